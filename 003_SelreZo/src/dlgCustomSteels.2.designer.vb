@@ -1,0 +1,65 @@
+Partial Class dlgCustomSteels
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ComboGroup As System.Windows.Forms.ComboBox
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents btnOk As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnInfo As System.Windows.Forms.Button
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents TabData As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageBOM As System.Windows.Forms.TabPage
+    Friend WithEvents txtDescr As System.Windows.Forms.TextBox
+    Friend WithEvents txtBOMPrefix As System.Windows.Forms.TextBox
+    Friend WithEvents txtPN As System.Windows.Forms.TextBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents lblPN As System.Windows.Forms.Label
+    Friend WithEvents ComboPNMode As System.Windows.Forms.ComboBox
+    Friend WithEvents ToggleBOM As System.Windows.Forms.CheckBox
+    Friend WithEvents TogglePNPrefix As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPageCustom As System.Windows.Forms.TabPage
+    Friend WithEvents GroupData As System.Windows.Forms.GroupBox
+    Friend WithEvents txtLength As System.Windows.Forms.TextBox
+    Friend WithEvents ComboMaterial As System.Windows.Forms.ComboBox
+    Friend WithEvents lblLen As System.Windows.Forms.Label
+    Friend WithEvents lblMaterial As System.Windows.Forms.Label
+    Friend WithEvents UltraToolTipManager As Infragistics.Win.UltraWinToolTip.UltraToolTipManager
+    Friend WithEvents btnTriBall As System.Windows.Forms.Button
+    Friend WithEvents btnCalcLen As System.Windows.Forms.Button
+    Friend WithEvents ErrorProvider As System.Windows.Forms.ErrorProvider
+    Friend WithEvents ComboCustomTitles As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboCustomValues As System.Windows.Forms.ComboBox
+    Friend WithEvents GridCustom As System.Windows.Forms.DataGridView
+    Friend WithEvents ToggleTriBall As System.Windows.Forms.CheckBox
+    Friend WithEvents PicPreview As System.Windows.Forms.PictureBox
+    Friend WithEvents ToggleAuthored As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupEnds As System.Windows.Forms.GroupBox
+    Friend WithEvents ToggleEnds As System.Windows.Forms.CheckBox
+    Friend WithEvents OptPosTop As System.Windows.Forms.RadioButton
+    Friend WithEvents OptPosLat As System.Windows.Forms.RadioButton
+    Friend WithEvents btnRot2 As System.Windows.Forms.Button
+    Friend WithEvents btnRot1 As System.Windows.Forms.Button
+    Friend WithEvents lblAngleE As System.Windows.Forms.Label
+    Friend WithEvents lblAngleS As System.Windows.Forms.Label
+    Friend WithEvents txtAngleEnd As System.Windows.Forms.TextBox
+    Friend WithEvents txtAngleStart As System.Windows.Forms.TextBox
+    Friend WithEvents ComboOrientEnd As System.Windows.Forms.ComboBox
+    Friend WithEvents ToggleEndSection As System.Windows.Forms.CheckBox
+    Friend WithEvents ComboOrientStart As System.Windows.Forms.ComboBox
+    Friend WithEvents ToggleStartSection As System.Windows.Forms.CheckBox
+    Friend WithEvents ToggleCreateJTAttach As System.Windows.Forms.CheckBox
+    Friend WithEvents PopupContainerEnds As Infragistics.Win.Misc.UltraPopupControlContainer
+    Friend WithEvents dropBtnEnds As Infragistics.Win.Misc.UltraDropDownButton
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents ComboRound As System.Windows.Forms.ComboBox
+    Friend WithEvents UltraListViewSteels As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents dropBtnSteels As Infragistics.Win.Misc.UltraDropDownButton
+    Friend WithEvents PopupContainerSteels As Infragistics.Win.Misc.UltraPopupControlContainer
+    Friend WithEvents ComboElement As System.Windows.Forms.ComboBox
+    Friend WithEvents btnTop2 As System.Windows.Forms.Button
+    Friend WithEvents BtnTop1 As System.Windows.Forms.Button
+    Friend WithEvents btnTop As System.Windows.Forms.Button
+    Friend WithEvents ToolView As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripDropDownView As System.Windows.Forms.ToolStripDropDownButton
+
+End Class

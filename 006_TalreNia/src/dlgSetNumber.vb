@@ -1,0 +1,96 @@
+Public Class dlgSetNumber
+
+    Public Sub New()
+
+        ' Questa chiamata è richiesta dalla finestra di progettazione.
+        Utils.setActiveLanguage()
+        InitializeComponent()
+
+        ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
+
+    End Sub
+
+    Private Sub dlgSetNumber_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+
+        ' Shares the "Dialog" settings with dlgReserveNumbers, so position and selected indexes
+        ' carry over between the two dialogs.
+        Me.Top = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Top", Me.Top))
+        Me.Left = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Left", Me.Left))
+
+
+        PopulateComboProject(Me.ComboProject)
+        PopulateComboSerials(Me.ComboSerial)
+
+        Dim pIndex As Integer = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "ProjectIndex", 0))
+        If Me.ComboProject.Items.Count > 0 And Me.ComboProject.Items.Count > pIndex Then
+            Me.ComboProject.SelectedIndex = pIndex
+        ElseIf Me.ComboProject.Items.Count > 0 Then
+            Me.ComboProject.SelectedIndex = 0
+        End If
+
+        Dim sIndex As Integer = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "SerialIndex", 0))
+        If Me.ComboSerial.Items.Count > 0 And Me.ComboSerial.Items.Count > sIndex Then
+            Me.ComboSerial.SelectedIndex = sIndex
+        ElseIf Me.ComboSerial.Items.Count > 0 Then
+            Me.ComboSerial.SelectedIndex = 0
+        End If
+
+    End Sub
+
+    Private Sub ComboCategory_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboProject.SelectedIndexChanged
+
+        UpdateNumber()
+
+    End Sub
+
+    Private Sub ComboType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSerial.SelectedIndexChanged
+
+        UpdateNumber()
+
+    End Sub
+
+    Private Sub UpdateNumber()
+
+        Dim numProgetto As ComboNumbering = Me.ComboProject.SelectedItem
+        Dim numTitolo As ComboNumbering = Me.ComboSerial.SelectedItem
+
+        If numProgetto IsNot Nothing And numTitolo IsNot Nothing Then
+
+            ' The allowed range runs from the series start up to the current count, so the counter
+            ' can only be set back. For example, start 1 and count 57 give the range 1 to 57, with
+            ' 57 preselected. A count of zero or less falls back to the start.
+            Dim fine As Integer = DataUtils.GetSerialNumberStart(numTitolo.Name)
+            Dim inizio As Integer = DataUtils.GetSerialNumberCount(numProgetto.Name, numTitolo.Name)
+            If inizio <= 0 Then
+                inizio = fine
+            End If
+
+            Dim strSerial As String = GetSerialNumberString(numProgetto.Name, numTitolo.Name)
+            Me.ComboSerial.Tag = Val(strSerial)
+
+            ' Reads NumQuantity.Value as left by the previous selection, before the range and
+            ' value are reset below.
+            Me.txtNumberNext.Text = numProgetto.Number & TalreNia.GetSerialNumberCount(numProgetto.Name, numTitolo.Name, Me.NumQuantity.Value)
+
+            Me.NumQuantity.Maximum = inizio
+            Me.NumQuantity.Minimum = fine
+            ' No ValueChanged handler exists here, so this assignment does not re-enter
+            ' UpdateNumber.
+            Me.NumQuantity.Value = inizio
+        End If
+
+    End Sub
+
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+
+        Dim numProgetto As ComboNumbering = Me.ComboProject.SelectedItem
+        Dim numTitolo As ComboNumbering = Me.ComboSerial.SelectedItem
+
+        ' For a value of 12 the note reads "ReducedValue to12".
+        SetFileNumbering(numProgetto.Name, numTitolo.Name, Me.NumQuantity.Value, "ReducedValue to" & Me.NumQuantity.Value)
+
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+
+    End Sub
+End Class

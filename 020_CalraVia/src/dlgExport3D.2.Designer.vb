@@ -1,0 +1,57 @@
+Partial Class dlgExport3D
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ListFormat As System.Windows.Forms.CheckedListBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDir As System.Windows.Forms.TextBox
+    Friend WithEvents ToggleKeepInNativeFolder As System.Windows.Forms.CheckBox
+    Friend WithEvents BtnBrowse As System.Windows.Forms.Button
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents tLblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents btnExport As System.Windows.Forms.Button
+    Friend WithEvents btnInfo As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents TabWRML As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents ToggleVRML2 As CheckBox
+    Friend WithEvents OptionVRML_MAC As RadioButton
+    Friend WithEvents OptionVRML_UNIX As RadioButton
+    Friend WithEvents OptionVRML_PC As RadioButton
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents ToggleVRMLLights As CheckBox
+    Friend WithEvents ToggleVRMLCamera As CheckBox
+    Friend WithEvents ToggleVRMLGZIP As CheckBox
+    Friend WithEvents ToggleVRMLMinFile As CheckBox
+    Friend WithEvents ToggleVRMLGroupBymaterial As CheckBox
+    Friend WithEvents ToggleVRMLConvex As CheckBox
+    Friend WithEvents ToggleVRMLBackground As CheckBox
+    Friend WithEvents ToggleVRMLImagesDirectory As CheckBox
+    Friend WithEvents ToggleVRMLTextures As CheckBox
+    Friend WithEvents lblPixelSquare As Label
+    Friend WithEvents lblImagesTo As Label
+    Friend WithEvents lblConvert As Label
+    Friend WithEvents txtPixel As TextBox
+    Friend WithEvents ToggleVRMLList As CheckBox
+    Friend WithEvents ToggleVRMLRedimPixel As CheckBox
+    Friend WithEvents lblQuality As Label
+    Friend WithEvents txtQuality As TextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents ToggleSTLInBinary As CheckBox
+    Friend WithEvents OptionSTL_MAC As RadioButton
+    Friend WithEvents OptionSTL_UNIX As RadioButton
+    Friend WithEvents OptionSTL_PC As RadioButton
+    Friend WithEvents Label10 As Label
+    Friend WithEvents OptionIGESExportCurves As RadioButton
+    Friend WithEvents OptionIGESExportTrimSurf As RadioButton
+    Friend WithEvents OptionIGESExportSolid As RadioButton
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents ToggleIGESExportNURBS As CheckBox
+    Friend WithEvents TabFormat As TabControl
+    Friend WithEvents TabPage3 As TabPage
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class dlgAssembly
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,56 @@
+Partial Class dlgAssembly
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents OptScrew3 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew8 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew7 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew6 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew11 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew10 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew9 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew14 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew13 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptScrew12 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWasher1_7 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWasher1_2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWasher1_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWasher1_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut5 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut7 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut1 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut6 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut8 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut4 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptNut0 As System.Windows.Forms.RadioButton
+    Friend WithEvents PopUpContainerScrew As Infragistics.Win.Misc.UltraPopupControlContainer
+    Friend WithEvents PopupContainerWasher1 As Infragistics.Win.Misc.UltraPopupControlContainer
+    Friend WithEvents PopuplContainerNut As Infragistics.Win.Misc.UltraPopupControlContainer
+    Friend WithEvents PicWasher2 As System.Windows.Forms.PictureBox
+    Friend WithEvents ImageListHoles As System.Windows.Forms.ImageList
+    Friend WithEvents GroupBoxHoles1 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblLastHole As System.Windows.Forms.Label
+    Friend WithEvents lblInterHole As System.Windows.Forms.Label
+    Friend WithEvents ComboToll1 As System.Windows.Forms.ComboBox
+    Friend WithEvents dropBtnHole3 As Infragistics.Win.Misc.UltraDropDownButton
+    Friend WithEvents dropBtnHole2 As Infragistics.Win.Misc.UltraDropDownButton
+    Friend WithEvents lblFirstHole As System.Windows.Forms.Label
+    Friend WithEvents dropBtnHole1 As Infragistics.Win.Misc.UltraDropDownButton
+    Friend WithEvents GroupBoxLastHole As System.Windows.Forms.GroupBox
+    Friend WithEvents OptLastHole3 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptLastHole2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptLastHole1 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptLastHole0 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBoxInterHole As System.Windows.Forms.GroupBox
+    Friend WithEvents OptInterHole2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptInterHole1 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptInterHole0 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBoxFirstHole As System.Windows.Forms.GroupBox
+    Friend WithEvents OptFirstHole2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptFirstHole1 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptFirstHole0 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupWasher2 As System.Windows.Forms.GroupBox
+    Friend WithEvents OptWasher2_7 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWasher2_2 As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWasher2_1 As System.Windows.Forms.RadioButton
+End Class
