@@ -1,0 +1,16 @@
+Imports IPROGetICOpenDialogs
+Imports Xunit
+
+Public Class OpenDialogsTests
+
+    <Fact>
+    Public Sub ToolsRunWhenNoOtherDialogIsOpen()
+        Dim key = SuiteKey()
+        key.SetValue("EnableMultiDialogs", 1)
+        Assert.True(New GetICOpenWindows().AreAllDialogsClosed(Process.GetCurrentProcess().Id))
+
+        key.DeleteValue("EnableMultiDialogs", False)
+        Assert.True(New GetICOpenWindows().AreAllDialogsClosed(Process.GetCurrentProcess().Id))
+    End Sub
+
+End Class
