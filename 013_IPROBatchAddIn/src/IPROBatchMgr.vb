@@ -787,7 +787,7 @@ Public Class IPROBatchMgr
                                             ' entirely.
                                             Do While File.Exists(strResultFile) = True
                                                 Application.DoEvents()
-                                                newStopWatch.Start()
+                                                newStopWatch.Restart()
                                                 Do
                                                 Loop Until newStopWatch.ElapsedMilliseconds > 200
                                                 newStopWatch.Stop()
@@ -977,7 +977,7 @@ Public Class IPROBatchMgr
                 ' sheets, colors, layers, same folder, only joined file, extension, folder, ignore
                 ' scale, join mode, join row/col, join sheets, scale, scale by view scale, sheet
                 ' list, temp folder, IC prefix, scale by view name, view name, overwrite.
-                cES.TypeName = Val(cStreamReader.ReadLine())
+                cES.TypeName = cStreamReader.ReadLine()
                 cES.Enabled = cStreamReader.ReadLine()
                 cES.Type = Val(cStreamReader.ReadLine())
                 cES.CurveType = Val(cStreamReader.ReadLine())
@@ -1300,9 +1300,10 @@ Public Class IPROBatchMgr
                                         Try
 
                                             Dim sJS As String
-                                            ' strFileName and strFolderPath still hold the values
-                                            ' of the last exported sheet. The joined file is named
-                                            ' after the drawing and placed where that sheet went.
+                                            ' The joined file is named after the drawing and placed
+                                            ' in this setting's folder (beside the drawing when it
+                                            ' exports into the same folder).
+                                            strFolderPath = If(cES.ExportInTheSameFolder, System.IO.Path.GetDirectoryName(strNextLine), cES.FolderName)
                                             sJS = joinSheetFiles(cES.FileExtension, cES.TEMPFolder, strFileName, cES.JoinMode, cES.JoinRowCol)
                                             If sJS <> "" Then
 
@@ -1739,7 +1740,7 @@ EndFunction:
             stParamExport.bStepKeepInNativeFolder = cStreamReader.ReadLine
             stParamExport.iStepVersion = Val(cStreamReader.ReadLine)
             stParamExport.bStepFixElementNames = cStreamReader.ReadLine
-            stParamExport.iStepUnit = Val(cStreamReader.ReadLine)
+            stParamExport.iStepUnit = [Enum].Parse(GetType(eZSTEPExportUnit), cStreamReader.ReadLine)
 
             '******************* IGES EXPORT
             stParamExport.bIGESEnabled = cStreamReader.ReadLine
@@ -1923,6 +1924,8 @@ EndFunction:
         End If
 
         If stParamExport.bIGESEnabled Then
+            uModel = eZModelType.Z_MODEL_IGES
+            strExtension = ".igs"
             studioAppSetups.IgesExportSetup.AllSurfaceAsNurbs = stParamExport.bIGESNurbs
             studioAppSetups.IgesExportSetup.CustomizationFavor = stParamExport.iIGESCustom
             ' Precedence is solid, then trimmed surface, otherwise curves.
@@ -1983,7 +1986,7 @@ EndFunction:
             studioAppSetups.WrlExportSetup.OutputLights = stParamExport.bVRMLLights
             studioAppSetups.WrlExportSetup.OutputTextureData = stParamExport.bVRMLTextures
             studioAppSetups.WrlExportSetup.OutputTextureImage = stParamExport.bVRMLImagesDirectory
-            studioAppSetups.WrlExportSetup.OutputTextureManifest = stParamExport.bVRMLTextures
+            studioAppSetups.WrlExportSetup.OutputTextureManifest = stParamExport.bVRMLList
             studioAppSetups.WrlExportSetup.ResizeImage = stParamExport.bVRMLRedimPixel
             studioAppSetups.WrlExportSetup.TextureConvertType = stParamExport.iVRMLConvert
             studioAppSetups.WrlExportSetup.VRML20 = Not stParamExport.bVRML2
@@ -2018,8 +2021,8 @@ EndFunction:
             If ExportElement(cIZElm, strSceneName, stParamExport.bOBJKeepInNativeFolder, stParamExport.strOBJDir, uModel, strExtension, strExportedFile) Then
                 AddMessageToReport(Now & "     " & strSceneName & " exported as " & strExtension)
                 If strExportedFile <> "" Then
-                    If File.Exists(strExportedFile) Then
-                        FixOBJMaterialPath(strExportedFile)
+                    If File.Exists(strExportedFile & strExtension) Then
+                        FixOBJMaterialPath(strExportedFile & strExtension)
                     End If
 
                 End If
@@ -2262,7 +2265,7 @@ EndFunction:
                             Try
                                 studioElement = studioSceneDoc.ImportModel(strLine, False)
                             Catch ex As Exception
-                                AddMessageToReport(Now() & "    Error Importing: :" & strOutputFolder)
+                                AddMessageToReport(Now() & "    Error Importing: :" & strLine)
                             End Try
                         End If
 
