@@ -1,5 +1,5 @@
 /* Stand-in for the Windows DLL functions the parts declare (user32, shell32, winspool.drv, mpr).
-   Linux has no Win32 windows, printers spooler or network drives: each call returns at once with
+   Linux has no Win32 windows or network drives: each call returns at once with
    the plain result a desktop without such things would give, so the callers go on. */
 #include <stdint.h>
 #include <string.h>
@@ -23,9 +23,19 @@ int EnumWindows(ENUMPROC proc, int lParam) { return 1; }
 /* shell32: nobody listens for association changes. */
 void SHChangeNotify(int eventId, int flags, intptr_t item1, intptr_t item2) { }
 
-/* winspool: a printer opens and its properties "dialog" closes at once with OK. */
-int OpenPrinterA(const char *name, int64_t *handle, void *defaults) { if (handle) *handle = 1; return name != 0; }
-int ClosePrinter(int64_t handle) { return 1; }
+/* winspool: the printers are CUPS's (libcups, loaded when first needed). A printer opens when CUPS
+   has a destination of that name; its properties "dialog" closes at once with OK. */
+#include <dlfcn.h>
+int64_t OpenPrinterA(const char *name, int64_t *handle, void *defaults) {
+    void *cups = name ? dlopen("libcups.so.2", RTLD_LAZY) : 0;
+    void *(*getDest)(void *, const char *, const char *) = cups ? dlsym(cups, "cupsGetNamedDest") : 0;
+    void (*freeDests)(int, void *) = cups ? dlsym(cups, "cupsFreeDests") : 0;
+    void *dest = getDest ? getDest(0, name, 0) : 0;
+    if (dest && freeDests) freeDests(1, dest);
+    if (handle) *handle = dest ? 1 : 0;
+    return dest != 0;
+}
+int64_t ClosePrinter(int64_t handle) { return 1; }
 int PrinterProperties(int hWnd, int hPrinter) { return 1; }
 
 /* mpr: no drive is mapped to a network share (ERROR_NOT_CONNECTED). */
