@@ -1,0 +1,295 @@
+' Part of the IronCAD stand-in (see Program.vb): a component of a shape in the old automation API.
+' One class plays every component type: it holds variables (Variable(id[, index])), the shapes under
+' its owner (Shapes), a profile (Profile), the curves of a path or line component (SetStartPoint,
+' AddLineTo, ...), and passes parameter-set calls on to its owner.
+Public Class HostComponent
+
+    Public Property Owner As HostShape
+    Public Property [Type] As Integer
+    ''' <summary>Variables by "id" or "id:index", in the order they were first used.</summary>
+    Public ReadOnly Vars As New List(Of HostVariable)
+    ''' <summary>Curves of a path: each call recorded as its name and arguments.</summary>
+    Public ReadOnly Curves As New List(Of HostCurve)
+    Private m_profile As HostShape
+    Private m_construction As Object = 0
+
+    Public Sub New(owner As HostShape, compType As Integer)
+        Me.Owner = owner
+        Me.Type = compType
+    End Sub
+
+    Public Function FindVariable(id As Integer, Optional index As Integer = 0) As HostVariable
+        For Each v In Vars
+            If v.Id = id AndAlso v.Index = index Then Return v
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The variable id (index for variable components); made when first used.</summary>
+    Public Function Variable(id As Object, Optional index As Object = 0) As HostVariable
+        Dim i As Integer = CInt(id), k As Integer = If(index Is Nothing, 0, CInt(index))
+        Dim v As HostVariable = FindVariable(i, k)
+        If v Is Nothing Then
+            v = New HostVariable With {.Id = i, .Index = k}
+            Vars.Add(v)
+        End If
+        Return v
+    End Function
+
+    Public Function GetDouble(id As Integer, Optional def As Double = 0) As Double
+        Dim v As HostVariable = FindVariable(id)
+        If v Is Nothing OrElse v.Value Is Nothing Then Return def
+        Return v.AsDouble
+    End Function
+
+    Public Sub SetValue(id As Integer, value As Object)
+        Variable(id).Value = value
+    End Sub
+
+    Public ReadOnly Property Application As HostApp
+        Get
+            Return Owner.Application
+        End Get
+    End Property
+
+    Public ReadOnly Property Page As HostDoc
+        Get
+            Return Owner.Page
+        End Get
+    End Property
+
+    ''' <summary>The shapes under the owner; Add creates one of the given type.</summary>
+    Public ReadOnly Property Shapes(Optional shapeType As Object = Nothing) As HostShapeList
+        Get
+            Return New HostShapeList(Owner, If(shapeType Is Nothing OrElse Not IsNumeric(shapeType), -1, CInt(shapeType)))
+        End Get
+    End Property
+
+    ''' <summary>The profile (sketch) of a profile component, made when first asked for.</summary>
+    Public Property Profile As HostShape
+        Get
+            If m_profile Is Nothing Then
+                m_profile = New HostShape(Owner.Doc, "profile", "Profile", -1) With {.Parent = Owner, .HolderComponent = Me}
+            End If
+            Return m_profile
+        End Get
+        Set(value As HostShape)
+            m_profile = value
+        End Set
+    End Property
+
+    Public ReadOnly Property HasProfile As Boolean
+        Get
+            Return m_profile IsNot Nothing
+        End Get
+    End Property
+
+    Public Property Construction As Object
+        Get
+            Return m_construction
+        End Get
+        Set(value As Object)
+            m_construction = value
+        End Set
+    End Property
+
+    Public ReadOnly Property NumberOfCurves As Integer
+        Get
+            Return Curves.Count
+        End Get
+    End Property
+
+    Public Sub Record(name As String, ParamArray args() As Object)
+        Curves.Add(New HostCurve With {.Kind = name, .Args = args.Select(Function(a) Convert.ToDouble(a)).ToArray()})
+    End Sub
+
+    Public Sub SetStartPoint(x As Double, y As Double, Optional z As Object = Nothing)
+        Record("start", x, y)
+    End Sub
+
+    Public Sub AddLineTo(x As Double, y As Double, Optional z As Object = Nothing)
+        Record("line", x, y)
+    End Sub
+
+    Public Sub AddArcTo(x As Double, y As Double, Optional bulge As Double = 0)
+        Record("arc", x, y, bulge)
+    End Sub
+
+    Public Sub AddFilletAt(vertex As Double, radius As Double)
+        Record("fillet", vertex, radius)
+    End Sub
+
+    Public Sub AddEllipse(x As Double, y As Double, r1 As Double, Optional r2 As Object = Nothing, Optional angle As Object = Nothing)
+        If r2 Is Nothing Then
+            Record("circle", x, y, r1)
+        Else
+            Record("ellipse", x, y, r1, CDbl(r2), If(angle Is Nothing, 0, CDbl(angle)))
+        End If
+    End Sub
+
+    Public Sub SetMatchPoint(a As Double, b As Double)
+        Record("match", a, b)
+    End Sub
+
+    ''' <summary>The surface finish of the owner shape.</summary>
+    Public ReadOnly Property SurfaceFinish As HostFinish
+        Get
+            Return Owner.Finish
+        End Get
+    End Property
+
+    Public Sub InsertShape(shape As Object, ParamArray more() As Object)
+        Dim s As HostShape = TryCast(shape, HostShape)
+        If s IsNot Nothing Then s.MoveTo(Owner)
+    End Sub
+
+    Public Sub InsertSection(n As Object)
+        Record("section", CDbl(n))
+    End Sub
+
+    Public Sub Update(Optional flag As Object = Nothing)
+        Owner.Update(flag)
+    End Sub
+
+    Public Property SheetThickness As Double
+        Get
+            Return Owner.SheetThickness
+        End Get
+        Set(value As Double)
+            Owner.SheetThickness = value
+        End Set
+    End Property
+
+    ' Parameter sets: passed on to the owner shape.
+    Public ReadOnly Property NumberOfParameters As Integer
+        Get
+            Return Owner.NumberOfParameters
+        End Get
+    End Property
+
+    Public Function GetParameterAt(i As Integer) As Integer
+        Return Owner.GetParameterAt(i)
+    End Function
+
+    Public Property ParameterName(handle As Integer) As String
+        Get
+            Return Owner.ParameterName(handle)
+        End Get
+        Set(value As String)
+            Owner.ParameterName(handle) = value
+        End Set
+    End Property
+
+    Public Property ParameterValue(handle As Integer) As Object
+        Get
+            Return Owner.ParameterValue(handle)
+        End Get
+        Set(value As Object)
+            Owner.ParameterValue(handle) = value
+        End Set
+    End Property
+
+    Public Property ParameterExpression(handle As Integer) As String
+        Get
+            Return Owner.ParameterExpression(handle)
+        End Get
+        Set(value As String)
+            Owner.ParameterExpression(handle) = value
+        End Set
+    End Property
+
+    Public Property ParameterNotes(handle As Integer) As String
+        Get
+            Return Owner.ParameterNotes(handle)
+        End Get
+        Set(value As String)
+            Owner.ParameterNotes(handle) = value
+        End Set
+    End Property
+
+    Public Property ParameterType(handle As Integer) As Integer
+        Get
+            Return Owner.ParameterType(handle)
+        End Get
+        Set(value As Integer)
+            Owner.ParameterType(handle) = value
+        End Set
+    End Property
+
+    Public Function CreateNewParameter(paramType As Object, name As String, Optional value As Object = Nothing) As Integer
+        Return Owner.CreateNewParameter(paramType, name, value)
+    End Function
+
+    Public Sub DeleteParameter(handle As Integer)
+        Owner.DeleteParameter(handle)
+    End Sub
+End Class
+
+''' <summary>One recorded curve call of a path: its kind and arguments.</summary>
+Public Class HostCurve
+    Public Property Kind As String
+    Public Property Args As Double()
+End Class
+
+''' <summary>The surface finish of a shape: colour, transparency, texture and its projection.</summary>
+Public Class HostFinish
+    Public Property SurfaceColor As Integer = &HC0C0C0
+    Public Property Transparency As Double
+    Public Property TextureFile As String = ""
+    Public Property Color As Integer
+        Get
+            Return SurfaceColor
+        End Get
+        Set(value As Integer)
+            SurfaceColor = value
+        End Set
+    End Property
+
+    Public Property ProjectionType(Optional i As Integer = 1) As Object
+        Get
+            Return Projection("type", i)
+        End Get
+        Set(value As Object)
+            SetProjection("type", i, value)
+        End Set
+    End Property
+
+    Public Property ProjectionWidth(Optional i As Integer = 1) As Object
+        Get
+            Return Projection("width", i)
+        End Get
+        Set(value As Object)
+            SetProjection("width", i, value)
+        End Set
+    End Property
+
+    Public Property ProjectionHeight(Optional i As Integer = 1) As Object
+        Get
+            Return Projection("height", i)
+        End Get
+        Set(value As Object)
+            SetProjection("height", i, value)
+        End Set
+    End Property
+
+    Public ReadOnly Texture As New Dictionary(Of String, Object)
+
+    Private Function Projection(key As String, i As Integer) As Object
+        Dim v As Object = Nothing
+        Texture.TryGetValue(key & i, v)
+        Return v
+    End Function
+
+    Private Sub SetProjection(key As String, i As Integer, value As Object)
+        Texture(key & i) = value
+    End Sub
+
+    Public Sub CreateTexture(file As String)
+        TextureFile = file
+    End Sub
+
+    Public Sub RemoveTexture()
+        TextureFile = ""
+        Texture.Clear()
+    End Sub
+End Class

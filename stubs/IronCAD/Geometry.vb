@@ -1,0 +1,59 @@
+' Part of the IronCAD stand-in (see Program.vb): plain geometry. Elements are their boxes (sizebox
+' through the global transform): a ray hits a box, two parts interfere when their boxes overlap.
+Public Module Geometry
+
+    ''' <summary>One ray hit: the element, the point where the ray enters its box, the box face's normal.</summary>
+    Public Class RayHit
+        Public Property Element As HostShape
+        Public Property Point As Double()
+        Public Property Normal As Double()
+        Public Property Distance As Double
+    End Class
+
+    ''' <summary>The elements with a sizebox whose boxes the ray (widened by radius) meets, nearest first.</summary>
+    Public Function RayTest(doc As HostDoc, p() As Double, d() As Double, Optional radius As Double = 0, Optional ignore As HostShape = Nothing) As List(Of RayHit)
+        Dim hits As New List(Of RayHit)
+        d = MathUtil.Normalize(d)
+        For Each e In doc.AllElements()
+            If e.Suppressed OrElse e.Hidden OrElse e Is ignore Then Continue For
+            Dim sz() As Double = e.Size
+            If sz(0) <= 0 AndAlso sz(1) <= 0 AndAlso sz(2) <= 0 Then Continue For
+            Dim b() As Double = e.BoundingBox()
+            Dim tMin As Double = Double.MinValue, tMax As Double = Double.MaxValue, axis As Integer = -1, sign As Double = 0
+            Dim miss As Boolean = False
+            For k As Integer = 0 To 2
+                Dim lo As Double = b(k) - radius, hi As Double = b(k + 3) + radius
+                If Math.Abs(d(k)) < 1.0E-15 Then
+                    If p(k) < lo OrElse p(k) > hi Then miss = True
+                Else
+                    Dim t1 As Double = (lo - p(k)) / d(k), t2 As Double = (hi - p(k)) / d(k)
+                    Dim s As Double = -1
+                    If t1 > t2 Then
+                        Dim t As Double = t1 : t1 = t2 : t2 = t : s = 1
+                    End If
+                    If t1 > tMin Then tMin = t1 : axis = k : sign = s
+                    If t2 < tMax Then tMax = t2
+                End If
+            Next
+            If miss OrElse tMax < Math.Max(tMin, 0) Then Continue For
+            Dim t0 As Double = Math.Max(tMin, 0)
+            Dim n() As Double = {0, 0, 0}
+            If axis >= 0 Then n(axis) = sign Else n = {-d(0), -d(1), -d(2)}
+            hits.Add(New RayHit With {.Element = e, .Distance = t0, .Normal = n,
+                     .Point = {p(0) + d(0) * t0, p(1) + d(1) * t0, p(2) + d(2) * t0}})
+        Next
+        Return hits.OrderBy(Function(h) h.Distance).ToList()
+    End Function
+
+    ''' <summary>True when the two boxes overlap with a positive volume.</summary>
+    Public Function Interfere(a As HostShape, b As HostShape) As Boolean
+        If a Is Nothing OrElse b Is Nothing OrElse a Is b Then Return False
+        Dim ba() As Double = a.BoundingBox(), bb() As Double = b.BoundingBox()
+        If ba Is Nothing OrElse bb Is Nothing Then Return False
+        For k As Integer = 0 To 2
+            If Math.Min(ba(k + 3), bb(k + 3)) - Math.Max(ba(k), bb(k)) <= 1.0E-12 Then Return False
+        Next
+        Return True
+    End Function
+
+End Module
