@@ -7,5 +7,13 @@ csharp -e "
 var suite = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\Prirevo\\IronPROXT\");
 suite.SetValue(\"ApplDir\", @\"$ROOT/\");
 suite.SetValue(\"PrefsDir\", @\"$ROOT/Prefs\");
+// IronCAD's installer: the version the suite looks for, and its install folder (stubs/IronCAD,
+// whose Bin is the suite's bin/ with IronCAD.exe).
+Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\\IronCAD\\New User Settings\\IRONCAD 19.0\").Close();
+var ic = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Directories\");
+ic.SetValue(\"Install\", @\"$ROOT/stubs/IronCAD/\");
+ic.SetValue(\"Working\", @\"$ROOT/\");
+Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\").Close();
 print(\"registry set for $ROOT\");
 "
+ln -sfn ../../bin "$ROOT/stubs/IronCAD/Bin"
