@@ -898,6 +898,48 @@ Namespace WW.Cad.Model.Entities
                 w.Write(c.Key, c.Value)
             Next
         End Sub
+
+        ''' <summary>Draws the kept types a drawing shows: POLYLINE (from its VERTEX), ATTRIB, SOLID and TRACE.</summary>
+        Friend Overrides Sub AddGeometry(ByVal s As DrawableSet, ByVal m As Matrix4D, ByVal iParentColor As Short, ByVal iDepth As Integer)
+            Select Case EntityType
+                Case "POLYLINE"
+                    Dim iFlags = 0
+                    For Each c In Codes
+                        If c.Key = 70 Then iFlags = I(c.Value)
+                    Next
+                    If (iFlags And (16 Or 64)) <> 0 Then Exit Sub
+                    Dim p As New DxfLwPolyline With {.Layer = Layer, .Color = Color, .Closed = (iFlags And 1) = 1}
+                    For Each f In Followers
+                        If f.EntityType = "VERTEX" Then
+                            For Each c In CType(f, DxfRawEntity).Codes
+                                If c.Key = 10 OrElse c.Key = 20 OrElse c.Key = 42 Then p.ReadCode(c.Key, c.Value)
+                            Next
+                        End If
+                    Next
+                    p.AddGeometry(s, m, iParentColor, iDepth)
+                Case "ATTRIB"
+                    Dim t As New DxfText With {.Layer = Layer, .Color = Color}
+                    For Each c In Codes
+                        If c.Key = 70 AndAlso (I(c.Value) And 1) = 1 Then Exit Sub
+                        ' ATTRIB keeps its vertical alignment in 74 (73 is the field length).
+                        If c.Key = 74 Then
+                            t.ReadCode(73, c.Value)
+                        ElseIf c.Key <> 73 AndAlso c.Key <> 7 Then
+                            t.ReadCode(c.Key, c.Value)
+                        End If
+                    Next
+                    t.AddGeometry(s, m, iParentColor, iDepth)
+                Case "SOLID", "TRACE"
+                    Dim q(3) As Point3D
+                    Dim bFourth = False
+                    For Each c In Codes
+                        If c.Key >= 10 AndAlso c.Key <= 33 AndAlso c.Key Mod 10 <= 3 Then ReadCoord(q(c.Key Mod 10), 10 + c.Key Mod 10, c.Key, c.Value)
+                        If c.Key = 13 Then bFourth = True
+                    Next
+                    If Not bFourth Then q(3) = q(2)
+                    s.AddPolyline(m, New List(Of Point3D) From {q(0), q(1), q(3), q(2)}, True, ResolveColor(s, iParentColor))
+            End Select
+        End Sub
     End Class
 
 End Namespace
