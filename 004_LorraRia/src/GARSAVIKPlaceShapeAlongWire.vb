@@ -3,6 +3,7 @@ Option Explicit On
 Imports System.Windows.Forms
 Imports interop
 Imports LorraRia.Utils
+Imports GARSAVIKUnits = IPROMain.IPROUnits
 
 ''' <summary>
 ''' Class that provides the tools to place an object along a wire 

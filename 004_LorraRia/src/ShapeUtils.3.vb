@@ -2,7 +2,7 @@ Option Explicit On
 Imports System.Runtime.InteropServices
 
 Imports TalreNia
-Imports GARSAVIKMain
+Imports GARSAVIKLic = IPROMain.IPROLic
 Imports GARSAVIKGetICOpenDialogs
 Imports ICAOCommon
 Imports interop.ICApiIronCAD

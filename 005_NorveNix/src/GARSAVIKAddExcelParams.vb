@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
-Imports GARSAVIKMain
-Imports GARSAVIKMain.GARSAVIKLic.LicenseAddinType
+Imports GARSAVIKLic = IPROMain.IPROLic
+Imports IPROMain.IPROLic.LicenseAddinType
 Imports interop.ICApiIronCAD
 
 <Guid("BDE74E7F-3D98-46E4-9D52-1830C54F4F5D"), _

@@ -3,12 +3,12 @@ Imports VB = Microsoft.VisualBasic
 
 
 Partial Public Class PShape
-    Inherits ZALRIDORCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
 
 
     Public Sub OnDragDropCreateBossThreadType1(ByVal pDragDropHook As Object)
-        Dim cGARSAVIKCmd As New GARSAVIKMain.GARSAVIKLic() 'verifica la licenza
+        Dim cGARSAVIKCmd As New IPROMain.IPROLic() 'verifica la licenza
         Dim numLicenze As Long = 0
         Dim nLicenza As Long = 0
         Dim bLicenzaOK As Boolean = False
@@ -39,9 +39,9 @@ Partial Public Class PShape
         If cGARSAVIKCmd.IsIronCADAddinVersion Then
             cGARSAVIKCmd.SilentMode = False
             Select Case cGARSAVIKCmd.VerifyIronCADAddInLicense(m_cIZBaseApp)
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.iIroncadLiteLicense
+                Case IPROMain.IPROLic.LicenseAddinType.iIroncadLiteLicense
                     bLicenzaOK = True
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.iIroncadProLicense
+                Case IPROMain.IPROLic.LicenseAddinType.iIroncadProLicense
                     bLicenzaOK = True
             End Select
         Else

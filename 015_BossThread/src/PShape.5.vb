@@ -2,7 +2,7 @@ Imports System.Math
 Imports IronCADCOMInterop
 
 Partial Public Class PShape
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
     'BossThread Interface Public Functions
     Private Function getTaperReshape(ByVal objShape As Object) As Double

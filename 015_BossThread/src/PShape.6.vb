@@ -9,7 +9,7 @@ Imports IPROMain.IPROSupportedSolidWorksStandards
 
 
 Partial Public Class PShape
-	Implements IC2DProjectedThreads
+	Inherits IC2DProjectedThreads
 
 	'm_dblD Holds the value of the Thread diameters
 

@@ -1,8 +1,8 @@
 Imports System.Runtime.InteropServices
 
 Imports System.Windows.Forms
-Imports ZALRIDORCommon
-Imports ZALRIDORCommon.UnitUtils
+Imports ICAOCommon
+Imports ICAOCommon.UnitUtils
 Imports interop.ICApiIronCAD
 Imports IronCADCOMInterop
 

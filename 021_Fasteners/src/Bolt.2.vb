@@ -6,7 +6,7 @@ Imports ICADConverter
 Imports VB = Microsoft.VisualBasic
 
 Partial Public Class Bolt
-	Implements ICAOCommon.IC2DProjectedThreads
+	Inherits ICAOCommon.IC2DProjectedThreads
 	
 	#Region "Constants and Variables"
 		#Region "Private Constants"
@@ -105,7 +105,7 @@ Partial Public Class Bolt
         ''' <summary>
         ''' This adds a compound shape to the parent's shape history and builds the bolt in it.
         ''' </summary>
-        Public Function Create(ByVal objParent As Object) As Object Implements ICAOCommon.IC2DProjectedThreads.Create
+        Public Function Create(ByVal objParent As Object) As Object
             Dim DocUtils As ICAOCommon.SceneUtils
             Dim objCurrentShapeHistory As Object
             
@@ -127,7 +127,7 @@ Partial Public Class Bolt
         ''' This rebuilds the shape from the table row for the current size and length, then
         ''' refreshes the BOM data.
         ''' </summary>
-        Public Function CreateInPart(ByRef objShape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.CreateInPart
+        Public Function CreateInPart(ByRef objShape As Object) As Boolean
             Dim strData() As String = Nothing
             Dim strCodice As String = ""
 
@@ -220,7 +220,7 @@ Partial Public Class Bolt
         ''' This rebuilds the bolt at a new size while keeping its length and refreshes its BOM
         ''' data.
         ''' </summary>
-        Public Function ChangeMeasure(ByRef objShape As Object, ByVal strNewMeasure As String) As Boolean Implements ICAOCommon.IC2DProjectedThreads.ChangeMeasure
+        Public Function ChangeMeasure(ByRef objShape As Object, ByVal strNewMeasure As String) As Boolean
             Dim strData() As String = Nothing
 
             If GetData(objShape) Then

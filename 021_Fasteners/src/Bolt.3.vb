@@ -8,7 +8,7 @@ Imports Microsoft.Win32
 #End Region
 
 Partial Public Class Bolt
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
 
 #Region "Variables"

@@ -4,7 +4,7 @@ Option Explicit On
 Imports ICAOCommon.UnitUtils
 Imports ICAOCommon.KeyUtils
 Partial Public Class Bolt
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
     ''' <summary>
     ''' Reads one catalogue row by fixed column index, converts lengths to the page's scene units

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Partial Public Class Bolt
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
 #Region "Variables"
 

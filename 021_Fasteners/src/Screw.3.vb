@@ -4,7 +4,7 @@ Option Explicit On
 Imports IronCADCOMInterop
 
 Partial Public Class Screw
-	Implements ICAOCommon.IC2DProjectedThreads
+	Inherits ICAOCommon.IC2DProjectedThreads
 	
 	
 	''' <summary>

@@ -5,7 +5,7 @@ Imports ICAOCommon
 Imports interop.ICApiIronCAD
 
 Partial Public Class Screw
-	Implements ICAOCommon.IC2DProjectedThreads
+	Inherits ICAOCommon.IC2DProjectedThreads
 	
 	'private variable
 

@@ -7,7 +7,7 @@ Imports ICAOCommon
 Imports ICAOCommon.ConnectionPointUtils
 
 Partial Public Class Screw
-    Implements IC2DProjectedThreads
+    Inherits IC2DProjectedThreads
 
     'disegna le pseudo head
     Private Sub CreateComponent(ByVal strValues() As String, ByVal bUpdateGeometry As Boolean)

@@ -1,7 +1,7 @@
 Imports ICADApi = Interop.ICApiIronCAD
 
 Partial Public Class Screw
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
 #Region "Member variables"
 #Region "   Base variables"

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 ClassInterface(ClassInterfaceType.None), _
 ProgId("Fasteners.Screw")> _
 Partial Public Class Screw
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     'Declarations
     Private m_iScrewType As Screw.ScrewTypes
@@ -99,7 +99,7 @@ Partial Public Class Screw
 #End Region
 
 #Region "Properties"
-    Public Property UnitOfMeasure() As ICAOCommon.UnitUtils.ICUnit Implements ICAOCommon.IC2DProjectedThreads.UnitOfMeasure
+    Public Property UnitOfMeasure() As ICAOCommon.UnitUtils.ICUnit
         Get
             Return m_iUnit
         End Get
@@ -363,7 +363,7 @@ Partial Public Class Screw
     End Property
 #End Region
 
-    Public Sub PreUpdate(ByVal objShape As Object) Implements ICAOCommon.IC2DProjectedThreads.PreUpdate
+    Public Sub PreUpdate(ByVal objShape As Object)
         Dim cBody As Object = Nothing
         ' The Alt state is read on entry, before any data loading, so it reflects the key as held
         ' while the user changed the screw.
@@ -543,7 +543,7 @@ Partial Public Class Screw
     ''' <summary>
     ''' Opens the edit dialog for a double-clicked screw.
     ''' </summary>
-    Public Sub DblClick(ByVal objPart As Object, ByVal x As Long, ByVal Y As Long) Implements ICAOCommon.IC2DProjectedThreads.DblClick
+    Public Sub DblClick(ByVal objPart As Object, ByVal x As Long, ByVal Y As Long)
 
         Dim iplicens As New IPROMain.IPROLic
         Dim l1, l2 As Long
@@ -599,7 +599,7 @@ Partial Public Class Screw
             End If
         End If
     End Sub
-    Public Function Create(ByVal objParent As Object) As Object Implements ICAOCommon.IC2DProjectedThreads.Create
+    Public Function Create(ByVal objParent As Object) As Object
         ' A Long compared with Nothing means zero, so a new ID is made only when none is set yet.
         If m_lngCompID = Nothing Then
             m_lngCompID = GenerateUniqueID()

@@ -1,7 +1,7 @@
 Imports IronCADCOMInterop
 
 Partial Public Class Grooves
-    Implements ICAOCommon.IC2DProjectedThreads
+    Inherits ICAOCommon.IC2DProjectedThreads
 
     Private Function CreateSMetal(ByVal objCyl As Object, ByVal dblDiam As Double, ByVal iDirection As Integer) As Boolean
 

@@ -1,0 +1,255 @@
+''' <summary>
+''' Unit conversion for the suite's shapes. A length is converted between millimetres,
+''' centimetres, metres, inches, feet and thou, the page (scene) units of the document the shapes
+''' are on, and the system units of IronCAD's API (metres); an angle between degrees and radians
+''' (the system angle unit).
+''' </summary>
+Public Class UnitUtils
+
+    ''' <summary>
+    ''' The units. The parts spell them in many ways; every spelling of one unit has that unit's
+    ''' value. 0 is "no unit", 1 to 5 are millimetres, centimetres, metres, inches and feet (the
+    ''' order of the unit index the parts store).
+    ''' </summary>
+    Public Enum ICUnit
+        ' no unit, unknown
+        IC_NONE = 0
+        icNone = 0
+        IUnNone = 0
+        IC_Unknown = 0
+        icUnitUnknown = 0
+        eInvalidUnits = 0
+        UNITS_INCONSISTENT = 0
+
+        ' millimetres
+        MILLIMETER = 1
+        MM = 1
+        IC_MILLIMETER = 1
+        IC_MILLIMETERS = 1
+        IC_UNIT_MILLIMETERS = 1
+        ICMM = 1
+        ICU_MM = 1
+        ICU_Millimeter = 1
+        ICUN_MILLIMETER = 1
+        ICUnit_Millimeter = 1
+        ICUnitMM = 1
+        UN_mm = 1
+        UNIT_MM = 1
+        cadUnitMillimeter = 1
+        cmm = 1
+        eICData_MM = 1
+        eICMillimeters = 1
+        eICUnit_MILLIMETERS = 1
+        eICUnitmm = 1
+        eIMillimeter = 1
+        eUnitMillimeters = 1
+        eyeMillimeter = 1
+        eyeMillimeters = 1
+        ic_mm = 1
+        ic_MMMillimeters = 1
+        icDistanceMM = 1
+        icLengthMM = 1
+        icMetricMillimeters = 1
+        icMillimeters = 1
+        icMillimeter = 1
+        icMillimiter = 1
+        icMMUnit = 1
+        icUnitMillimeter = 1
+        icUnitMillimeters = 1
+        iMILLIMETERS = 1
+        IUnMillimeters = 1
+        icMetricUnit = 1
+        icUnitMetric = 1
+        MetricUnit = 1
+
+        ' centimetres
+        IC_Centimeters = 2
+        IC_UNIT_CENTIMETERS = 2
+        ICCentimeter = 2
+        UN_cm = 2
+        cadUnitCentimeter = 2
+        eICCentimeters = 2
+        ic_Centimeter = 2
+        icMetricCentimeters = 2
+        icUnitCentimeters = 2
+        icCentimeters = 2
+
+        ' metres
+        METER = 3
+        DISTANCE_M = 3
+        IC_UNIT_METERS = 3
+        UN_m = 3
+        eUnitMeters = 3
+        eyeMeters = 3
+        ic_Meter = 3
+        icMeters = 3
+
+        ' inches
+        Inch = 4
+        Inches = 4
+        IC_INCH = 4
+        UN_inch = 4
+        UNIT_INCH = 4
+        UNIT_INCHES = 4
+        UNITS_INCHES = 4
+        IC_UNIT_INCHES = 4
+        icInches = 4
+        icUnitInches = 4
+        eICData_INCH = 4
+        eICUnitIn = 4
+        eyeInch = 4
+        ic_ImperialInches = 4
+        ic_inches = 4
+        ic_INCHInches = 4
+        icInch = 4
+        icLengthInches = 4
+        icUnitInch = 4
+        iINCHES = 4
+        IUnInches = 4
+        kInches = 4
+        imperialDistanceUnit = 4
+        icDistanceUnit2 = 4
+
+        ' feet
+        Feet = 5
+        UNIT_FEET = 5
+        eICUnitFt = 5
+        ic_feet = 5
+        icFeet = 5
+        iFEET = 5
+
+        ' feet and inches in sixteenths, inches in thirty-seconds: page formats in inches
+        icFTin16s = 7
+        icInches32s = 8
+
+        ' thou (a thousandth of an inch)
+        eICData_THOU = 9
+        icUnitThou = 9
+
+        ' the page (scene, model, document) units of the document
+        UNIT_PAGEUNITS = 10
+        eICUnit_PAGEUNITS = 10
+        ICUnit_Page = 10
+        ICUnitSystemPageUnit = 10
+        ICPage = 10
+        icPageUnit = 10
+        icSceneUnit = 10
+        icUserPageUnits = 10
+        kPageUnits = 10
+        Document = 10
+        eICUnitDocument = 10
+        DefaultUnit = 10
+        ICModelUnits = 10
+        icModelUnitsNoScale = 10
+        Length = 10
+
+        ' IronCAD's system length unit (metres), the unit of its API
+        UNIT_SYSTEM_LENGTH_UNITS = 11
+        UNIT_IRONCADSCENEUNITS = 11
+        ICUnitSystemUnit = 11
+        icSystemUnit = 11
+        icSystemSetting = 11
+        icUnitSystemMillimeter = 11
+        IC_INTERNAL_UNITS = 11
+        ICInternal = 11
+        icInternalUnit = 11
+        eInternalUnit = 11
+        IUnSysUnits = 11
+        iUnited = 11
+        UNIT = 11
+        UnitMeasure = 11
+
+        ' angles
+        ANGLE_DEGREES = 12
+        UNIT_DEGREES = 12
+        icDegrees = 12
+        UNIT_SYSTEM_ANGLE_UNITS = 13
+        icRadians = 13
+    End Enum
+
+    Private m_objPage As Object
+
+    ''' <summary>The page used when ConvertUnits is given no page.</summary>
+    Public Property Page() As Object
+        Get
+            Return m_objPage
+        End Get
+        Set(ByVal value As Object)
+            m_objPage = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Converts dValue from one unit to another. Page units are read from objPage, or from Page
+    ''' when objPage is Nothing (millimetres when neither is set). A length is never converted to
+    ''' an angle: such a value is returned unchanged.
+    ''' </summary>
+    Public Function ConvertUnits(ByVal objPage As Object, ByVal dValue As Double, ByVal eFrom As ICUnit, ByVal eTo As ICUnit) As Double
+        If objPage Is Nothing Then objPage = m_objPage
+        Dim eF As ICUnit = Resolve(objPage, eFrom)
+        Dim eT As ICUnit = Resolve(objPage, eTo)
+        If eF = eT Then Return dValue
+        If IsAngle(eF) <> IsAngle(eT) Then Return dValue
+        Return dValue * UnitFactor(eF) / UnitFactor(eT)
+    End Function
+
+    ''' <summary>The length unit of the page's document (millimetres if it tells none).</summary>
+    Public Overridable Function GetPageLengthUnits(ByVal objPage As Object) As ICUnit
+        If objPage Is Nothing Then objPage = m_objPage
+        If objPage Is Nothing Then Return ICUnit.MM
+        Dim vUnit As Object = Nothing
+        Try
+            vUnit = objPage.LengthUnit
+        Catch ex As Exception
+            Return ICUnit.MM
+        End Try
+        Return UnitFromDocument(vUnit)
+    End Function
+
+    ''' <summary>
+    ''' Maps the document's length unit (IronCAD's eZLengthUnit, by name) to an ICUnit.
+    ''' </summary>
+    Protected Shared Function UnitFromDocument(ByVal vUnit As Object) As ICUnit
+        If vUnit Is Nothing Then Return ICUnit.MM
+        Dim strName As String
+        If TypeOf vUnit Is [Enum] Then
+            strName = [Enum].GetName(vUnit.GetType(), vUnit)
+        Else
+            strName = CStr(vUnit)
+        End If
+        If strName Is Nothing Then Return ICUnit.MM
+        strName = strName.ToUpperInvariant()
+        If strName.Contains("CENTI") Then Return ICUnit.IC_Centimeters
+        If strName.Contains("MILL") Then Return ICUnit.MM
+        If strName.Contains("INCH") Then Return ICUnit.Inch
+        If strName.Contains("FOOT") OrElse strName.Contains("FEET") Then Return ICUnit.Feet
+        If strName.EndsWith("METER") OrElse strName.EndsWith("METRE") Then Return ICUnit.METER
+        Return ICUnit.MM
+    End Function
+
+    Private Function Resolve(ByVal objPage As Object, ByVal eUnit As ICUnit) As ICUnit
+        If eUnit = ICUnit.UNIT_PAGEUNITS Then Return GetPageLengthUnits(objPage)
+        If eUnit = ICUnit.IC_NONE Then Return ICUnit.MM
+        Return eUnit
+    End Function
+
+    Private Shared Function IsAngle(ByVal eUnit As ICUnit) As Boolean
+        Return eUnit = ICUnit.ANGLE_DEGREES OrElse eUnit = ICUnit.UNIT_SYSTEM_ANGLE_UNITS
+    End Function
+
+    ''' <summary>Size of one unit in metres (lengths) or radians (angles).</summary>
+    Private Shared Function UnitFactor(ByVal eUnit As ICUnit) As Double
+        Select Case eUnit
+            Case ICUnit.MM : Return 0.001
+            Case ICUnit.IC_Centimeters : Return 0.01
+            Case ICUnit.METER, ICUnit.UNIT_SYSTEM_LENGTH_UNITS : Return 1.0
+            Case ICUnit.Inch, ICUnit.icFTin16s, ICUnit.icInches32s : Return 0.0254
+            Case ICUnit.Feet : Return 0.3048
+            Case ICUnit.icUnitThou : Return 0.0000254
+            Case ICUnit.ANGLE_DEGREES : Return Math.PI / 180.0
+            Case ICUnit.UNIT_SYSTEM_ANGLE_UNITS : Return 1.0
+            Case Else : Return 0.001
+        End Select
+    End Function
+
+End Class

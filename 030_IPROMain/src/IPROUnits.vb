@@ -1,0 +1,30 @@
+''' <summary>
+''' Unit conversion (ICAOCommon.UnitUtils) for an element of IronCAD's API: the page units are the
+''' length unit of the element's document.
+''' </summary>
+Public Class IPROUnits
+    Inherits ICAOCommon.UnitUtils
+
+    Private m_objElement As Object
+
+    Public Sub New()
+    End Sub
+
+    ''' <summary>objElement: an IZElement whose document gives the page units.</summary>
+    Public Sub New(ByVal objElement As Object)
+        m_objElement = objElement
+    End Sub
+
+    ''' <summary>The length unit of the page, or, without a page, of the element's document.</summary>
+    Public Overrides Function GetPageLengthUnits(ByVal objPage As Object) As ICUnit
+        If objPage Is Nothing AndAlso Page Is Nothing AndAlso m_objElement IsNot Nothing Then
+            Try
+                Return UnitFromDocument(m_objElement.OwningDoc.LengthUnit)
+            Catch ex As Exception
+                Return ICUnit.MM
+            End Try
+        End If
+        Return MyBase.GetPageLengthUnits(objPage)
+    End Function
+
+End Class

@@ -1,0 +1,71 @@
+Imports ICAOCommon
+Imports Xunit
+
+Public Class Part029Tests
+
+    ''' <summary>A page of a document in centimetres, as the host's page answers for its document.</summary>
+    Public Class CentimetrePage
+        Public ReadOnly Property LengthUnit As String = "Z_CENTIMETER"
+    End Class
+
+    <Fact>
+    Public Sub ConvertsLengthsBetweenUnitsAndPageUnits()
+        Dim cUnits As New UnitUtils
+        Assert.Equal(1.0, cUnits.ConvertUnits(Nothing, 25.4, UnitUtils.ICUnit.ICUN_MILLIMETER, UnitUtils.ICUnit.UN_inch), 9)
+        Assert.Equal(304.8, cUnits.ConvertUnits(Nothing, 1, UnitUtils.ICUnit.icFeet, UnitUtils.ICUnit.eyeMillimeters), 9)
+        ' page units come from the page's document: 12 mm are 1.2 cm, 0.012 m in system units
+        cUnits.Page = New CentimetrePage
+        Assert.Equal(1.2, cUnits.ConvertUnits(Nothing, 12, UnitUtils.ICUnit.MM, UnitUtils.ICUnit.UNIT_PAGEUNITS), 9)
+        Assert.Equal(0.012, cUnits.ConvertUnits(Nothing, 1.2, UnitUtils.ICUnit.icPageUnit, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS), 9)
+        Assert.Equal(Math.PI / 2, cUnits.ConvertUnits(Nothing, 90, UnitUtils.ICUnit.icDegrees, UnitUtils.ICUnit.icRadians), 9)
+    End Sub
+
+    <Fact>
+    Public Sub TransformsPointsAndDirections()
+        ' a quarter turn about Z, then a move by (10, 0, 5): (1, 0, 0) goes to (10, 1, 5)
+        Dim m As New ICMatrix4d
+        Dim vAxis As New ICVector4d
+        vAxis.SetPosition(0, 0, 2)
+        m.SetRotationAboutArbitraryAxis(vAxis, 90)
+        m.SetTranslation(10, 0, 5)
+        Dim p As New ICVector4d
+        p.SetPosition(1, 0, 0)
+        Dim q As ICVector4d = m.MultiplyByPoint(p)
+        Assert.Equal(10.0, q.X, 9) : Assert.Equal(1.0, q.Y, 9) : Assert.Equal(5.0, q.Z, 9)
+        Dim v As ICVector4d = m.MultiplyByVector(p)
+        Assert.Equal(0.0, v.X, 9) : Assert.Equal(1.0, v.Y, 9) : Assert.Equal(0.0, v.Z, 9)
+
+        ' axis and angle back; the inverse brings the point home
+        Dim dX, dY, dZ, dAngle As Double
+        m.GetAxisAndAngle(dX, dY, dZ, dAngle)
+        Assert.Equal(1.0, dZ, 9) : Assert.Equal(90.0, dAngle, 9)
+        Dim mInv As New ICMatrix4d
+        mInv.Copy(m)
+        mInv.Invert()
+        Dim r As ICVector4d = mInv.MultiplyByPoint(q)
+        Assert.Equal(1.0, r.X, 9) : Assert.Equal(0.0, r.Y, 9) : Assert.Equal(0.0, r.Z, 9)
+
+        ' this transform first, then a half turn about X: (1, 0, 0) ends at (10, -1, -5)
+        Dim mX As New ICMatrix4d
+        mX.SetRotation(1, 180)
+        m.MultiplySelfByMatrix(mX)
+        q = m.MultiplyByPoint(p)
+        Assert.Equal(10.0, q.X, 9) : Assert.Equal(-1.0, q.Y, 9) : Assert.Equal(-5.0, q.Z, 9)
+    End Sub
+
+    <Fact>
+    Public Sub MapsOnePointAndDirectionOntoAnother()
+        ' +Z at the origin onto -X at (0, 0, 3): (0, 0, 1) on the old axis lands at (-1, 0, 3)
+        Dim m As New ICMatrix4d
+        Dim o As New ICVector4d, z As New ICVector4d, t As New ICVector4d, n As New ICVector4d
+        z.SetPosition(0, 0, 1)
+        t.SetPosition(0, 0, 3)
+        n.SetPosition(-2, 0, 0)
+        m.SetRotationFromPtAndVecToPtAndVec(o, z, t, n)
+        Dim q As ICVector4d = m.MultiplyByPoint(z)
+        Assert.Equal(-1.0, q.X, 9) : Assert.Equal(0.0, q.Y, 9) : Assert.Equal(3.0, q.Z, 9)
+        Assert.Equal(ICVector4d.ICColinearStatus.COLINEAR_SAMEDIRECTIONS, m.MultiplyByVector(z).GetColinearStatus(n))
+        Assert.Equal(ICVector4d.ICColinearStatus.cvcNotColinear, z.GetColinearStatus(n))
+    End Sub
+
+End Class
