@@ -7,7 +7,7 @@ Imports System.Globalization
 Imports CMCApi
 Imports System.Text
 
-Imports interop = IRONCAD.Interop
+Imports interop
 Module Utils
 
 

@@ -12,7 +12,7 @@ Imports CX_ICAOCommon.clsICAOCommon
 Imports GARSAVIKMain
 Imports GARSAVIKDrill.clsICAutomation.eBehaviorClass
 Imports CX_ICAOCommon
-Imports interop = IronCADCOMInterop
+Imports interop
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class dlgSetData

@@ -22,6 +22,32 @@ Namespace interop.ICApiIronCAD
 		<DispId(2)> _
 		Sub AddChild(<MarshalAsAttribute(UnmanagedType.Interface)> ByVal piChild As IZElement)
 
+		Function AddChildFromExternalFile(ByVal bstrFileName As String, ByVal vbLinked As Boolean) As IZElement
+
+		Property BOMDescription() As String
+
+		Property BOMPartNumber() As String
+
+		Property IncludedInBOM() As Boolean
+
+		Property IsHidden() As Boolean
+
+		Sub GetExpansionStateInBOM(ByRef pvbExpanded As Boolean)
+
+		Sub SetExpansionStateInBOM(ByVal vbExpanded As Boolean, ByVal vbFlag As Boolean)
+
+		''' <summary>The linked file's name, "" when the assembly is not linked.</summary>
+		Function GetExternallyLinkedInfo(ByRef pvbLinked As Boolean) As String
+
+		Sub Export(ByVal bstrFileName As String, ByVal eModelType As eZModelType)
+
+		''' <summary>Moves the children up to the parent and removes the assembly.</summary>
+		Sub Disassemble()
+
+		Sub RegenerateParts(ByVal vbFlag As Boolean)
+
+		Sub Update()
+
 	End Interface
 
 End Namespace

@@ -14,7 +14,7 @@ Namespace interop.ICApiIronCAD
 		''' The value is marshaled as a VARIANT and sent together with vbIsSet.
 		''' </summary>
 		<DispId(1)> _
-		Sub Add(ByVal bstrName As String, <MarshalAsAttribute(UnmanagedType.Struct)> ByVal varValue As Object, ByVal vbIsSet As Boolean)
+		Sub Add(ByVal bstrName As String, <MarshalAsAttribute(UnmanagedType.Struct)> ByVal varValue As Object, Optional ByVal vbIsSet As Boolean = False)
 
 		''' <summary>
 		''' Default property, so set("name") reads an attribute by name, the lookup the remark above
@@ -22,6 +22,18 @@ Namespace interop.ICApiIronCAD
 		''' </summary>
 		<DispId(5)> _
 		Default ReadOnly Property ByName(ByVal bstrName As String) As <MarshalAsAttribute(UnmanagedType.Interface)> ZAttribute
+
+		ReadOnly Property Count() As Integer
+
+		''' <summary>Indexes run from 1 to Count.</summary>
+		Function ByIndex(ByVal lIndex As Integer) As IZAttribute
+
+		Function get_ByIndex(ByVal lIndex As Integer) As IZAttribute
+
+		''' <summary>By index (1 to Count) or by name.</summary>
+		Function Item(ByVal varIndex As Object) As IZAttribute
+
+		Sub Delete(ByVal bstrName As String)
 
 	End Interface
 

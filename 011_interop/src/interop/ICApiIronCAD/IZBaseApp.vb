@@ -71,6 +71,31 @@ Namespace interop.ICApiIronCAD
 		<DispId(43)> _
 		ReadOnly Property ProductType() As eZProductType
 
+		''' <summary>
+		''' The members below follow the type library's members above, in no order of its own.
+		''' </summary>
+		ReadOnly Property Type() As eZAppType
+
+		ReadOnly Property ApiVersion() As String
+
+		ReadOnly Property AttributeMgr() As ZAttributeMgr
+
+		ReadOnly Property CatalogMgr() As IZCatalogMgr
+
+		ReadOnly Property EnvironmentMgr() As IZEnvironmentMgr
+
+		Function GetProcessID() As Integer
+
+		Function OpenFile(ByVal bstrFileName As String, ByVal vbAsReadOnly As Boolean) As IZDoc
+
+		Function OpenNewDoc(ByVal eType As eZDocType, ByVal vbAsReadOnly As Boolean, ByVal vbVisible As Boolean, ByVal bstrTemplate As String) As IZSceneDoc
+
+		''' <summary>Default property, so app(fileName) gives the preview picture of a scene file.</summary>
+		Default ReadOnly Property FilePreview(ByVal bstrFileName As String) As Object
+
+		''' <summary>Closes the application.</summary>
+		Sub [Exit]()
+
 	End Interface
 
 End Namespace

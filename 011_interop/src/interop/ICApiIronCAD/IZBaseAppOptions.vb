@@ -11,6 +11,8 @@ Namespace interop.ICApiIronCAD
 		''' </summary>
 		<DispId(2)> _
 		ReadOnly Property General() As <MarshalAsAttribute(UnmanagedType.Interface)> ZGeneralOptions
+		ReadOnly Property Directories() As IZDirectoriesOptions
+
 	End Interface
 
 End Namespace

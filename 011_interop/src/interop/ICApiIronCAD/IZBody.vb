@@ -15,6 +15,18 @@ Namespace interop.ICApiIronCAD
 		<DispId(3)> _
 		Function GetEdgeIds() As <MarshalAsAttribute(UnmanagedType.Struct)> Object
 
+		''' <summary>The wire's edge curves (IZEdgeCurve).</summary>
+		Function GetEdges() As IZArray
+
+		''' <summary>Min x, y, z then max x, y, z, in an array of six doubles.</summary>
+		Function GetBoundingBox() As Object
+
+		''' <summary>
+		''' The nearest point of the body to piPoint: its distance, the point, the kind and id of
+		''' the entity it lies on and the normal there.
+		''' </summary>
+		Sub FindClosestToPoint(ByVal piPoint As IZMathPoint, ByRef pdDistance As Double, ByRef ppiClosest As ZMathPoint, ByRef peEntityType As eZEntityType, ByRef plEntityId As Integer, ByRef ppiNormal As ZMathVector)
+
 	End Interface
 
 End Namespace

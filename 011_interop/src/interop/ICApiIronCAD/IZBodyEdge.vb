@@ -31,6 +31,10 @@ Namespace interop.ICApiIronCAD
 		<DispId(9)> _
 		Default ReadOnly Property CurveType(ByVal lEdgeId As Integer) As eZCurve3DType
 
+		Function EdgeType(ByVal lEdgeId As Integer) As eZCurve3DType
+
+		Sub GetCircleData(ByVal lEdgeId As Integer, ByRef pvbReversed As Boolean, ByRef ppiCenter As ZMathPoint, ByRef ppiAxis As ZMathVector, ByRef pdRadius As Double)
+
 	End Interface
 
 	<ComImportAttribute(), _
@@ -47,6 +51,23 @@ Namespace interop.ICApiIronCAD
 
 		<DispId(23)> _
 		Function GetFace(ByVal lFaceId As Integer) As <MarshalAsAttribute(UnmanagedType.Interface)> ZFace
+
+		''' <summary>The edge ids of a face, outer and inner loops, in an array.</summary>
+		Function GetFaceEdgeIds(ByVal lFaceId As Integer) As Object
+
+		Function GetInnerEdgeIds(ByVal lFaceId As Integer) As Object
+
+		''' <summary>Min x, y, z then max x, y, z, in an array of six doubles.</summary>
+		Function GetFaceBoundingBox(ByVal lFaceId As Integer) As Object
+
+		''' <summary>Default property, so faces(id) gives the surface type of that face.</summary>
+		Default ReadOnly Property SurfaceType(ByVal lFaceId As Integer) As eZSurfaceType
+
+		Sub GetCylinderData(ByVal lFaceId As Integer, ByRef pvbReversed As Boolean, ByRef ppiCenter As ZMathPoint, ByRef ppiAxis As ZMathVector, ByRef pdRadius As Double)
+
+		Sub GetSphereData(ByVal lFaceId As Integer, ByRef pvbReversed As Boolean, ByRef ppiCenter As ZMathPoint, ByRef pdRadius As Double)
+
+		Function GetSurfaceFinish(ByVal lFaceId As Integer, ByVal vbCreate As Boolean) As IZSurfaceFinish
 
 	End Interface
 

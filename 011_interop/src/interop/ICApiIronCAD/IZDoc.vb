@@ -20,6 +20,20 @@ Namespace interop.ICApiIronCAD
 		<DispId(17)> _
 		Sub Close2(ByVal vbCloseImmediately As Boolean)
 
+		ReadOnly Property Type() As eZDocType
+
+		ReadOnly Property Name() As String
+
+		ReadOnly Property PrintControl() As IZPrintControl
+
+		Sub Save()
+
+		Sub Close()
+
+		Sub SaveAs(ByVal bstrFileName As String)
+
+		Sub SetModifiedFlag(ByVal vbModified As Boolean)
+
 	End Interface
 
 End Namespace
