@@ -36,6 +36,7 @@ Namespace IronCADCOMInterop
 		eOnMoveBehavior = 0
 		eyeBehaviorComponentType = 0
 		eyeBehaviorConVar = 0
+		EyeMoveBehaviorMode = 0
 		triMoveControl = 0
 		triDoubleClickEvent = 1
 		eOnRemoveBehavior = 2
@@ -75,6 +76,7 @@ Namespace IronCADCOMInterop
 		eyeBehaviorOnUpdate = 1
 		eMaintainPosition = 4
 		eyeMBTMoveWithParent = 4
+		EyeMoveUser = 5
 	End Enum
 
 	Public Enum EyeParameterTypes As Integer
@@ -711,8 +713,6 @@ Namespace IronCADCOMInterop
 		Public Const eyeGeometryTypes_CircularEdge As EyeGeometryTypes = EyeGeometryTypes.triCurveCircle
 		Public Const eyeSelectedItemsTypes_Shapes As EyeSelectedItemsTypes = EyeSelectedItemsTypes.triShape
 		Public Const eyeShapeTypes_Shape As EyeShapeTypes = EyeShapeTypes.eyeShape
-		Public Const EyeMoveBehaviorMode As EyeBehaviorComponentVariables = EyeBehaviorComponentVariables.triMoveControl
-		Public Const EyeMoveUser As EyeMoveBehaviorTypes = CType(5, EyeMoveBehaviorTypes)
 	End Module
 
 	Public Enum EyeCameraProjectionTypes As Integer
