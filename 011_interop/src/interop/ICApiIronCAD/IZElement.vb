@@ -68,6 +68,7 @@ Namespace interop.ICApiIronCAD
 		''' <summary>Copies or links at the transform; the new elements come back as an array.</summary>
 		Function CreateCopies(ByVal lCount As Integer, ByVal piMatrix As IZMathMatrix) As Object
 		Function CreateLinks(ByVal lCount As Integer, ByVal piMatrix As IZMathMatrix) As Object
+		''' <summary>The elements linked to this one, as an array of IZElement.</summary>
 		Function GetInternallyLinkedElements() As Object
 		Function GetInternallyLinkedElementsCount() As Integer
 		Sub Unlink()

@@ -40,6 +40,7 @@ Namespace interop.ICApiIronCAD
 
 	Public Interface IZSelectionMgr
 		Function SelectionsAvailable() As Boolean
+		''' <summary>The selected elements as an array of IZElement.</summary>
 		Function GetSelectedElements() As Object
 		Function GetSelectedElementsZArray() As IZArray
 		Sub AddElementToSelection(ByVal piElement As IZElement, ByVal vbAppend As Boolean)
@@ -131,6 +132,7 @@ Namespace interop.ICApiIronCAD
 		Inherits IZDoc
 		ReadOnly Property ActiveSheet() As IZTDSheet
 		ReadOnly Property TDExportControl() As IZTDExportControl
+		''' <summary>The sheets as an array of IZTDSheet.</summary>
 		Function GetTDSheets() As Object
 		Function GetTDSheetsCount() As Integer
 		Function GetTDSheetsZArray() As IZArray
@@ -146,6 +148,7 @@ Namespace interop.ICApiIronCAD
 		ReadOnly Property DefaultCurveType() As eZTDExportCurveRepresentation
 		ReadOnly Property SelectionMgr() As IZSelectionMgr
 		ReadOnly Property TDExportControl() As IZTDExportControl
+		''' <summary>The views as an array of IZTDView.</summary>
 		Function GetTDViews() As Object
 	End Interface
 
