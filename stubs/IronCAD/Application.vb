@@ -53,7 +53,7 @@ Partial Public Class HostApp
         Dim d As New HostDoc(h, kind, If(name, If(kind = "drawing", "Drawing", "Scene") & (h.Docs.Count + 1)))
         h.Docs.Add(d)
         h.m_active = d
-        h.RaiseDocumentCreated(d)
+        h.FireDocumentCreated(d)
         Return d
     End Function
 
@@ -76,16 +76,16 @@ Partial Public Class HostApp
         d.Path = file
         h.Docs.Add(d)
         h.m_active = d
-        h.RaiseDocumentOpened(d)
+        h.FireDocumentOpened(d)
         Return d
     End Function
 
     Public Sub CloseDoc(d As HostDoc)
         Dim h As HostApp = Main
-        h.RaiseDocumentPreClose(d)
+        h.FireDocumentPreClose(d)
         h.Docs.Remove(d)
         If h.m_active Is d Then h.m_active = h.Docs.LastOrDefault()
-        h.RaiseDocumentClosed(d)
+        h.FireDocumentClosed(d)
     End Sub
 
     ''' <summary>The main window: made when first asked for, hidden unless the host is shown.</summary>

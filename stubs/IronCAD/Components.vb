@@ -232,7 +232,7 @@ Public Class HostCurve
 End Class
 
 ''' <summary>The surface finish of a shape: colour, transparency, texture and its projection.</summary>
-Public Class HostFinish
+Partial Public Class HostFinish
     Public Property SurfaceColor As Integer = &HC0C0C0
     Public Property Transparency As Double
     Public Property TextureFile As String = ""

@@ -159,7 +159,7 @@ Partial Public Class HostDoc
 
 End Class
 
-Public Class HostCamera
+Partial Public Class HostCamera
     Public Property Position As Double() = {0, 0, 1}
     Public Property Direction As Double() = {0, 0, -1}
     Public Property Up As Double() = {0, 1, 0}
@@ -202,7 +202,7 @@ Public Class HostPane
     End Property
 End Class
 
-Public Class HostConfig
+Partial Public Class HostConfig
     Public Property Id As Integer
     Public Property Name As String
     Public Property IsDefault As Boolean
@@ -210,7 +210,7 @@ Public Class HostConfig
 End Class
 
 ''' <summary>A drawing sheet with its views.</summary>
-Public Class HostSheet
+Partial Public Class HostSheet
     Public ReadOnly Doc As HostDoc
     Public Property Label As String = "Sheet1"
     Public Property ZeroWidthLines As Boolean
@@ -230,7 +230,7 @@ Public Class HostSheet
     End Property
 End Class
 
-Public Class HostView
+Partial Public Class HostView
     Public Property Label As String = "View1"
     Public Property Scale As Double = 1
     Public Property UpdateCount As Integer

@@ -1,29 +1,32 @@
 ' Part of the IronCAD stand-in (see Program.vb): the component types and variable ids that the host
 ' itself interprets (position, anchor, sizebox, the behaviour an add-in binds), and the names the
 ' scene file writes for them. Every other component and variable is kept as the add-ins set it.
+Imports IronCADCOMInterop
+
 Public Module Ids
 
-    ' Component types (values of IronCADCOMInterop.EyeShapeComponentTypes).
-    Public CompPosition As Integer = 4
+    ' Component types (values of IronCADCOMInterop.EyeShapeComponentTypes). The anchor is the
+    ' component the add-ins reach as Components(5), with the position's variable ids.
+    Public CompPosition As Integer = EyeShapeComponentTypes.ePositionAndAnchorComponent
     Public CompAnchor As Integer = 5
-    Public CompSizebox As Integer = 6
-    Public CompAddOn As Integer = 7
-    Public CompBehavior As Integer = 8
+    Public CompSizebox As Integer = EyeShapeComponentTypes.eSizeboxComponent
+    Public CompAddOn As Integer = EyeShapeComponentTypes.eAddOn
+    Public CompBehavior As Integer = EyeShapeComponentTypes.eBehavior
 
     ' Variables of the position and anchor components (EyePositionAndAnchorComponentVariables).
-    Public VarPosX As Integer = 0
-    Public VarPosY As Integer = 1
-    Public VarPosZ As Integer = 2
-    Public VarRotX As Integer = 3
-    Public VarRotY As Integer = 4
-    Public VarRotZ As Integer = 5
-    Public VarRotAngle As Integer = 6
+    Public VarPosX As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXPosition
+    Public VarPosY As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentYPosition
+    Public VarPosZ As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentZPosition
+    Public VarRotX As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXRotAxisNormal
+    Public VarRotY As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentYRotAxisNormal
+    Public VarRotZ As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentZRotAxisNormal
+    Public VarRotAngle As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentRotationAngle
     ' Variables of the sizebox component (EyeSizeboxComponentVariables).
-    Public VarLength As Integer = 0
-    Public VarWidth As Integer = 1
-    Public VarHeight As Integer = 2
+    Public VarLength As Integer = EyeSizeboxComponentVariables.eSizeboxComponentLength
+    Public VarWidth As Integer = EyeSizeboxComponentVariables.eSizeboxComponentWidth
+    Public VarHeight As Integer = EyeSizeboxComponentVariables.eSizeboxComponentHeight
     ' Variable of the add-on component that names the add-in class (EyeAddOnComponentVariables).
-    Public VarClassID As Integer = 0
+    Public VarClassID As Integer = EyeAddOnComponentVariables.eClassID
 
     ''' <summary>Names the scene file uses for the component types above.</summary>
     Public Function ComponentNames() As Dictionary(Of String, Integer)
@@ -47,8 +50,10 @@ Public Module Ids
     End Function
 
     ' Geometry of an edge or face hit (EyeGeometryTypes).
+    ' (A plane and a sphere have no constant there: they take numbers of their own.)
     Public GeometryTypes As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase) From {
-        {"line", 1}, {"circle", 2}, {"arc", 3}, {"plane", 4}, {"cylinder", 5}, {"cone", 6}, {"sphere", 7}}
+        {"line", EyeGeometryTypes.triCurveLine}, {"circle", EyeGeometryTypes.triCurveCircle}, {"arc", eyeGeometryTypes_Arc},
+        {"cylinder", EyeGeometryTypes.triSurfaceCylinder}, {"cone", EyeGeometryTypes.triSurfaceCone}, {"plane", 3}, {"sphere", 7}}
 
     Public Function GeometryTypeOf(name As String) As Integer
         Dim t As Integer
@@ -57,12 +62,13 @@ Public Module Ids
     End Function
 
     ' Selection actions that add to the selection (EyeSelectActionType); the others replace it.
-    Public SelectAddActions As New HashSet(Of Integer) From {1}
+    Public SelectAddActions As New HashSet(Of Integer) From {EyeSelectActionType.eAddToSelection}
 
     ' Shape types (EyeShapeTypes) of each kind of element; a shape made with another type is a "shape".
     Public ShapeTypes As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase) From {
-        {"scene", 0}, {"assembly", 1}, {"part", 2}, {"sheetmetal", 2}, {"facet", 2}, {"wire", 2},
-        {"shape", 3}, {"feature", 3}, {"profile", 4}, {"pattern", 3}}
+        {"scene", EyeShapeTypes.eyeShapeTypeUnknown}, {"assembly", EyeShapeTypes.eAssemblyShape}, {"part", EyeShapeTypes.ePartShape},
+        {"sheetmetal", EyeShapeTypes.ePartShape}, {"facet", EyeShapeTypes.ePartShape}, {"wire", EyeShapeTypes.ePartShape},
+        {"shape", EyeShapeTypes.eyeShape}, {"feature", EyeShapeTypes.eyeShape}, {"profile", EyeShapeTypes.eyeProfileShape}, {"pattern", EyeShapeTypes.eyeShape}}
 
     Public Function ShapeTypeOfKind(kind As String) As Integer
         Dim t As Integer

@@ -51,7 +51,7 @@ Public Module Program
         AddinLoader.LoadSuiteAssemblies()
         If loadAddins Then LoadServers(app)
         Dim doc As HostDoc = If(file Is Nothing, app.NewDoc(), app.OpenDoc(file))
-        app.RaiseDocumentWithFrameOpened(doc)
+        app.FireDocumentWithFrameOpened(doc)
         Pump(app)
 
         Dim rc As Integer = 0
@@ -103,7 +103,7 @@ Public Module Program
                 Console.Error.WriteLine("IronCAD: DeInitSelf of " & s.GetType().FullName & ": " & Describe(ex))
             End Try
         Next
-        app.RaiseAppDestroy()
+        app.FireAppDestroy()
         If Not quiet Then
             For Each d In app.Docs
                 TreePrinter.Print(d, Console.Out)

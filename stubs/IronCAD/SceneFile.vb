@@ -104,7 +104,8 @@ Public Module SceneFile
                     s.Connectors.Add(New HostConnector With {.Id = CInt(Attr(e, "id")), .Name = Attr(e, "name"), .ConnectorType = CInt(Dbl(e, "type", 0)), .Matrix = Vec(e, "matrix", MathUtil.Identity(), 16)})
                 Case "edge", "face"
                     Dim en As New HostEntity With {.Id = CInt(Attr(e, "id")), .Name = If(Attr(e, "name"), ""), .Geometry = If(Attr(e, "geometry"), ""),
-                        .Point = Vec(e, "point", {0, 0, 0}), .End = Vec(e, "end", {0, 0, 0}), .Normal = Vec(e, "normal", {0, 0, 1}), .Radius = Dbl(e, "radius", 0)}
+                        .Point = Vec(e, "point", {0, 0, 0}), .End = Vec(e, "end", {0, 0, 0}), .Normal = Vec(e, "normal", {0, 0, 1}), .Radius = Dbl(e, "radius", 0),
+                        .Faces = Vec(e, "faces", {}, -1).Select(Function(f) CInt(f)).ToArray()}
                     If e.Name.LocalName = "edge" Then s.Edges.Add(en) Else s.Faces.Add(en)
             End Select
         Next
@@ -236,6 +237,7 @@ Public Module SceneFile
             If e.Geometry = "line" Then xe.Add(New XAttribute("end", FormatVec(e.End)))
             If e.Geometry <> "line" Then xe.Add(New XAttribute("normal", FormatVec(e.Normal)))
             If e.Radius <> 0 Then xe.Add(New XAttribute("radius", Num(e.Radius)))
+            If e.Faces.Length > 0 Then xe.Add(New XAttribute("faces", String.Join(",", e.Faces)))
             x.Add(xe)
         Next
     End Sub

@@ -307,7 +307,7 @@ Public Class HostAttributeSet
     Public ReadOnly Items As New List(Of HostProp)
 End Class
 
-Public Class HostParam
+Partial Public Class HostParam
     Public Property Handle As Integer
     Public Property Name As String
     Public Property Value As Object
@@ -337,4 +337,6 @@ Public Class HostEntity
     Public Property [End] As Double() = {0, 0, 0}
     Public Property Normal As Double() = {0, 0, 1}
     Public Property Radius As Double
+    ''' <summary>For an edge: the ids of the faces it bounds.</summary>
+    Public Property Faces As Integer() = {}
 End Class

@@ -1,0 +1,188 @@
+' Part of the IronCAD stand-in (see Program.vb): drawing sheets, views and linked scenes, printing
+' and drawing export. A print or an export writes a plain file that lists what it printed or
+' exported (prints go to the application's PrintFolder, the temp folder by default).
+Imports interop.ICApiIronCAD
+
+Partial Public Class HostSheet
+    Implements IZTDSheet
+
+    Private ReadOnly Property ZLabel As String Implements IZTDSheet.Label
+        Get
+            Return Label
+        End Get
+    End Property
+
+    Private Property ZZeroWidthLines As Boolean Implements IZTDSheet.ZeroWidthLines
+        Get
+            Return ZeroWidthLines
+        End Get
+        Set(value As Boolean)
+            ZeroWidthLines = value
+        End Set
+    End Property
+
+    Private ReadOnly Property ZDefaultCurveType As eZTDExportCurveRepresentation Implements IZTDSheet.DefaultCurveType
+        Get
+            Return CType(0, eZTDExportCurveRepresentation)
+        End Get
+    End Property
+
+    Private ReadOnly Property ZSelectionMgr As IZSelectionMgr Implements IZTDSheet.SelectionMgr
+        Get
+            Return New HostSelectionMgr(Doc)
+        End Get
+    End Property
+
+    Private ReadOnly Property ZTDExportControl As IZTDExportControl Implements IZTDSheet.TDExportControl
+        Get
+            Return Doc.ExportSettings
+        End Get
+    End Property
+
+    Private Function ZGetTDViews() As Object Implements IZTDSheet.GetTDViews
+        Return Views.Cast(Of Object)().ToArray()
+    End Function
+
+    ' The old automation API's sheet.
+    Public ReadOnly Property PrinterControl As HostPrintControl
+        Get
+            Return New HostPrintControl(Doc) With {.Sheet = Me}
+        End Get
+    End Property
+
+    Public ReadOnly Property ExportDrawingControl As HostExportControl
+        Get
+            Return New HostExportControl(Doc) With {.Sheet = Me}
+        End Get
+    End Property
+End Class
+
+Partial Public Class HostView
+    Implements IZTDView
+
+    Private ReadOnly Property ZLabel As String Implements IZTDView.Label
+        Get
+            Return Label
+        End Get
+    End Property
+
+    Private ReadOnly Property ZScale As Double Implements IZTDView.Scale
+        Get
+            Return Scale
+        End Get
+    End Property
+
+    Public Sub Update(flag As Boolean) Implements IZTDView.Update
+        UpdateCount += 1
+    End Sub
+End Class
+
+Public Class HostLinkedScene
+    Implements IZTDLinkedScene
+
+    Private ReadOnly m_doc As HostDoc
+    Private ReadOnly m_i As Integer
+
+    Public Sub New(doc As HostDoc, i As Integer)
+        m_doc = doc
+        m_i = i
+    End Sub
+
+    Public ReadOnly Property FullPathName As String Implements IZTDLinkedScene.FullPathName
+        Get
+            Return m_doc.LinkedScenes(m_i)
+        End Get
+    End Property
+
+    Public Sub ChangeSource(file As String, flag As Boolean) Implements IZTDLinkedScene.ChangeSource
+        m_doc.LinkedScenes(m_i) = file
+        m_doc.Modified = True
+    End Sub
+End Class
+
+''' <summary>Drawing export (smart API's TDExportControl, old API's ExportDrawingControl).</summary>
+Public Class HostExportControl
+    Implements IZTDExportControl
+
+    Private ReadOnly m_doc As HostDoc
+    Public Property Sheet As HostSheet
+
+    Public Sub New(doc As HostDoc)
+        m_doc = doc
+    End Sub
+
+    Public Property DPI As Integer = 96 Implements IZTDExportControl.DPI
+    Public Property Width As Integer Implements IZTDExportControl.Width
+    Public Property Height As Integer Implements IZTDExportControl.Height
+    Public Property ColorDepth As eZTDExportColorDepth Implements IZTDExportControl.ColorDepth
+    Public Property JPGQuality As eZTDExportJPGQuality Implements IZTDExportControl.JPGQuality
+    Public Property CurveRepresentation As eZTDExportCurveRepresentation Implements IZTDExportControl.CurveRepresentation
+    Public Property ExportColors As Boolean Implements IZTDExportControl.ExportColors
+    Public Property Transparency As Boolean Implements IZTDExportControl.Transparency
+    Public Property ICPrefix As Boolean Implements IZTDExportControl.ICPrefix
+    Public Property IgnoreViewScale As Boolean Implements IZTDExportControl.IgnoreViewScale
+    Public Property ViewScale As Double = 1
+
+    Public Sub SetDwgDxfBasedOnViewScale(flag As Boolean, scale As Double) Implements IZTDExportControl.SetDwgDxfBasedOnViewScale
+        ViewScale = scale
+    End Sub
+
+    Public Sub ExportSheet(s As IZTDSheet, file As String, t As eZExportDrawingType) Implements IZTDExportControl.ExportSheet
+        Dim hs As HostSheet = CType(s, HostSheet)
+        m_doc.WriteOutput(file, "drawing " & t.ToString() & " of sheet " & hs.Label & " (" & hs.Views.Count & " views, " & DPI & " dpi)")
+    End Sub
+
+    ''' <summary>The old API's export of its sheet (all sheets without one).</summary>
+    Public Sub Export(file As String, Optional t As Object = Nothing)
+        m_doc.WriteOutput(file, "drawing type " & CStr(If(t, "")) & " of sheet " & If(Sheet Is Nothing, "(all)", Sheet.Label) & " (" & DPI & " dpi)")
+    End Sub
+End Class
+
+''' <summary>Printing (smart API's PrintControl, old API's PrinterControl).</summary>
+Public Class HostPrintControl
+    Implements IZPrintControl
+
+    Private ReadOnly m_doc As HostDoc
+    Public Property Sheet As HostSheet
+
+    Public Sub New(doc As HostDoc)
+        m_doc = doc
+    End Sub
+
+    Public Property Printer As Integer Implements IZPrintControl.Printer
+    Public Property Copies As Integer = 1 Implements IZPrintControl.Copies
+    Public Property PrintMethod As Integer Implements IZPrintControl.PrintMethod
+    Public Property PrintQuality As Integer Implements IZPrintControl.PrintQuality
+    Public Property PrintRangeType As eZPrintRange Implements IZPrintControl.PrintRangeType
+    Public Property PrintRangeString As String = "" Implements IZPrintControl.PrintRangeString
+    Public Property ScaleToFitPage As Boolean Implements IZPrintControl.ScaleToFitPage
+    Public Property UseZeroWidthLines As Boolean Implements IZPrintControl.UseZeroWidthLines
+    Public Property PrintMode As Integer
+    Public Property FittedPagePrint As Boolean
+
+    ''' <summary>The printers of the machine (the installed ones known to .NET), by name.</summary>
+    Public Function GetAvailablePrinters() As Object Implements IZPrintControl.GetAvailablePrinters
+        Dim names As New List(Of Object)
+        Try
+            For Each p As String In Drawing.Printing.PrinterSettings.InstalledPrinters
+                names.Add(New HostPrinter With {.Name = p})
+            Next
+        Catch
+        End Try
+        Return names.ToArray()
+    End Function
+
+    ''' <summary>Writes the print job as a plain file in the application's print folder.</summary>
+    Public Sub PrintDocument() Implements IZPrintControl.PrintDocument
+        Dim what As String = If(Sheet Is Nothing, "all sheets", "sheet " & Sheet.Label)
+        Dim file As String = IO.Path.Combine(m_doc.App.Main.PrintFolder, m_doc.Name & "_" & If(Sheet Is Nothing, "all", Sheet.Label) & ".print.txt")
+        m_doc.WriteOutput(file, "print of " & what & " on printer " & Printer & ", " & Copies & " copies, method " & PrintMethod & ", mode " & PrintMode & If(ScaleToFitPage OrElse FittedPagePrint, ", fitted", ""),
+                          If(m_doc.Kind = "scene", m_doc.AllElements(), Nothing))
+    End Sub
+End Class
+
+Public Class HostPrinter
+    Implements IZPrinter
+
+    Public Property Name As String Implements IZPrinter.Name
+End Class
