@@ -31,6 +31,15 @@ Partial Public Class HostApp
         End If
     End Sub
 
+    ''' <summary>A host of its own (fresh = True), which becomes the running one; tests start each with one.</summary>
+    Public Sub New(fresh As Boolean)
+        If fresh OrElse Current Is Nothing Then
+            Current = Me
+        Else
+            m_main = Current
+        End If
+    End Sub
+
     ''' <summary>The host this object stands for (itself, or the running one it was created on).</summary>
     Public ReadOnly Property Main As HostApp
         Get

@@ -18,6 +18,23 @@ Public Class HostHook
     Public Property AltPressed As Boolean
     Public Property ShiftPressed As Boolean
 
+    ''' <summary>
+    ''' A drop's hook, as IronCAD.exe makes it from its command line: on the element named (name
+    ''' or path), on its edge or face (id or name), at a point with a normal (the part's
+    ''' coordinates), with the right button; without a target the drop falls on nothing.
+    ''' </summary>
+    Public Shared Function Drop(doc As HostDoc, Optional target As String = Nothing, Optional edge As String = Nothing, Optional face As String = Nothing,
+                                Optional point As Double() = Nothing, Optional normal As Double() = Nothing, Optional right As Boolean = False) As HostHook
+        Dim o As New Dictionary(Of String, String)
+        If target IsNot Nothing Then o("-on") = target
+        If edge IsNot Nothing Then o("-edge") = edge
+        If face IsNot Nothing Then o("-face") = face
+        If point IsNot Nothing Then o("-point") = MathUtil.FormatVec(point)
+        If normal IsNot Nothing Then o("-normal") = MathUtil.FormatVec(normal)
+        If right Then o("-right") = "1"
+        Return Program.MakeHook(doc.App.Main, doc, o)
+    End Function
+
     Public ReadOnly Property Application As HostApp
         Get
             Return App
