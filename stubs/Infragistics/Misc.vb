@@ -1,0 +1,208 @@
+' Stands in for Infragistics.Win.Misc (Infragistics WinForms): UltraDropDownButton with its
+' UltraPopupControlContainer, UltraPanel and UltraSplitter.
+
+Namespace Infragistics.Win.Misc
+
+    Public Enum SplitButtonDisplayStyle
+        [Default] = 0
+        DropDownButtonOnly
+        WithoutDropDown
+        ShowSplitButton
+    End Enum
+
+    ''' <summary>Shows a control of the form as a drop-down under a button.</summary>
+    Public Class UltraPopupControlContainer
+        Inherits Component
+
+        Private m_popupControl As Control
+        Private m_dropDown As ToolStripDropDown
+        Private m_host As ToolStripControlHost
+        Private m_oldParent As Control
+        Private m_oldLocation As Point
+
+        Public Event AfterDropDownResize As EventHandler
+        Friend Event Closed As EventHandler
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal container As IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
+
+        Public Property DropDownResizeHandleStyle As DropDownResizeHandleStyle
+        Public Property PreferredDropDownSize As Size = Size.Empty
+
+        ''' <summary>The control shown in the drop-down; it stays hidden on its form.</summary>
+        Public Property PopupControl As Control
+            Get
+                Return m_popupControl
+            End Get
+            Set(ByVal value As Control)
+                m_popupControl = value
+                If value IsNot Nothing Then value.Visible = False
+            End Set
+        End Property
+
+        Friend ReadOnly Property IsDisplayed As Boolean
+            Get
+                Return m_dropDown IsNot Nothing AndAlso m_dropDown.Visible
+            End Get
+        End Property
+
+        ''' <summary>Opens the drop-down under the owner control.</summary>
+        Friend Sub Show(ByVal owner As Control)
+            If m_popupControl Is Nothing OrElse IsDisplayed Then Return
+            m_oldParent = m_popupControl.Parent
+            m_oldLocation = m_popupControl.Location
+            Dim sz As Size = If(PreferredDropDownSize.IsEmpty, m_popupControl.Size, PreferredDropDownSize)
+            m_popupControl.Size = sz
+            m_popupControl.Visible = True
+            m_host = New ToolStripControlHost(m_popupControl)
+            m_host.AutoSize = False
+            m_host.Size = sz
+            m_host.Margin = Padding.Empty
+            m_host.Padding = Padding.Empty
+            m_dropDown = New ToolStripDropDown()
+            m_dropDown.Padding = Padding.Empty
+            m_dropDown.Items.Add(m_host)
+            AddHandler m_dropDown.Closed, AddressOf OnDropDownClosed
+            m_dropDown.Show(owner, New Point(0, owner.Height))
+        End Sub
+
+        Friend Sub Close()
+            If m_dropDown IsNot Nothing Then m_dropDown.Close()
+        End Sub
+
+        Private Sub OnDropDownClosed(ByVal sender As Object, ByVal e As ToolStripDropDownClosedEventArgs)
+            Dim dd As ToolStripDropDown = m_dropDown
+            m_dropDown = Nothing
+            If m_popupControl IsNot Nothing Then
+                Dim sz As Size = m_popupControl.Size
+                m_popupControl.Visible = False
+                If m_oldParent IsNot Nothing AndAlso Not m_oldParent.IsDisposed Then
+                    m_oldParent.Controls.Add(m_popupControl)
+                    m_popupControl.Location = m_oldLocation
+                End If
+                If sz <> PreferredDropDownSize Then
+                    PreferredDropDownSize = sz
+                    RaiseEvent AfterDropDownResize(Me, EventArgs.Empty)
+                End If
+            End If
+            If dd IsNot Nothing Then dd.Dispose()
+            RaiseEvent Closed(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    ''' <summary>A button that opens its popup (an UltraPopupControlContainer's control) below itself.</summary>
+    Public Class UltraDropDownButton
+        Inherits Button
+
+        Private m_provider As UltraPopupControlContainer
+        Private ReadOnly m_appearance As New Appearance
+
+        Public Event ClosedUp As EventHandler
+        Public Event DroppingDown As CancelEventHandler
+
+        Public Sub New()
+            AddHandler m_appearance.Changed, AddressOf OnAppearanceChanged
+            TextImageRelation = TextImageRelation.ImageBeforeText
+        End Sub
+
+        Public Shadows Property Appearance As Appearance
+            Get
+                Return m_appearance
+            End Get
+            Set(ByVal value As Appearance)
+                If value Is Nothing Then Return
+                m_appearance.Image = value.Image
+                m_appearance.BackColor = value.BackColor
+                m_appearance.ForeColor = value.ForeColor
+            End Set
+        End Property
+
+        Public Property ButtonStyle As UIElementButtonStyle
+        Public Property ImageSize As Size = New Size(16, 16)
+        Public Property PopupItemKey As String
+        Public Property RightAlignPopup As DefaultableBoolean
+        Public Property ShowOutline As Boolean = True
+        Public Property Style As SplitButtonDisplayStyle
+        Public Property UseOsThemes As DefaultableBoolean
+
+        Public Property PopupItemProvider As UltraPopupControlContainer
+            Get
+                Return m_provider
+            End Get
+            Set(ByVal value As UltraPopupControlContainer)
+                If m_provider IsNot Nothing Then RemoveHandler m_provider.Closed, AddressOf OnPopupClosed
+                m_provider = value
+                If m_provider IsNot Nothing Then AddHandler m_provider.Closed, AddressOf OnPopupClosed
+            End Set
+        End Property
+
+        Public ReadOnly Property IsDroppedDown As Boolean
+            Get
+                Return m_provider IsNot Nothing AndAlso m_provider.IsDisplayed
+            End Get
+        End Property
+
+        Public Sub DropDown()
+            If m_provider Is Nothing OrElse IsDroppedDown Then Return
+            Dim e As New CancelEventArgs()
+            RaiseEvent DroppingDown(Me, e)
+            If e.Cancel Then Return
+            m_provider.Show(Me)
+        End Sub
+
+        Public Sub CloseUp()
+            If m_provider IsNot Nothing Then m_provider.Close()
+        End Sub
+
+        Protected Overrides Sub OnClick(ByVal e As EventArgs)
+            MyBase.OnClick(e)
+            If Style = SplitButtonDisplayStyle.DropDownButtonOnly Then
+                If IsDroppedDown Then CloseUp() Else DropDown()
+            End If
+        End Sub
+
+        Private Sub OnPopupClosed(ByVal sender As Object, ByVal e As EventArgs)
+            RaiseEvent ClosedUp(Me, EventArgs.Empty)
+        End Sub
+
+        Private Sub OnAppearanceChanged(ByVal sender As Object, ByVal e As EventArgs)
+            Dim img As Image = m_appearance.GetImage(ImageList)
+            If img IsNot Nothing Then
+                MyBase.Image = img
+            ElseIf m_appearance.Image IsNot Nothing AndAlso ImageList IsNot Nothing AndAlso IsNumeric(m_appearance.Image) Then
+                ImageIndex = CInt(m_appearance.Image)
+            End If
+            m_appearance.ApplyTo(Me)
+        End Sub
+    End Class
+
+    ''' <summary>A panel whose child controls lie in its ClientArea.</summary>
+    Public Class UltraPanel
+        Inherits Panel
+
+        Private ReadOnly m_clientArea As New Panel
+
+        Public Sub New()
+            m_clientArea.Dock = DockStyle.Fill
+            Controls.Add(m_clientArea)
+        End Sub
+
+        Public ReadOnly Property ClientArea As Panel
+            Get
+                Return m_clientArea
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>A splitter between docked controls.</summary>
+    Public Class UltraSplitter
+        Inherits Splitter
+
+        Public Property RestoreExtent As Integer
+    End Class
+
+End Namespace
