@@ -719,7 +719,6 @@ Namespace IronCADCOMInterop
 	End Module
 
 	Public Enum EyeCameraProjectionTypes As Integer
-		triParallel = 0
 		triPerspective = 1
 	End Enum
 

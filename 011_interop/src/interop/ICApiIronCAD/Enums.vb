@@ -6,11 +6,9 @@ Namespace interop.ICApiIronCAD
 	''' </summary>
 	Public Enum eZAppType As Integer
 		Z_IRONCAD = 0
-		Z_INOVATE = 1
 	End Enum
 
 	Public Enum eZProductType As Integer
-		Z_PT_IRONCAD = 0
 		Z_PT_INOVATE = 1
 	End Enum
 
@@ -20,7 +18,6 @@ Namespace interop.ICApiIronCAD
 	End Enum
 
 	Public Enum eZEnvType As Integer
-		Z_ENV_SCENE = 0
 		Z_ENV_DRAWING = 1
 	End Enum
 
@@ -53,13 +50,11 @@ Namespace interop.ICApiIronCAD
 	End Enum
 
 	Public Enum eZCurve3DType As Integer
-		Z_CURVE3D_UNKNOWN = 0
 		Z_CURVE3D_LINE = 1
 		Z_CURVE3D_CIRCLE = 2
 	End Enum
 
 	Public Enum eZSurfaceType As Integer
-		Z_SURFACE_UNKNOWN = 0
 		Z_SURFACE_PLANE = 1
 		Z_SURFACE_CYLINDER = 2
 		Z_SURFACE_SPHERE = 3
@@ -117,14 +112,15 @@ Namespace interop.ICApiIronCAD
 	End Enum
 
 	Public Enum eZImageFormat As Integer
-		Z_IMAGE_BMP = 0
 		Z_IMAGE_JPG = 1
 	End Enum
 
+	''' <summary>
+	''' The 2D export dialog passes numbers for the other formats: DWG 5 (R13), 7 (R14), 17 (R2000),
+	''' DXF 6, 8, 18, PDF 19.
+	''' </summary>
 	Public Enum eZExportDrawingType As Integer
-		Z_TD_EXPORT_DWG = 0
-		Z_TD_EXPORT_DXF = 1
-		Z_TD_EXPORT_JPG = 2
+		Z_TD_EXPORT_JPG = 20
 	End Enum
 
 	Public Enum eZTDExportColorDepth As Integer
