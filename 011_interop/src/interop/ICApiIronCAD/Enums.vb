@@ -9,6 +9,7 @@ Namespace interop.ICApiIronCAD
 	End Enum
 
 	Public Enum eZProductType As Integer
+		Z_PT_IRONCAD = 0
 		Z_PT_INOVATE = 1
 	End Enum
 
@@ -18,6 +19,7 @@ Namespace interop.ICApiIronCAD
 	End Enum
 
 	Public Enum eZEnvType As Integer
+		Z_ENV_SCENE = 0
 		Z_ENV_DRAWING = 1
 	End Enum
 
@@ -50,11 +52,13 @@ Namespace interop.ICApiIronCAD
 	End Enum
 
 	Public Enum eZCurve3DType As Integer
+		Z_CURVE3D_UNKNOWN = 0
 		Z_CURVE3D_LINE = 1
 		Z_CURVE3D_CIRCLE = 2
 	End Enum
 
 	Public Enum eZSurfaceType As Integer
+		Z_SURFACE_UNKNOWN = 0
 		Z_SURFACE_PLANE = 1
 		Z_SURFACE_CYLINDER = 2
 		Z_SURFACE_SPHERE = 3
