@@ -8,7 +8,7 @@ Public Module Ids
     ' Component types (values of IronCADCOMInterop.EyeShapeComponentTypes). The anchor is the
     ' component the add-ins reach as Components(5), with the position's variable ids.
     Public CompPosition As Integer = EyeShapeComponentTypes.ePositionAndAnchorComponent
-    Public CompAnchor As Integer = 5
+    Public CompAnchor As Integer = EyeShapeComponentTypes.eAnchorPosition
     Public CompSizebox As Integer = EyeShapeComponentTypes.eSizeboxComponent
     Public CompAddOn As Integer = EyeShapeComponentTypes.eAddOn
     Public CompBehavior As Integer = EyeShapeComponentTypes.eBehavior
