@@ -88,8 +88,11 @@ Public Class IPROPrintDWG
                 ' PrintableArea is in hundredths of an inch, so ×0.01 gives inches and ×25.4 gives
                 ' millimetres before the factor applies. Example: 827 → 8.27 in → 210.06 mm →
                 ' about 793.9.
-                dWidth = cPageSettings.PrintableArea.Width * 0.01F * 25.4F * DXFUnitToMMFactor
-                dHeight = cPageSettings.PrintableArea.Height * 0.01F * 25.4F * DXFUnitToMMFactor
+                Dim rPrintableArea As RectangleF = cPageSettings.PrintableArea
+                ' Mono reports no printable area: the whole paper is taken instead.
+                If rPrintableArea.IsEmpty Then rPrintableArea = New RectangleF(0, 0, cPageSettings.PaperSize.Width, cPageSettings.PaperSize.Height)
+                dWidth = rPrintableArea.Width * 0.01F * 25.4F * DXFUnitToMMFactor
+                dHeight = rPrintableArea.Height * 0.01F * 25.4F * DXFUnitToMMFactor
                 ' PrintableArea does not follow the Landscape flag, so width and height are
                 ' swapped here to match the rotated page.
                 If cPageSettings.Landscape Then

@@ -202,10 +202,9 @@ Public Class dlgPrintMgr
         ' non appena popolo il combo predo la corrente... al primo giro
         If ComboApplications.Items.Count > 0 Then
             Dim lCurrApp As Integer = GetSelectedApplication()
-            ' Without a saved choice the last entry is selected. A saved index must be below the
-            ' item count or this assignment throws, and the count drops when an IronCAD version is
-            ' removed.
-            If lCurrApp < 0 Then
+            ' Without a saved choice the last entry is selected, and so it is when the saved index
+            ' is past the list (the count drops when an IronCAD version is removed).
+            If lCurrApp < 0 Or lCurrApp >= ComboApplications.Items.Count Then
                 ComboApplications.SelectedIndex = ComboApplications.Items.Count - 1
             Else
                 ComboApplications.SelectedIndex = lCurrApp

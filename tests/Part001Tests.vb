@@ -1,0 +1,196 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Text
+Imports IPROPrintExe
+Imports Xunit
+
+''' <summary>
+''' 001 print manager. The licence stand-in refuses, which disables Print and Select as the code
+''' does; the tests enable them as a passed check would and go on from there. Printing goes to the
+''' CUPS printer PDF (stubs/printer.sh), which writes its PDFs to ~/PDF.
+''' </summary>
+Public Class Part001Tests
+    Implements IDisposable
+
+    Private ReadOnly m_strTemp As String
+    Private ReadOnly m_strOldTemp As String
+
+    Public Sub New()
+        m_strOldTemp = Environment.GetEnvironmentVariable("TEMP")
+        m_strTemp = Path.Combine(Path.GetTempPath(), "p001-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(m_strTemp)
+        Environment.SetEnvironmentVariable("TEMP", m_strTemp)
+        SaveSetting("IronPROXT-IPROPRint", "Dialog", "ToggleClearAfterPrint", "0")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("TEMP", m_strOldTemp)
+        IPROPrintMgr.IPROPrintMgr.ChooseFiles = Nothing
+        Try
+            Directory.Delete(m_strTemp, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private ReadOnly Property PrintList As String
+        Get
+            Return Path.Combine(m_strTemp, "PrintList.log")
+        End Get
+    End Property
+
+    Private Function MakeFile(ByVal strName As String, Optional ByVal strText As String = "") As String
+        Dim strFile As String = Path.Combine(m_strTemp, strName)
+        File.WriteAllText(strFile, strText)
+        Return strFile
+    End Function
+
+    ''' <summary>A landscape DXF: a 200 x 100 frame, a circle and a text.</summary>
+    Private Function MakeDxf(ByVal strName As String) As String
+        Dim sb As New StringBuilder
+        Dim add = Sub(ParamArray pairs As Object()) sb.Append(String.Join(vbLf, pairs.Select(Function(o) Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))) & vbLf)
+        add(0, "SECTION", 2, "ENTITIES")
+        Dim corners = {{0, 0}, {200, 0}, {200, 100}, {0, 100}}
+        For i As Integer = 0 To 3
+            add(0, "LINE", 8, "0", 10, corners(i, 0), 20, corners(i, 1), 30, 0, 11, corners((i + 1) Mod 4, 0), 21, corners((i + 1) Mod 4, 1), 31, 0)
+        Next
+        add(0, "CIRCLE", 8, "0", 10, 100, 20, 50, 30, 0, 40, 30)
+        add(0, "TEXT", 8, "0", 10, 10, 20, 10, 30, 0, 40, 8, 1, "IPROPrint")
+        add(0, "ENDSEC", 0, "EOF")
+        Return MakeFile(strName, sb.ToString())
+    End Function
+
+    Private Function NewDialog() As dlgPrintMgr
+        Dim dlg As New dlgPrintMgr
+        dlg.Show()
+        Application.DoEvents()
+        Return dlg
+    End Function
+
+    Private Shared Function CallPrivate(ByVal obj As Object, ByVal strName As String, ParamArray args As Object()) As Object
+        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
+    End Function
+
+    Private Shared Function PdfFolder() As String
+        Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+    End Function
+
+    Private Shared Function PdfFiles() As String()
+        If Not Directory.Exists(PdfFolder()) Then Return New String() {}
+        Return Directory.GetFiles(PdfFolder(), "*.pdf")
+    End Function
+
+    ''' <summary>Waits for cups-pdf to write a PDF that was not there before.</summary>
+    Private Shared Function WaitForNewPdf(ByVal before As String()) As String
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < 30000
+            Dim strNew = PdfFiles().Except(before).FirstOrDefault()
+            If strNew IsNot Nothing AndAlso New FileInfo(strNew).Length > 0 Then
+                Threading.Thread.Sleep(500)
+                Return strNew
+            End If
+            Threading.Thread.Sleep(200)
+        Loop
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub WindowListsCupsPrintersAndTheDrawingsOfThePrintList()
+        Dim strIcd = MakeFile("a.icd"), strDxf = MakeFile("b.DXF"), strDwg = MakeFile("c.dwg")
+        File.WriteAllLines(PrintList, {"# list", strIcd, "  " & strDxf & "  ", MakeFile("d.txt"), Path.Combine(m_strTemp, "gone.icd"), strDwg})
+        Using dlg = NewDialog()
+            Assert.Contains("PDF", dlg.ComboPrinters.Items.Cast(Of String)())
+            Assert.Equal(New Drawing.Printing.PrinterSettings().PrinterName, dlg.ComboPrinters.SelectedItem)
+            Assert.Equal("Online", dlg.lblStatus.Text)
+            ' The licence stand-in refuses: Print, Select and Cancel are off.
+            Assert.False(dlg.btnPrint.Enabled)
+            Assert.False(dlg.btnSelectDrawings.Enabled)
+            Assert.False(dlg.btnCancel.Enabled)
+            ' Comments, other types and missing files are left out; the icon follows the type.
+            Assert.Equal({strIcd, strDxf, strDwg}, dlg.LvFilesToPrint.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+            Assert.Equal({0, 1, 2}, dlg.LvFilesToPrint.Items.Cast(Of ListViewItem)().Select(Function(i) i.ImageIndex))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearAtStartupOpensWithAnEmptyListAndKeepsTheFile()
+        File.WriteAllLines(PrintList, {MakeFile("a.icd")})
+        SaveSetting("IronPROXT-IPROPRint", "Dialog", "ToggleClearAfterPrint", "1")
+        Using dlg = NewDialog()
+            Assert.True(dlg.ToggleClearAtStartup.Checked)
+            Assert.Empty(dlg.LvFilesToPrint.Items)
+            dlg.ToggleClearAtStartup.Checked = False
+        End Using
+        Assert.True(File.Exists(PrintList))
+        Assert.Equal("0", GetSetting("IronPROXT-IPROPRint", "Dialog", "ToggleClearAfterPrint", ""))
+    End Sub
+
+    <Fact>
+    Public Sub SelectAddsTheChosenDrawingsToThePrintListOnce()
+        Dim strIcd = MakeFile("a.icd"), strDxf = MakeFile("b.dxf"), strDwg = MakeFile("c.dwg")
+        Using dlg = NewDialog()
+            dlg.btnSelectDrawings.Enabled = True
+            IPROPrintMgr.IPROPrintMgr.ChooseFiles = Function() {strIcd, strDxf}
+            dlg.btnSelectDrawings.PerformClick()
+            Assert.Equal(2, dlg.LvFilesToPrint.Items.Count)
+
+            IPROPrintMgr.IPROPrintMgr.ChooseFiles = Function() {strDxf, strDwg}
+            dlg.btnSelectDrawings.PerformClick()
+            Assert.Equal({strIcd, strDxf, strDwg}, dlg.LvFilesToPrint.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+
+            ' A cancelled file dialog changes nothing.
+            IPROPrintMgr.IPROPrintMgr.ChooseFiles = Function() Nothing
+            dlg.btnSelectDrawings.PerformClick()
+            Assert.Equal(3, dlg.LvFilesToPrint.Items.Count)
+        End Using
+        Assert.Equal({strIcd, strDxf, strDwg}, File.ReadAllLines(PrintList).Where(Function(l) Not l.StartsWith("#")))
+    End Sub
+
+    <Fact>
+    Public Sub ClearListEmptiesTheListAndDeletesThePrintList()
+        File.WriteAllLines(PrintList, {MakeFile("a.icd"), MakeFile("b.dxf")})
+        Using dlg = NewDialog()
+            Assert.Equal(2, dlg.LvFilesToPrint.Items.Count)
+            dlg.btnClearList.PerformClick()
+            Assert.Empty(dlg.LvFilesToPrint.Items)
+        End Using
+        Assert.False(File.Exists(PrintList))
+    End Sub
+
+    <Fact>
+    Public Sub PrintsADxfDrawingOnTheCupsPrinter()
+        Dim strDxf = MakeDxf("frame.dxf")
+        File.WriteAllLines(PrintList, {strDxf})
+        Dim before = PdfFiles()
+        Using dlg = NewDialog()
+            dlg.btnPrint.Enabled = True
+            dlg.btnPrint.PerformClick()
+            Assert.Contains("Print Completed   of :" & strDxf, dlg.txtLog.Text)
+            Assert.DoesNotContain("Error", dlg.txtLog.Text)
+        End Using
+        Dim strPdf = WaitForNewPdf(before)
+        Assert.NotNull(strPdf)
+        ' The drawing is wider than high, so the page is printed in landscape.
+        Assert.Contains("/Rotate 90", File.ReadAllText(strPdf, Encoding.ASCII).Replace("/Rotate  90", "/Rotate 90"))
+    End Sub
+
+    <Fact>
+    Public Sub AnUnreadableDrawingIsReportedInTheLog()
+        Dim strDwg = MakeFile("broken.dwg", "not a drawing")
+        File.WriteAllLines(PrintList, {strDwg})
+        Using dlg = NewDialog()
+            dlg.btnPrint.Enabled = True
+            dlg.btnPrint.PerformClick()
+            Assert.Contains("Error during elaboration of :" & strDwg, dlg.txtLog.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PrinterPropertiesOpenOnlyAPrinterThatCupsKnows()
+        Using dlg = NewDialog()
+            Assert.Equal(1L, CallPrivate(dlg, "ShowPrinterProperties", "PDF", 0L))
+            Assert.Equal(0L, CallPrivate(dlg, "ShowPrinterProperties", "NoSuchPrinter", 0L))
+            dlg.btnPrinterProp.PerformClick()
+        End Using
+    End Sub
+
+End Class
