@@ -170,7 +170,9 @@ Public Class Part001Tests
         Dim strPdf = WaitForNewPdf(before)
         Assert.NotNull(strPdf)
         ' The drawing is wider than high, so the page is printed in landscape.
-        Assert.Contains("/Rotate 90", File.ReadAllText(strPdf, Encoding.ASCII).Replace("/Rotate  90", "/Rotate 90"))
+        Dim box = Text.RegularExpressions.Regex.Match(File.ReadAllText(strPdf, Encoding.ASCII), "MediaBox\s*\[\s*0\s+0\s+([\d.]+)\s+([\d.]+)")
+        Assert.True(box.Success)
+        Assert.True(Double.Parse(box.Groups(1).Value, Globalization.CultureInfo.InvariantCulture) > Double.Parse(box.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     <Fact>
