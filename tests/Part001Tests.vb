@@ -47,15 +47,15 @@ Public Class Part001Tests
     ''' <summary>A landscape DXF: a 200 x 100 frame, a circle and a text.</summary>
     Private Function MakeDxf(ByVal strName As String) As String
         Dim sb As New StringBuilder
-        Dim add = Sub(ParamArray pairs As Object()) sb.Append(String.Join(vbLf, pairs.Select(Function(o) Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))) & vbLf)
-        add(0, "SECTION", 2, "ENTITIES")
+        Dim add = Sub(pairs As Object()) sb.Append(String.Join(vbLf, pairs.Select(Function(o) Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))) & vbLf)
+        add({0, "SECTION", 2, "ENTITIES"})
         Dim corners = {{0, 0}, {200, 0}, {200, 100}, {0, 100}}
         For i As Integer = 0 To 3
-            add(0, "LINE", 8, "0", 10, corners(i, 0), 20, corners(i, 1), 30, 0, 11, corners((i + 1) Mod 4, 0), 21, corners((i + 1) Mod 4, 1), 31, 0)
+            add({0, "LINE", 8, "0", 10, corners(i, 0), 20, corners(i, 1), 30, 0, 11, corners((i + 1) Mod 4, 0), 21, corners((i + 1) Mod 4, 1), 31, 0})
         Next
-        add(0, "CIRCLE", 8, "0", 10, 100, 20, 50, 30, 0, 40, 30)
-        add(0, "TEXT", 8, "0", 10, 10, 20, 10, 30, 0, 40, 8, 1, "IPROPrint")
-        add(0, "ENDSEC", 0, "EOF")
+        add({0, "CIRCLE", 8, "0", 10, 100, 20, 50, 30, 0, 40, 30})
+        add({0, "TEXT", 8, "0", 10, 10, 20, 10, 30, 0, 40, 8, 1, "IPROPrint"})
+        add({0, "ENDSEC", 0, "EOF"})
         Return MakeFile(strName, sb.ToString())
     End Function
 
@@ -176,13 +176,35 @@ Public Class Part001Tests
     End Sub
 
     <Fact>
-    Public Sub AnUnreadableDrawingIsReportedInTheLog()
-        Dim strDwg = MakeFile("broken.dwg", "not a drawing")
+    Public Sub ADrawingGoneSinceItWasListedIsReportedInTheLog()
+        Dim strDwg = MakeFile("gone.dwg")
         File.WriteAllLines(PrintList, {strDwg})
         Using dlg = NewDialog()
+            File.Delete(strDwg)
             dlg.btnPrint.Enabled = True
             dlg.btnPrint.PerformClick()
             Assert.Contains("Error during elaboration of :" & strDwg, dlg.txtLog.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InfoShowsTheProgramAndItsLicenceFile()
+        Dim texts As New List(Of String)
+        Using dlg = NewDialog(), tmr As New Timer With {.Interval = 100}
+            ' The about box is modal: the timer reads and closes it.
+            AddHandler tmr.Tick, Sub()
+                                     Dim about = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text.StartsWith("About"))
+                                     If about Is Nothing Then Exit Sub
+                                     tmr.Stop()
+                                     texts.Add(about.Text)
+                                     texts.AddRange(about.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+                                     about.Close()
+                                 End Sub
+            tmr.Start()
+            dlg.btnInfo.PerformClick()
+            Assert.Contains("About IPROPrintExe", texts)
+            Assert.Contains("Version 1.0.0", texts)
+            Assert.Contains(texts, Function(t) t.Contains(dlg.GetAppFolder() & "\IronPROXT.lic"))
         End Using
     End Sub
 

@@ -161,10 +161,13 @@ Public Class IPROLic
     Public Sub New(ByVal objApplication As Object)
     End Sub
 
-    ''' <summary>True: the suite runs as IronCAD add-ins (VerifyIronCADAddInLicense is asked).</summary>
+    ''' <summary>
+    ''' False: the classic edition, whose checks read the licence file (verifyLicense, which
+    ''' refuses). True would let the print manager (001) skip its check, as the add-in edition does.
+    ''' </summary>
     Public ReadOnly Property IsIronCADAddinVersion() As Boolean
         Get
-            Return True
+            Return False
         End Get
     End Property
 
