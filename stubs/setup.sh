@@ -15,6 +15,10 @@ var ic = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\
 ic.SetValue(\"Install\", @\"$ROOT/stubs/IronCAD/\");
 ic.SetValue(\"Working\", @\"$ROOT/\");
 Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\").Close();
+// The suite's installer: the batch add-in server (013), loaded only while 001 or 020 enable it.
+var bam = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\\IronPROXT_BAM\");
+bam.SetValue(\"ProgID\", \"IPROBatchAddIn.IPROBatchMgr\");
+if (bam.GetValue(\"LoadOnStartup\") == null) bam.SetValue(\"LoadOnStartup\", 0);
 print(\"registry set for $ROOT\");
 "
 ln -sfn ../../bin "$ROOT/stubs/IronCAD/Bin"
