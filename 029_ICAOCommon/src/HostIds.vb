@@ -1,3 +1,5 @@
+Imports IronCADCOMInterop
+
 ''' <summary>
 ''' The components and variables of IronCAD's automation shapes this library reads and writes
 ''' (ids of IronCADCOMInterop's EyeShapeComponentTypes, EyePositionAndAnchorComponentVariables and
@@ -5,24 +7,24 @@
 ''' </summary>
 Friend Module HostIds
 
-    Friend Const PositionComponentType As Integer = 1
-    Friend Const AnchorComponentType As Integer = 2
-    Friend Const HistoryComponentType As Integer = 3
-    Friend Const SizeboxComponentType As Integer = 4
-    Friend Const LookComponentType As Integer = 5
+    Friend Const PositionComponentType As Integer = EyeShapeComponentTypes.ePositionAndAnchorComponent
+    Friend Const AnchorComponentType As Integer = EyeShapeComponentTypes.eAnchorPosition
+    Friend Const HistoryComponentType As Integer = EyeShapeComponentTypes.triHistory
+    Friend Const SizeboxComponentType As Integer = EyeShapeComponentTypes.eSizeboxComponent
+    Friend Const LookComponentType As Integer = EyeShapeComponentTypes.eyeLookComponent
 
-    Friend Const PosX As Integer = 1
-    Friend Const PosY As Integer = 2
-    Friend Const PosZ As Integer = 3
-    Friend Const RotX As Integer = 4
-    Friend Const RotY As Integer = 5
-    Friend Const RotZ As Integer = 6
-    Friend Const RotAngle As Integer = 7
-    Friend Const Mirror As Integer = 8
+    Friend Const PosX As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXPosition
+    Friend Const PosY As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentYPosition
+    Friend Const PosZ As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentZPosition
+    Friend Const RotX As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXRotAxisNormal
+    Friend Const RotY As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentYRotAxisNormal
+    Friend Const RotZ As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentZRotAxisNormal
+    Friend Const RotAngle As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentRotationAngle
+    Friend Const Mirror As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentMirroredAboutPlane
 
-    Friend Const BoxLength As Integer = 1
-    Friend Const BoxWidth As Integer = 2
-    Friend Const BoxHeight As Integer = 3
+    Friend Const BoxLength As Integer = EyeSizeboxComponentVariables.eSizeboxComponentLength
+    Friend Const BoxWidth As Integer = EyeSizeboxComponentVariables.eSizeboxComponentWidth
+    Friend Const BoxHeight As Integer = EyeSizeboxComponentVariables.eSizeboxComponentHeight
 
     Friend Function PositionComponent(ByVal objShape As Object) As Object
         Return objShape.Components(PositionComponentType).Item(1)

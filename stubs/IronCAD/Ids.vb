@@ -12,6 +12,13 @@ Public Module Ids
     Public CompSizebox As Integer = EyeShapeComponentTypes.eSizeboxComponent
     Public CompAddOn As Integer = EyeShapeComponentTypes.eAddOn
     Public CompBehavior As Integer = EyeShapeComponentTypes.eBehavior
+    ' The history (the shapes under a shape), which every shape has, as it has a position, an
+    ' anchor and a sizebox: these are made when first asked for.
+    Public CompHistory As Integer = EyeShapeComponentTypes.triHistory
+
+    Public Function IsStandardComponent(t As Integer) As Boolean
+        Return t = CompHistory OrElse t = CompPosition OrElse t = CompAnchor OrElse t = CompSizebox
+    End Function
 
     ' Variables of the position and anchor components (EyePositionAndAnchorComponentVariables).
     Public VarPosX As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXPosition
@@ -32,7 +39,7 @@ Public Module Ids
     Public Function ComponentNames() As Dictionary(Of String, Integer)
         Return New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase) From {
             {"position", CompPosition}, {"anchor", CompAnchor}, {"sizebox", CompSizebox},
-            {"addon", CompAddOn}, {"behavior", CompBehavior}}
+            {"addon", CompAddOn}, {"behavior", CompBehavior}, {"history", CompHistory}}
     End Function
 
     ''' <summary>Names the scene file uses for the variables of a component type.</summary>

@@ -200,6 +200,8 @@ Public Module SceneFile
         If s.Finish.Transparency <> 0 Then x.Add(New XAttribute("transparency", Num(s.Finish.Transparency)))
         If s.Finish.TextureFile <> "" Then x.Add(New XAttribute("texture", s.Finish.TextureFile))
         For Each c In s.Comps
+            ' A shape's standard components are made when asked for: empty ones say nothing.
+            If Ids.IsStandardComponent(c.Type) AndAlso c.Vars.Count = 0 AndAlso c.Curves.Count = 0 AndAlso Not c.HasProfile Then Continue For
             x.Add(WriteComponent(c))
         Next
         For Each a In s.AttributeSets

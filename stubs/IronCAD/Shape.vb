@@ -134,6 +134,7 @@ Partial Public Class HostShape
 
     Public Function ComponentsOf(compType As Integer) As List(Of HostComponent)
         If compType < 0 Then Return Comps.ToList()
+        If Ids.IsStandardComponent(compType) AndAlso FindComponent(compType) Is Nothing Then AddComponent(compType)
         Return Comps.Where(Function(c) c.Type = compType).ToList()
     End Function
 

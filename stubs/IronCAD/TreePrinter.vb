@@ -55,6 +55,7 @@ Public Module TreePrinter
         If s.ExternalFile <> "" Then w.WriteLine(i2 & "external file " & s.ExternalFile)
         If s.UpdateCount > 0 Then w.WriteLine(i2 & "regenerated " & s.UpdateCount & " time(s)")
         For Each c In s.Comps
+            If Ids.IsStandardComponent(c.Type) AndAlso c.Vars.Count = 0 AndAlso c.Curves.Count = 0 AndAlso Not c.HasProfile Then Continue For
             PrintComponent(c, w, i2)
         Next
         For Each a2 In s.AttributeSets
