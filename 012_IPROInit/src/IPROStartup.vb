@@ -81,7 +81,7 @@ Partial Public Class IPROStartup
     ''' Only drawings are touched. Title block fields are filled only when AutoUpdateTitleBlock is
     ''' set. Exceptions from FillPropertyFields are swallowed and never reach the caller.
     ''' </summary>
-    Public Sub DocumentOpened(ByVal piNewDoc As ICApiIronCAD.IZDoc)
+    Public Sub DocumentOpened(ByVal piNewDoc As ICApiIronCAD.IZDoc) Handles m_cAppEvents.DocumentWithFrameOpened
         'Per prima cosa se la doc che viene apperta è di tipo drawing gestione title block
 
         If piNewDoc.Type = ICApiIronCAD.eZDocType.Z_DRAWING Then
@@ -731,6 +731,7 @@ Partial Public Class IPROStartup
     ''' or a drawing, the cast or call throws and the error is swallowed.
     ''' </summary>
     Private Sub cButtonIPROSaveExtLinks_OnUpdate() Handles cButtonIPROSaveExtLinks.OnUpdate
+        cButtonIPROSaveExtLinks.Enabled = False
         Try
             Dim doc As ICApiIronCAD.IZDoc = Me.m_cICapp.ActiveDoc
             Dim SDoc As ICApiIronCAD.IZSceneDoc = CType(doc, ICApiIronCAD.IZSceneDoc)
@@ -851,10 +852,8 @@ Partial Public Class IPROStartup
         Dim cTBEdit As IPROTitleBlock.TitleBlockEditor = New IPROTitleBlock.TitleBlockEditor
 
         Try
-            ' The editor gets the running IronCAD instance from the COM running object table
-            ' instead of m_cICapp. If no instance is registered, GetObject throws and the command
-            ' does nothing.
-            Dim objIC As Object = GetObject(, "IronCAD.Application")
+            ' The editor gets the application this add-in was loaded by.
+            Dim objIC As Object = m_cICapp
             If Not objIC Is Nothing Then
 
                 cTBEdit.StartTitleBlockEditor(objIC)
