@@ -19,6 +19,20 @@ Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 
 var bam = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\\IronPROXT_BAM\");
 bam.SetValue(\"ProgID\", \"IPROBatchAddIn.IPROBatchMgr\");
 if (bam.GetValue(\"LoadOnStartup\") == null) bam.SetValue(\"LoadOnStartup\", 0);
+// The suite's installer: its machine-wide values, which 012 copies to the user's key at IronCAD's
+// start, with the data folders in this repository; and 012's add-in server, loaded by IronCAD.
+var lm = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\\Prirevo\\IronPROXT\");
+lm.SetValue(\"ApplDir\", @\"$ROOT/\");
+lm.SetValue(\"NameVersion\", \"XT\");
+lm.SetValue(\"ProductVersion\", \"18.06.00\");
+lm.SetValue(\"PrefsDir\", @\"$ROOT/Prefs\");
+lm.SetValue(\"MaterialDir\", @\"$ROOT/DataFiles/Materials/\");
+lm.SetValue(\"NormeDir\", @\"$ROOT/DataFiles/\");
+lm.SetValue(\"MelneToDir\", @\"$ROOT/DataFiles/Library/\");
+lm.SetValue(\"ArchDir\", @\"$ROOT/DataFiles/Arch/\");
+var addin = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\\IronPROXT\");
+addin.SetValue(\"ProgID\", \"IPROInit.IPROStartup\");
+addin.SetValue(\"LoadOnStartup\", 1);
 print(\"registry set for $ROOT\");
 "
 ln -sfn ../../bin "$ROOT/stubs/IronCAD/Bin"

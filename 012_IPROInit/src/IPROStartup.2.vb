@@ -65,38 +65,35 @@ Partial Public Class IPROStartup
             ' The application object also raises the application events.
             m_cAppEvents = m_cICapp
 
-            cButtonSetMaterial = CreateCommand(piAddinSite, "SetMaterial", "Set Material", "Applies a material to the selected parts")
-            cButtonCtlogSet = CreateCommand(piAddinSite, "CtlogSet", "Catalog Set", "Chooses the catalogs of the suite")
-            cButtonExplorer = CreateCommand(piAddinSite, "Explorer", "Open", "Opens a document")
-            cButtonInsert = CreateCommand(piAddinSite, "Insert", "Insert", "Inserts a document into the active scene")
-            cButtonSave = CreateCommand(piAddinSite, "Save", "Save", "Saves the active document")
-            cButtonSaveAs = CreateCommand(piAddinSite, "SaveAs", "Save As", "Saves the active document under a new name")
-            cButtonExport = CreateCommand(piAddinSite, "Export", "Export Manager", "Exports documents to other formats")
-            cButtonImport = CreateCommand(piAddinSite, "Import", "Import Manager", "Imports models into the active scene")
-            cButtonPROActiveMgr = CreateCommand(piAddinSite, "PROActiveMgr", "Active Manager", "Edits the properties of the scene's parts")
-            cButtonIPROCodeGen = CreateCommand(piAddinSite, "IPROCodeGen", "Code Generator", "Gives the selected element a code")
-            cButtonIPROExternLinkMgr = CreateCommand(piAddinSite, "IPROExternLinkMgr", "External Links", "Lists the external links of the scene")
-            cButtonIPROSaveExtLinks = CreateCommand(piAddinSite, "IPROSaveExtLinks", "Save with Links", "Saves the scene with its linked files into a folder")
-            cButtonIPROReplaceElms = CreateCommand(piAddinSite, "IPROReplaceElms", "Replace", "Replaces the selected element with a file")
-            cButtonIPROKernelMgr = CreateCommand(piAddinSite, "IPROKernelMgr", "Kernel Manager", "Sets the modeling kernel of the parts")
-            cButtonIPROEditSMTable = CreateCommand(piAddinSite, "IPROEditSMTable", "Sheet Metal Table", "Edits the sheet metal table")
-            cButton2D_TMC = CreateCommand(piAddinSite, "2D_TMC", "Create 2D", "Creates the drawing of the active scene")
-            cButtonTitleBlockField = CreateCommand(piAddinSite, "TitleBlockField", "Title Block Field", "Turns the selected text into a title block field")
-            cButtonPurge2DStyles = CreateCommand(piAddinSite, "Purge2DStyles", "Purge Styles", "Removes the unused styles of the drawing")
-            cButtonTitleBlock = CreateCommand(piAddinSite, "TitleBlock", "Title Block", "Edits the title block of the drawing")
-            cButtonIPROExportImg = CreateCommand(piAddinSite, "IPROExportImg", "Export Image", "Exports an image of the scene")
-            cButtonTalreNia = CreateCommand(piAddinSite, "TalreNia", "Numbering", "Numbers the selected parts")
-            cButtonIPROAddAttachment = CreateCommand(piAddinSite, "IPROAddAttachment", "Add Attachment", "Attaches a file to the selected element")
-            cButtonIPROOpenAttachment = CreateCommand(piAddinSite, "IPROOpenAttachment", "Open Attachment", "Opens a file attached to the selected element")
+            ' The toolbar commands; IronCAD raises OnUpdate and OnClick on them.
+            cButtonSetMaterial = New ICApiIronCAD.ZCommandHandler
+            cButtonCtlogSet = New ICApiIronCAD.ZCommandHandler
+            cButtonExplorer = New ICApiIronCAD.ZCommandHandler
+            cButtonInsert = New ICApiIronCAD.ZCommandHandler
+            cButtonSave = New ICApiIronCAD.ZCommandHandler
+            cButtonSaveAs = New ICApiIronCAD.ZCommandHandler
+            cButtonExport = New ICApiIronCAD.ZCommandHandler
+            cButtonImport = New ICApiIronCAD.ZCommandHandler
+            cButtonPROActiveMgr = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROCodeGen = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROExternLinkMgr = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROSaveExtLinks = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROReplaceElms = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROKernelMgr = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROEditSMTable = New ICApiIronCAD.ZCommandHandler
+            cButton2D_TMC = New ICApiIronCAD.ZCommandHandler
+            cButtonTitleBlockField = New ICApiIronCAD.ZCommandHandler
+            cButtonPurge2DStyles = New ICApiIronCAD.ZCommandHandler
+            cButtonTitleBlock = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROExportImg = New ICApiIronCAD.ZCommandHandler
+            cButtonTalreNia = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROAddAttachment = New ICApiIronCAD.ZCommandHandler
+            cButtonIPROOpenAttachment = New ICApiIronCAD.ZCommandHandler
             cProgress.Value += 10
         Finally
             cSplash.Close()
         End Try
     End Sub
-
-    Private Function CreateCommand(ByVal piAddinSite As ICApiIronCAD.ZAddinSite, ByVal strName As String, ByVal strCaption As String, ByVal strTip As String) As ICApiIronCAD.ZCommandHandler
-        Return piAddinSite.CreateCommandHandler(strName, strCaption, strTip, strTip)
-    End Function
 
 #End Region
 

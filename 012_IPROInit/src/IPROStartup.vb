@@ -566,10 +566,12 @@ Partial Public Class IPROStartup
     End Sub
 
     Private Sub cButtonExport_OnClick() Handles cButtonExport.OnClick
+#If PART008 Then
         Dim objManageIPROExport As IPROExport.IPROExport
         objManageIPROExport = New IPROExport.IPROExport
         'start Export window
         objManageIPROExport.StartExportManager(m_cICapp)
+#End If
     End Sub
 
     Private Sub cButtonExport_OnUpdate() Handles cButtonExport.OnUpdate
@@ -874,10 +876,12 @@ Partial Public Class IPROStartup
 
 
     Private Sub cButtonIPROExportImg_OnClick() Handles cButtonIPROExportImg.OnClick
+#If PART007 Then
         Dim fImg As SelraTro.IPROCaptureScene = New SelraTro.IPROCaptureScene
 
         fImg.StartApplication(m_cICapp)
         fImg = Nothing
+#End If
     End Sub
 
     Private Sub cButtonIPROExportImg_OnUpdate() Handles cButtonIPROExportImg.OnUpdate
@@ -1111,7 +1115,9 @@ Partial Public Class IPROStartup
                         execSelAssembly(Val1) = iSelElements
                     Next
                     'Pass the proper object or array element
+#If PART006 Then
                     TalreNia.TalreNia.ApplyNumberingToElements(execSelAssembly)
+#End If
                 End If
 
             Catch ex As Exception

@@ -74,7 +74,7 @@ Namespace IPROTools
         Friend Sub CollectParts(ByVal cElement As ICApiIronCAD.IZElement, ByVal cList As List(Of ICApiIronCAD.IZElement))
             If cElement Is Nothing Then Exit Sub
             If IsPartOrAssembly(cElement) Then cList.Add(cElement)
-            If cElement.Type <> ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY AndAlso cElement.Type <> ICApiIronCAD.eZElementType.Z_ELEMENT_SCENE Then Exit Sub
+            If cElement.Type <> ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then Exit Sub
             Dim cChild As ICApiIronCAD.IZElement = cElement.GetFirstChild
             Do While cChild IsNot Nothing
                 CollectParts(cChild, cList)
@@ -82,10 +82,12 @@ Namespace IPROTools
             Loop
         End Sub
 
-        ''' <summary>The parts and assemblies of a scene, top down.</summary>
+        ''' <summary>The parts and assemblies of a scene (below its top element), top down.</summary>
         Friend Function GetSceneParts(ByVal cScene As ICApiIronCAD.IZSceneDoc) As List(Of ICApiIronCAD.IZElement)
             Dim cList As New List(Of ICApiIronCAD.IZElement)
-            If cScene IsNot Nothing Then CollectParts(cScene.GetTopElement, cList)
+            If cScene Is Nothing Then Return cList
+            CollectParts(cScene.GetTopElement, cList)
+            If cList.Count > 0 Then cList.RemoveAt(0)
             Return cList
         End Function
 
