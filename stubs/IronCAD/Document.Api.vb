@@ -27,8 +27,11 @@ Partial Public Class HostDoc
         End Get
     End Property
 
+    ''' <summary>The document takes the new file, as IronCAD's Save As does.</summary>
     Private Sub ZSaveAs(file As String) Implements IZDoc.SaveAs
         SceneFile.Save(Me, file)
+        Path = file
+        Modified = False
     End Sub
 
     Private Sub ZSetModifiedFlag(modified As Boolean) Implements IZDoc.SetModifiedFlag
@@ -37,9 +40,10 @@ Partial Public Class HostDoc
 
     ' ---- IZSceneDoc ----------------------------------------------------------------------------
 
+    ''' <summary>The full file name once the document has a file (callers save beside it), else its name.</summary>
     Private ReadOnly Property ZName As String Implements IZSceneDoc.Name
         Get
-            Return Name
+            Return If(Path <> "", Path, Name)
         End Get
     End Property
 
