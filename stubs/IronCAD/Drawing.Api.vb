@@ -129,7 +129,24 @@ Public Class HostExportControl
 
     Public Sub ExportSheet(s As IZTDSheet, file As String, t As eZExportDrawingType) Implements IZTDExportControl.ExportSheet
         Dim hs As HostSheet = CType(s, HostSheet)
-        m_doc.WriteOutput(file, "drawing " & t.ToString() & " of sheet " & hs.Label & " (" & hs.Views.Count & " views, " & DPI & " dpi)")
+        Dim what As String = "drawing " & t.ToString() & " of sheet " & hs.Label & " (" & hs.Views.Count & " views, " & DPI & " dpi)"
+        Dim ext As String = IO.Path.GetExtension(file).ToLowerInvariant()
+        If ext = ".dxf" OrElse ext = ".dwg" Then
+            ' A CAD file is a DXF text file (DWG too, as the CAD library stand-in reads it): the
+            ' sheet's A3 frame and a text saying what was exported.
+            Dim dxf As New List(Of String) From {"0", "SECTION", "2", "ENTITIES"}
+            Dim c() As Double = {0, 0, 420, 0, 420, 297, 0, 297, 0, 0}
+            For i As Integer = 0 To 6 Step 2
+                dxf.AddRange({"0", "LINE", "8", "0", "10", CStr(c(i)), "20", CStr(c(i + 1)), "30", "0", "11", CStr(c(i + 2)), "21", CStr(c(i + 3)), "31", "0"})
+            Next
+            dxf.AddRange({"0", "TEXT", "8", "0", "10", "10", "20", "10", "30", "0", "40", "5", "1", what, "0", "ENDSEC", "0", "EOF"})
+            Dim dir As String = IO.Path.GetDirectoryName(file)
+            If dir <> "" AndAlso Not IO.Directory.Exists(dir) Then IO.Directory.CreateDirectory(dir)
+            IO.File.WriteAllLines(file, dxf)
+            m_doc.Outputs.Add(what & " -> " & file)
+        Else
+            m_doc.WriteOutput(file, what)
+        End If
     End Sub
 
     ''' <summary>The old API's export of its sheet (all sheets without one).</summary>
@@ -178,6 +195,14 @@ Public Class HostPrintControl
         Dim file As String = IO.Path.Combine(m_doc.App.Main.PrintFolder, m_doc.Name & "_" & If(Sheet Is Nothing, "all", Sheet.Label) & ".print.txt")
         m_doc.WriteOutput(file, "print of " & what & " on printer " & Printer & ", " & Copies & " copies, method " & PrintMethod & ", mode " & PrintMode & If(ScaleToFitPage OrElse FittedPagePrint, ", fitted", ""),
                           If(m_doc.Kind = "scene", m_doc.AllElements(), Nothing))
+        ' The PDF printer (Bullzip's) takes the job when its run-once settings wait for it: it prints
+        ' into the output file they name, then removes them.
+        Dim runOnce As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Bullzip", "PDF Printer", "runonce.ini")
+        If IO.File.Exists(runOnce) Then
+            Dim output As String = IO.File.ReadAllLines(runOnce).Where(Function(l) l.StartsWith("output=", StringComparison.OrdinalIgnoreCase)).Select(Function(l) l.Substring(7)).FirstOrDefault()
+            If Not String.IsNullOrEmpty(output) Then m_doc.WriteOutput(output, "PDF of " & what & " (" & Copies & " copies)")
+            IO.File.Delete(runOnce)
+        End If
     End Sub
 End Class
 

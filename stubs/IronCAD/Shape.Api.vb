@@ -207,9 +207,19 @@ Partial Public Class HostShape
         info = Nothing
     End Sub
 
-    ''' <summary>Model export: a plain file listing the element and what is under it.</summary>
+    ''' <summary>
+    ''' Model export: a plain file listing the element and what is under it, named as given plus the
+    ''' format's extension (IronCAD adds it); a Wavefront file with its material file names that
+    ''' file by its full path (mtllib), as IronCAD writes it.
+    ''' </summary>
     Private Sub ZExport(file As String, modelType As eZModelType) Implements IZPart.Export, IZAssembly.Export
-        Doc.WriteOutput(file, "model " & modelType.ToString() & " of " & Name, Descendants(True))
+        Dim m As Integer = modelType
+        Dim ext As String = If(m <= 15, ".sat", If(m <= 31, ".x_t", {".igs", ".stp", ".stp", ".stl", ".wrl", ".obj", ".CATProduct", ".pdf"}(Math.Min(m - 32, 7))))
+        Doc.WriteOutput(file & ext, "model " & modelType.ToString() & " of " & Name, Descendants(True))
+        If modelType = eZModelType.Z_MODEL_WAVEFRONG_OBJ AndAlso Doc.App.Main.Obj.OutputMaterialFile Then
+            IO.File.AppendAllText(file & ext, "mtllib " & file & ".mtl" & vbLf)
+            IO.File.WriteAllText(file & ".mtl", "newmtl " & Name & vbLf)
+        End If
     End Sub
 
     Private Sub ZRegenerate() Implements IZPart.Regenerate, IZPart.Update, IZAssembly.Update
