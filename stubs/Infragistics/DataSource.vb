@@ -19,8 +19,11 @@ Namespace Infragistics.Win.UltraWinDataSource
             End Get
             Set(ByVal value As String)
                 Column.ColumnName = value
+                If Source IsNot Nothing Then Source.OnSchemaChanged()
             End Set
         End Property
+
+        Friend Source As UltraDataSource
 
         Public ReadOnly Property DataType As Type
             Get
@@ -51,6 +54,7 @@ Namespace Infragistics.Win.UltraWinDataSource
             Set(ByVal value As DefaultableBoolean)
                 m_readOnly = value
                 Column.ReadOnly = (value = DefaultableBoolean.True)
+                If Source IsNot Nothing Then Source.OnSchemaChanged()
             End Set
         End Property
 
@@ -73,7 +77,7 @@ Namespace Infragistics.Win.UltraWinDataSource
         End Function
 
         Public Function Add(ByVal key As String, ByVal dataType As Type) As UltraDataColumn
-            Dim c As New UltraDataColumn(m_source.Table.Columns.Add(key, dataType))
+            Dim c As New UltraDataColumn(m_source.Table.Columns.Add(key, dataType)) With {.Source = m_source}
             m_items.Add(c)
             m_source.OnSchemaChanged()
             Return c

@@ -494,9 +494,15 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Friend Sub New(ByVal column As UltraGridColumn)
             Me.Column = column
+            AddHandler Appearance.Changed, Sub(s, e)
+                                               If column.GridColumn.DataGridView IsNot Nothing Then column.GridColumn.DataGridView.InvalidateColumn(column.GridColumn.Index)
+                                           End Sub
         End Sub
 
         Public ReadOnly Property Column As UltraGridColumn
+
+        ''' <summary>The header's look; its image is drawn left of the caption.</summary>
+        Public ReadOnly Property Appearance As New Appearance
 
         Public Overrides Property Caption As String
             Get
@@ -887,6 +893,26 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
+        ''' <summary>The row's Tag; for a bound row it stays with the data row while the grid rebuilds its rows.</summary>
+        Public Overrides Property Tag As Object
+            Get
+                Dim drv As DataRowView = TryCast(GridRow.DataBoundItem, DataRowView)
+                If drv Is Nothing Then Return GridRow.Tag
+                Dim t As Object = Nothing
+                Grid.RowTags.TryGetValue(drv.Row, t)
+                Return t
+            End Get
+            Set(ByVal value As Object)
+                Dim drv As DataRowView = TryCast(GridRow.DataBoundItem, DataRowView)
+                If drv Is Nothing Then
+                    GridRow.Tag = value
+                Else
+                    Grid.RowTags.Remove(drv.Row)
+                    If value IsNot Nothing Then Grid.RowTags.Add(drv.Row, value)
+                End If
+            End Set
+        End Property
+
         Public ReadOnly Property ListObject As Object
             Get
                 Return GridRow.DataBoundItem
@@ -1107,6 +1133,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Private ReadOnly m_cells As New ConditionalWeakTable(Of DataGridViewCell, UltraGridCell)
         Private ReadOnly m_columns As New ConditionalWeakTable(Of DataGridViewColumn, UltraGridColumn)
         Private m_lastActiveRow As DataGridViewRow
+        Friend ReadOnly RowTags As New ConditionalWeakTable(Of DataRow, Object)
         Private m_editControl As Control
 
         Public Event AfterEnterEditMode As EventHandler
@@ -1141,7 +1168,7 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
-        ''' <summary>The data source; an UltraDataSource is shown through its table.</summary>
+        ''' <summary>The data source; an UltraDataSource is shown through its table, one grid column per data column.</summary>
         Public Shadows Property DataSource As Object
             Get
                 Return m_dataSource
@@ -1152,19 +1179,44 @@ Namespace Infragistics.Win.UltraWinGrid
                 m_dataSource = value
                 Dim uds As UltraDataSource = TryCast(value, UltraDataSource)
                 If uds IsNot Nothing Then
+                    AutoGenerateColumns = False
                     AddHandler uds.SchemaChanged, AddressOf OnSchemaChanged
-                    MyBase.DataSource = uds.Table
-                    Me.ReadOnly = (uds.Band.ReadOnly = DefaultableBoolean.True)
+                    OnSchemaChanged(uds, EventArgs.Empty)
                 Else
+                    AutoGenerateColumns = True
                     MyBase.DataSource = value
                 End If
             End Set
         End Property
 
+        ''' <summary>Keeps one grid column per data column (found through its Tag), then binds the table again.</summary>
         Private Sub OnSchemaChanged(ByVal sender As Object, ByVal e As EventArgs)
             Dim uds As UltraDataSource = DirectCast(sender, UltraDataSource)
             Me.ReadOnly = (uds.Band.ReadOnly = DefaultableBoolean.True)
-            ' Rebinding picks up added or removed columns.
+            Dim keep As New List(Of DataGridViewColumn)
+            Dim i As Integer = 0
+            For Each dc As UltraDataColumn In uds.Band.Columns
+                Dim gc As DataGridViewColumn = Nothing
+                For Each c As DataGridViewColumn In Columns
+                    If c.Tag Is dc Then gc = c : Exit For
+                Next
+                If gc Is Nothing Then
+                    gc = If(dc.DataType Is GetType(Boolean), CType(New DataGridViewCheckBoxColumn(), DataGridViewColumn), New DataGridViewTextBoxColumn())
+                    gc.Tag = dc
+                    gc.HeaderText = dc.Key
+                    gc.ValueType = dc.DataType
+                    gc.SortMode = DataGridViewColumnSortMode.NotSortable
+                    Columns.Insert(Math.Min(i, Columns.Count), gc)
+                End If
+                gc.Name = dc.Key
+                gc.DataPropertyName = dc.Key
+                gc.ReadOnly = (dc.ReadOnly = DefaultableBoolean.True)
+                keep.Add(gc)
+                i += 1
+            Next
+            For Each c As DataGridViewColumn In New List(Of DataGridViewColumn)(Columns.Cast(Of DataGridViewColumn)())
+                If Not keep.Contains(c) Then Columns.Remove(c)
+            Next
             MyBase.DataSource = Nothing
             MyBase.DataSource = uds.Table
         End Sub
@@ -1172,6 +1224,20 @@ Namespace Infragistics.Win.UltraWinGrid
         Protected Overrides Sub OnColumnAdded(ByVal e As DataGridViewColumnEventArgs)
             e.Column.SortMode = DataGridViewColumnSortMode.NotSortable
             MyBase.OnColumnAdded(e)
+        End Sub
+
+        ''' <summary>Draws a column header's appearance image left of its caption.</summary>
+        Protected Overrides Sub OnCellPainting(ByVal e As DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            If e.Handled OrElse e.RowIndex <> -1 OrElse e.ColumnIndex < 0 Then Return
+            Dim img As Image = ColumnOf(Columns(e.ColumnIndex)).Header.Appearance.GetImage(Nothing)
+            If img Is Nothing Then Return
+            e.PaintBackground(e.ClipBounds, False)
+            Dim sz As Integer = Math.Min(16, e.CellBounds.Height - 4)
+            e.Graphics.DrawImage(img, e.CellBounds.Left + 3, e.CellBounds.Top + (e.CellBounds.Height - sz) \ 2, sz, sz)
+            Dim r As New Rectangle(e.CellBounds.Left + sz + 6, e.CellBounds.Top, Math.Max(0, e.CellBounds.Width - sz - 8), e.CellBounds.Height)
+            TextRenderer.DrawText(e.Graphics, CStr(If(e.Value, "")), If(e.CellStyle.Font, Font), r, e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
+            e.Handled = True
         End Sub
 
         Friend Function RowOf(ByVal r As DataGridViewRow) As UltraGridRow

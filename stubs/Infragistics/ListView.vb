@@ -504,22 +504,18 @@ Namespace Infragistics.Win.UltraWinListView
         End Sub
 
         Private Function List() As List(Of UltraListViewItem)
-            Dim l As New List(Of UltraListViewItem)
-            For Each it As ListViewItem In m_owner.BaseSelectedItems
-                l.Add(DirectCast(it, UltraListViewItem))
-            Next
-            Return l
+            Return m_owner.Items.Items.FindAll(Function(it) it.Selected AndAlso it.ListView Is m_owner)
         End Function
 
         Public ReadOnly Property Count As Integer
             Get
-                Return m_owner.BaseSelectedItems.Count
+                Return List().Count
             End Get
         End Property
 
         Default Public ReadOnly Property Item(ByVal index As Integer) As UltraListViewItem
             Get
-                Return DirectCast(m_owner.BaseSelectedItems(index), UltraListViewItem)
+                Return List()(index)
             End Get
         End Property
 
@@ -889,7 +885,7 @@ Namespace Infragistics.Win.UltraWinListView
         Protected Overrides Sub OnItemActivate(ByVal e As EventArgs)
             MyBase.OnItemActivate(e)
             Dim it As UltraListViewItem = TryCast(FocusedItem, UltraListViewItem)
-            If it Is Nothing AndAlso MyBase.SelectedItems.Count > 0 Then it = TryCast(MyBase.SelectedItems(0), UltraListViewItem)
+            If it Is Nothing AndAlso SelectedItems.Count > 0 Then it = SelectedItems(0)
             If it IsNot Nothing Then RaiseEvent ItemActivated(Me, New ItemActivatedEventArgs(it))
         End Sub
 

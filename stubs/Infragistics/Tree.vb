@@ -633,6 +633,8 @@ Namespace Infragistics.Win.UltraWinTree
         Private ReadOnly m_images As New ImageList() With {.ColorDepth = ColorDepth.Depth32Bit}
         Private ReadOnly m_imageIndex As New Dictionary(Of Image, Integer)
         Private m_userImages As ImageList
+        Private ReadOnly m_userMap As New Dictionary(Of Integer, Integer)
+        Private m_userMapCount As Integer
         Private m_updating As Integer
         Private m_borderStyle As UIElementBorderStyle
         Private m_appearance As New Appearance
@@ -711,12 +713,8 @@ Namespace Infragistics.Win.UltraWinTree
                 m_userImages = value
                 m_images.Images.Clear()
                 m_imageIndex.Clear()
-                If value IsNot Nothing Then
-                    m_images.ImageSize = value.ImageSize
-                    For i As Integer = 0 To value.Images.Count - 1
-                        m_images.Images.Add(value.Images(i))
-                    Next
-                End If
+                m_userMap.Clear()
+                If value IsNot Nothing Then m_images.ImageSize = value.ImageSize
                 For Each n As UltraTreeNode In AllNodes()
                     n.ApplyImage()
                 Next
@@ -735,9 +733,21 @@ Namespace Infragistics.Win.UltraWinTree
                 m_imageIndex(im) = i
                 Return i
             End If
-            If IsNumeric(img) Then
+            If IsNumeric(img) AndAlso m_userImages IsNot Nothing Then
+                ' An index in ImageList: its image is copied into the TreeView's list when first used
+                ' (ImageList may be filled after it was set).
                 Dim i As Integer = CInt(img)
-                If i >= 0 AndAlso m_userImages IsNot Nothing AndAlso i < m_userImages.Images.Count Then Return i
+                If i < 0 OrElse i >= m_userImages.Images.Count Then Return -1
+                If m_userImages.Images.Count <> m_userMapCount Then
+                    m_userMap.Clear()
+                    m_userMapCount = m_userImages.Images.Count
+                End If
+                Dim j As Integer
+                If m_userMap.TryGetValue(i, j) Then Return j
+                j = m_images.Images.Count
+                m_images.Images.Add(m_userImages.Images(i))
+                m_userMap(i) = j
+                Return j
             End If
             Return -1
         End Function
