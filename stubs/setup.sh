@@ -20,9 +20,10 @@ var bam = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD
 bam.SetValue(\"ProgID\", \"IPROBatchAddIn.IPROBatchMgr\");
 if (bam.GetValue(\"LoadOnStartup\") == null) bam.SetValue(\"LoadOnStartup\", 0);
 // The suite's installer: its machine-wide values, which 012 copies to the user's key at IronCAD's
-// start, with the data folders in this repository; and 012's add-in server, loaded by IronCAD.
+// start, with the data folders in this repository (ApplDir ends with a backslash, as on Windows:
+// 012 cuts the shipped files' paths after it); and 012's add-in server, loaded by IronCAD.
 var lm = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\\Prirevo\\IronPROXT\");
-lm.SetValue(\"ApplDir\", @\"$ROOT/\");
+lm.SetValue(\"ApplDir\", @\"$ROOT\\\");
 lm.SetValue(\"NameVersion\", \"XT\");
 lm.SetValue(\"ProductVersion\", \"18.06.00\");
 lm.SetValue(\"PrefsDir\", @\"$ROOT/Prefs\");

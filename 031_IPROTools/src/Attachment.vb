@@ -46,8 +46,8 @@ Namespace IPROAttachment
             Dim cFiles As New List(Of String)
             Dim cSet As ICApiIronCAD.IZAttributeSet = cElement.AttributeMgr.GetAttributeSet(SET_NAME)
             If cSet Is Nothing Then Return cFiles
-            For i As Integer = 1 To cSet.Count
-                cFiles.Add(CStr(cSet.ByIndex(i).AttributeValue))
+            For Each cAtt As ICApiIronCAD.IZAttribute In Attributes(cSet)
+                cFiles.Add(CStr(cAtt.AttributeValue))
             Next
             Return cFiles
         End Function

@@ -35,8 +35,7 @@ Namespace IPROExtLinkMgr
         End Sub
 
         ''' <summary>
-        ''' Copies the active scene and every file it links into the folder the user picks; the
-        ''' scene is saved there under its own name.
+        ''' Copies the active scene and every file it links into the folder the user picks.
         ''' </summary>
         Public Sub SaveFileToPackage(ByVal cApp As ICApiIronCAD.IZBaseApp)
             Dim cScene As ICApiIronCAD.IZSceneDoc = GetActiveScene(cApp)
@@ -59,9 +58,14 @@ Namespace IPROExtLinkMgr
                     If File.Exists(strLink) Then File.Copy(strLink, Path.Combine(strFolder, Path.GetFileName(strLink)), True)
                 Next
             End If
-            Dim strName As String = Path.GetFileName(CType(cScene, ICApiIronCAD.IZDoc).Name)
-            If strName = "" Then strName = "Scene.ics"
-            CType(cScene, ICApiIronCAD.IZDoc).SaveAs(Path.Combine(strFolder, strName))
+            ' A scene with a file is saved in place and copied; a new one is saved into the package.
+            Dim cDoc As ICApiIronCAD.IZDoc = CType(cScene, ICApiIronCAD.IZDoc)
+            If File.Exists(cDoc.Name) Then
+                cDoc.Save()
+                File.Copy(cDoc.Name, Path.Combine(strFolder, Path.GetFileName(cDoc.Name)), True)
+            Else
+                cDoc.SaveAs(Path.Combine(strFolder, Path.GetFileNameWithoutExtension(cDoc.Name) & ".ics"))
+            End If
         End Sub
 
         ''' <summary>Asks for a file and puts it in the element's place.</summary>

@@ -74,8 +74,7 @@ Namespace IPROTitleBlock
             Dim cFields As New List(Of KeyValuePair(Of String, String))
             Dim cSet As ICApiIronCAD.IZAttributeSet = CType(cDoc, ICApiIronCAD.IZSceneDoc).AttributeMgr.GetAttributeSet(SET_NAME)
             If cSet Is Nothing Then Return cFields
-            For i As Integer = 1 To cSet.Count
-                Dim cAtt As ICApiIronCAD.IZAttribute = cSet.ByIndex(i)
+            For Each cAtt As ICApiIronCAD.IZAttribute In Attributes(cSet)
                 cFields.Add(New KeyValuePair(Of String, String)(cAtt.AttributeName, CStr(cAtt.AttributeValue)))
             Next
             Return cFields

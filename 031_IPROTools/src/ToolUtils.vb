@@ -91,6 +91,19 @@ Namespace IPROTools
             Return cList
         End Function
 
+        ''' <summary>
+        ''' The attributes of a set in their order, whether ByIndex counts from 0 or from 1 (the
+        ''' index out of range gives Nothing).
+        ''' </summary>
+        Friend Function Attributes(ByVal cSet As ICApiIronCAD.IZAttributeSet) As List(Of ICApiIronCAD.IZAttribute)
+            Dim cList As New List(Of ICApiIronCAD.IZAttribute)
+            For i As Integer = 0 To cSet.Count
+                Dim cAtt As ICApiIronCAD.IZAttribute = cSet.ByIndex(i)
+                If cAtt IsNot Nothing Then cList.Add(cAtt)
+            Next
+            Return cList
+        End Function
+
     End Module
 
 End Namespace
