@@ -395,13 +395,7 @@ Namespace Infragistics.Win.UltraWinListView
         End Sub
 
         Friend Sub OnAppearanceChanged(ByVal sender As Object, ByVal e As EventArgs)
-            Dim img As Object = m_appearance.Image
-            If img Is Nothing Then Return
-            If TypeOf img Is Image Then
-                If Owner IsNot Nothing Then ImageIndex = Owner.ImageIndexOf(DirectCast(img, Image))
-            ElseIf IsNumeric(img) Then
-                ImageIndex = CInt(img)
-            End If
+            If Owner IsNot Nothing Then ImageIndex = Owner.ImageIndexOf(m_appearance.Image)
         End Sub
     End Class
 
@@ -700,14 +694,18 @@ Namespace Infragistics.Win.UltraWinListView
             m_owner = owner
         End Sub
 
+        ''' <summary>The images that item appearance indexes refer to.</summary>
         Public Property ImageList As ImageList
             Get
-                Return m_owner.SmallImageList
+                Return m_imageList
             End Get
             Set(ByVal value As ImageList)
-                m_owner.SmallImageList = value
+                m_imageList = value
+                m_owner.RefreshImages()
             End Set
         End Property
+
+        Private m_imageList As ImageList
 
         Public Property FullRowSelect As Boolean
             Get
@@ -727,6 +725,8 @@ Namespace Infragistics.Win.UltraWinListView
 
     Public Class UltraListViewIconsViewSettings
         Private ReadOnly m_owner As UltraListView
+        Private m_imageList As ImageList
+        Private m_imageSize As Size
 
         Friend Sub New(ByVal owner As UltraListView)
             m_owner = owner
@@ -734,20 +734,48 @@ Namespace Infragistics.Win.UltraWinListView
 
         Public Property ImageList As ImageList
             Get
-                Return m_owner.LargeImageList
+                Return m_imageList
             End Get
             Set(ByVal value As ImageList)
-                m_owner.LargeImageList = value
+                m_imageList = value
+                m_owner.RefreshImages()
             End Set
         End Property
 
+        ''' <summary>The size of the item images in the Icons view.</summary>
         Public Property ImageSize As Size
+            Get
+                Return m_imageSize
+            End Get
+            Set(ByVal value As Size)
+                m_imageSize = value
+                m_owner.RefreshImages()
+            End Set
+        End Property
+
         Public Property ItemSize As Size
         Public Property Spacing As Size
     End Class
 
     Public Class UltraListViewThumbnailsViewSettings
+        Private ReadOnly m_owner As UltraListView
+        Private m_imageSize As Size
+
+        Friend Sub New(ByVal owner As UltraListView)
+            m_owner = owner
+        End Sub
+
+        ''' <summary>The size of the item images in the Thumbnails view.</summary>
         Public Property ImageSize As Size
+            Get
+                Return m_imageSize
+            End Get
+            Set(ByVal value As Size)
+                m_imageSize = value
+                m_owner.RefreshImages()
+            End Set
+        End Property
+
         Public Property Spacing As Size
     End Class
 
@@ -760,6 +788,11 @@ Namespace Infragistics.Win.UltraWinListView
         Private m_updating As Integer
         Private m_sortColumn As UltraListViewColumnBase
         Private m_sortDescending As Boolean
+        Private ReadOnly m_small As New ImageList() With {.ColorDepth = ColorDepth.Depth32Bit, .ImageSize = New Size(16, 16)}
+        Private ReadOnly m_large As New ImageList() With {.ColorDepth = ColorDepth.Depth32Bit, .ImageSize = New Size(32, 32)}
+        Private ReadOnly m_sources As New List(Of Image)
+        Private ReadOnly m_sourceIndex As New Dictionary(Of Image, Integer)
+        Private ReadOnly m_userIndex As New Dictionary(Of String, Integer)
 
         Public Event ItemActivated(ByVal sender As Object, ByVal e As ItemActivatedEventArgs)
 
@@ -772,6 +805,9 @@ Namespace Infragistics.Win.UltraWinListView
             ItemSettings = New UltraListViewItemSettings(Me)
             ViewSettingsDetails = New UltraListViewDetailsViewSettings(Me)
             ViewSettingsIcons = New UltraListViewIconsViewSettings(Me)
+            ViewSettingsThumbnails = New UltraListViewThumbnailsViewSettings(Me)
+            MyBase.SmallImageList = m_small
+            MyBase.LargeImageList = m_large
             MyBase.View = System.Windows.Forms.View.Details
             ShowGroups = False
             RebuildColumns()
@@ -785,7 +821,7 @@ Namespace Infragistics.Win.UltraWinListView
         Public ReadOnly Property ItemSettings As UltraListViewItemSettings
         Public ReadOnly Property ViewSettingsDetails As UltraListViewDetailsViewSettings
         Public ReadOnly Property ViewSettingsIcons As UltraListViewIconsViewSettings
-        Public ReadOnly Property ViewSettingsThumbnails As New UltraListViewThumbnailsViewSettings
+        Public ReadOnly Property ViewSettingsThumbnails As UltraListViewThumbnailsViewSettings
         Public Property Appearance As Appearance
 
         Friend ReadOnly Property BaseItems As ListView.ListViewItemCollection
@@ -828,6 +864,7 @@ Namespace Infragistics.Win.UltraWinListView
                     Case Else
                         MyBase.View = System.Windows.Forms.View.LargeIcon
                 End Select
+                RefreshImages()
             End Set
         End Property
 
@@ -851,14 +888,61 @@ Namespace Infragistics.Win.UltraWinListView
             EndUpdate()
         End Sub
 
-        ''' <summary>Index of an image in the lists of the control, added when missing.</summary>
-        Friend Function ImageIndexOf(ByVal img As Image) As Integer
-            If SmallImageList Is Nothing Then SmallImageList = New ImageList()
-            Dim i As Integer = SmallImageList.Images.Count
-            SmallImageList.Images.Add(img)
-            If LargeImageList IsNot Nothing AndAlso LargeImageList IsNot SmallImageList Then LargeImageList.Images.Add(img)
-            Return i
+        ''' <summary>Index in the control's image lists of an Image, or of an index in the ImageList of the view settings.</summary>
+        Friend Function ImageIndexOf(ByVal img As Object) As Integer
+            If img Is Nothing Then Return -1
+            Dim im As Image = TryCast(img, Image)
+            If im Is Nothing AndAlso IsNumeric(img) Then
+                Dim user As ImageList = If(ViewSettingsDetails.ImageList, ViewSettingsIcons.ImageList)
+                Dim i As Integer = CInt(img)
+                If user Is Nothing OrElse i < 0 OrElse i >= user.Images.Count Then Return -1
+                Dim key As String = user.GetHashCode() & ":" & user.Images.Count & ":" & i
+                Dim j As Integer
+                If m_userIndex.TryGetValue(key, j) Then Return j
+                j = AddImage(user.Images(i))
+                m_userIndex(key) = j
+                Return j
+            End If
+            If im Is Nothing Then Return -1
+            Dim k As Integer
+            If m_sourceIndex.TryGetValue(im, k) Then Return k
+            k = AddImage(im)
+            m_sourceIndex(im) = k
+            Return k
         End Function
+
+        Private Function AddImage(ByVal im As Image) As Integer
+            m_sources.Add(im)
+            m_small.Images.Add(im)
+            m_large.Images.Add(im)
+            Return m_sources.Count - 1
+        End Function
+
+        ''' <summary>The large images take the size of the current view's settings.</summary>
+        Friend Sub RefreshImages()
+            If m_large Is Nothing Then Return
+            Dim sz As Size = New Size(32, 32)
+            If m_view = UltraListViewStyle.Thumbnails AndAlso ViewSettingsThumbnails IsNot Nothing AndAlso ViewSettingsThumbnails.ImageSize.Width > 0 Then
+                sz = ViewSettingsThumbnails.ImageSize
+            ElseIf m_view = UltraListViewStyle.Thumbnails Then
+                sz = New Size(96, 96)
+            ElseIf ViewSettingsIcons IsNot Nothing AndAlso ViewSettingsIcons.ImageSize.Width > 0 AndAlso ViewSettingsIcons.ImageSize.Height > 0 Then
+                sz = ViewSettingsIcons.ImageSize
+            End If
+            sz = New Size(Math.Min(256, Math.Max(1, sz.Width)), Math.Min(256, Math.Max(1, sz.Height)))
+            If m_large.ImageSize <> sz Then
+                m_large.ImageSize = sz
+                m_large.Images.Clear()
+                For Each im As Image In m_sources
+                    m_large.Images.Add(im)
+                Next
+            End If
+            If Items IsNot Nothing Then
+                For Each it As UltraListViewItem In Items
+                    it.OnAppearanceChanged(Nothing, EventArgs.Empty)
+                Next
+            End If
+        End Sub
 
         Friend Sub RebuildColumns()
             BeginUpdate()

@@ -262,6 +262,7 @@ Namespace Infragistics.Win.UltraWinTree
             Base.Add(node)
             If ph IsNot Nothing Then ph.Remove()
             node.Attached()
+            If m_parent IsNot Nothing AndAlso m_parent.WantExpanded AndAlso Not m_parent.Expanding AndAlso Not m_parent.IsExpanded Then m_parent.Expand()
             Return node
         End Function
 
@@ -420,14 +421,19 @@ Namespace Infragistics.Win.UltraWinTree
             End Get
         End Property
 
+        ''' <summary>Expanded; a node expanded before it has children opens when they come.</summary>
         Public Property Expanded As Boolean
             Get
-                Return IsExpanded
+                Return IsExpanded OrElse (WantExpanded AndAlso Nodes.Count = 0)
             End Get
             Set(ByVal value As Boolean)
+                WantExpanded = value
                 If value Then Expand() Else Collapse()
             End Set
         End Property
+
+        Friend WantExpanded As Boolean
+        Friend Expanding As Boolean
 
         Public Property Selected As Boolean
             Get
@@ -796,12 +802,18 @@ Namespace Infragistics.Win.UltraWinTree
             Return GetNodeFromPoint(New Point(x, y))
         End Function
 
+        ''' <summary>The active (focused) node; setting it does not change the selection.</summary>
         Public Property ActiveNode As UltraTreeNode
             Get
                 Return TryCast(SelectedNode, UltraTreeNode)
             End Get
             Set(ByVal value As UltraTreeNode)
-                SelectedNode = value
+                m_inSelect = True
+                Try
+                    SelectedNode = value
+                Finally
+                    m_inSelect = False
+                End Try
             End Set
         End Property
 
@@ -908,7 +920,12 @@ Namespace Infragistics.Win.UltraWinTree
             Dim node As UltraTreeNode = TryCast(e.Node, UltraTreeNode)
             If node Is Nothing Then Return
             Dim ce As New CancelableNodeEventArgs(node)
-            RaiseEvent BeforeExpand(Me, ce)
+            node.Expanding = True
+            Try
+                RaiseEvent BeforeExpand(Me, ce)
+            Finally
+                node.Expanding = False
+            End Try
             e.Cancel = ce.Cancel
             If Not e.Cancel Then
                 ' The placeholder of Always goes once the node was asked for its children.
