@@ -5,9 +5,9 @@
 ' double-click on a shape, a regenerate, a toolbar command), runs until an add-in calls Exit or its
 ' last window closes, then prints the element tree and saves the scene when asked.
 '
-'   IronCAD.exe [file] [-select A,B] [-drop ProgId.Method -on Name [-edge E | -face F]
-'               [-point x,y,z] [-normal x,y,z] [-geometry circle -radius r] [-right] [-alt]
-'               [-shift] [-shape Name]] [-dblclick Name] [-regen Name] [-command Name]
+'   IronCAD.exe [file] [-select A,B] [-drop ProgId.Method -on Name [-edge E | -face F |
+'               -vertex x,y,z] [-point x,y,z] [-normal x,y,z] [-geometry circle -radius r] [-right]
+'               [-alt] [-shift] [-shape Name]] [-dblclick Name] [-regen Name] [-command Name]
 '               [-save [file]] [-quiet] [-noaddins]
 '
 ' The actions run in the order given. See README.md.
@@ -70,7 +70,7 @@ Public Module Program
                     Case "-drop"
                         If drop IsNot Nothing Then rc = rc Or RunDrop(app, doc, drop)
                         drop = New DropSpec With {.Target = act(1)}
-                    Case "-on", "-edge", "-face", "-point", "-normal", "-geometry", "-radius", "-shape", "-right", "-alt", "-shift"
+                    Case "-on", "-edge", "-face", "-vertex", "-point", "-normal", "-geometry", "-radius", "-shape", "-right", "-alt", "-shift"
                         If drop Is Nothing Then Return Fail(act(0) & " belongs to a -drop")
                         drop.Options(act(0)) = If(act.Length > 1, act(1), "1")
                     Case Else
@@ -219,8 +219,13 @@ Public Module Program
             Dim s As HostShape = Need(doc, v)
             Dim part As HostShape = If(s.OwnerPart, s)
             Dim ent As HostEntity = Nothing
+            Dim vertex As String = Nothing
             Dim isEdge As Boolean = o.TryGetValue("-edge", v)
-            If isEdge OrElse o.TryGetValue("-face", v) Then
+            If o.TryGetValue("-vertex", vertex) Then
+                ' A vertex: the picked point is the vertex.
+                hook.HitElementType = 1
+                hook.PickPoint = ParseVec(vertex)
+            ElseIf isEdge OrElse o.TryGetValue("-face", v) Then
                 Dim list As List(Of HostEntity) = If(isEdge, part.Edges, part.Faces)
                 ent = list.FirstOrDefault(Function(e) e.Name = v OrElse CStr(e.Id) = v)
                 If ent Is Nothing Then ent = New HostEntity With {.Id = CInt(Val(v)), .Name = v, .Geometry = If(isEdge, "line", "plane")}

@@ -81,11 +81,10 @@ Partial Public Class HostShape
         End Set
     End Property
 
-    ''' <summary>The shape this one is a link of, or Nothing.</summary>
+    ''' <summary>The shapes linked with this one (its linked copies and their source).</summary>
     Public ReadOnly Property Links(Optional all As Object = Nothing) As HostList
         Get
-            Dim src As Integer = If(LinkSource <> 0, LinkSource, Id)
-            Return New HostList(Doc.AllElements().Where(Function(e) e IsNot Me AndAlso (e.LinkSource = src OrElse e.Id = src) AndAlso (e.LinkSource <> 0 OrElse LinkSource <> 0)))
+            Return New HostList(LinkedElements())
         End Get
     End Property
 
