@@ -3,9 +3,10 @@ Imports Xunit
 
 Public Class Part029Tests
 
-    ''' <summary>A page of a document in centimetres, as the host's page answers for its document.</summary>
+    ''' <summary>A page of a document in centimetres.</summary>
     Public Class CentimetrePage
-        Public ReadOnly Property LengthUnit As String = "Z_CENTIMETER"
+        Implements interop.ICApiIronCAD.IZSceneDocProperty
+        Public Property LengthUnit As interop.ICApiIronCAD.eZLengthUnit = interop.ICApiIronCAD.eZLengthUnit.Z_CENTIMETER Implements interop.ICApiIronCAD.IZSceneDocProperty.LengthUnit
     End Class
 
     <Fact>

@@ -1,16 +1,14 @@
 Imports IronCADCOMInterop
 
 ''' <summary>
-''' The components and variables of IronCAD's automation shapes this library reads and writes
-''' (ids of IronCADCOMInterop's EyeShapeComponentTypes, EyePositionAndAnchorComponentVariables and
-''' EyeSizeboxComponentVariables).
+''' The components and variables of IronCAD's automation shapes this library reads and writes.
 ''' </summary>
 Friend Module HostIds
 
-    Friend Const PositionComponentType As Integer = EyeShapeComponentTypes.ePositionAndAnchorComponent
-    Friend Const AnchorComponentType As Integer = EyeShapeComponentTypes.eAnchorPosition
+    Friend Const PositionComponentType As Integer = EyeShapeComponentTypes.eyePositionComponent
+    Friend Const AnchorComponentType As Integer = EyeShapeComponentTypes.eyeAnchorComponent
     Friend Const HistoryComponentType As Integer = EyeShapeComponentTypes.triHistory
-    Friend Const SizeboxComponentType As Integer = EyeShapeComponentTypes.eSizeboxComponent
+    Friend Const SizeboxComponentType As Integer = EyeShapeComponentTypes.eyeSizeboxComponent
     Friend Const LookComponentType As Integer = EyeShapeComponentTypes.eyeLookComponent
 
     Friend Const PosX As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXPosition
@@ -20,7 +18,7 @@ Friend Module HostIds
     Friend Const RotY As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentYRotAxisNormal
     Friend Const RotZ As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentZRotAxisNormal
     Friend Const RotAngle As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentRotationAngle
-    Friend Const Mirror As Integer = EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentMirroredAboutPlane
+    Friend Const Mirror As Integer = EyePositionAndAnchorComponentVariables.EPOSANCHVAR_MIRROR
 
     Friend Const BoxLength As Integer = EyeSizeboxComponentVariables.eSizeboxComponentLength
     Friend Const BoxWidth As Integer = EyeSizeboxComponentVariables.eSizeboxComponentWidth
@@ -38,14 +36,24 @@ Friend Module HostIds
         Return objShape.Components(SizeboxComponentType).Item(1)
     End Function
 
-    ''' <summary>The matrix of a position or anchor component: its rotation, then its point.</summary>
+    ''' <summary>
+    ''' The matrix of a position or anchor component: its rotation (an axis and an angle in degrees;
+    ''' a missing axis is Z), then its point.
+    ''' </summary>
     Friend Function ComponentMatrix(ByVal objComp As Object) As ICMatrix4d
         Dim m As New ICMatrix4d
         Dim v As New ICVector4d
-        v.SetPosition(objComp.Variable(RotX).Value, objComp.Variable(RotY).Value, objComp.Variable(RotZ).Value)
-        m.SetRotationAboutArbitraryAxis(v, objComp.Variable(RotAngle).Value)
-        m.SetTranslation(objComp.Variable(PosX).Value, objComp.Variable(PosY).Value, objComp.Variable(PosZ).Value)
+        v.SetPosition(ValueOf(objComp, RotX, 0), ValueOf(objComp, RotY, 0), ValueOf(objComp, RotZ, 1))
+        m.SetRotationAboutArbitraryAxis(v, ValueOf(objComp, RotAngle, 0))
+        m.SetTranslation(ValueOf(objComp, PosX, 0), ValueOf(objComp, PosY, 0), ValueOf(objComp, PosZ, 0))
         Return m
+    End Function
+
+    ''' <summary>A variable's value as a number; dDefault when it has none.</summary>
+    Friend Function ValueOf(ByVal objComp As Object, ByVal lId As Integer, ByVal dDefault As Double) As Double
+        Dim v As Object = objComp.Variable(lId).Value
+        If v Is Nothing OrElse Not IsNumeric(v) Then Return dDefault
+        Return CDbl(v)
     End Function
 
 End Module

@@ -120,14 +120,14 @@ Public Class ICPosition
     ''' <summary>Reads the values from the shape's position component.</summary>
     Public Sub GetPositionFromShape(ByVal objShape As Object)
         Dim objComp As Object = HostIds.PositionComponent(objShape)
-        m_dPosX = objComp.Variable(HostIds.PosX).Value
-        m_dPosY = objComp.Variable(HostIds.PosY).Value
-        m_dPosZ = objComp.Variable(HostIds.PosZ).Value
-        m_dRotX = objComp.Variable(HostIds.RotX).Value
-        m_dRotY = objComp.Variable(HostIds.RotY).Value
-        m_dRotZ = objComp.Variable(HostIds.RotZ).Value
-        m_dRotAngle = objComp.Variable(HostIds.RotAngle).Value
-        m_lMirror = objComp.Variable(HostIds.Mirror).Value
+        m_dPosX = HostIds.ValueOf(objComp, HostIds.PosX, 0)
+        m_dPosY = HostIds.ValueOf(objComp, HostIds.PosY, 0)
+        m_dPosZ = HostIds.ValueOf(objComp, HostIds.PosZ, 0)
+        m_dRotX = HostIds.ValueOf(objComp, HostIds.RotX, 0)
+        m_dRotY = HostIds.ValueOf(objComp, HostIds.RotY, 0)
+        m_dRotZ = HostIds.ValueOf(objComp, HostIds.RotZ, 1)
+        m_dRotAngle = HostIds.ValueOf(objComp, HostIds.RotAngle, 0)
+        m_lMirror = CInt(HostIds.ValueOf(objComp, HostIds.Mirror, 0))
     End Sub
 
     ''' <summary>Writes the values to the position component of Shape.</summary>

@@ -69,14 +69,11 @@ Public Class ICShape
     End Property
 
     ''' <summary>
-    ''' The transform from the shape's own (sizebox) frame to its parent's: back from the anchor,
-    ''' then to the position.
+    ''' The transform from the shape's own frame, the frame of its sizebox, to its parent's: the
+    ''' shape's position.
     ''' </summary>
     Public Function SizeboxToParentTransform() As ICMatrix4d
-        Dim m As ICMatrix4d = AnchorTransform
-        m.Invert()
-        m.MultiplySelfByMatrix(PositionTransform)
-        Return m
+        Return PositionTransform
     End Function
 
     ''' <summary>
@@ -85,9 +82,9 @@ Public Class ICShape
     ''' </summary>
     Public Function BoundingBox(ByVal eIndex As ICBoundingBoxIndices) As Double
         Dim objComp As Object = HostIds.SizeboxComponent(m_objShape)
-        Dim dL As Double = objComp.Variable(HostIds.BoxLength).Value
-        Dim dW As Double = objComp.Variable(HostIds.BoxWidth).Value
-        Dim dH As Double = objComp.Variable(HostIds.BoxHeight).Value
+        Dim dL As Double = HostIds.ValueOf(objComp, HostIds.BoxLength, 0)
+        Dim dW As Double = HostIds.ValueOf(objComp, HostIds.BoxWidth, 0)
+        Dim dH As Double = HostIds.ValueOf(objComp, HostIds.BoxHeight, 0)
         Select Case eIndex
             Case ICBoundingBoxIndices.ICBoundingBoxMinX : Return -dL / 2
             Case ICBoundingBoxIndices.ICBoundingBoxMinY : Return -dW / 2

@@ -5,9 +5,7 @@ Public Class SceneUtils
     ''' <summary>The history of a shape: its list of shapes (Shapes), which new shapes are added to.</summary>
     Public Function GetShapeHistory(ByVal objShape As Object) As Object
         If objShape Is Nothing Then Return Nothing
-        Dim objComps As Object = objShape.Components(HostIds.HistoryComponentType)
-        If objComps.Count = 0 Then Return Nothing
-        Return objComps.Item(1)
+        Return objShape.Components(HostIds.HistoryComponentType).Item(1)
     End Function
 
     ''' <summary>The shape whose history holds this shape (Nothing at the top).</summary>

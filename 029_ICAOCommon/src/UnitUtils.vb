@@ -1,3 +1,5 @@
+Imports interop.ICApiIronCAD
+
 ''' <summary>
 ''' Unit conversion for the suite's shapes. A length is converted between millimetres,
 ''' centimetres, metres, inches, feet and thou, the page (scene) units of the document the shapes
@@ -167,6 +169,9 @@ Public Class UnitUtils
         icRadians = 13
     End Enum
 
+    ''' <summary>Yards: the unit after feet in the order of the stored unit index (no part names it).</summary>
+    Private Const YARDS As ICUnit = CType(6, ICUnit)
+
     Private m_objPage As Object
 
     ''' <summary>The page used when ConvertUnits is given no page.</summary>
@@ -193,38 +198,24 @@ Public Class UnitUtils
         Return dValue * UnitFactor(eF) / UnitFactor(eT)
     End Function
 
-    ''' <summary>The length unit of the page's document (millimetres if it tells none).</summary>
+    ''' <summary>The length unit of the page's document (millimetres if it has none).</summary>
     Public Overridable Function GetPageLengthUnits(ByVal objPage As Object) As ICUnit
         If objPage Is Nothing Then objPage = m_objPage
-        If objPage Is Nothing Then Return ICUnit.MM
-        Dim vUnit As Object = Nothing
-        Try
-            vUnit = objPage.LengthUnit
-        Catch ex As Exception
-            Return ICUnit.MM
-        End Try
-        Return UnitFromDocument(vUnit)
+        Return UnitOfDocument(objPage)
     End Function
 
-    ''' <summary>
-    ''' Maps the document's length unit (IronCAD's eZLengthUnit, by name) to an ICUnit.
-    ''' </summary>
-    Protected Shared Function UnitFromDocument(ByVal vUnit As Object) As ICUnit
-        If vUnit Is Nothing Then Return ICUnit.MM
-        Dim strName As String
-        If TypeOf vUnit Is [Enum] Then
-            strName = [Enum].GetName(vUnit.GetType(), vUnit)
-        Else
-            strName = CStr(vUnit)
-        End If
-        If strName Is Nothing Then Return ICUnit.MM
-        strName = strName.ToUpperInvariant()
-        If strName.Contains("CENTI") Then Return ICUnit.IC_Centimeters
-        If strName.Contains("MILL") Then Return ICUnit.MM
-        If strName.Contains("INCH") Then Return ICUnit.Inch
-        If strName.Contains("FOOT") OrElse strName.Contains("FEET") Then Return ICUnit.Feet
-        If strName.EndsWith("METER") OrElse strName.EndsWith("METRE") Then Return ICUnit.METER
-        Return ICUnit.MM
+    ''' <summary>The length unit of a document of IronCAD's API (millimetres if it is none).</summary>
+    Protected Shared Function UnitOfDocument(ByVal objDoc As Object) As ICUnit
+        Dim cDoc As IZSceneDocProperty = TryCast(objDoc, IZSceneDocProperty)
+        If cDoc Is Nothing Then Return ICUnit.MM
+        Select Case cDoc.LengthUnit
+            Case eZLengthUnit.Z_CENTIMETER : Return ICUnit.IC_Centimeters
+            Case eZLengthUnit.Z_METER : Return ICUnit.METER
+            Case eZLengthUnit.Z_INCH : Return ICUnit.Inch
+            Case eZLengthUnit.Z_FOOT : Return ICUnit.Feet
+            Case eZLengthUnit.Z_YARD : Return YARDS
+            Case Else : Return ICUnit.MM
+        End Select
     End Function
 
     Private Function Resolve(ByVal objPage As Object, ByVal eUnit As ICUnit) As ICUnit
@@ -245,6 +236,7 @@ Public Class UnitUtils
             Case ICUnit.METER, ICUnit.UNIT_SYSTEM_LENGTH_UNITS : Return 1.0
             Case ICUnit.Inch, ICUnit.icFTin16s, ICUnit.icInches32s : Return 0.0254
             Case ICUnit.Feet : Return 0.3048
+            Case YARDS : Return 0.9144
             Case ICUnit.icUnitThou : Return 0.0000254
             Case ICUnit.ANGLE_DEGREES : Return Math.PI / 180.0
             Case ICUnit.UNIT_SYSTEM_ANGLE_UNITS : Return 1.0

@@ -1,3 +1,5 @@
+Imports interop.ICApiIronCAD
+
 ''' <summary>
 ''' Unit conversion (ICAOCommon.UnitUtils) for an element of IronCAD's API: the page units are the
 ''' length unit of the element's document.
@@ -18,11 +20,8 @@ Public Class IPROUnits
     ''' <summary>The length unit of the page, or, without a page, of the element's document.</summary>
     Public Overrides Function GetPageLengthUnits(ByVal objPage As Object) As ICUnit
         If objPage Is Nothing AndAlso Page Is Nothing AndAlso m_objElement IsNot Nothing Then
-            Try
-                Return UnitFromDocument(m_objElement.OwningDoc.LengthUnit)
-            Catch ex As Exception
-                Return ICUnit.MM
-            End Try
+            Dim cElement As IZElement = TryCast(m_objElement, IZElement)
+            If cElement IsNot Nothing Then Return UnitOfDocument(cElement.OwningDoc)
         End If
         Return MyBase.GetPageLengthUnits(objPage)
     End Function
