@@ -444,6 +444,8 @@ Public Class IPROBatchMgr
             strKey = "Software\\IronCAD\\" & strApp & "\\Applications\\IronPROXT_BAM"
             key = My.Computer.Registry.CurrentUser.OpenSubKey(strKey, True)
             key.SetValue("LoadOnStartup", 1, Microsoft.Win32.RegistryValueKind.DWord)
+            ' On disk at once, as Windows does, for the IronCAD started next (Mono would write it later).
+            key.Flush()
         End If
     End Sub
     Sub DisableAddin(ByVal strApp As String)
@@ -453,6 +455,8 @@ Public Class IPROBatchMgr
             strKey = "Software\\IronCAD\\" & strApp & "\\Applications\\IronPROXT_BAM"
             key = My.Computer.Registry.CurrentUser.OpenSubKey(strKey, True)
             key.SetValue("LoadOnStartup", 0, Microsoft.Win32.RegistryValueKind.DWord)
+            ' On disk at once, as Windows does, for the IronCAD started next (Mono would write it later).
+            key.Flush()
         End If
     End Sub
     ''' <summary>
