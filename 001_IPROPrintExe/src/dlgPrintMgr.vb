@@ -829,7 +829,7 @@ clean_exit:
 
             ' The drawing paths are not on the command line. They go only into
             ' IPROBatchCommand.dat.
-            objPRocess.StartInfo.Arguments = GetTemplateFolder() & "\Drawing\Blank.ics"
+            objPRocess.StartInfo.Arguments = """" & GetTemplateFolder() & "\Drawing\Blank.ics"""
 
             objPRocess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
