@@ -1,6 +1,7 @@
 ' Part of the IronCAD stand-in (see Program.vb): drawing sheets, views and linked scenes, printing
 ' and drawing export. A print or an export writes a plain file that lists what it printed or
-' exported (prints go to the application's PrintFolder, the temp folder by default).
+' exported (prints go to the application's PrintFolder, the temp folder by default); a print of a
+' drawing also goes to the chosen printer of the machine (CUPS), one page a sheet.
 Imports interop.ICApiIronCAD
 
 Partial Public Class HostSheet
@@ -46,7 +47,7 @@ Partial Public Class HostSheet
     ' The old automation API's sheet.
     Public ReadOnly Property PrinterControl As HostPrintControl
         Get
-            Return New HostPrintControl(Doc) With {.Sheet = Me}
+            Return New HostPrintControl(Doc) With {.Sheet = Me, .OneBased = True}
         End Get
     End Property
 
@@ -203,6 +204,56 @@ Public Class HostPrintControl
             If Not String.IsNullOrEmpty(output) Then m_doc.WriteOutput(output, "PDF of " & what & " (" & Copies & " copies)")
             IO.File.Delete(runOnce)
         End If
+        PrintPages(If(Sheet Is Nothing, m_doc.Sheets_, New List(Of HostSheet) From {Sheet}))
+    End Sub
+
+    ''' <summary>True for the old API's control, whose printers count from 1 (the smart API's from 0).</summary>
+    Public Property OneBased As Boolean
+
+    ''' <summary>
+    ''' Prints the sheets on the chosen printer of the machine, one landscape page each: the sheet's
+    ''' views as labelled frames and a title with the drawing and the sheet. A printer number past
+    ''' the list prints nothing.
+    ''' </summary>
+    Private Sub PrintPages(sheets As List(Of HostSheet))
+        Dim names As Drawing.Printing.PrinterSettings.StringCollection = Drawing.Printing.PrinterSettings.InstalledPrinters
+        Dim index As Integer = If(OneBased, Printer - 1, Printer)
+        If sheets.Count = 0 OrElse index < 0 OrElse index >= names.Count Then Exit Sub
+        Dim page As Integer = 0
+        Using pd As New Drawing.Printing.PrintDocument
+            pd.PrinterSettings.PrinterName = names(index)
+            pd.PrinterSettings.Copies = CShort(Math.Max(1, Copies))
+            pd.DefaultPageSettings.Landscape = True
+            pd.DocumentName = m_doc.Name
+            AddHandler pd.PrintPage,
+                Sub(sender As Object, e As Drawing.Printing.PrintPageEventArgs)
+                    Dim sh As HostSheet = sheets(page)
+                    Dim r As Drawing.Rectangle = e.MarginBounds
+                    Using pen As New Drawing.Pen(Drawing.Color.Black, If(UseZeroWidthLines OrElse sh.ZeroWidthLines, 0, 2)),
+                          font As New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 12)
+                        e.Graphics.DrawRectangle(pen, r)
+                        ' Mono misplaces text drawn at a point of a landscape page: it is drawn at
+                        ' the origin of a moved page instead.
+                        Dim text = Sub(t As String, x As Single, y As Single)
+                                       Dim st = e.Graphics.Save()
+                                       e.Graphics.TranslateTransform(x, y)
+                                       e.Graphics.DrawString(t, font, Drawing.Brushes.Black, 0, 0)
+                                       e.Graphics.Restore(st)
+                                   End Sub
+                        Dim n As Integer = Math.Max(1, sh.Views.Count)
+                        Dim w As Integer = (r.Width - 20 * (n + 1)) \ n
+                        For i As Integer = 0 To sh.Views.Count - 1
+                            Dim v As New Drawing.Rectangle(r.Left + 20 + i * (w + 20), r.Top + 20, w, r.Height - 100)
+                            e.Graphics.DrawRectangle(pen, v)
+                            text(sh.Views(i).Label & "  (scale " & sh.Views(i).Scale & ")", v.Left + 5, v.Top + 5)
+                        Next
+                        text(m_doc.Name & " - " & sh.Label, r.Left + 20, r.Bottom - 50)
+                    End Using
+                    page += 1
+                    e.HasMorePages = page < sheets.Count
+                End Sub
+            pd.Print()
+        End Using
     End Sub
 End Class
 
