@@ -8,6 +8,7 @@ var suite = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\Prire
 suite.SetValue(\"ApplDir\", @\"$ROOT/\");
 suite.SetValue(\"PrefsDir\", @\"$ROOT/Prefs\");
 suite.SetValue(\"TemplateDir\", @\"$ROOT/Templates\");
+suite.SetValue(\"NumberingDir\", @\"$ROOT/Prefs/Numbering\");
 // IronCAD's installer: the version the suite looks for, and its install folder (stubs/IronCAD,
 // whose Bin is the suite's bin/ with IronCAD.exe).
 Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\\IronCAD\\New User Settings\\IRONCAD 19.0\").Close();

@@ -50,6 +50,8 @@ Public Class dlgCategories
         End With
 
         populateGrid()
+        ' Under Mono the first cell is already in edit with the empty value it had before filling.
+        GridData.RefreshEdit()
         ' Filling the cells raises CellValueChanged, so the flag is cleared only after loading.
         m_bDataChanged = False
 

@@ -68,9 +68,8 @@ Public Class dlgSetNumber
             Dim strSerial As String = GetSerialNumberString(numProgetto.Name, numTitolo.Name)
             Me.ComboSerial.Tag = Val(strSerial)
 
-            ' Reads NumQuantity.Value as left by the previous selection, before the range and
-            ' value are reset below.
-            Me.txtNumberNext.Text = numProgetto.Number & TalreNia.GetSerialNumberCount(numProgetto.Name, numTitolo.Name, Me.NumQuantity.Value)
+            ' The next free number while the counter keeps the preselected value.
+            Me.txtNumberNext.Text = numProgetto.Number & TalreNia.GetSerialNumberCount(numProgetto.Name, numTitolo.Name, 0)
 
             Me.NumQuantity.Maximum = inizio
             Me.NumQuantity.Minimum = fine

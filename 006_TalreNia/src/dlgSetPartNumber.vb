@@ -128,8 +128,7 @@ Public Class dlgSetPartNumber
     End Sub
 
     ''' <summary>
-    ''' This handler runs on project changes. It disables reset and reserve, and they come back only
-    ''' when the serial selection changes.
+    ''' This handler runs on project changes. Like a serial change, it enables reset and reserve.
     ''' </summary>
     Private Sub ComboCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboProject.SelectedIndexChanged
 
@@ -148,8 +147,8 @@ Public Class dlgSetPartNumber
 
             If Me.txtFileNumber.Text <> "" Then
                 Me.btnOk.Enabled = True
-                Me.btnSetNewValue.Enabled = False
-                Me.btnReserveNumbers.Enabled = False
+                Me.btnSetNewValue.Enabled = True
+                Me.btnReserveNumbers.Enabled = True
             End If
 
         End If
