@@ -8,7 +8,8 @@
 '   IronCAD.exe [file] [-select A,B] [-drop ProgId.Method -on Name [-edge E | -face F |
 '               -vertex x,y,z] [-point x,y,z] [-normal x,y,z] [-geometry circle -radius r] [-right]
 '               [-alt] [-shift] [-shape Name]] [-dblclick Name] [-regen Name] [-command Name]
-'               [-save [file]] [-quiet] [-noaddins]
+'               [-popup Name] [-menu Name:Entry] [-move Name:dx,dy,dz] [-copy Name:dx,dy,dz]
+'               [-sizebox Name:l,w,h] [-save [file]] [-quiet] [-noaddins]
 '
 ' The actions run in the order given. See README.md.
 Imports System.Threading
@@ -61,12 +62,6 @@ Public Module Program
             doc = If(app.ActiveDoc_, doc)
             Try
                 Select Case act(0)
-                    Case "-select"
-                        doc.Selection.Clear()
-                        For Each n In act(1).Split(","c)
-                            Dim s As HostShape = Need(doc, n)
-                            doc.Selection.Add(s)
-                        Next
                     Case "-drop"
                         If drop IsNot Nothing Then rc = rc Or RunDrop(app, doc, drop)
                         drop = New DropSpec With {.Target = act(1)}
@@ -76,6 +71,8 @@ Public Module Program
                     Case Else
                         If drop IsNot Nothing Then rc = rc Or RunDrop(app, doc, drop) : drop = Nothing
                         Select Case act(0)
+                            Case "-select"
+                                doc.SelectElements(act(1).Split(","c).Select(Function(n) Need(doc, n)))
                             Case "-dblclick"
                                 Dim s As HostShape = Need(doc, act(1))
                                 Dim obj As Object = BehaviourOf(s)
@@ -84,6 +81,22 @@ Public Module Program
                                 Regenerate(Need(doc, act(1)))
                             Case "-command"
                                 app.ClickCommand(act(1))
+                            Case "-popup"
+                                For Each e In Need(doc, act(1)).PopupMenu().Entries
+                                    Console.WriteLine("menu " & e.CommandId & " " & e.Text & If(e.Description <> "", " (" & e.Description & ")", ""))
+                                Next
+                            Case "-menu", "-move", "-copy", "-sizebox"
+                                ' Name:value, split at the last colon.
+                                Dim k As Integer = act(1).LastIndexOf(":"c)
+                                If k <= 0 Then Return Fail(act(0) & " wants Name:value")
+                                Dim s As HostShape = Need(doc, act(1).Substring(0, k))
+                                Dim val As String = act(1).Substring(k + 1)
+                                Select Case act(0)
+                                    Case "-menu" : s.MenuCommand(val)
+                                    Case "-move" : s.TriballMove(ParseVec(val))
+                                    Case "-copy" : s.TriballCopy(ParseVec(val))
+                                    Case "-sizebox" : s.SizeboxEdit(ParseVec(val))
+                                End Select
                             Case Else
                                 Return Fail("unknown option " & act(0))
                         End Select

@@ -102,6 +102,8 @@ Public Module SceneFile
                                  .Expression = If(Attr(e, "expression"), ""), .ParamType = CInt(Dbl(e, "type", 0)), .Notes = If(Attr(e, "notes"), "")})
                 Case "connector"
                     s.Connectors.Add(New HostConnector With {.Id = CInt(Attr(e, "id")), .Name = Attr(e, "name"), .ConnectorType = CInt(Dbl(e, "type", 0)), .Matrix = Vec(e, "matrix", MathUtil.Identity(), 16)})
+                Case "extension"
+                    s.AttachExtension(Attr(e, "progId"), True)
                 Case "edge", "face"
                     Dim en As New HostEntity With {.Id = CInt(Attr(e, "id")), .Name = If(Attr(e, "name"), ""), .Geometry = If(Attr(e, "geometry"), ""),
                         .Point = Vec(e, "point", {0, 0, 0}), .End = Vec(e, "end", {0, 0, 0}), .Normal = Vec(e, "normal", {0, 0, 1}), .Radius = Dbl(e, "radius", 0),
@@ -230,6 +232,9 @@ Public Module SceneFile
         Next
         For Each c In s.Connectors
             x.Add(New XElement("connector", New XAttribute("id", c.Id), New XAttribute("name", If(c.Name, "")), New XAttribute("type", c.ConnectorType), New XAttribute("matrix", FormatVec(c.Matrix))))
+        Next
+        For Each k In s.Extensions.Keys
+            x.Add(New XElement("extension", New XAttribute("progId", k)))
         Next
         For Each en In s.Edges.Select(Function(e) Tuple.Create("edge", e)).Concat(s.Faces.Select(Function(e) Tuple.Create("face", e)))
             Dim e As HostEntity = en.Item2

@@ -427,10 +427,7 @@ Partial Public Class HostShape
 
     Private Sub ZAddExtensionObject(progId As String, flag As Boolean) Implements IZExtensibility.AddExtensionObject
         If Extensions.ContainsKey(progId) Then Return
-        Dim o As Object = AddinLoader.CreateAddinObject(progId)
-        Extensions(progId) = o
-        Dim edo As IZExtensionDataObject = TryCast(o, IZExtensionDataObject)
-        If edo IsNot Nothing Then edo.OnInitialized(Me)
+        AttachExtension(progId, False)
         Doc.Modified = True
     End Sub
 
