@@ -1,13 +1,8 @@
 Imports ICAOCommon
+Imports ICStandIn
 Imports Xunit
 
 Public Class Part029Tests
-
-    ''' <summary>A page of a document in centimetres.</summary>
-    Public Class CentimetrePage
-        Implements interop.ICApiIronCAD.IZSceneDocProperty
-        Public Property LengthUnit As interop.ICApiIronCAD.eZLengthUnit = interop.ICApiIronCAD.eZLengthUnit.Z_CENTIMETER Implements interop.ICApiIronCAD.IZSceneDocProperty.LengthUnit
-    End Class
 
     <Fact>
     Public Sub ConvertsLengthsBetweenUnitsAndPageUnits()
@@ -15,7 +10,9 @@ Public Class Part029Tests
         Assert.Equal(1.0, cUnits.ConvertUnits(Nothing, 25.4, UnitUtils.ICUnit.ICUN_MILLIMETER, UnitUtils.ICUnit.UN_inch), 9)
         Assert.Equal(304.8, cUnits.ConvertUnits(Nothing, 1, UnitUtils.ICUnit.icFeet, UnitUtils.ICUnit.eyeMillimeters), 9)
         ' page units come from the page's document: 12 mm are 1.2 cm, 0.012 m in system units
-        cUnits.Page = New CentimetrePage
+        Dim doc As HostDoc = New HostApp(True).NewDoc()
+        doc.Units = "cm"
+        cUnits.Page = doc
         Assert.Equal(1.2, cUnits.ConvertUnits(Nothing, 12, UnitUtils.ICUnit.MM, UnitUtils.ICUnit.UNIT_PAGEUNITS), 9)
         Assert.Equal(0.012, cUnits.ConvertUnits(Nothing, 1.2, UnitUtils.ICUnit.icPageUnit, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS), 9)
         Assert.Equal(Math.PI / 2, cUnits.ConvertUnits(Nothing, 90, UnitUtils.ICUnit.icDegrees, UnitUtils.ICUnit.icRadians), 9)
@@ -67,6 +64,34 @@ Public Class Part029Tests
         Assert.Equal(-1.0, q.X, 9) : Assert.Equal(0.0, q.Y, 9) : Assert.Equal(3.0, q.Z, 9)
         Assert.Equal(ICVector4d.ICColinearStatus.COLINEAR_SAMEDIRECTIONS, m.MultiplyByVector(z).GetColinearStatus(n))
         Assert.Equal(ICVector4d.ICColinearStatus.cvcNotColinear, z.GetColinearStatus(n))
+    End Sub
+
+    <Fact>
+    Public Sub PlacesShapesOfTheSceneAndWalksTheirTree()
+        Dim doc As HostDoc = New HostApp(True).NewDoc()
+        doc.Units = "in"
+        Dim asm As HostShape = doc.Root.AddChild("assembly", "Assembly")
+        Dim cScene As New SceneUtils
+        Dim part As Object = cScene.GetShapeHistory(asm).Shapes(2).Add
+
+        ' a quarter turn about Z at (10, 0, 0): the part's (1, 0, 0) lies at (10, 1, 0) in the assembly
+        Dim cShape As New ICShape With {.Shape = part}
+        Dim cPos As ICPosition = cShape.Position
+        cPos.PosX = 10
+        cPos.RotAngle = 90
+        cPos.SetShapePosition()
+        Dim p As New ICVector4d
+        p.SetPosition(1, 0, 0)
+        Dim q As ICVector4d = cShape.SizeboxToParentTransform.MultiplyByPoint(p)
+        Assert.Equal(10.0, q.X, 9) : Assert.Equal(1.0, q.Y, 9) : Assert.Equal(0.0, q.Z, 9)
+        Assert.Equal(10.0, CType(part, HostShape).GlobalMatrix(12), 9)
+
+        ' page units are the document's: 2 inches of the page are 50.8 mm
+        Assert.Equal(50.8, cScene.ConvertUnits(CType(part, HostShape).Page, 2, UnitUtils.ICUnit.icPageUnit, UnitUtils.ICUnit.MM), 9)
+
+        Assert.Same(asm, cScene.GetShapeParent(part))
+        cScene.DeleteShape(part)
+        Assert.Empty(asm.Children)
     End Sub
 
 End Class
