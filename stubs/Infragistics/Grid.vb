@@ -1135,6 +1135,8 @@ Namespace Infragistics.Win.UltraWinGrid
         Private m_lastActiveRow As DataGridViewRow
         Friend ReadOnly RowTags As New ConditionalWeakTable(Of DataRow, Object)
         Private m_editControl As Control
+        Private m_mouseDown As Boolean
+        Private m_pendingClick As UltraGridCell
 
         Public Event AfterEnterEditMode As EventHandler
         Public Event AfterExitEditMode As EventHandler
@@ -1151,6 +1153,8 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Sub New()
             AllowUserToAddRows = False
             AllowUserToDeleteRows = False
+            ' Editing starts through F2, PerformAction(EnterEditMode) or an Edit click action.
+            EditMode = DataGridViewEditMode.EditProgrammatically
             RowHeadersWidth = 24
             BackgroundColor = SystemColors.Window
             DisplayLayout = New UltraGridLayout(Me)
@@ -1319,11 +1323,40 @@ Namespace Infragistics.Win.UltraWinGrid
             RaiseEvent AfterExitEditMode(Me, EventArgs.Empty)
         End Sub
 
+        ''' <summary>ClickCell comes after the MouseUp handlers have run; Edit click actions start editing.</summary>
         Protected Overrides Sub OnCellClick(ByVal e As DataGridViewCellEventArgs)
             MyBase.OnCellClick(e)
-            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
-                RaiseEvent ClickCell(Me, New ClickCellEventArgs(CellOf(MyBase.Rows(e.RowIndex).Cells(e.ColumnIndex))))
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.RowIndex >= MyBase.Rows.Count Then Return
+            Dim c As UltraGridCell = CellOf(MyBase.Rows(e.RowIndex).Cells(e.ColumnIndex))
+            If m_mouseDown Then
+                m_pendingClick = c
+            Else
+                RaiseClickCell(c)
             End If
+        End Sub
+
+        Private Sub RaiseClickCell(ByVal c As UltraGridCell)
+            RaiseEvent ClickCell(Me, New ClickCellEventArgs(c))
+            Dim a As CellClickAction = DisplayLayout.Override.CellClickAction
+            If (a = CellClickAction.Edit OrElse a = CellClickAction.EditAndSelectText) AndAlso CurrentCell Is c.GridCell AndAlso Not IsCurrentCellInEditMode Then
+                BeginEdit(a = CellClickAction.EditAndSelectText)
+            End If
+        End Sub
+
+        Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+            m_mouseDown = True
+            MyBase.OnMouseDown(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            Try
+                MyBase.OnMouseUp(e)
+            Finally
+                m_mouseDown = False
+            End Try
+            Dim c As UltraGridCell = m_pendingClick
+            m_pendingClick = Nothing
+            If c IsNot Nothing Then RaiseClickCell(c)
         End Sub
 
         Protected Overrides Sub OnCellDoubleClick(ByVal e As DataGridViewCellEventArgs)
@@ -1349,6 +1382,12 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+            If e.KeyCode = Keys.F2 AndAlso Not IsCurrentCellInEditMode AndAlso CurrentCell IsNot Nothing Then
+                MyBase.OnKeyDown(e)
+                If Not e.Handled Then PerformAction(UltraGridAction.EnterEditMode)
+                e.Handled = True
+                Return
+            End If
             If e.KeyCode = Keys.Delete AndAlso Not IsCurrentCellInEditMode AndAlso SelectedRows.Count > 0 AndAlso DisplayLayout.Override.AllowDelete <> DefaultableBoolean.False Then
                 MyBase.OnKeyDown(e)
                 If Not e.Handled Then DeleteSelectedRows(True)
