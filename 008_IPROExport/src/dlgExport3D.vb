@@ -730,7 +730,7 @@ Public Class dlgExport3D
                             End If
                             bAbsPosition = ToggleIGESAbsolutePosition.Checked
                         End With
-                    Case 4
+                    Case 5
                         imp = CIAOCAD.eZModelType.Z_MODEL_STEREOLITHOGRAPHY
                         extension = ".stl"
                         With CType(m_cIZBaseApp, CIAOCAD.IZBaseAppSetups)
@@ -744,7 +744,7 @@ Public Class dlgExport3D
                                 .StlExportSetup.EndOfLine = CIAOCAD.eZEndOfLineType.Z_UNIX
                             End If
                         End With
-                    Case 5
+                    Case 4
                         imp = CIAOCAD.eZModelType.Z_MODEL_VRML
                         extension = ".wrl"
                         With CType(m_cIZBaseApp, CIAOCAD.IZBaseAppSetups)
@@ -777,7 +777,7 @@ Public Class dlgExport3D
                             .WrlExportSetup.OutputTextureManifest = ToggleVRMLList.Checked
                             .WrlExportSetup.ResizeImage = ToggleVRMLRedimPixel.Checked
                             .WrlExportSetup.TextureConvertType = Val(ComboVRMLConvert.SelectedItem.DataValue)
-                            .WrlExportSetup.VRML20 = Not ToggleVRML2.Checked
+                            .WrlExportSetup.VRML20 = ToggleVRML2.Checked
                         End With
                     Case 6
                         ' 3D PDF is only written when the API version reads above 17; otherwise

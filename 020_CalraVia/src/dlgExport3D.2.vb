@@ -390,7 +390,7 @@ Partial Public Class dlgExport3D
         ' Only saving is skipped while m_bDontUpdate is set. The enabling below always runs, so
         ' the dependent controls follow the value even when it is set from code.
         If Not m_bDontUpdate Then
-            SaveSetting("IronPROXT-IPROExport", "DlgExport", "ToggleVRMLTextures", CStr(Val(ToggleVRMLTextures.Checked)))
+            SaveSetting("IronPROXT-IPROExport", "DlgExport", "VRMLTextures", CStr(Val(ToggleVRMLTextures.Checked)))
         End If
 
         ToggleVRMLImagesDirectory.Enabled = ToggleVRMLTextures.Checked

@@ -234,7 +234,7 @@ Partial Public Class dlgExport3D
                                     Dim sKey As String = rkiro.GetValue("Install") & "Bin\IronCAD.exe"
                                     If My.Computer.FileSystem.FileExists(sKey) Then
                                         strAppName = strKeyName
-                                        strPathExeFile = sKey
+                                        strPathExeFile = rkiro.GetValue("Install")
 
                                         bOk = True
 
@@ -297,10 +297,8 @@ Partial Public Class dlgExport3D
                                 Dim sKey As String = CStr(rkiro.GetValue("Install"))
                                 If My.Computer.FileSystem.FileExists(sKey & "\Bin\IronCAD.exe") Then
                                     strAppName = strKeyName
-                                    ' This returns the install folder, not the executable path,
-                                    ' while getLatestIronCADInstalled returns the full path to the
-                                    ' executable. Callers of the two functions must treat the
-                                    ' second ByRef argument differently.
+                                    ' This returns the install folder, as getLatestIronCADInstalled
+                                    ' does; the caller appends "Bin\IronCAD.exe".
                                     strPathExeFile = sKey
 
                                     bOk = True
