@@ -38,3 +38,5 @@ addin.SetValue(\"LoadOnStartup\", 1);
 print(\"registry set for $ROOT\");
 "
 ln -sfn ../../bin "$ROOT/stubs/IronCAD/Bin"
+# The suite's programs live in <application folder>\Bin (008 starts IPROExportExe.exe there).
+ln -sfn bin "$ROOT/Bin"

@@ -341,8 +341,9 @@ Partial Public Class dlgExport3D
             extProcess.StartInfo.LoadUserProfile = True
             extProcess.StartInfo.CreateNoWindow = True
             extProcess.StartInfo.FileName = strAppPath
-            ' With an empty template folder this argument becomes "\Drawing\Blank.ics".
-            extProcess.StartInfo.Arguments = GetTemplateFolder() & "\Drawing\Blank.ics"
+            ' With an empty template folder this argument becomes "\Drawing\Blank.ics". Quoted, so a
+            ' folder with spaces stays one argument.
+            extProcess.StartInfo.Arguments = """" & GetTemplateFolder() & "\Drawing\Blank.ics"""
             ' With UseShellExecute set to True, CreateNoWindow has no effect, and this window
             ' style is what hides the application.
             extProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
