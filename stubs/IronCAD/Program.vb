@@ -138,7 +138,7 @@ Public Module Program
     End Function
 
     Private Function Describe(ex As Exception) As String
-        While ex.InnerException IsNot Nothing AndAlso (TypeOf ex Is Reflection.TargetInvocationException OrElse TypeOf ex Is MissingMemberException = False AndAlso ex.InnerException IsNot Nothing)
+        While TypeOf ex Is Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing
             ex = ex.InnerException
         End While
         Return ex.GetType().Name & ": " & ex.Message & vbLf & ex.StackTrace

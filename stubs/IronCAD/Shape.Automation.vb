@@ -120,10 +120,15 @@ Partial Public Class HostShape
         c.SetValue(VarPosZ, c.GetDouble(VarPosZ) + dz)
     End Sub
 
-    ''' <summary>Rotates about an axis (x, y, z) through the origin by angle degrees.</summary>
-    Public Sub Rotate(Optional a As Object = Nothing, Optional b As Object = Nothing, Optional c As Object = Nothing, Optional d As Object = Nothing, Optional e As Object = Nothing)
-        If d Is Nothing Then Return
-        PositionMatrix = MathUtil.Multiply(PositionMatrix, MathUtil.FromAxisAngle(CDbl(a), CDbl(b), CDbl(c), CDbl(d), 0, 0, 0))
+    ''' <summary>
+    ''' Rotates the shape about its own X, Y or Z axis by an angle in radians; the axis is given by
+    ''' a position variable id (1 to 3 for the translations, 4 to 6 for the rotations).
+    ''' </summary>
+    Public Sub Rotate(axis As Object, angleRad As Double)
+        Dim k As Integer = (CInt(axis) - 1) Mod 3
+        Dim a() As Double = {0, 0, 0}
+        a(Math.Max(0, k)) = 1
+        PositionMatrix = MathUtil.Multiply(MathUtil.FromAxisAngle(a(0), a(1), a(2), angleRad * 180 / Math.PI, 0, 0, 0), PositionMatrix)
     End Sub
 
     ''' <summary>The local Z axis in global coordinates.</summary>
