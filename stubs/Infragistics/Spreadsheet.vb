@@ -1,5 +1,5 @@
 ' Stands in for Infragistics.Win.UltraWinSpreadsheet (Infragistics WinForms): UltraSpreadsheet
-' on a DataGridView showing the cells of a workbook's active worksheet, with the selection,
+' showing the cells of a workbook's worksheets (a DataGridView and sheet tabs), with the selection,
 ' edit and action events the dialogs handle.
 
 Imports Infragistics.Documents.Excel
@@ -104,25 +104,33 @@ Namespace Infragistics.Win.UltraWinSpreadsheet
         Public Property DisplayMessage As Boolean = True
     End Class
 
-    ''' <summary>Shows the cells of the workbook's active worksheet (columns A, B, ..., rows 1, 2, ...).</summary>
+    ''' <summary>Shows the cells of the workbook's active worksheet (columns A, B, ..., rows 1, 2, ...), with a tab per worksheet below.</summary>
     Public Class UltraSpreadsheet
-        Inherits DataGridView
+        Inherits UserControl
+        Implements ISupportInitialize
 
         Private m_workbook As Workbook
         Private m_active As Worksheet
+        Private ReadOnly m_grid As New SheetGrid(Me)
+        Private ReadOnly m_sheets As New TabControl()
 
         Public Event EditModeEntering(ByVal sender As Object, ByVal e As SpreadsheetEditModeEnteringEventArgs)
         Public Event PerformingAction(ByVal sender As Object, ByVal e As SpreadsheetPerformingActionEventArgs)
-        Public Shadows Event SelectionChanged(ByVal sender As Object, ByVal e As SpreadsheetSelectionChangedEventArgs)
+        Public Event SelectionChanged(ByVal sender As Object, ByVal e As SpreadsheetSelectionChangedEventArgs)
         Public Event UserPromptDisplaying(ByVal sender As Object, ByVal e As SpreadsheetUserPromptDisplayingEventArgs)
 
         Public Sub New()
-            VirtualMode = True
-            AllowUserToAddRows = False
-            AllowUserToDeleteRows = False
-            RowHeadersWidth = 50
-            SelectionMode = DataGridViewSelectionMode.CellSelect
-            BackgroundColor = SystemColors.Window
+            m_grid.Dock = DockStyle.Fill
+            m_sheets.Dock = DockStyle.Bottom
+            m_sheets.Alignment = TabAlignment.Bottom
+            m_sheets.Height = 24
+            Controls.Add(m_grid)
+            Controls.Add(m_sheets)
+            AddHandler m_sheets.SelectedIndexChanged, Sub(s, e)
+                                                          If m_workbook IsNot Nothing AndAlso m_sheets.SelectedIndex >= 0 AndAlso m_sheets.SelectedIndex < m_workbook.Worksheets.Count Then
+                                                              ActiveWorksheet = m_workbook.Worksheets(m_sheets.SelectedIndex)
+                                                          End If
+                                                      End Sub
         End Sub
 
         Public Property AllowAddWorksheet As Boolean = True
@@ -135,26 +143,79 @@ Namespace Infragistics.Win.UltraWinSpreadsheet
             End Get
             Set(ByVal value As Workbook)
                 m_workbook = value
+                m_sheets.TabPages.Clear()
+                If value IsNot Nothing Then
+                    For Each ws As Worksheet In value.Worksheets
+                        m_sheets.TabPages.Add(ws.Name)
+                    Next
+                End If
                 ActiveWorksheet = If(value IsNot Nothing AndAlso value.Worksheets.Count > 0, value.Worksheets(0), Nothing)
             End Set
         End Property
 
+        ''' <summary>The worksheet shown.</summary>
         Public Property ActiveWorksheet As Worksheet
             Get
                 Return m_active
             End Get
             Set(ByVal value As Worksheet)
+                If value Is m_active AndAlso value IsNot Nothing Then Return
                 m_active = value
-                ShowSheet()
+                If value IsNot Nothing AndAlso m_workbook IsNot Nothing Then
+                    Dim i As Integer = m_workbook.Worksheets.IndexOf(value)
+                    If i >= 0 AndAlso i < m_sheets.TabPages.Count AndAlso m_sheets.SelectedIndex <> i Then m_sheets.SelectedIndex = i
+                End If
+                m_grid.ShowSheet(value)
             End Set
         End Property
 
-        Private Sub ShowSheet()
+        Friend Sub OnGridSelectionChanged(ByVal ranges As List(Of SpreadsheetCellRange))
+            RaiseEvent SelectionChanged(Me, New SpreadsheetSelectionChangedEventArgs(New SpreadsheetPane(New SpreadsheetSelection(ranges))))
+        End Sub
+
+        Friend Function OnEditModeEntering(ByVal cell As WorksheetCell) As Boolean
+            Dim e As New SpreadsheetEditModeEnteringEventArgs(cell)
+            RaiseEvent EditModeEntering(Me, e)
+            Return Not e.Cancel
+        End Function
+
+        Friend Function OnPerformingAction(ByVal action As SpreadsheetAction) As Boolean
+            Dim e As New SpreadsheetPerformingActionEventArgs(action)
+            RaiseEvent PerformingAction(Me, e)
+            Return Not e.Cancel
+        End Function
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+    End Class
+
+    ''' <summary>The cells of one worksheet, in virtual mode.</summary>
+    Friend Class SheetGrid
+        Inherits DataGridView
+
+        Private ReadOnly m_owner As UltraSpreadsheet
+        Private m_sheet As Worksheet
+
+        Friend Sub New(ByVal owner As UltraSpreadsheet)
+            m_owner = owner
+            VirtualMode = True
+            AllowUserToAddRows = False
+            AllowUserToDeleteRows = False
+            RowHeadersWidth = 50
+            SelectionMode = DataGridViewSelectionMode.CellSelect
+            BackgroundColor = SystemColors.Window
+        End Sub
+
+        Friend Sub ShowSheet(ByVal sheet As Worksheet)
+            m_sheet = sheet
             Rows.Clear()
             Columns.Clear()
-            If m_active Is Nothing Then Return
-            Dim nCols As Integer = Math.Max(m_active.UsedColumns() + 3, 26)
-            Dim nRows As Integer = Math.Max(m_active.UsedRows() + 10, 50)
+            If sheet Is Nothing Then Return
+            Dim nCols As Integer = Math.Max(sheet.UsedColumns() + 3, 26)
+            Dim nRows As Integer = Math.Max(sheet.UsedRows() + 10, 50)
             For c As Integer = 0 To nCols - 1
                 Dim col As New DataGridViewTextBoxColumn()
                 col.HeaderText = WorksheetCell.ColumnName(c)
@@ -170,9 +231,9 @@ Namespace Infragistics.Win.UltraWinSpreadsheet
 
         Protected Overrides Sub OnCellValueNeeded(ByVal e As DataGridViewCellValueEventArgs)
             MyBase.OnCellValueNeeded(e)
-            If m_active Is Nothing Then Return
+            If m_sheet Is Nothing Then Return
             Dim row As WorksheetRow = Nothing
-            If m_active.Rows.Items.TryGetValue(e.RowIndex, row) Then
+            If m_sheet.Rows.Items.TryGetValue(e.RowIndex, row) Then
                 Dim cell As WorksheetCell = Nothing
                 If row.Cells.Items.TryGetValue(e.ColumnIndex, cell) Then e.Value = cell.Value
             End If
@@ -180,31 +241,26 @@ Namespace Infragistics.Win.UltraWinSpreadsheet
 
         Protected Overrides Sub OnCellValuePushed(ByVal e As DataGridViewCellValueEventArgs)
             MyBase.OnCellValuePushed(e)
-            If m_active Is Nothing Then Return
+            If m_sheet Is Nothing Then Return
             Dim v As Object = e.Value
             Dim d As Double
             If TypeOf v Is String AndAlso Double.TryParse(CStr(v), d) Then v = d
             If TypeOf v Is String AndAlso CStr(v) = "" Then v = Nothing
-            m_active.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = v
+            m_sheet.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = v
         End Sub
 
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             MyBase.OnCellBeginEdit(e)
-            If m_active Is Nothing Then e.Cancel = True : Return
-            Dim ee As New SpreadsheetEditModeEnteringEventArgs(m_active.Rows(e.RowIndex).Cells(e.ColumnIndex))
-            RaiseEvent EditModeEntering(Me, ee)
-            If ee.Cancel Then e.Cancel = True
+            If m_sheet Is Nothing OrElse Not m_owner.OnEditModeEntering(m_sheet.Rows(e.RowIndex).Cells(e.ColumnIndex)) Then e.Cancel = True
         End Sub
 
         ''' <summary>Paste and delete are actions the owner may cancel.</summary>
         Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
             If (e.Control AndAlso e.KeyCode = Keys.V) OrElse e.KeyCode = Keys.Delete Then
-                Dim pe As New SpreadsheetPerformingActionEventArgs(If(e.KeyCode = Keys.Delete, SpreadsheetAction.Other, SpreadsheetAction.Paste))
-                RaiseEvent PerformingAction(Me, pe)
-                If pe.Cancel Then Return True
-                If e.KeyCode = Keys.Delete AndAlso m_active IsNot Nothing Then
+                If Not m_owner.OnPerformingAction(If(e.KeyCode = Keys.Delete, SpreadsheetAction.Other, SpreadsheetAction.Paste)) Then Return True
+                If e.KeyCode = Keys.Delete AndAlso m_sheet IsNot Nothing Then
                     For Each c As DataGridViewCell In SelectedCells
-                        m_active.Rows(c.RowIndex).Cells(c.ColumnIndex).Value = Nothing
+                        m_sheet.Rows(c.RowIndex).Cells(c.ColumnIndex).Value = Nothing
                     Next
                     Invalidate()
                     Return True
@@ -225,9 +281,8 @@ Namespace Infragistics.Win.UltraWinSpreadsheet
                 Next
                 ranges.Add(New SpreadsheetCellRange(r0, c0, r1, c1))
             End If
-            RaiseEvent SelectionChanged(Me, New SpreadsheetSelectionChangedEventArgs(New SpreadsheetPane(New SpreadsheetSelection(ranges))))
+            m_owner.OnGridSelectionChanged(ranges)
         End Sub
-
     End Class
 
 End Namespace
