@@ -674,6 +674,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Function Add(ByVal key As String, ByVal caption As String) As UltraGridGroup
             Dim g As New UltraGridGroup(m_band, key, caption)
             m_items.Add(g)
+            m_band.Grid.UpdateHeaderHeight()
             Return g
         End Function
 
@@ -708,7 +709,10 @@ Namespace Infragistics.Win.UltraWinGrid
 
     ''' <summary>The band of the grid: its columns and groups.</summary>
     Public Class UltraGridBand
+        Friend ReadOnly Grid As UltraGrid
+
         Friend Sub New(ByVal grid As UltraGrid)
+            Me.Grid = grid
             Columns = New ColumnsCollection(grid)
             Groups = New GroupsCollection(Me)
         End Sub
@@ -1230,18 +1234,72 @@ Namespace Infragistics.Win.UltraWinGrid
             MyBase.OnColumnAdded(e)
         End Sub
 
-        ''' <summary>Draws a column header's appearance image left of its caption.</summary>
+        ''' <summary>Draws a column header: its group's caption above it (when columns are grouped) and its appearance image left of its caption.</summary>
         Protected Overrides Sub OnCellPainting(ByVal e As DataGridViewCellPaintingEventArgs)
             MyBase.OnCellPainting(e)
             If e.Handled OrElse e.RowIndex <> -1 OrElse e.ColumnIndex < 0 Then Return
-            Dim img As Image = ColumnOf(Columns(e.ColumnIndex)).Header.Appearance.GetImage(Nothing)
-            If img Is Nothing Then Return
-            e.PaintBackground(e.ClipBounds, False)
-            Dim sz As Integer = Math.Min(16, e.CellBounds.Height - 4)
-            e.Graphics.DrawImage(img, e.CellBounds.Left + 3, e.CellBounds.Top + (e.CellBounds.Height - sz) \ 2, sz, sz)
-            Dim r As New Rectangle(e.CellBounds.Left + sz + 6, e.CellBounds.Top, Math.Max(0, e.CellBounds.Width - sz - 8), e.CellBounds.Height)
-            TextRenderer.DrawText(e.Graphics, CStr(If(e.Value, "")), If(e.CellStyle.Font, Font), r, e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
+            Dim col As UltraGridColumn = ColumnOf(Columns(e.ColumnIndex))
+            Dim img As Image = col.Header.Appearance.GetImage(Nothing)
+            Dim grouped As Boolean = DisplayLayout.Bands(0).Groups.Count > 0
+            If img Is Nothing AndAlso Not grouped Then Return
+            e.PaintBackground(e.CellBounds, False)
+            Dim font As Font = If(e.CellStyle.Font, Me.Font)
+            Dim b As Rectangle = e.CellBounds
+            If grouped Then
+                Dim top As New Rectangle(b.Left, b.Top, b.Width, b.Height \ 2)
+                b = New Rectangle(b.Left, b.Top + b.Height \ 2, b.Width, b.Height - b.Height \ 2)
+                e.Graphics.DrawLine(SystemPens.ControlDark, b.Left, b.Top, b.Right, b.Top)
+                Dim g As UltraGridGroup = col.RowLayoutColumnInfo.ParentGroup
+                If g IsNot Nothing Then
+                    ' The caption is centred over the neighbouring columns of the same group.
+                    Dim span As Rectangle = GroupSpan(col, g)
+                    Dim st As Drawing2D.GraphicsState = e.Graphics.Save()
+                    e.Graphics.SetClip(top)
+                    TextRenderer.DrawText(e.Graphics, g.Header.Caption, font, New Rectangle(span.Left, top.Top, span.Width, top.Height), e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter Or TextFormatFlags.EndEllipsis)
+                    e.Graphics.Restore(st)
+                End If
+            End If
+            Dim x As Integer = b.Left + 3
+            If img IsNot Nothing Then
+                Dim sz As Integer = Math.Min(16, b.Height - 4)
+                e.Graphics.DrawImage(img, x, b.Top + (b.Height - sz) \ 2, sz, sz)
+                x += sz + 3
+            End If
+            TextRenderer.DrawText(e.Graphics, CStr(If(e.Value, "")), font, New Rectangle(x, b.Top, Math.Max(0, b.Right - x - 2), b.Height), e.CellStyle.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis)
             e.Handled = True
+        End Sub
+
+        ''' <summary>The header area of the displayed columns next to a column that share its group.</summary>
+        Private Function GroupSpan(ByVal col As UltraGridColumn, ByVal g As UltraGridGroup) As Rectangle
+            Dim shown As New List(Of DataGridViewColumn)
+            For Each c As DataGridViewColumn In Columns
+                If c.Visible Then shown.Add(c)
+            Next
+            shown.Sort(Function(a, b) a.DisplayIndex.CompareTo(b.DisplayIndex))
+            Dim i As Integer = shown.IndexOf(col.GridColumn)
+            Dim first As Integer = i, last As Integer = i
+            While first > 0 AndAlso ColumnOf(shown(first - 1)).RowLayoutColumnInfo.ParentGroup Is g
+                first -= 1
+            End While
+            While last < shown.Count - 1 AndAlso ColumnOf(shown(last + 1)).RowLayoutColumnInfo.ParentGroup Is g
+                last += 1
+            End While
+            Dim r As Rectangle = GetCellDisplayRectangle(col.GridColumn.Index, -1, False)
+            Dim left As Integer = r.Left, right As Integer = r.Right
+            For k As Integer = first To i - 1
+                left -= shown(k).Width
+            Next
+            For k As Integer = i + 1 To last
+                right += shown(k).Width
+            Next
+            Return New Rectangle(left, r.Top, right - left, r.Height)
+        End Function
+
+        ''' <summary>Grouped columns get headers of two lines (group caption, column caption).</summary>
+        Friend Sub UpdateHeaderHeight()
+            If DisplayLayout Is Nothing OrElse DisplayLayout.Bands(0).Groups.Count = 0 Then Return
+            ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
+            ColumnHeadersHeight = 2 * (Font.Height + 6)
         End Sub
 
         Friend Function RowOf(ByVal r As DataGridViewRow) As UltraGridRow
