@@ -854,8 +854,10 @@ Partial Public Class IPROStartup
         Dim cTBEdit As IPROTitleBlock.TitleBlockEditor = New IPROTitleBlock.TitleBlockEditor
 
         Try
-            ' The editor gets the application this add-in was loaded by.
-            Dim objIC As Object = m_cICapp
+            ' The editor gets the running IronCAD instance from the COM running object table
+            ' instead of m_cICapp. If no instance is registered, GetObject throws and the command
+            ' does nothing.
+            Dim objIC As Object = GetObject(, "IronCAD.Application")
             If Not objIC Is Nothing Then
 
                 cTBEdit.StartTitleBlockEditor(objIC)
