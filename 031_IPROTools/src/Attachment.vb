@@ -24,7 +24,7 @@ Namespace IPROAttachment
         Public Sub CmdOpenAttachmentDialog(ByVal cElement As ICApiIronCAD.IZElement)
             Dim cFiles As List(Of String) = GetAttachments(cElement)
             If cFiles.Count = 0 Then Exit Sub
-            Using dlg As New dlgToolList("Attachments", "Attachments of """ & cElement.Name & """:", False)
+            Using dlg As New dlgToolList("Attachments", "Attachments of """ & cElement.Name & """:")
                 dlg.lstItems.Items.AddRange(cFiles.ToArray)
                 dlg.lstItems.SelectedIndex = 0
                 If dlg.ShowDialog() = DialogResult.OK AndAlso dlg.lstItems.SelectedIndex >= 0 Then

@@ -14,7 +14,7 @@ Namespace IPROKernelMgr
 
         Public Sub StartKernelMgr(ByVal cApp As ICApiIronCAD.IZBaseApp)
             Dim regKey As RegistryKey = Registry.CurrentUser.CreateSubKey(GetGeneralKey(cApp))
-            Using dlg As New dlgToolList("Kernel Manager", "Kernel of new parts:", False)
+            Using dlg As New dlgToolList("Kernel Manager", "Kernel of new parts:")
                 dlg.lstItems.Items.AddRange(Kernels)
                 dlg.lstItems.SelectedIndex = Math.Max(0, Array.IndexOf(Kernels, CStr(regKey.GetValue("ModelingKernel", ""))))
                 If dlg.ShowDialog() = DialogResult.OK AndAlso dlg.lstItems.SelectedIndex >= 0 Then

@@ -12,7 +12,7 @@ Namespace IPROSetMaterial
 
         Public Sub ApplyMaterialToSelection(ByVal zSelElements As ICApiIronCAD.IZArray)
             Dim cMaterials As List(Of KeyValuePair(Of String, Double)) = ReadMaterials(GetMaterialFile())
-            Using dlg As New dlgToolList("Set Material", "Material:", False)
+            Using dlg As New dlgToolList("Set Material", "Material:")
                 For Each cMaterial As KeyValuePair(Of String, Double) In cMaterials
                     dlg.lstItems.Items.Add(cMaterial.Key)
                 Next

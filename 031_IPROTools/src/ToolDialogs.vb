@@ -62,17 +62,17 @@ Namespace IPROTools
     End Class
 
     ''' <summary>
-    ''' Lets the user pick one item (or check several) of a list.
+    ''' Lets the user pick one item of a list.
     ''' </summary>
     Friend Class dlgToolList
         Inherits Form
 
         Friend WithEvents lblPrompt As New Label
-        Friend WithEvents lstItems As New CheckedListBox
+        Friend WithEvents lstItems As New ListBox
         Friend WithEvents btnOK As New Button
         Friend WithEvents btnCancel As New Button
 
-        Friend Sub New(ByVal strTitle As String, ByVal strPrompt As String, ByVal bCheckBoxes As Boolean)
+        Friend Sub New(ByVal strTitle As String, ByVal strPrompt As String)
             Text = strTitle
             ClientSize = New Size(360, 300)
             FormBorderStyle = FormBorderStyle.FixedDialog
@@ -82,7 +82,6 @@ Namespace IPROTools
             lblPrompt.SetBounds(10, 10, 340, 18)
             lblPrompt.Text = strPrompt
             lstItems.SetBounds(10, 32, 340, 220)
-            lstItems.CheckOnClick = bCheckBoxes
             btnOK.SetBounds(194, 266, 75, 24)
             btnOK.Text = "OK"
             btnOK.DialogResult = DialogResult.OK

@@ -1,5 +1,5 @@
 ' Part of the IronCAD stand-in (see Program.vb): prints a document's element tree with each
-' element's data, as IronCAD.exe does when it ends.
+' element's data (and the document's attribute sets), as IronCAD.exe does when it ends.
 Public Module TreePrinter
 
     Public Sub Print(d As HostDoc, w As IO.TextWriter)
@@ -22,6 +22,9 @@ Public Module TreePrinter
                 PrintElement(e, w, "  ")
             Next
         End If
+        For Each a In d.DocAttributeSets
+            w.WriteLine("  attributes " & a.Name & ": " & String.Join(", ", a.Items.Select(Function(x) x.Name & "=" & Show(x.Value))))
+        Next
         For Each o In d.Outputs
             w.WriteLine("  output " & o)
         Next
