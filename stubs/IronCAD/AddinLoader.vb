@@ -12,8 +12,8 @@ Public Module AddinLoader
     Public Sub LoadSuiteAssemblies()
         If s_loaded Then Return
         s_loaded = True
-        Dim dir As String = IO.Path.GetDirectoryName(GetType(AddinLoader).Assembly.Location)
-        Dim own As String = IO.Path.GetFullPath(GetType(AddinLoader).Assembly.Location)
+        Dim dir As String = Program.ProgramFolder()
+        Dim own As String = IO.Path.GetFullPath(GetType(AddinLoader).Assembly.Location.Replace("\"c, "/"c))
         For Each f In IO.Directory.GetFiles(dir).Where(Function(x) x.EndsWith(".dll", StringComparison.OrdinalIgnoreCase) OrElse x.EndsWith(".exe", StringComparison.OrdinalIgnoreCase)).OrderBy(Function(x) x)
             If String.Equals(IO.Path.GetFullPath(f), own, StringComparison.OrdinalIgnoreCase) Then Continue For
             Try

@@ -20,6 +20,23 @@ Public Module Program
 
     <STAThread>
     Public Function Main(args() As String) As Integer
+        ' Started as 001 and 020 start it ("<Install>Bin\IronCAD.exe"), Mono takes the folder before
+        ' the backslash for the program's: the assemblies are looked for where IronCAD.exe is.
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveBeside
+        Return Run(args)
+    End Function
+
+    ''' <summary>The folder of IronCAD.exe ("\" in the path it was started by separates too).</summary>
+    Public Function ProgramFolder() As String
+        Return IO.Path.GetDirectoryName(GetType(Program).Assembly.Location.Replace("\"c, "/"c))
+    End Function
+
+    Private Function ResolveBeside(sender As Object, e As ResolveEventArgs) As Reflection.Assembly
+        Dim f As String = IO.Path.Combine(ProgramFolder(), New Reflection.AssemblyName(e.Name).Name & ".dll")
+        Return If(IO.File.Exists(f), Reflection.Assembly.LoadFrom(f), Nothing)
+    End Function
+
+    Private Function Run(args() As String) As Integer
         Dim app As New HostApp()
         Dim file As String = Nothing
         Dim saveTo As String = Nothing, save As Boolean = False, quiet As Boolean = False, loadAddins As Boolean = True
