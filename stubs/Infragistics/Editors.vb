@@ -388,12 +388,44 @@ Namespace Infragistics.Win.UltraWinEditors
 
         Public Sub New()
             m_buttonsRight = New EditorButtonsCollection(Me)
-            m_buttonPanel.Dock = DockStyle.Right
             m_buttonPanel.Width = 0
             m_buttonPanel.Margin = Padding.Empty
             m_buttonPanel.Padding = Padding.Empty
             m_buttonPanel.FlowDirection = FlowDirection.RightToLeft
-            Controls.Add(m_buttonPanel)
+            m_buttonPanel.Visible = False
+        End Sub
+
+        ' The buttons lie over the right edge of the text box, on its parent.
+        Private Sub PlaceButtons()
+            If m_buttonPanel.Parent IsNot Parent Then
+                If m_buttonPanel.Parent IsNot Nothing Then m_buttonPanel.Parent.Controls.Remove(m_buttonPanel)
+                If Parent IsNot Nothing Then Parent.Controls.Add(m_buttonPanel)
+            End If
+            If Parent Is Nothing Then Return
+            m_buttonPanel.Height = Math.Max(1, Height - 4)
+            m_buttonPanel.Location = New Point(Right - 2 - m_buttonPanel.Width, Top + 2)
+            m_buttonPanel.Visible = Visible AndAlso m_buttonsRight.Count > 0
+            m_buttonPanel.BringToFront()
+        End Sub
+
+        Protected Overrides Sub OnParentChanged(ByVal e As EventArgs)
+            MyBase.OnParentChanged(e)
+            PlaceButtons()
+        End Sub
+
+        Protected Overrides Sub OnLocationChanged(ByVal e As EventArgs)
+            MyBase.OnLocationChanged(e)
+            PlaceButtons()
+        End Sub
+
+        Protected Overrides Sub OnSizeChanged(ByVal e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            PlaceButtons()
+        End Sub
+
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            PlaceButtons()
         End Sub
 
         Public ReadOnly Property ButtonsRight As EditorButtonsCollection
@@ -406,17 +438,30 @@ Namespace Infragistics.Win.UltraWinEditors
             m_buttonPanel.Controls.Clear()
             For Each b As EditorButtonBase In m_buttonsRight
                 Dim btn As New Button()
-                btn.Text = If(TypeOf b Is DropDownEditorButton, "▾", If(b.Text, "..."))
+                If TypeOf b Is DropDownEditorButton Then
+                    btn.Image = Arrow()
+                Else
+                    btn.Text = If(b.Text, "...")
+                End If
                 btn.Margin = Padding.Empty
                 btn.FlatStyle = FlatStyle.Flat
                 btn.FlatAppearance.BorderSize = 0
-                btn.Size = New Size(18, 16)
+                btn.Size = New Size(18, Math.Max(12, Height - 4))
                 Dim target As EditorButtonBase = b
                 AddHandler btn.Click, Sub(s, ev) target.OnButtonClick()
                 m_buttonPanel.Controls.Add(btn)
             Next
             m_buttonPanel.Width = 18 * m_buttonsRight.Count
+            PlaceButtons()
         End Sub
+
+        Private Shared Function Arrow() As Image
+            Dim bm As New Bitmap(9, 5)
+            Using g As Graphics = Graphics.FromImage(bm)
+                g.FillPolygon(Brushes.Black, New Point() {New Point(0, 0), New Point(8, 0), New Point(4, 4)})
+            End Using
+            Return bm
+        End Function
 
         Friend Function RaiseBeforeDropDown(ByVal button As EditorButtonBase) As Boolean
             Dim e As New BeforeEditorButtonDropDownEventArgs(button)

@@ -55,6 +55,8 @@ Namespace Infragistics.Win.Misc
             If m_popupControl Is Nothing OrElse IsDisplayed Then Return
             m_oldParent = m_popupControl.Parent
             m_oldLocation = m_popupControl.Location
+            ' The control keeps the font it had on its form.
+            m_popupControl.Font = m_popupControl.Font
             Dim sz As Size = If(PreferredDropDownSize.IsEmpty, m_popupControl.Size, PreferredDropDownSize)
             m_popupControl.Size = sz
             m_popupControl.Visible = True

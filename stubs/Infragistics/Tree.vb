@@ -656,7 +656,6 @@ Namespace Infragistics.Win.UltraWinTree
             Nodes = New TreeNodesCollection(Me, Nothing)
             Override = New Override()
             UIElement = New UltraTreeUIElement(Me)
-            MyBase.ImageList = m_images
             HideSelection = False
         End Sub
 
@@ -737,6 +736,7 @@ Namespace Infragistics.Win.UltraWinTree
                 i = m_images.Images.Count
                 m_images.Images.Add(im)
                 m_imageIndex(im) = i
+                If MyBase.ImageList Is Nothing Then MyBase.ImageList = m_images
                 Return i
             End If
             If IsNumeric(img) AndAlso m_userImages IsNot Nothing Then
@@ -753,6 +753,7 @@ Namespace Infragistics.Win.UltraWinTree
                 j = m_images.Images.Count
                 m_images.Images.Add(m_userImages.Images(i))
                 m_userMap(i) = j
+                If MyBase.ImageList Is Nothing Then MyBase.ImageList = m_images
                 Return j
             End If
             Return -1
