@@ -95,6 +95,11 @@ Public Class Part012Tests
     ''' closes it); fails when no such dialog opened.
     ''' </summary>
     Private Sub ClickWithDialog(Of T As Form)(command As String, drive As Action(Of T))
+        Assert.True(Click(command, drive), "no " & GetType(T).Name & " opened")
+    End Sub
+
+    ''' <summary>Clicks the command; True when a dialog of type T opened (it is driven, then closed).</summary>
+    Private Function Click(Of T As Form)(command As String, drive As Action(Of T)) As Boolean
         Dim driven As Boolean = False
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
@@ -114,12 +119,13 @@ Public Class Part012Tests
         timer.Start()
         Try
             m_app.ClickCommand(command)
+            Application.DoEvents()
         Finally
             timer.Stop()
             timer.Dispose()
         End Try
-        Assert.True(driven, "no " & GetType(T).Name & " opened")
-    End Sub
+        Return driven
+    End Function
 
     Private Function TempFile(name As String, content As String) As String
         Dim f As String = Path.Combine(m_temp, name)
@@ -391,6 +397,30 @@ Public Class Part012Tests
         m_app.ClickCommand("Purge2DStyles")
         Dim field As KeyValuePair(Of String, String) = Assert.Single(IPROTitleBlock.TitleBlockEditor.ReadFields(drawing))
         Assert.Equal("Pump", field.Value)
+    End Sub
+
+    <Fact>
+    Public Sub ExportStopsAtTheLicenceCheck()
+        Assert.False(Click(Of IPROExport.dlgExplorer)("Export", Sub(d) d.Close()))
+    End Sub
+
+    <Fact>
+    Public Sub NumberingGivesTheSelectedPartsConsecutiveNumbers()
+        Dim dir As String = Path.Combine(m_temp, "Numbering")
+        Directory.CreateDirectory(dir)
+        For Each f In {"Numbering/Projects.dat", "Numbering/Series.dat", "Categories.dat"}
+            File.Copy(Path.Combine(RepoRoot, "Prefs", f), Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        SetValue(Registry.CurrentUser, "Software\Prirevo\IronPROXT", "NumberingDir", dir)
+        SetValue(Registry.CurrentUser, "Software\Prirevo\IronPROXT", "PrefsDir", dir)
+        SelectOnly("Shaft", "Bush")
+        ClickWithDialog(Of TalreNia.dlgSetPartNumber)("TalreNia", Sub(d)
+                                                                   d.ComboProject.SelectedIndex = 1
+                                                                   d.ComboSerial.SelectedIndex = 0
+                                                                   d.btnOk.PerformClick()
+                                                               End Sub)
+        Assert.Equal("24-200-P0001", Shape("Shaft").BOMPartNumber)
+        Assert.Equal("24-200-P0002", Shape("Bush").BOMPartNumber)
     End Sub
 
     <Fact>

@@ -566,12 +566,10 @@ Partial Public Class IPROStartup
     End Sub
 
     Private Sub cButtonExport_OnClick() Handles cButtonExport.OnClick
-#If PART008 Then
         Dim objManageIPROExport As IPROExport.IPROExport
         objManageIPROExport = New IPROExport.IPROExport
         'start Export window
         objManageIPROExport.StartExportManager(m_cICapp)
-#End If
     End Sub
 
     Private Sub cButtonExport_OnUpdate() Handles cButtonExport.OnUpdate
@@ -1117,9 +1115,7 @@ Partial Public Class IPROStartup
                         execSelAssembly(Val1) = iSelElements
                     Next
                     'Pass the proper object or array element
-#If PART006 Then
                     TalreNia.TalreNia.ApplyNumberingToElements(execSelAssembly)
-#End If
                 End If
 
             Catch ex As Exception
