@@ -114,6 +114,8 @@ Public Class Part013Tests
         lines.AddRange({"1", strOut, "False", "False", "False", "True", "False", "True", "False", "False", "False", "0"})
         lines.AddRange({"0", strOut, "False", "0", strOut, "False"})
         lines.Add(strScene)
+        ' An earlier IGES export is kept: the new one takes the next free name.
+        MakeFile("out/Bracket.igs", "earlier")
 
         Dim strReport = RunBatch(lines)
 
@@ -124,7 +126,8 @@ Public Class Part013Tests
         Assert.Contains("model Z_MODEL_STEP of", strStep)
         Assert.Contains("Bracket_Asm (assembly)", strStep)
         Assert.Contains("Plate_A (part)", strStep)
-        Assert.Contains("model Z_MODEL_IGES of", File.ReadAllText(Path.Combine(strOut, "Bracket.igs")))
+        Assert.Equal("earlier", File.ReadAllText(Path.Combine(strOut, "Bracket.igs")))
+        Assert.Contains("model Z_MODEL_IGES of", File.ReadAllText(Path.Combine(strOut, "Bracket_1.igs")))
         Assert.True(File.Exists(Path.Combine(m_strDir, "Bracket.stl")))
         Assert.Contains("mtllib Bracket.mtl", File.ReadAllLines(Path.Combine(strOut, "Bracket.obj")))
         Assert.Contains(strScene & " exported as .obj", strReport)
