@@ -84,8 +84,11 @@ Public Class IPRODrill
         End If
         cLic = Nothing
         If Not bLicense Then Exit Sub
+        RemoveDrillHolesOfSelection(pDragDropHook)
+    End Sub
 
-
+    ''' <summary>The removal that follows a passed licence check.</summary>
+    Friend Sub RemoveDrillHolesOfSelection(ByVal pDragDropHook As Object)
         m_objPage = pDragDropHook.page
         If m_objPage.SelectedItems(32).Count > 0 Then
             For i = 1 To m_objPage.SelectedItems(32).count
@@ -201,8 +204,6 @@ Public Class IPRODrill
         Dim nDaysLeft As Long = 0
         Dim bLicense As Boolean = False
         Dim cApp As Object = pDragDropHook.application
-        Dim ZSceneWin As Win32HWNDWrapper
-        Dim lHWND As Integer
 
         Try
             m_cIZBaseApp = cApp.ZIronCADApp
@@ -229,7 +230,14 @@ Public Class IPRODrill
         End If
         cLic = Nothing
         If Not bLicense Then Exit Sub
+        StartDrillElaboration(pDragDropHook)
+    End Sub
 
+    ''' <summary>The drill run that follows a passed licence check.</summary>
+    Friend Sub StartDrillElaboration(ByVal pDragDropHook As Object)
+        Dim cApp As Object
+        Dim ZSceneWin As Win32HWNDWrapper
+        Dim lHWND As Integer
         m_bInterruptRequest = False
         m_bPRODrillIsWorking = True
         m_dlgDrillStatus = New dlgDrillStatus()
@@ -267,6 +275,7 @@ Public Class IPRODrill
                         m_bPRODrillIsWorking = False
                         m_dlgDrillStatus.Close()
                         MessageBox.Show(My.Resources.SN_BADSELECTION, "IPRODrill", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Exit For
                     End If
                 Next
             Else

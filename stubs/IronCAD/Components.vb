@@ -25,16 +25,24 @@ Public Class HostComponent
         Return Nothing
     End Function
 
-    ''' <summary>The variable id (index for variable components); made when first used.</summary>
-    Public Function Variable(id As Object, Optional index As Object = 0) As HostVariable
-        Dim i As Integer = CInt(id), k As Integer = If(index Is Nothing, 0, CInt(index))
-        Dim v As HostVariable = FindVariable(i, k)
-        If v Is Nothing Then
-            v = New HostVariable With {.Id = i, .Index = k}
-            Vars.Add(v)
-        End If
-        Return v
-    End Function
+    ''' <summary>
+    ''' The variable id (index for variable components); made when first used. Assigning to it
+    ''' (Variable(id) = value) sets its value.
+    ''' </summary>
+    Public Property Variable(id As Object, Optional index As Object = 0) As Object
+        Get
+            Dim i As Integer = CInt(id), k As Integer = If(index Is Nothing, 0, CInt(index))
+            Dim v As HostVariable = FindVariable(i, k)
+            If v Is Nothing Then
+                v = New HostVariable With {.Id = i, .Index = k}
+                Vars.Add(v)
+            End If
+            Return v
+        End Get
+        Set(value As Object)
+            CType(Variable(id, index), HostVariable).Value = value
+        End Set
+    End Property
 
     Public Function GetDouble(id As Integer, Optional def As Double = 0) As Double
         Dim v As HostVariable = FindVariable(id)
@@ -138,10 +146,12 @@ Public Class HostComponent
         End Get
     End Property
 
-    Public Sub InsertShape(shape As Object, ParamArray more() As Object)
+    ''' <summary>Inserts a copy of the shape into the owner and returns it (the source stays).</summary>
+    Public Function InsertShape(shape As Object, ParamArray more() As Object) As HostShape
         Dim s As HostShape = TryCast(shape, HostShape)
-        If s IsNot Nothing Then s.MoveTo(Owner)
-    End Sub
+        If s Is Nothing Then Return Nothing
+        Return s.CloneTo(Owner, False)
+    End Function
 
     Public Sub InsertSection(n As Object)
         Record("section", CDbl(n))

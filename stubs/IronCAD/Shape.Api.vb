@@ -202,9 +202,17 @@ Partial Public Class HostShape
         Return ExternalFile
     End Function
 
+    ''' <summary>Whether the boxes meet; info lists the parts at or under the other element that meet this one.</summary>
     Private Sub ZCheckInterference(other As IZElement, ByRef interference As Boolean, ByRef info As Object) Implements IZPart.CheckInterference
-        interference = Geometry.Interfere(Me, TryCast(other, HostShape))
-        info = Nothing
+        Dim o As HostShape = TryCast(other, HostShape)
+        interference = Geometry.Interfere(Me, o)
+        Dim hits As New List(Of Object)
+        If interference Then
+            For Each s In o.Descendants(True)
+                If {"part", "sheetmetal", "facet"}.Contains(s.Kind) AndAlso Geometry.Interfere(Me, s) Then hits.Add(s)
+            Next
+        End If
+        info = New HostArray(hits)
     End Sub
 
     ''' <summary>
