@@ -424,6 +424,15 @@ Public Class Part012Tests
     End Sub
 
     <Fact>
+    Public Sub TitleBlockFieldMakesAFieldOfTheSelectedTextOnly()
+        Dim drawing As HostDoc = m_app.NewDoc("drawing")
+        Assert.Throws(Of InvalidOperationException)(Sub() m_app.ClickCommand("TitleBlockField"))
+        drawing.Selection.Add(drawing.Root.AddChild("text", "Project"))
+        m_app.ClickCommand("TitleBlockField")
+        Assert.Equal("Project", Assert.Single(IPROTitleBlock.TitleBlockEditor.ReadFields(drawing)).Key)
+    End Sub
+
+    <Fact>
     Public Sub AttachmentsAreAddedToTheFirstSelectedPartAndOpenOnlyWhenThereAreSome()
         Dim file As String = TempFile("Datasheet.txt", "bearing data")
         SelectOnly("Shaft", "Plate")
