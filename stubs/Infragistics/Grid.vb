@@ -1140,6 +1140,7 @@ Namespace Infragistics.Win.UltraWinGrid
         Friend ReadOnly RowTags As New ConditionalWeakTable(Of DataRow, Object)
         Private m_editControl As Control
         Private m_mouseDown As Boolean
+        Private m_editRequest As Boolean
         Private m_pendingClick As UltraGridCell
 
         Public Event AfterEnterEditMode As EventHandler
@@ -1397,8 +1398,23 @@ Namespace Infragistics.Win.UltraWinGrid
             RaiseEvent ClickCell(Me, New ClickCellEventArgs(c))
             Dim a As CellClickAction = DisplayLayout.Override.CellClickAction
             If (a = CellClickAction.Edit OrElse a = CellClickAction.EditAndSelectText) AndAlso CurrentCell Is c.GridCell AndAlso Not IsCurrentCellInEditMode Then
-                BeginEdit(a = CellClickAction.EditAndSelectText)
+                StartEdit(a = CellClickAction.EditAndSelectText)
             End If
+        End Sub
+
+        ''' <summary>Edit mode starts only here (the DataGridView would also start it on a click).</summary>
+        Private Function StartEdit(ByVal selectAll As Boolean) As Boolean
+            m_editRequest = True
+            Try
+                Return BeginEdit(selectAll)
+            Finally
+                m_editRequest = False
+            End Try
+        End Function
+
+        Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+            If Not m_editRequest Then e.Cancel = True : Return
+            MyBase.OnCellBeginEdit(e)
         End Sub
 
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
@@ -1471,7 +1487,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Dim cur As DataGridViewCell = CurrentCell
             Select Case action
                 Case UltraGridAction.EnterEditMode
-                    If cur IsNot Nothing Then done = IsCurrentCellInEditMode OrElse BeginEdit(False)
+                    If cur IsNot Nothing Then done = IsCurrentCellInEditMode OrElse StartEdit(False)
                 Case UltraGridAction.ExitEditMode
                     done = Not IsCurrentCellInEditMode OrElse EndEdit()
                 Case UltraGridAction.NextCell

@@ -171,6 +171,14 @@ Namespace Infragistics.Win.Misc
             RaiseEvent ClosedUp(Me, EventArgs.Empty)
         End Sub
 
+        ''' <summary>A drop-down button shows an arrow at its right edge.</summary>
+        Protected Overrides Sub OnPaint(ByVal pevent As PaintEventArgs)
+            MyBase.OnPaint(pevent)
+            If Style = SplitButtonDisplayStyle.WithoutDropDown Then Return
+            Dim x As Integer = Width - 12, y As Integer = Height \ 2 - 2
+            pevent.Graphics.FillPolygon(If(Enabled, Brushes.Black, Brushes.Gray), New Point() {New Point(x, y), New Point(x + 7, y), New Point(x + 3, y + 4)})
+        End Sub
+
         Private Sub OnAppearanceChanged(ByVal sender As Object, ByVal e As EventArgs)
             Dim img As Image = m_appearance.GetImage(ImageList)
             If img IsNot Nothing Then

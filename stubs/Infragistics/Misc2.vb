@@ -83,11 +83,38 @@ End Namespace
 
 Namespace Infragistics.Win.UltraWinProgressBar
 
-    ''' <summary>A progress bar.</summary>
+    ''' <summary>A progress bar that shows its percentage as text.</summary>
     Public Class UltraProgressBar
         Inherits ProgressBar
 
-        Public Property TextVisible As Boolean = True
+        Private m_textVisible As Boolean = True
+
+        Public Sub New()
+            SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
+        End Sub
+
+        Public Property TextVisible As Boolean
+            Get
+                Return m_textVisible
+            End Get
+            Set(ByVal value As Boolean)
+                m_textVisible = value
+                Invalidate()
+            End Set
+        End Property
+
+        Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+            Dim r As Rectangle = ClientRectangle
+            e.Graphics.Clear(SystemColors.Control)
+            Dim range As Integer = Math.Max(1, Maximum - Minimum)
+            Dim frac As Double = Math.Max(0, Math.Min(1, (Value - Minimum) / range))
+            Dim w As Integer = CInt((r.Width - 2) * frac)
+            If w > 0 Then e.Graphics.FillRectangle(SystemBrushes.Highlight, r.Left + 1, r.Top + 1, w, r.Height - 2)
+            e.Graphics.DrawRectangle(SystemPens.ControlDark, r.Left, r.Top, r.Width - 1, r.Height - 1)
+            If m_textVisible Then
+                TextRenderer.DrawText(e.Graphics, CInt(frac * 100) & "%", Font, r, ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+            End If
+        End Sub
     End Class
 
 End Namespace
