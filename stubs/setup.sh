@@ -32,6 +32,9 @@ lm.SetValue(\"MaterialDir\", @\"$ROOT/DataFiles/Materials/\");
 lm.SetValue(\"NormeDir\", @\"$ROOT/DataFiles/\");
 lm.SetValue(\"MelneToDir\", @\"$ROOT/DataFiles/Library/\");
 lm.SetValue(\"ArchDir\", @\"$ROOT/DataFiles/Arch/\");
+// The same data folders in the user's key, as 012's first start copies them: 012 then finds the
+// shipped files already in place instead of copying another checkout's over them.
+foreach (var name in new[] { \"MaterialDir\", \"NormeDir\", \"MelneToDir\", \"ArchDir\" }) suite.SetValue(name, lm.GetValue(name));
 var addin = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\\IronPROXT\");
 addin.SetValue(\"ProgID\", \"IPROInit.IPROStartup\");
 addin.SetValue(\"LoadOnStartup\", 1);
