@@ -94,4 +94,37 @@ Public Class Part029Tests
         Assert.Empty(asm.Children)
     End Sub
 
+    <Fact>
+    Public Sub LooksUpBearingsByBoreAndSizes()
+        ' a bore alone finds the first bearing with it: 6004, 20 x 42 x 12
+        Dim cBall As New ICAOStandard.BearingStandards With {.TypeOfBearing = ICAOStandard.BearingStandards.BearingTypes.FloatingBearing, .Bearing = 1}
+        cBall.SetDimensionsTable()
+        cBall.BoreDiameter = 20
+        Dim bFound As Boolean
+        Assert.Equal(42.0, cBall.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Bearings_DiameterMax, bFound))
+        Assert.True(bFound)
+        ' with the outside diameter too: 6204, 20 x 47 x 14, balls of 7.938 on a 33.5 pitch circle
+        cBall.OutsideDiameter = 47
+        Assert.Equal(14.0, cBall.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Bearings_Thickness, bFound))
+        Assert.Equal(7.938, cBall.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Bearings_Dimension9, bFound))
+        Assert.Equal(29.531, cBall.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Bearings_Dimension4, bFound), 3)
+
+        ' NU 206: rollers between the 37.5 inner and 55.5 outer raceway are 9 high
+        Dim cRoller As New ICAOStandard.BearingStandards With {.TypeOfBearing = ICAOStandard.BearingStandards.BearingTypes.CollectionBuiltInBearings, .Bearing = ICAOStandard.BearingStandards.TypeOfBear.RU}
+        cRoller.SetDimensionsTable()
+        cRoller.BoreDiameter = 30
+        cRoller.OutsideDiameter = 62
+        Assert.Equal(9.0, cRoller.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.O_surface_of_pin, bFound))
+        Assert.Equal(37.5, cRoller.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.O_of_inner_spacer, bFound))
+
+        ' a bearing no table holds: not found, sizes worked out from those given, no lubrication hole
+        cRoller.Bearing = ICAOStandard.BearingStandards.TypeOfBear.SL
+        cRoller.BoreDiameter = 33
+        cRoller.OutsideDiameter = 70
+        cRoller.Thickness = 20
+        Assert.Equal(20.0, cRoller.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Thickness, bFound))
+        Assert.False(bFound)
+        Assert.Equal(0.0, cRoller.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.D_lug_width, bFound))
+    End Sub
+
 End Class
