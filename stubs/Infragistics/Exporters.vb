@@ -296,6 +296,9 @@ Namespace Infragistics.Win.UltraWinGrid.DocumentExport
                     Next
                     sb.Append("</FixedPage>")
                     put("Documents/1/Pages/" & (p + 1) & ".fpage", sb.ToString())
+                    If font IsNot Nothing Then
+                        put("Documents/1/Pages/_rels/" & (p + 1) & ".fpage.rels", "<?xml version=""1.0"" encoding=""utf-8""?><Relationships xmlns=""http://schemas.openxmlformats.org/package/2006/relationships""><Relationship Type=""http://schemas.microsoft.com/xps/2005/06/required-resource"" Target=""/Resources/Font.ttf"" Id=""F0""/></Relationships>")
+                    End If
                 Next
             End Using
         End Sub
