@@ -197,7 +197,12 @@ Public Class Placement
         If Not bLicOK Then
             Exit Sub
         End If
+        CreateCustomSteel(pDragDropHook)
+    End Sub
 
+    ''' <summary>The drop, from right behind the licence check.</summary>
+    Friend Sub CreateCustomSteel(ByVal pDragDropHook As Object)
+        Dim objIC As Object
 
         ' Fresh vectors on every drop, so a dialog opened by an earlier drop does not share them
         ' with this one.

@@ -430,11 +430,14 @@ Public Class SelreZo
 
       ' X, Y, Z carry the position of the last unsuppressed I-shape into the second loop. They
       ' stay at zero if every I-shape is suppressed.
+      If (bOK = True) Then UpdateCustomSteel(objShape)
+   End Sub
+
+   ''' <summary>The regeneration, from right behind the licence check.</summary>
+   Friend Sub UpdateCustomSteel(ByVal objShape As Object)
       Dim X As Double
       Dim Y As Double
       Dim Z As Double
-
-      If (bOK = True) Then
 
          m_objShapePart = objShape
 
@@ -488,8 +491,6 @@ Public Class SelreZo
             End If
 
          End If
-
-      End If
 
    End Sub
 
@@ -558,7 +559,12 @@ Public Class SelreZo
       End If
 
       If (bOK = False) Then Exit Sub
+      EditCustomSteel(objPart)
+   End Sub
 
+   ''' <summary>The edit, from right behind the licence check.</summary>
+   Friend Sub EditCustomSteel(ByVal objPart As Object)
+      Dim objApp As Object
 
       '******************************************************
       'LICENSE OK

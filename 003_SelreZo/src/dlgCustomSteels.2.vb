@@ -412,13 +412,13 @@ Code:
 			If m_cPlacement.AttachedToStart Then
 				m_cPlacement.LandingAttachPointIndex = 1
 				m_cPlacement.OverDropAttachPointIndex = 0
-				Call m_cCompToEdit.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
+				Call SetConnector.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
 			End If
 
 			If m_cPlacement.AttachedToEnd Then
 				m_cPlacement.LandingAttachPointIndex = 0
 				m_cPlacement.OverDropAttachPointIndex = 1
-				Call m_cCompToEdit.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
+				Call SetConnector.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
 			End If
 
 		Catch ex As Exception

@@ -42,7 +42,7 @@ Partial Public Class dlgCustomSteels
                 'set new OverDrop connector over
                 m_cPlacement.OverDropAttachPointIndex = index
                 'now update
-                m_cCompToEdit.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
+                SetConnector.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
             End If
             If m_cPlacement.AttachedToEnd Then
                 m_cPlacement.LandingAttachPointIndex = 0
@@ -62,7 +62,7 @@ Partial Public Class dlgCustomSteels
                 'set new OverDrop connector over
                 m_cPlacement.OverDropAttachPointIndex = index
                 'now update
-                m_cCompToEdit.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
+                SetConnector.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
             End If
 
         Catch ex As Exception
@@ -100,7 +100,7 @@ Partial Public Class dlgCustomSteels
                 'set new landing connector
                 m_cPlacement.LandingAttachPointIndex = index
                 'now update
-                m_cCompToEdit.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
+                SetConnector.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
             End If
             If m_cPlacement.AttachedToEnd Then
                 'overdrop is attached to the top of the landing
@@ -121,7 +121,7 @@ Partial Public Class dlgCustomSteels
                 'set new landing connector
                 m_cPlacement.LandingAttachPointIndex = index
                 'now update
-                m_cCompToEdit.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
+                SetConnector.setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement)
             End If
 
         Catch ex As Exception

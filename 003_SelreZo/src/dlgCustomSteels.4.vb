@@ -393,7 +393,7 @@ Partial Public Class dlgCustomSteels
     Private Sub btnCalcLen_Click(sender As Object, e As EventArgs) Handles btnCalcLen.Click
         Dim dist As Double
         Dim iNumOfDec As Integer
-        dist = calcDistance(m_objShapePart)
+        dist = CalcDistance.calcDistance(m_objShapePart)
         iNumOfDec = Me.ComboRound.SelectedIndex
         If Me.ComboRound.SelectedIndex = Me.ComboRound.Items.Count - 1 Then iNumOfDec = -1
         ' A distance of 0 or below leaves the length text unchanged.
