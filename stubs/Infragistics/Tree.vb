@@ -884,6 +884,9 @@ Namespace Infragistics.Win.UltraWinTree
                     m_inSelect = False
                 End Try
             End If
+            For Each n As UltraTreeNode In newSel
+                Paint(n, True)
+            Next
             RaiseEvent AfterSelect(Me, New SelectEventArgs(New SelectedNodesCollection(newSel)))
             Return True
         End Function
@@ -891,6 +894,7 @@ Namespace Infragistics.Win.UltraWinTree
         ''' <summary>Extended selection marks the other selected nodes with the selection colours.</summary>
         Private Sub Paint(ByVal n As UltraTreeNode, ByVal selected As Boolean)
             If Not Extended Then Return
+            If selected AndAlso n Is SelectedNode Then selected = False
             n.BackColor = If(selected, SystemColors.Highlight, Color.Empty)
             n.ForeColor = If(selected, SystemColors.HighlightText, Color.Empty)
         End Sub
