@@ -355,7 +355,19 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Property HeaderClickAction As HeaderClickAction
         Public Property HeaderStyle As HeaderStyle
         Public Property InvalidValueBehavior As InvalidValueBehavior
+        ''' <summary>Numbers shown in the row selectors (the row's position from 1).</summary>
         Public Property RowSelectorNumberStyle As RowSelectorNumberStyle
+            Get
+                Return m_rowSelectorNumberStyle
+            End Get
+            Set(ByVal value As RowSelectorNumberStyle)
+                m_rowSelectorNumberStyle = value
+                If value <> RowSelectorNumberStyle.None AndAlso value <> RowSelectorNumberStyle.Default Then m_grid.RowHeadersWidth = Math.Max(m_grid.RowHeadersWidth, 44)
+                m_grid.Invalidate()
+            End Set
+        End Property
+
+        Private m_rowSelectorNumberStyle As RowSelectorNumberStyle
         Public Property RowSelectorStyle As HeaderStyle
     End Class
 
@@ -1301,6 +1313,14 @@ Namespace Infragistics.Win.UltraWinGrid
             If DisplayLayout Is Nothing OrElse DisplayLayout.Bands(0).Groups.Count = 0 Then Return
             ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             ColumnHeadersHeight = 2 * (Font.Height + 6)
+        End Sub
+
+        Protected Overrides Sub OnRowPostPaint(ByVal e As DataGridViewRowPostPaintEventArgs)
+            MyBase.OnRowPostPaint(e)
+            Dim st As RowSelectorNumberStyle = DisplayLayout.Override.RowSelectorNumberStyle
+            If st = RowSelectorNumberStyle.None OrElse st = RowSelectorNumberStyle.Default OrElse Not RowHeadersVisible Then Return
+            Dim r As New Rectangle(e.RowBounds.Left + 12, e.RowBounds.Top, RowHeadersWidth - 14, e.RowBounds.Height)
+            TextRenderer.DrawText(e.Graphics, (e.RowIndex + 1).ToString(), Font, r, ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Right)
         End Sub
 
         Friend Function RowOf(ByVal r As DataGridViewRow) As UltraGridRow
