@@ -9,9 +9,9 @@ Imports System.ComponentModel.TypeConverter
 Imports System.Enum
 Imports System.Environment
 Imports CX_ICAOCommon.clsICAOCommon
-Imports GARSAVIKMain
+Imports IPROMain
 Imports GARSAVIKDrill.clsICAutomation.eBehaviorClass
-Imports CX_ICAOCommon
+Imports ICAOCommon
 Imports interop
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _

@@ -5,7 +5,7 @@ Imports IronCADCOMInterop.EyeSolidComponentVariables
 Imports IronCADCOMInterop.EyeShapeOperationTypes
 Imports System.Math
 
-Imports CX_ICAOCommon.ICAOCommon
+Imports ICAOCommon
 
 Partial Public Class Grooves
     Inherits ICAOCommon.IC2DProjectedThreads
