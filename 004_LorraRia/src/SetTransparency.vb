@@ -312,7 +312,7 @@ Public Class SetTransparency
                 Activate()
 
                 dlgMain = New dlgTransparencyList
-                dlgMain.GARSAVIKSetTransparency = Me
+                dlgMain.IPROSetTransparency = Me
 
                 Dim pSubsetInfo As ICApiIronCAD.IZAttributeSet = m_cIZBase.AttributeMgr.CreateAttributeSet("GARSAVIKTransparencyList")
                 pSubsetInfo.Add("GARSAVIKTransparencyList", dlgMain)

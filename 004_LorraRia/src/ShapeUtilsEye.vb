@@ -480,8 +480,8 @@ Partial Public Class ShapeUtils
             If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.EyeSelectedWires).Count > 1 Then
                 Dim bRightButtonDown As Boolean = pDragDropHook.RightButtonDown
                 Dim oApp As Object = pDragDropHook.application
-                Dim cIROPlaceAlongWire As IPROPlaceShapeAlongWire
-                cIROPlaceAlongWire = New IPROPlaceShapeAlongWire
+                Dim cIROPlaceAlongWire As GARSAVIKPlaceShapeAlongWire
+                cIROPlaceAlongWire = New GARSAVIKPlaceShapeAlongWire
                 If cIROPlaceAlongWire.StartShapeAlongWireCmd(oApp, pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.EyeSelectedWires)) Then
                 End If
             Else
