@@ -2238,7 +2238,7 @@ Public Class SelreZo
 
             Debug.Print(cIZAttributeSet.Item(iAttVal).AttributeName)
 
-            Dim cIZAttribute As IZAttribute = cIZAttributeSet(iAttVal)
+            Dim cIZAttribute As IZAttribute = cIZAttributeSet.Item(iAttVal)
             Dim DblTemplArray(15) As Double
 
             ' Mod 20150902
@@ -2304,7 +2304,7 @@ Public Class SelreZo
 
             Debug.Print(cIZAttributeSet.Item(iAttVal).AttributeName)
 
-            Dim cIZAttribute As IZAttribute = cIZAttributeSet(iAttVal)
+            Dim cIZAttribute As IZAttribute = cIZAttributeSet.Item(iAttVal)
             Dim DblTemplArray(15) As Double
             Dim strArray() As String = CType(cIZAttribute.AttributeValue, String).Split(";")
             For M As Integer = 0 To 15

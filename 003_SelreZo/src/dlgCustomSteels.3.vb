@@ -377,7 +377,7 @@ Partial Public Class dlgCustomSteels
         ' The host window gets focus first so the posted key press is handled there while this
         ' dialog stays open.
         apiSetFocus(HWnDParent)
-        apiPostMessage(HWnDParent, WM_KEYDOWN, 121, Nothing)
+        apiPostMessage(HWnDParent, WM_KEYDOWN, 121, "")
     End Sub
 #End Region
 

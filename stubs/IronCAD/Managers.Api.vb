@@ -130,13 +130,13 @@ Public Class HostAttributeSetApi
         End Get
     End Property
 
-    ''' <summary>0-based, as the callers loop.</summary>
+    ''' <summary>1 to Count, as the declarations say and the callers loop.</summary>
     Public Function ByIndex(i As Integer) As IZAttribute Implements IZAttributeSet.ByIndex, IZAttributeSet.get_ByIndex
-        If i < 0 OrElse i >= Data.Items.Count Then Return Nothing
-        Return New HostAttribute(Data.Items(i), Me)
+        If i < 1 OrElse i > Data.Items.Count Then Return Nothing
+        Return New HostAttribute(Data.Items(i - 1), Me)
     End Function
 
-    ''' <summary>By name, or by 0-based index.</summary>
+    ''' <summary>By name, or by index (1 to Count).</summary>
     Public Function Item(index As Object) As IZAttribute Implements IZAttributeSet.Item
         If TypeOf index Is String Then Return ByName(CStr(index))
         Return ByIndex(CInt(index))

@@ -66,10 +66,19 @@ Partial Public Class HostShape
         Return s
     End Function
 
+    ''' <summary>Moves the element under another parent; into another document with new ids there.</summary>
     Public Sub MoveTo(newParent As HostShape)
         If Parent IsNot Nothing Then Parent.Children.Remove(Me)
         Parent = newParent
         newParent.Children.Add(Me)
+        If newParent.Doc IsNot Doc Then
+            For Each s In Descendants(True)
+                s.Doc.Unregister(s)
+                s.Doc = newParent.Doc
+                s.Id = s.Doc.NewId()
+                s.Doc.Register(s)
+            Next
+        End If
         Doc.Modified = True
     End Sub
 

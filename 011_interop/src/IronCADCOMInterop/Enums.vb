@@ -480,7 +480,8 @@ Namespace IronCADCOMInterop
 		eyeShapeWert = 32
 		eyeSHELL = 33
 		eyeSurfaceShape = 34
-		eyeTemp = 35
+		' An empty part that the steel profiles (003) add and then fill with the library features.
+		eyeTemp = 3
 		icShapeInstance = 36
 		icShapeTypeVariableParameters = 37
 		icShapeVariable = 38

@@ -1,0 +1,191 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 003 steel profiles: a profile dropped from the shipped library (DataFiles/Library/Profiles) is
+''' built as a part of the scene, with its length, BOM data from the group's templates, material
+''' and custom properties. The drop's licence check refuses (the stand-in), so the runs start
+''' right behind it (Placement.CreateCustomSteel, SelreZo.EditCustomSteel / UpdateCustomSteel).
+''' </summary>
+Public Class Part003Tests
+    Implements IDisposable
+
+    Private ReadOnly m_saved As New List(Of Action)
+
+    Public Sub New()
+        For Each kv In {({"MelneToDir", RepoRoot & "/DataFiles/Library/"}), ({"MaterialDir", RepoRoot & "/DataFiles/Materials/"}), ({"PrefsDir", RepoRoot & "/Prefs"})}
+            Dim strOld As Object = CodeKey().GetValue(kv(0))
+            Dim strName As String = kv(0)
+            CodeKey().SetValue(strName, kv(1))
+            m_saved.Add(Sub()
+                            If strOld Is Nothing Then CodeKey().DeleteValue(strName, False) Else CodeKey().SetValue(strName, strOld)
+                        End Sub)
+        Next
+        Try
+            DeleteSetting("IronPROXT-CustomSteels")
+        Catch
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels).ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+        Try
+            DeleteSetting("IronPROXT-CustomSteels")
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>The suite's key as the part's code names it (Mono keeps a key opened under another spelling apart).</summary>
+    Private Shared Function CodeKey() As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+    End Function
+
+    Private Shared Function OpenScene() As HostDoc
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p003-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, "<scene name=""Frame"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+            "<element id=""2"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.4"" /><var id=""width"" value=""0.4"" /><var id=""height"" value=""0.01"" /></component>" &
+            "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element>" &
+            "</element></scene>")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Return cDoc
+    End Function
+
+    Private Shared Sub SaveDefaults(ByVal strGroup As String, ByVal strElement As String, ByVal strLength As String)
+        SaveSetting("IronPROXT-CustomSteels", "Dialog", "DropBehavior", "2")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", strGroup)
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", strElement)
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", strLength)
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Decimals", "3")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "MaterialName", "S235JR")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", "1")
+    End Sub
+
+    ''' <summary>A profile dropped with the saved defaults on the plate's top face.</summary>
+    Private Shared Function DropWithDefaults(ByVal cDoc As HostDoc, ByVal strGroup As String, ByVal strElement As String, ByVal strLength As String) As HostShape
+        SaveDefaults(strGroup, strElement, strLength)
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Return cDoc.FindByName("Assembly1").Children.Last()
+    End Function
+
+    Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
+        Return CStr(cShape.CustomProps.Single(Function(p) p.Name = strName).Value)
+    End Function
+
+    Private Shared Function Section(ByVal cShape As HostShape, ByVal strName As String) As HostShape
+        Return cShape.Children.Single(Function(c) c.Name = strName)
+    End Function
+
+    Private Shared Function OpenDialog() As SelreZo.dlgCustomSteels
+        Return Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels).Single()
+    End Function
+
+    <Fact>
+    Public Sub ADropWithTheSavedDefaultsBuildsTheProfileOnTheFace()
+        Dim cDoc As HostDoc = OpenScene()
+
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1.5")
+
+        Assert.Equal("HEA100-1.5", cSteel.Name)
+        Assert.Equal("HEA100-1.5", cSteel.BOMPartNumber)
+        Assert.Equal("HEA HEA100 L=1.5 S235JR", cSteel.BOMDescription)
+        Assert.Equal("S235JR", cSteel.MaterialName)
+        Assert.Equal(7850, cSteel.Density)
+        Assert.Equal(1.5, Section(cSteel, "_HEA100").Size(2), 6)
+        Assert.Equal(0.01, cSteel.GlobalMatrix(14), 6)
+        Assert.Equal("EN 10365", Prop(cSteel, "Standard"))
+        Assert.Equal("HEA100", Prop(cSteel, "Measure"))
+        Assert.Equal(2, cSteel.AttributeSets.Single(Function(a) a.Name = "IPROSteelC_Attachments").Items.Count)
+        Assert.Equal("{C0CD8BB4-66E9-4B4E-ACEF-80F70EBCE132}", cSteel.Behaviour)
+    End Sub
+
+    <Fact>
+    Public Sub TheDialogOfADropBuildsAPreviewAndOkKeepsItWithTheEntries()
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", "Tubes")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", "RHS60x40x4")
+        Dim cDoc As HostDoc = OpenScene()
+
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        Assert.Equal(2, cDoc.FindByName("Assembly1").Children.Count)
+        dlg.txtLength.Text = "0.8"
+        dlg.ComboMaterial.SelectedItem = "S355JR"
+        dlg.btnOk.PerformClick()
+
+        Assert.Empty(Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels))
+        Dim cSteel As HostShape = cDoc.FindByName("Assembly1").Children.Last()
+        Assert.Equal("RHS60x40x4-0.8", cSteel.BOMPartNumber)
+        Assert.Equal("Tube RHS60x40x4 L=0.8 S355JR cut 0/0", cSteel.BOMDescription)
+        Assert.Equal(0.8, Section(cSteel, "_RHS60x40x4").Size(2), 6)
+        Assert.Equal("S355JR", cSteel.MaterialName)
+        Assert.Equal("0.8", GetSetting("IronPROXT-CustomSteels", "Steels", "Length", ""))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheDialogOfADropRemovesThePreview()
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", "HEA")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", "HEA120")
+        Dim cDoc As HostDoc = OpenScene()
+
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Assert.Equal(2, cDoc.FindByName("Assembly1").Children.Count)
+        OpenDialog().btnCancel.PerformClick()
+
+        Assert.Single(cDoc.FindByName("Assembly1").Children)
+    End Sub
+
+    <Fact>
+    Public Sub ADoubleClickEditsTheProfileLengthAndStartCut()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+
+        Call New SelreZo.SelreZo().EditCustomSteel(cSteel)
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        Assert.Equal("1", dlg.txtLength.Text)
+        dlg.txtLength.Text = "1.2"
+        dlg.ToggleStartSection.Checked = True
+        dlg.txtAngleStart.Text = "45"
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal("RHS60x40x4-1.2", cSteel.BOMPartNumber)
+        Assert.Equal("Tube RHS60x40x4 L=1.2 S235JR cut 45/0", cSteel.BOMDescription)
+        Assert.Equal(1.2, Section(cSteel, "_RHS60x40x4").Size(2), 6)
+        Assert.Equal("45", Prop(cSteel, "Start cut angle"))
+    End Sub
+
+    <Fact>
+    Public Sub ASizeboxEditOfTheSectionUpdatesLengthAndBOMData()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1.5")
+        Section(cSteel, "_HEA100").Size = {0.1, 0.096, 2.25}
+
+        Call New SelreZo.SelreZo().UpdateCustomSteel(cSteel)
+
+        Assert.Equal("HEA100-2.25", cSteel.BOMPartNumber)
+        Assert.Equal("HEA HEA100 L=2.25 S235JR", cSteel.BOMDescription)
+        Assert.Equal("2.25", Prop(cSteel, "Length"))
+    End Sub
+
+    <Fact>
+    Public Sub TheSectionComboSwitchesTheActiveSection()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+
+        Call New SelreZo.SelreZo().EditCustomSteel(cSteel)
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        dlg.ComboIShapeActive.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+
+        Assert.True(Section(cSteel, "_RHS60x40x4").Suppressed)
+        Assert.False(Section(cSteel, "_RHS40x60x4").Suppressed)
+        Assert.Equal(1, Section(cSteel, "_RHS40x60x4").Size(2), 6)
+    End Sub
+
+End Class
