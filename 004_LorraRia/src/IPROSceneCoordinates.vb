@@ -130,6 +130,11 @@ Public Class IPROSceneCoordinates
         If Not bLicenseOK Then
             Exit Sub
         End If
+        GetCoordinatesOfDrop(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub GetCoordinatesOfDrop(ByVal pDragDropHook As Object)
 
         If Not (m_cIZApp Is Nothing) Then
             Dim cIZSceneDoc As IZSceneDoc = m_cIZApp.ActiveDoc

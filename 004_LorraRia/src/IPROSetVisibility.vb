@@ -96,6 +96,11 @@ Public Class IPROSetVisibility
         If (iLicense = False) Then
             Exit Sub
         End If
+        SetVisibilityOfDrop(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetVisibilityOfDrop(ByVal pDragDropHook As Object)
 
         Try
             Dim bAltPressed As Boolean = pDragDropHook.AltPressed

@@ -51,6 +51,11 @@ Partial Public Class ShapeUtils
         x = Nothing
         ' Without a verified licence the drag does nothing.
         If bVerifyOk = False Then Exit Sub
+        JoinSelectedShapes(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub JoinSelectedShapes(ByVal pDragDropHook As Object)
         Dim objPage, colSelectedShapes
         objPage = pDragDropHook.page
 

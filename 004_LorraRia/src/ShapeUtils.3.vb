@@ -238,6 +238,11 @@ Partial Public Class ShapeUtils
 
         ' Nothing below runs without a recognised licence.
         If Not iAppVersion Then Exit Sub
+        SplitSelectedShapes(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SplitSelectedShapes(ByVal pDragDropHook As Object)
 
         Dim objPage = pDragDropHook.page
         Dim objShapesSelected = objPage.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItemsShapes)

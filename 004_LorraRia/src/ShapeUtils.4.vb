@@ -65,6 +65,11 @@ Partial Public Class ShapeUtils
         If bValidLic = False Then
             Exit Sub
         End If
+        CountPartsOfScene(pDragDropHook, cIronCADApp)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub CountPartsOfScene(ByVal pDragDropHook As Object, ByVal cIronCADApp As ICApiIronCAD.IZBaseApp)
 
         If cIronCADApp Is Nothing Then Exit Sub
 
@@ -158,6 +163,11 @@ Partial Public Class ShapeUtils
         If bValidLic = False Then
             Exit Sub
         End If
+        UpdateCodeGenPartsOfScene(pDragDropHook, cApp, cIronCADApp)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub UpdateCodeGenPartsOfScene(ByVal pDragDropHook As Object, ByVal cApp As Object, ByVal cIronCADApp As ICApiIronCAD.IZBaseApp)
 
         If cIronCADApp Is Nothing Then Exit Sub
 

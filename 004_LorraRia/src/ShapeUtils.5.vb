@@ -172,6 +172,11 @@ Partial Public Class ShapeUtils
         cLicense = Nothing
 
         If vld = False Then Exit Sub
+        ConvertFormetalOfScene(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub ConvertFormetalOfScene(ByVal pDragDropHook As Object)
 
         Dim cICApp As Object
         cICApp = pDragDropHook.application
@@ -292,6 +297,11 @@ Partial Public Class ShapeUtils
         cLicense = Nothing
 
         If vld = False Then Exit Sub
+        CreateConfigFromSelection(pDragDropHook, cInovApp)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub CreateConfigFromSelection(ByVal pDragDropHook As Object, ByVal cInovApp As IZBaseApp)
 
 
         'verifico se ci sono parti non dispiegate in assemblato

@@ -75,6 +75,11 @@ Partial Public Class ShapeUtils
         IPROLIC = Nothing
 
         If licOK = False Then Exit Sub
+        CreateConfigResettingExisting(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub CreateConfigResettingExisting(ByVal pDragDropHook As Object)
 
         Dim IRON As Object = pDragDropHook.application
         Dim app As ICApp.IZBaseApp = Nothing
@@ -455,6 +460,11 @@ Partial Public Class ShapeUtils
         IPROLIC = Nothing
 
         If licOK = False Then Exit Sub
+        StartConfigUsingCustoms(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub StartConfigUsingCustoms(ByVal pDragDropHook As Object)
 
         Dim IRON As Object = pDragDropHook.application
         Dim app As ICApp.IZBaseApp = Nothing
@@ -568,6 +578,11 @@ Partial Public Class ShapeUtils
         IPROLIC = Nothing
 
         If licOK = False Then Exit Sub
+        SetIncludeInBOMOfDrop(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetIncludeInBOMOfDrop(ByVal pDragDropHook As Object)
 
         Dim IRON As Object = pDragDropHook.application
         Dim app As ICApp.IZBaseApp = Nothing
@@ -686,6 +701,11 @@ Partial Public Class ShapeUtils
         IPROLIC = Nothing
 
         If licOK = False Then Exit Sub
+        StartManageSuppressed(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub StartManageSuppressed(ByVal pDragDropHook As Object)
 
         Dim IRON As Object = pDragDropHook.application
         Dim app As ICApp.IZBaseApp = Nothing

@@ -68,6 +68,11 @@ Partial Public Class ShapeUtils
         ' This must stay ahead of any access to the page, so no dialog opens when the licence
         ' check fails.
         If llAddinRunPermitted = False Then Exit Sub
+        SetVariablesOfSelection(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetVariablesOfSelection(ByVal pDragDropHook As Object)
         Dim pageInfo As Object
         pageInfo = pDragDropHook.page
         ' Only the first selected shape is edited, since the collection is indexed from 1. When
@@ -135,6 +140,11 @@ Partial Public Class ShapeUtils
         End If
         objAddInStuff = Nothing
         If llAddinRunPermitted = False Then Exit Sub
+        SetParametersOfSelection(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetParametersOfSelection(ByVal pDragDropHook As Object)
         Dim pageInfo As Object
         pageInfo = pDragDropHook.page
         ' The dialog is created without any selection check, because it edits the page's
@@ -195,6 +205,11 @@ Partial Public Class ShapeUtils
         End If
         objAddInStuff = Nothing
         If llAddinRunPermitted = False Then Exit Sub
+        SetProfileVariablesOfSelection(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetProfileVariablesOfSelection(ByVal pDragDropHook As Object)
         Dim pageInfo As Object
         pageInfo = pDragDropHook.page
         If pageInfo.SelectedItems(EyeSelectedItemsTypes.eyeShapes).Count() > 0 Then

@@ -115,6 +115,11 @@ Partial Public Class ShapeUtils
         cLic = Nothing
 
         If Not bLicOK Then Exit Sub
+        SetNumberingOfSelection(pDragDropHook, pIronCAD)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetNumberingOfSelection(ByVal pDragDropHook As Object, ByVal pIronCAD As ICApiIronCAD.IZBaseApp)
 
         If pIronCAD Is Nothing Then Exit Sub
 
@@ -228,6 +233,11 @@ Partial Public Class ShapeUtils
         cLic = Nothing
 
         If Not bLicOK Then Exit Sub
+        SetSmoothnessOfParts(pDragDropHook, pIronCAD)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetSmoothnessOfParts(ByVal pDragDropHook As Object, ByVal pIronCAD As ICApiIronCAD.IZBaseApp)
 
         If pIronCAD Is Nothing Then Exit Sub
 
@@ -409,6 +419,11 @@ Partial Public Class ShapeUtils
         cLic = Nothing
 
         If Not bLicOK Then Exit Sub
+        RemoveAddOnOfDrop(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub RemoveAddOnOfDrop(ByVal pDragDropHook As Object)
 
         Dim Page As Object
 

@@ -56,6 +56,11 @@ Partial Public Class ShapeUtils
         If bLicOk = False Then
             Exit Sub
         End If
+        SetHiddenStateOfDrop(pDragDropHook, m_cIC)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub SetHiddenStateOfDrop(ByVal pDragDropHook As Object, ByVal m_cIC As ICApiIronCAD.IZBaseApp)
         ' Exceptions in the body are swallowed. A failure partway keeps whatever hide and
         ' selection state was already reached, and no count is shown.
         Try
@@ -349,6 +354,11 @@ Partial Public Class ShapeUtils
         If bLicOk = False Then
             Exit Sub
         End If
+        ResetSizeBoxes(pDragDropHook, m_cIC)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub ResetSizeBoxes(ByVal pDragDropHook As Object, ByVal m_cIC As ICApiIronCAD.IZBaseApp)
         ' Without an application object nothing is reset and no message appears.
         If Not m_cIC Is Nothing Then
             Dim m_cIZSceneDoc As ICApiIronCAD.IZSceneDoc = m_cIC.ActiveDoc
@@ -474,6 +484,12 @@ Partial Public Class ShapeUtils
         If bLicOk = False Then
             Exit Sub
         End If
+        PlaceElementAlongWire(pDragDropHook)
+    End Sub
+
+    ''' <summary>What the drop does once the licence check has passed (tries and tests start here).</summary>
+    Friend Sub PlaceElementAlongWire(ByVal pDragDropHook As Object)
+        Dim bLicOk As Boolean = True
         If bLicOk = True Then
             ' At least two selected wires are needed. With one wire or none, a warning is shown
             ' instead.

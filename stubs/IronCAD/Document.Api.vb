@@ -472,6 +472,7 @@ Public Class HostConfigMgr
 
     Public Function CreateConfiguration(name As String, f1 As Boolean, f2 As Boolean, Optional f3 As Boolean = True) As IZConfiguration Implements IZConfigurationMgr.CreateConfiguration
         Dim c As New HostConfig With {.Id = m_doc.Configurations.Max(Function(x) x.Id) + 1, .Name = name, .Doc = m_doc}
+        c.SuppressedIds.AddRange(m_doc.AllElements().Where(Function(e) e.Suppressed).Select(Function(e) e.Id))
         m_doc.Configurations.Add(c)
         m_doc.Modified = True
         Return c

@@ -207,6 +207,8 @@ Partial Public Class HostConfig
     Public Property Name As String
     Public Property IsDefault As Boolean
     Public Property Active As Boolean
+    ''' <summary>The elements suppressed when the configuration was created (what it shows).</summary>
+    Public ReadOnly SuppressedIds As New List(Of Integer)
 End Class
 
 ''' <summary>A drawing sheet with its views.</summary>

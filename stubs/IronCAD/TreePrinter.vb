@@ -15,7 +15,7 @@ Public Module TreePrinter
             Dim c As HostCamera = d.Camera
             w.WriteLine("  camera position (" & Fv(c.Position) & ") direction (" & Fv(c.Direction) & ") up (" & Fv(c.Up) & ") fov " & Fn(c.FieldOfView) & " scale " & Fn(c.Scale))
             For Each cf In d.Configurations
-                w.WriteLine("  configuration " & cf.Id & " """ & cf.Name & """" & If(cf.IsDefault, " default", "") & If(cf.Active, " active", ""))
+                w.WriteLine("  configuration " & cf.Id & " """ & cf.Name & """" & If(cf.IsDefault, " default", "") & If(cf.Active, " active", "") & If(cf.SuppressedIds.Count > 0, " suppresses " & String.Join(",", cf.SuppressedIds), ""))
             Next
             If d.Selection.Count > 0 Then w.WriteLine("  selection: " & String.Join(", ", d.Selection.Select(Function(e) e.Name & " #" & e.Id)))
             For Each e In d.Root.Children

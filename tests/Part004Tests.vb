@@ -1,0 +1,197 @@
+Imports System.IO
+Imports ICStandIn
+Imports Xunit
+Imports interop.ICApiIronCAD
+
+''' <summary>
+''' 004 scene tools (LorraRia.ShapeUtils): each drop's licence check refuses (the stand-in), so the
+''' runs start right behind it, on a scene of an assembly with a plate, a shaft and a sub-assembly.
+''' </summary>
+Public Class Part004Tests
+
+    Private Const SCENE As String =
+        "<scene name=""Tools"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
+        "<element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+        "<element id=""2"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+        "<element id=""5"" kind=""shape"" name=""Block""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" &
+        "<element id=""6"" kind=""shape"" name=""Boss""><component type=""position""><var id=""z"" value=""0.01"" /></component><component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.02"" /></component></element></element>" &
+        "<element id=""3"" kind=""part"" name=""Shaft""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.01"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component>" &
+        "<element id=""4"" kind=""shape"" name=""Cylinder""><component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component></element></element>" &
+        "<element id=""7"" kind=""assembly"" name=""Sub""><element id=""8"" kind=""part"" name=""Pin"" /><element id=""9"" kind=""part"" name=""Nut"" /></element>" &
+        "</element></scene>"
+
+    Private Shared Function OpenScene(Optional ByVal strXml As String = SCENE) As HostDoc
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p004-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, strXml)
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Return cDoc
+    End Function
+
+    Private Shared Sub SelectNames(ByVal cDoc As HostDoc, ParamArray strNames() As String)
+        cDoc.Selection.Clear()
+        For Each strName As String In strNames
+            cDoc.Selection.Add(cDoc.FindByName(strName))
+        Next
+    End Sub
+
+    Private Shared Function AppOf(ByVal objHook As Object) As IZBaseApp
+        Return objHook.application.ZIronCADApp
+    End Function
+
+    ''' <summary>Closes each message box the action shows and gives back their texts.</summary>
+    Private Shared Function Messages(ByVal act As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                                        Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                        texts.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
+                                        f.Close()
+                                        Exit For
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        Try
+            act()
+        Finally
+            tm.Stop()
+            tm.Dispose()
+        End Try
+        Return texts
+    End Function
+
+    <Fact>
+    Public Sub CountingPartsCountsThePartsOfEveryAssembly()
+        Dim objHook As Object = HostHook.Drop(OpenScene(), "Plate")
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().CountPartsOfScene(objHook, AppOf(objHook)))
+        Assert.Equal({"The scene holds 4 parts."}, texts)
+    End Sub
+
+    Private Shared Function Shape(ByVal cDoc As HostDoc, ByVal strName As String) As HostShape
+        Return cDoc.FindByName(strName)
+    End Function
+
+    <Fact>
+    Public Sub SmoothnessGoesOnTheSelectedPartsAndTheirAssemblies()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Plate", "Sub")
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        WhenShown(Of LorraRia.dlgSetSmoothness)(Sub(d)
+                                                    d.txtSmoothness.Value = 55
+                                                    d.btnOk.PerformClick()
+                                                End Sub)
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().SetSmoothnessOfParts(objHook, AppOf(objHook)))
+        Assert.Equal({"Smoothness set on 3 parts."}, texts)
+        Assert.Equal({55, 0, 55, 55}, {"Plate", "Shaft", "Pin", "Nut"}.Select(Function(n) Shape(cDoc, n).FacetSmoothness).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub BomLeftDropIncludesRightDropExcludesTheHitPartOrTheSelection()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().SetIncludeInBOMOfDrop(HostHook.Drop(cDoc, "Shaft", right:=True)))
+        Assert.Equal({"1 elements excluded from the BOM."}, texts)
+        Assert.False(Shape(cDoc, "Shaft").IncludedInBOM)
+        Assert.True(Shape(cDoc, "Plate").IncludedInBOM)
+
+        SelectNames(cDoc, "Sub")
+        texts = Messages(Sub() Call New LorraRia.ShapeUtils().SetIncludeInBOMOfDrop(HostHook.Drop(cDoc, "Plate", right:=True)))
+        Assert.Equal({"3 elements excluded from the BOM."}, texts)
+        Assert.False(Shape(cDoc, "Nut").IncludedInBOM)
+
+        cDoc.Selection.Clear()
+        texts = Messages(Sub() Call New LorraRia.ShapeUtils().SetIncludeInBOMOfDrop(HostHook.Drop(cDoc, "Shaft")))
+        Assert.True(Shape(cDoc, "Shaft").IncludedInBOM)
+    End Sub
+
+    <Fact>
+    Public Sub HideHidesTheHitPartAndARightDropWithoutHitUnhidesAll()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().SetHiddenStateOfDrop(HostHook.Drop(cDoc, "Shaft"), AppOf(HostHook.Drop(cDoc))))
+        Assert.Equal({"1 parts hidden."}, texts)
+        Assert.True(Shape(cDoc, "Shaft").Hidden)
+        Assert.False(Shape(cDoc, "Plate").Hidden)
+
+        Messages(Sub() Call New LorraRia.ShapeUtils().SetHiddenStateOfDrop(HostHook.Drop(cDoc, right:=True), AppOf(HostHook.Drop(cDoc))))
+        Assert.False(Shape(cDoc, "Shaft").Hidden)
+    End Sub
+
+    <Fact>
+    Public Sub HideWithTheRightButtonHidesAllButTheSelection()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Pin")
+        Messages(Sub() Call New LorraRia.ShapeUtils().SetHiddenStateOfDrop(HostHook.Drop(cDoc, right:=True), AppOf(HostHook.Drop(cDoc))))
+        Assert.False(Shape(cDoc, "Pin").Hidden)
+        Assert.True(Shape(cDoc, "Plate").Hidden)
+        Assert.True(Shape(cDoc, "Nut").Hidden)
+    End Sub
+
+    <Fact>
+    Public Sub ResetSizeboxFitsThePartsBoxToItsShapes()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().ResetSizeBoxes(HostHook.Drop(cDoc, "Plate"), AppOf(HostHook.Drop(cDoc))))
+        Assert.Equal({"1 sizeboxes reset."}, texts)
+        Assert.Equal(0.03, Shape(cDoc, "Plate").Size(2), 6)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationFromSelectionIsNamedAfterItAndKeepsTheSuppression()
+        Dim cDoc As HostDoc = OpenScene()
+        Shape(cDoc, "Nut").Suppressed = True
+        SelectNames(cDoc, "Shaft")
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        Dim cTools As New LorraRia.ShapeUtils()
+        cTools.CreateConfigFromSelection(objHook, AppOf(objHook))
+        cTools.CreateConfigFromSelection(objHook, AppOf(objHook))
+        Assert.Equal({"Default", "Shaft", "Shaft_1"}, cDoc.Configurations.Select(Function(c) c.Name).ToArray())
+        Assert.Equal({2, 7, 9}, cDoc.Configurations(1).SuppressedIds.OrderBy(Function(i) i).ToArray())
+        Assert.True(Shape(cDoc, "Nut").Suppressed)
+        Assert.False(Shape(cDoc, "Plate").Suppressed)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationResetReplacesTheOneOfTheSameName()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Shaft")
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        Dim cTools As New LorraRia.ShapeUtils()
+        cTools.CreateConfigResettingExisting(objHook)
+        Assert.Equal({2, 7}, cDoc.Configurations(1).SuppressedIds.OrderBy(Function(i) i).ToArray())
+        Shape(cDoc, "Nut").Suppressed = True
+        cTools.CreateConfigResettingExisting(objHook)
+        Assert.Equal({"Default", "Shaft"}, cDoc.Configurations.Select(Function(c) c.Name).ToArray())
+        Assert.Equal({2, 7, 9}, cDoc.Configurations(1).SuppressedIds.OrderBy(Function(i) i).ToArray())
+        Assert.True(cDoc.Configurations(0).Active)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveAddOnTakesTheCodeGeneratorAndTheActivePartOffTheHitPart()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cShaft As HostShape = Shape(cDoc, "Shaft")
+        cShaft.Extensions("IPROCodeGen.IPROCodeGenEDO") = New Object
+        cShaft.Extensions("IPROActivePart.EDOMoveCopy") = New Object
+        cShaft.AttributeSets.Add(New HostAttributeSet With {.Name = "IPROActivePart"})
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().RemoveAddOnOfDrop(HostHook.Drop(cDoc, "Shaft")))
+        Assert.Equal({"1 code-generated parts removed." & vbCrLf & vbCrLf & "1 active parts removed." & vbCrLf}, texts)
+        Assert.Empty(cShaft.Extensions)
+        Assert.Empty(cShaft.AttributeSets)
+    End Sub
+
+    <Fact>
+    Public Sub NumberingHandsTheSelectionToTheNumberingDialog()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Plate", "Sub")
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        Dim cGiven As Object = Nothing
+        WhenShown(Of TalreNia.dlgSetPartNumber)(Sub(d)
+                                                    cGiven = d.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).First(Function(f) f.FieldType Is GetType(IZElement())).GetValue(d)
+                                                    d.Close()
+                                                End Sub)
+        Call New LorraRia.ShapeUtils().SetNumberingOfSelection(objHook, AppOf(objHook))
+        Assert.Equal({"Plate", "Sub"}, CType(cGiven, IZElement()).Where(Function(e) e IsNot Nothing).Select(Function(e) e.Name).ToArray())
+    End Sub
+
+End Class
