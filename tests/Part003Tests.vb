@@ -188,4 +188,65 @@ Public Class Part003Tests
         Assert.Equal(1, Section(cSteel, "_RHS40x60x4").Size(2), 6)
     End Sub
 
+    <Fact>
+    Public Sub TheSectionComboAppliedToTheAssemblySwitchesEverySteelInIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+        Dim cSecond As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2")
+
+        Call New SelreZo.SelreZo().EditCustomSteel(cFirst)
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        dlg.tsApplyConfAss.PerformClick()
+        dlg.ComboIShapeActive.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+
+        For Each cSteel In {cFirst, cSecond}
+            Assert.True(Section(cSteel, "_RHS60x40x4").Suppressed)
+            Assert.False(Section(cSteel, "_RHS40x60x4").Suppressed)
+        Next
+        Assert.Equal(2, Section(cSecond, "_RHS40x60x4").Size(2), 6)
+        Assert.Equal("True", GetSetting("IronPROXT-CustomSteels", "Dialog", "ApplyConf2Ass", ""))
+    End Sub
+
+    <Fact>
+    Public Sub ADescriptionNameStaysTheNameAfterARegeneration()
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "PartNameMode", "1")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1.5")
+        Assert.Equal("HEA HEA100 L=1.5 S235JR", cSteel.Name)
+        Section(cSteel, "_HEA100").Size = {0.1, 0.096, 2}
+
+        Call New SelreZo.SelreZo().UpdateCustomSteel(cSteel)
+
+        Assert.Equal("HEA HEA100 L=2 S235JR", cSteel.Name)
+    End Sub
+
+    <Fact>
+    Public Sub TheGroupCustomDataIsWrittenWhenTheCustomListIsFull()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1")
+        Dim cEdit As New SelreZo.SelreZo(CObj(cSteel))
+        cEdit.CustomData = Enumerable.Range(1, 4).Select(Function(i) New ICAOCommon.tCustomData With {.strTitle = "T" & i, .strValue = "V" & i}).ToArray()
+
+        cEdit.setBOMInformations(cSteel)
+
+        Assert.Equal("V4", Prop(cSteel, "T4"))
+        Assert.Equal("EN 10365", Prop(cSteel, "Standard"))
+        Assert.Equal("Any", Prop(cSteel, "Supplier"))
+    End Sub
+
+    <Fact>
+    Public Sub TheBOMTemplatesOfAGroupApplyToItsProfilesOnly()
+        Dim strPN As String = "none", strDescr As String = "none"
+
+        Assert.True(SelreZo.DataUtils.GetPartNumberAndDescription("hea", "HEA120", strPN, strDescr))
+        Assert.Equal("<C>-<L>", strPN)
+        Assert.Equal("<N> <C> L=<L> <M>", strDescr)
+        strPN = "none"
+        Assert.False(SelreZo.DataUtils.GetPartNumberAndDescription("IPE", "IPE100", strPN, strDescr))
+        Assert.Equal("none", strPN)
+        Assert.Equal("S355JR", SelreZo.DataUtils.GetDefaultMaterial("Tubes", "RHS60x40x4"))
+        Assert.Equal(7.9, SelreZo.DataUtils.GetMaterialDensity(RepoRoot & "/DataFiles/Materials/CustomProfiles.dat", "AISI 304"), 6)
+    End Sub
+
 End Class

@@ -559,7 +559,7 @@ Module DataUtils
         End If
     End Function
 
-    Public Function GetCustomDefined(ByVal strFolderName As String, ByVal strComponent As String, ByVal tCustoms() As tCustomData, ByVal iStartIndex As Integer) As Boolean
+    Public Function GetCustomDefined(ByVal strFolderName As String, ByVal strComponent As String, ByRef tCustoms() As tCustomData, ByVal iStartIndex As Integer) As Boolean
 
         Dim strFamily As String = ""
 

@@ -1557,7 +1557,7 @@ Public Class SelreZo
 
 
             m_strDesCode = cIZVariableComponent.Variable(EyeVariableComponentVariables.eyeVariableStringVariable, 2).Value
-            m_iPartNameMode = CBool(cIZVariableComponent.Variable(EyeVariableComponentVariables.eyeVariableDoubleVariable, 2).Value)     'FromName
+            m_iPartNameMode = CInt(cIZVariableComponent.Variable(EyeVariableComponentVariables.eyeVariableDoubleVariable, 2).Value)     'FromName
 
             m_bUseDecimalInLen = cIZVariableComponent.Variable(EyeVariableComponentVariables.eyeVariableDoubleVariable, 3).Value
 

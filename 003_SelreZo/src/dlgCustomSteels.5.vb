@@ -211,7 +211,9 @@ Partial Public Class dlgCustomSteels
         saveConfSettings()
     End Sub
     Private Sub saveConfSettings()
-
+        SaveSetting("IronPROXT-CustomSteels", "Dialog", "ApplyConf2Part", Me.tsApplyConfPart.Checked)
+        SaveSetting("IronPROXT-CustomSteels", "Dialog", "ApplyConf2Ass", Me.tsApplyConfAss.Checked)
+        SaveSetting("IronPROXT-CustomSteels", "Dialog", "ApplyConf2Scene", Me.tsApplyConfScene.Checked)
     End Sub
 
     Private Sub btnSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSettings.Click
