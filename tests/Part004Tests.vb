@@ -194,4 +194,86 @@ Public Class Part004Tests
         Assert.Equal({"Plate", "Sub"}, CType(cGiven, IZElement()).Where(Function(e) e IsNot Nothing).Select(Function(e) e.Name).ToArray())
     End Sub
 
+    ''' <summary>Runs the action with the preferences folder at a copy of the shipped Prefs.</summary>
+    Private Shared Sub WithPrefs(ByVal act As Action(Of String))
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "p004prefs-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(strDir, "Customs"))
+        For Each f In Directory.GetFiles(Path.Combine(RepoRoot, "Prefs", "Customs"))
+            File.Copy(f, Path.Combine(strDir, "Customs", Path.GetFileName(f)))
+        Next
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            Dim objOld As Object = k.GetValue("PrefsDir")
+            k.SetValue("PrefsDir", strDir)
+            Try
+                act(strDir)
+            Finally
+                If objOld Is Nothing Then k.DeleteValue("PrefsDir", False) Else k.SetValue("PrefsDir", objOld)
+                Directory.Delete(strDir, True)
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function PropsOf(ByVal cShape As HostShape) As String()
+        Return cShape.CustomProps.Select(Function(p) p.Name).OrderBy(Function(n) n).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub UpdatingCodeGeneratedPartsGivesThemTheDefaultCustomProperties()
+        Dim cDoc As HostDoc = OpenScene()
+        Shape(cDoc, "Shaft").Extensions("IPROCodeGen.IPROCodeGenEDO") = New Object
+        Shape(cDoc, "Sub").Extensions("IPROCodeGen.IPROCodeGenEDO") = New Object
+        Shape(cDoc, "Sub").BOMExpanded = True
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        Dim texts As List(Of String) = Nothing
+        WithPrefs(Sub(d) texts = Messages(Sub() Call New LorraRia.ShapeUtils().UpdateCodeGenPartsOfScene(objHook, objHook.application, AppOf(objHook))))
+        Assert.Equal({"2 parts updated."}, texts)
+        Assert.Equal({"Approved by", "Finish", "Supplier"}, PropsOf(Shape(cDoc, "Shaft")))
+        Assert.Equal({"Approved by", "Project", "Supplier"}, PropsOf(Shape(cDoc, "Sub")))
+        Assert.Empty(PropsOf(Shape(cDoc, "Plate")))
+
+        ' With the right button every part and assembly gets them; a collapsed assembly counts as a part.
+        Shape(cDoc, "Sub").BOMExpanded = False
+        WithPrefs(Sub(d) texts = Messages(Sub() Call New LorraRia.ShapeUtils().UpdateCodeGenPartsOfScene(HostHook.Drop(cDoc, right:=True), objHook.application, AppOf(objHook))))
+        Assert.Equal({"7 parts updated."}, texts)
+        Assert.Equal({"Approved by", "Finish", "Supplier"}, PropsOf(Shape(cDoc, "Plate")))
+        Assert.Equal({"Approved by", "Finish", "Project", "Supplier"}, PropsOf(Shape(cDoc, "Sub")))
+    End Sub
+
+    <Fact>
+    Public Sub FormetalConversionFlagsSteelPartsAndSetsTheirKernel()
+        Dim cDoc As HostDoc = OpenScene()
+        For Each n In {"Plate", "Shaft"}
+            Dim c = Shape(cDoc, n).AddComponent(34)
+            c.Variable(2, 1).Value = If(n = "Plate", "Steel", "Bronze")
+        Next
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().ConvertFormetalOfScene(HostHook.Drop(cDoc)))
+        Assert.Equal({"Done !"}, texts)
+        Assert.Equal(1, CInt(Shape(cDoc, "Plate").Component(34).Variable(1, 4).Value))
+        Assert.Equal(0, CInt(If(Shape(cDoc, "Shaft").Component(34).Variable(1, 4).Value, 0)))
+        Assert.Equal(1, CInt(Shape(cDoc, "Shaft").KernelType))
+        Assert.Equal(1, CInt(Shape(cDoc, "Nut").KernelType))
+    End Sub
+
+    <Fact>
+    Public Sub JoinMakesOneAssemblyOfTheSelectedAssembliesParts()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""2"" kind=""part"" name=""Plate"">", "<element id=""10"" kind=""assembly"" name=""Other""><element id=""2"" kind=""part"" name=""Plate"">").Replace("<element id=""3"" kind=""part""", "</element><element id=""3"" kind=""part"""))
+        SelectNames(cDoc, "Other", "Sub")
+        Call New LorraRia.ShapeUtils().JoinSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Null(Shape(cDoc, "Other"))
+        Assert.Null(Shape(cDoc, "Sub"))
+        Dim cNew As HostShape = Shape(cDoc, "Assembly1").Children.Single(Function(c) c.Kind = "assembly")
+        Assert.Equal({"Nut", "Pin", "Plate"}, cNew.Children.Select(Function(c) c.Name).OrderBy(Function(n) n).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SplitMovesTheSelectedShapesIntoANewPart()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("kind=""shape"" name=""Boss""", "kind=""shape"" type=""4"" name=""Boss"""))
+        SelectNames(cDoc, "Boss")
+        Call New LorraRia.ShapeUtils().SplitSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Equal({"Block"}, Shape(cDoc, "Plate").Children.Select(Function(c) c.Name).ToArray())
+        Dim cNew As HostShape = Shape(cDoc, "Assembly1").Children.Last()
+        Assert.Equal("part", cNew.Kind)
+        Assert.Equal({"Boss"}, cNew.Children.Select(Function(c) c.Name).ToArray())
+    End Sub
+
 End Class

@@ -343,7 +343,7 @@ Partial Public Class HostShape
 
     ''' <summary>The other elements linked with this one.</summary>
     Public Function LinkedElements() As List(Of HostShape)
-        If LinkSource = 0 AndAlso Not Doc.AllElements().Any(Function(e) e.LinkSource = Id) Then Return New List(Of HostShape)
+        If LinkSource = 0 AndAlso (Id = 0 OrElse Not Doc.AllElements().Any(Function(e) e.LinkSource = Id)) Then Return New List(Of HostShape)
         Dim src As Integer = If(LinkSource <> 0, LinkSource, Id)
         Return Doc.AllElements().Where(Function(e) e IsNot Me AndAlso (e.Id = src OrElse e.LinkSource = src)).ToList()
     End Function
