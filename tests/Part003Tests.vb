@@ -249,4 +249,35 @@ Public Class Part003Tests
         Assert.Equal(7.9, SelreZo.DataUtils.GetMaterialDensity(RepoRoot & "/DataFiles/Materials/CustomProfiles.dat", "AISI 304"), 6)
     End Sub
 
+    ''' <summary>
+    ''' A drop near the end of a steel, as the drop's snap check leaves the placement (the
+    ''' stand-in's parts list no instance-axis sizeboxes, which that check reads): attached to
+    ''' the end, its connector 1 (the end point) over the new steel's connector 0.
+    ''' </summary>
+    <Fact>
+    Public Sub ADropAtTheEndOfASteelContinuesItWithTheCutsSwapped()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cOld As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+        Dim cOldSteel As New SelreZo.SelreZo(CObj(cOld))
+        cOldSteel.EndTaperAngle = 30
+        cOldSteel.EndTaperOrientation = 1
+        cOldSteel.UpdatePart(cOld)
+        Dim objAssembly As Object = HostHook.Drop(cDoc).Page.shape.ChildShapes.Item(1)
+        Dim cPlacement As New SelreZo.Placement
+        For Each kv In New Dictionary(Of String, Object) From {{"m_objTPartOverDrop", objAssembly.ChildShapes.Item(2)}, {"m_objShapeParent", cDoc.FindByName("Assembly1")},
+                {"m_objPage", cDoc}, {"m_bAttachedToEnd", True}, {"m_iIdxOverDropAttachPoint", 1}, {"m_iIdxLandingAttachPoint", 0}}
+            GetType(SelreZo.Placement).GetField(kv.Key, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cPlacement, kv.Value)
+        Next
+
+        GetType(SelreZo.Placement).GetMethod("CreateComponentUsingDefaultSettings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cPlacement, Nothing)
+
+        Dim cNew As HostShape = cDoc.FindByName("Assembly1").Children.Last()
+        Assert.NotSame(cOld, cNew)
+        Assert.Equal("RHS60x40x4", Prop(cNew, "Measure"))
+        Assert.Equal("30", Prop(cNew, "Start cut angle"))
+        Assert.Equal("0", Prop(cNew, "End cut angle"))
+        Assert.Equal("IPROSteels_N", cPlacement.OverDropAttachPointName)
+        Assert.Equal(cOld.GlobalMatrix(14) + 1, cNew.GlobalMatrix(14), 6)
+    End Sub
+
 End Class
