@@ -276,4 +276,71 @@ Public Class Part004Tests
         Assert.Equal({"Boss"}, cNew.Children.Select(Function(c) c.Name).ToArray())
     End Sub
 
+    ''' <summary>The modeless dialog of that type the job left open.</summary>
+    Private Shared Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
+    <Fact>
+    Public Sub VariablesDialogWritesTheGridIntoTheShapesVariableSet()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Shaft")
+        Call New LorraRia.ShapeUtils().SetVariablesOfSelection(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgVariables)()
+        Assert.Equal(401, dlg.GridData.RowCount)
+        dlg.GridData.Rows(3).Cells(1).Value = "Len"
+        dlg.GridData.Rows(3).Cells(2).Value = "2,5"
+        dlg.ToggleMirrored.Checked = True
+        dlg.btnOk.PerformClick()
+        Assert.True(dlg.IsDisposed)
+        Dim cSet As HostComponent = Shape(cDoc, "Shaft").Component(43)
+        Assert.Equal("Len", CStr(cSet.Variable(2, 3).Value))
+        Assert.Equal(2.5, CDbl(cSet.Variable(1, 3).Value))
+        Assert.Equal(1, CInt(Shape(cDoc, "Shaft").Component(4).Variable(9).Value))
+    End Sub
+
+    <Fact>
+    Public Sub VariablesDialogRemovesTheSetWhenTheGridIsEmptied()
+        Dim cDoc As HostDoc = OpenScene()
+        Shape(cDoc, "Shaft").AddComponent(43).Variable(1, 2).Value = 7
+        SelectNames(cDoc, "Shaft")
+        Call New LorraRia.ShapeUtils().SetVariablesOfSelection(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgVariables)()
+        Assert.Equal(7, CInt(dlg.GridData.Rows(2).Cells(2).Value))
+        dlg.GridData.Rows(2).Cells(2).Value = Nothing
+        dlg.btnOk.PerformClick()
+        Assert.Null(Shape(cDoc, "Shaft").FindComponent(43))
+    End Sub
+
+    <Fact>
+    Public Sub ProfileVariablesOpenTheProfileTableDialog()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Shaft")
+        Call New LorraRia.ShapeUtils().SetProfileVariablesOfSelection(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgProfileVariables)()
+        Assert.Equal(101, dlg.GridData.RowCount)
+        dlg.GridData.Rows(0).Cells(1).Value = "Steel"
+        dlg.GridData.Rows(0).Cells(2).Value = "40"
+        dlg.btnOk.PerformClick()
+        Assert.True(dlg.IsDisposed)
+        Dim cTable As HostComponent = Shape(cDoc, "Shaft").Component(34)
+        Assert.Equal("Steel", CStr(cTable.Variable(2, 0).Value))
+        Assert.Equal(40, CDbl(cTable.Variable(1, 0).Value))
+    End Sub
+
+    <Fact>
+    Public Sub ParametersDialogReadsAndWritesTheSelectedShapesParameters()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""4"" kind=""shape"" name=""Cylinder"">", "<element id=""4"" kind=""shape"" name=""Cylinder""><component type=""17"" /><parameter handle=""1"" name=""Len"" value=""0.08"" /><parameter handle=""2"" name=""Dia"" value=""0.02"" />"))
+        SelectNames(cDoc, "Cylinder")
+        Call New LorraRia.ShapeUtils().SetParametersOfSelection(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgParams)()
+        dlg.btnGetParams.PerformClick()
+        Assert.Equal("Len", CStr(dlg.GridParams.Rows(0).Cells(0).Value))
+        Assert.Equal("Dia", CStr(dlg.GridParams.Rows(1).Cells(0).Value))
+        dlg.GridParams.Rows(1).Cells(1).Value = 0.03
+        dlg.btnSetParams.PerformClick()
+        dlg.btnCancel.PerformClick()
+        Assert.Equal(0.03, CDbl(Shape(cDoc, "Cylinder").Params.Single(Function(p) p.Name = "Dia").Value), 6)
+    End Sub
+
 End Class

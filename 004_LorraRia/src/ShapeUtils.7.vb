@@ -217,12 +217,12 @@ Partial Public Class ShapeUtils
             shape = pageInfo.SelectedItems(EyeSelectedItemsTypes.eyeShapes).item(1)
 
             'Rstart:BUGID: 1592, On DoubleClick shape variables dialog goes beneath the docking panel.
-            Dim ShapeVariablesFrm As dlgVariables
+            Dim ShapeVariablesFrm As dlgProfileVariables
             Dim ICApp1 As Object
             ICApp1 = shape.application
             Dim hwnd As Integer = ICApp1.hwnd
             Dim icHWND As Win32HWNDWrapper = New Win32HWNDWrapper(hwnd)
-            ShapeVariablesFrm = New dlgVariables
+            ShapeVariablesFrm = New dlgProfileVariables
             'Rend:BUGID: 1592
             ShapeVariablesFrm.Shape = shape
             ShapeVariablesFrm.Show(icHWND)

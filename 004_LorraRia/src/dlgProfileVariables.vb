@@ -57,6 +57,7 @@ Public Class dlgProfileVariables
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Call updateProfileVariables()
+        Me.Close()
     End Sub
 
     Private Sub InitGrid()
