@@ -280,4 +280,36 @@ Public Class Part003Tests
         Assert.Equal(cOld.GlobalMatrix(14) + 1, cNew.GlobalMatrix(14), 6)
     End Sub
 
+    <Fact>
+    Public Sub ASteelWithoutConnectorsRegeneratesToo()
+        SaveDefaults("HEA", "HEA120", "1")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", "0")
+        Dim cDoc As HostDoc = OpenScene()
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Dim cSteel As HostShape = cDoc.FindByName("Assembly1").Children.Last()
+        Assert.Empty(cSteel.Connectors)
+        Section(cSteel, "_HEA120").Size = {0.12, 0.114, 0.75}
+        Dim nUpdates As Integer = cSteel.UpdateCount
+
+        Call New SelreZo.SelreZo().UpdateCustomSteel(cSteel)
+
+        Assert.Equal("HEA120-0.75", cSteel.BOMPartNumber)
+        Assert.True(cSteel.UpdateCount > nUpdates)
+    End Sub
+
+    <Fact>
+    Public Sub WithDropBehaviourOneOnlyADropOnNothingOpensTheDialog()
+        SaveDefaults("HEA", "HEA100", "1")
+        SaveSetting("IronPROXT-CustomSteels", "Dialog", "DropBehavior", "1")
+        Dim cDoc As HostDoc = OpenScene()
+
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Assert.Empty(Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels))
+        Assert.Equal("HEA100-1", cDoc.FindByName("Assembly1").Children.Last().BOMPartNumber)
+
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, point:={0.5, 0, 0}))
+        OpenDialog().btnOk.PerformClick()
+        Assert.Equal(2, cDoc.AllElements().Where(Function(e) e.Name = "HEA100-1").Count())
+    End Sub
+
 End Class

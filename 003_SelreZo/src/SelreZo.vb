@@ -485,7 +485,7 @@ Public Class SelreZo
                ' the connectors are repositioned and the shape is updated.
                Me.setBOMInformations(m_objShapePart)
                'setBOMInformation method is already calling updateTaperReshape
-               UpdateConnectors()
+               If CType(m_cIZElement, IZConnectorMgr).GetConnectorsCount() >= 2 Then UpdateConnectors()
                m_objShapePart.update()
 
             End If
