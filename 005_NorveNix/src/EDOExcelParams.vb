@@ -53,7 +53,7 @@ Public Class EDOExcelParams
     ''' Id 100 is the one OnPopupMenu inserts. Ids only need to be unique within this object's own
     ''' menu entries.
     ''' </summary>
-    Public Sub OnMenuCommand(ByVal piElement As ICApiIronCAD.IZElement, ByVal lCommandID As Integer) Implements ICApiIronCAD.IZEDOSelectionCallback.OnMenuCommand
+    Public Sub OnMenuCommand(ByVal piElement As ICApiIronCAD.IZElement, ByVal lCommandID As Integer) Implements ICApiIronCAD.IZEDOSelectionCallback.OnMenuCommand, ICApiIronCAD.IZEDOInteractionCallback.OnMenuCommand
         Select Case lCommandID
             Case 100
                 Dim lCurrentProcessId As Integer = CInt(piElement.Application.GetProcessID)
@@ -76,7 +76,7 @@ Public Class EDOExcelParams
         End Select
     End Sub
 
-    Public Sub OnPopupMenu(ByVal piElement As ICApiIronCAD.IZElement, ByVal lHWND As Long, ByVal lClientX As Integer, ByVal lClientY As Integer, ByVal eSelType As ICApiIronCAD.eZSubSelectionType, ByVal piMenu As ICApiIronCAD.ZMenu, ByRef pvbOverride As Boolean) Implements ICApiIronCAD.IZEDOSelectionCallback.OnPopupMenu
+    Public Sub OnPopupMenu(ByVal piElement As ICApiIronCAD.IZElement, ByVal lHWND As Long, ByVal lClientX As Integer, ByVal lClientY As Integer, ByVal eSelType As ICApiIronCAD.eZSubSelectionType, ByVal piMenu As ICApiIronCAD.ZMenu, ByRef pvbOverride As Boolean) Implements ICApiIronCAD.IZEDOSelectionCallback.OnPopupMenu, ICApiIronCAD.IZEDOInteractionCallback.OnPopupMenu
         ' The entry is offered only when the whole shape is selected. Index -1 appends it after
         ' the existing items.
         If eSelType = eZSubSelectionType.Z_SELECT_SHAPE And eSelType <> eZSubSelectionType.Z_SELECT_CHILD_ATTACHMENTPT Then

@@ -151,7 +151,7 @@ Public Class EDOMoveCopy
 #End Region
 
 #Region "IZEDOSelectionCallback implementation"
-    Public Sub OnPopupMenu(ByVal piElement As ICApiIronCAD.IZElement, ByVal lHWND As Long, ByVal lClientX As Integer, ByVal lClientY As Integer, ByVal eSelType As ICApiIronCAD.eZSubSelectionType, ByVal piMenu As ICApiIronCAD.ZMenu, ByRef pvbOverride As Boolean) Implements ICApiIronCAD.IZEDOSelectionCallback.OnPopupMenu
+    Public Sub OnPopupMenu(ByVal piElement As ICApiIronCAD.IZElement, ByVal lHWND As Long, ByVal lClientX As Integer, ByVal lClientY As Integer, ByVal eSelType As ICApiIronCAD.eZSubSelectionType, ByVal piMenu As ICApiIronCAD.ZMenu, ByRef pvbOverride As Boolean) Implements ICApiIronCAD.IZEDOSelectionCallback.OnPopupMenu, ICApiIronCAD.IZEDOInteractionCallback.OnPopupMenu
         If eSelType = eZSubSelectionType.Z_SELECT_SHAPE And eSelType <> eZSubSelectionType.Z_SELECT_CHILD_ATTACHMENTPT Then
             If piElement.Type = eZElementType.Z_ELEMENT_ASSEMBLY Then
 
@@ -162,7 +162,7 @@ Public Class EDOMoveCopy
         End If
     End Sub
 
-    Public Sub OnMenuCommand(ByVal piElement As ICApiIronCAD.IZElement, ByVal lCommandID As Integer) Implements ICApiIronCAD.IZEDOSelectionCallback.OnMenuCommand
+    Public Sub OnMenuCommand(ByVal piElement As ICApiIronCAD.IZElement, ByVal lCommandID As Integer) Implements ICApiIronCAD.IZEDOSelectionCallback.OnMenuCommand, ICApiIronCAD.IZEDOInteractionCallback.OnMenuCommand
         Select Case lCommandID
             Case 100
                 Return

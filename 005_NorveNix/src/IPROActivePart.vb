@@ -296,7 +296,7 @@ Public Class IPROActivePart
         Dim arrParams As New ArrayList
 
         'Get all parameters in shape
-        GetParamsInShape((m_objShape), arrParams, False)
+        ParamUtils.GetParamsInShape((m_objShape), arrParams, False)
 
         'Get params whose notes are "Key"
         For index = 0 To arrParams.Count - 1
@@ -1155,7 +1155,7 @@ NothingFound:
 
         objActiveShape = objTShape.instanceshape
         'Get all parameters in shape
-        If GetParamsInShape(objActiveShape, arrParams, False) > 0 Then
+        If ParamUtils.GetParamsInShape(objActiveShape, arrParams, False) > 0 Then
             bRes = True
         End If
 

@@ -5,7 +5,7 @@ Imports Infragistics.Documents.Excel
 
 Public Class dlgAddExcelParams
 
-    Private m_cIPROAddExcelParams As IPROAddExcelParams
+    Private m_cIPROAddExcelParams As GARSAVIKAddExcelParams
 
     Private m_strExcelFileName As String
     ''' <summary>
@@ -44,7 +44,7 @@ Public Class dlgAddExcelParams
     ''' Must be set before OK is pressed. A value of another type fails the cast when it is
     ''' assigned.
     ''' </summary>
-    Public WriteOnly Property IPROAddExcelParams() As Object
+    Public WriteOnly Property GARSAVIKAddExcelParams() As Object
         Set(ByVal value As Object)
             m_cIPROAddExcelParams = value
         End Set

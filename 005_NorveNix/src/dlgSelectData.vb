@@ -515,6 +515,7 @@ Public Class dlgSelectData
                         Dim obj As Object = objShapes.Item(iIndex)
                         Dim nType As Integer = GetIPROHoleType(obj)
                         If nType > 0 Then
+#If PART024 Then
                             Select Case nType
                                 Case 1
                                     Dim hle As New Holes.HoleSimple
@@ -529,12 +530,15 @@ Public Class dlgSelectData
                                     Dim hlecd As New Holes.HoleCDrill
                                     hlecd.SetHoleByParameters(obj)
                             End Select
+#End If
                         End If
 
+#If PART015 Then
                         If isBossThread(obj) Then
                             Dim boss As New BossThread.PShape
                             boss.SetBossByParameters(obj)
                         End If
+#End If
                     Next
                 End If
             End If

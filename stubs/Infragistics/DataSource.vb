@@ -90,6 +90,13 @@ Namespace Infragistics.Win.UltraWinDataSource
             m_source.OnSchemaChanged()
         End Sub
 
+        Public Sub Remove(ByVal column As UltraDataColumn)
+            If column Is Nothing Then Return
+            m_items.Remove(column)
+            m_source.Table.Columns.Remove(column.Column)
+            m_source.OnSchemaChanged()
+        End Sub
+
         Public ReadOnly Property Count As Integer
             Get
                 Return m_items.Count
@@ -225,6 +232,15 @@ Namespace Infragistics.Win.UltraWinDataSource
             m_items.Clear()
             m_source.Table.Rows.Clear()
         End Sub
+
+        ''' <summary>A new empty row at the given index.</summary>
+        Public Function Insert(ByVal index As Integer) As UltraDataRow
+            Dim dr As DataRow = m_source.Table.NewRow()
+            Dim r As New UltraDataRow(dr)
+            m_items.Insert(index, r)
+            m_source.Table.Rows.InsertAt(dr, index)
+            Return r
+        End Function
 
         Public Sub Remove(ByVal row As UltraDataRow)
             m_items.Remove(row)

@@ -147,6 +147,9 @@ Namespace Infragistics.Win.UltraWinGrid
         PrevRow
         FirstRowInGrid
         LastRowInGrid
+        Undo
+        Redo
+        DeleteCells
     End Enum
 
     Public Enum ViewStyleBand
@@ -1111,6 +1114,13 @@ Namespace Infragistics.Win.UltraWinGrid
             End Get
         End Property
 
+        ''' <summary>The header of a selected column.</summary>
+        Default Public ReadOnly Property Item(ByVal index As Integer) As ColumnHeader
+            Get
+                Return m_grid.ColumnOf(m_grid.SelectedColumns(index)).Header
+            End Get
+        End Property
+
         Public Sub Clear()
             For Each c As DataGridViewColumn In m_grid.SelectedColumns
                 c.Selected = False
@@ -1527,10 +1537,37 @@ Namespace Infragistics.Win.UltraWinGrid
                     If d IsNot Nothing Then Clipboard.SetDataObject(d) : done = True
                 Case UltraGridAction.Paste
                     done = PasteFromClipboard()
+                Case UltraGridAction.Cut
+                    Dim d As DataObject = GetClipboardContent()
+                    If d IsNot Nothing Then Clipboard.SetDataObject(d) : done = ClearSelectedCells()
+                Case UltraGridAction.DeleteCells
+                    done = ClearSelectedCells()
             End Select
             RaiseEvent AfterPerformAction(Me, New AfterUltraGridPerformActionEventArgs(action))
             Return done
         End Function
+
+        ''' <summary>Empties the selected cells (the active one without a selection) that may be edited.</summary>
+        Private Function ClearSelectedCells() As Boolean
+            Dim cells As New List(Of DataGridViewCell)
+            For Each c As DataGridViewCell In SelectedCells
+                cells.Add(c)
+            Next
+            If cells.Count = 0 AndAlso CurrentCell IsNot Nothing Then cells.Add(CurrentCell)
+            If IsCurrentCellInEditMode Then EndEdit()
+            Dim done As Boolean = False
+            For Each c In cells
+                If c.ReadOnly Then Continue For
+                c.Value = DBNull.Value
+                done = True
+            Next
+            Return done
+        End Function
+
+        ''' <summary>Ends the edit of the active cell: its value goes to the data source.</summary>
+        Public Sub UpdateData()
+            If IsCurrentCellInEditMode Then EndEdit()
+        End Sub
 
         Private Function MoveTo(ByVal cur As DataGridViewCell, ByVal dRow As Integer, ByVal dCol As Integer) As Boolean
             If cur Is Nothing Then Return False

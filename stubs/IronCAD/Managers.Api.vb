@@ -107,13 +107,21 @@ Public Class HostAttributeSetApi
         m_doc = doc
     End Sub
 
+    Public ReadOnly Property Doc As HostDoc
+        Get
+            Return m_doc
+        End Get
+    End Property
+
     Public Sub Add(name As String, value As Object, Optional isSet As Boolean = False) Implements IZAttributeSet.Add
         Dim a As HostProp = Data.Items.FirstOrDefault(Function(x) x.Name = name)
         If a Is Nothing Then
-            Data.Items.Add(New HostProp With {.Name = name, .Value = value})
+            a = New HostProp With {.Name = name, .Value = value}
+            Data.Items.Add(a)
         Else
             a.Value = value
         End If
+        If isSet AndAlso a.SubSet Is Nothing Then a.SubSet = New HostAttributeSet With {.Name = name}
         If m_doc IsNot Nothing Then m_doc.Modified = True
     End Sub
 
@@ -174,8 +182,10 @@ Public Class HostAttribute
         End Set
     End Property
 
+    ''' <summary>The attribute's own set when it was added as a set, else the set holding it.</summary>
     Public ReadOnly Property AttributeSet As IZAttributeSet Implements IZAttribute.AttributeSet
         Get
+            If m_a.SubSet IsNot Nothing Then Return New HostAttributeSetApi(m_a.SubSet, m_set.Doc)
             Return m_set
         End Get
     End Property

@@ -90,11 +90,7 @@ Public Module SceneFile
                 Case "component"
                     ReadComponent(e, s)
                 Case "attributes"
-                    Dim a As New HostAttributeSet With {.Name = Attr(e, "name")}
-                    For Each i In e.Elements("attribute")
-                        a.Items.Add(New HostProp With {.Name = Attr(i, "name"), .Value = ReadValue(i), .PropType = CInt(Dbl(i, "type", 0))})
-                    Next
-                    s.AttributeSets.Add(a)
+                    s.AttributeSets.Add(ReadAttributeSet(e))
                 Case "property"
                     s.CustomProps.Add(New HostProp With {.Name = Attr(e, "name"), .Value = ReadValue(e), .PropType = CInt(Dbl(e, "type", 0))})
                 Case "parameter"
@@ -207,14 +203,7 @@ Public Module SceneFile
             x.Add(WriteComponent(c))
         Next
         For Each a In s.AttributeSets
-            Dim xa As New XElement("attributes", New XAttribute("name", a.Name))
-            For Each i In a.Items
-                Dim xi As New XElement("attribute", New XAttribute("name", i.Name))
-                WriteValue(xi, i.Value)
-                If i.PropType <> 0 Then xi.Add(New XAttribute("type", i.PropType))
-                xa.Add(xi)
-            Next
-            x.Add(xa)
+            x.Add(WriteAttributeSet(a))
         Next
         For Each p In s.CustomProps
             Dim xp As New XElement("property", New XAttribute("name", p.Name))
@@ -284,6 +273,29 @@ Public Module SceneFile
     ' ---- values ----------------------------------------------------------------------------------
 
     ''' <summary>A value with its type: t="s" string, "i" integer, "b" boolean, none a number, absent Nothing.</summary>
+    ''' <summary>An attribute set; an attribute added as a set holds its own set inside.</summary>
+    Private Function ReadAttributeSet(e As XElement) As HostAttributeSet
+        Dim a As New HostAttributeSet With {.Name = Attr(e, "name")}
+        For Each i In e.Elements("attribute")
+            Dim p As New HostProp With {.Name = Attr(i, "name"), .Value = ReadValue(i), .PropType = CInt(Dbl(i, "type", 0))}
+            If i.Element("attributes") IsNot Nothing Then p.SubSet = ReadAttributeSet(i.Element("attributes"))
+            a.Items.Add(p)
+        Next
+        Return a
+    End Function
+
+    Private Function WriteAttributeSet(a As HostAttributeSet) As XElement
+        Dim xa As New XElement("attributes", New XAttribute("name", a.Name))
+        For Each i In a.Items
+            Dim xi As New XElement("attribute", New XAttribute("name", i.Name))
+            WriteValue(xi, i.Value)
+            If i.PropType <> 0 Then xi.Add(New XAttribute("type", i.PropType))
+            If i.SubSet IsNot Nothing Then xi.Add(WriteAttributeSet(i.SubSet))
+            xa.Add(xi)
+        Next
+        Return xa
+    End Function
+
     Private Sub WriteValue(x As XElement, v As Object, Optional name As String = "value")
         If v Is Nothing Then Return
         Dim t As String = Nothing
@@ -296,6 +308,8 @@ Public Module SceneFile
             t = "i" : s = Convert.ToInt64(v).ToString(Inv)
         ElseIf TypeOf v Is Double OrElse TypeOf v Is Single OrElse TypeOf v Is Decimal Then
             s = Num(Convert.ToDouble(v))
+        ElseIf TypeOf v Is Byte() Then
+            t = "y" : s = Convert.ToBase64String(CType(v, Byte()))
         Else
             t = "s" : s = Convert.ToString(v, Inv)
         End If
@@ -310,6 +324,7 @@ Public Module SceneFile
             Case "s" : Return s
             Case "b" : Return s = "true"
             Case "i" : Return CInt(Long.Parse(s, Inv))
+            Case "y" : Return Convert.FromBase64String(s)
             Case Else : Return Double.Parse(s, Inv)
         End Select
     End Function

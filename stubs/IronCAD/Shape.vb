@@ -310,6 +310,8 @@ Public Class HostProp
     Public Property Name As String
     Public Property Value As Object
     Public Property PropType As Integer
+    ''' <summary>The attribute's own set (added as a set: IZAttributeSet.Add with vbIsSet).</summary>
+    Public Property SubSet As HostAttributeSet
 End Class
 
 Public Class HostAttributeSet

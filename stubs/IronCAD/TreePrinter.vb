@@ -62,7 +62,7 @@ Public Module TreePrinter
             PrintComponent(c, w, i2)
         Next
         For Each a2 In s.AttributeSets
-            w.WriteLine(i2 & "attributes " & a2.Name & ": " & String.Join(", ", a2.Items.Select(Function(x) x.Name & "=" & Show(x.Value))))
+            w.WriteLine(i2 & "attributes " & a2.Name & ": " & ShowSet(a2))
         Next
         For Each pr In s.CustomProps
             w.WriteLine(i2 & "property " & pr.Name & " = " & Show(pr.Value))
@@ -113,10 +113,16 @@ Public Module TreePrinter
         Return String.Join(",", a.Select(Function(d) Fn(d)))
     End Function
 
+    ''' <summary>The attributes of a set; one added as a set shows its own set in braces.</summary>
+    Private Function ShowSet(a As HostAttributeSet) As String
+        Return String.Join(", ", a.Items.Select(Function(x) x.Name & "=" & Show(x.Value) & If(x.SubSet Is Nothing, "", " {" & ShowSet(x.SubSet) & "}")))
+    End Function
+
     Private Function Show(v As Object) As String
         If v Is Nothing Then Return "(none)"
         If TypeOf v Is Double Then Return Fn(CDbl(v))
         If TypeOf v Is String Then Return """" & CStr(v) & """"
+        If TypeOf v Is Byte() Then Return CType(v, Byte()).Length & " bytes"
         Return Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)
     End Function
 
