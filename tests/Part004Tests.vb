@@ -343,4 +343,48 @@ Public Class Part004Tests
         Assert.Equal(0.03, CDbl(Shape(cDoc, "Cylinder").Params.Single(Function(p) p.Name = "Dia").Value), 6)
     End Sub
 
+    <Fact>
+    Public Sub SuppressedManagerListsTheSuppressedPartsAndUnsuppressesTheChosenOne()
+        Dim cDoc As HostDoc = OpenScene()
+        Shape(cDoc, "Plate").Suppressed = True
+        Shape(cDoc, "Nut").Suppressed = True
+        Call New LorraRia.ShapeUtils().StartManageSuppressed(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgMgrSuppressed)()
+        Dim cNodes = dlg.TreeSuppressed.Nodes(0).Nodes
+        Assert.Equal({"Plate", "Nut"}, Enumerable.Range(0, cNodes.Count).Select(Function(i) cNodes(i).Text).ToArray())
+        cNodes(1).Selected = True
+        dlg.btnUnSuppress.PerformClick()
+        Assert.False(Shape(cDoc, "Nut").Suppressed)
+        Assert.True(Shape(cDoc, "Plate").Suppressed)
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SuppressedManagerWithNothingSuppressedSaysSoAndCloses()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim texts = Messages(Sub() Call New LorraRia.ShapeUtils().StartManageSuppressed(HostHook.Drop(cDoc)))
+        Assert.Equal({"The scene holds no suppressed part."}, texts)
+        Assert.Empty(Application.OpenForms.OfType(Of LorraRia.dlgMgrSuppressed)().Where(Function(f) f.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationByCustomPropertiesShowsThePartsWhoseValuesMatch()
+        Dim cDoc As HostDoc = OpenScene()
+        For Each kv In {({"Plate", "Acme"}), ({"Nut", "acme ltd"}), ({"Shaft", "Other"})}
+            Shape(cDoc, kv(0)).CustomProps.Add(New HostProp With {.Name = "Supplier", .Value = kv(1)})
+        Next
+        Call New LorraRia.ShapeUtils().StartConfigUsingCustoms(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgConfigUsingCustoms)()
+        dlg.GridSearch.Rows(0).Cells(1).Value = "supp"
+        dlg.GridSearch.Rows(0).Cells(2).Value = "ACME"
+        dlg.btnOk.PerformClick()
+        Assert.Equal("Enter a configuration name.", dlg.StatusLabel.Text)
+        dlg.txtConfigName.Text = "Acme parts"
+        dlg.btnOk.PerformClick()
+        Assert.True(dlg.IsDisposed)
+        Dim cConfig As HostConfig = cDoc.Configurations.Single(Function(c) c.Name = "Acme parts")
+        Assert.Equal({3, 8}, cConfig.SuppressedIds.OrderBy(Function(i) i).ToArray())
+        Assert.False(cDoc.AllElements().Any(Function(e) e.Suppressed))
+    End Sub
+
 End Class

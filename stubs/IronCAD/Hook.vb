@@ -41,6 +41,13 @@ Public Class HostHook
         End Get
     End Property
 
+    ''' <summary>The window of the scene dropped on (the host's main window).</summary>
+    Public ReadOnly Property hwnd As Integer
+        Get
+            Return App.hwnd
+        End Get
+    End Property
+
     Public ReadOnly Property Page As HostDoc
         Get
             Return Doc
