@@ -562,7 +562,7 @@ Module DataUtils
 
         Try
             Dim regEtr As Microsoft.Win32.RegistryKey
-            regEtr = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Fasteners\\")
+            regEtr = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
 
             If regEtr IsNot Nothing Then
                 Dim ik As Integer = 0

@@ -99,7 +99,7 @@ Module Utils
         Dim folder As String = ""
         Dim iniFolder As String = Nothing
         ' prendo il path delle preferenze
-        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Bearings\\")
+        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
         If Not (rKey Is Nothing) Then
             ' prendo la cartella dati della libraria corrente
             iniFolder = rKey.GetValue("Norme Dir#" & iIDNorma)
@@ -118,7 +118,7 @@ Module Utils
         Dim folder As String = ""
         Dim iniFolder As String = ""
         ' prendo il path delle preferenze
-        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Bearings\\")
+        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
         If Not (rKey Is Nothing) Then
             ' prendo la cartella dati della libraria corrente
             iniFolder = rKey.GetValue("Data#" & iIDFamily)
@@ -158,7 +158,7 @@ Module Utils
         Dim folder As String = ""
         Dim iniFile As String = ""
         ' prendo il path delle preferenze
-        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Bearings\\")
+        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
         If Not (rKey Is Nothing) Then
             ' prendo il file Ini della libraria corrente
             iniFile = rKey.GetValue("File INI#" & iIDFamily)

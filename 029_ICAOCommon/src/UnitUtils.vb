@@ -141,11 +141,12 @@ Public Class UnitUtils
         Document = 10
         eICUnitDocument = 10
         DefaultUnit = 10
-        ICModelUnits = 10
-        icModelUnitsNoScale = 10
         Length = 10
 
-        ' IronCAD's system length unit (metres), the unit of its API
+        ' IronCAD's system length unit (metres), the unit of its API and of its model (010, 024
+        ' give shape positions and sizes in model units)
+        ICModelUnits = 11
+        icModelUnitsNoScale = 11
         UNIT_SYSTEM_LENGTH_UNITS = 11
         UNIT_IRONCADSCENEUNITS = 11
         ICUnitSystemUnit = 11
