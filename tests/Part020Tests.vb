@@ -26,6 +26,7 @@ Public Class Part020Tests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        SaveSetting("IronPROXT-IPROExplorer", "Dialog", "FavouritesDir", "")
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next

@@ -134,7 +134,7 @@ Public Class dlgExplorer
         oSubitemColumns.DataType = GetType(String)
 
         oSubitemColumns = lvwFiles.SubItemColumns.Add(My.Resources.SN_LASTDATE)
-        oSubitemColumns.Text = My.Resources.SN_FILETYPE
+        oSubitemColumns.Text = My.Resources.SN_LASTDATE
         oSubitemColumns.DataType = GetType(Date)
         oSubitemColumns.Format = DateFormat
 
