@@ -387,4 +387,52 @@ Public Class Part004Tests
         Assert.False(cDoc.AllElements().Any(Function(e) e.Suppressed))
     End Sub
 
+    ''' <summary>What the public drop sets before its licence check: the fields it keeps from the hook.</summary>
+    Private Shared Function WithFields(Of T)(ByVal obj As T, ParamArray fields() As Object) As T
+        For i As Integer = 0 To fields.Length - 1 Step 2
+            GetType(T).GetField(CStr(fields(i)), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(obj, fields(i + 1))
+        Next
+        Return obj
+    End Function
+
+    Private Shared Function Hidden(ByVal cDoc As HostDoc) As String()
+        Return cDoc.AllElements().Where(Function(e) e.Hidden AndAlso (e.Kind = "part" OrElse e.Kind = "assembly")).Select(Function(e) e.Name).OrderBy(Function(n) n).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub VisibilityLeftDropIsolatesTheHitPartAndAnEmptyDropStepsBack()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cVis = WithFields(New LorraRia.IPROSetVisibility(), "m_cIZBaseApp", AppOf(HostHook.Drop(cDoc)))
+        cVis.SetVisibilityOfDrop(HostHook.Drop(cDoc, "Shaft"))
+        Assert.Equal({"Nut", "Pin", "Plate", "Sub"}, Hidden(cDoc))
+        Assert.Equal({"Shaft"}, cDoc.Selection.Select(Function(e) e.Name).ToArray())
+        ' With Alt the selection itself is hidden.
+        Dim cAltHook As HostHook = HostHook.Drop(cDoc)
+        cAltHook.AltPressed = True
+        cVis.SetVisibilityOfDrop(cAltHook)
+        Assert.Contains("Shaft", Hidden(cDoc))
+
+        cDoc.Selection.Clear()
+        cVis.SetVisibilityOfDrop(HostHook.Drop(cDoc))
+        Assert.Equal({"Nut", "Pin", "Plate", "Sub"}, Hidden(cDoc))
+        cVis.SetVisibilityOfDrop(HostHook.Drop(cDoc))
+        Assert.Equal(New String() {}, Hidden(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub VisibilityStatesAreSavedAndAppliedFromTheList()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cVis = WithFields(New LorraRia.IPROSetVisibility(), "m_cIZBaseApp", AppOf(HostHook.Drop(cDoc)))
+        Shape(cDoc, "Shaft").Hidden = True
+        cVis.SetVisibilityOfDrop(HostHook.Drop(cDoc, right:=True))
+        Dim dlg = OpenForm(Of LorraRia.dlgVisibilityList)()
+        dlg.btnSaveNewState.PerformClick()
+        Assert.Equal({"State 0"}, dlg.LVStatusVisibility.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        Shape(cDoc, "Shaft").Hidden = False
+        dlg.LVStatusVisibility.Items(0).Selected = True
+        GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg.LVStatusVisibility, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+        Assert.Equal({"Shaft"}, Hidden(cDoc))
+        dlg.Close()
+    End Sub
+
 End Class

@@ -150,10 +150,12 @@ Partial Public Class HostDoc
         Return New HostArray(hits.Select(Function(h) CObj(New HostRayResult(h))))
     End Function
 
+    ''' <summary>Hides the selection; hidden elements leave the selection.</summary>
     Private Sub ZHideSelected() Implements IZSceneDocUtility.HideSelected
         For Each s In Selection
             s.Hidden = True
         Next
+        Selection.Clear()
         Modified = True
     End Sub
 
@@ -314,6 +316,7 @@ Public Class HostSelectionMgr
         For Each s In m_doc.Selection
             s.Hidden = True
         Next
+        m_doc.Selection.Clear()
         m_doc.Modified = True
     End Sub
 
