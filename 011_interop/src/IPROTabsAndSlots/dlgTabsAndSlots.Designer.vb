@@ -1,0 +1,160 @@
+Namespace IPROTabsAndSlots
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class dlgTabsAndSlots
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lvTabs = New Infragistics.Win.UltraWinListView.UltraListView()
+        Me.cmbMode = New System.Windows.Forms.ComboBox()
+        Me.txtCopies = New System.Windows.Forms.NumericUpDown()
+        Me.txtDistance = New System.Windows.Forms.TextBox()
+        Me.txtStartOffset = New System.Windows.Forms.TextBox()
+        Me.txtEndOffset = New System.Windows.Forms.TextBox()
+        Me.txtTabLength = New System.Windows.Forms.TextBox()
+        Me.txtTabHeight = New System.Windows.Forms.TextBox()
+        Me.txtHeightReduction = New System.Windows.Forms.TextBox()
+        Me.cmbCustomStart = New System.Windows.Forms.ComboBox()
+        Me.txtCustomDistances = New System.Windows.Forms.TextBox()
+        Me.chkInvert = New System.Windows.Forms.CheckBox()
+        Me.chkApplySlots = New System.Windows.Forms.CheckBox()
+        Me.lblEdgeLength = New System.Windows.Forms.Label()
+        Me.lblCalc = New System.Windows.Forms.Label()
+        Me.btnApply = New System.Windows.Forms.Button()
+        Me.btnOK = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        CType(Me.txtCopies, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'lvTabs
+        '
+        Me.lvTabs.Location = New System.Drawing.Point(12, 12)
+        Me.lvTabs.Name = "lvTabs"
+        Me.lvTabs.Size = New System.Drawing.Size(200, 300)
+        Me.lvTabs.MultiSelect = False
+        '
+        'cmbMode
+        '
+        Me.cmbMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbMode.Items.AddRange(New Object() {"Fixed number", "Fixed distance", "Distance with fixed number", "Centred", "Centred and stretched", "Custom positions"})
+        Me.cmbMode.Location = New System.Drawing.Point(230, 12)
+        Me.cmbMode.Name = "cmbMode"
+        Me.cmbMode.Size = New System.Drawing.Size(200, 21)
+        '
+        'txtCopies
+        '
+        Me.txtCopies.Location = New System.Drawing.Point(230, 42)
+        Me.txtCopies.Minimum = 1
+        Me.txtCopies.Maximum = 1000
+        Me.txtCopies.Value = 2
+        Me.txtCopies.Name = "txtCopies"
+        Me.txtCopies.Size = New System.Drawing.Size(90, 20)
+        '
+        'text boxes
+        '
+        Me.txtDistance.Location = New System.Drawing.Point(340, 42)
+        Me.txtDistance.Name = "txtDistance"
+        Me.txtDistance.Size = New System.Drawing.Size(90, 20)
+        Me.txtStartOffset.Location = New System.Drawing.Point(230, 72)
+        Me.txtStartOffset.Name = "txtStartOffset"
+        Me.txtStartOffset.Size = New System.Drawing.Size(90, 20)
+        Me.txtEndOffset.Location = New System.Drawing.Point(340, 72)
+        Me.txtEndOffset.Name = "txtEndOffset"
+        Me.txtEndOffset.Size = New System.Drawing.Size(90, 20)
+        Me.txtTabLength.Location = New System.Drawing.Point(230, 102)
+        Me.txtTabLength.Name = "txtTabLength"
+        Me.txtTabLength.Size = New System.Drawing.Size(90, 20)
+        Me.txtTabHeight.Location = New System.Drawing.Point(340, 102)
+        Me.txtTabHeight.Name = "txtTabHeight"
+        Me.txtTabHeight.Size = New System.Drawing.Size(90, 20)
+        Me.txtHeightReduction.Location = New System.Drawing.Point(230, 132)
+        Me.txtHeightReduction.Name = "txtHeightReduction"
+        Me.txtHeightReduction.Size = New System.Drawing.Size(90, 20)
+        Me.cmbCustomStart.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbCustomStart.Items.AddRange(New Object() {"From start", "From centre", "From end"})
+        Me.cmbCustomStart.Location = New System.Drawing.Point(230, 162)
+        Me.cmbCustomStart.Name = "cmbCustomStart"
+        Me.cmbCustomStart.Size = New System.Drawing.Size(90, 21)
+        Me.txtCustomDistances.Location = New System.Drawing.Point(340, 162)
+        Me.txtCustomDistances.Name = "txtCustomDistances"
+        Me.txtCustomDistances.Size = New System.Drawing.Size(90, 20)
+        Me.chkInvert.Location = New System.Drawing.Point(230, 192)
+        Me.chkInvert.Name = "chkInvert"
+        Me.chkInvert.Size = New System.Drawing.Size(200, 20)
+        Me.chkInvert.Text = "Invert direction"
+        Me.chkApplySlots.Location = New System.Drawing.Point(230, 216)
+        Me.chkApplySlots.Name = "chkApplySlots"
+        Me.chkApplySlots.Size = New System.Drawing.Size(200, 20)
+        Me.chkApplySlots.Text = "Apply slots"
+        Me.chkApplySlots.Checked = True
+        Me.lblEdgeLength.Location = New System.Drawing.Point(230, 242)
+        Me.lblEdgeLength.Name = "lblEdgeLength"
+        Me.lblEdgeLength.Size = New System.Drawing.Size(200, 20)
+        Me.lblCalc.Location = New System.Drawing.Point(230, 266)
+        Me.lblCalc.Name = "lblCalc"
+        Me.lblCalc.Size = New System.Drawing.Size(200, 40)
+        '
+        'buttons
+        '
+        Me.btnApply.Location = New System.Drawing.Point(190, 320)
+        Me.btnApply.Name = "btnApply"
+        Me.btnApply.Size = New System.Drawing.Size(75, 23)
+        Me.btnApply.Text = "Apply"
+        Me.btnOK.Location = New System.Drawing.Point(275, 320)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(75, 23)
+        Me.btnOK.Text = "OK"
+        Me.btnCancel.Location = New System.Drawing.Point(360, 320)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(75, 23)
+        Me.btnCancel.Text = "Cancel"
+        '
+        'dlgTabsAndSlots
+        '
+        Me.ClientSize = New System.Drawing.Size(450, 355)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lvTabs, Me.cmbMode, Me.txtCopies, Me.txtDistance, Me.txtStartOffset, Me.txtEndOffset, Me.txtTabLength, Me.txtTabHeight, Me.txtHeightReduction, Me.cmbCustomStart, Me.txtCustomDistances, Me.chkInvert, Me.chkApplySlots, Me.lblEdgeLength, Me.lblCalc, Me.btnApply, Me.btnOK, Me.btnCancel})
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "dlgTabsAndSlots"
+        Me.ShowInTaskbar = False
+        Me.Text = "Tabs and Slots"
+        CType(Me.txtCopies, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Friend WithEvents lvTabs As Infragistics.Win.UltraWinListView.UltraListView
+    Friend WithEvents cmbMode As System.Windows.Forms.ComboBox
+    Friend WithEvents txtCopies As System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtDistance As System.Windows.Forms.TextBox
+    Friend WithEvents txtStartOffset As System.Windows.Forms.TextBox
+    Friend WithEvents txtEndOffset As System.Windows.Forms.TextBox
+    Friend WithEvents txtTabLength As System.Windows.Forms.TextBox
+    Friend WithEvents txtTabHeight As System.Windows.Forms.TextBox
+    Friend WithEvents txtHeightReduction As System.Windows.Forms.TextBox
+    Friend WithEvents cmbCustomStart As System.Windows.Forms.ComboBox
+    Friend WithEvents txtCustomDistances As System.Windows.Forms.TextBox
+    Friend WithEvents chkInvert As System.Windows.Forms.CheckBox
+    Friend WithEvents chkApplySlots As System.Windows.Forms.CheckBox
+    Friend WithEvents lblEdgeLength As System.Windows.Forms.Label
+    Friend WithEvents lblCalc As System.Windows.Forms.Label
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents btnOK As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+
+End Class
+End Namespace
