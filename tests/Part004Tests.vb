@@ -435,4 +435,55 @@ Public Class Part004Tests
         dlg.Close()
     End Sub
 
+    ''' <summary>The scene with every part solid (1.0, as the transparency tool counts).</summary>
+    Private Shared Function SolidScene() As HostDoc
+        Dim cDoc As HostDoc = OpenScene()
+        For Each n In {"Plate", "Shaft", "Pin", "Nut"}
+            Shape(cDoc, n).Finish.Transparency = 1
+        Next
+        Return cDoc
+    End Function
+
+    Private Shared Function Transparencies(ByVal cDoc As HostDoc) As Double()
+        Return {"Plate", "Shaft", "Pin", "Nut"}.Select(Function(n) Shape(cDoc, n).Finish.Transparency).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub TransparencyLeavesTheHitPartSolidAndAnEmptyDropRestoresAll()
+        Dim cDoc As HostDoc = SolidScene()
+        Shape(cDoc, "Nut").Finish.Transparency = 0.5
+        Dim cTransp As New LorraRia.SetTransparency(AppOf(HostHook.Drop(cDoc)))
+        cTransp.OnDragDropSetTransparencyState(HostHook.Drop(cDoc, "Shaft"))
+        Assert.Equal({0.3, 1, 0.3, 0.3}, Transparencies(cDoc))
+        cDoc.Selection.Clear()
+        cTransp.OnDragDropSetTransparencyState(HostHook.Drop(cDoc))
+        Assert.Equal({1, 1, 1, 0.5}, Transparencies(cDoc))
+        Assert.Empty(cDoc.AllElements().SelectMany(Function(e) e.AttributeSets))
+    End Sub
+
+    <Fact>
+    Public Sub TransparencyStatesAreSavedAndAppliedFromTheList()
+        Dim cDoc As HostDoc = SolidScene()
+        Dim cTransp As New LorraRia.SetTransparency(AppOf(HostHook.Drop(cDoc)))
+        cTransp.OnDragDropSetTransparencyState(HostHook.Drop(cDoc, right:=True))
+        Dim dlg = OpenForm(Of LorraRia.dlgTransparencyList)()
+        ' Opening the list makes every part transparent; the selection is made solid and saved.
+        Assert.Equal({0.3, 0.3, 0.3, 0.3}, Transparencies(cDoc))
+        SelectNames(cDoc, "Pin")
+        dlg.btnSetSolid.PerformClick()
+        dlg.btnSaveNewState.PerformClick()
+        Assert.Equal({"State 0"}, dlg.LVStatusVisibility.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        dlg.Close()
+        cDoc.Selection.Clear()
+        cTransp.OnDragDropSetTransparencyState(HostHook.Drop(cDoc))
+        Assert.Equal({1, 1, 1, 1}, Transparencies(cDoc))
+
+        cTransp.OnDragDropSetTransparencyState(HostHook.Drop(cDoc, right:=True))
+        dlg = OpenForm(Of LorraRia.dlgTransparencyList)()
+        dlg.LVStatusVisibility.Items(0).Selected = True
+        GetType(Control).GetMethod("OnMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg.LVStatusVisibility, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+        Assert.Equal({0.3, 0.3, 1, 0.3}, Transparencies(cDoc))
+        dlg.Close()
+    End Sub
+
 End Class
