@@ -210,7 +210,7 @@ Imports IPROMain
 			' The path is the temp folder, then the document file name, then a random name, then
 			' ".jpg". The random part keeps repeated captures of the same document from reusing
 			' one file.
-			Dim strVal As String = strTmp & "\" & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strRandomName & ".jpg"
+			Dim strVal As String = System.IO.Path.Combine(strTmp, System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strRandomName & ".jpg")
 
 			'delete the file, the file should'nt be there, but just in can be...
 			If My.Computer.FileSystem.FileExists(strVal) Then
@@ -296,7 +296,7 @@ Imports IPROMain
             Dim strTmp As String = My.Computer.FileSystem.SpecialDirectories.Temp
             'https://msdn.microsoft.com/en-us/library/system.io.path.getrandomfilename(v=vs.110).aspx
             Dim strRandomName As String = System.IO.Path.GetRandomFileName()
-            Dim strVal As String = strTmp & "\" & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strRandomName & ".jpg"
+            Dim strVal As String = System.IO.Path.Combine(strTmp, System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strRandomName & ".jpg")
 
             'delete the file, the file should'nt be there, but just in can be...
             If My.Computer.FileSystem.FileExists(strVal) Then
@@ -663,7 +663,7 @@ Imports IPROMain
 
 				'https://msdn.microsoft.com/en-us/library/system.io.path.getrandomfilename(v=vs.110).aspx
 				Dim strRandomName As String = System.IO.Path.GetRandomFileName()
-				Dim strFileName As String = strTmp + "\" & strRandomName & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name).Replace(".ics", ".jpg")
+				Dim strFileName As String = System.IO.Path.Combine(strTmp, strRandomName & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name).Replace(".ics", ".jpg"))
 				m_cPictureBox.Image.Save(strFileName)
 
 				' The path is quoted so a folder with spaces stays a single argument. The host
@@ -968,7 +968,7 @@ Imports IPROMain
 			Dim img As New Bitmap(m_cPictureBox.Image, m_cPictureBox.Width, m_cPictureBox.Height)
 
 			'This will be the cropped image;
-			Dim bmp As New Bitmap(m_cPictureBox.Width, m_cPictureBox.Height)
+			Dim bmp As New Bitmap(cropWidth, cropHeight)
 			Dim g As Graphics = Graphics.FromImage(bmp)
 
 			g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic

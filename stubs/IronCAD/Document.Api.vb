@@ -120,7 +120,7 @@ Partial Public Class HostDoc
                 hidden.Add(CInt(i))
             Next
         End If
-        WriteOutput(file, "image " & format.ToString() & " " & w & "x" & h, AllElements().Where(Function(e) Not e.Hidden AndAlso Not hidden.Contains(e.Id)))
+        WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, AllElements().Where(Function(e) Not e.Hidden AndAlso Not hidden.Contains(e.Id)))
     End Sub
 
     Private Sub ZRedraw() Implements IZSceneDoc.Redraw
@@ -554,7 +554,7 @@ Public Class HostWindow
     End Sub
 
     Public Sub ExportImage(file As String, format As eZImageFormat, w As Integer, h As Integer) Implements IZPane.ExportImage
-        m_doc.WriteOutput(file, "image " & format.ToString() & " " & w & "x" & h, m_doc.AllElements().Where(Function(e) Not e.Hidden))
+        m_doc.WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, m_doc.AllElements().Where(Function(e) Not e.Hidden))
     End Sub
 
     Public Sub GetViewExtents(ByRef w As Double, ByRef h As Double) Implements IZRender.GetViewExtents

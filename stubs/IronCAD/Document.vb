@@ -95,6 +95,42 @@ Partial Public Class HostDoc
         Outputs.Add(what & " -> " & file)
     End Sub
 
+    ''' <summary>
+    ''' An image export: a w x h picture (a JPEG, or PNG/BMP by the file's extension) of the export's
+    ''' listing and of each element as a coloured box with its name (Outputs names them).
+    ''' </summary>
+    Public Sub WriteImage(file As String, what As String, w As Integer, h As Integer, Optional elements As IEnumerable(Of HostShape) = Nothing)
+        If w <= 0 OrElse w > 4096 Then w = 640
+        If h <= 0 OrElse h > 4096 Then h = 480
+        Dim shown As List(Of HostShape) = If(elements, Enumerable.Empty(Of HostShape)()).ToList()
+        Dim colours() As Drawing.Color = {Drawing.Color.SteelBlue, Drawing.Color.IndianRed, Drawing.Color.SeaGreen, Drawing.Color.Goldenrod}
+        Using b As New Drawing.Bitmap(w, h), g As Drawing.Graphics = Drawing.Graphics.FromImage(b), f As New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 10)
+            g.Clear(Drawing.Color.White)
+            g.DrawString(what & " - " & If(Path <> "", Path, Name), f, Drawing.Brushes.Black, 4, 4)
+            Dim i As Integer = 0
+            Dim bw As Integer = Math.Max(20, (w - 8) \ 4 - 8)
+            For Each e In shown
+                Dim x As Integer = 8 + (i Mod 4) * (bw + 8), y As Integer = 28 + (i \ 4) * 56
+                Using br As New Drawing.SolidBrush(colours(i Mod colours.Length))
+                    g.FillRectangle(br, x, y, bw, 48)
+                End Using
+                g.DrawString(e.Name, f, Drawing.Brushes.White, x + 2, y + 2)
+                i += 1
+            Next
+            Dim dir As String = IO.Path.GetDirectoryName(file)
+            If dir <> "" AndAlso Not IO.Directory.Exists(dir) Then IO.Directory.CreateDirectory(dir)
+            ' through a stream: System.Drawing's own file calls would take a backslash literally
+            Using fs As New IO.FileStream(file, IO.FileMode.Create)
+                Select Case IO.Path.GetExtension(file).ToLowerInvariant()
+                    Case ".png" : b.Save(fs, Drawing.Imaging.ImageFormat.Png)
+                    Case ".bmp" : b.Save(fs, Drawing.Imaging.ImageFormat.Bmp)
+                    Case Else : b.Save(fs, Drawing.Imaging.ImageFormat.Jpeg)
+                End Select
+            End Using
+        End Using
+        Outputs.Add(what & " -> " & file & If(shown.Count > 0, ": " & String.Join(", ", shown.Select(Function(e) e.Name)), ""))
+    End Sub
+
     ' ---- the old automation API's page ---------------------------------------------------------
 
     Public ReadOnly Property Application As HostApp

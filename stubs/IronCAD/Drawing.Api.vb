@@ -145,6 +145,8 @@ Public Class HostExportControl
             If dir <> "" AndAlso Not IO.Directory.Exists(dir) Then IO.Directory.CreateDirectory(dir)
             IO.File.WriteAllLines(file, dxf)
             m_doc.Outputs.Add(what & " -> " & file)
+        ElseIf t = eZExportDrawingType.Z_TD_EXPORT_JPG Then
+            m_doc.WriteImage(file, what, Width, Height)
         Else
             m_doc.WriteOutput(file, what)
         End If
