@@ -133,6 +133,12 @@ Public Class IPROInsert
             End If
         End If
         If bLicense = False Then Exit Sub
+        ShowCatalogEntryDialog(pDragDropHook)
+    End Sub
+
+    ''' <summary>The catalogue entry dialog that follows a passed licence check.</summary>
+    Friend Sub ShowCatalogEntryDialog(ByVal pDragDropHook As Object)
+        Dim objICapp As Object
         '
         Dim cdlgIPROInsert As New dlgInsert
         '
@@ -214,6 +220,12 @@ Public Class IPROInsert
             End If
         End If
         If bLicense = False Then Exit Sub
+        ShowInsertDialog(pDragDropHook)
+    End Sub
+
+    ''' <summary>The drop's placement and the insert dialog that follow a passed licence check.</summary>
+    Friend Sub ShowInsertDialog(ByVal pDragDropHook As Object)
+        Dim objICapp As Object
         'Reset attributes before dialog is displayed
         m_cVecPosition = New ICVector4d
         ' Fresh vectors are created so that no coordinates from an earlier drop carry over.

@@ -23,6 +23,7 @@ Public Class dlgInsert
 
     Private Const WM_KEYUP As Integer = &H101
     Private Const WM_KEYDOWN As Integer = &H100
+    Private Const VK_F10 As Integer = &H79
 #End Region
 
     Private m_bDontUpdate As Boolean
