@@ -486,4 +486,38 @@ Public Class Part004Tests
         dlg.Close()
     End Sub
 
+    <Fact>
+    Public Sub CoordinatesOfAPickedPointGoIntoTheCoordinatesList()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""5"" kind=""shape"" name=""Block"">", "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /><element id=""5"" kind=""shape"" name=""Block"">"))
+        Dim objHook As Object = HostHook.Drop(cDoc, "Shaft", point:={0.005, 0.002, 0.08})
+        Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(objHook), "m_objPage", objHook.page, "m_objICAppl", objHook.application)
+        cCoords.GetCoordinatesOfDrop(objHook)
+        Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
+        Dim cRow = dlg.UltraDataSource.Rows(dlg.UltraDataSource.Rows.Count - 1)
+        ' The local point is the pick point on the part; the row names the part's path.
+        Assert.Equal({0.005, 0.002, 0.08}, {"LX", "LY", "LZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
+        Assert.Equal("Assembly1\Shaft", CStr(cRow("ELM")))
+        cCoords.Terminate()
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PlacingAlongAWireCopiesTheSelectedPartAlongIt()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        SelectNames(cDoc, "Pin", "Path")
+        Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgShapeAlongWire)()
+        dlg.txtNumber.Text = "3"
+        dlg.ToggleDistribution.Checked = True
+        dlg.btnOk.PerformClick()
+        Dim cPins = cDoc.AllElements().Where(Function(e) e.Name = "Pin").ToList()
+        Assert.Equal(4, cPins.Count)
+        ' The three links sit at the start, the middle and the end of the wire, evenly spaced on X.
+        Dim dX = cPins.Skip(1).Select(Function(e) e.PositionMatrix(12)).ToArray()
+        Assert.Equal(0, dX(0))
+        Assert.Equal(dX(1) * 2, dX(2), 6)
+        Assert.True(dX(1) > 0)
+        Assert.All(cPins.Skip(1), Sub(e) Assert.Equal(0, e.PositionMatrix(13)))
+    End Sub
+
 End Class
