@@ -400,8 +400,9 @@ Public Class Part012Tests
     End Sub
 
     <Fact>
-    Public Sub ExportStopsAtTheLicenceCheck()
+    Public Sub ExportAndExportImageStopAtTheLicenceCheck()
         Assert.False(Click(Of IPROExport.dlgExplorer)("Export", Sub(d) d.Close()))
+        Assert.False(Click(Of SelraTro.dlgImageMgr)("IPROExportImg", Sub(d) d.Close()))
     End Sub
 
     <Fact>

@@ -876,12 +876,10 @@ Partial Public Class IPROStartup
 
 
     Private Sub cButtonIPROExportImg_OnClick() Handles cButtonIPROExportImg.OnClick
-#If PART007 Then
         Dim fImg As SelraTro.IPROCaptureScene = New SelraTro.IPROCaptureScene
 
         fImg.StartApplication(m_cICapp)
         fImg = Nothing
-#End If
     End Sub
 
     Private Sub cButtonIPROExportImg_OnUpdate() Handles cButtonIPROExportImg.OnUpdate
