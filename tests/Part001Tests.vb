@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Text
 Imports IPROPrintExe
+Imports Microsoft.Win32
 Imports Xunit
 
 ''' <summary>
@@ -16,14 +17,18 @@ Public Class Part001Tests
     Private ReadOnly m_strOldTemp As String
 
     Public Sub New()
+        ' %TEMP% is the temp folder that IronCAD.exe and the batch add-in use too (Mono's
+        ' SpecialDirectories.Temp follows TEMP when it is set).
         m_strOldTemp = Environment.GetEnvironmentVariable("TEMP")
+        Environment.SetEnvironmentVariable("TEMP", Path.GetTempPath().TrimEnd("/"c))
+        File.Delete(PrintList)
         m_strTemp = Path.Combine(Path.GetTempPath(), "p001-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(m_strTemp)
-        Environment.SetEnvironmentVariable("TEMP", m_strTemp)
         SaveSetting("IronPROXT-IPROPRint", "Dialog", "ToggleClearAfterPrint", "0")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(PrintList)
         Environment.SetEnvironmentVariable("TEMP", m_strOldTemp)
         IPROPrintMgr.IPROPrintMgr.ChooseFiles = Nothing
         Try
@@ -34,7 +39,7 @@ Public Class Part001Tests
 
     Private ReadOnly Property PrintList As String
         Get
-            Return Path.Combine(m_strTemp, "PrintList.log")
+            Return Path.Combine(Path.GetTempPath(), "PrintList.log")
         End Get
     End Property
 
@@ -173,6 +178,43 @@ Public Class Part001Tests
         Dim box = Text.RegularExpressions.Regex.Match(File.ReadAllText(strPdf, Encoding.ASCII), "MediaBox\s*\[\s*0\s+0\s+([\d.]+)\s+([\d.]+)")
         Assert.True(box.Success)
         Assert.True(Double.Parse(box.Groups(1).Value, Globalization.CultureInfo.InvariantCulture) > Double.Parse(box.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
+    End Sub
+
+    <Fact>
+    Public Sub PrintsIcdDrawingsThroughHiddenIronCADSessionsOfSixDrawings()
+        ' As the installers register IronCAD (stubs/setup.sh): its install folder holds Bin\IronCAD.exe.
+        Registry.LocalMachine.CreateSubKey("Software\IronCAD\New User Settings\IRONCAD 19.0").Close()
+        Using k = Registry.CurrentUser.CreateSubKey("Software\IronCAD\IRONCAD 19.0\Directories")
+            k.SetValue("Install", Path.Combine(RepoRoot, "stubs", "IronCAD") & "/")
+        End Using
+        Using k = Registry.CurrentUser.CreateSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM")
+            k.SetValue("ProgID", "IPROBatchAddIn.IPROBatchMgr")
+        End Using
+        Dim strName = "d" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim drawings = Enumerable.Range(1, 7).Select(Function(i) MakeFile(strName & "_" & i & ".icd",
+            "<drawing name=""" & strName & "_" & i & """><sheet label=""S1""><view label=""Front"" /></sheet><sheet label=""S2"" /></drawing>")).ToArray()
+        File.WriteAllLines(PrintList, drawings)
+        Using dlg = NewDialog()
+            dlg.btnPrint.Enabled = True
+            dlg.PrintMethodVecto.Checked = True
+            dlg.OptQualityPrecise.Checked = True
+            dlg.NumCopies.Value = 2
+            dlg.ToggleUseZeroWidhtLine.Checked = True
+            dlg.btnPrint.PerformClick()
+            For Each strDrawing In drawings
+                Assert.Contains("Completed   of " & strDrawing & " Sheet :S2", dlg.txtLog.Text)
+                Assert.Contains("Closing   of " & strDrawing, dlg.txtLog.Text)
+            Next
+        End Using
+        ' Each sheet went to the chosen printer (the old API counts printers from 1).
+        Dim strPrinted = File.ReadAllText(Path.Combine(Path.GetTempPath(), strName & "_7_S1.print.txt"))
+        Assert.Contains("print of sheet S1 on printer 1, 2 copies, method 1, mode 1", strPrinted)
+        ' Sessions take six drawings: the second one's command file lists the seventh alone.
+        Assert.Equal({"PRINT", "0", "PDF", "1", "1", "2", "False", "False", "True", drawings(6)},
+                     File.ReadAllLines(Path.Combine(Path.GetTempPath(), "IPROBatchCommand.dat")))
+        ' The batch add-in and the suite's add-in start again with the next IronCAD.
+        Assert.Equal(0, Registry.CurrentUser.OpenSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM").GetValue("LoadOnStartup"))
+        Assert.Equal(0, SuiteKey().GetValue("DontStartUpAddIn"))
     End Sub
 
     <Fact>

@@ -817,7 +817,7 @@ clean_exit:
         If Not ((strAppName = "") Or (strPathExeFile = "")) Then
             'Definizione del processo
             '-----------------------------------------------------------------------------------------------
-            strPathExeFile = strPathExeFile & "Bin\IronCAD.exe"
+            strPathExeFile = Path.Combine(strPathExeFile, "Bin", "IronCAD.exe")
 
 
             Dim objPRocess As New Process
