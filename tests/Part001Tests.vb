@@ -187,9 +187,6 @@ Public Class Part001Tests
         Using k = Registry.CurrentUser.CreateSubKey("Software\IronCAD\IRONCAD 19.0\Directories")
             k.SetValue("Install", Path.Combine(RepoRoot, "stubs", "IronCAD") & "/")
         End Using
-        Using k = Registry.CurrentUser.CreateSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM")
-            k.SetValue("ProgID", "IPROBatchAddIn.IPROBatchMgr")
-        End Using
         Dim strName = "d" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim drawings = Enumerable.Range(1, 7).Select(Function(i) MakeFile(strName & "_" & i & ".icd",
             "<drawing name=""" & strName & "_" & i & """><sheet label=""S1""><view label=""Front"" /></sheet><sheet label=""S2"" /></drawing>")).ToArray()
