@@ -624,6 +624,8 @@ Public Class dlgPrintMgr
             tRegistry = tRegistry.CreateSubKey("Prirevo\IronPROXT")
             tRegistry.SetValue("DontStartUpAddIn", iValue)
         End If
+        ' On disk at once, as Windows does, for the IronCAD started next (Mono would write it later).
+        tRegistry.Flush()
 
     End Sub
 
