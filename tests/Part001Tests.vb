@@ -210,7 +210,9 @@ Public Class Part001Tests
         Assert.Equal({"PRINT", "0", "PDF", "1", "1", "2", "False", "False", "True", drawings(6)},
                      File.ReadAllLines(Path.Combine(Path.GetTempPath(), "IPROBatchCommand.dat")))
         ' The batch add-in and the suite's add-in start again with the next IronCAD.
-        Assert.Equal(0, Registry.CurrentUser.OpenSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM").GetValue("LoadOnStartup"))
+        Using k = Registry.CurrentUser.OpenSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM")
+            Assert.Equal(0, k.GetValue("LoadOnStartup"))
+        End Using
         Assert.Equal(0, SuiteKey().GetValue("DontStartUpAddIn"))
     End Sub
 
