@@ -57,9 +57,11 @@ Partial Public Class HostShape
         End Get
     End Property
 
+    ''' <summary>Linked elements share the attributes of the element they are links of.</summary>
     Private ReadOnly Property ZAttributeMgr As ZAttributeMgr Implements IZElement.AttributeMgr
         Get
-            Return New HostAttributeMgr(AttributeSets, Doc)
+            Dim src As HostShape = If(LinkSource <> 0, Doc.FindById(LinkSource), Nothing)
+            Return New HostAttributeMgr(If(src, Me).AttributeSets, Doc)
         End Get
     End Property
 

@@ -60,6 +60,9 @@ Public Class IPRODrillSlots
             Dim omni As Object = cTarget.GetChildren
             If omni.length <= iBefore Then Continue For
             Dim cSlot As ICApiIronCAD.IZElement = omni(omni.length - 1)
+            'THE SLOT IS A FEATURE OF ITS OWN, NOT A LINK OF THE TAB'S FEATURE
+            Dim cSlotElm As ICApiIronCAD.IZSceneElement = cSlot
+            cSlotElm.Unlink()
             cSlot.AttributeMgr.RemoveAttributeSet("IPROTabsAndSlots")
             Try
                 Dim ciz As ICApiIronCAD.IZExtensibility = cSlot
@@ -99,11 +102,12 @@ Public Class IPRODrillSlots
         Return 0
     End Function
 
-    ''' <summary>The parts of the active document the feature meets, the part holding it left out.</summary>
+    ''' <summary>The parts of the active document the feature meets; cIZPart and the part holding the feature left out.</summary>
     Private Function GetPartsMet(ByVal cIZPart As ICApiIronCAD.IZElement, ByVal cIZDrill As ICApiIronCAD.IZElement) As List(Of ICApiIronCAD.IZElement)
         Dim cParts As New List(Of ICApiIronCAD.IZElement)
         Dim cIZDoc As ICApiIronCAD.IZSceneDoc = m_cIZBase.ActiveDoc
         Dim cIZCheck As ICApiIronCAD.IZPart = cIZDrill
+        Dim lHolderID As Integer = cIZDrill.GetParent.Id
         Dim cIZElm As ICApiIronCAD.IZElement = cIZDoc.GetFirstChild
         Do While cIZElm IsNot Nothing
             Dim bHit As Boolean = False
@@ -117,7 +121,7 @@ Public Class IPRODrillSlots
                     Dim obj As Object = Nothing
                     cIZArray.Get(i, obj)
                     Dim cMet As ICApiIronCAD.IZElement = obj
-                    If cMet.Id <> cIZPart.Id And Not cParts.Exists(Function(p) p.Id = cMet.Id) Then cParts.Add(cMet)
+                    If cMet.Id <> cIZPart.Id And cMet.Id <> lHolderID And Not cParts.Exists(Function(p) p.Id = cMet.Id) Then cParts.Add(cMet)
                 Next
             End If
             cIZElm = cIZDoc.GetNextChild

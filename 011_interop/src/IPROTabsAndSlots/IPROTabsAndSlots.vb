@@ -390,7 +390,12 @@ Public Class IPROTabsAndSlots
         End If
         ' Without a licence the drop is ignored and this method shows no message.
         If Not bLicense Then Exit Sub
+        CreateTabsAndSlots(pDragDropHook)
+    End Sub
 
+    ''' <summary>The drop that follows a passed licence check (m_cIZBase set from the hook).</summary>
+    Friend Sub CreateTabsAndSlots(ByVal pDragDropHook As Object)
+        Dim ICapp As Object
 
         If pDragDropHook.HitElement IsNot Nothing Then
             m_objTPartOverDrop = pDragDropHook.HitElement.part(True)
@@ -519,6 +524,11 @@ Public Class IPROTabsAndSlots
         End If
         IPROLic = Nothing
         If Not bLicense Then Exit Sub
+        UpdateAllSlots(pDragDropHook)
+    End Sub
+
+    ''' <summary>The update that follows a passed licence check (m_cIZBase set from the hook).</summary>
+    Friend Sub UpdateAllSlots(ByVal pDragDropHook As Object)
         If m_cIZBase Is Nothing Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
         Dim cIZSDoc As ICApiIronCAD.IZSceneDoc = m_cIZBase.ActiveDoc
@@ -540,7 +550,7 @@ Public Class IPROTabsAndSlots
                         If cIZElms.Length > 0 Then
                             'UPDATE ALL TABS FOR EACH ELEMENT
                             For i As Integer = 0 To cIZElms.Length - 1
-                                UpdateAllTabsOnPart(cIZElms(i))
+                                UpdateTabsOnPart(cIZElms(i))
                             Next
                         End If
                     End If
@@ -560,7 +570,7 @@ Public Class IPROTabsAndSlots
                 If OmniElm.Type = ICApiIronCAD.eZElementType.Z_ELEMENT_SHEETMETAL_PART _
                     Or OmniElm.Type = ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then
                     'UPDATE ALL TABS
-                    UpdateAllTabsOnPart(OmniElm)
+                    UpdateTabsOnPart(OmniElm)
                 End If
             Else
                 'GET ALL PARTS OR ASSEMBLIES WHICH CONTAINS AT LEAST 1 PARTS WITH TABS
@@ -569,7 +579,7 @@ Public Class IPROTabsAndSlots
                     If cIZElms.Length > 0 Then
                         'UPDATE ALL TABS FOR EACH ELEMENT
                         For i As Integer = 0 To cIZElms.Length - 1
-                            UpdateAllTabsOnPart(cIZElms(i))
+                            UpdateTabsOnPart(cIZElms(i))
                         Next
                     End If
                 End If
@@ -737,7 +747,12 @@ Public Class IPROTabsAndSlots
             End If
         End If
         If Not bLicense Then Exit Sub
+        EditTabs(cIZElement)
+    End Sub
 
+    ''' <summary>The edit that follows a passed licence check.</summary>
+    Friend Sub EditTabs(ByVal cIZElement As ICApiIronCAD.IZElement)
+        m_cIZBase = cIZElement.Application
         'GET THE TABID OF THE SELECTED TAB
         Try
             ' PopulateTabList depends on NumOfCopies, which this call loads.
@@ -862,7 +877,11 @@ Public Class IPROTabsAndSlots
             End If
         End If
         If Not bLicense Then Exit Sub
+        UpdateTabsOnPart(cIZElement)
+    End Sub
 
+    ''' <summary>The update that follows a passed licence check.</summary>
+    Friend Sub UpdateTabsOnPart(ByVal cIZElement As ICApiIronCAD.IZElement)
         m_cIZElement = cIZElement
         'GET ALL CHILDREN OF CURRENT PART
         Dim omni As Object = cIZElement.GetChildren

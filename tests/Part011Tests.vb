@@ -1,0 +1,131 @@
+Imports System.IO
+Imports ICStandIn
+Imports Xunit
+Imports IPROTabsAndSlots
+
+''' <summary>
+''' 011 tabs and slots: tab models of &lt;MelneToDir&gt;Tabs placed along a straight edge of a sheet
+''' metal part, their DRILL features cut as slots into the parts they meet. The drops' and the
+''' menu's licence checks refuse (the stand-in), so the runs start right behind them.
+''' </summary>
+Public Class Part011Tests
+
+    Private Shared Function OpenScene() As HostDoc
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p011-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, "<scene name=""Tabs"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+            "<element id=""2"" kind=""sheetmetal"" name=""Plate"" sheetThickness=""0.002""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.002"" /></component>" &
+            "<edge id=""21"" name=""Front"" geometry=""line"" point=""-0.1,-0.05,0.002"" end=""0.1,-0.05,0.002"" faces=""12,11"" />" &
+            "<edge id=""22"" name=""Corner"" geometry=""circle"" point=""0.1,0.05,0"" normal=""0,0,1"" radius=""0.001"" faces=""11"" />" &
+            "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.002"" normal=""0,0,1"" /><face id=""12"" name=""Side"" geometry=""plane"" point=""0,-0.05,0.001"" normal=""0,-1,0"" /></element>" &
+            "<element id=""3"" kind=""sheetmetal"" name=""Wall"" sheetThickness=""0.003""><component type=""position""><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
+            "<element id=""4"" kind=""sheetmetal"" name=""PlateLink"" linkOf=""2"" sheetThickness=""0.002""><component type=""position""><var id=""x"" value=""1"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.002"" /></component></element>" &
+            "</element></scene>")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Return cDoc
+    End Function
+
+    ''' <summary>What the drop does before its licence check: it keeps the hook's application.</summary>
+    Private Shared Function TabsOf(ByVal objHook As Object) As IPROTabsAndSlots.IPROTabsAndSlots
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        GetType(IPROTabsAndSlots.IPROTabsAndSlots).GetField("m_cIZBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cTabs, objHook.application.ZIronCADApp)
+        Return cTabs
+    End Function
+
+    Private Shared Function OpenDialog() As dlgTabsAndSlots
+        Return Application.OpenForms.OfType(Of dlgTabsAndSlots)().LastOrDefault()
+    End Function
+
+    Private Shared Function TabFeatures(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.FindByName("Assembly1/Plate").Children.Where(Function(c) TabIdOf(c) <> "").ToList()
+    End Function
+
+    Private Shared Function TabIdOf(ByVal cElm As interop.ICApiIronCAD.IZElement) As String
+        Dim cSet As interop.ICApiIronCAD.IZAttributeSet = cElm.AttributeMgr.GetAttributeSet("IPROTabsAndSlots")
+        Return If(cSet Is Nothing, "", CStr(cSet.Item("TabID").AttributeValue))
+    End Function
+
+    Private Shared Function Slots(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.FindByName("Assembly1/Wall").Children.Where(Function(c) c.AttributeSets.Any(Function(a) a.Name = "IPRODrillSlots")).ToList()
+    End Function
+
+    ''' <summary>Drops Tab20 on the front edge with the dialog: copies, mode 0, OK.</summary>
+    Private Shared Function CreateTabs(ByVal cDoc As HostDoc, ByVal iCopies As Integer) As IPROTabsAndSlots.IPROTabsAndSlots
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", edge:="Front")
+        Dim cTabs As IPROTabsAndSlots.IPROTabsAndSlots = TabsOf(objHook)
+        cTabs.CreateTabsAndSlots(objHook)
+        Dim dlg As dlgTabsAndSlots = OpenDialog()
+        Assert.NotNull(dlg)
+        dlg.lvTabs.Items.OfType(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().First(Function(i) CStr(i.Value) = "Tab20").Selected = True
+        dlg.cmbMode.SelectedIndex = 0
+        dlg.txtCopies.Value = iCopies
+        dlg.btnOK.PerformClick()
+        Return cTabs
+    End Function
+
+    <Fact>
+    Public Sub DroppingATabOnAnEdgePlacesTheCopiesAndCutsTheirSlots()
+        Dim cDoc As HostDoc = OpenScene()
+        CreateTabs(cDoc, 3)
+        Dim cFeatures As List(Of HostShape) = TabFeatures(cDoc)
+        Assert.Equal(6, cFeatures.Count)
+        Dim strTabID As String = cFeatures.Select(Function(f) TabIdOf(f)).Distinct().Single()
+        Assert.NotEqual("", strTabID)
+        Dim xs As List(Of Double) = cFeatures.Where(Function(f) f.Name = "Tab").Select(Function(f) Math.Round(f.PositionMatrix(12), 4)).OrderBy(Function(x) x).ToList()
+        Assert.Equal(New Double() {-0.1, -0.01, 0.08}, xs)
+        Assert.Equal(3, Slots(cDoc).Count)
+    End Sub
+
+    <Fact>
+    Public Sub EditingATabSetChangesItsNumberOfCopies()
+        Dim cDoc As HostDoc = OpenScene()
+        CreateTabs(cDoc, 3)
+        Dim cTab As HostShape = TabFeatures(cDoc).First()
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        cTabs.EditTabs(cTab)
+        Dim dlg As dlgTabsAndSlots = OpenDialog()
+        Assert.True(dlg.OnEdit)
+        Assert.Equal(3D, dlg.txtCopies.Value)
+        dlg.txtCopies.Value = 2
+        dlg.btnOK.PerformClick()
+        Assert.Equal(4, TabFeatures(cDoc).Count)
+        Assert.Equal(2, Slots(cDoc).Count)
+        Assert.DoesNotContain(cDoc.FindByName("Assembly1/Plate").Children, Function(c) c.Name.StartsWith("||"))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingFromTheTabMenuRemovesTheTabsAndTheirSlots()
+        Dim cDoc As HostDoc = OpenScene()
+        CreateTabs(cDoc, 2)
+        Dim cTab As HostShape = TabFeatures(cDoc).First()
+        cTab.MenuCommand("Delete Tabs")
+        Assert.Empty(TabFeatures(cDoc))
+        Assert.Empty(Slots(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub UpdatingAllSlotsCutsThemAgain()
+        Dim cDoc As HostDoc = OpenScene()
+        CreateTabs(cDoc, 2)
+        For Each cSlot In Slots(cDoc)
+            CType(cSlot, interop.ICApiIronCAD.IZElement).Remove()
+        Next
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        TabsOf(objHook).UpdateAllSlots(objHook)
+        Assert.Equal(2, Slots(cDoc).Count)
+        Assert.Equal(4, TabFeatures(cDoc).Count)
+    End Sub
+
+    <Fact>
+    Public Sub TheRefusedLicenceLeavesThePartUntouched()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", edge:="Front")
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        cTabs.OnDragDropCreateTabsAndSlots(objHook)
+        Assert.Null(OpenDialog())
+        Assert.Empty(cDoc.FindByName("Assembly1/Plate").Children)
+    End Sub
+
+End Class
