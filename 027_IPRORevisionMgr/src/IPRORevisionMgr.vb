@@ -79,7 +79,11 @@ Public Class IPRORevisionMgr
         If bIsLicensed = False Then
             Exit Sub
         End If
+        OpenRevisionDialog(oIronApp, oApp)
+    End Sub
 
+    ''' <summary>The manager window that follows a passed licence check.</summary>
+    Friend Sub OpenRevisionDialog(ByVal oIronApp As Object, ByVal oApp As IZBaseApp)
         If oApp Is Nothing Then
             Exit Sub
         End If
@@ -466,19 +470,15 @@ Public Class IPRORevisionMgr
 
             If nRevisions > 25 Then
                 'Conto le Zeta
-                Dim nConta As Integer = Int(nRevisions / 25)
+                Dim nConta As Integer = Int(nRevisions / 26)
                 strSymbol = "A"
                 If nConta > 1 Then
                     Dim [cChar] As Char = strSymbol.Chars(0)
                     [cChar] = System.Convert.ToChar(System.Convert.ToInt16([cChar]) + nConta - 1)
                     strSymbol = [cChar]
                 End If
-                ' The remainder, less one when not zero, picks the second letter. For 26 that is 1
-                ' - 1 = 0, which gives "A".
-                nRevisions = nRevisions Mod 25
-                If nRevisions > 0 Then
-                    nRevisions = nRevisions - 1
-                End If
+                ' The remainder picks the second letter: 26 gives "A", 51 gives "Z".
+                nRevisions = nRevisions Mod 26
             End If
             Dim cChar2 As Char = strRet.Chars(0)
             cChar2 = System.Convert.ToChar(System.Convert.ToInt16(cChar2) + nRevisions)

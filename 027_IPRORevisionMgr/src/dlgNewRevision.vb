@@ -1,0 +1,3 @@
+''' <summary>The data of one revision: IPRORevisionMgr fills it, and reads it back on OK.</summary>
+Public Class dlgNewRevision
+End Class
