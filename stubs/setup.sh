@@ -43,3 +43,5 @@ print(\"registry set for $ROOT\");
 ln -sfn ../../bin "$ROOT/stubs/IronCAD/Bin"
 # The suite's programs live in <application folder>\Bin (008 starts IPROExportExe.exe there).
 ln -sfn bin "$ROOT/Bin"
+# Windows Paint, which the image manager (007) starts: a stand-in that keeps the picture in ~/Paint.
+ln -sfn "$ROOT/stubs/MSPaint" /usr/local/bin/MSPaint

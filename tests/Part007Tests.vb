@@ -155,6 +155,32 @@ Public Class Part007Tests
         IO.File.Delete(file)
     End Sub
 
+    <Fact>
+    Public Sub CopiesThePictureToTheClipboard()
+        Dim dlg = OpenImageManager()
+        dlg.tsCopy.PerformClick()
+        Assert.Equal("Copied to the clipboard", dlg.lblStatus.Text)
+        Assert.True(Clipboard.ContainsImage())
+    End Sub
+
+    <Fact>
+    Public Sub OpensThePictureInThePaintProgram()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "paint007_" & Path.GetRandomFileName())
+        Dim strPaint As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Paint")
+        Directory.CreateDirectory(strDir)
+        m_app.OpenDoc(Path.Combine(strDir, "Pump.ics"))
+        Dim dlg = OpenImageManager()
+        Dim before = If(Directory.Exists(strPaint), Directory.GetFiles(strPaint), {})
+        dlg.tsPaint.PerformClick()
+        Dim opened = Directory.GetFiles(strPaint).Except(before).Single()
+        Assert.EndsWith("Pump.jpg", opened)
+        Assert.Equal(dlg.PicBox.Image.Size, Image.FromFile(opened).Size)
+        ' the copy beside the document is gone after the wait
+        Assert.Empty(Directory.GetFiles(strDir))
+        File.Delete(opened)
+        Directory.Delete(strDir)
+    End Sub
+
     Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
