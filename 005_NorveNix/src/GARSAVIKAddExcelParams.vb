@@ -62,7 +62,11 @@ Public Class GARSAVIKAddExcelParams
         End If
 
         cGARSAVIKLic = Nothing
-        If bIsLicensed Then
+        If bIsLicensed Then AddExcelParameters(pDragDropHook, cApp)
+    End Sub
+
+    ''' <summary>What the drop does once the licence is found: the selected or hit part, an Excel file, the link dialog.</summary>
+    Friend Sub AddExcelParameters(ByVal pDragDropHook As Object, ByVal cApp As IZBaseApp)
 
             Dim typShape As Object = Nothing
             ' A selected part takes priority over the part under the drop point.
@@ -94,7 +98,6 @@ Public Class GARSAVIKAddExcelParams
                 End If
             End With
 
-        End If
 
 Exit_Sub:
 
@@ -224,7 +227,7 @@ Exit_Sub:
         Try
             Dim cZExt As IZExtensibility = m_cIZElement
             ' Attached by ProgID. Errors are swallowed, so a failed attach gives no message.
-            cZExt.AddExtensionObject("GARSAVIKActivePart.EDOUpdateByExcel", True)
+            cZExt.AddExtensionObject("IPROActivePart.EDOUpdateByExcel", True)
 
         Catch ex As Exception
 

@@ -86,6 +86,14 @@ Public Class IPROActivePart
         End If
 
         If bLicOK Then
+            EditActivePart(objShape)
+        End If
+
+    End Sub
+
+    ''' <summary>What a double-click does once the licence is found: the selection dialog in edit mode.</summary>
+    Friend Sub EditActivePart(ByVal objShape As Object)
+        Dim objApplication As Object = objShape.application
             Dim lProcessId As Integer
             lProcessId = m_cIZBaseApp.GetProcessID()
             Dim cDialogs As New IPROGetICOpenDialogs.GetICOpenWindows
@@ -110,7 +118,6 @@ Public Class IPROActivePart
 
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             End If
-        End If
 
     End Sub
 
@@ -178,6 +185,12 @@ Public Class IPROActivePart
             End If
         End If
 
+        If bLicOK Then DropActivePart(objShape, pDragDropHook)
+
+    End Sub
+
+    ''' <summary>What a drop does once the licence is found: the catalogue update on the next tick.</summary>
+    Friend Sub DropActivePart(ByVal objShape As Object, ByVal pDragDropHook As Object)
         ' These fields are what OnTimedEvent reads later. A second drop before the tick replaces
         ' them, and both ticks then work on the latest shape.
         m_objShape = objShape
@@ -193,7 +206,6 @@ Public Class IPROActivePart
         End If
 
 
-        If bLicOK Then
             ' The work is deferred to the first tick of a 150 ms WinForms timer, so it runs on the
             ' UI thread after DropHook has returned. OnTimedEvent disables the timer on that tick,
             ' so it runs once per drop.
@@ -203,7 +215,6 @@ Public Class IPROActivePart
             'Enable timer.
             cTimer.Enabled = True
             AddHandler cTimer.Tick, AddressOf OnTimedEvent
-        End If
 
     End Sub
 
@@ -392,7 +403,7 @@ Public Class IPROActivePart
 
         If iRow >= 0 Then
             'Key found - update shape
-            Dim bPartNameUsingDescription As Boolean = CBool(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", 0))
+            Dim bPartNameUsingDescription As Boolean = CBool(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", 0) = 1)
 
             For lCol As Integer = 0 To cDataSource.Band.Columns.Count - 1
                 Dim sDescriptor As String
@@ -496,7 +507,7 @@ Public Class IPROActivePart
                         cIZCustomPropMgr = m_cIZElement.Item(True)
 
                         'Last parameter - obscures the property
-                        cIZCustomPropMgr.AddCustomProp(strColumnKey, strVal, True)
+                        cIZCustomPropMgr.AddCustomProp(strColumnKey.Replace("_CUSTOM_", ""), strVal, True)
                     Catch ex As Exception
 
                     End Try
@@ -1082,6 +1093,13 @@ NothingFound:
         If Not bLicOK Then
             Exit Sub
         End If
+        SetExcelDrivedParameters(pDragDropHook, cIZBaseApp, objApplication)
+    End Sub
+
+    ''' <summary>What the drop does once the licence is found: the Excel links of the element dropped on.</summary>
+    Friend Sub SetExcelDrivedParameters(ByVal pDragDropHook As Object, ByVal cIZBaseApp As IZBaseApp, ByVal objApplication As Object)
+        Dim lProcessId As Integer
+        Dim cDialogs As IPROGetICOpenDialogs.GetICOpenWindows
 
         If cIZBaseApp Is Nothing Then
             'Error: ICApp not valid
@@ -1220,6 +1238,11 @@ NothingFound:
         If Not bLicOK Then
             Exit Sub
         End If
+        RefreshExcelDrivedParameters(pDragDropHook, cIZBaseApp, objApplication)
+    End Sub
+
+    ''' <summary>What the drop does once the licence is found: left updates every element from its Excel links, right lists the linked files.</summary>
+    Friend Sub RefreshExcelDrivedParameters(ByVal pDragDropHook As Object, ByVal cIZBaseApp As IZBaseApp, ByVal objApplication As Object)
 
         If cIZBaseApp Is Nothing Then
             'Error: ICApp not valid
@@ -1458,7 +1481,7 @@ NothingFound:
         Dim lRes As Integer
         Dim cIZAttrSet As IZAttributeSet
         Dim cField As IZAttribute
-        Dim bPartNameUsingDescription As Boolean = CBool(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", 0))
+        Dim bPartNameUsingDescription As Boolean = CBool(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", 0) = 1)
 
         lRes = -1
 
@@ -1973,7 +1996,7 @@ ExitProc1:
             Dim cDataSource As UltraDataSource
             cDataSource = cGrid.DataSource
 
-            Dim bPartNameUsingDescription As Boolean = CBool(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", 0))
+            Dim bPartNameUsingDescription As Boolean = CBool(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", 0) = 1)
 
             Dim cIZDoc As IZSceneDoc
 
@@ -2093,7 +2116,7 @@ ExitProc1:
                         cIZCustomPropMgr = cIZElement.Item(True)
 
                         'Last parameter - obscures the property
-                        cIZCustomPropMgr.AddCustomProp(strColumnKey, strVal, True)
+                        cIZCustomPropMgr.AddCustomProp(strColumnKey.Replace("_CUSTOM_", ""), strVal, True)
                     Catch ex As Exception
 
                     End Try

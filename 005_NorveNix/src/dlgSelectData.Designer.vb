@@ -38,6 +38,8 @@ Partial Class dlgSelectData
         Me.PicPreview = New System.Windows.Forms.PictureBox()
         Me.ToggleAuthored = New System.Windows.Forms.CheckBox()
         Me.TabData = New System.Windows.Forms.TabControl()
+        ' The tab pages set an ImageKey; Mono looks the key up in the tab control's image list, which must exist.
+        Me.TabData.ImageList = New System.Windows.Forms.ImageList()
         Me.TabPageBOM = New System.Windows.Forms.TabPage()
         Me.Label35 = New System.Windows.Forms.Label()
         Me.ComboPartName = New System.Windows.Forms.ComboBox()

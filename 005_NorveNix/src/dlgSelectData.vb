@@ -861,7 +861,7 @@ Public Class dlgSelectData
             .AllowUserToAddRows = False
             .Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
             .Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-            .Columns(2).Width = 0
+            .Columns(2).Width = .Columns(2).MinimumWidth
             .SelectionMode = DataGridViewSelectionMode.CellSelect
 
             .Columns(0).Name = My.Resources.SN_PARAMETER

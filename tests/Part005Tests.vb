@@ -1,0 +1,119 @@
+Imports System.IO
+Imports System.Reflection
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 005 active parts: a part whose catalogue table (attribute set "IPROActivePart") sets its
+''' parameters, BOM fields and custom properties. The drop, double-click and Excel commands'
+''' licence checks refuse (the stand-in), so the runs start right behind them.
+''' </summary>
+Public Class Part005Tests
+
+    ''' <summary>A plate and a bolt whose table has three rows keyed by Length (30 matches row 1).</summary>
+    Friend Const BoltScene As String = "<scene name=""Bolts"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
+        "<element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+        "<element id=""2"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+        "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element>" &
+        "<element id=""3"" kind=""part"" name=""Bolt""><component type=""position""><var id=""z"" value=""0.01"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.008"" /><var id=""width"" value=""0.008"" /><var id=""height"" value=""0.02"" /></component>" &
+        "<component type=""addon""><var id=""classId"" value=""NorveNix.IPROActivePart"" t=""s"" /></component>" &
+        "<component type=""17"" /><parameter handle=""1"" name=""Length"" value=""30"" notes=""key"" /><parameter handle=""2"" name=""Diameter"" value=""5"" />" &
+        "<attributes name=""IPROActivePart"">" &
+        "<attribute name=""IColumns"" value=""IColumns"" t=""s""><attributes name=""IColumns"">" &
+        "<attribute name=""Columns"" value=""PartNumber;\PartNumber\;PartNumber|Description;\Description\;Description|Length;\Length\;Parameter|Diameter;\Diameter\;Parameter|Finish;\_CUSTOM_Finish\;Custom|"" t=""s"" />" &
+        "<attribute name=""Positions"" value=""0|1|2|3|4|"" t=""s"" /></attributes></attribute>" &
+        "<attribute name=""IRows"" value=""IRows"" t=""s""><attributes name=""IRows"">" &
+        "<attribute name=""Row0"" value=""B-20|Bolt M8x20|20|8|Zinc|"" t=""s"" /><attribute name=""Row1"" value=""B-30|Bolt M8x30|30|8|Black|"" t=""s"" />" &
+        "<attribute name=""Row2"" value=""B-40|Bolt M10x40|40|10|Zinc|"" t=""s"" /></attributes></attribute>" &
+        "<attribute name=""UOM"" value=""0"" t=""i"" /></attributes></element></element></scene>"
+
+    Friend Shared Function OpenScene(Optional ByVal strXml As String = BoltScene) As HostDoc
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, strXml)
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Return cDoc
+    End Function
+
+    Private Shared Function CallPrivate(ByVal obj As Object, ByVal strName As String, ParamArray args As Object()) As Object
+        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
+    End Function
+
+    ''' <summary>An active part as the drop or double-click leaves it before its licence check: it keeps the host.</summary>
+    Private Shared Function ActivePartOf(ByVal cDoc As HostDoc) As NorveNix.IPROActivePart
+        Dim cPart As New NorveNix.IPROActivePart
+        GetType(NorveNix.IPROActivePart).GetField("m_cIZBaseApp", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cPart, cDoc.App)
+        Return cPart
+    End Function
+
+    Private Shared Function ParamOf(ByVal cShape As HostShape, ByVal strName As String) As Double
+        Return CDbl(cShape.Params.First(Function(p) p.Name = strName).Value)
+    End Function
+
+    Private Shared Function CustomOf(ByVal cShape As HostShape, ByVal strName As String) As String
+        Dim p As HostProp = cShape.CustomProps.FirstOrDefault(Function(x) x.Name = strName)
+        Return If(p Is Nothing, Nothing, CStr(p.Value))
+    End Function
+
+    Private Shared Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
+    End Function
+
+    <Fact>
+    Public Sub DropWritesTheCatalogueRowOfTheKeyParameters()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cPart As NorveNix.IPROActivePart = ActivePartOf(cDoc)
+
+        cPart.DropActivePart(cBolt, HostHook.Drop(cDoc, "Plate", face:="Top"))
+        CallPrivate(cPart, "OnTimedEvent", New Timer, EventArgs.Empty)
+
+        Assert.Equal("B-30", cBolt.BOMPartNumber)
+        Assert.Equal("Bolt M8x30", cBolt.BOMDescription)
+        Assert.Equal("B-30", cBolt.Name)
+        Assert.Equal(8.0, ParamOf(cBolt, "Diameter"))
+        Assert.Equal("Black", CustomOf(cBolt, "Finish"))
+        Assert.Contains("IPROActivePart.EDOMoveCopy", cBolt.Extensions.Keys)
+    End Sub
+
+    <Fact>
+    Public Sub AKeyValueNoRowHoldsLeavesThePartAndTheDescriptionModeNamesIt()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "1")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cPart As NorveNix.IPROActivePart = ActivePartOf(cDoc)
+
+        cPart.UpdateParamsUsingKey(cBolt)
+        Assert.Equal("Bolt M8x30", cBolt.Name)
+
+        cBolt.Params.First(Function(p) p.Name = "Length").Value = 25.0
+        cBolt.BOMPartNumber = ""
+        cPart.UpdateParamsUsingKey(cBolt)
+        Assert.Equal("", cBolt.BOMPartNumber)
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickEditsThePartWithTheRowPicked()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        ActivePartOf(cDoc).EditActivePart(cBolt)
+
+        Dim dlg As NorveNix.dlgSelectData = OpenForm(Of NorveNix.dlgSelectData)()
+        Assert.NotNull(dlg)
+        Assert.Equal(4, dlg.ComboCode.Items.Count)
+        dlg.ComboCode.SelectedIndex = 3
+        dlg.btnOK.PerformClick()
+
+        Assert.Equal("B-40", cBolt.BOMPartNumber)
+        Assert.Equal(40.0, ParamOf(cBolt, "Length"))
+        Assert.Equal(10.0, ParamOf(cBolt, "Diameter"))
+        ' In edit mode the part stays when the dialog closes.
+        Assert.NotNull(cDoc.FindByName(cBolt.Name))
+    End Sub
+
+End Class
