@@ -117,6 +117,17 @@ Public Class Part001Tests
     End Sub
 
     <Fact>
+    Public Sub ASavedIronCADPastTheListFallsBackToTheLastOne()
+        Registry.LocalMachine.CreateSubKey("Software\IronCAD\New User Settings\IRONCAD 19.0").Close()
+        SaveSetting("IronPROXT", "ProductToRun", "SelectedVersion", "7")
+        Using dlg = NewDialog()
+            Assert.NotEmpty(dlg.ComboApplications.Items)
+            Assert.Equal(dlg.ComboApplications.Items.Count - 1, dlg.ComboApplications.SelectedIndex)
+        End Using
+        Assert.NotEqual("7", GetSetting("IronPROXT", "ProductToRun", "SelectedVersion", ""))
+    End Sub
+
+    <Fact>
     Public Sub ClearAtStartupOpensWithAnEmptyListAndKeepsTheFile()
         File.WriteAllLines(PrintList, {MakeFile("a.icd")})
         SaveSetting("IronPROXT-IPROPRint", "Dialog", "ToggleClearAfterPrint", "1")
