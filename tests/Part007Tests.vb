@@ -62,11 +62,20 @@ Public Class Part007Tests
     End Sub
 
     <Fact>
-    Public Sub CapturesADrawingSheetAt300Dpi()
-        Dim drw = m_app.NewDoc("drawing")
+    Public Sub CapturesADrawingSheetAt300DpiAndPaintsItAsJpg()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "paint007_" & Path.GetRandomFileName())
+        Directory.CreateDirectory(strDir)
+        Dim drw = m_app.OpenDoc(Path.Combine(strDir, "Pump.icd"))
         Dim dlg = OpenImageManager()
         Assert.Equal(New Size(640, 906), dlg.PicBox.Image.Size)
         Assert.StartsWith("drawing Z_TD_EXPORT_JPG of sheet Sheet1 (0 views, 300 dpi) -> ", drw.Outputs.Single())
+        Dim strPaint As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Paint")
+        Dim before = If(Directory.Exists(strPaint), Directory.GetFiles(strPaint), {})
+        dlg.tsPaint.PerformClick()
+        Dim opened = Directory.GetFiles(strPaint).Except(before).Single()
+        Assert.EndsWith("Pump.jpg", opened)
+        File.Delete(opened)
+        Directory.Delete(strDir, True)
     End Sub
 
     <Fact>

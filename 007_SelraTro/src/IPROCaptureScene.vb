@@ -663,7 +663,7 @@ Imports IPROMain
 
 				'https://msdn.microsoft.com/en-us/library/system.io.path.getrandomfilename(v=vs.110).aspx
 				Dim strRandomName As String = System.IO.Path.GetRandomFileName()
-				Dim strFileName As String = System.IO.Path.Combine(strTmp, strRandomName & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name).Replace(".ics", ".jpg"))
+				Dim strFileName As String = System.IO.Path.Combine(strTmp, strRandomName & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name).Replace(".ics", ".jpg").Replace(".icd", ".jpg"))
 				m_cPictureBox.Image.Save(strFileName)
 
 				' The path is quoted so a folder with spaces stays a single argument. The host
@@ -708,7 +708,7 @@ Imports IPROMain
 				Dim saveFileDialog1 As New SaveFileDialog()
 				' The document name is a full path. Removing ".ics" leaves a name the dialog can
 				' offer and a folder for InitialDirectory.
-				Dim fileName As String = m_cIZBase.ActiveDoc.Name.Replace(".ics", "")
+				Dim fileName As String = m_cIZBase.ActiveDoc.Name.Replace(".ics", "").Replace(".icd", "")
 				saveFileDialog1.FileName = fileName
 
 				If fileName <> "" Then
