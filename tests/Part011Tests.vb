@@ -51,19 +51,27 @@ Public Class Part011Tests
         Return cDoc.FindByName("Assembly1/Wall").Children.Where(Function(c) c.AttributeSets.Any(Function(a) a.Name = "IPRODrillSlots")).ToList()
     End Function
 
-    ''' <summary>Drops Tab20 on the front edge with the dialog: copies, mode 0, OK.</summary>
-    Private Shared Function CreateTabs(ByVal cDoc As HostDoc, ByVal iCopies As Integer) As IPROTabsAndSlots.IPROTabsAndSlots
+    ''' <summary>Drops on the front edge and picks Tab20 in the dialog.</summary>
+    Private Shared Function DropTab20(ByVal cDoc As HostDoc) As dlgTabsAndSlots
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", edge:="Front")
-        Dim cTabs As IPROTabsAndSlots.IPROTabsAndSlots = TabsOf(objHook)
-        cTabs.CreateTabsAndSlots(objHook)
+        TabsOf(objHook).CreateTabsAndSlots(objHook)
         Dim dlg As dlgTabsAndSlots = OpenDialog()
         Assert.NotNull(dlg)
         dlg.lvTabs.Items.OfType(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().First(Function(i) CStr(i.Value) = "Tab20").Selected = True
+        Return dlg
+    End Function
+
+    Private Shared Function TabStarts(ByVal cDoc As HostDoc) As Double()
+        Return cDoc.FindByName("Assembly1/Plate").Children.Where(Function(f) f.Name = "Tab").Select(Function(f) Math.Round(f.PositionMatrix(12), 4)).OrderBy(Function(x) x).ToArray()
+    End Function
+
+    ''' <summary>Drops Tab20 on the front edge with the dialog: copies, mode 0, OK.</summary>
+    Private Shared Sub CreateTabs(ByVal cDoc As HostDoc, ByVal iCopies As Integer)
+        Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
         dlg.cmbMode.SelectedIndex = 0
         dlg.txtCopies.Value = iCopies
         dlg.btnOK.PerformClick()
-        Return cTabs
-    End Function
+    End Sub
 
     <Fact>
     Public Sub DroppingATabOnAnEdgePlacesTheCopiesAndCutsTheirSlots()
@@ -73,8 +81,7 @@ Public Class Part011Tests
         Assert.Equal(6, cFeatures.Count)
         Dim strTabID As String = cFeatures.Select(Function(f) TabIdOf(f)).Distinct().Single()
         Assert.NotEqual("", strTabID)
-        Dim xs As List(Of Double) = cFeatures.Where(Function(f) f.Name = "Tab").Select(Function(f) Math.Round(f.PositionMatrix(12), 4)).OrderBy(Function(x) x).ToList()
-        Assert.Equal(New Double() {-0.1, -0.01, 0.08}, xs)
+        Assert.Equal(New Double() {-0.1, -0.01, 0.08}, TabStarts(cDoc))
         Assert.Equal(3, Slots(cDoc).Count)
     End Sub
 
@@ -126,6 +133,38 @@ Public Class Part011Tests
         cTabs.OnDragDropCreateTabsAndSlots(objHook)
         Assert.Null(OpenDialog())
         Assert.Empty(cDoc.FindByName("Assembly1/Plate").Children)
+    End Sub
+
+    ''' <summary>Fixed distance: as many tabs as fit before the end offset (none runs into it).</summary>
+    <Fact>
+    Public Sub FixedDistanceKeepsTheTabsBeforeTheEndOffset()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
+        dlg.cmbMode.SelectedIndex = 1
+        dlg.txtDistance.Text = "30"
+        dlg.txtStartOffset.Text = "0"
+        dlg.txtEndOffset.Text = "95"
+        dlg.btnApply.PerformClick()
+        ' free length 105 mm, tabs 20 mm every 30 mm: starts at 0, 30, 60 (a 4th would end at 110)
+        Assert.Equal(New Double() {-0.1, -0.07, -0.04}, TabStarts(cDoc))
+        Assert.Equal(3D, dlg.txtCopies.Value)
+        dlg.btnCancel.PerformClick()
+        Assert.Empty(cDoc.FindByName("Assembly1/Plate").Children)
+    End Sub
+
+    ''' <summary>The tab height taken from the sheet metal part its slot goes into, written to the profile's H.</summary>
+    <Fact>
+    Public Sub TheTabHeightComesFromTheSheetMetalPartMet()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
+        dlg.btnThickness.PerformClick()
+        Assert.Equal("3", dlg.txtTabHeight.Text)
+        Dim cTab As interop.ICApiIronCAD.IZExtrudeFeature = cDoc.FindByName("Assembly1/Plate").Children.First(Function(f) f.Name = "Tab")
+        Dim cProfile As interop.ICApiIronCAD.IZSceneElement = cTab.CrossSection
+        Dim cParams As interop.ICApiIronCAD.IZParameterMgr = cProfile.ParameterMgr
+        Dim dH As Double = Enumerable.Range(0, cParams.Count).Select(Function(j) cParams.GetParameter(j)).First(Function(p) p.Name = "H").Value
+        Assert.Equal(0.003, dH, 6)
+        dlg.btnCancel.PerformClick()
     End Sub
 
 End Class

@@ -1157,10 +1157,11 @@ Public Class IPROTabsAndSlots
                 'FIXED DISTANCE USING START OFFSET
                 dblArea = dblEdgeLength - dblStartOffset - dblEndOffset
                 m_dblCalcDist = iUnits.ConvertUnits(Nothing, m_dblDist, IPROUnits.ICUnit.UNIT_PAGEUNITS, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
-                ' Assigning to Integer rounds (to even on .5) instead of truncating. Free length
-                ' 80 with distance 30 gives 2.67, so 3 tabs start at 10, 40, 70, and a 20 tab ends
-                ' at 90. A free length of 75 gives 2. The result also replaces Copies.
-                m_iCalcNum = dblArea / m_dblCalcDist
+                ' As many tabs as fit between the offsets: the starts lie within the free length
+                ' less one tab. Free length 80 with distance 30 and a 20 tab gives 3 tabs at 10,
+                ' 40, 70 (the last ends at 90); 105 gives 3 too, as a 4th would end at 110. The
+                ' result also replaces Copies.
+                m_iCalcNum = Int((dblArea - dblTabLength) / m_dblCalcDist + 0.000001) + 1
                 m_iTabNum = m_iCalcNum
                 If m_bInvertDirection Then
                     ' Inverted, the last tab ends the start offset before the far end. Example:

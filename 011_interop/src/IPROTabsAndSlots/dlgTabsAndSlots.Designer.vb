@@ -34,6 +34,7 @@ Partial Class dlgTabsAndSlots
         Me.lblEdgeLength = New System.Windows.Forms.Label()
         Me.lblCalc = New System.Windows.Forms.Label()
         Me.btnApply = New System.Windows.Forms.Button()
+        Me.btnThickness = New System.Windows.Forms.Button()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         CType(Me.txtCopies, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -109,6 +110,10 @@ Partial Class dlgTabsAndSlots
         '
         'buttons
         '
+        Me.btnThickness.Location = New System.Drawing.Point(340, 130)
+        Me.btnThickness.Name = "btnThickness"
+        Me.btnThickness.Size = New System.Drawing.Size(90, 23)
+        Me.btnThickness.Text = "H = thickness"
         Me.btnApply.Location = New System.Drawing.Point(190, 320)
         Me.btnApply.Name = "btnApply"
         Me.btnApply.Size = New System.Drawing.Size(75, 23)
@@ -125,7 +130,7 @@ Partial Class dlgTabsAndSlots
         'dlgTabsAndSlots
         '
         Me.ClientSize = New System.Drawing.Size(450, 355)
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lvTabs, Me.cmbMode, Me.txtCopies, Me.txtDistance, Me.txtStartOffset, Me.txtEndOffset, Me.txtTabLength, Me.txtTabHeight, Me.txtHeightReduction, Me.cmbCustomStart, Me.txtCustomDistances, Me.chkInvert, Me.chkApplySlots, Me.lblEdgeLength, Me.lblCalc, Me.btnApply, Me.btnOK, Me.btnCancel})
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.lvTabs, Me.cmbMode, Me.txtCopies, Me.txtDistance, Me.txtStartOffset, Me.txtEndOffset, Me.txtTabLength, Me.txtTabHeight, Me.txtHeightReduction, Me.cmbCustomStart, Me.txtCustomDistances, Me.chkInvert, Me.chkApplySlots, Me.lblEdgeLength, Me.lblCalc, Me.btnThickness, Me.btnApply, Me.btnOK, Me.btnCancel})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -153,6 +158,7 @@ Partial Class dlgTabsAndSlots
     Friend WithEvents lblEdgeLength As System.Windows.Forms.Label
     Friend WithEvents lblCalc As System.Windows.Forms.Label
     Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents btnThickness As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 

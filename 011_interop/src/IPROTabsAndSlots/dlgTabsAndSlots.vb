@@ -76,6 +76,15 @@ Public Class dlgTabsAndSlots
         ApplyValues()
     End Sub
 
+    ''' <summary>The tab height becomes the thickness of the sheet metal part its DRILL feature meets.</summary>
+    Private Sub btnThickness_Click(sender As Object, e As EventArgs) Handles btnThickness.Click
+        If m_cTabs.TabModelName = "" Then Exit Sub
+        If m_cTabs.GetSMThicknessOfPartToDrill() Then
+            txtTabHeight.Text = Num(m_cTabs.TabHeight)
+            ApplyValues()
+        End If
+    End Sub
+
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         If m_cTabs.TabModelName = "" Then Exit Sub
         ApplyValues()
@@ -116,6 +125,8 @@ Public Class dlgTabsAndSlots
         txtHeightReduction.Text = Num(m_cTabs.TabHeightReduction)
         txtTabLength.Enabled = m_cTabs.IsParameterLDefined
         txtTabHeight.Enabled = m_cTabs.IsParameterHDefined
+        btnThickness.Enabled = Not m_cTabs.IsThereAutoSlotInTab
+        chkApplySlots.Enabled = Not m_cTabs.IsThereAutoSlotInTab
         lblEdgeLength.Text = "Edge: " & Num(m_cTabs.EdgeLength)
         lblCalc.Text = "Tabs: " & m_cTabs.CalcCopies & "  Gap: " & Num(Math.Round(m_cTabs.CalcDistance, 3))
         If m_cTabs.PlacementMode = 1 Then txtCopies.Value = Math.Max(1, m_cTabs.CalcCopies)
