@@ -520,4 +520,42 @@ Public Class Part004Tests
         Assert.All(cPins.Skip(1), Sub(e) Assert.Equal(0, e.PositionMatrix(13)))
     End Sub
 
+    <Fact>
+    Public Sub ConfigurationsAreRefusedWhileASheetMetalPartIsUnfolded()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""sheetmetal"" name=""Bracket"" /><element id=""7"" kind=""assembly"""))
+        Shape(cDoc, "Bracket").Folded = False
+        SelectNames(cDoc, "Shaft")
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        Call New LorraRia.ShapeUtils().CreateConfigFromSelection(objHook, AppOf(objHook))
+        Call New LorraRia.ShapeUtils().CreateConfigResettingExisting(objHook)
+        Assert.Equal({"Default"}, cDoc.Configurations.Select(Function(c) c.Name).ToArray())
+        Assert.False(cDoc.AllElements().Any(Function(e) e.Suppressed))
+    End Sub
+
+    <Fact>
+    Public Sub JoinWithTheRightButtonCopiesAndKeepsTheSources()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Sub")
+        Call New LorraRia.ShapeUtils().JoinSelectedShapes(HostHook.Drop(cDoc, right:=True))
+        Assert.NotNull(Shape(cDoc, "Sub"))
+        Assert.Equal(2, cDoc.AllElements().Count(Function(e) e.Kind = "assembly" AndAlso e.Parent IsNot Nothing AndAlso e.Parent.Name = "Assembly1"))
+        Assert.Equal(2, cDoc.AllElements().Count(Function(e) e.Name = "Nut"))
+    End Sub
+
+    <Fact>
+    Public Sub SplittingEveryShapeOfAPartDeletesTheEmptiedPartButACopyKeepsIt()
+        Dim strXml As String = SCENE.Replace("kind=""shape"" name=""Boss""", "kind=""shape"" type=""4"" name=""Boss""").Replace("kind=""shape"" name=""Block""", "kind=""shape"" type=""4"" name=""Block""")
+        Dim cDoc As HostDoc = OpenScene(strXml)
+        SelectNames(cDoc, "Block", "Boss")
+        Call New LorraRia.ShapeUtils().SplitSelectedShapes(HostHook.Drop(cDoc, right:=True))
+        Assert.Equal({"Block", "Boss"}, Shape(cDoc, "Plate").Children.Select(Function(c) c.Name).ToArray())
+        Assert.Equal(2, cDoc.AllElements().Count(Function(e) e.Name = "Boss"))
+
+        cDoc = OpenScene(strXml)
+        SelectNames(cDoc, "Block", "Boss")
+        Call New LorraRia.ShapeUtils().SplitSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Null(Shape(cDoc, "Plate"))
+        Assert.Equal({"Block", "Boss"}, Shape(cDoc, "Assembly1").Children.Last().Children.Select(Function(c) c.Name).ToArray())
+    End Sub
+
 End Class

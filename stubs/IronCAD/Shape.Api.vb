@@ -456,7 +456,7 @@ Partial Public Class HostShape
 
     Private ReadOnly Property ZIsFolded As Boolean Implements IZSheetMetalPart.IsFolded
         Get
-            Return True
+            Return Folded
         End Get
     End Property
 

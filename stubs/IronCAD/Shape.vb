@@ -22,6 +22,8 @@ Partial Public Class HostShape
     Public Property AuthoredState As Object = False
     Public Property AutoUpdate As Object = True
     Public Property KernelType As Object = 0
+    ''' <summary>A sheet-metal part is folded unless unfolded (flat pattern).</summary>
+    Public Property Folded As Boolean = True
     Public Property SheetThickness As Double
     Public Property MaterialName As String = ""
     Public Property Density As Double
