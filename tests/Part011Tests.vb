@@ -167,4 +167,34 @@ Public Class Part011Tests
         dlg.btnCancel.PerformClick()
     End Sub
 
+    ''' <summary>Centred (the middle tab on the middle of the edge), centred and stretched (one tab as long as the edge between the offsets), custom positions from the end.</summary>
+    <Fact>
+    Public Sub TheCentredStretchedAndCustomModesPlaceTheTabsByTheirRules()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
+        dlg.cmbMode.SelectedIndex = 3
+        dlg.txtCopies.Value = 3
+        dlg.txtDistance.Text = "50"
+        dlg.btnApply.PerformClick()
+        Assert.Equal(New Double() {-0.06, -0.01, 0.04}, TabStarts(cDoc))
+
+        dlg.cmbMode.SelectedIndex = 4
+        dlg.txtStartOffset.Text = "10"
+        dlg.txtEndOffset.Text = "30"
+        dlg.btnApply.PerformClick()
+        Assert.Equal(New Double() {-0.09}, TabStarts(cDoc))
+        Dim cTab As interop.ICApiIronCAD.IZExtrudeFeature = cDoc.FindByName("Assembly1/Plate").Children.First(Function(f) f.Name = "Tab")
+        Dim cProfile As interop.ICApiIronCAD.IZSceneElement = cTab.CrossSection
+        Dim cParams As interop.ICApiIronCAD.IZParameterMgr = cProfile.ParameterMgr
+        Assert.Equal(0.16, Enumerable.Range(0, cParams.Count).Select(Function(j) cParams.GetParameter(j)).First(Function(p) p.Name = "L").Value, 6)
+
+        dlg.cmbMode.SelectedIndex = 5
+        dlg.cmbCustomStart.SelectedIndex = 2
+        dlg.txtCustomDistances.Text = "10;30"
+        dlg.btnApply.PerformClick()
+        ' from the end of the 200 mm edge: the 20 mm tab flush with the end, less 10, then less 30
+        Assert.Equal(New Double() {0.04, 0.07}, TabStarts(cDoc))
+        dlg.btnCancel.PerformClick()
+    End Sub
+
 End Class

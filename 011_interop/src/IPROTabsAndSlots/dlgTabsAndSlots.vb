@@ -113,8 +113,8 @@ Public Class dlgTabsAndSlots
         If txtTabLength.Text <> "" Then m_cTabs.TabLength = Val(txtTabLength.Text)
         If txtTabHeight.Text <> "" Then m_cTabs.TabHeight = Val(txtTabHeight.Text)
         m_cTabs.TabHeightReduction = Val(txtHeightReduction.Text)
-        m_cTabs.ApplyParameters()
         m_cTabs.DoPlacement()
+        m_cTabs.ApplyParameters()
         m_cTabs.SelectFeatures()
         ShowSizes()
     End Sub
