@@ -164,7 +164,7 @@ Friend Module HoleUtils
 						' Only the first variables component is read for the tag.
 						objVariableComp = pChildShapes.Item(j).InstanceShape.Components(EyeShapeComponentTypes.Eye_Component_Variables).Item(1) 'ONE BASED
 						If objVariableComp.Variable(EyeVariableComponentVariables.Eye_vComponent_VariableType_Heading, 0).value = "IronPRO" _
-						   And objVariableComp.Variable(EyeVariableComponentVariables.Eye_vComponent_VariableType_Heading, 1).value = "HGallelin" Then
+						   And objVariableComp.Variable(EyeVariableComponentVariables.Eye_vComponent_VariableType_Heading, 1).value = "HSeeger" Then
 							' The hole ID is stored in the third heading entry (index 2) of
 							' the tagged component.
 							If objVariableComp.Variable(CType(1, EyeVariableComponentVariables), 2).value = lID Then

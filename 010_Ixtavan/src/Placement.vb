@@ -134,6 +134,16 @@ Public Class Placement
 
         _TheIronProXT = Nothing
 
+        CreateSeeger(pDragDropHook, _LicenseAppValid)
+    End Sub
+
+    ''' <summary>
+    ''' The drop behind the licence check: the placement from the hit, then the ring dialog
+    ''' (opened in its expired mode when the licence is not valid).
+    ''' </summary>
+    Friend Sub CreateSeeger(ByVal pDragDropHook As Object, ByVal _LicenseAppValid As Boolean)
+        Dim ZApp As Object
+
         m_cVecPosition = New ICAOCommon.ICVector4d()
         m_cVecRotation = New ICAOCommon.ICVector4d()
         m_objPartOverDrop = Nothing

@@ -412,6 +412,14 @@ ProgId("Ixtavan.Seeger")> Public Class Seeger
                 bValid = False
             End If
         End If
+        EditSeeger(objPart, bValid)
+    End Sub
+
+    ''' <summary>
+    ''' The double-click behind the licence check: reads the ring's data and opens the dialog in
+    ''' edit mode (expired mode when the licence is not valid).
+    ''' </summary>
+    Friend Sub EditSeeger(ByVal objPart As Object, ByVal bValid As Boolean)
         '--------------------------
         ' Get the parameters values
         If GetData(objPart) Then

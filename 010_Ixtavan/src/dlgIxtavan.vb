@@ -659,7 +659,7 @@ Public Class dlgIxtavan
     apiSetFocus(hWnd)
     ' Posts a key press to the host window after giving it focus. PostMessage returns at once, and
     ' the host handles the key as if it were typed.
-    apiPostMessage(hWnd, WM_KEYDOWN, 121, Nothing)
+    apiPostMessage(hWnd, WM_KEYDOWN, 121, "")
   End Sub
 
 #Region "Private Methods"

@@ -1,0 +1,97 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 010 retaining rings: a ring dropped on a circular edge is sized from the shipped tables
+''' (DataFiles/Norme/UNI/Seeger) and built as a part with BOM data, material and custom
+''' properties; a double-click edits it; a groove can be cut into the shaft. The licence checks of
+''' the drop and the double-click refuse (the stand-in), so the runs start right behind them
+''' (Placement.CreateSeeger, Seeger.EditSeeger).
+''' </summary>
+Public Class Part010Tests
+    Implements IDisposable
+
+    Private ReadOnly m_saved As New List(Of Action)
+
+    Public Sub New()
+        For Each kv In {({"NormeDir", RepoRoot & "/DataFiles/"}), ({"MaterialDir", RepoRoot & "/DataFiles/Materials/"}), ({"PrefsDir", RepoRoot & "/Prefs"})}
+            Dim strOld As Object = CodeKey().GetValue(kv(0))
+            Dim strName As String = kv(0)
+            CodeKey().SetValue(strName, kv(1))
+            m_saved.Add(Sub()
+                            If strOld Is Nothing Then CodeKey().DeleteValue(strName, False) Else CodeKey().SetValue(strName, strOld)
+                        End Sub)
+        Next
+        ClearSettings()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) TypeOf x Is Ixtavan.dlgIxtavan OrElse TypeOf x Is Ixtavan.dlgBadSelection).ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+        ClearSettings()
+    End Sub
+
+    Private Shared Sub ClearSettings()
+        Try
+            DeleteSetting("IronPROXT-Ixtavan")
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>The suite's key as the part's code names it (Mono keeps a key opened under another spelling apart).</summary>
+    Private Shared Function CodeKey() As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+    End Function
+
+    Private Shared Function OpenScene() As HostDoc
+        Return New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+    End Function
+
+    Private Shared Function OpenDialog() As Ixtavan.dlgIxtavan
+        Return Application.OpenForms.OfType(Of Ixtavan.dlgIxtavan)().Single()
+    End Function
+
+    ''' <summary>A drop on the shaft's top rim (20 mm), right behind the licence check.</summary>
+    Private Shared Function DropOnShaft(ByVal cDoc As HostDoc, Optional ByVal bLicensed As Boolean = True) As Ixtavan.dlgIxtavan
+        Call New Ixtavan.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), bLicensed)
+        Return OpenDialog()
+    End Function
+
+    Private Shared Function Rings(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.FindByName("Assembly1").Children.Where(Function(s) s.Name.StartsWith("Ring")).ToList()
+    End Function
+
+    Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
+        Return CStr(cShape.CustomProps.Single(Function(p) p.Name = strName).Value)
+    End Function
+
+    <Fact>
+    Public Sub ARingDroppedOnTheShaftRimIsSizedFromTheTableAndBuiltWithItsBOMData()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Ixtavan.dlgIxtavan = DropOnShaft(cDoc)
+        Assert.Equal("20", dlg.ComboMeasure.SelectedItem)
+
+        dlg.btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("Ring DIN 471 20", cRing.Name)
+        Assert.Equal("SG20-67", cRing.BOMPartNumber)
+        Assert.Equal("Retaining ring DIN 471 20 Spring steel C67S", cRing.BOMDescription)
+        Assert.Equal("C67S", cRing.MaterialName)
+        Assert.Equal(7850, cRing.Density, 3)
+        Assert.Equal("Phosphated", Prop(cRing, "Finish"))
+        Assert.Equal("Seeger-Orbis", Prop(cRing, "Supplier"))
+        Assert.Equal("DIN 471", Prop(cRing, "Norm"))
+        Dim dPos() As Double = cRing.PositionMatrix
+        Assert.Equal(0.05, dPos(12), 6)
+        Assert.Equal(0.09, dPos(14), 6)
+        Assert.True(Ixtavan.Utils.isAnIronPROSeeger(cRing))
+    End Sub
+
+End Class
