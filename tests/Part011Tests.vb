@@ -197,4 +197,44 @@ Public Class Part011Tests
         dlg.btnCancel.PerformClick()
     End Sub
 
+    ''' <summary>Custom positions and the inverted direction are kept with the tabs and read back by the edit.</summary>
+    <Fact>
+    Public Sub CustomPositionsAreKeptWithTheTabsForTheEdit()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
+        dlg.cmbMode.SelectedIndex = 5
+        dlg.cmbCustomStart.SelectedIndex = 0
+        dlg.txtCustomDistances.Text = "10.5;20"
+        dlg.chkInvert.Checked = True
+        dlg.btnOK.PerformClick()
+
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        cTabs.EditTabs(TabFeatures(cDoc).First())
+        dlg = OpenDialog()
+        Assert.Equal(5, dlg.cmbMode.SelectedIndex)
+        Assert.Equal("10.5;20", dlg.txtCustomDistances.Text)
+        Assert.True(dlg.chkInvert.Checked)
+        Assert.Equal(New Double() {-0.0895, -0.0695}, TabStarts(cDoc))
+        dlg.btnCancel.PerformClick()
+    End Sub
+
+    ''' <summary>With parts selected in the tree only those are updated.</summary>
+    <Fact>
+    Public Sub UpdatingAllSlotsTakesOnlyTheSelectedParts()
+        Dim cDoc As HostDoc = OpenScene()
+        CreateTabs(cDoc, 2)
+        For Each cSlot In Slots(cDoc)
+            CType(cSlot, interop.ICApiIronCAD.IZElement).Remove()
+        Next
+        cDoc.SelectElements({cDoc.FindByName("Assembly1/Wall")})
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        TabsOf(objHook).UpdateAllSlots(objHook)
+        Assert.Empty(Slots(cDoc))
+
+        cDoc.SelectElements({cDoc.FindByName("Assembly1/Plate")})
+        objHook = HostHook.Drop(cDoc)
+        TabsOf(objHook).UpdateAllSlots(objHook)
+        Assert.Equal(2, Slots(cDoc).Count)
+    End Sub
+
 End Class
