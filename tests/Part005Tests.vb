@@ -56,6 +56,11 @@ Public Class Part005Tests
         Return If(p Is Nothing, Nothing, CStr(p.Value))
     End Function
 
+    ''' <summary>The catalogue grid of the table editor (a private control).</summary>
+    Private Shared Function GridOf(ByVal dlg As NorveNix.dlgSetData) As Infragistics.Win.UltraWinGrid.UltraGrid
+        Return CType(GetType(NorveNix.dlgSetData).GetProperty("ultraGridData", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), Infragistics.Win.UltraWinGrid.UltraGrid)
+    End Function
+
     Private Shared Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().FirstOrDefault()
     End Function
@@ -114,6 +119,100 @@ Public Class Part005Tests
         Assert.Equal(10.0, ParamOf(cBolt, "Diameter"))
         ' In edit mode the part stays when the dialog closes.
         Assert.NotNull(cDoc.FindByName(cBolt.Name))
+    End Sub
+
+    <Fact>
+    Public Sub TheTableEditorWritesColumnsAndRowsTheDropReadsBack()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim dlg As New NorveNix.dlgSetData
+        dlg.Shape = cBolt
+        dlg.Show()
+        Try
+            Assert.Equal(3, GridOf(dlg).Rows.Count)
+            Assert.True(dlg.AddCustomColumn("Coating"))
+            Assert.False(dlg.AddCustomColumn("Coating"))
+            dlg.InsertRow(GridOf(dlg).Rows(2))
+            Dim oDS As Infragistics.Win.UltraWinDataSource.UltraDataSource = GridOf(dlg).DataSource
+            Dim oRow = oDS.Rows(3)
+            oRow.SetCellValue("\PartNumber\", "B-50")
+            oRow.SetCellValue("\Description\", "Bolt M12x50")
+            oRow.SetCellValue("\Length\", "50")
+            oRow.SetCellValue("\Diameter\", "12")
+            oRow.SetCellValue("\_CUSTOM_Coating\", "Wax")
+            dlg.btnOk.PerformClick()
+        Finally
+            dlg.Dispose()
+        End Try
+
+        Dim cSet As HostAttributeSet = cBolt.AttributeSets.First(Function(a) a.Name = "IPROActivePart")
+        Dim cRows As HostAttributeSet = cSet.Items.First(Function(a) a.Name = "IRows").SubSet
+        Assert.Equal(4, cRows.Items.Count)
+        Assert.Equal("B-50|Bolt M12x50|50|12||Wax|", CStr(cRows.Items(3).Value))
+        Assert.Contains("Coating;\_CUSTOM_Coating\;Custom|", CStr(cSet.Items.First(Function(a) a.Name = "IColumns").SubSet.Items(0).Value))
+
+        ' The drop now finds the new row by its key.
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
+        cBolt.Params.First(Function(p) p.Name = "Length").Value = 50.0
+        ActivePartOf(cDoc).UpdateParamsUsingKey(cBolt)
+        Assert.Equal("B-50", cBolt.BOMPartNumber)
+        Assert.Equal("Wax", CustomOf(cBolt, "Coating"))
+    End Sub
+
+    <Fact>
+    Public Sub APartWithoutTableStartsWithItsParametersAndKeepsAtLeastOneRow()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        cBolt.AttributeSets.Clear()
+        Dim dlg As New NorveNix.dlgSetData
+        dlg.Shape = cBolt
+        dlg.Show()
+        Try
+            Dim oDS As Infragistics.Win.UltraWinDataSource.UltraDataSource = GridOf(dlg).DataSource
+            Assert.Equal({"\PartNumber\", "\Description\", "\Length\", "\Diameter\"}, Enumerable.Range(0, oDS.Band.Columns.Count).Select(Function(i) oDS.Band.Columns(i).Key).ToArray())
+            Assert.Single(GridOf(dlg).Rows)
+            Assert.Equal("30", CStr(oDS.Rows(0).GetCellValue("\Length\")))
+            dlg.DeleteRow(GridOf(dlg).Rows(0))
+            Assert.Single(GridOf(dlg).Rows)
+            ' Parameter columns of existing parameters stay; custom ones go.
+            Assert.False(dlg.RemoveColumn(GridOf(dlg).DisplayLayout.Bands(0).Columns("\Length\")))
+            dlg.AddCustomColumn("Note")
+            Assert.True(dlg.RemoveColumn(GridOf(dlg).DisplayLayout.Bands(0).Columns("\_CUSTOM_Note\")))
+        Finally
+            dlg.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheTableIsImportedFromACsvFileByItsCaptions()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As New NorveNix.dlgSetData
+        dlg.Shape = cDoc.FindByName("Bolt")
+        dlg.Show()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N") & ".csv")
+        Try
+            File.WriteAllLines(strFile, {"Part number,Length,Diameter,Grade", "C-1,12,4,8.8", "C-2,16,4,10.9"})
+            Assert.True(dlg.ImportCSVFile(GridOf(dlg), strFile))
+            Dim oDS As Infragistics.Win.UltraWinDataSource.UltraDataSource = GridOf(dlg).DataSource
+            Assert.Equal(2, oDS.Rows.Count)
+            Assert.Equal("C-2", CStr(oDS.Rows(1).GetCellValue("\PartNumber\")))
+            Assert.Equal("16", CStr(oDS.Rows(1).GetCellValue("\Length\")))
+            Assert.Equal("10.9", CStr(oDS.Rows(1).GetCellValue("\_CUSTOM_Grade\")))
+        Finally
+            File.Delete(strFile)
+            dlg.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsKeepTheDropBehaviour()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "0")
+        Dim dlg As New NorveNix.dlgSettings
+        dlg.Show()
+        dlg.ComboDropBehavior.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+        Assert.Equal("1", GetSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", ""))
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
     End Sub
 
 End Class
