@@ -215,4 +215,130 @@ Public Class Part005Tests
         SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
     End Sub
 
+    ''' <summary>A workbook with a sheet "Sizes": B1 a part number, B2 a length.</summary>
+    Private Shared Function MakeWorkbook(ByVal strFolder As String, ByVal dLength As Double) As String
+        Directory.CreateDirectory(strFolder)
+        Dim strFile As String = Path.Combine(strFolder, "Sizes.xlsx")
+        Dim book As New Infragistics.Documents.Excel.Workbook
+        Dim sheet = book.Worksheets.Add("Sizes")
+        sheet.Rows(0).Cells(0).Value = "PartNumber"
+        sheet.Rows(0).Cells(1).Value = "B-XL"
+        sheet.Rows(1).Cells(0).Value = "Length"
+        sheet.Rows(1).Cells(1).Value = dLength
+        book.Save(strFile)
+        Return strFile
+    End Function
+
+    <Fact>
+    Public Sub TheExcelDialogLinksAParameterToACell()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim dlg As New NorveNix.dlgSetExcelParams
+        dlg.IZElement = cBolt
+        dlg.Show()
+        Try
+            Assert.Equal(4, dlg.GridExcelFields.Rows.Count)
+            Assert.Equal("Length", CStr(dlg.GridExcelFields.Rows(2).Cells(0).Value))
+            dlg.GridExcelFields.Rows(2).Cells(1).Value = "/data"
+            dlg.GridExcelFields.Rows(2).Cells(2).Value = "Sizes.xlsx"
+            dlg.GridExcelFields.Rows(2).Cells(3).Value = "Sizes"
+            dlg.GridExcelFields.Rows(2).Cells(4).Value = "B2"
+            ' A row without its cell is not a link.
+            dlg.GridExcelFields.Rows(3).Cells(1).Value = "/data"
+            dlg.btnOk.PerformClick()
+        Finally
+            dlg.Dispose()
+        End Try
+
+        Dim cSet As HostAttributeSet = cBolt.AttributeSets.First(Function(a) a.Name = "IPROActivePart_DrivedFields")
+        Assert.Equal({"Length|Parameter|/data|Sizes.xlsx|Sizes|B2"}, cSet.Items.Select(Function(a) CStr(a.Value)).ToArray())
+        Assert.Contains("IPROActivePart.EDOExcelParams", cBolt.Extensions.Keys)
+        Assert.True(NorveNix.IPROActivePart.AreThereExcelFilesDefined(cBolt))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateFromExcelSetsTheLinkedParameterAndItsCatalogueRow()
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        MakeWorkbook(strFolder, 40)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
+        cSet.Items.Add(New HostProp With {.Name = "Field1", .Value = "Length|Parameter|" & strFolder & "|Sizes.xlsx|Sizes|B2"})
+        cBolt.AttributeSets.Add(cSet)
+        Dim cPlate As HostShape = cDoc.FindByName("Plate")
+        cPlate.AttributeSets.Add(New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"})
+        cPlate.AttributeSets(0).Items.Add(New HostProp With {.Name = "Field1", .Value = "PartNumber|PartNumber|" & strFolder & "|Missing.xlsx|Sizes|B1"})
+        Try
+            Dim objHook As Object = HostHook.Drop(cDoc)
+            ActivePartOf(cDoc).RefreshExcelDrivedParameters(objHook, cDoc.App, objHook.application)
+
+            Assert.Equal("B-40", cBolt.BOMPartNumber)
+            Assert.Equal("Bolt M10x40", cBolt.BOMDescription)
+            Dim dlg As NorveNix.dlgMessages = OpenForm(Of NorveNix.dlgMessages)()
+            Assert.NotNull(dlg)
+            Assert.Contains("Missing.xlsx", dlg.txtMessage.Text)
+            Assert.DoesNotContain("Bolt", dlg.txtMessage.Text)
+            dlg.Close()
+
+            ' Right: the files the elements are linked to.
+            objHook = HostHook.Drop(cDoc, right:=True)
+            ActivePartOf(cDoc).RefreshExcelDrivedParameters(objHook, cDoc.App, objHook.application)
+            Dim dlgList As NorveNix.dlgListExcel = OpenForm(Of NorveNix.dlgListExcel)()
+            Assert.NotNull(dlgList)
+            Assert.Contains(dlgList.ListFiles.Items.Cast(Of String)(), Function(f) f.StartsWith("B-40:") AndAlso f.Contains("Sizes.xlsx  [Sizes!B2]"))
+            dlgList.Close()
+        Finally
+            Directory.Delete(strFolder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AddedExcelParametersReadTheirCellsWithTheirUnits()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        Dim strFile As String = Path.Combine(strFolder, "Params.xlsx")
+        Directory.CreateDirectory(strFolder)
+        Dim book As New Infragistics.Documents.Excel.Workbook
+        Dim sheet = book.Worksheets.Add("Params")
+        sheet.Rows(0).Cells(0).Value = "Width" : sheet.Rows(0).Cells(1).Value = 25 : sheet.Rows(0).Cells(2).Value = "cm"
+        sheet.Rows(1).Cells(0).Value = "Angle" : sheet.Rows(1).Cells(1).Value = 30 : sheet.Rows(1).Cells(2).Value = "Deg"
+        book.Save(strFile)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cPlate As HostShape = cDoc.FindByName("Plate")
+        Dim cAdd As New NorveNix.GARSAVIKAddExcelParams
+        GetType(NorveNix.GARSAVIKAddExcelParams).GetField("m_cIZElement", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cAdd, cPlate)
+        Dim dlg As New NorveNix.dlgAddExcelParams
+        dlg.ExcelFileName = strFile
+        dlg.GARSAVIKAddExcelParams = cAdd
+        dlg.Show()
+        Try
+            Dim grid As DataGridView = FindGrid(dlg.UltraSpreadsheet)
+            grid.ClearSelection()
+            grid.Rows(0).Cells(0).Selected = True
+            grid.Rows(1).Cells(2).Selected = True
+            ' Mono's grid does not report a selection set in code: it is told as a drag would.
+            grid.GetType().GetMethod("OnSelectionChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+            Assert.True(dlg.btnOK.Enabled)
+            dlg.btnOK.PerformClick()
+            Assert.Equal(DialogResult.OK, dlg.DialogResult)
+        Finally
+            dlg.Dispose()
+            Directory.Delete(strFolder, True)
+        End Try
+
+        Assert.Equal("excel(""" & strFile & """,""Params"",""R1C2"") * 0.01", cPlate.Params.First(Function(p) p.Name = "Width").Expression)
+        Assert.Equal("excel(""" & strFile & """,""Params"",""R2C2"") * PI() / 180", cPlate.Params.First(Function(p) p.Name = "Angle").Expression)
+        Assert.False(cAdd.EvaluateParameterName("2Width"))
+        Assert.False(cAdd.EvaluateParameterName("Wi dth"))
+    End Sub
+
+    Private Shared Function FindGrid(ByVal c As Control) As DataGridView
+        If TypeOf c Is DataGridView Then Return CType(c, DataGridView)
+        For Each cc As Control In c.Controls
+            Dim g As DataGridView = FindGrid(cc)
+            If g IsNot Nothing Then Return g
+        Next
+        Return Nothing
+    End Function
+
 End Class
