@@ -438,6 +438,78 @@ Module BearingsThrust
     End Sub
 
     '#############################################################################################################
+    'SUBROUTINE:   CreateTS
+    'PURPOSE:       Create thrust spherical roller bearing (shaft washer below, housing washer above, barrel
+    '               rollers between them leaning on the pitch circle).
+    'PARAMETERS:    -Parent: IC object under which to create bearing.
+    '               -Values: -Bearing dimensions (bore, outside, height, housing washer bore, shaft washer
+    '                         outside, roller diameter, pitch, washers' height, fillet, rollers per bearing).
+    '                        -Detail specifications (flags True if needed, False otherwise).
+    '#############################################################################################################
+    Public Sub CreateTS(ByVal Parent As Object, ByVal dblBoreDiameter As Double, _
+                        ByVal dblOutsideDiameter As Double, ByVal dblHeight As Double, _
+                        ByVal dblHousingWasherBore As Double, _
+                        ByVal dblShaftWasherOutside As Double, _
+                        ByVal dblRollerDiameter As Double, ByVal dblPitch As Double, _
+                        ByVal dblWashersHeight As Double, ByVal dblRadius1 As Double, _
+                        ByVal dblRollersPerBearing As Double, _
+                        ByVal bIsFullDetailed As Boolean, _
+                        ByVal iShapeType As Integer, _
+                        ByVal iBallNumber As Integer)
+
+        Dim tSpinShapeData As tSpinShapeData
+        Dim objPath As Object
+        'Each washer takes half of the height the rollers leave.
+        Dim dblRingThickness As Double = dblWashersHeight / 2
+        If dblRingThickness <= 0 Or dblRingThickness >= dblHeight / 2 Then dblRingThickness = dblHeight / 4
+
+        'Create lower (shaft) washer.
+        tSpinShapeData = AddSpinShape(Parent)
+        tSpinShapeData.cPart.Shape.Name = "BottomRing"
+        objPath = tSpinShapeData.objPath
+        objPath.SetStartPoint(dblBoreDiameter / 2, 0)
+        objPath.AddLineTo(dblShaftWasherOutside / 2, 0)
+        objPath.AddLineTo(dblShaftWasherOutside / 2, dblRingThickness)
+        objPath.AddLineTo(dblBoreDiameter / 2, dblRingThickness)
+        objPath.AddLineTo(dblBoreDiameter / 2, 0)
+        objPath.AddFilletAt(1, dblRadius1)
+        UpdateSpinShape(tSpinShapeData)
+
+        'Create upper (housing) washer.
+        tSpinShapeData = AddSpinShape(Parent)
+        tSpinShapeData.cPart.Shape.Name = "TopRing"
+        objPath = tSpinShapeData.objPath
+        objPath.SetStartPoint(dblHousingWasherBore / 2, dblHeight - dblRingThickness)
+        objPath.AddLineTo(dblOutsideDiameter / 2, dblHeight - dblRingThickness)
+        objPath.AddLineTo(dblOutsideDiameter / 2, dblHeight)
+        objPath.AddLineTo(dblHousingWasherBore / 2, dblHeight)
+        objPath.AddLineTo(dblHousingWasherBore / 2, dblHeight - dblRingThickness)
+        objPath.AddFilletAt(3, dblRadius1)
+        UpdateSpinShape(tSpinShapeData)
+
+        If bIsFullDetailed Then
+            Dim dblGap As Double = dblHeight - (2 * dblRingThickness)
+            'Rollers sit on the circle midway between the washers' free edges.
+            Dim dblContactDiameter As Double = (dblShaftWasherOutside + dblHousingWasherBore) / 2
+            Dim lngRollerNumber As Long
+            If iBallNumber >= 4 Then
+                lngRollerNumber = iBallNumber
+            ElseIf dblRollersPerBearing >= 4 Then
+                lngRollerNumber = CLng(dblRollersPerBearing)
+            Else
+                lngRollerNumber = GetCylindricalThrustRollerCount(dblGap, dblContactDiameter / 2)
+            End If
+            'Barrel rollers as long as the gap, wider in the middle than at their ends.
+            CreateThrustBearings(Parent, lngRollerNumber, dblRingThickness + dblGap / 2, 0, dblContactDiameter, _
+                                 iShapeType, False, True, , , dblRollerDiameter * 0.8, dblRollerDiameter, _
+                                 dblGap, 0.1, 0)
+        End If
+
+        DestructSpinShapeData(tSpinShapeData)
+
+    End Sub
+
+    '#############################################################################################################
     'SUBROUTINE:   CreateThrustBearings
     'PURPOSE:       CREATION OF A THRUST BEARING, SPHERIC, ONE OF THE TWO BODIES
     'PARAMETERS:    -objParent: IC object under which to create bearing.
