@@ -64,7 +64,7 @@ Public Class Part010Tests
     End Function
 
     Private Shared Function Rings(ByVal cDoc As HostDoc) As List(Of HostShape)
-        Return cDoc.FindByName("Assembly1").Children.Where(Function(s) s.Name.StartsWith("Ring")).ToList()
+        Return cDoc.FindByName("Assembly1").Children.Where(Function(s) Ixtavan.Utils.isAnIronPROSeeger(s)).ToList()
     End Function
 
     Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
@@ -91,7 +91,71 @@ Public Class Part010Tests
         Dim dPos() As Double = cRing.PositionMatrix
         Assert.Equal(0.05, dPos(12), 6)
         Assert.Equal(0.09, dPos(14), 6)
-        Assert.True(Ixtavan.Utils.isAnIronPROSeeger(cRing))
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickingARingEditsItsSizeInPlace()
+        Dim cDoc As HostDoc = OpenScene()
+        DropOnShaft(cDoc).btnOk.PerformClick()
+        Dim cRing As HostShape = Rings(cDoc).Single()
+
+        Call New Ixtavan.Seeger().EditSeeger(cRing, True)
+        Dim dlg As Ixtavan.dlgIxtavan = OpenDialog()
+        Assert.Equal("20", dlg.ComboMeasure.SelectedItem)
+        dlg.ComboMeasure.SelectedItem = "25"
+        dlg.btnOk.PerformClick()
+
+        Assert.Same(cRing, Rings(cDoc).Single())
+        Assert.Equal("Ring DIN 471 25", cRing.Name)
+        Assert.Equal("SG25-67", cRing.BOMPartNumber)
+        Assert.Equal("25", Prop(cRing, "Measure"))
+    End Sub
+
+    <Fact>
+    Public Sub CancelBeforeApplyDeletesThePreviewRing()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Ixtavan.dlgIxtavan = DropOnShaft(cDoc)
+        Assert.Single(Rings(cDoc))
+
+        dlg.btnCancel.PerformClick()
+
+        Assert.Empty(Rings(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub ADropOnAFlatFaceShowsTheBadSelectionDialogAndBuildsNoRing()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim bShown As Boolean = False
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f In Application.OpenForms.OfType(Of Ixtavan.dlgBadSelection)().ToList()
+                                     bShown = True
+                                     f.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+        Call New Ixtavan.Placement().CreateSeeger(HostHook.Drop(cDoc, "Plate", face:="Top"), True)
+        tmr.Dispose()
+
+        Assert.True(bShown)
+        Assert.Empty(Application.OpenForms.OfType(Of Ixtavan.dlgIxtavan)())
+        Assert.Empty(Rings(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutALicenceTheDialogAsksForAManualPartNumberAndOffersNoGroove()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Ixtavan.dlgIxtavan = DropOnShaft(cDoc, False)
+        Assert.False(dlg.ComboHollowMode.Enabled)
+        Assert.False(dlg.btnTriBall.Enabled)
+        Assert.Equal(1, dlg.ComboPNMode.SelectedIndex)
+
+        dlg.txtPN.Text = "MY-RING"
+        dlg.btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("MY-RING", cRing.BOMPartNumber)
+        Assert.Equal("C67S", cRing.MaterialName)
     End Sub
 
 End Class

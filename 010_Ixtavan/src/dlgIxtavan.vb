@@ -886,10 +886,11 @@ Public Class dlgIxtavan
       ComboNormative.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "IDNormative", CStr(0)))
       ComboMeasure.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "IDMeasure", CStr(0)))
       ComboMaterial.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "IDMaterial", CStr(0)))
-      ComboHollowMode.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "IDHollowMode", CStr(0)))
+      ' Without a licence the groove and the automatic part number stay off (set on load).
+      If Not m_bLicenseExpired Then ComboHollowMode.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "IDHollowMode", CStr(0)))
       TogglePNPrefix.Checked = Not (Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "AddPrefix", CStr(0))) = 0)
       ToggleBOM.Checked = Not (Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "AddToBOM", CStr(1))) = 0)
-      ComboPNMode.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "PNMode", CStr(0)))
+      If Not m_bLicenseExpired Then ComboPNMode.SelectedIndex = Val(GetSetting("IronPROXT-Ixtavan", "Ixtavan", "PNMode", CStr(0)))
       txtBOMPrefix.Text = GetSetting("IronPROXT-Ixtavan", "Ixtavan", "PNPrefix", "")
       ComboPartName.SelectedIndex = GetSetting("IronPROXT-Ixtavan", "Ixtavan", "PartNameMode", CStr(0))
 
