@@ -492,7 +492,12 @@ Public Class IPROSplinedShaft
 		''
 		'' Dialogo
 		''
-		If m_bLic = True Then
+		If m_bLic = True Then ShowSplinedShaftDialog(pDragDropHook)
+	End Sub
+
+	''' <summary>The placement and the dialog that follow a passed licence check.</summary>
+	Friend Sub ShowSplinedShaftDialog(ByVal pDragDropHook As Object)
+			Dim objApplication As Object
 			Dim tempForm As dlgSplinedShaft
 			Dim hwnd As Integer
 			Dim wnd As Win32HWNDWrapper
@@ -524,7 +529,6 @@ Public Class IPROSplinedShaft
 			' The dialog is shown modeless with the host window as owner. It receives this
 			' instance, and OnEdit False marks a new part.
 			tempForm.Show(wnd)
-		End If
 	End Sub
 	''
 	Public Sub DblClick(ByVal objPart As Object, ByVal x As Long, ByVal Y As Long)

@@ -127,7 +127,7 @@ Public Class dlgSplinedShaft
         apiSetFocus(hWnd)
 
         'start Tri-Ball interactor
-        Call apiPostMessage(hWnd, WM_KEYDOWN, 121, Nothing)
+        Call apiPostMessage(hWnd, WM_KEYDOWN, 121, "")
     End Sub
     Private Sub ToggleTriBall_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleTriBall.CheckedChanged
         ' Val(True) is -1, which getSettings reads back as checked.
