@@ -658,7 +658,7 @@ Public Class SketcherCtrl
         End If
     End Sub
 
-    Public Function OpenImageReferenceFiles(ByVal cSetCamera As GARSAVIKSetCameras) As Boolean
+    Public Function OpenImageReferenceFiles(ByVal cSetCamera As IPROSetCameras) As Boolean
         Dim bOK As Boolean = False
         If Not cSetCamera.ImageFileTop = "" Then
             Try

@@ -298,7 +298,7 @@ Module Utils
         objSizeBox.Variable(EyeSizeboxComponentVariables.triLinkHandles).Value = EyeSizeboxLinkHandles.triNoLink
     End Sub
 
-    Public Sub GetShapePosition(ByVal shape, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
+    Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
         Dim pos
         ' Reads the first position component and hands X, Y and Z back through the ByRef
         ' arguments.
@@ -309,7 +309,7 @@ Module Utils
         Z = pos.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
-    Public Sub SetShapePosition(ByVal shape, ByVal X As Double, ByVal y As Double, ByVal z As Double)
+    Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim pos
         pos = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
@@ -318,14 +318,14 @@ Module Utils
         pos.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
-    Public Sub SetShapeZPosition(ByVal shape, ByVal z As Double)
+    Public Sub SetShapeZPosition(ByVal shape As Object, ByVal z As Double)
         Dim pos
         pos = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
         pos.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
-    Public Sub SetShapeAnchorPosition(ByVal shape, ByVal X As Double, ByVal y As Double, ByVal z As Double)
+    Public Sub SetShapeAnchorPosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim pos
         ' Uses the same variable ids as the position, but writes to the anchor component instead.
         pos = shape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
@@ -406,7 +406,7 @@ Module Utils
     End Function
 
     Public Function XFormShapeToTreeShape(ByVal objShape) As Object
-        Dim objTent As Object, strName As String, strSysPathName As String, objSelectedItems, strGUID As String
+        Dim objTent As Object, strName As String, strSysPathName As String, objSelectedItems As Object, strGUID As String
         ' This uses the same rename, select and restore sequence as XformShapeToIZElement, but
         ' returns the selected tree shape itself.
         objSelectedItems = objShape.Page.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
@@ -530,10 +530,10 @@ Module Utils
 
     End Function
 
-    Private Sub calcAssemblyBoundingBox(cIZelem As ICApiIronCAD.IZElement, ByRef vBBox)
+    Private Sub calcAssemblyBoundingBox(cIZelem As ICApiIronCAD.IZElement, ByRef vBBox As Object)
         Dim cIZPartElem As ICApiIronCAD.IZElement
         Dim cIZPart As ICApiIronCAD.IZPart, cIZBody As ICApiIronCAD.IZBody
-        Dim vSelfBBox, iValcount As Integer
+        Dim vSelfBBox As Object, iValcount As Integer
         Dim dblX As Double, dblY As Double, dblZ As Double
         Dim dblXmin As Double, dblYmin As Double, dblZmin As Double
         Dim dblXmax As Double, dblYmax As Double, dblZmax As Double
@@ -749,7 +749,7 @@ Module Utils
     ''' writes below update the assembly box in place. Both boxes are read as xmin, ymin, zmin,
     ''' xmax, ymax, zmax in indices 0 to 5.
     ''' </summary>
-    Private Sub evaluateSBox(cIZElm As ICApiIronCAD.IZElement, ByVal vBSBoxAss, ByVal vBSBoxPart)
+    Private Sub evaluateSBox(cIZElm As ICApiIronCAD.IZElement, ByVal vBSBoxAss As Object, ByVal vBSBoxPart As Object)
 
         Dim cMatrix As New ICAOCommon.ICMatrix4d
         Dim pVector As ICAOCommon.ICVector4d = Nothing

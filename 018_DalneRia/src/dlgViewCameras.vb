@@ -5,13 +5,13 @@ Imports WW.Cad.Model
 Imports WW.Math
 
 Public Class dlgViewCameras
-    Private m_cGARSAVIKSetCameras As GARSAVIKSetCameras
+    Private m_cGARSAVIKSetCameras As IPROSetCameras
     ''' <summary>
     ''' Must be set before the form loads. Load and FormClosing use this object without checking for
     ''' Nothing.
     ''' </summary>
-    Public WriteOnly Property GARSAVIKSetCamera() As GARSAVIKSetCameras
-        Set(ByVal Value As GARSAVIKSetCameras)
+    Public WriteOnly Property IPROSetCamera() As IPROSetCameras
+        Set(ByVal Value As IPROSetCameras)
             m_cGARSAVIKSetCameras = Value
         End Set
     End Property
