@@ -118,6 +118,19 @@ Public Class Part008Tests
         Assert.Empty(Exported())
     End Sub
 
+    ''' <summary>An existing file is kept: the export takes the next free "_n" name.</summary>
+    <Fact>
+    Public Sub ExistingFileGetsTheNextFreeName()
+        SaveSetting("IronPROXT-IPROExport", "DlgExport", "Type2", "1")
+        Directory.CreateDirectory(OutDir)
+        File.WriteAllText(Path.Combine(OutDir, "Shaft.stp"), "old")
+        File.WriteAllText(Path.Combine(OutDir, "Shaft_1.stp"), "old")
+        Dim dlg = ShowExport(OpenScene(MakeScene(), "Shaft"))
+        dlg.btnExport.PerformClick()
+        Assert.Equal("old", File.ReadAllText(Path.Combine(OutDir, "Shaft.stp")))
+        Assert.Contains("Z_MODEL_STEP", File.ReadAllText(Path.Combine(OutDir, "Shaft_2.stp")))
+    End Sub
+
     ''' <summary>The VRML tab (index 4) exports VRML with the VRML options, VRML 2.0 as ticked.</summary>
     <Fact>
     Public Sub VrmlTabExportsVrmlWithItsOwnOptions()

@@ -137,6 +137,48 @@ Public Class Part020Tests
         Assert.Equal({strKept, strKept}, dlg.LvFilesToExport.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
     End Sub
 
+    ''' <summary>Info shows the about box with the program's title and version.</summary>
+    <Fact>
+    Public Sub InfoShowsTheProgramAndVersion()
+        Dim dlg = ShowDialog()
+        Dim strTitle As String = Nothing
+        Dim tick As New Timer With {.Interval = 50}
+        AddHandler tick.Tick,
+            Sub()
+                Dim about = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text.StartsWith("About"))
+                If about Is Nothing Then Return
+                tick.Stop()
+                strTitle = String.Join("|", about.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                about.Close()
+            End Sub
+        tick.Start()
+        dlg.btnInfo.PerformClick()
+        tick.Dispose()
+        Assert.Contains("IPROExportExe", strTitle)
+    End Sub
+
+    ''' <summary>Options, output folders and the window position come back in the next session.</summary>
+    <Fact>
+    Public Sub SettingsAreSavedAndRestored()
+        Dim dlg = ShowDialog()
+        dlg.ListFormat.SelectedIndex = 2
+        dlg.txtDir.Text = Path.Combine(m_strDir, "step")
+        dlg.ComboStepUnit.SelectedIndex = 3
+        dlg.ListFormat.SelectedIndex = 5
+        dlg.ToggleSTLInBinary.Checked = True
+        dlg.Left = 40
+        dlg.Close()
+
+        Dim dlg2 = ShowDialog()
+        Assert.Equal(40, dlg2.Left)
+        dlg2.ListFormat.SelectedIndex = 2
+        Assert.Equal(Path.Combine(m_strDir, "step"), dlg2.txtDir.Text)
+        Assert.Equal(3, dlg2.ComboStepUnit.SelectedIndex)
+        Assert.True(dlg2.ToggleSTLInBinary.Checked)
+        dlg2.ListFormat.SelectedIndex = 5
+        Assert.Equal(OutDir, dlg2.txtDir.Text)
+    End Sub
+
     ''' <summary>The textures option is read back under the key it is saved with.</summary>
     <Fact>
     Public Sub TexturesOptionIsKept()
