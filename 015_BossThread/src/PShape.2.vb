@@ -141,8 +141,8 @@ Partial Public Class PShape
         Dim dblLg As Double
         Dim dblP As Double
         Dim aComponents As Object
-        aComponents = objShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.iEyeTypeCircle)
-        ' Only shapes with at least one circle component are loaded.
+        aComponents = objShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeData)
+        ' Only shapes with a data component are loaded.
         If aComponents.Count > 0 Then
             m_objIShape = objShape
             m_objPage = objShape.application.activepage

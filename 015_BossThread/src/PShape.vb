@@ -726,7 +726,7 @@ Partial Public Class PShape
                 m_objPartSelected = pDragDropHook.HitElement.part(False)
                 ' FORM
                 m_objPage = pDragDropHook.page
-                Dim MyForm As New dlgBossThread
+                Dim MyForm As New dlgBossThread1
 
                 'postino
                 'acquisisco le dimensioni...

@@ -206,6 +206,7 @@ Public Class dlgBossThread1
         m_cBossThread.dblDiamCyl = Val(ComboCylDiam.Text.Replace(",", "."))
         m_cBossThread.dblLenCyl = Val(ComboCylLength.Text.Replace(",", "."))
         m_cBossThread.IsUserPitch = ToggleEditPitch.Checked
+        m_cBossThread.ThreadMode = ComboThreadMode.SelectedIndex
         m_cBossThread.ThreadValue = "M "
         m_cBossThread.Diameter = Val(txtDiameter.Text.Replace(",", "."))
         ' An empty or unreadable diameter becomes 0 through Val, and the diameter of the selected
@@ -418,6 +419,7 @@ Public Class dlgBossThread1
             ComboRunOutLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenRunOut", 2)
             ComboCylDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamCyl", txtDiameter.Text)
             ComboCylLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenCyl", 50)
+            ComboPitch.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "Pitch", ComboPitch.Text)
 
             ' The flags are stored by saveSettings as CInt, True as -1 and False as 0, and are
             ' converted back to Boolean here.
@@ -571,7 +573,7 @@ Public Class dlgBossThread1
         If ToggleEditPitch.Checked = False Then
             populatePitchCombo(ComboPitch, m_cBossThread.DiameterSelEdge, False, m_cBossThread.EnglishUnit)
         Else
-            populatePitchCombo(ComboPitch, m_cBossThread.EnglishUnit)
+            populatePitchCombo(ComboPitch, m_cBossThread.DiameterSelEdge, True, m_cBossThread.EnglishUnit)
         End If
         ComboPitch.Enabled = ToggleEditPitch.Checked
     End Sub
