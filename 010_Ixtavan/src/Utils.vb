@@ -4,7 +4,8 @@ Imports IronCADCOMInterop
 
 ''' <summary>
 ''' Shared helpers of the retaining rings. The bodies are those of the bearings' Utils (017), the
-''' material folder and matrix reading those of the gears' Utils (022); the ring test, the unit
+''' material folder and matrix reading those of the gears' Utils (022, the translation kept in
+''' model units as the shapes take it); the ring test, the unit
 ''' conversion and the matrix print are this part's own. Shapes are late-bound objects, and the
 ''' first component of each type is used.
 ''' </summary>
@@ -175,8 +176,8 @@ Module Utils
 
     'inizializza i valori del box per l'anello esterno
     Public Sub InitializeSizebox(ByVal shape As Object, ByVal lung As Double, ByVal Width As Double, ByVal alt As Double)
-        ' The first UDC component is used and is not added here.
-        With shape.Components(EyeShapeComponentTypes.eUDC).Item(1)
+        ' The first sizebox component is used and is not added here.
+        With shape.Components(EyeShapeComponentTypes.eSizeboxComponent).Item(1)
             .Variable(EyeSizeboxComponentVariables.eBoxLength).Value = lung
             .Variable(EyeSizeboxComponentVariables.eBoxWidth).Value = Width 'larghezza
             .Variable(EyeSizeboxComponentVariables.eBoxHeight).Value = alt 'spessore
@@ -667,9 +668,9 @@ Module Utils
         dblData(2, 3) = mtx(11)
 
         ' The page is set on the converter above, and Nothing is passed as the page for each call.
-        dblData(3, 0) = cUnitsUtils.ConvertUnits(Nothing, mtx(12), ICUnit.icSystemUnit, ICUnit.icSceneUnit)
-        dblData(3, 1) = cUnitsUtils.ConvertUnits(Nothing, mtx(13), ICUnit.icSystemUnit, ICUnit.icSceneUnit)
-        dblData(3, 2) = cUnitsUtils.ConvertUnits(Nothing, mtx(14), ICUnit.icSystemUnit, ICUnit.icSceneUnit)
+        dblData(3, 0) = cUnitsUtils.ConvertUnits(Nothing, mtx(12), ICUnit.icSystemUnit, ICUnit.ICModelUnits)
+        dblData(3, 1) = cUnitsUtils.ConvertUnits(Nothing, mtx(13), ICUnit.icSystemUnit, ICUnit.ICModelUnits)
+        dblData(3, 2) = cUnitsUtils.ConvertUnits(Nothing, mtx(14), ICUnit.icSystemUnit, ICUnit.ICModelUnits)
         dblData(3, 3) = mtx(15)
 
         objFinalMtrx.SetMatrix(dblData)

@@ -424,6 +424,8 @@ Namespace IronCADCOMInterop
 		eyeSketchShape = 2
 		ePart = 3
 		ePartShape = 3
+		' a regular CAD part, whose children 010's groove search walks
+		Eye_1StChild = 3
 		eShapeType_Part = 3
 		eShapeTypePart = 3
 		eyePart = 3
@@ -464,7 +466,6 @@ Namespace IronCADCOMInterop
 		eSyShapeUser = 16
 		eVIShape = 17
 		eVoidIShape = 18
-		Eye_1StChild = 19
 		Eye_Reference = 20
 		eyeChain = 21
 		eyeCOMPONENTS = 22
