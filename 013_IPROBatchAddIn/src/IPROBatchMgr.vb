@@ -1993,7 +1993,7 @@ EndFunction:
             studioAppSetups.WrlExportSetup.OutputTextureManifest = stParamExport.bVRMLList
             studioAppSetups.WrlExportSetup.ResizeImage = stParamExport.bVRMLRedimPixel
             studioAppSetups.WrlExportSetup.TextureConvertType = stParamExport.iVRMLConvert
-            studioAppSetups.WrlExportSetup.VRML20 = Not stParamExport.bVRML2
+            studioAppSetups.WrlExportSetup.VRML20 = stParamExport.bVRML2
 
             If ExportElement(cIZElm, strSceneName, stParamExport.bVRMLKeepInNativeFolder, stParamExport.strVRMLDir, uModel, strExtension) Then
                 AddMessageToReport(Now & "     " & strSceneName & " exported as " & strExtension)

@@ -729,9 +729,7 @@ Partial Public Class dlgExport3D
 
                         IZAppSetups.WrlExportSetup.TextureConvertType = CType(Val(ComboVRMLConvert.SelectedItem.DataValue), eZTextureConvertType)
 
-                        ' The comparison binds before the assignment, so VRML20 is set to the
-                        ' opposite of ToggleVRML2: it is True when the toggle is unchecked.
-                        IZAppSetups.WrlExportSetup.VRML20 = ToggleVRML2.Checked = False
+                        IZAppSetups.WrlExportSetup.VRML20 = ToggleVRML2.Checked
 
                 End Select
 
