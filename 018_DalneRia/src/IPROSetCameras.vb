@@ -186,6 +186,11 @@ Public Class IPROSetCameras
             Exit Sub
         End If
 
+        ShowCameras(pDragDropHook, cApplicationObject)
+    End Sub
+
+    ''' <summary>What a passed licence check goes on to: images, saved cameras, the window.</summary>
+    Friend Sub ShowCameras(ByVal pDragDropHook As Object, ByVal cApplicationObject As Object)
         ' m_objPage is assigned only after the licence check, and SetCamera exits while it is
         ' Nothing. Until this line runs, SetCamera does nothing.
         m_objPage = pDragDropHook.page
@@ -503,7 +508,7 @@ Public Class IPROSetCameras
         Try
 
             Dim tPath As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim _strImageExport As String = tPath + "\" + System.IO.Path.GetRandomFileName() + ".jpg"
+            Dim _strImageExport As String = System.IO.Path.Combine(tPath, System.IO.Path.GetRandomFileName() + ".jpg")
             strImageExport = _strImageExport
 
 
@@ -693,7 +698,7 @@ Public Class IPROSetCameras
         Try
 
             Dim tPath As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim _strImageExport As String = tPath + "\" + System.IO.Path.GetRandomFileName() + ".jpg"
+            Dim _strImageExport As String = System.IO.Path.Combine(tPath, System.IO.Path.GetRandomFileName() + ".jpg")
             strImageExport = _strImageExport
 
             'Se il file esiste allora elimino.
@@ -738,6 +743,7 @@ Public Class IPROSetCameras
             oZSceneDoc.WindowMgr.ActivePane.Render.XformViewToModel(w, h, x2, y2, z2)
 
             Dim nScale As Integer = 1
+            oZSceneDoc.WindowMgr.ActivePane.ExportImage(_strImageExport, eZImageFormat.Z_IMAGE_JPG, w * nScale, h * nScale)
 
             oZSceneDoc.CameraMgr.ActiveCamera.Position = ptPout
             oZSceneDoc.CameraMgr.ActiveCamera.CenterOfInterest = ptFocus

@@ -557,15 +557,25 @@ Public Class HostWindow
         m_doc.WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, m_doc.AllElements().Where(Function(e) Not e.Hidden))
     End Sub
 
+    ''' <summary>The pane's size in pixels (the view coordinates XformViewToModel takes).</summary>
     Public Sub GetViewExtents(ByRef w As Double, ByRef h As Double) Implements IZRender.GetViewExtents
-        w = 0.8 : h = 0.6
+        w = 800 : h = 600
     End Sub
 
-    ''' <summary>View (pixels of an 800 x 600 pane, 1 mm each) to model: a plane through the camera's target.</summary>
+    ''' <summary>
+    ''' View (pixels of an 800 x 600 pane, 1 mm each) to model: the plane through the camera's target
+    ''' facing the eye, the pane's right along view direction x up, its top along up.
+    ''' </summary>
     Public Sub XformViewToModel(x As Double, y As Double, ByRef mx As Double, ByRef my As Double, ByRef mz As Double) Implements IZRender.XformViewToModel
-        Dim c() As Double = m_doc.Camera.CenterOfInterest
-        mx = c(0) + (x - 400) / 1000
-        my = c(1) + (300 - y) / 1000
-        mz = c(2)
+        Dim cam As HostCamera = m_doc.Camera
+        Dim c() As Double = cam.CenterOfInterest
+        Dim d() As Double = {c(0) - cam.Position(0), c(1) - cam.Position(1), c(2) - cam.Position(2)}
+        Dim u() As Double = MathUtil.Normalize(cam.Up)
+        Dim r() As Double = MathUtil.Normalize(MathUtil.Cross(d, u))
+        If Double.IsNaN(r(0)) OrElse (r(0) = 0 AndAlso r(1) = 0 AndAlso r(2) = 0) Then r = {1, 0, 0} : u = {0, 1, 0}
+        Dim dx As Double = (x - 400) / 1000, dy As Double = (300 - y) / 1000
+        mx = c(0) + r(0) * dx + u(0) * dy
+        my = c(1) + r(1) * dx + u(1) * dy
+        mz = c(2) + r(2) * dx + u(2) * dy
     End Sub
 End Class

@@ -43,6 +43,8 @@ Public Module SceneFile
                     d.Sheets_.Add(s)
                 Case "link"
                     d.LinkedScenes.Add(Attr(e, "path"))
+                Case "attributes"
+                    d.Root.AttributeSets.Add(ReadAttributeSet(e))
             End Select
         Next
         Dim sel As XElement = r.Element("selection")
@@ -158,6 +160,9 @@ Public Module SceneFile
                       New XAttribute("default", If(cf.IsDefault, "true", "false")), New XAttribute("active", If(cf.Active, "true", "false"))))
             Next
             If d.Selection.Count > 0 Then r.Add(New XElement("selection", New XAttribute("ids", String.Join(" ", d.Selection.Select(Function(e) e.Id)))))
+            For Each a In d.Root.AttributeSets
+                r.Add(WriteAttributeSet(a))
+            Next
             For Each e In d.Root.Children
                 r.Add(WriteElement(e))
             Next
