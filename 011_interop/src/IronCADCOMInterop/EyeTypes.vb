@@ -16,7 +16,7 @@ Namespace IronCADCOMInterop
 		eyeFaceHit = 3
 		eyeHitFace = 3
 		eyeBodyHit = 4
-		iEyeHitElementType_ShapeComponent = 5
+		iEyeHitElementType_ShapeComponent = 2 ' the hit on an edge of a shape component (a circle for the boss thread)
 	End Enum
 
 	Public Enum EyeSelectedItemsTypes As Integer

@@ -1,0 +1,213 @@
+Imports System.IO
+Imports ICStandIn
+Imports Microsoft.Win32
+Imports Xunit
+
+''' <summary>
+''' 015 boss thread: dropped on a circular edge the boss dialog opens (the drop's licence result
+''' does not stop it: the dialog is told the licence expired); Apply builds the boss on the part, a
+''' second Apply updates it. The cosmetic-thread callbacks that 2D drawings call read the boss's data
+''' back; 005's update rebuilds it from its parameters.
+''' </summary>
+Public Class Part015Tests
+
+    Private Shared ReadOnly PrefsDir As String = Path.Combine(Path.GetTempPath(), "p015prefs")
+
+    Private Shared Function OpenScene() As HostDoc
+        Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
+            k.SetValue("PrefsDir", PrefsDir)
+        End Using
+        Registry.CurrentUser.DeleteSubKeyTree("Software\\VB and VBA Program Settings\\IronPROXT-BossThread1", False)
+        Return New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+    End Function
+
+    Private Shared Function OpenDialog(ByVal cDoc As HostDoc, Optional ByVal cBoss As BossThread.PShape = Nothing) As BossThread.dlgBossThread1
+        If cBoss Is Nothing Then cBoss = New BossThread.PShape
+        cBoss.OnDragDropCreateBossThreadType1(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
+        Return Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single()
+    End Function
+
+    ''' <summary>Fills the dialog: M10 x 1.5, thread 20, run-out 8 x 2, body 12 x 30.</summary>
+    Private Shared Sub Fill(ByVal dlg As BossThread.dlgBossThread1)
+        dlg.txtDiameter.Text = "10"
+        dlg.ComboPitch.Text = "1.5"
+        dlg.ComboLength.Text = "20"
+        dlg.ComboRunOutDiam.Text = "8"
+        dlg.ComboRunOutLength.Text = "2"
+        dlg.ComboCylDiam.Text = "12"
+        dlg.ComboCylLength.Text = "30"
+    End Sub
+
+    Private Shared Function Bosses(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.AllElements().Where(Function(s) s.Name = "BossThread").ToList()
+    End Function
+
+    Private Shared Function Data(ByVal cShape As HostShape, ByVal iKind As Integer, ByVal iSlot As Integer) As Object
+        Return cShape.Component(34).FindVariable(iKind, iSlot).Value
+    End Function
+
+    <Fact>
+    Public Sub ApplyBuildsTheBossOnTheDroppedPartAndASecondApplyUpdatesIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            Fill(dlg)
+            dlg.btnApply.PerformClick()
+            Dim cBoss As HostShape = Assert.Single(Bosses(cDoc))
+            Assert.Equal("Shaft", cBoss.Parent.Name)
+            Assert.Equal("IronPRO", Data(cBoss, 2, 0))
+            Assert.Equal("BossThread", Data(cBoss, 2, 1))
+            Assert.Equal(10.0, CDbl(Data(cBoss, 1, 10)))
+            Assert.Equal(1.5, CDbl(Data(cBoss, 1, 12)))
+            Assert.Equal(20.0, CDbl(Data(cBoss, 1, 26)))
+            Assert.Equal(12.0, CDbl(Data(cBoss, 1, 22)))
+
+            dlg.ComboLength.Text = "25"
+            dlg.ComboThreadMode.SelectedIndex = 1
+            dlg.btnApply.PerformClick()
+            Assert.Same(cBoss, Assert.Single(Bosses(cDoc)))
+            Assert.Equal(25.0, CDbl(Data(cBoss, 1, 26)))
+            ' The left-hand thread chosen in the dialog reaches the boss.
+            Assert.Equal(1, CInt(Data(cBoss, 1, 18)))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheDropWithoutLicenceOpensTheDialogToldSo()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBoss As New BossThread.PShape
+        cBoss.OnDragDropCreateBossThread(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
+        Dim dlg = Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single()
+        Try
+            Assert.True(dlg.LicenseExpired)
+            Assert.Equal(0.02, cBoss.DiameterSelEdge, 6)
+            Assert.Empty(Bosses(cDoc))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheLastPitchAndThePitchListAreTakenFromTheTable()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            dlg.txtDiameter.Text = "12"
+            Assert.Equal({"1.75", "1.5", "1.25", "1"}, dlg.ComboPitch.Items.Cast(Of String)().ToArray())
+            ' Edit pitch lists every pitch of the table (the call once made with 2 arguments).
+            dlg.ToggleEditPitch.Checked = True
+            Assert.Equal(16, dlg.ComboPitch.Items.Count)
+            dlg.ComboPitch.Text = "1.25"
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        ' The pitch saved at Apply is read back by the next dialog.
+        Dim dlg2 = OpenDialog(cDoc)
+        Try
+            Assert.Equal("1.25", dlg2.ComboPitch.Text)
+        Finally
+            dlg2.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PresetsAreSavedAppliedAndDeleted()
+        Dim cDoc As HostDoc = OpenScene()
+        If Directory.Exists(PrefsDir) Then Directory.Delete(PrefsDir, True)
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            Fill(dlg)
+            Assert.True(BossThread.DataUtils.SaveBossThread1Settings("Small", dlg))
+            BossThread.DataUtils.populateComboSettings(dlg.ComboSettings, False)
+            Dim cInfo = Assert.Single(dlg.ComboSettings.Items.Cast(Of BossThread.SettingInfo)())
+            Assert.Equal("Small", cInfo.Name)
+
+            dlg.ComboLength.Text = "99"
+            dlg.ComboSettings.SelectedIndex = 0
+            dlg.btnApplySetting.PerformClick()
+            Assert.Equal("20", dlg.ComboLength.Text)
+            Assert.Equal("1.5", dlg.ComboPitch.Text)
+
+            dlg.btnDeleteSetting.PerformClick()
+            Assert.Empty(dlg.ComboSettings.Items)
+            Assert.False(dlg.btnApplySetting.Enabled)
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WrongRunOutOrLengthDisablesApply()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            Fill(dlg)
+            dlg.ComboRunOutDiam.Text = "10"
+            Assert.False(dlg.btnApply.Enabled)
+            dlg.ComboRunOutDiam.Text = "8"
+            Assert.True(dlg.btnApply.Enabled)
+            dlg.ComboRunOutLength.Text = "1"
+            Assert.False(dlg.btnOk.Enabled)
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheProjectedThreadIsReadFromTheBoss()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            Fill(dlg)
+            dlg.toggleCalloutP.Checked = True
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Dim cShape As HostShape = Bosses(cDoc).Single()
+
+        Dim cThreads As New BossThread.PShape
+        Dim dInner, dOuter, dTaper, dLen, dOffset, vx, vy, vz As Double
+        Dim bHole, bTaperProj As Boolean
+        Assert.True(cThreads.IC2DProjectedThreads_GetProjectedThreadInformation(cShape, dInner, dOuter, dTaper, dLen, dOffset, vx, vy, vz, bHole, bTaperProj))
+        ' Page in mm, system unit metres: M10 x 1.5, 20 long after body 30 and run-out 2.
+        Assert.Equal(0.01, dOuter, 6)
+        Assert.Equal(0.0085, dInner, 6)
+        Assert.Equal(0.02, dLen, 6)
+        Assert.Equal(0.032, dOffset, 6)
+        Assert.False(bHole)
+        Assert.Equal(1.0, vz)
+        Assert.Equal("M10 x 1.5", cThreads.IC2DProjectedThreads_Callout.Trim())
+
+        ' A shape that is no boss thread gives no thread.
+        Assert.False(New BossThread.PShape().IC2DProjectedThreads_Initialize(cDoc.FindByName("Shaft")))
+    End Sub
+
+    <Fact>
+    Public Sub TheBossIsRebuiltFromItsParameters()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            Fill(dlg)
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Dim objShape As Object = Bosses(cDoc).Single()
+        objShape.Components(17).Add()
+        objShape.CreateNewParameter(0, "diam", 16)
+        objShape.CreateNewParameter(0, "p", 2)
+
+        Dim cRebuilt As New BossThread.PShape
+        cRebuilt.SetBossByParameters(objShape)
+        Dim cShape As HostShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("BossThread "))
+        Assert.Equal(16.0, CDbl(Data(cShape, 1, 10)))
+        Assert.Equal(2.0, CDbl(Data(cShape, 1, 12)))
+        Assert.Equal("BossThread M16x2", cShape.Name)
+    End Sub
+
+End Class
