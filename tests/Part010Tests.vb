@@ -179,4 +179,23 @@ Public Class Part010Tests
         Assert.Equal("Ring DIN 471 20", cDoc.FindByName("Ring DIN 471 20").Name)
     End Sub
 
+    <Fact>
+    Public Sub InfoShowsTheAboutBoxOfTheRings()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Ixtavan.dlgIxtavan = DropOnShaft(cDoc)
+        Dim strTitle As String = Nothing
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f In Application.OpenForms.OfType(Of IPROMain.dlgAbout)().ToList()
+                                     strTitle = f.lblTitle.Text
+                                     f.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+        dlg.btnInfo.PerformClick()
+        tmr.Dispose()
+
+        Assert.Equal("Ixtavan", strTitle)
+    End Sub
+
 End Class
