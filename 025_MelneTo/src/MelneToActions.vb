@@ -467,7 +467,7 @@ Public Class MelneToActions
         GetData(objShape)
 
         'Aggiorna i parametri in base ai dati letti
-        GetParamsInShape(objShape, cParamArray, True)
+        ParamUtils.GetParamsInShape(objShape, cParamArray, True)
 
         For i As Integer = 0 To cParamArray.Count - 1
             Dim cPar As Object = cParamArray.Item(i)
@@ -612,7 +612,7 @@ Public Class MelneToActions
             m_bAutoredState = objShape.AuthoredState
             m_cIZElement = XformShapeToIZElement(m_objShape)
             m_cParamArray = New ArrayList
-            GetParamsInShape(m_objShape, m_cParamArray)
+            ParamUtils.GetParamsInShape(m_objShape, m_cParamArray, True)
 
             'Manage BOM data
             Try
@@ -758,7 +758,7 @@ Public Class MelneToActions
             m_cParamArray = New ArrayList
             ' This clears the snapshot before GetOriginalParams fills it.
             ReDim m_strOrgParams(0)
-            GetParamsInShape(m_objShape, m_cParamArray)
+            ParamUtils.GetParamsInShape(m_objShape, m_cParamArray, True)
             GetOriginalParams()
             m_bRecordNotFound = False
             Dim strErrors As String = ""
@@ -901,7 +901,7 @@ Public Class MelneToActions
                                     ' and other types are stored as typed.
                                     If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
                                         Dim cUnitConv As New ICAOCommon.UnitUtils
-                                        dval = cUnitConv.ConvertUnits(m_objShape.page, dval, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                        dval = cUnitConv.ConvertUnits(m_objShape.page, dval, m_iUnit, UnitUtils.ICUnit.DefaultUnit)
                                     End If
                                     cPar.ParameterValue(lParam) = dval
                                     ApplyParameterUsingGrid = True
@@ -912,7 +912,7 @@ Public Class MelneToActions
                                     Dim dval As Double
                                     dval = Val(strValue.Replace(",", "."))
                                     Dim cUnitConv As New ICAOCommon.UnitUtils
-                                    dval = cUnitConv.ConvertUnits(m_objShape.page, dval, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                    dval = cUnitConv.ConvertUnits(m_objShape.page, dval, m_iUnit, UnitUtils.ICUnit.DefaultUnit)
 
                                     Dim strParName As String = cPar.ParameterExpression(lParam)
                                     strParName = strParName.ToString.Trim.ToLower

@@ -839,7 +839,7 @@ Public Class dlgModify
         objBaseAppOptions = CType(m_cLibActions.ICBaseApp, IZBaseAppOptions)
         lPrecision = objBaseAppOptions.General.DialogPrecision
         Dim al As New ArrayList
-        If GetParamsInShape(objShape, al, True) Then
+        If ParamUtils.GetParamsInShape(objShape, al, True) Then
             Dim i1 As Integer = 0
             Dim j As Integer = 0
             Dim iParams As Integer
@@ -891,7 +891,7 @@ Public Class dlgModify
         objBaseAppOptions = CType(m_cLibActions.ICBaseApp, IZBaseAppOptions)
         lPrecision = objBaseAppOptions.General.DialogPrecision
         Dim al As New ArrayList
-        If GetParamsInShape(objShape, al, True) Then
+        If ParamUtils.GetParamsInShape(objShape, al, True) Then
             Dim i1 As Integer = 0
             Dim j As Integer = 0
             Dim iParams As Integer

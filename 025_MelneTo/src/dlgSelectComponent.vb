@@ -2382,7 +2382,7 @@ Public Class dlgSelectComponent
         Dim dimensions As Double = 0
 
         ' Legge le dimensioni
-        ParamUtils.GetParamInShape(m_cLibActions.Shape, dimensions, 0, "")
+        ParamUtils.GetParamInShape(m_cLibActions.Shape, "L", dimensions)
 
         If dimensions > 0 Then
 
