@@ -558,4 +558,66 @@ Public Class Part004Tests
         Assert.Equal({"Block", "Boss"}, Shape(cDoc, "Assembly1").Children.Last().Children.Select(Function(c) c.Name).ToArray())
     End Sub
 
+    ''' <summary>Answers the next file dialog (Mono's form: its file name box, then its accept button).</summary>
+    Private Shared Function AllControls(ByVal c As Control) As List(Of Control)
+        Dim cList As New List(Of Control) From {c}
+        For Each x As Control In c.Controls
+            cList.AddRange(AllControls(x))
+        Next
+        Return cList
+    End Function
+
+    Private Shared Sub AnswerFileDialog(ByVal strTitle As String, ByVal strFile As String)
+        Dim tm As New Timer With {.Interval = 50}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms
+                                    If f.Text = strTitle AndAlso f.Visible Then
+                                        tm.Stop()
+                                        tm.Dispose()
+                                        Dim lstCtl = AllControls(f)
+                                        lstCtl.OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso Not x.Text.Contains("|") AndAlso Not x.Text.Contains("(")).Text = strFile
+                                        lstCtl.OfType(Of Button)().First(Function(x) x.Text = "Save" OrElse x.Text = "Open").PerformClick()
+                                        Return
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+    End Sub
+
+    <Fact>
+    Public Sub CoordinatesExportToDxfPointsAndToExcel()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim objHook As Object = HostHook.Drop(cDoc, "Shaft", point:={0.005, 0.002, 0.08})
+        Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(objHook), "m_objPage", objHook.page, "m_objICAppl", objHook.application)
+        cCoords.GetCoordinatesOfDrop(objHook)
+        cCoords.GetCoordinatesOfDrop(HostHook.Drop(cDoc, "Plate", point:={0.01, 0.0, 0.01}))
+        Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p004-" & Guid.NewGuid().ToString("N") & ".dxf")
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            Dim objOld As Object = k.GetValue("TemplateDir")
+            k.SetValue("TemplateDir", Path.Combine(RepoRoot, "Templates"))
+            Try
+                AnswerFileDialog("IPROGetCoordinates - Select DXF file to save", strFile)
+                dlg.tsExportTODXF.PerformClick()
+                AnswerFileDialog("IPROGetCoordinates - Select XLS file to save", Path.ChangeExtension(strFile, ".xls"))
+                dlg.tsExportTOExcel.PerformClick()
+            Finally
+                If objOld Is Nothing Then k.DeleteValue("TemplateDir", False) Else k.SetValue("TemplateDir", objOld)
+            End Try
+        End Using
+        Dim strLines As String() = File.ReadAllLines(strFile)
+        File.Delete(strFile)
+        Dim cSheet = Infragistics.Documents.Excel.Workbook.Load(Path.ChangeExtension(strFile, ".xls")).Worksheets(0)
+        File.Delete(Path.ChangeExtension(strFile, ".xls"))
+        Dim strCells = Enumerable.Range(0, 6).SelectMany(Function(r) Enumerable.Range(0, 10).Select(Function(k) CStr(cSheet.Rows(r).Cells(k).Value))).ToList()
+        Assert.Contains("Assembly1\Shaft", strCells)
+        Assert.Contains("Assembly1\Plate", strCells)
+        Assert.Equal(2, strLines.Count(Function(l) l = "POINT"))
+        Assert.Equal(2, strLines.Count(Function(l) l = "INTERSECTION"))
+        Assert.Equal({"ENTITIES", "0", "POINT"}, strLines.Skip(3).Take(3).ToArray())
+        Assert.Equal({"0", "ENDSEC", "0", "EOF"}, strLines.Skip(strLines.Length - 4).ToArray())
+        cCoords.Terminate()
+        dlg.Close()
+    End Sub
+
 End Class
