@@ -198,4 +198,15 @@ Public Class Part010Tests
         Assert.Equal("Ixtavan", strTitle)
     End Sub
 
+    <Fact>
+    Public Sub ASavedShaftTypeIsTakenAgainOnAShaftEdge()
+        SaveSetting("IronPROXT-Ixtavan", "Ixtavan", "ComponentAct", "5")
+        Dim cDoc As HostDoc = OpenScene()
+        DropOnShaft(cDoc).btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("Ring DIN 983 20", cRing.Name)
+        Assert.Equal("SGK20-67", cRing.BOMPartNumber)
+    End Sub
+
 End Class
