@@ -35,6 +35,13 @@ lm.SetValue(\"ArchDir\", @\"$ROOT/DataFiles/Arch/\");
 // The same data folders in the user's key, as 012's first start copies them: 012 then finds the
 // shipped files already in place instead of copying another checkout's over them.
 foreach (var name in new[] { \"MaterialDir\", \"NormeDir\", \"MelneToDir\", \"ArchDir\" }) suite.SetValue(name, lm.GetValue(name));
+// 017 bearings: the norm list, its folder under NormeDir, the tables' folder and the normatives INI
+// (the key as the part's code spells it, with doubled backslashes).
+var brg = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\\\Prirevo\\\\IronPROXT\\\\Bearings\\\\\");
+brg.SetValue(\"Norme#0\", \"UNI\");
+brg.SetValue(\"Norme Dir#0\", @\"Norme\\UNI\\\");
+brg.SetValue(\"Data#0\", @\"Bearings\\\");
+brg.SetValue(\"File INI#0\", \"Bearings.ini\");
 var addin = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\\IronPROXT\");
 addin.SetValue(\"ProgID\", \"IPROInit.IPROStartup\");
 addin.SetValue(\"LoadOnStartup\", 1);

@@ -52,7 +52,7 @@
     ''' CLASS_ID is the same GUID as the Guid attribute on this class. It is passed to
     ''' SetShapeBehavior when a shape is built.
     ''' </summary>
-    Private Const DENSITY As Double = 0.78
+    Private Const DENSITY As Double = 7.8
     Private Const CLASS_ID As String = "{B83D9405-0BBF-11D5-85DD-00E08110F9CF}"
 
     Public Property UnitOfMeasure() As ICAOCommon.UnitUtils.ICUnit
@@ -580,7 +580,7 @@
         If Not m_iAutoPartNumber = 1 Then
             Dim strDescr As String = ""
             Dim strPartNumberLib As String = ""
-            If DataUtils.GetPartNumberAndDescription(strDataFilePath, strINIF, 1, m_iBearingType, strPartNumberLib, strDescr) = True Then
+            If DataUtils.GetPartNumberAndDescription(strDataFilePath, strINIF, 2, m_iBearingType, strPartNumberLib, strDescr) = True Then
                 strPartNumberLib = strPartNumberLib.Trim.Replace(vbTab, "")
                 Dim tmpSupplier As String = ""
                 Dim tmpSupplierCode As String = ""
@@ -704,7 +704,7 @@
             m_tDCustoms(1).strTitle = My.Resources.CUSTOM_NORME
             m_tDCustoms(1).strValue = m_strNorma
             iCustomCount = 2
-            If DataUtils.GetCustomDefined(strDataFilePath, strINIF, m_iBearingType, m_tDCustoms, iCustomCount) Then
+            If DataUtils.GetCustomDefined(strDataFilePath, strINIF, 2, m_iBearingType, m_tDCustoms, iCustomCount) Then
                 ' Only non-empty values from slot 2 are expanded and counted, so file custom
                 ' entries are stored after them.
                 For cc As Integer = 2 To m_tDCustoms.Length - 1

@@ -145,7 +145,7 @@ Module DataUtils
     End Function
 
     Public Function GetCustomDefined(ByVal strPathINIFile As String, ByVal strINIFile As String, _
-                                                    ByVal iIDComp As Integer, ByVal tCustoms As tCustomData(), ByVal iStartIndex As Integer) As Boolean
+                                                    ByVal iIFamily As Integer, ByVal iIDComp As Integer, ByRef tCustoms As tCustomData(), ByVal iStartIndex As Integer) As Boolean
         Dim line As String
         GetCustomDefined = False
 
@@ -164,7 +164,7 @@ Module DataUtils
                             strCells = line.Split(str_Separator, StringSplitOptions.RemoveEmptyEntries)
                             If strCells.Length > 3 Then
                                 '' file name, part number, description, family ID + componentID
-                                If strCells(0).Trim.ToUpper = strINIFile.ToUpper And Val(strCells(3)) = iIDComp Then
+                                If strCells(0).Trim.ToUpper = strINIFile.ToUpper And strCells(3).Trim = iIFamily.ToString & " " & iIDComp.ToString Then
                                     ' The optional fifth cell names an overrides file resolved
                                     ' against the same folder as IPRO_BOM.INI.
                                     If strCells.Length > 4 Then

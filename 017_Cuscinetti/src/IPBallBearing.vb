@@ -54,9 +54,9 @@ Public Class IPBallBearing
     Private m_objShapePart As Object 'Shape che descrive la part geometry
     Private m_iUnit As UnitUtils.ICUnit
     ''' <summary>
-    ''' Multiplied by 1000 before it is written to MassDensity, so parts receive 0.78 * 1000 = 780.
+    ''' Bearing steel in g/cm3, multiplied by 1000 before it is written to MassDensity (kg/m3): 7800.
     ''' </summary>
-    Private Const DENSITY As Double = 0.78
+    Private Const DENSITY As Double = 7.8
     ''' <summary>
     ''' Must equal the Guid attribute on the class. It is what SetShapeBehavior attaches to each
     ''' created shape.
@@ -364,6 +364,12 @@ Public Class IPBallBearing
             End If
         End If
 
+        OpenEditor(objPart, bTrialversion)
+    End Sub
+
+    ''' <summary>The double-click after the licence check: the editor on the bearing (returned when it opened).</summary>
+    Friend Function OpenEditor(ByVal objPart As Object, ByVal bTrialversion As Boolean) As dlgBearings
+        Dim objApp As Object
         ' If the part is succesfully created then 
         If GetData(objPart) Then
             ' GetData has already refreshed the fields from the shape. LoadData then recomputes
@@ -395,9 +401,10 @@ Public Class IPBallBearing
 
                 'Apro la finestra
                 frm.Show(hWnd1)
+                Return frm
             End If
         End If
-    End Sub
+    End Function
 #End Region
 
 #Region "Creation"
@@ -1016,7 +1023,7 @@ Public Class IPBallBearing
             Dim iCustomCounter As Integer = 2
 
             ' Si verifica se sono stati inseriti dei parametri custom direttamente nel file dati.
-            If DataUtils.GetCustomDefined(strFolderData, strFileINI, m_iBearingType, m_tDCustoms, iCustomCounter) Then
+            If DataUtils.GetCustomDefined(strFolderData, strFileINI, 0, m_iBearingType, m_tDCustoms, iCustomCounter) Then
 
                 ' Scans every slot from 2 on and fills in the tokens. iCustomCounter goes up once
                 ' per non-empty value, and it fixes where the '#' entries are appended below.

@@ -49,7 +49,7 @@ Public Class IPRollerBearing
     Private m_cIZElement As interop.ICApiIronCAD.IZElement
     Private m_iUnit As UnitUtils.ICUnit
 
-    Private Const DENSITY As Double = 0.78
+    Private Const DENSITY As Double = 7.8
 
     ''' <summary>
     ''' Must equal the Guid attribute of the class.
@@ -1096,7 +1096,7 @@ Public Class IPRollerBearing
             ' The loop below advances liIndice once per non-empty value, and the custom data
             ' entries are written from that slot on.
             Dim liIndice As Integer = 2
-            If DataUtils.GetCustomDefined(strFileData, strFileIni, m_iBearingType, m_tDCustoms, liIndice) Then
+            If DataUtils.GetCustomDefined(strFileData, strFileIni, 1, m_iBearingType, m_tDCustoms, liIndice) Then
                 ' Codice e normativa
                 For i As Integer = 2 To m_tDCustoms.Length - 1
 

@@ -528,7 +528,7 @@ Public Class dlgBearings
         apiSetFocus(iHAppMain)
         'key to attivate MyselfTriBall
         'Questa cosa attiva in OnKeyDown della classe TriBall che è sottoscritta agli eventi fi IroNCAD
-        apiPostMessage(iHAppMain, WM_KEYDOWN, Keys.F10, Nothing)
+        apiPostMessage(iHAppMain, WM_KEYDOWN, Keys.F10, "")
     End Sub
 #End Region
 

@@ -1,0 +1,181 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 017 bearings: a bearing dropped on a circular edge is sized from the shipped tables
+''' (DataFiles/Norme/UNI/Bearings.ini and Bearings/*.dat), built as spin-profile rings (and rolling
+''' elements when detailed) with BOM data, custom properties and density; a double-click edits it.
+''' The licence checks refuse (the stand-in), so the runs start right behind them
+''' (Placement.PlaceAndShowDialog with a valid licence, the dialog opened as DblClick opens it).
+''' </summary>
+Public Class Part017Tests
+    Implements IDisposable
+
+    Private ReadOnly m_saved As New List(Of Action)
+
+    Public Sub New()
+        For Each kv In {({"", "NormeDir", RepoRoot & "/DataFiles/"}), ({"", "PrefsDir", RepoRoot & "/Prefs"}),
+                        ({"Bearings\\", "Norme#0", "UNI"}), ({"Bearings\\", "Norme Dir#0", "Norme\UNI\"}),
+                        ({"Bearings\\", "Data#0", "Bearings\"}), ({"Bearings\\", "File INI#0", "Bearings.ini"})}
+            Dim strSub As String = kv(0), strName As String = kv(1)
+            Dim strOld As Object = CodeKey(strSub).GetValue(strName)
+            CodeKey(strSub).SetValue(strName, kv(2))
+            m_saved.Add(Sub()
+                            If strOld Is Nothing Then CodeKey(strSub).DeleteValue(strName, False) Else CodeKey(strSub).SetValue(strName, strOld)
+                        End Sub)
+        Next
+        ClearSettings()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Cuscinetti.dlgBearings)().ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+        ClearSettings()
+    End Sub
+
+    Private Shared Sub ClearSettings()
+        Try
+            DeleteSetting("IronPROXT-Bearings")
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>The suite's keys as the part's code names them (Mono keeps a key opened under another spelling apart).</summary>
+    Private Shared Function CodeKey(ByVal strSub As String) As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\" & strSub)
+    End Function
+
+    Private Shared Function OpenScene() As HostDoc
+        Return New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+    End Function
+
+    ''' <summary>A drop on the shaft's top rim (20 mm), right behind the licence check.</summary>
+    Private Shared Function DropOnShaft(ByVal cDoc As HostDoc) As Cuscinetti.dlgBearings
+        Return New Cuscinetti.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+    End Function
+
+    ''' <summary>Runs the action with a timer closing any message box it shows (their texts are returned).</summary>
+    Private Shared Function ClosingMessages(ByVal act As Action) As List(Of String)
+        Dim lst As New List(Of String)
+        Using tick As New Timer With {.Interval = 50}
+            AddHandler tick.Tick, Sub()
+                                      For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
+                                          lst.Add(String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)) & f.Text)
+                                          f.Close()
+                                      Next
+                                  End Sub
+            tick.Start()
+            act()
+        End Using
+        Return lst
+    End Function
+
+    Private Shared Function Bearings(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.FindByName("Assembly1").Children.Where(Function(s) s.Name <> "Plate" AndAlso s.Name <> "Shaft").ToList()
+    End Function
+
+    Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
+        Dim p = cShape.CustomProps.FirstOrDefault(Function(c) c.Name = strName)
+        Return If(p Is Nothing, Nothing, CStr(p.Value))
+    End Function
+
+    Private Shared Function Names(ByVal cShape As HostShape) As String()
+        Return cShape.Children.Select(Function(c) c.Name).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ABallBearingDroppedOnTheShaftRimIsSizedFromTheTableAndBuiltWithItsBOMData()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlg = DropOnShaft(cDoc)))
+        Assert.Equal("20", dlg.ComboDiamInt.SelectedItem)
+        Assert.Equal("6204", dlg.txtCode.Text)
+
+        dlg.btnOk.PerformClick()
+
+        Dim cBearing As HostShape = Bearings(cDoc).Single()
+        Assert.Equal("BB6204", cBearing.Name)
+        Assert.Equal("BB6204", cBearing.BOMPartNumber)
+        Assert.Equal("Ball bearing ISO 15 62 6204", cBearing.BOMDescription)
+        Assert.Equal(7800, cBearing.Density, 3)
+        Assert.Equal("6204", Prop(cBearing, "Measure"))
+        Assert.Equal("Bearing works", Prop(cBearing, "Supplier"))
+        Assert.Equal("Open", Prop(cBearing, "Seal"))
+        Assert.Equal({"Inside Ring", "Outside Ring"}, Names(cBearing))
+        Dim dPos() As Double = cBearing.PositionMatrix
+        Assert.Equal(0.05, dPos(12), 6)
+        Assert.Equal(0.09, dPos(14), 6)
+        Assert.Equal(0, Cuscinetti.Utils.GetFamilyOfComponent(cBearing))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheDropDialogWithoutApplyRemovesThePreview()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
+        Assert.Single(Bearings(cDoc))
+        dlg.btnCancel.PerformClick()
+        Assert.Empty(Bearings(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub ADoubleClickedBallBearingTakesAnotherSizeOnApply()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
+        dlg.btnOk.PerformClick()
+        Dim cBearing As HostShape = Bearings(cDoc).Single()
+
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True)))
+        Assert.Equal("6204", dlgEdit.txtCode.Text)
+        dlgEdit.ComboDiamInt.SelectedItem = "25"
+        dlgEdit.btnOk.PerformClick()
+
+        Assert.Same(cBearing, Bearings(cDoc).Single())
+        Assert.Equal("BB6205", cBearing.Name)
+        Assert.Equal("6205", Prop(cBearing, "Measure"))
+        Assert.Equal({"Inside Ring", "Outside Ring"}, Names(cBearing))
+    End Sub
+
+    ''' <summary>Thrust bearings read their own templates (family 2) and the custom titles file of their row.</summary>
+    <Fact>
+    Public Sub ADetailedSphericalRollerThrustBearingIsBuiltWithItsOwnTemplates()
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Family", "2")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Component3", "4")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "4")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Detailed3", "1")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlg = DropOnShaft(cDoc)))
+        dlg.btnOk.PerformClick()
+
+        Dim cBearing As HostShape = Bearings(cDoc).Single()
+        Assert.Equal("TS51104", cBearing.BOMPartNumber)
+        Assert.Equal("Spherical roller thrust bearing ISO 104 511 51104", cBearing.BOMDescription)
+        Assert.Equal("Bearing works", Prop(cBearing, "Supplier"))
+        Assert.Equal({"BottomRing", "TopRing", "Rollers"}, Names(cBearing))
+        Assert.Equal(2, Cuscinetti.Utils.GetFamilyOfComponent(cBearing))
+    End Sub
+
+    <Fact>
+    Public Sub ARollerBearingGetsTheCustomPropertiesOfItsOwnRow()
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Family", "1")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlg = DropOnShaft(cDoc)))
+        dlg.btnOk.PerformClick()
+
+        Dim cBearing As HostShape = Bearings(cDoc).Single()
+        Assert.Equal("RBNU204", cBearing.BOMPartNumber)
+        Assert.Equal("Bearing works", Prop(cBearing, "Supplier"))
+        Assert.Equal("Polyamide", Prop(cBearing, "Cage"))
+    End Sub
+
+End Class
