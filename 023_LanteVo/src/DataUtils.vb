@@ -152,7 +152,7 @@ Module DataUtils
                         If Not strLine.StartsWith("#"c) Then
                             'splits the line in substrings.
                             Dim substrings() As String = strLine.Split(separator, StringSplitOptions.RemoveEmptyEntries)
-                            If substrings.Length > 3 Then
+                            If substrings.Length > 4 Then
 
                                 ' Val parses the leading number with "." as the decimal separator
                                 ' whatever the culture, and gives 0 for text. The first matching
@@ -397,7 +397,7 @@ Module DataUtils
                         If Not strLine.StartsWith("#"c) Then
                             'splits the line in substrings.
                             Dim substrings() As String = strLine.Split(separator, StringSplitOptions.RemoveEmptyEntries)
-                            If substrings.Length > 6 Then
+                            If substrings.Length > If(bInner, 8, 6) Then
                                 Dim dMinD As Double = Val(substrings(0))
                                 Dim dMaxD As Double = Val(substrings(1))
 

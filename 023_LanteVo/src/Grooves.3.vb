@@ -119,7 +119,7 @@ Partial Public Class Grooves
         objPrimarySecondVar = objHole.Components(EyeShapeComponentTypes.EyeComponentPrimary).Item(1)
 
         objPrimarySecondVar.Variable(EyeSolidComponentVariables.EyeSolidVarOpEditHandle).Value = EyeActivatedEditHandles.EyeAutoEditHandle
-        objPrimarySecondVar.Variable(EyeSolidComponentVariables.EyeSolidVarPSOpType).value = EyeShapeOperationTypes.EyeAddOperation
+        objPrimarySecondVar.Variable(EyeSolidComponentVariables.EyeSolidVarPSOpType).value = EyeShapeOperationTypes.eyeSubtract
 
         objHole.Update()
         objHole.ResetSizeBox()

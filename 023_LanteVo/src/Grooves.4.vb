@@ -63,7 +63,7 @@ Partial Public Class Grooves
             objTrack.SetStartPoint((dblDiam / 2) + s35Mult, 0)
             objTrack.AddLineTo((dblDiam / 2) + m_c, 0)
             objTrack.AddLineTo((dblDiam / 2) + m_c - dblT1Delta, -(m_t1 * iDirection))
-            objTrack.AddLineTo((dblDiam / 2) - m_t, -(m_t1))
+            objTrack.AddLineTo((dblDiam / 2) - m_t, -(m_t1 * iDirection))
             objTrack.AddLineTo((dblDiam / 2) - m_t, (m_t1 + m_b - dblTDelta) * iDirection)
             objTrack.AddLineTo((dblDiam / 2), (m_t1 + m_b) * iDirection)
             objTrack.AddLineTo((dblDiam / 2) + s35Mult, (m_b + m_t1) * iDirection)
@@ -76,7 +76,7 @@ Partial Public Class Grooves
             objTrack.SetStartPoint(0, 0)
             objTrack.AddLineTo((dblDiam / 2) - m_c, 0)
             objTrack.AddLineTo((dblDiam / 2) - m_c + dblT1Delta, -(m_t1 * iDirection))
-            objTrack.AddLineTo((dblDiam / 2) + m_t, -(m_t1))
+            objTrack.AddLineTo((dblDiam / 2) + m_t, -(m_t1 * iDirection))
             objTrack.AddLineTo((dblDiam / 2) + m_t, (m_t1 + m_b - dblTDelta) * iDirection)
             objTrack.AddLineTo((dblDiam / 2), (m_t1 + m_b) * iDirection)
             objTrack.AddLineTo(0, (m_b + m_t1) * iDirection)
@@ -154,7 +154,7 @@ Partial Public Class Grooves
             objTrack.AddLineTo((dblDiam / 2) + m_c - m_t - dblT1Delta, -(m_t1 * iDirection))
             ' The arc value is scaled by iDirection along with the y values, so a flipped profile
             ' bends the same way.
-            dblLPoint = calcEllipticalRatioUsingRadius((dblDiam / 2) + m_c - m_t - dblT1Delta, -(m_t1), (dblDiam / 2) - m_t, (m_b - dblTDelta) * iDirection, m_r)
+            dblLPoint = calcEllipticalRatioUsingRadius((dblDiam / 2) + m_c - m_t - dblT1Delta, -(m_t1 * iDirection), (dblDiam / 2) - m_t, (m_b - dblTDelta) * iDirection, m_r)
             objTrack.AddArcTo((dblDiam / 2) - m_t, (m_b - dblTDelta) * iDirection, dblLPoint * iDirection)
             objTrack.AddLineTo((dblDiam / 2), m_b * iDirection)
             objTrack.AddLineTo((dblDiam / 2), (m_b * 3) * iDirection)

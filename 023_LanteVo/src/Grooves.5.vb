@@ -67,7 +67,7 @@ Partial Public Class Grooves
             objShape.SetStartPoint(dblDiam / 2 + dblSpace, 0)
             objShape.AddLineTo(dblDiam / 2 + m_c - m_t, 0)
             objShape.AddLineTo(dblDiam / 2 + m_c - m_t - dblAngle1, -m_t1 * iDirection)
-            dblAngle = Utils.calcEllipticalRatioUsingRadius(dblDiam / 2 + m_c - m_t - dblAngle1, -m_t1, _
+            dblAngle = Utils.calcEllipticalRatioUsingRadius(dblDiam / 2 + m_c - m_t - dblAngle1, -m_t1 * iDirection, _
                                                         dblDiam / 2 - m_t, (m_b - dbla) * iDirection, m_r)
             ' The arc value takes the sign of iDirection too, so the arc bends the same way when
             ' the profile is mirrored.

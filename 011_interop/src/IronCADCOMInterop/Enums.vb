@@ -290,6 +290,8 @@ Namespace IronCADCOMInterop
 		eyeShapeComponentTypesBody = 14
 		eyeShapeComponentTypesExtrude = 14
 		eyeShapeComponentTypeSolid = 14
+		eyeShapeOperation = 14
+		eyeShapeSolid = 14
 		eyeShapeComponentTypesRevolute = 14
 		eyeShapeComponentTypesSolid = 14
 		eyeShapeSolidComponent = 14
@@ -396,6 +398,7 @@ Namespace IronCADCOMInterop
 		eSolidOpernCut = 1
 		eyedShapeOperationDifference = 1
 		eyeOperationSubtract = 1
+		eyeOpSubtract = 1
 		EyeOperationTypeCut = 1
 		eyeShapeOpCut = 1
 		eyeSubtract = 1
@@ -587,6 +590,7 @@ Namespace IronCADCOMInterop
 		EyeSolidVarPSOpType = 1
 		eyesolOperationType = 1
 		eyeVariableOperation = 1
+		eyeOpOperation = 1
 		eySolidOperationType = 1
 		icSolidComponentOperationType = 1
 		SCV_Operation = 1
@@ -628,6 +632,7 @@ Namespace IronCADCOMInterop
 		triExtrudeDistDown = 27
 		triExtrudeDistUp = 28
 		Variable = 29
+		eyeOpEndType = 30
 	End Enum
 
 	Public Enum EyeTextureProjectionTypes As Integer
@@ -718,6 +723,7 @@ Namespace IronCADCOMInterop
 		Public Const eyeGeometryTypes_CircularEdge As EyeGeometryTypes = EyeGeometryTypes.triCurveCircle
 		Public Const eyeSelectedItemsTypes_Shapes As EyeSelectedItemsTypes = EyeSelectedItemsTypes.triShape
 		Public Const eyeShapeTypes_Shape As EyeShapeTypes = EyeShapeTypes.eyeShape
+		Public Const eyeOpEndFull As Integer = 1
 	End Module
 
 	Public Enum EyeCameraProjectionTypes As Integer
