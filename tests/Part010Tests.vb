@@ -209,4 +209,21 @@ Public Class Part010Tests
         Assert.Equal("SGK20-67", cRing.BOMPartNumber)
     End Sub
 
+    <Fact>
+    Public Sub ARingDroppedOnABoreIsABoreRingOfTheBoreSize()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p010-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, "<scene name=""Bore"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1""><element id=""2"" kind=""part"" name=""Plate"">" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+            "<edge id=""21"" name=""Bore"" geometry=""circle"" point=""0,0,0.01"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
+            "<face id=""23"" name=""BoreWall"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element></element></scene>")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Call New Ixtavan.Placement().CreateSeeger(HostHook.Drop(cDoc, "Plate", edge:="Bore"), True)
+        OpenDialog().btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("Ring DIN 472 20", cRing.Name)
+        Assert.Equal("SGH20-67", cRing.BOMPartNumber)
+    End Sub
+
 End Class
