@@ -1125,7 +1125,7 @@ Public Class dlgSelectComponent
 
         ' PostMessage queues the message rather than waiting for it, so it is handled by the CAD
         ' window after the focus change above.
-        Call apiPostMessage(hwnd, WM_KEYDOWN, 121, Nothing)
+        Call apiPostMessage(hwnd, WM_KEYDOWN, 121, "")
 
     End Sub
 
