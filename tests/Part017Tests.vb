@@ -178,4 +178,46 @@ Public Class Part017Tests
         Assert.Equal("Polyamide", Prop(cBearing, "Cage"))
     End Sub
 
+    Private Shared Function DropAndOk(ByVal cDoc As HostDoc, ByVal strFamily As String) As HostShape
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Family", strFamily)
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
+        dlg.btnOk.PerformClick()
+        Return Bearings(cDoc).Single()
+    End Function
+
+    <Fact>
+    Public Sub ADoubleClickedRollerBearingBecomesAnAssemblyOfAnotherSize()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBearing As HostShape = DropAndOk(cDoc, "1")
+        Assert.Equal("RBNU204", cBearing.BOMPartNumber)
+
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPRollerBearing().OpenEditor(cBearing, True)))
+        dlgEdit.ComboDiamInt.SelectedItem = "25"
+        dlgEdit.ComboShapeType.SelectedIndex = 1
+        dlgEdit.btnOk.PerformClick()
+
+        Dim cNew As HostShape = Bearings(cDoc).Single()
+        Assert.Equal("RBNU205", cNew.BOMPartNumber)
+        Assert.Equal("assembly", cNew.Kind)
+        Assert.Equal(1, Cuscinetti.Utils.GetFamilyOfComponent(cNew))
+    End Sub
+
+    <Fact>
+    Public Sub ADoubleClickedThrustBearingTakesAnotherSizeOnApply()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBearing As HostShape = DropAndOk(cDoc, "2")
+        Assert.Equal("TB51104", cBearing.BOMPartNumber)
+
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
+        dlgEdit.ComboDiamInt.SelectedItem = "25"
+        dlgEdit.btnApply.PerformClick()
+        dlgEdit.Close()
+
+        Assert.Equal("TB51105", Bearings(cDoc).Single().BOMPartNumber)
+        Assert.Equal("51105", Prop(Bearings(cDoc).Single(), "Measure"))
+    End Sub
+
 End Class

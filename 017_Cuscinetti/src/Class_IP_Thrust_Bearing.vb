@@ -343,6 +343,11 @@
         ' The order matters. GetData fills the data-file name, size code and unit that LoadData
         ' needs. LoadData refreshes the dimensions and file custom data. GetBOMInformation must
         ' succeed before the dialog opens.
+        OpenEditor(objPart, bLic)
+    End Sub
+
+    ''' <summary>The double-click after the licence check: the editor on the bearing (returned when it opened).</summary>
+    Friend Function OpenEditor(ByVal objPart As Object, ByVal bLic As Boolean) As dlgBearings
         If GetData(objPart) Then
             m_objShapeMain = objPart
             LoadData()
@@ -358,9 +363,10 @@
                 frmBerings.ComponentToEdit = Me
                 frmBerings.PartToEdit = objPart
                 frmBerings.Show(oWin32Window)
+                Return frmBerings
             End If
         End If
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Direction is reset to 0 on every create. Shape type 0 builds a part; any other value builds

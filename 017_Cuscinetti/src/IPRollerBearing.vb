@@ -523,9 +523,15 @@ Public Class IPRollerBearing
 
 
         ' Legge i dati custom
+        OpenEditor(objPart, bStandardLicence)
+    End Sub
+
+    ''' <summary>The double-click after the licence check: the editor on the bearing (returned when it opened).</summary>
+    Friend Function OpenEditor(ByVal objPart As Object, ByVal bStandardLicence As Boolean) As dlgBearings
+        Dim app As Object
         If Not GetData(objPart) Then
             ' GetData fails when the shape was not made by this class, and then no dialog opens.
-            Exit Sub
+            Exit Function
         End If
 
         ' Imposta la proprietà del nostro ptr alla shape
@@ -535,7 +541,7 @@ Public Class IPRollerBearing
 
         ' Carica le proprietà per il BOM
         If Not GetBOMInformation() Then
-            Exit Sub
+            Exit Function
         End If
 
         Dim oForm As New Cuscinetti.dlgBearings
@@ -556,8 +562,8 @@ Public Class IPRollerBearing
         ' The dialog is modeless with the host window as owner, so this returns at once while the
         ' dialog keeps working on Me and objPart.
         oForm.Show(pParent)
-
-    End Sub
+        Return oForm
+    End Function
 
 
     ''' <summary>
