@@ -429,6 +429,14 @@ Partial Public Class Grooves
 
         If bRun = False Then Exit Sub
 
+        OnDropLicensed(pDragDropHook)
+
+    End Sub
+
+    ''' <summary>The drop's work once the licence check has passed (m_cIZApp is set).</summary>
+    Friend Sub OnDropLicensed(ByVal pDragDropHook As Object)
+
+        Dim objApp As Object
         Dim Zocument As ICApiIronCAD.IZSceneDoc
         Dim Zproperty As ICApiIronCAD.IZSceneDocProperty
 

@@ -1,0 +1,175 @@
+Imports System.IO
+Imports System.Reflection
+Imports ICStandIn
+Imports Microsoft.Win32
+Imports Xunit
+
+''' <summary>
+''' 023 grooves: dropped on a circular edge of a cylinder, the dialog takes the groove's sizes from
+''' the shipped DIN 509 tables and Apply cuts the groove into the part; a double-click reopens it
+''' for edit, the host's Update follows the cylinder's diameter. The drop's licence check refuses
+''' (the stand-in), so the drop is taken up right behind it.
+''' </summary>
+Public Class Part023Tests
+
+    ''' <summary>A shaft of diameter 20 and length 80 (scene in mm) holding its cylinder; its edge at z = 50.</summary>
+    Private Shared Function OpenScene() As HostDoc
+        Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
+        End Using
+        Registry.CurrentUser.DeleteSubKeyTree("Software\\VB and VBA Program Settings\\IronPROXT-Groove", False)
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p023-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, "<scene name=""Grooves"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+            "<element id=""2"" kind=""part"" name=""Shaft"">" &
+            "<component type=""sizebox""><var id=""length"" value=""20"" /><var id=""width"" value=""20"" /><var id=""height"" value=""80"" /></component>" &
+            "<edge id=""21"" name=""Shoulder"" geometry=""circle"" point=""0,0,50"" normal=""0,0,1"" radius=""10"" />" &
+            "<face id=""24"" name=""End"" geometry=""plane"" point=""0,0,50"" normal=""0,0,1"" />" &
+            "<element id=""3"" kind=""shape"" name=""Cylinder""><component type=""sizebox""><var id=""length"" value=""20"" /><var id=""width"" value=""20"" /><var id=""height"" value=""80"" /></component></element>" &
+            "</element></element></scene>")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Return cDoc
+    End Function
+
+    ''' <summary>The drop as it goes on once the licence check has passed.</summary>
+    Private Shared Sub DropBehindLicence(ByVal objHook As Object)
+        Dim cGroove As New LanteVo.Grooves
+        GetType(LanteVo.Grooves).GetField("m_cIZApp", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cGroove, objHook.application.ZIronCADApp)
+        cGroove.OnDropLicensed(objHook)
+    End Sub
+
+    Private Shared Function OpenDialog(ByVal cDoc As HostDoc) As LanteVo.dlgGroove
+        DropBehindLicence(HostHook.Drop(cDoc, "Shaft", edge:="Shoulder"))
+        Return Application.OpenForms.OfType(Of LanteVo.dlgGroove)().Single()
+    End Function
+
+    Private Shared Function Grooves(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.AllElements().Where(Function(s) s.Name.StartsWith("Groove")).ToList()
+    End Function
+
+    Private Shared Function Data(ByVal cShape As HostShape, ByVal iKind As Integer, ByVal iSlot As Integer) As Object
+        Return cShape.Component(34).FindVariable(iKind, iSlot).Value
+    End Function
+
+    <Fact>
+    Public Sub ApplyCutsTheFormEGrooveFromTheTableIntoTheShaft()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = OpenDialog(cDoc)
+        Try
+            Assert.Equal("DIN 509", dlg.ComboNormative.Text)
+            Assert.Equal("E", dlg.ComboType.Text)
+            dlg.btnApply.PerformClick()
+
+            Dim cGroove As HostShape = Assert.Single(Grooves(cDoc))
+            Assert.Equal("Shaft", cGroove.Parent.Name)
+            Assert.Equal("Groove DIN 509 E 0.6x0.3", cGroove.Name)
+            Assert.Equal("Grooves", Data(cGroove, 2, 1))
+            Assert.Equal(20.0, CDbl(Data(cGroove, 1, 10)))
+            Assert.Equal(2.5, CDbl(Data(cGroove, 1, 13)))
+            Assert.Equal(3, CInt(Data(cGroove, 1, 9)))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Drops and applies the table's form E groove; the dialog is closed again.</summary>
+    Private Shared Function ApplyGroove(ByVal cDoc As HostDoc) As HostShape
+        Dim dlg = OpenDialog(cDoc)
+        dlg.btnOk.PerformClick()
+        Return Assert.Single(Grooves(cDoc))
+    End Function
+
+    <Fact>
+    Public Sub DoubleClickOpensTheGrooveForEditAndApplyRebuildsIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cGroove As HostShape = ApplyGroove(cDoc)
+
+        Dim cEdit As New LanteVo.Grooves
+        cEdit.DblClick(cGroove, 0, 0)
+        Dim dlg = Application.OpenForms.OfType(Of LanteVo.dlgGroove)().Single()
+        Try
+            Assert.True(cEdit.OnEdit)
+            Assert.Equal(2.5, Val(dlg.txtB.Text))
+            dlg.txtB.Text = "3"
+            dlg.btnApply.PerformClick()
+            Assert.Same(cGroove, Assert.Single(Grooves(cDoc)))
+            Assert.Equal(3.0, CDbl(Data(cGroove, 1, 13)))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UpdateFollowsTheCylindersNewDiameter()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cGroove As HostShape = ApplyGroove(cDoc)
+        cDoc.FindByName("Cylinder").Size = New Double() {100, 100, 80}
+
+        Dim cHost As New LanteVo.Grooves
+        cHost.Update(cGroove)
+
+        ' Diameter 100 takes the DIN 509 E row 80-500: r 1, t 0.4, b 4.
+        Assert.Equal(100.0, CDbl(Data(cGroove, 1, 10)))
+        Assert.Equal(4.0, CDbl(Data(cGroove, 1, 13)))
+        Assert.Equal("Groove DIN 509 E 1x0.4", cGroove.Name)
+    End Sub
+
+    <Fact>
+    Public Sub TheDrawingCalloutIsReadBackFromTheGroove()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cGroove As HostShape = ApplyGroove(cDoc)
+        Dim cThreads As New LanteVo.Grooves
+        Dim dIn, dOut, dTaper, dLen, dOff, vx, vy, vz As Double
+        Dim bHole, bTaper As Boolean
+
+        Assert.True(cThreads.IC2DProjectedThreads_GetProjectedThreadInformation(CType(cGroove, Object), dIn, dOut, dTaper, dLen, dOff, vx, vy, vz, bHole, bTaper))
+        Assert.Equal("DIN 509 E 0.6x0.3", cThreads.IC2DProjectedThreads_Callout)
+        Assert.False(bHole)
+    End Sub
+
+    <Fact>
+    Public Sub ADropOnAFaceTellsOfTheBadSelection()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim bShown As Boolean
+        Using tick As New Timer With {.Interval = 50}
+            AddHandler tick.Tick, Sub()
+                                      For Each f In Application.OpenForms.OfType(Of LanteVo.dlgBadSelection)().ToList()
+                                          tick.Stop()
+                                          bShown = True
+                                          f.Close()
+                                      Next
+                                  End Sub
+            tick.Start()
+            DropBehindLicence(HostHook.Drop(cDoc, "Shaft", face:="End"))
+        End Using
+        Assert.True(bShown)
+        Assert.Empty(Grooves(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub TheTableReadersKeepToTheirRows()
+        Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
+        End Using
+        ' Grooves.ini line 5: the standard, its table and its form.
+        Dim cNorm As LanteVo.NormativeData = LanteVo.DataUtils.getNormaInfo(5)
+        Assert.Equal("DIN 76", cNorm.Name)
+        Assert.Equal("DIN76_AB.dat", cNorm.FileData)
+        Assert.Equal(5, cNorm.Form)
+
+        ' A/B: half-open ranges, so diameter 10 takes the row 10-12; inner grooves read ci and bi.
+        Dim dR, dT, dB, dC, dP As Double
+        Assert.True(LanteVo.DataUtils.GetParametersOfFormAB("DIN76_AB.dat", False, 10, dR, dT, dB, dC, dP))
+        Assert.Equal({1.5, 0.8, 2.3, 3.7, 5.2}, {dP, dR, dT, dC, dB})
+        Assert.True(LanteVo.DataUtils.GetParametersOfFormAB("DIN76_AB.dat", True, 10, dR, dT, dB, dC, dP))
+        Assert.Equal({4.8, 6.0}, {dC, dB})
+        ' No row covers diameter 16.
+        Assert.False(LanteVo.DataUtils.GetParametersOfFormAB("DIN76_AB.dat", False, 16, dR, dT, dB, dC, dP))
+
+        ' The counterpart's chamfer a is the row's last field.
+        Dim dA As Double
+        Assert.True(LanteVo.DataUtils.GetParameterA("DIN509_F.dat", 20, dA))
+        Assert.Equal(0.1, dA)
+    End Sub
+
+End Class
