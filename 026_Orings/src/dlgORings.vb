@@ -641,7 +641,7 @@ Public Class dlgORings
 		lhWnd = m_objShapePart.application.HWND
 		apiSetFocus(lhWnd)
 		'simulate F10
-		apiPostMessage(lhWnd, WM_KEYDOWN, Keys.F10, vbNullString)
+		apiPostMessage(lhWnd, WM_KEYDOWN, Keys.F10, "")
 	End Sub
 #Region "Setup"
 	''' <summary>
