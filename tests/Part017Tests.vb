@@ -183,7 +183,7 @@ Public Class Part017Tests
         Dim dlg As Cuscinetti.dlgBearings = Nothing
         ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
         dlg.btnOk.PerformClick()
-        Return Bearings(cDoc).Single()
+        Return Bearings(cDoc).Last()
     End Function
 
     <Fact>
@@ -218,6 +218,27 @@ Public Class Part017Tests
 
         Assert.Equal("TB51105", Bearings(cDoc).Single().BOMPartNumber)
         Assert.Equal("51105", Prop(Bearings(cDoc).Single(), "Measure"))
+    End Sub
+
+    ''' <summary>A bearing built as a part is one of the suite's bearings: selecting it while another is edited moves the editor to it.</summary>
+    <Fact>
+    Public Sub SelectingAnotherBearingPartWhileEditingMovesTheEditorToIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropAndOk(cDoc, "0")
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cFirst, True))
+        dlgEdit.ComboDiamInt.SelectedItem = "25"
+        dlgEdit.btnOk.PerformClick()
+        Dim cSecond As HostShape = DropAndOk(cDoc, "0")
+        Assert.Equal("part", cSecond.Kind)
+
+        ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cFirst, True))
+        Assert.Equal("6205", dlgEdit.txtCode.Text)
+        cDoc.SelectItem(cSecond)
+        Dim miActivated = GetType(Cuscinetti.dlgBearings).GetMethod("dlgBearings_Activated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        miActivated.Invoke(dlgEdit, {Nothing, EventArgs.Empty})
+        Assert.Equal("6204", dlgEdit.txtCode.Text)
+        Assert.False(Cuscinetti.Utils.isAnIronPROBearing(cDoc.FindByName("Shaft")))
     End Sub
 
 End Class

@@ -1174,13 +1174,13 @@ Module Utils
         Dim bRes As Boolean = False
         ' controllo che lo shape abbia custom data (BearingCode e IPBearings)
         ' controllo Family
-        If (objShape.Type = EyeShapeTypes.eAssembly) Then
+        If (objShape.Type = EyeShapeTypes.eAssembly) Or (objShape.Type = EyeShapeTypes.ePart) Then
             If (objShape.Components(EyeShapeComponentTypes.eExternalVariables).Count > 0) Then
                 Dim objCustomData As Object
                 objCustomData = objShape.Components(EyeShapeComponentTypes.eExternalVariables).Item(1)
-                ' Only assemblies qualify, and any type ending in "Bearing" is accepted. That is
-                ' wider than the three names GetFamilyOfComponent checks. Both sides of And are
-                ' always evaluated.
+                ' Parts and assemblies qualify (shape type 0 builds parts), and any type ending in
+                ' "Bearing" is accepted. That is wider than the three names GetFamilyOfComponent
+                ' checks. Both sides of And are always evaluated.
                 If (objCustomData.Variable(EyeVariableComponentVariables.eVariableValue, 0).Value = "IronPRO") And (objCustomData.Variable(EyeVariableComponentVariables.eVariableValue, 1).Value.ToString.EndsWith("Bearing")) Then bRes = True
             End If
         End If
