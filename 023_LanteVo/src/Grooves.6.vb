@@ -112,8 +112,10 @@ Partial Public Class Grooves
     End Function
 
     ''' <summary>
-    ''' The probe cylinder of diameter dblDiam, 2 long from the edge towards iDirection (+1 or -1),
-    ''' named TMP_Cylinder so GetIDAssociatedCylinder passes it by.
+    ''' The probe: a ring 6 wide around diameter dblDiam, 2 long from the edge towards iDirection
+    ''' (+1 or -1), named TMP_Cylinder so GetIDAssociatedCylinder passes it by. It meets what lies
+    ''' beyond the diameter: a shoulder beside a shaft, the wall around a bore, nothing at a shaft's
+    ''' free end (the counterpart).
     ''' </summary>
     Private Function CreateTmpShape(ByVal objShape As Object, ByVal dblDiam As Double, ByVal iDirection As Integer) As Boolean
         Dim objProf As Object
@@ -121,7 +123,7 @@ Partial Public Class Grooves
         Dim i As Integer
 
         objShape.Name = "TMP_Cylinder"
-        InitializeSizebox(objShape, dblDiam, dblDiam, 2 * iDirection)
+        InitializeSizebox(objShape, dblDiam + 12, dblDiam + 12, 2 * iDirection)
 
         objProf = objShape.Components(EyeShapeComponentTypes.eyeShapeSolid).Item(1).Profile
         If objProf.Components(EyeShapeComponentTypes.EyeComponentCurve).Count > 0 Then
@@ -130,6 +132,9 @@ Partial Public Class Grooves
                 objProf.Components(EyeShapeComponentTypes.EyeComponentCurve).Remove(objTrack)
             Next
         End If
+        objTrack = objProf.Components(EyeShapeComponentTypes.EyeComponentCurve).Add
+        objTrack.SetStartPoint(0, 0)
+        objTrack.AddEllipse(0, 0, dblDiam / 2 + 6)
         objTrack = objProf.Components(EyeShapeComponentTypes.EyeComponentCurve).Add
         objTrack.SetStartPoint(0, 0)
         objTrack.AddEllipse(0, 0, dblDiam / 2)
