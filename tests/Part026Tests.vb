@@ -1,0 +1,71 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 026 O-rings: an O-ring dropped on a circular edge is sized from the shipped table
+''' (DataFiles/Norme/UNI/ORings/ISO3601.dat) and built as a part with its BOM data. The licence
+''' check of the drop refuses (the stand-in), so the run starts right behind it
+''' (Placement.CreateOring).
+''' </summary>
+Public Class Part026Tests
+    Implements IDisposable
+
+    Private ReadOnly m_saved As New List(Of Action)
+
+    Public Sub New()
+        For Each kv In {({"NormeDir", RepoRoot & "/DataFiles/"}), ({"MaterialDir", RepoRoot & "/DataFiles/Materials/"}), ({"PrefsDir", RepoRoot & "/Prefs"})}
+            Dim strOld As Object = CodeKey().GetValue(kv(0))
+            Dim strName As String = kv(0)
+            CodeKey().SetValue(strName, kv(1))
+            m_saved.Add(Sub()
+                            If strOld Is Nothing Then CodeKey().DeleteValue(strName, False) Else CodeKey().SetValue(strName, strOld)
+                        End Sub)
+        Next
+        ClearSettings()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) TypeOf x Is Orings.dlgORings OrElse TypeOf x Is Orings.dlgBadSelection).ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+        ClearSettings()
+    End Sub
+
+    Private Shared Sub ClearSettings()
+        Try
+            DeleteSetting("IronPROXT-ORings")
+        Catch
+        End Try
+    End Sub
+
+    Private Shared Function CodeKey() As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+    End Function
+
+    <Fact>
+    Public Sub AnORingDroppedOnTheShaftRimIsSizedFromTheTableAndBuiltWithItsBOMData()
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
+        Assert.Equal("1.8", dlg.ComboDiamTorus.SelectedItem)
+        dlg.ComboDiamTorus.SelectedItem = "2.65"
+        Assert.Equal("20x2.65", dlg.ComboCode.SelectedItem)
+
+        dlg.btnOk.PerformClick()
+
+        Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
+        Assert.Equal("O-ring ISO 3601-1 20x2.65", cRing.Name)
+        Assert.Equal("OR20x2.65-N70", cRing.BOMPartNumber)
+        Assert.Equal("O-ring ISO 3601-1 20x2.65 Nitrile rubber NBR 70", cRing.BOMDescription)
+        Assert.Equal("NBR 70", cRing.MaterialName)
+        Assert.Equal("Parker", CStr(cRing.CustomProps.Single(Function(p) p.Name = "Supplier").Value))
+        Assert.Equal("2.65", CStr(cRing.CustomProps.Single(Function(p) p.Name = "Series").Value))
+        Assert.Contains(cRing.Children, Function(c) c.Name = "Body")
+    End Sub
+End Class
