@@ -147,6 +147,31 @@ Public Class Part023Tests
     End Sub
 
     <Fact>
+    Public Sub OnACounterpartTheChamferATakesThePlaceOfTheGroove()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cGroove As HostShape = ApplyGroove(cDoc)
+        ' The groove is told it sits on the counterpart (slot 6 of its data).
+        cGroove.Component(34).FindVariable(1, 6).Value = -1
+
+        Dim cEdit As New LanteVo.Grooves
+        cEdit.DblClick(cGroove, 0, 0)
+        Dim dlg = Application.OpenForms.OfType(Of LanteVo.dlgGroove)().Single()
+        Try
+            Assert.True(cEdit.OnCounterPart)
+            ' Form F: the chamfer a of the row 18-80 (the table's last field).
+            dlg.ComboType.SelectedIndex = 1
+            Assert.True(dlg.PanelA.Visible)
+            Assert.Equal(0.1, Val(dlg.txtA.Text))
+            dlg.btnApply.PerformClick()
+            Assert.Same(cGroove, Assert.Single(Grooves(cDoc)))
+            Assert.StartsWith("Groove DIN 509 F 0.1x45", cGroove.Name)
+            Assert.Equal(0.1, CDbl(Data(cGroove, 1, 16)))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheTableReadersKeepToTheirRows()
         Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
             k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
