@@ -102,7 +102,7 @@ Public Class Part017Tests
         Dim cBearing As HostShape = Bearings(cDoc).Single()
         Assert.Equal("BB6204", cBearing.Name)
         Assert.Equal("BB6204", cBearing.BOMPartNumber)
-        Assert.Equal("Ball bearing ISO 15 62 6204", cBearing.BOMDescription)
+        Assert.Equal("Deep groove ball bearing ISO 15 62 6204", cBearing.BOMDescription)
         Assert.Equal(7800, cBearing.Density, 3)
         Assert.Equal("6204", Prop(cBearing, "Measure"))
         Assert.Equal("Bearing works", Prop(cBearing, "Supplier"))
