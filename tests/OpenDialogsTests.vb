@@ -5,7 +5,7 @@ Public Class OpenDialogsTests
 
     <Fact>
     Public Sub ToolsRunWhenNoOtherDialogIsOpen()
-        Dim key = SuiteKey()
+        Dim key = SuiteKey("Software\Prirevo\IronPROXT\")
         key.SetValue("EnableMultiDialogs", 1)
         Assert.True(New GetICOpenWindows().AreAllDialogsClosed(Process.GetCurrentProcess().Id))
 

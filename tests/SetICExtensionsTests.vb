@@ -7,7 +7,7 @@ Public Class SetICExtensionsTests
 
     <Fact>
     Public Sub AssociatesEveryShippedExtensionWithTheProgram()
-        SuiteKey().SetValue("PrefsDir", Path.Combine(RepoRoot, "Prefs"))
+        SuiteKey("Software\\Prirevo\\IronPROXT\\").SetValue("PrefsDir", Path.Combine(RepoRoot, "Prefs"))
 
         Assert.Equal(0, IPROSetICExt.main({"/opt/viewer"}))
 

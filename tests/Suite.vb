@@ -14,8 +14,12 @@ Friend Module Suite
         End Get
     End Property
 
-    Friend Function SuiteKey() As RegistryKey
-        Return Registry.CurrentUser.CreateSubKey("Software\Prirevo\IronPROXT")
+    ''' <summary>
+    ''' The suite's key, opened with the spelling the code under test uses: Mono keeps the values of
+    ''' each spelling apart within a process.
+    ''' </summary>
+    Friend Function SuiteKey(Optional ByVal strSpelling As String = "Software\Prirevo\IronPROXT") As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey(strSpelling)
     End Function
 
 End Module
