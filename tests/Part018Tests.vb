@@ -64,10 +64,11 @@ Public Class Part018Tests
         Dim cSet = StartBehindLicence(HostHook.Drop(cDoc, "Table"))
         Dim dlg = Application.OpenForms.OfType(Of DalneRia.dlgViewCameras)().Single()
         Try
-            ' the top and the front picture of the scene lie under the sketch
+            ' the top, front and right pictures of the scene lie under the sketch
             Assert.True(File.Exists(cSet.ImageFileTop))
             Assert.True(File.Exists(cSet.ImageFileFront))
-            Assert.Equal(2, dlg.SketcherCtrl.DxfModel.Entities.Count)
+            Assert.True(File.Exists(cSet.ImageFileRight))
+            Assert.Equal(3, dlg.SketcherCtrl.DxfModel.Entities.Count)
             Assert.Equal({"", "Door"}, dlg.ComboCameraList.Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray())
             Assert.Equal({-240.0, 360.0}, {Math.Round(cSet.ZMin, 6), Math.Round(cSet.ZMax, 6)})
 
@@ -114,6 +115,31 @@ Public Class Part018Tests
         Dim ptd = d("PTD").Split(";"c).Select(Function(v) Val(v)).ToArray()
         Assert.True(ptd(0) > pto(0))
         Assert.Equal(pto(1), ptd(1), 6)
+    End Sub
+
+    <Fact>
+    Public Sub TheFrontViewShowsTheFrontPictureAndACameraPlacedThereTakesHeightAndTargetFromTheClicks()
+        Dim cApp As New HostApp(True)
+        Dim cDoc As HostDoc = OpenScene(cApp, Scene(DOOR))
+        StartBehindLicence(HostHook.Drop(cDoc, "Table"))
+        Dim dlg = Application.OpenForms.OfType(Of DalneRia.dlgViewCameras)().Single()
+        Try
+            dlg.tsFront.PerformClick()
+            Assert.Equal({False, True, False}, dlg.SketcherCtrl.DxfModel.Entities.Select(Function(e) e.Visible).ToArray())
+            dlg.btnCamera.PerformClick()
+            Mouse(dlg.SketcherCtrl, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
+            Mouse(dlg.SketcherCtrl, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 300, 200, 0))
+            Mouse(dlg.SketcherCtrl, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
+            Dim cPt1 = dlg.SketcherCtrl.ConvertVideoPoint2Model(New Point(100, 100))
+            Dim cPt2 = dlg.SketcherCtrl.ConvertVideoPoint2Model(New Point(300, 200))
+            Dim cNew = CType(dlg.SketcherCtrl.CamerasList(1), DalneRia.Camera)
+            ' the picture's vertical is Z: the first click gives the height, the second the target's X
+            Assert.Equal(cPt1.Y, cNew.Height, 6)
+            Assert.Equal(cPt1.X, cNew.Position.X, 6)
+            Assert.Equal(cPt2.X, cNew.LookAt.X, 6)
+        Finally
+            dlg.Close()
+        End Try
     End Sub
 
     <Fact>

@@ -414,7 +414,7 @@ Public Class Camera
                     cNewCamera.m_cPT.X = m_cPT.X
                     cNewCamera.m_cPT.Y = m_dHeight
                     cNewCamera.Height = m_cPT.Y
-                    cNewCamera.m_cPTD.X = m_cPTD.Y
+                    cNewCamera.m_cPTD.X = m_cPTD.X
                     cNewCamera.m_cPTD.Y = m_dHeight
 
                 ElseIf m_cSketcher.StandardView = SketcherCtrl.StandardViews.PLAN_YZ Then
@@ -422,7 +422,7 @@ Public Class Camera
                     cNewCamera.m_cPT.Y = m_cPT.X
                     cNewCamera.Height = m_cPT.Y
                     cNewCamera.m_cPTD.X = m_dHeight
-                    cNewCamera.m_cPTD.Y = m_cPT.X
+                    cNewCamera.m_cPTD.Y = m_cPTD.X
                 End If
                 ' The number comes from the list count: with 3 cameras the new one is suffixed 4.
                 ' It is not checked against existing names.

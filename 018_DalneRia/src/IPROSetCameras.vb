@@ -201,10 +201,10 @@ Public Class IPROSetCameras
         End If
 
         ' The images are captured before the saved cameras are read. Each capture also sets the
-        ' origin and scale fields for its view. This path never sets the right-view fields, so
-        ' ImageFileRight stays Nothing and ScaleRight stays zero here.
+        ' origin and scale fields for its view; the sketch's view buttons switch between the three.
         m_strImageFileTop = CreateSceneTopImage()
         m_strImageFileFront = CreateSceneFrontImage()
+        m_strImageFileRight = CreateSceneRigthImage()
 
         Dim oZSceneDocProperty As IZSceneDocProperty
         oZSceneDocProperty = CType(m_cIZBaseApp.ActiveDoc, IZSceneDocProperty)
@@ -608,7 +608,7 @@ Public Class IPROSetCameras
         Try
 
             Dim tPath As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim _strImageExport As String = tPath + "\" + System.IO.Path.GetRandomFileName() + ".jpg"
+            Dim _strImageExport As String = System.IO.Path.Combine(tPath, System.IO.Path.GetRandomFileName() + ".jpg")
             strImageExport = _strImageExport
 
             'Se il file esiste allora elimino.
