@@ -241,4 +241,23 @@ Public Class Part017Tests
         Assert.False(Cuscinetti.Utils.isAnIronPROBearing(cDoc.FindByName("Shaft")))
     End Sub
 
+    ''' <summary>A change of the BOM data alone keeps the bearing's stored row (sizes, unit) and custom data.</summary>
+    <Fact>
+    Public Sub APrefixAloneIsAddedToThePartNumberAndTheStoredSizesStay()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBearing As HostShape = DropAndOk(cDoc, "0")
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True))
+        dlgEdit.TogglePNPrefix.Checked = True
+        dlgEdit.txtBOMPrefix.Text = "X-"
+        dlgEdit.btnOk.PerformClick()
+
+        Assert.Equal("X-BB6204", cBearing.BOMPartNumber)
+        Assert.Equal("Open", Prop(cBearing, "Seal"))
+        Dim cStored As New Cuscinetti.IPBallBearing(cBearing)
+        Assert.Equal(20, cStored.DiameterInternal)
+        Assert.Equal(47, cStored.DiameterExternal)
+        Assert.Equal(ICAOCommon.UnitUtils.ICUnit.iMILLIMETERS, cStored.UnitOfMeasure)
+    End Sub
+
 End Class

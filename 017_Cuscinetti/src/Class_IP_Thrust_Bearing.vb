@@ -581,6 +581,8 @@
         Dim strLibraryFolder As String = ""
         strDataFilePath = Utils.GetLibraryDataFolder(m_iIDNorma)
         m_objShapeMain = objShape
+        ' A component made for a BOM-only update has not read its catalogue row yet (unit, sizes, PN data).
+        If m_iUnit = 0 Then LoadData()
         Dim strPartNName As String = ""
         Dim strINIF As String = Utils.GetLibraryINIFile(0)
         If Not m_iAutoPartNumber = 1 Then

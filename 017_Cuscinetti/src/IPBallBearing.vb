@@ -822,6 +822,8 @@ Public Class IPBallBearing
 
         'Setto lo shape principale
         m_objShapeMain = objShape
+        ' A component made for a BOM-only update has not read its catalogue row yet (unit, sizes, PN data).
+        If m_iUnit = 0 Then LoadData()
 
         Dim strStqStdPN As String = ""   ' Stq Part Number standard
         strFileINI = Utils.GetLibraryINIFile(0) 'Riprendo il nome del file ini

@@ -918,6 +918,8 @@ Public Class IPRollerBearing
         strFileData = GetLibraryDataFolder(m_iIDNorma)
 
         m_objShapeMain = objShape
+        ' A component made for a BOM-only update has not read its catalogue row yet (unit, sizes, PN data).
+        If m_iUnit = 0 Then LoadData()
 
         strPartNameFormula = ""
 
