@@ -68,4 +68,23 @@ Public Class Part026Tests
         Assert.Equal("2.65", CStr(cRing.CustomProps.Single(Function(p) p.Name = "Series").Value))
         Assert.Contains(cRing.Children, Function(c) c.Name = "Body")
     End Sub
+
+    <Fact>
+    Public Sub DoubleClickingAnORingEditsItsSizeInPlace()
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
+        Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
+
+        Call New Orings.Oring().EditOring(cRing, True)
+        Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
+        Assert.Equal("1.8", dlg.ComboDiamTorus.SelectedItem)
+        dlg.ComboDiamTorus.SelectedItem = "3.55"
+        dlg.btnOk.PerformClick()
+
+        Assert.Same(cRing, cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single())
+        Assert.Equal("O-ring ISO 3601-1 20x3.55", cRing.Name)
+        Assert.Equal("OR20x3.55-N70", cRing.BOMPartNumber)
+    End Sub
 End Class

@@ -160,7 +160,7 @@ Public Class dlgORings
 				If (m_iIDComponent = 1 Or m_iIDComponent = 2 Or m_iIDComponent = 6) Then
 					dropBtnOringShaft.Appearance.Image = m_iIDComponent - 1
 					If (m_iIDComponent = 6) Then
-						dropBtnOringShaft.Appearance.Image = 3
+						dropBtnOringShaft.Appearance.Image = 2
 					End If
 					' Tag holds the component type and Appearance.Image an index into
 					' ImgListOrings.
@@ -168,7 +168,7 @@ Public Class dlgORings
 					dropBtnOringHole.Tag = 3	'immagine di default del Hole
 				Else
 					dropBtnOringHole.Tag = m_iIDComponent
-					dropBtnOringHole.Appearance.Image = m_iIDComponent - 1
+					dropBtnOringHole.Appearance.Image = m_iIDComponent
 					dropBtnOringShaft.Tag = 1 'immagine di default del Shaft
 					dropBtnOringShaft.Appearance.Image = 0
 				End If
@@ -1222,7 +1222,7 @@ Public Class dlgORings
 		If (m_iIDComponent = 1 Or m_iIDComponent = 2 Or m_iIDComponent = 6) Then
 			dropBtnOringShaft.Appearance.Image = m_iIDComponent - 1
 			If (m_iIDComponent = 6) Then
-				dropBtnOringShaft.Appearance.Image = 3
+				dropBtnOringShaft.Appearance.Image = 2
 			End If
 			TabTypes.Tabs(0).Selected = True
 		Else
