@@ -260,4 +260,23 @@ Public Class Part017Tests
         Assert.Equal(ICAOCommon.UnitUtils.ICUnit.iMILLIMETERS, cStored.UnitOfMeasure)
     End Sub
 
+    ''' <summary>Dropped on a flat face there is no diameter to match: the saved size goes at the picked point, unturned.</summary>
+    <Fact>
+    Public Sub ABearingDroppedOnAFaceTakesTheSavedSizeAtThePickedPoint()
+        SaveSetting("IronPROXT-Bearings", "Bearings", "IDDiamInt", "1")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        ClosingMessages(Sub() dlg = New Cuscinetti.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.02, 0.01, 0.01}), True))
+        Assert.False(dlg.ToggleAuto.Visible)
+        dlg.btnOk.PerformClick()
+
+        Dim cBearing As HostShape = Bearings(cDoc).Single()
+        Assert.Equal("BB6201", cBearing.BOMPartNumber)
+        Dim dPos() As Double = cBearing.PositionMatrix
+        Assert.Equal(0.02, dPos(12), 6)
+        Assert.Equal(0.01, dPos(13), 6)
+        Assert.Equal(0.01, dPos(14), 6)
+        Assert.Equal(1, dPos(10), 6)
+    End Sub
+
 End Class
