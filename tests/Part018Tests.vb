@@ -143,6 +143,41 @@ Public Class Part018Tests
     End Sub
 
     <Fact>
+    Public Sub FrontAndRightPicturesLookFromBeforeAndFromTheRightWhereverTheCameraLooked()
+        Dim cApp As New HostApp(True)
+        Dim strScene = Scene().Replace("name=""Table"">", "name=""Table""><component type=""position""><var id=""x"" value=""5"" /><var id=""y"" value=""-20"" /></component>").
+            Replace("value=""-0.1""", "value=""4.9""").Replace("value=""-0.15""", "value=""-20.15""").
+            Replace("position=""0,-3,1.5""", "position=""10,-23,1.5""").Replace("target=""0,0,0""", "target=""10,-20,0""")
+        Dim cDoc As HostDoc = OpenScene(cApp, strScene)
+        Dim cSet = StartBehindLicence(HostHook.Drop(cDoc, "Table"))
+        Application.OpenForms.OfType(Of DalneRia.dlgViewCameras)().Single().Close()
+        ' the pane is 800 x 600 pixels of 1 mm: the front picture's left edge is the top one's, the
+        ' right picture's left edge (its Y) lies 100 mm below the top picture's lower edge
+        Assert.Equal(Math.Round(cSet.StartPointTop.X, 6), Math.Round(cSet.StartPointFront.X, 6))
+        Assert.Equal(Math.Round(cSet.StartPointTop.Y - 100, 6), Math.Round(cSet.StartPointRight.X, 6))
+        Assert.Equal(1.0, cSet.ScaleRight, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ANewCameraStartsAtTheHeightLastUsedForTheSceneUnits()
+        Dim cApp As New HostApp(True)
+        Dim cDoc As HostDoc = OpenScene(cApp, Scene())
+        StartBehindLicence(HostHook.Drop(cDoc, "Table"))
+        Dim dlg = Application.OpenForms.OfType(Of DalneRia.dlgViewCameras)().Single()
+        Try
+            SaveSetting("DalneRia", "Camera", "Height_" & CInt(dlg.SketcherCtrl.Units), "175")
+            dlg.btnCamera.PerformClick()
+            Assert.Equal("175", dlg.ComboNewCameraHeight.Text)
+            Mouse(dlg.SketcherCtrl, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 20, 20, 0))
+            Mouse(dlg.SketcherCtrl, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 60, 20, 0))
+            Mouse(dlg.SketcherCtrl, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 60, 20, 0))
+            Assert.Equal(175.0, CType(dlg.SketcherCtrl.CamerasList(0), DalneRia.Camera).Height)
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnEmptySceneOpensNoWindowAndMakesNoPicture()
         Dim cApp As New HostApp(True)
         Dim cDoc As HostDoc = OpenScene(cApp, "<scene name=""Empty"" units=""mm"" />")

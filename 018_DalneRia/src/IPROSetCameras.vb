@@ -598,7 +598,7 @@ Public Class IPROSetCameras
 
     ''' <summary>
     ''' Builds the side view in the same way as the top view. The eye is placed on X at the target's
-    ''' Z plus the distance, with +Z as up. The horizontal image axis is Y.
+    ''' X plus the distance, with +Z as up. The horizontal image axis is Y.
     ''' </summary>
     Private Function CreateSceneRigthImage() As String
 
@@ -627,7 +627,7 @@ Public Class IPROSetCameras
 
             Dim result As Double = Math.Sqrt((ptFocus(0) - ptPout(0)) ^ 2 + (ptFocus(1) - ptPout(1)) ^ 2 + (ptFocus(2) - ptPout(2)) ^ 2)
 
-            Dim focusZ As Double = ptFocus(2) + result
+            Dim focusZ As Double = ptFocus(0) + result
 
             Dim nPos(2) As Double
             nPos(0) = focusZ
@@ -687,7 +687,7 @@ Public Class IPROSetCameras
     End Function
 
     ''' <summary>
-    ''' Sets up the front view. The eye's Y is minus the sum of the target's X and the distance,
+    ''' Sets up the front view. The eye's Y is the target's Y minus the distance,
     ''' with +Z as up. The horizontal image axis is X, and the vertical axis is Z.
     ''' </summary>
     Private Function CreateSceneFrontImage() As String
@@ -717,11 +717,11 @@ Public Class IPROSetCameras
 
             Dim result As Double = Math.Sqrt((ptFocus(0) - ptPout(0)) ^ 2 + (ptFocus(1) - ptPout(1)) ^ 2 + (ptFocus(2) - ptPout(2)) ^ 2)
 
-            Dim focusZ As Double = ptFocus(0) + result
+            Dim focusZ As Double = ptFocus(1) - result
 
             Dim nPos(2) As Double
             nPos(0) = ptFocus(0)
-            nPos(1) = -focusZ
+            nPos(1) = focusZ
             nPos(2) = ptFocus(2)
             oZSceneDoc.CameraMgr.ActiveCamera.Position = nPos
 

@@ -411,6 +411,7 @@ Public Class dlgViewCameras
         ' Default heights are stored per drawing unit, so values for different units are kept
         ' apart.
         Dim sT As String = GetSetting("DalneRia", "Camera", "Height_" & CInt(SketcherCtrl.Units), ComboNewCameraHeight.Text)
+        ComboNewCameraHeight.Text = sT
 
         PanelCamera.Location = New System.Drawing.Point(dx, dy)
         PanelCamera.Visible = True

@@ -542,11 +542,13 @@ Public Class HostWindow
         End Get
     End Property
 
-    ''' <summary>Points the camera at the centre of everything.</summary>
+    ''' <summary>Points the camera at the centre of everything: the eye moves with the target, the view keeps its direction.</summary>
     Public Sub FitGeometry() Implements IZPane.FitGeometry
         Dim b() As Double = m_doc.Root.BoundingBox()
         If b Is Nothing Then Return
+        Dim c() As Double = m_doc.Camera.CenterOfInterest, p() As Double = m_doc.Camera.Position
         m_doc.Camera.CenterOfInterest = {(b(0) + b(3)) / 2, (b(1) + b(4)) / 2, (b(2) + b(5)) / 2}
+        m_doc.Camera.Position = {p(0) - c(0) + m_doc.Camera.CenterOfInterest(0), p(1) - c(1) + m_doc.Camera.CenterOfInterest(1), p(2) - c(2) + m_doc.Camera.CenterOfInterest(2)}
     End Sub
 
     Public Sub GetWindowRect(ByRef left As Integer, ByRef top As Integer, ByRef right As Integer, ByRef bottom As Integer) Implements IZPane.GetWindowRect
