@@ -704,10 +704,10 @@ Public Class AnTenuta
 
         ' The Sm step depends on D1: below 30 gives 0.3 mm, 30 to 60 inclusive gives 0.4 mm, above
         ' 60 gives 0.5 mm. For example, D1 = 45 in a millimetre scene gives Sm = 0.4 mm.
-        If m_dblD1 < ConvertFromSceneUnitToMM(m_objShapePart.page, 30.0) Then
+        If m_dblD1 < ConvertToSceneUnit(m_objShapePart.page, 30.0, ICUnit.eIMillimeter) Then
             m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.3, ICUnit.eIMillimeter)
-        ElseIf m_dblD1 >= ConvertFromSceneUnitToMM(m_objShapePart.page, 30.0) And _
-               m_dblD1 <= ConvertFromSceneUnitToMM(m_objShapePart.page, 60.0) Then
+        ElseIf m_dblD1 >= ConvertToSceneUnit(m_objShapePart.page, 30.0, ICUnit.eIMillimeter) And _
+               m_dblD1 <= ConvertToSceneUnit(m_objShapePart.page, 60.0, ICUnit.eIMillimeter) Then
 
             m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.4, ICUnit.eIMillimeter)
         Else

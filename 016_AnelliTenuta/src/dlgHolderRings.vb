@@ -428,7 +428,7 @@ Public Class dlgHolderRings
         Dim hwnd As Integer
         hwnd = m_objShapePart.application.HWND
         apiSetFocus(hwnd)
-        apiPostMessage(hwnd, WM_KEYDOWN, 121, Nothing)
+        apiPostMessage(hwnd, WM_KEYDOWN, 121, "")
     End Sub
 
     ''' <summary>
@@ -480,7 +480,7 @@ Public Class dlgHolderRings
         If Not strNormeFolder.EndsWith("\") Then strNormeFolder = strNormeFolder + "\"
         ' The data file path is norm folder + component folder + FileDim of the selected
         ' normative.
-        If strCompFolder.StartsWith("\") Then strCompFolder.Substring(1)
+        If strCompFolder.StartsWith("\") Then strCompFolder = strCompFolder.Substring(1)
 
         Dim oRecordTmp As NormativeData
         oRecordTmp = CType(ComboNormative.SelectedItem, NormativeData)
@@ -516,7 +516,7 @@ Public Class dlgHolderRings
         strNormeFolder = Utils.GetLibraryDataFolder(m_iIDNorma)
         strCompFolder = Utils.GetLibraryCompFolder(m_iIDFamily)
         If Not strNormeFolder.EndsWith("\") Then strNormeFolder = strNormeFolder + "\"
-        If strCompFolder.StartsWith("\") Then strCompFolder.Substring(1)
+        If strCompFolder.StartsWith("\") Then strCompFolder = strCompFolder.Substring(1)
 
         Dim oRecordTmp As NormativeData
         oRecordTmp = CType(ComboNormative.SelectedItem, NormativeData)
@@ -553,7 +553,7 @@ Public Class dlgHolderRings
         strNormeFolder = Utils.GetLibraryDataFolder(m_iIDNorma)
         strCompFolder = Utils.GetLibraryCompFolder(m_iIDFamily)
         If Not strNormeFolder.EndsWith("\") Then strNormeFolder = strNormeFolder + "\"
-        If strCompFolder.StartsWith("\") Then strCompFolder.Substring(1)
+        If strCompFolder.StartsWith("\") Then strCompFolder = strCompFolder.Substring(1)
 
         Dim oRecordTmp As NormativeData
         oRecordTmp = CType(ComboNormative.SelectedItem, NormativeData)
@@ -586,7 +586,7 @@ Public Class dlgHolderRings
         strNormeFolder = Utils.GetLibraryDataFolder(m_iIDNorma)
         strCompFolder = Utils.GetLibraryCompFolder(m_iIDFamily)
         If Not strNormeFolder.EndsWith("\") Then strNormeFolder = strNormeFolder + "\"
-        If strCompFolder.StartsWith("\") Then strCompFolder.Substring(1)
+        If strCompFolder.StartsWith("\") Then strCompFolder = strCompFolder.Substring(1)
 
         Dim oRecordTmp As NormativeData = CType(ComboNormative.SelectedItem, NormativeData)
         strDatabaseFile = strNormeFolder & strCompFolder & oRecordTmp.FileDim

@@ -1,0 +1,142 @@
+Option Strict On
+Option Explicit On
+
+Namespace My.Resources
+
+    ''' <summary>The texts and images of the holder rings (images are blank placeholders).</summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module Resources
+
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("AnelliTenuta.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOM_LENGTH() As String
+            Get
+                Return ResourceManager.GetString("CUSTOM_LENGTH")
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOM_MEASURE() As String
+            Get
+                Return ResourceManager.GetString("CUSTOM_MEASURE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOM_NAME() As String
+            Get
+                Return ResourceManager.GetString("CUSTOM_NAME")
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOM_NORME() As String
+            Get
+                Return ResourceManager.GetString("CUSTOM_NORME")
+            End Get
+        End Property
+
+        Friend ReadOnly Property CUSTOM_VALUE() As String
+            Get
+                Return ResourceManager.GetString("CUSTOM_VALUE")
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_INIT_ERROR() As String
+            Get
+                Return ResourceManager.GetString("MSG_INIT_ERROR")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SN_PARTNUMBER_AUTO() As String
+            Get
+                Return ResourceManager.GetString("SN_PARTNUMBER_AUTO")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SN_PARTNUMBER_CUSTOM() As String
+            Get
+                Return ResourceManager.GetString("SN_PARTNUMBER_CUSTOM")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SN_PARTNUMBER_CUSTOM1() As String
+            Get
+                Return ResourceManager.GetString("SN_PARTNUMBER_CUSTOM1")
+            End Get
+        End Property
+
+        Friend ReadOnly Property SN_PARTNUMBER_CUSTOM2() As String
+            Get
+                Return ResourceManager.GetString("SN_PARTNUMBER_CUSTOM2")
+            End Get
+        End Property
+
+        Friend ReadOnly Property EditTable() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("EditTable"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IpMech_02() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IpMech_02"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IpMech_03() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IpMech_03"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IpMech_04() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IpMech_04"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IpMech_05() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IpMech_05"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property IpMech_06() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("IpMech_06"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property Warning48() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("Warning48"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property anello01() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("anello01"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property anello02() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("anello02"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property anello03() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("anello03"), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+
+    End Module
+End Namespace

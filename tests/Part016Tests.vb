@@ -1,0 +1,87 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 016 holder rings: a ring dropped on a circular edge is sized from the shipped DIN 3760 table
+''' (DataFiles/Norme/UNI/AnelliTenuta) and built with its BOM data; a double-click edits it and
+''' Apply rebuilds it. The drop's licence check refuses (the stand-in), so the insert runs start
+''' right behind it (Placement.PlaceAndShowDialog); the double-click's check does not block.
+''' </summary>
+Public Class Part016Tests
+    Implements IDisposable
+
+    Private ReadOnly m_saved As New List(Of Action)
+
+    Public Sub New()
+        For Each kv In {({"NormeDir", RepoRoot & "/DataFiles/"}), ({"PrefsDir", RepoRoot & "/Prefs"})}
+            Dim strOld As Object = CodeKey().GetValue(kv(0))
+            Dim strName As String = kv(0)
+            CodeKey().SetValue(strName, kv(1))
+            m_saved.Add(Sub()
+                            If strOld Is Nothing Then CodeKey().DeleteValue(strName, False) Else CodeKey().SetValue(strName, strOld)
+                        End Sub)
+        Next
+        ClearSettings()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of AnelliTenuta.dlgHolderRings)().ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+        ClearSettings()
+    End Sub
+
+    Private Shared Sub ClearSettings()
+        Try
+            DeleteSetting("IronPROXT-HRings")
+        Catch
+        End Try
+    End Sub
+
+    Private Shared Function CodeKey() As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+    End Function
+
+    Private Shared Function OpenScene() As HostDoc
+        Return New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+    End Function
+
+    Private Shared Function OpenDialog() As AnelliTenuta.dlgHolderRings
+        Return Application.OpenForms.OfType(Of AnelliTenuta.dlgHolderRings)().Single()
+    End Function
+
+    ''' <summary>A drop on the shaft's top rim (20 mm), right behind the licence check.</summary>
+    Private Shared Function DropOnShaft(ByVal cDoc As HostDoc) As AnelliTenuta.dlgHolderRings
+        Return New AnelliTenuta.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+    End Function
+
+    Private Shared Function Rings(ByVal cDoc As HostDoc) As List(Of HostShape)
+        Return cDoc.AllElements().Where(Function(s) AnelliTenuta.UTILS.isAnIronPROHolderRing(s)).ToList()
+    End Function
+
+    Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
+        Return CStr(cShape.CustomProps.Single(Function(p) p.Name = strName).Value)
+    End Function
+
+    <Fact>
+    Public Sub ARingDroppedOnTheShaftRimIsSizedFromTheTableAndBuiltWithItsBOMData()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As AnelliTenuta.dlgHolderRings = DropOnShaft(cDoc)
+        Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
+        Assert.Equal("35", dlg.ComboDiamRing.SelectedItem)
+
+        dlg.btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("Seal DIN 3760 A 20x35x7", cRing.Name)
+        Assert.Equal("AT20x35x7", cRing.BOMPartNumber)
+        Assert.Equal("Shaft seal DIN 3760 A 20x35x7 Rotary shaft seals, plain outer face", cRing.BOMDescription)
+        Assert.Equal("NBR", Prop(cRing, "Elastomer"))
+        Assert.Equal("20x35x7", Prop(cRing, "Measure"))
+    End Sub
+End Class
