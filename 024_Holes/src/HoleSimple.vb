@@ -631,7 +631,7 @@ Public Class HoleSimple
             ' A fresh instance does the work, so the reload inside UpdateThread does not overwrite
             ' this instance's fields. Only the shape stored last is processed, and clearing it
             ' makes a later tick without a new PostUpdate do nothing.
-            Dim oRoute As New Holes.HoleSimple
+            Dim oRoute As New HoleSimple
             oRoute.UpdateThread(m_objIShapeHole)
             m_objIShapeHole = Nothing
         End If

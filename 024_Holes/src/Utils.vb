@@ -1248,4 +1248,31 @@ Module Utils
 
     End Function
 
+    ''' <summary>Thread texture on a hole: the thread image wrapped round the radius, one pitch high (the start depth is not kept by the texture).</summary>
+    Sub SetThreadImageNEW(ByRef objHole As Object, ByVal dblRadius As Double, ByVal dblStart As Double, ByVal dblPitch As Double)
+        Call ResetThreadImageNEW(objHole)
+        objHole.TextureFile = GetAppFolder() & "\Images\" & FILE_THREAD_TEXTURE
+        objHole.ProjectionType(1) = IronCADCOMInterop.EyeTextureProjectionTypes.eTexProjTypePlanar
+        objHole.ProjectionWidth(1) = 2 * Math.PI * dblRadius
+        objHole.ProjectionHeight(1) = dblPitch
+        objHole.Update()
+    End Sub
+
+    Sub SetThreadImage(ByRef objHole As Object, ByVal dblRadius As Double, ByVal dblStart As Double, ByVal dblPitch As Double)
+        Call SetThreadImageNEW(objHole, dblRadius, dblStart, dblPitch)
+    End Sub
+
+    ''' <summary>Colour of a plain hole from the dialog's "A;R;G;B;Name" text.</summary>
+    Sub SetHoleColor(ByRef objHole As Object, ByVal strColorInfo As String)
+        Dim a() As String = strColorInfo.Split(";"c)
+        If a.Length < 4 Then Exit Sub
+        Call ResetThreadImageNEW(objHole)
+        objHole.SurfaceColor = RGB(CInt(a(1)), CInt(a(2)), CInt(a(3)))
+    End Sub
+
 End Module
+
+''' <summary>The hole information bits of IC2DProjectedThreads_HoleInformationFlags.</summary>
+Public Enum eHoleInformationFlag
+    HIFWantBottomAngles = &H40
+End Enum

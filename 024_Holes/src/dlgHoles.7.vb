@@ -79,7 +79,7 @@ Partial Public Class dlgHoles
 				Else
 					' The thread-per-inch list is rebuilt for this diameter before the lookup. If
 					' the stored value is not in it, the selection stays unchanged.
-					DataUtils.populateComboTreadPerInches(ComboPitch, Val(ComboSTDDim.Text.Replace(",", ".")))
+					DataUtils.populateComboTreadPerInches(ComboPitch, Conversion.Val(ComboSTDDim.Text.Replace(",", ".")))
 					Dim val = Me.ComboPitch.FindStringExact(shpData.ThreadPerInch)
 					If (val >= 0) Then
 						Me.ComboPitch.SelectedIndex = val
@@ -210,7 +210,7 @@ Partial Public Class dlgHoles
 					End If
 					txtPitch.Text = shpData.ThreadPitch.ToString.Replace(",", ".")
 				Else
-					DataUtils.populateComboTreadPerInches(ComboPitch, Val(ComboSTDDim.Text.Replace(",", ".")))
+					DataUtils.populateComboTreadPerInches(ComboPitch, Conversion.Val(ComboSTDDim.Text.Replace(",", ".")))
 					Dim val = Me.ComboPitch.FindStringExact(shpData.ThreadPerInch)
 					If (val >= 0) Then
 						Me.ComboPitch.SelectedIndex = val
@@ -346,7 +346,7 @@ Partial Public Class dlgHoles
 
 					txtPitch.Text = shpData.ThreadPitch.ToString.Replace(",", ".")
 				Else
-					DataUtils.populateComboTreadPerInches(ComboPitch, Val(ComboSTDDim.Text.Replace(",", ".")))
+					DataUtils.populateComboTreadPerInches(ComboPitch, Conversion.Val(ComboSTDDim.Text.Replace(",", ".")))
 					Dim val = Me.ComboPitch.FindStringExact(shpData.ThreadPerInch)
 					If (val >= 0) Then
 						Me.ComboPitch.SelectedIndex = val
