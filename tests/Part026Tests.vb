@@ -87,4 +87,29 @@ Public Class Part026Tests
         Assert.Equal("O-ring ISO 3601-1 20x3.55", cRing.Name)
         Assert.Equal("OR20x3.55-N70", cRing.BOMPartNumber)
     End Sub
+
+    <Fact>
+    Public Sub ApplyWithNothingChangedLeavesTheORingAsItIs()
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
+        Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
+
+        Call New Orings.Oring().EditOring(cRing, True)
+        Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        dlg.btnApply.PerformClick()
+
+        Assert.Equal("O-ring ISO 3601-1 20x1.8", cRing.Name)
+    End Sub
+
+    <Fact>
+    Public Sub CancelBeforeApplyDeletesThePreviewORing()
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Assert.Single(cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)))
+
+        Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnCancel.PerformClick()
+
+        Assert.Empty(cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)))
+    End Sub
 End Class

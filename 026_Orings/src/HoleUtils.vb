@@ -71,14 +71,14 @@ Module HoleUtils
         Dim mathPt As ICApiIronCAD.ZMathPoint
 
         ' temp is used only to create the point. Its coordinates are overwritten below with values
-        ' converted to millimetres.
+        ' converted to metres, the unit the ray test takes.
         mathPt = oMathUtility.CreateMathPoint(temp)
 
         'Convert the units to global
 
-        mathPt.X = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posX, ICAOCommon.UnitUtils.ICUnit.icDistanceMM)
-        mathPt.Y = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posY, ICAOCommon.UnitUtils.ICUnit.icDistanceMM)
-        mathPt.Z = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posZ, ICAOCommon.UnitUtils.ICUnit.icDistanceMM)
+        mathPt.X = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posX, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        mathPt.Y = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posY, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        mathPt.Z = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posZ, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
 
         '==== Create the vector using ID vector direction
 

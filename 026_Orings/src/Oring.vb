@@ -1010,7 +1010,7 @@ ProgId("Orings.Oring")> Public Class Oring
                 Utils.SetShapePosition(objChildShape, x3, y3, z3)
 
                 Select Case m_iSeegerType
-                    ' Types 1, 3 and 5 cut a shaft groove, and 2, 4 and 6 cut a hole groove. Any
+                    ' Types 1, 2 and 6 cut a shaft groove, and 3, 4 and 5 cut a hole groove. Any
                     ' other type leaves the child shape empty but still tagged. The chamfered
                     ' shaft groove uses MS where every other groove uses M, and 60 is passed as
                     ' the chamfer angle.
@@ -1062,6 +1062,7 @@ ProgId("Orings.Oring")> Public Class Oring
             Dim objHistory As Object = New ICAOCommon.SceneUtils().GetShapeHistory(m_objShapePart)
             Dim objSpin As Object = objHistory.Shapes(EyeShapeTypes.eSpin).Add
             objSpin.Name = "Body"
+            Utils.InitializeSizebox(m_objShapePart, m_dblDExt, m_dblDExt, m_dblS)
             Dim objAccess As Object
             If objSpin.Components(EyeShapeComponentTypes.eAcespines).Count = 0 Then
                 objAccess = objSpin.Components(EyeShapeComponentTypes.eAcespines).Add()
