@@ -620,4 +620,19 @@ Public Class Part004Tests
         dlg.Close()
     End Sub
 
+    <Fact>
+    Public Sub CoordinatesWithShiftListEverySelectedShape()
+        Dim cDoc As HostDoc = OpenScene()
+        SelectNames(cDoc, "Shaft", "Pin")
+        Dim cHook As HostHook = HostHook.Drop(cDoc, "Plate")
+        cHook.ShiftPressed = True
+        Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(cHook), "m_objPage", cHook.Page, "m_objICAppl", cHook.Application)
+        cCoords.GetCoordinatesOfDrop(cHook)
+        Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
+        Dim n As Integer = dlg.UltraDataSource.Rows.Count
+        Assert.Equal({"Assembly1\Shaft", "Assembly1\Sub\Pin"}, {n - 2, n - 1}.Select(Function(i) CStr(dlg.UltraDataSource.Rows(i)("ELM"))).ToArray())
+        cCoords.Terminate()
+        dlg.Close()
+    End Sub
+
 End Class
