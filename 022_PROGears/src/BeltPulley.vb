@@ -1323,7 +1323,7 @@ Public Class BeltPulley
             T_Pt_Start_Y = Pt_Center_Start_Y
             ' P1 and P2 are already in system units, so the straight length is converted back with
             ' ConvertToSceneUnit before it is added.
-            m_dblBeltLength = m_dblBeltLength + Utils.ConvertToSceneUnit(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)))
+            m_dblBeltLength = m_dblBeltLength + Utils.ConvertToSceneUnit(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)), UnitUtils.ICUnit.icSystemUnit)
 
             'fine parte relativa al primo arco tangente + linea + raggio esterno se c'è -------------------------------------------------
 
@@ -1470,7 +1470,7 @@ Public Class BeltPulley
             T_Pt_Start_X = Pt_Center_Start_X
             T_Pt_Start_Y = Pt_Center_Start_Y
 
-            m_dblBeltLength = m_dblBeltLength + Utils.ConvertToSceneUnit(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)))
+            m_dblBeltLength = m_dblBeltLength + Utils.ConvertToSceneUnit(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)), UnitUtils.ICUnit.icSystemUnit)
 
             'fine parte relativa al primo arco tangente + linea + raggio esterno se c'è -------------------------------------------------
 

@@ -87,7 +87,7 @@ Public Class dlgPulleyBelt
 
                 ' Thickness, width and pitch all come from the first pulley, so Pulleys must hold
                 ' at least one item here.
-                Dim pPulley As New Pulley(m_cBelt.Pulleys.Item(0))
+                Dim pPulley As New Pulley(m_cBelt.Pulleys(0))
                 DataUtils.GetPulleyBeltDimensions(pPulley, dThickness, sCode, sDescription, sPN)
                 m_cBelt.Type = pPulley.Type
                 m_cBelt.Thickness = dThickness
@@ -224,7 +224,7 @@ Public Class dlgPulleyBelt
         Dim sCatFileName As String
 
         Try
-            pPulley = New Pulley(m_cBelt.Pulleys.Item(0))
+            pPulley = New Pulley(m_cBelt.Pulleys(0))
             sCatFileName = Utils.GetNormeFolder()
             If Not sCatFileName.EndsWith("\") Then
                 sCatFileName = sCatFileName & "\"
