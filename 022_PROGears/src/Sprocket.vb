@@ -1150,7 +1150,7 @@
     ''' Adds a new threaded blind hole for the set screw on every call.
     ''' </summary>
     Private Function CreateForoVite(ByVal objParent As Object) As Object
-        Dim objI As Object = CreateObject("Holes.HoleSimple")
+        Dim objI As New Holes.HoleSimple
         Dim dblDW As Double, objF As Object, dblDia As Double, dblD As Double, dblDSS As Double, dblDPPGB As Double, dblDPPG As Double
         '*************************************************************************
         dblD = ConvertToSceneUnit(m_objShapePart.page, m_dblDm, m_iUnit) 'Diametro del mozzo
