@@ -19,10 +19,10 @@ Public Class EDOMoveCopy
     Implements IZEDOInteractionCallback
     Implements IPersistStream
 
-    Sub OnDeselect(piElement As IZElement, ByRef pvbOverride As Boolean) Implements IZExtensionDataObject.OnDeselect
+    Sub OnDeselect(piElement As IZElement, ByRef pvbOverride As Boolean) Implements IZEDOSelectionCallback.OnDeselect
     End Sub
 
-    Sub OnSelect(piElement As IZElement, ByRef pvbOverride As Boolean) Implements IZExtensionDataObject.OnSelect
+    Sub OnSelect(piElement As IZElement, ByRef pvbOverride As Boolean) Implements IZEDOSelectionCallback.OnSelect
     End Sub
 
     ReadOnly Property Description As String Implements IZExtensionDataObject.Description
@@ -237,7 +237,7 @@ Public Class EDOMoveCopy
     Sub OnPreTriballMove(piElement As IZElement, ByRef pvbHandled As Boolean) Implements IZEDOTriballCallback.OnPreTriballMove
     End Sub
 
-    Public Sub GetClassID(ByRef pClassID As Guid) Implements IZExtensionDataObject.GetClassID
+    Public Sub GetClassID(ByRef pClassID As Guid) Implements IPersist.GetClassID
     End Sub
 
 
@@ -259,7 +259,7 @@ Public Class EDOMoveCopy
         Marshal.ReleaseComObject(pstm)
     End Sub
 
-    Public Sub OnPopupMenu(piElement As IZElement, lHWND As Long, lClientX As Integer, lClientY As Integer, eSelType As eZSubSelectionType, piMenu As ZMenu, ByRef pvbOverride As Boolean) Implements IZEDOInteractionCallback.OnPopupMenu
+    Public Sub OnPopupMenu(piElement As IZElement, lHWND As Long, lClientX As Integer, lClientY As Integer, eSelType As eZSubSelectionType, piMenu As ZMenu, ByRef pvbOverride As Boolean) Implements IZEDOInteractionCallback.OnPopupMenu, IZEDOSelectionCallback.OnPopupMenu
 
         ' The delete entry is offered only when a whole shape is selected.
         If eSelType = eZSubSelectionType.Z_SELECT_SHAPE And eSelType <> eZSubSelectionType.Z_SELECT_CHILD_ATTACHMENTPT Then
@@ -279,7 +279,7 @@ Public Class EDOMoveCopy
         End If
     End Sub
 
-    Public Sub OnMenuCommand(piElement As IZElement, lCommandID As Integer) Implements IZEDOInteractionCallback.OnMenuCommand
+    Public Sub OnMenuCommand(piElement As IZElement, lCommandID As Integer) Implements IZEDOInteractionCallback.OnMenuCommand, IZEDOSelectionCallback.OnMenuCommand
         Select Case lCommandID
             Case 100
 

@@ -834,7 +834,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
             ' The -1 argument reads the line for m_strCodice from the custom data file. A missing
             ' line skips the whole update and returns False.
             If objParameterDataFile.GetParameterData(strDataFile, m_strCodice, -1) Then
-                m_strPNData = objParameterDataFile.Item(objParameterDataFile.ParameterCount - 1).Text
+                m_strPNData = objParameterDataFile.Parameter(objParameterDataFile.ParameterCount - 1).Text
 
                 'Carico le informazioni dell'oggetto
                 m_dblSpess = objParameterDataFile.GetParameterValueByName("Th")
@@ -863,13 +863,13 @@ ProgId("Fasteners.Nut")> Public Class Nut
                         param = paramMgr.GetParameter(iParamIndex)
 
                         Dim iCustomParamIndex           As Integer
-                        Dim objParameterFileParameter   As ParameterFileParameter
+                        Dim objParameterFileParameter   As DataParameter
 
                         'Ciclo per tutti i parametri letti dal file delle misure
                         'alcuni verranno usati, altri no
                         For iCustomParamIndex = 0 To objParameterDataFile.ParameterCount - 1
 
-                            objParameterFileParameter = objParameterDataFile.Item(iCustomParamIndex)
+                            objParameterFileParameter = objParameterDataFile.Parameter(iCustomParamIndex)
 
                             'Stampo il confronto tra parametri (per debug)
                             Debug.Print(param.Name.ToUpper() & " ----> " & objParameterFileParameter.Name.ToUpper())
@@ -1019,7 +1019,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
 
                 If objParameterDataFile.GetParameterData(strDataFile, m_strCodice, -1) Then
 
-                    m_strPNData = objParameterDataFile.Item(objParameterDataFile.ParameterCount - 1).Text
+                    m_strPNData = objParameterDataFile.Parameter(objParameterDataFile.ParameterCount - 1).Text
 
                     'Carico le informazioni dell'oggetto
                     m_dblSpess = objParameterDataFile.GetParameterValueByName("Th")
@@ -1043,12 +1043,12 @@ ProgId("Fasteners.Nut")> Public Class Nut
                             param = paramMgr.GetParameter(iParamIndex)
 
                             Dim iCustomParamIndex As Integer
-                            Dim objParameterFileParameter As ParameterFileParameter
+                            Dim objParameterFileParameter As DataParameter
                             'Ciclo per tutti i parametri letti dal file delle misure
                             'alcuni verranno usati, altri no
                             For iCustomParamIndex = 0 To objParameterDataFile.ParameterCount - 1
 
-                                objParameterFileParameter = objParameterDataFile.Item(iCustomParamIndex)
+                                objParameterFileParameter = objParameterDataFile.Parameter(iCustomParamIndex)
 
                                 'Stampo il confronto tra parametri
                                 Debug.Print(param.Name.ToUpper() & " ----> " & objParameterFileParameter.Name.ToUpper())

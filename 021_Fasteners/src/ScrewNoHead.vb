@@ -169,7 +169,7 @@ Public Class ScrewNoHead
         Get
             ' A unit of 0 is turned into millimeters and stays stored in m_iUnit.
             If m_iUnit = 0 Then
-                m_iUnit = IUnMillimeters
+                m_iUnit = ICUnit.IUnMillimeters
             End If
             Return Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, m_dblL, m_iUnit)
         End Get

@@ -10,8 +10,6 @@ Partial Public Class dlgAssembly
 #Region "Private Const"
     'send keystroke
     Private Const WM_KEYDOWN As Int32 = &H100
-    Private Declare Function apiSetFocus Lib "user32" Alias "SetFocus" (ByVal hWnd As Integer) As Integer
-    Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Int32, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As String) As Int32
 #End Region
 
 
