@@ -47,6 +47,19 @@ Public Class Part005Tests
         Return cPart
     End Function
 
+    ''' <summary>The drop's work runs on its timer's first tick: the messages are pumped until the part is renamed.</summary>
+    Private Shared Sub WaitForTheTimer(ByVal cBolt As HostShape)
+        Dim t As DateTime = DateTime.Now
+        Do While cBolt.Name = "Bolt" AndAlso (DateTime.Now - t).TotalSeconds < 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        For i As Integer = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
     Private Shared Function ParamOf(ByVal cShape As HostShape, ByVal strName As String) As Double
         Return CDbl(cShape.Params.First(Function(p) p.Name = strName).Value)
     End Function
@@ -74,7 +87,7 @@ Public Class Part005Tests
         Dim cPart As NorveNix.IPROActivePart = ActivePartOf(cDoc)
 
         cPart.DropActivePart(cBolt, HostHook.Drop(cDoc, "Plate", face:="Top"))
-        CallPrivate(cPart, "OnTimedEvent", New Timer, EventArgs.Empty)
+        WaitForTheTimer(cBolt)
 
         Assert.Equal("B-30", cBolt.BOMPartNumber)
         Assert.Equal("Bolt M8x30", cBolt.BOMDescription)
@@ -340,5 +353,52 @@ Public Class Part005Tests
         Next
         Return Nothing
     End Function
+
+    ''' <summary>The bolt 2 mm above the plate, with the drill shape its holes are made from.</summary>
+    Private Shared Function DrillScene() As String
+        Return BoltScene.Replace("<component type=""position""><var id=""z"" value=""0.01"" /></component>", "<component type=""position""><var id=""z"" value=""0.012"" /></component>") _
+            .Replace("<component type=""17"" />", "<component type=""17"" /><element id=""4"" kind=""shape"" type=""4"" name=""HWDRILL_1""><component type=""position""><var id=""z"" value=""-0.01"" /></component>" &
+                     "<component type=""sizebox""><var id=""length"" value=""0.008"" /><var id=""width"" value=""0.008"" /><var id=""height"" value=""0.03"" /></component><component type=""14""><var id=""1"" value=""0"" /></component></element>")
+    End Function
+
+    Private Shared Function HolesIn(ByVal cDoc As HostDoc) As List(Of Double)
+        Return cDoc.FindByName("Plate").Children.Where(Function(c) c.Name = "Hole").Select(Function(c) Math.Round(c.BoundingBox()(0) + 0.004, 6)).OrderBy(Function(x) x).ToList()
+    End Function
+
+    <Fact>
+    Public Sub TheDropDrillsThePartItStandsOnAndTriBallMovesAndCopiesDrillAgain()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
+        Dim cDoc As HostDoc = OpenScene(DrillScene())
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cPart As NorveNix.IPROActivePart = ActivePartOf(cDoc)
+        cPart.DropActivePart(cBolt, HostHook.Drop(cDoc, "Plate", face:="Top"))
+        WaitForTheTimer(cBolt)
+        Assert.Equal({0.0}, HolesIn(cDoc))
+
+        ' The extension object the drop attached redrills after a move and drills for a copy.
+        cBolt.TriballMove({0.02, 0, 0})
+        Assert.Equal({0.02}, HolesIn(cDoc))
+        cBolt.TriballCopy({-0.05, 0, 0})
+        Assert.Equal({-0.03, 0.02}, HolesIn(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub TheExtensionMenusOpenTheExcelLinksAndDropThemselvesWithoutExcelParameters()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        cBolt.AttachExtension("IPROActivePart.EDOExcelParams", False)
+        Dim bShown As Boolean = False
+        Dialogs.WhenShown(Of NorveNix.dlgSetExcelParams)(Sub(d)
+                                                              bShown = d.GridExcelFields.Rows.Count = 4
+                                                              d.btnCancel.PerformClick()
+                                                          End Sub)
+        cBolt.MenuCommand("Excel parameters...")
+        Assert.True(bShown)
+
+        cBolt.AttachExtension("IPROActivePart.EDOUpdateByExcel", False)
+        Assert.Contains("Update parameters from Excel", cBolt.PopupMenu().Entries.Select(Function(x) x.Text))
+        cBolt.MenuCommand("Open Excel parameter file")
+        Assert.DoesNotContain("IPROActivePart.EDOUpdateByExcel", cBolt.Extensions.Keys)
+    End Sub
 
 End Class

@@ -737,7 +737,7 @@ Public Class IPROActivePart
                 Debug.Print("*******")
                 Dim dMinDist As Double
                 dMinDist = 0#
-                For dCounter As Integer = 1 To lHitNum - 1
+                For dCounter As Integer = 0 To lHitNum - 1
                     RayTestResultArray.Get(dCounter, RayTestResult)
                     objTShape = XformIZElementToTShape(objActPart.application.activePage, RayTestResult.HitElement)
                     GetRayResultGlobalPosition(objActPart.application.activepage, RayTestResult, dHitX, dHitY, dHitZ)

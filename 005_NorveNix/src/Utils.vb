@@ -1884,8 +1884,8 @@ Friend Module Utils
 
     ''' <summary>
     ''' Builds a 4x4 matrix from 16 values in row order, so mtx needs at least 16 elements. Only
-    ''' elements 12 to 14 are converted from inches to page units; for example, 1 becomes 25.4 when
-    ''' page units are millimetres.
+    ''' elements 12 to 14 are converted from the API's length unit (metres) to page units; for
+    ''' example, 0.01 becomes 10 when page units are millimetres.
     ''' </summary>
     Public Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICAOCommon.ICMatrix4d
         Dim arTempMatrix(3, 3) As Double
@@ -1906,9 +1906,9 @@ Friend Module Utils
         arTempMatrix(2, 1) = mtx(9)
         arTempMatrix(2, 2) = mtx(10)
         arTempMatrix(2, 3) = mtx(11)
-        arTempMatrix(3, 0) = cIUnitUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        arTempMatrix(3, 1) = cIUnitUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        arTempMatrix(3, 2) = cIUnitUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        arTempMatrix(3, 0) = cIUnitUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        arTempMatrix(3, 1) = cIUnitUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        arTempMatrix(3, 2) = cIUnitUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         arTempMatrix(3, 3) = mtx(15)
 
         cIMatrix.SetMatrix(arTempMatrix)

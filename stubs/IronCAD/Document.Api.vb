@@ -253,15 +253,19 @@ Public Class HostRayResult
         End Get
     End Property
 
+    ''' <summary>In the hit element's own coordinates (the callers carry it to global through the element's transform).</summary>
     Public ReadOnly Property HitPoint As ZMathPoint Implements IZRayTestResult.HitPoint
         Get
-            Return New ZMathPoint(m_h.Point(0), m_h.Point(1), m_h.Point(2))
+            Dim p() As Double = MathUtil.TransformPoint(MathUtil.Invert(m_h.Element.GlobalMatrix), m_h.Point)
+            Return New ZMathPoint(p(0), p(1), p(2))
         End Get
     End Property
 
+    ''' <summary>In the hit element's own coordinates, as the hit point.</summary>
     Public ReadOnly Property NormalDirection As ZMathVector Implements IZRayTestResult.NormalDirection
         Get
-            Return New ZMathVector(m_h.Normal(0), m_h.Normal(1), m_h.Normal(2))
+            Dim n() As Double = MathUtil.TransformVector(MathUtil.Invert(m_h.Element.GlobalMatrix), m_h.Normal)
+            Return New ZMathVector(n(0), n(1), n(2))
         End Get
     End Property
 

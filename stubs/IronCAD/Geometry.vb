@@ -10,19 +10,24 @@ Public Module Geometry
         Public Property Distance As Double
     End Class
 
-    ''' <summary>The elements with a sizebox whose boxes the ray (widened by radius) meets, nearest first.</summary>
+    ''' <summary>The elements with a sizebox whose boxes the ray (a cylinder of the radius) meets, nearest first.</summary>
     Public Function RayTest(doc As HostDoc, p() As Double, d() As Double, Optional radius As Double = 0, Optional ignore As HostShape = Nothing) As List(Of RayHit)
         Dim hits As New List(Of RayHit)
         d = MathUtil.Normalize(d)
         For Each e In doc.AllElements()
             If e.Suppressed OrElse e.Hidden OrElse e Is ignore Then Continue For
+            ' Bodies are hit: a shape inside a part is part of the part's body.
+            If e.OwnerPart IsNot Nothing AndAlso e.OwnerPart IsNot e Then Continue For
             Dim sz() As Double = e.Size
             If sz(0) <= 0 AndAlso sz(1) <= 0 AndAlso sz(2) <= 0 Then Continue For
-            Dim b() As Double = e.BoundingBox()
+            ' A sizebox is the body; the shapes inside (holes) do not widen it.
+            Dim b() As Double = e.BoundingBox(False)
             Dim tMin As Double = Double.MinValue, tMax As Double = Double.MaxValue, axis As Integer = -1, sign As Double = 0
             Dim miss As Boolean = False
             For k As Integer = 0 To 2
-                Dim lo As Double = b(k) - radius, hi As Double = b(k + 3) + radius
+                ' The ray is a cylinder: the box grows by the radius across the ray, not along it.
+                Dim w As Double = radius * Math.Sqrt(Math.Max(0, 1 - d(k) * d(k)))
+                Dim lo As Double = b(k) - w, hi As Double = b(k + 3) + w
                 If Math.Abs(d(k)) < 1.0E-15 Then
                     If p(k) < lo OrElse p(k) > hi Then miss = True
                 Else

@@ -232,7 +232,7 @@ Partial Public Class HostShape
     ''' length and width and rising from it in height, through the global transform; an element
     ''' without a sizebox takes the box around its children. Nothing when there is none.
     ''' </summary>
-    Public Function BoundingBox() As Double()
+    Public Function BoundingBox(Optional withChildren As Boolean = True) As Double()
         Dim sz() As Double = Size
         Dim box() As Double = Nothing
         If sz(0) > 0 OrElse sz(1) > 0 OrElse sz(2) > 0 Then
@@ -250,7 +250,7 @@ Partial Public Class HostShape
             Next
         End If
         For Each c In Children
-            If c.Suppressed Then Continue For
+            If c.Suppressed OrElse Not withChildren Then Continue For
             Dim cb() As Double = c.BoundingBox()
             If cb Is Nothing Then Continue For
             If box Is Nothing Then
