@@ -11,7 +11,7 @@ Module HoleUtils
     ''' </summary>
     Public Function addThroughSimpleHoleThreadToPart(ByVal cZrayResult As ICApiIronCAD.IZRayTestResult, ByVal objShapeFastener As Object, ByVal cIZScrewElement As ICApiIronCAD.IZElement, ByVal dblDiam As Double, ByVal dPitch As Double, ByVal bIsImperial As Boolean, ByVal bCreateCallout As Boolean, ByVal bUseScrewPosition As Boolean) As Object
 
-        Dim holeSimple As Object = CreateObject("Holes.HoleSimple")
+        Dim holeSimple As New Holes.HoleSimple
         Dim triPart, triHolePart, triHoleShape As Object
 
         Dim dAxisX As Double
@@ -302,7 +302,7 @@ Module HoleUtils
                                      ByVal dblDiam As Double, ByVal dPitch As Double, ByVal iTollIdx As Integer, ByVal dblLen As Double,
                                      ByVal bThread As Boolean, ByVal dThreadLen As Double,
                                      ByVal bIsImperial As Boolean, ByVal bFlat As Boolean, ByVal bCreateCallout As Boolean, ByVal bUseScrewPosition As Boolean) As Object
-        Dim holeSimple As Object = CreateObject("Holes.HoleSimple")
+        Dim holeSimple As New Holes.HoleSimple
         Dim triPart, triHolePart, triHoleShape As Object
 
         Dim dAxisX As Double
@@ -576,7 +576,7 @@ Module HoleUtils
     Public Function addThroughSimpleHoleToPart(ByVal cZrayResult As ICApiIronCAD.IZRayTestResult, ByVal objShapeFastener As Object, ByVal cIZScrewElement As ICApiIronCAD.IZElement,
                                                ByVal dblDiam As Double, ByVal dToll As Double, ByVal iTollIdx As Integer, ByVal bISImperial As Boolean, ByVal bUseScrewPosition As Boolean) As Object
         Dim lngID As Long
-        Dim holeSimple As Object = CreateObject("Holes.HoleSimple")
+        Dim holeSimple As New Holes.HoleSimple
         Dim triPart, triHolePart, triHoleShape As Object
 
         Dim dAngle As Double
@@ -790,7 +790,7 @@ Module HoleUtils
                                               ByVal dToll As Double, ByVal iTollIdx As Integer, ByVal bIsImperial As Boolean) As Object
 
 
-        Dim holeCBore As Object = CreateObject("Holes.HoleCBore")
+        Dim holeCBore As New Holes.HoleCBore
         Dim triPart, triHolePart, triHoleCBore As Object
 
         Dim lngID As Long
@@ -884,7 +884,7 @@ Module HoleUtils
                                        ByVal dblDiam As Double, ByVal dblDiamInc As Double, ByVal dblLungInc As Double,
                                        ByVal dToll As Double, ByVal iTollIdx As Integer, ByVal dblLen As Double, ByVal bISImperial As Boolean) As Object
 
-        Dim holeCBore As Object = CreateObject("Holes.HoleCBore")
+        Dim holeCBore As New Holes.HoleCBore
         addCBoreHoleToPart = Nothing
 
         Dim triPart, triHolePart, triHoleCBore As Object
@@ -968,7 +968,7 @@ Module HoleUtils
                                           ByVal dblDiam As Double, ByVal dblDiamInc As Double, ByVal dblAngInc As Double,
                                           ByVal dToll As Double, ByVal iTollIdx As Integer, ByVal bIsImperial As Boolean)
 
-        Dim holeCSink As Object = CreateObject("Holes.HoleCSink")
+        Dim holeCSink As New Holes.HoleCSink
         Dim triPart, triHolePart, triHoleCSink As Object
 
         Dim lngID As Long
@@ -1047,7 +1047,7 @@ Module HoleUtils
                                   ByVal dblDiam As Double, ByVal dblDiamInc As Double, ByVal dblAngInc As Double,
                                   ByVal dToll As Double, ByVal iTollIdx As Integer, ByVal dblLen As Double, ByVal bIsImperial As Boolean)
 
-        Dim holeCSink As Object = CreateObject("Holes.HoleCSink")
+        Dim holeCSink As New Holes.HoleCSink
         Dim triPart, triHolePart, triHoleCSink As Object
 
         Dim lngID As Long
@@ -1121,7 +1121,7 @@ Module HoleUtils
                                           ByVal dblDiam As Double, ByVal dblDiamInc As Double, ByVal dblHInc As Double, ByVal dblAngInc As Double,
                                           ByVal dToll As Double, ByVal iTollIdx As Integer)
 
-        Dim holeCDrill As Object = CreateObject("Holes.HoleCDrill")
+        Dim holeCDrill As New Holes.HoleCDrill
         Dim triPart, triHolePart, triHoleCDrill As Object
 
         Dim lngID As Long
@@ -1197,7 +1197,7 @@ Module HoleUtils
                                    ByVal dblDiam As Double, ByVal dblDiamInc As Double, ByVal dblHInc As Double, ByVal dblAngInc As Double,
                                    ByVal dToll As Double, ByVal iTollIdx As Integer, ByVal dblLen As Double)
 
-        Dim holeCDrill As Object = CreateObject("Holes.HoleCDrill")
+        Dim holeCDrill As New Holes.HoleCDrill
         Dim triPart, triHolePart, triHoleCDrill As Object
 
         Dim lngID As Long
