@@ -112,4 +112,25 @@ Public Class Part026Tests
 
         Assert.Empty(cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)))
     End Sub
+
+    <Fact>
+    Public Sub AGrooveIsCutIntoTheShaftOnceHoweverOftenItIsApplied()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p026-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, "<scene name=""Groove"" units=""mm""><element id=""3"" kind=""part"" name=""Shaft"">" &
+            "<component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.01"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component>" &
+            "<component type=""15"" /><edge id=""21"" name=""TopRim"" geometry=""circle"" point=""0,0,0.08"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
+            "<face id=""23"" name=""Mantle"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.08"" normal=""0,0,1"" /></element></scene>")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        dlg.ComboHollowMode.SelectedIndex = 1
+        dlg.btnApply.PerformClick()
+        dlg.btnApply.PerformClick()
+
+        ' The groove geometry is 010's (GeometryUtils, linked), which names it "HSeeger <diameter>".
+        Dim cGroove As HostShape = cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger"))
+        Assert.Equal(0.08, cGroove.PositionMatrix(14), 6)
+    End Sub
 End Class

@@ -184,20 +184,20 @@ Module HoleUtils
             Dim vVarVariables As Object
             ' Child shape items are one-based.
             For iIndex = 1 To pChildShapes.Count ' Iterate through list of child shapes
-                ' Instance and variable shapes are containers, so only their children are
+                ' Regular parts and variable shapes are containers, so only their children are
                 ' searched. Types of 0 or below are skipped.
-                If pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.icShapeInstance Then
+                If pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.Eye_1StChild Then
                     getCollectionOfHolesUsingID(pChildShapes.Item(iIndex).ChildShapes, lID, objHoleCollection)
                 ElseIf pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.icShapeVariable Then
                     getCollectionOfHolesUsingID(pChildShapes.Item(iIndex).ChildShapes, lID, objHoleCollection)
                     'Ignore the shape type of the root Nodes of the trees so 
                 ElseIf pChildShapes.Item(iIndex).InstanceShape.Type > 0 Then
                     'Search for the variables components which have the ObjectTypeProgID and the ObjectID of this hole to be found
-                    If pChildShapes.Item(iIndex).InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.icShapeComponentVariableSet).Count > 0 Then
+                    If pChildShapes.Item(iIndex).InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.Eye_Component_Variables).Count > 0 Then
                         ' Only the first variable set is checked. A shape matches when variable
                         ' names 0 and 1 are "IronPRO" and "HORing" and variable value 2 equals
                         ' lID.
-                        vVarVariables = pChildShapes.Item(iIndex).InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.icShapeComponentVariableSet).Item(1)
+                        vVarVariables = pChildShapes.Item(iIndex).InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.Eye_Component_Variables).Item(1)
                         'check Eyeshape for ironPRO Assembly and HORing Code
                         If (vVarVariables.Variable(IronCADCOMInterop.EyeVariableComponentVariables.icVariableComponentName, 0).value = "IronPRO" And _
                             vVarVariables.Variable(IronCADCOMInterop.EyeVariableComponentVariables.icVariableComponentName, 1).value = "HORing") Then

@@ -1059,10 +1059,11 @@ ProgId("Orings.Oring")> Public Class Oring
         m_dblH = m_dblS * 0.8
         If bUpdateGeometry Then
             ' The ring is a circle of the torus diameter spun about the Z axis.
-            Dim objHistory As Object = New ICAOCommon.SceneUtils().GetShapeHistory(m_objShapePart)
-            Dim objSpin As Object = objHistory.Shapes(EyeShapeTypes.eSpin).Add
+            ' It sits just under the edge it was dropped on, as the ring body of 010 does.
+            Dim objSpin As Object = m_objShapePart.Components(CType(23, EyeShapeComponentTypes)).Item(1).Shapes(EyeShapeTypes.eSpin).Add
             objSpin.Name = "Body"
-            Utils.InitializeSizebox(m_objShapePart, m_dblDExt, m_dblDExt, m_dblS)
+            Utils.InitializeSizebox(objSpin, m_dblDExt / 2, m_dblDExt / 2, m_dblS)
+            Utils.SetShapePosition(objSpin, 0, 0, -m_dblS)
             Dim objAccess As Object
             If objSpin.Components(EyeShapeComponentTypes.eAcespines).Count = 0 Then
                 objAccess = objSpin.Components(EyeShapeComponentTypes.eAcespines).Add()
