@@ -84,4 +84,48 @@ Public Class Part016Tests
         Assert.Equal("NBR", Prop(cRing, "Elastomer"))
         Assert.Equal("20x35x7", Prop(cRing, "Measure"))
     End Sub
+    <Fact>
+    Public Sub DoubleClickingARingAndApplyingAnotherSizeRebuildsItInPlace()
+        Dim cDoc As HostDoc = OpenScene()
+        DropOnShaft(cDoc).btnOk.PerformClick()
+        Dim cRing As HostShape = Rings(cDoc).Single()
+
+        Call New AnelliTenuta.AnTenuta().DblClick(cRing, 0, 0)
+        Dim dlg As AnelliTenuta.dlgHolderRings = OpenDialog()
+        Assert.Equal("35", dlg.ComboDiamRing.SelectedItem)
+        dlg.ComboDiamRing.SelectedItem = "40"
+        dlg.btnApply.PerformClick()
+
+        Assert.Same(cRing, Rings(cDoc).Single())
+        Assert.Equal("20x40x7", Prop(cRing, "Measure"))
+        Assert.Equal(0.04, New AnelliTenuta.AnTenuta(cRing).RingDiameter, 6)
+        ' The ring keeps its automatic part number and name (its own mode, restored by the edit).
+        Assert.Equal("AT20x40x7", cRing.BOMPartNumber)
+        Assert.Equal("Seal DIN 3760 A 20x40x7", cRing.Name)
+        dlg.btnOk.PerformClick()
+        Assert.Same(cRing, Rings(cDoc).Single())
+    End Sub
+
+    <Fact>
+    Public Sub CancelBeforeApplyDeletesThePreviewRing()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As AnelliTenuta.dlgHolderRings = DropOnShaft(cDoc)
+        Assert.Single(Rings(cDoc))
+
+        dlg.btnCancel.PerformClick()
+
+        Assert.Empty(Rings(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutALicenceTheDropOpensTheDialogWithAManualPartNumberAndNoBOMTabs()
+        Dim cDoc As HostDoc = OpenScene()
+        Call New AnelliTenuta.Placement().OnDragDropCreateHolderRing(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
+        Dim dlg As AnelliTenuta.dlgHolderRings = OpenDialog()
+
+        Assert.False(dlg.TabData.Visible)
+        Assert.Equal(1, dlg.ComboPNMode.SelectedIndex)
+        Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
+        Assert.Single(Rings(cDoc))
+    End Sub
 End Class

@@ -626,7 +626,8 @@ Public Class dlgHolderRings
             ComboDiamRing.SelectedIndex = Val(GetSetting("IronPROXT-HRings", "HRings", "IDTorusDiam", CStr(0)))
             TogglePNPrefix.Checked = (Val(GetSetting("IronPROXT-HRings", "HRings", "AddPrefix", CStr(0))) <> 0)
             ToggleBOM.Checked = (Val(GetSetting("IronPROXT-HRings", "HRings", "AddToBOM", CStr(1))) <> 0)
-            ComboPNMode.SelectedIndex = Val(GetSetting("IronPROXT-HRings", "HRings", "PNMode", CStr(0)))
+            ' Without a licence the part number stays manual (set on load).
+            If Not m_bLicenseExpired Then ComboPNMode.SelectedIndex = Val(GetSetting("IronPROXT-HRings", "HRings", "PNMode", CStr(0)))
             txtBOMPrefix.Text = GetSetting("IronPROXT-HRings", "HRings", "PNPrefix", "")
             ComboPartName.SelectedIndex = GetSetting("IronPROXT-HRings", "HRings", "PartNameMode", CStr(0))
         Catch ex As Exception
@@ -792,15 +793,16 @@ Public Class dlgHolderRings
             ComboNormative.SelectedIndex = iPos
         End If
         txtCode.Text = m_cCompToEdit.Code
-        ' The diameter's ToString follows the current culture and may use a comma, while the combo
+        ' The ring keeps its diameters in scene units; they are looked up in the table's unit. The
+        ' diameter's ToString follows the current culture and may use a comma, while the combo
         ' items use a dot. FindString is a prefix match, so the first item starting with that text
         ' is taken.
-        iPos = ComboDiamShaft.FindString(m_cCompToEdit.ShaftDiameter.ToString.Replace(",", "."))
+        iPos = ComboDiamShaft.FindString(Math.Round(Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, m_cCompToEdit.ShaftDiameter, m_cCompToEdit.UnitOfMeasure), 3).ToString.Replace(",", "."))
         If iPos >= 0 Then
             ComboDiamShaft.SelectedIndex = iPos
         End If
         'Ricerca Toroide
-        iPos = ComboDiamRing.FindString(m_cCompToEdit.RingDiameter.ToString.Replace(",", "."))
+        iPos = ComboDiamRing.FindString(Math.Round(Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, m_cCompToEdit.RingDiameter, m_cCompToEdit.UnitOfMeasure), 3).ToString.Replace(",", "."))
         If iPos >= 0 Then
             ComboDiamRing.SelectedIndex = iPos
         End If
