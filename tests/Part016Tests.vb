@@ -128,4 +128,19 @@ Public Class Part016Tests
         Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
         Assert.Single(Rings(cDoc))
     End Sub
+    <Fact>
+    Public Sub ADropOnAFlatFaceBuildsTheFirstSizeAtThePickedPointWithoutAuto()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As AnelliTenuta.dlgHolderRings = New AnelliTenuta.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.02, 0.01, 0.01}), True)
+
+        Assert.False(dlg.ToggleAuto.Visible)
+        Assert.True(dlg.ComboDiamShaft.Enabled)
+        dlg.btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("10x22x7", Prop(cRing, "Measure"))
+        Dim dPos() As Double = cRing.GlobalMatrix
+        Assert.Equal(0.02, dPos(12), 6)
+        Assert.Equal(0.01, dPos(13), 6)
+    End Sub
 End Class
