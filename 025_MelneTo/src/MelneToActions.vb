@@ -707,9 +707,22 @@ Public Class MelneToActions
         End If
 
         If bVerifyLic Then
+            DropAfterLicence(objShape, pDragDropHook)
+
+        Else
+            Dim cSceneUtils As New ICAOCommon.SceneUtils
+            cSceneUtils.DeleteShape(objShape)
+            cSceneUtils = Nothing
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' What DropHook does once the licence check has passed.
+    ''' </summary>
+    Friend Sub DropAfterLicence(ByVal objShape As Object, ByVal pDragDropHook As Object)
             Dim dblCompMtx(15) As Double
             Dim cMatrix4d As New ICAOCommon.ICMatrix4d  'IC Object
-            Dim cPointDrop As ICAOCommon.ICVector4d
+            Dim cPointDrop As Object ' the drop target's parent shape (it fills the matrix)
             cPointDrop = pDragDropHook.GetFastenerParent(dblCompMtx)
 
 
@@ -787,12 +800,6 @@ Public Class MelneToActions
             AddHandler cResultTimer.Tick, AddressOf OnTimedEvent
             cResultTimer.Interval = 150
             cResultTimer.Enabled = True
-
-        Else
-            Dim cSceneUtils As New ICAOCommon.SceneUtils
-            cSceneUtils.DeleteShape(objShape)
-            cSceneUtils = Nothing
-        End If
     End Sub
 
     ''' <summary>
