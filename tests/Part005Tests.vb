@@ -401,4 +401,35 @@ Public Class Part005Tests
         Assert.DoesNotContain("IPROActivePart.EDOUpdateByExcel", cBolt.Extensions.Keys)
     End Sub
 
+    <Fact>
+    Public Sub Export2DWritesADrawingForEveryCatalogueRow()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strFolder)
+        Dim strIcd As String = Path.Combine(strFolder, "Bolt.icd")
+        File.WriteAllText(strIcd, "<drawing name=""Bolt"" units=""mm""><sheet label=""Sheet1""><view label=""Front"" scale=""1"" /></sheet></drawing>")
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "1")
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "OutputDir", strFolder)
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "UseOutputDir", "0")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As New NorveNix.dlgSetData
+        dlg.Shape = cDoc.FindByName("Bolt")
+        dlg.Show()
+        Try
+            Dialogs.WhenShown(Of NorveNix.dlgExport2D)(Sub(d)
+                                                           d.txtICDFile.Text = strIcd
+                                                           d.btnExport.Enabled = True
+                                                           d.btnExport.PerformClick()
+                                                           If d.Visible Then d.Close()
+                                                       End Sub)
+            CType(GetType(NorveNix.dlgSetData).GetProperty("tsBtnExport2D", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ToolStripButton).PerformClick()
+            Dim files = Directory.GetFiles(strFolder).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".icd")).OrderBy(Function(f) f).ToArray()
+            ' One drawing a row, named after the row's part number.
+            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, files)
+        Finally
+            dlg.Dispose()
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "0")
+            Directory.Delete(strFolder, True)
+        End Try
+    End Sub
+
 End Class

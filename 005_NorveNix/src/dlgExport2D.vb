@@ -618,6 +618,15 @@ Public Class dlgExport2D
     ''' section and the export type in getExportSettings.
     ''' </summary>
     Private Sub populateListFormat()
+        ' The list first: a tab selected (Mono selects the first one added) selects its format in the list.
+        ListFormat.Items.Add("DWG R13")
+        ListFormat.Items.Add("DWG R14")
+        ListFormat.Items.Add("DWG R2000")
+        ListFormat.Items.Add("DXF R13")
+        ListFormat.Items.Add("DXF R14")
+        ListFormat.Items.Add("DXF R2000")
+        ListFormat.Items.Add("PDF")
+
         TabFormat.TabPages.Clear()
         TabFormat.TabPages.Add("DWG R13")
         TabFormat.TabPages.Add("DWG R14")
@@ -626,14 +635,6 @@ Public Class dlgExport2D
         TabFormat.TabPages.Add("DXF R14")
         TabFormat.TabPages.Add("DXF R2000")
         TabFormat.TabPages.Add("PDF")
-
-        ListFormat.Items.Add("DWG R13")
-        ListFormat.Items.Add("DWG R14")
-        ListFormat.Items.Add("DWG R2000")
-        ListFormat.Items.Add("DXF R13")
-        ListFormat.Items.Add("DXF R14")
-        ListFormat.Items.Add("DXF R2000")
-        ListFormat.Items.Add("PDF")
         Try
             ' Check states come from values Type0 to Type6 in the shared "DlgExport" section. If
             ' one conversion fails, the Catch leaves the remaining items unchecked.
