@@ -224,7 +224,7 @@ Public Class Part001Tests
         Using k = Registry.CurrentUser.OpenSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM")
             Assert.Equal(0, k.GetValue("LoadOnStartup"))
         End Using
-        Assert.Equal(0, SuiteKey().GetValue("DontStartUpAddIn"))
+        Assert.Equal(0, SuiteKey("Software\\Prirevo\\IronPROXT\\").GetValue("DontStartUpAddIn"))
     End Sub
 
     <Fact>
