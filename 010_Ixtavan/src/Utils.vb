@@ -100,7 +100,7 @@ Module Utils
         Dim folder As String = ""
         Dim iniFolder As String = Nothing
         ' prendo il path delle preferenze
-        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
+        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\" & PartKey & "\\")
         If Not (rKey Is Nothing) Then
             ' prendo la cartella dati della libraria corrente
             iniFolder = rKey.GetValue("Norme Dir#" & iIDNorma)
@@ -119,7 +119,7 @@ Module Utils
         Dim folder As String = ""
         Dim iniFolder As String = ""
         ' prendo il path delle preferenze
-        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
+        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\" & PartKey & "\\")
         If Not (rKey Is Nothing) Then
             ' prendo la cartella dati della libraria corrente
             iniFolder = rKey.GetValue("Data#" & iIDFamily)
@@ -128,7 +128,7 @@ Module Utils
             folder = iniFolder
         Else
             'di default se non impostato
-            iniFolder = "Seeger\"
+            iniFolder = PartKey & "\"
             folder = iniFolder
         End If
         Return folder
@@ -159,7 +159,7 @@ Module Utils
         Dim folder As String = ""
         Dim iniFile As String = ""
         ' prendo il path delle preferenze
-        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Seeger\\")
+        Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\" & PartKey & "\\")
         If Not (rKey Is Nothing) Then
             ' prendo il file Ini della libraria corrente
             iniFile = rKey.GetValue("File INI#" & iIDFamily)
@@ -168,7 +168,7 @@ Module Utils
             folder = iniFile
         Else
             'di default se non impostato
-            iniFile = "Seeger.ini"
+            iniFile = PartKey & ".ini"
             folder = iniFile
         End If
         Return folder
@@ -544,13 +544,13 @@ Module Utils
     End Sub
 
     ' serve per saoer se uno Shape dipende da IronPROBearing
-    Public Function isAnIronPROSeeger(ByVal objShape As Object) As Boolean
-        ' A ring holds "IronPRO"/"Seeger" in the string slots 0-1 of its first user-defined
+    Private Function IsPartShape(ByVal objShape As Object) As Boolean
+        ' A ring holds "IronPRO"/PartKey in the string slots 0-1 of its first user-defined
         ' component, with 0 in property slot 0 (as Seeger.SetData writes them).
         If objShape.Components(EyeShapeComponentTypes.eUserDefinedComponent).Count = 0 Then Return False
         Dim objVar As Object = objShape.Components(EyeShapeComponentTypes.eUserDefinedComponent).Item(1)
         Return objVar.Variable(EyeVariableComponentVariables.eCustomStringVariable, 0).Value = "IronPRO" And _
-            objVar.Variable(EyeVariableComponentVariables.eCustomStringVariable, 1).Value = "Seeger" And _
+            objVar.Variable(EyeVariableComponentVariables.eCustomStringVariable, 1).Value = PartKey And _
             objVar.Variable(EyeVariableComponentVariables.eComponentPropertyVariable, 0).Value = 0
     End Function
 
