@@ -42,6 +42,13 @@ brg.SetValue(\"Norme#0\", \"UNI\");
 brg.SetValue(\"Norme Dir#0\", @\"Norme\\UNI\\\");
 brg.SetValue(\"Data#0\", @\"Bearings\\\");
 brg.SetValue(\"File INI#0\", \"Bearings.ini\");
+// 021 fasteners: the norm list, its folder under NormeDir, and per family (0 bolts, 1 screws, 2
+// headless screws, 3 washers, 4 nuts) the tables' folder and the normatives INI.
+var fst = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\\\Prirevo\\\\IronPROXT\\\\Fasteners\\\\\");
+fst.SetValue(\"Norme#0\", \"UNI\");
+fst.SetValue(\"Norme Dir#0\", @\"Norme\\UNI\\\");
+var fam = new[] { \"Bolts\", \"Screws\", \"ScrewsND\", \"Washers\", \"Nuts\" };
+for (int f = 0; f < fam.Length; f++) { fst.SetValue(\"Data#\" + f, fam[f] + @\"\\\"); fst.SetValue(\"File INI#\" + f, fam[f] + \".ini\"); }
 var addin = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\IronCAD\\IRONCAD 19.0\\Applications\\IronPROXT\");
 addin.SetValue(\"ProgID\", \"IPROInit.IPROStartup\");
 addin.SetValue(\"LoadOnStartup\", 1);

@@ -2264,4 +2264,18 @@ Module DataUtils
     End Function
 
 
+    ''' <summary>
+    ''' The material names of a material file (rows name|density|texture, as GetMaterialDensity
+    ''' reads them), for the dialogs' material combos.
+    ''' </summary>
+    Public Function populateComboMaterial(ByVal strPathMatFile As String, ByVal cCombo As ComboBox) As Boolean
+        cCombo.Items.Clear()
+        If Not My.Computer.FileSystem.FileExists(strPathMatFile) Then Return False
+        For Each line As String In File.ReadAllLines(strPathMatFile, System.Text.Encoding.Default)
+            If line.StartsWith("#") OrElse line.Trim = "" Then Continue For
+            cCombo.Items.Add(line.Split("|"c)(0).Trim)
+        Next
+        Return cCombo.Items.Count > 0
+    End Function
+
 End Module

@@ -1,46 +1,41 @@
 Partial Public Class Bolt
     Public Enum BoltTypes
-        ESAGONALE_NOCOLLARINO = 0
-        ESAGONALE_COLLARINO
-        QUADRO
-        SENZA_TESTA
-        SVASATA_CALOTTA_NASELLO
-        SVASATA_NASELLO
-        SVASATA_QUADRO
-        TONDA_NASELLO
-        TONDA_QUADRO
-        BARRA_FILETTATA
+        ' The dialogs' type ids (option Tags 1..10, INI sections [n], IPRO_BOM.INI type): 5 is the bar
+        ' whose length is typed (dlgFasteners), 1, 2 and 4 take washers and nut (dlgAssembly).
+        ESAGONALE_NOCOLLARINO = 1
+        ESAGONALE_COLLARINO = 2
+        SENZA_TESTA = 3
+        QUADRO = 4
+        BARRA_FILETTATA = 5
+        TONDA_NASELLO = 6
+        TONDA_QUADRO = 7
+        SVASATA_NASELLO = 8
+        SVASATA_CALOTTA_NASELLO = 9
+        SVASATA_QUADRO = 10
     End Enum
 End Class
 
 Partial Public Class Screw
     Public Enum ScrewTypes
-        VT_T = 0
-        VT_CILINDRICA_ESAGONOINCASSATO
-        VT_SVASATA_ESAGONOINCASSATO
-        VT_BOTTONE_ESAGONOINCASSATO
-        VT_CILINDRICA_INTAGLIO
-        VT_SVASATA_INTAGLIO
-        VT_SVASATA_CALOTTA_INTAGLIO
-        VT_CILINDRICA_CALOTTA_CROCEPH
-        VT_CILINDRICA_CALOTTA_CROCEPZ
-        VT_SVASATA_CROCEPH
-        VT_SVASATA_CROCEPZ
-        VT_SVASATA_CALOTTA_CROCEPH
-        VT_SVASATA_CALOTTA_CROCEPZ
-        VT_ESAGONALEFLANGIA
-        VT_TORX_CALOTTA
-        VT_TORX_EXTERNAL
-        VT_TORX_SVASATA
-        ST_ESAGONALE_PIANA
-        ST_ESAGONALE_CONICA
-        ST_ESAGONALE_CILINDRICA
-        ST_ESAGONALE_COPPA
-        ST_INTAGLIO_PIANA
-        ST_INTAGLIO_CONICA
-        ST_INTAGLIO_CILINDRICA
-        ST_INTAGLIO_COPPA
-        PRIGIONIERE
+        ' The dialogs' type ids (option Tags 1..17): the recessed heads Screw.3 counterbores are 1, 3,
+        ' 4, 7, 10 and 13, the ones dlgAssembly gives washers are those and 17; 16 has no assembly.
+        VT_CILINDRICA_ESAGONOINCASSATO = 1
+        VT_SVASATA_ESAGONOINCASSATO = 2
+        VT_BOTTONE_ESAGONOINCASSATO = 3
+        VT_CILINDRICA_INTAGLIO = 4
+        VT_SVASATA_INTAGLIO = 5
+        VT_SVASATA_CALOTTA_INTAGLIO = 6
+        VT_CILINDRICA_CALOTTA_CROCEPZ = 7
+        VT_SVASATA_CROCEPZ = 8
+        VT_SVASATA_CALOTTA_CROCEPZ = 9
+        VT_CILINDRICA_CALOTTA_CROCEPH = 10
+        VT_SVASATA_CROCEPH = 11
+        VT_SVASATA_CALOTTA_CROCEPH = 12
+        VT_TORX_EXTERNAL = 13
+        VT_TORX_SVASATA = 14
+        VT_TORX_CALOTTA = 15
+        VT_ESAGONALEFLANGIA = 16
+        VT_T = 17
     End Enum
 End Class
 

@@ -62,6 +62,6 @@ Partial Public Class dlgFasteners
     ' The norms of the chosen family (the selected tab: bolt 0 ... nut 4) and component type.
     Private Sub populateComboNormative()
         m_iIDFamily = TabTypes.SelectedTab.Index
-        DataUtils.populateComboNormative(Utils.GetLibraryINIFile(m_iIDFamily), m_iIDComponent, ComboNormative)
+        DataUtils.populateComboNormative(Utils.GetLibraryDataFolder(m_iIDNorma) & Utils.GetLibraryINIFile(m_iIDFamily), m_iIDComponent, ComboNormative)
     End Sub
 End Class
