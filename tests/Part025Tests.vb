@@ -5,45 +5,187 @@ Imports Microsoft.Win32
 Imports Xunit
 
 ''' <summary>
-''' 025 library components: a catalogue drop reads the component's table row into the dropped shape.
-''' The drop's licence check refuses (the stand-in), so the try begins right behind it.
+''' 025 library components: a catalogue drop reads the component's table row into the dropped shape;
+''' a double-click edits it, several selected pipes are re-keyed at once, the host's regenerate keeps
+''' sizebox, properties and BOM fields. The licence checks of the drop, the double-click and the
+''' re-keying refuse (the stand-in), so those tries begin right behind them.
 ''' </summary>
 Public Class Part025Tests
 
-    <Fact>
-    Public Sub TheDropWritesTheKeyedTableRowToTheShape()
-        Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+    ''' <summary>A pipe as the catalogue drops it: its INI in the comment component, DN its key.</summary>
+    Private Shared Function PipeXml(ByVal iId As Integer, ByVal strName As String, Optional ByVal strMore As String = "") As String
+        Return "<element id=""" & iId & """ kind=""part"" name=""" & strName & """>" &
+            "<component type=""sizebox""><var id=""length"" value=""1"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.02"" /></component>" &
+            "<component type=""addon""><var id=""classId"" value=""MelneTo.MelneToActions"" t=""s"" /></component><component type=""behavior"" />" &
+            "<component type=""17"" /><component type=""34""><var id=""2"" index=""1"" value=""MelneTo"" t=""s"" /><var id=""2"" index=""2"" value=""Pipes\Pipes.ini"" t=""s"" /></component>" &
+            "<parameter handle=""1"" name=""DN"" value=""20"" notes=""key"" /><parameter handle=""2"" name=""D"" value=""10"" type=""1"" />" &
+            "<parameter handle=""3"" name=""S"" value=""1"" type=""1"" /><parameter handle=""4"" name=""L"" value=""1000"" type=""1"" />" & strMore & "</element>"
+    End Function
+
+    ''' <summary>A pipe of a scene in metres, keyed by its outside diameter (a length in the scene's unit), 3 m long.</summary>
+    Private Shared Function MetrePipeXml(ByVal iId As Integer, ByVal strName As String) As String
+        Return PipeXml(iId, strName).Replace(" notes=""key""", "").Replace("name=""D"" value=""10""", "name=""D"" value=""0.0269"" notes=""key""").Replace("value=""1000""", "value=""3""")
+    End Function
+
+    Private Const PlateXml As String = "<element id=""1"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+        "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element>"
+
+    Private Shared Function OpenScene(ByVal strElements As String, Optional ByVal strUnits As String = "mm") As HostDoc
+        Using k As RegistryKey = SuiteKey("Software\\Prirevo\\IronPROXT\\")
             k.SetValue("MelneToDir", Path.Combine(RepoRoot, "DataFiles", "Library") & "/")
             k.SetValue("MaterialDir", Path.Combine(RepoRoot, "DataFiles", "Materials") & "/")
         End Using
         SaveSetting("IronPROXT-MelneTo", "Norma", "Name", "UNI")
-        ' No dialog after the drop.
+        SaveSetting("IronPROXT-MelneTo", "Dialog", "PNMode", "0")
+        SaveSetting("IronPROXT-MelneTo", "Dialog", "PartNameMode", "0")
+        ' No dialog after a drop unless a test asks for one.
         SaveSetting("IronPROXT-MelneTo", "Dialog", "DropBehavior", "2")
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p025-" & Guid.NewGuid().ToString("N") & ".ics")
-        File.WriteAllText(strFile, "<scene name=""Pipes"" units=""mm""><element id=""1"" kind=""part"" name=""Pipe"">" &
-            "<component type=""sizebox""><var id=""length"" value=""1"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.02"" /></component>" &
-            "<component type=""17"" /><component type=""14""><var id=""2"" index=""1"" value=""MelneTo"" t=""s"" /><var id=""2"" index=""2"" value=""Pipes\Pipes.ini"" t=""s"" /></component>" &
-            "<parameter handle=""1"" name=""DN"" value=""20"" notes=""key"" /><parameter handle=""2"" name=""D"" value=""0.01"" type=""1"" />" &
-            "<parameter handle=""3"" name=""S"" value=""0.001"" type=""1"" /></element></scene>")
+        File.WriteAllText(strFile, "<scene name=""Pipes"" units=""" & strUnits & """>" & strElements & "</scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
-        Dim objHook As Object = HostHook.Drop(cDoc)
-        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        Return cDoc
+    End Function
+
+    ''' <summary>The drop's work behind its licence check; its timer's tick is waited for.</summary>
+    Private Shared Function DropPipe(ByVal cDoc As HostDoc, ByVal cPipe As HostShape, Optional ByVal strOn As String = Nothing) As MelneTo.MelneToActions
+        Dim objHook As Object = HostHook.Drop(cDoc, strOn, face:=If(strOn Is Nothing, Nothing, "Top"))
         Dim cActions As New MelneTo.MelneToActions
         ' What the drop keeps before its licence check: the application.
         GetType(MelneTo.MelneToActions).GetField("m_cIZBaseApp", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cActions, objHook.application.ZIronCADApp)
-
         cActions.DropAfterLicence(cPipe, objHook)
-        Dim t As DateTime = DateTime.Now.AddSeconds(3)
-        While DateTime.Now < t AndAlso (cPipe.BOMPartNumber = "" OrElse cPipe.BOMPartNumber.Contains("<"))
+        WaitFor(Function() cPipe.Doc Is Nothing OrElse (cPipe.BOMPartNumber <> "" AndAlso Not cPipe.BOMPartNumber.Contains("<")))
+        Return cActions
+    End Function
+
+    Private Shared Sub WaitFor(ByVal fDone As Func(Of Boolean))
+        Dim t As DateTime = DateTime.Now.AddSeconds(5)
+        While DateTime.Now < t AndAlso Not fDone()
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
+        For i As Integer = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
 
-        Assert.Equal(26.9, CDbl(cPipe.Params.Single(Function(p) p.Name = "D").Value), 6)
+    Private Shared Function OpenForm(Of T As Form)() As T
+        WaitFor(Function() Application.OpenForms.OfType(Of T)().Any())
+        Return Application.OpenForms.OfType(Of T)().Single()
+    End Function
+
+    Private Shared Function Param(ByVal cShape As HostShape, ByVal strName As String) As Double
+        Return CDbl(cShape.Params.Single(Function(p) p.Name = strName).Value)
+    End Function
+
+    Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
+        Return CStr(cShape.CustomProps.Single(Function(p) p.Name = strName).Value)
+    End Function
+
+    <Fact>
+    Public Sub TheDropWritesTheKeyedTableRowToTheShape()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+
+        DropPipe(cDoc, cPipe)
+
+        Assert.Equal(26.9, Param(cPipe, "D"), 6)
         Assert.Equal("TUBE-26.9x2.6", cPipe.BOMPartNumber)
         Assert.Equal("Steel pipe UNI EN 10255 DN20 S235JR", cPipe.BOMDescription)
         Assert.Equal("S235JR", cPipe.MaterialName)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickEditsThePipeWithAnotherKey()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        DropPipe(cDoc, cPipe)
+
+        Call New MelneTo.MelneToActions().DblClickAfterLicence(cPipe, cDoc.App)
+        Dim dlg As MelneTo.dlgSelectComponent = OpenForm(Of MelneTo.dlgSelectComponent)()
+        Assert.Equal("20", dlg.ComboKey.SelectedItem)
+        dlg.ComboKey.SelectedItem = "25"
+        dlg.btnOK.PerformClick()
+
+        Assert.Equal(33.7, Param(cPipe, "D"), 6)
+        Assert.Equal(3.2, Param(cPipe, "S"), 6)
+        Assert.Equal("TUBE-33.7x3.2", cPipe.BOMPartNumber)
+        Assert.Equal("TUBE-33.7x3.2", cPipe.Name)
+        Assert.Contains(cPipe, cDoc.AllElements())
+    End Sub
+
+    <Fact>
+    Public Sub InAMetreSceneTheEditKeepsTheLengthAndTheTableValuesComeInMetres()
+        Dim cDoc As HostDoc = OpenScene(MetrePipeXml(2, "Pipe"), "m")
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        DropPipe(cDoc, cPipe)
+        Assert.Equal(20, Param(cPipe, "DN"), 6)
+        Assert.Equal(0.0026, Param(cPipe, "S"), 9)
+        Assert.Equal(3, Param(cPipe, "L"), 9)
+
+        Call New MelneTo.MelneToActions().DblClickAfterLicence(cPipe, cDoc.App)
+        OpenForm(Of MelneTo.dlgSelectComponent)().btnOK.PerformClick()
+
+        Assert.Equal(0.0269, Param(cPipe, "D"), 9)
+        Assert.Equal(3, Param(cPipe, "L"), 9)
+    End Sub
+
+    ''' <summary>A flange of 005's active parts (bound by its class id), keyed by its D in its own table.</summary>
+    Private Const FlangeXml As String = "<element id=""5"" kind=""part"" name=""Flange"">" &
+        "<component type=""addon""><var id=""classId"" value=""{FA748AB7-1C1B-4F4A-B29B-7779DD4C786A}"" t=""s"" /></component>" &
+        "<component type=""17"" /><parameter handle=""1"" name=""D"" value=""26.9"" notes=""key"" type=""1"" />" &
+        "<attributes name=""IPROActivePart"">" &
+        "<attribute name=""IColumns"" value=""IColumns"" t=""s""><attributes name=""IColumns"">" &
+        "<attribute name=""Columns"" value=""PartNumber;\PartNumber\;PartNumber|D;\D\;Parameter|"" t=""s"" />" &
+        "<attribute name=""Positions"" value=""0|1|"" t=""s"" /></attributes></attribute>" &
+        "<attribute name=""IRows"" value=""IRows"" t=""s""><attributes name=""IRows"">" &
+        "<attribute name=""Row0"" value=""FL-20|26.9|"" t=""s"" /><attribute name=""Row1"" value=""FL-32|42.4|"" t=""s"" /></attributes></attribute>" &
+        "<attribute name=""UOM"" value=""0"" t=""i"" /></attributes></element>"
+
+    <Fact>
+    Public Sub ReKeyingTheSelectionChangesEveryPipeAndTheActivePartWithThem()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe1") & PipeXml(3, "Pipe2") & FlangeXml)
+        Dim cPipes() As HostShape = {cDoc.FindByName("Pipe1"), cDoc.FindByName("Pipe2")}
+        Dim cFlange As HostShape = cDoc.FindByName("Flange")
+        DropPipe(cDoc, cPipes(0))
+        DropPipe(cDoc, cPipes(1))
+        cDoc.SelectElements({cPipes(0), cFlange, cPipes(1)})
+
+        Call New MelneTo.MelneToActions().ModifySelectionAfterLicence(HostHook.Drop(cDoc), cDoc.App)
+        Dim dlg As MelneTo.dlgModify = OpenForm(Of MelneTo.dlgModify)()
+        Assert.Equal("20", dlg.ComboKey.SelectedItem)
+        dlg.ComboKey.SelectedItem = "32"
+        dlg.btnOK.PerformClick()
+
+        For Each cPipe In cPipes
+            Assert.Equal(42.4, Param(cPipe, "D"), 6)
+            Assert.Equal(3.2, Param(cPipe, "S"), 6)
+            Assert.Equal("TUBE-42.4x3.2", cPipe.BOMPartNumber)
+        Next
+        Assert.Equal(42.4, Param(cFlange, "D"), 6)
+        Assert.Equal("FL-32", cFlange.BOMPartNumber)
+    End Sub
+
+    <Fact>
+    Public Sub InAMetreSceneReKeyingWritesTheTableMillimetresInMetres()
+        Dim cDoc As HostDoc = OpenScene(MetrePipeXml(2, "Pipe1") & MetrePipeXml(3, "Pipe2"), "m")
+        Dim cPipes() As HostShape = {cDoc.FindByName("Pipe1"), cDoc.FindByName("Pipe2")}
+        DropPipe(cDoc, cPipes(0))
+        DropPipe(cDoc, cPipes(1))
+        cDoc.SelectElements(cPipes)
+
+        Call New MelneTo.MelneToActions().ModifySelectionAfterLicence(HostHook.Drop(cDoc), cDoc.App)
+        Dim dlg As MelneTo.dlgModify = OpenForm(Of MelneTo.dlgModify)()
+        dlg.ComboKey.SelectedItem = "32"
+        ' The length list of the row (an editable sub-key): every selected pipe gets the one chosen.
+        dlg.ComboSubKey1.Text = "6000.0"
+        dlg.btnOK.PerformClick()
+
+        For Each cPipe In cPipes
+            Assert.Equal(0.0424, Param(cPipe, "D"), 9)
+            Assert.Equal(6, Param(cPipe, "L"), 9)
+        Next
     End Sub
 
 End Class

@@ -385,6 +385,14 @@ Public Class MelneToActions
         cIPROLic = Nothing
         If bVerifyLic = False Then Exit Sub
 
+        ModifySelectionAfterLicence(pDragDropHook, cIZBaseApp)
+    End Sub
+
+    ''' <summary>
+    ''' What OnDragDropModifySelection does once the licence check has passed.
+    ''' </summary>
+    Friend Sub ModifySelectionAfterLicence(ByVal pDragDropHook As Object, ByVal cIZBaseApp As IZBaseApp)
+        Dim objApp As Object
         If cIZBaseApp Is Nothing Then Exit Sub
         m_cIZBaseApp = cIZBaseApp
 
@@ -606,7 +614,15 @@ Public Class MelneToActions
         End If
 
         If bVerifyLic Then
+            DblClickAfterLicence(objShape, cIZBaseApp)
+        End If
+    End Sub
 
+    ''' <summary>
+    ''' What DblClick does once the licence check has passed.
+    ''' </summary>
+    Friend Sub DblClickAfterLicence(ByVal objShape As Object, ByVal cIZBaseApp As IZBaseApp)
+        Dim objApp As Object
             m_objShape = objShape
             m_cIZBaseApp = cIZBaseApp
             m_bAutoredState = objShape.AuthoredState
@@ -647,8 +663,6 @@ Public Class MelneToActions
             cDialog.OnEdit = True
             cDialog.IPROActions = Me
             cDialog.Show(cWin32Prg)
-
-        End If
     End Sub
 
     ''' <summary>

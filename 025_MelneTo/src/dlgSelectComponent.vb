@@ -2130,9 +2130,10 @@ Public Class dlgSelectComponent
 
                                 Dim u As New UnitUtils
 
-                                ' Length parameters are read in millimetres and converted to the
-                                ' dialog unit. Other parameter types are copied unchanged.
-                                eleParamValue = u.ConvertUnits(m_cLibActions.Shape.page, TmpElement.Parametervalue(eleParam), ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
+                                ' Length parameters are read in the scene's unit (as the drop
+                                ' and dlgModify read them) and converted to the dialog unit.
+                                ' Other parameter types are copied unchanged.
+                                eleParamValue = u.ConvertUnits(m_cLibActions.Shape.page, TmpElement.Parametervalue(eleParam), ICAOCommon.UnitUtils.ICUnit.DefaultUnit, m_cLibActions.UnitOfMeasure)
 
                             End If
 
