@@ -2,6 +2,7 @@
 Partial Module Utils
 
     Friend Const PartKey As String = "Seeger"
+    Friend Const PartFolder As String = PartKey
 
     Public Function isAnIronPROSeeger(ByVal objShape As Object) As Boolean
         Return IsPartShape(objShape)

@@ -1,24 +1,8 @@
 Imports IronCADCOMInterop
 Imports interop.ICApiIronCAD
 
-''' <summary>The helpers 014 calls that the linked UTILS (003's) does not hold.</summary>
+''' <summary>The helpers 014 calls that the linked UTILS (017's and 003's) does not hold.</summary>
 Partial Module UTILS
-
-    Public Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, ByRef RotZ As Double, ByRef RotAngle As Double)
-        Dim objPos As Object = shape.Components(EyeShapeComponentTypes.ePosition).Item(1)
-        RotX = objPos.Variable(EyePositionAndAnchorComponentVariables.eAngleAxisRotationX).Value
-        RotY = objPos.Variable(EyePositionAndAnchorComponentVariables.eAngleAxisRotationY).Value
-        RotZ = objPos.Variable(EyePositionAndAnchorComponentVariables.eAngleAxisRotationZ).Value
-        RotAngle = objPos.Variable(EyePositionAndAnchorComponentVariables.eAngleAxisRotationAngle).Value
-    End Sub
-
-    Public Sub InitializeSizebox(ByVal shape As Object, ByVal lung As Double, ByVal Width As Double, ByVal alt As Double)
-        With shape.Components(EyeShapeComponentTypes.eUDC).Item(1)
-            .Variable(EyeSizeboxComponentVariables.eBoxLength).Value = lung
-            .Variable(EyeSizeboxComponentVariables.eBoxWidth).Value = Width
-            .Variable(EyeSizeboxComponentVariables.eBoxHeight).Value = alt
-        End With
-    End Sub
 
     Public Function XFormTShapeToIZElement(ByVal cIZDoc As IZDoc, ByVal objTShape As Object) As IZElement
         Try

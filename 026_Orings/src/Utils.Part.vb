@@ -2,6 +2,7 @@
 Partial Module Utils
 
     Friend Const PartKey As String = "ORings"
+    Friend Const PartFolder As String = PartKey
 
     Public Function isAnIronPROOring(ByVal objShape As Object) As Boolean
         Return IsPartShape(objShape)
