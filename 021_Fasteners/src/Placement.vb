@@ -208,6 +208,18 @@ Public Class Placement
                 End If
             End If
             cIPROLic = Nothing
+            PlaceAndShowDialog(pDragDropHook, bModeEnabledFasteners)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "<IPROFasteners>")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The drop's work after the licence check: the position, rotation and edge diameter from the
+    ''' hit, then dlgFasteners opened on them (LicenseExpired when the check failed).
+    ''' </summary>
+    Friend Function PlaceAndShowDialog(ByVal pDragDropHook As Object, ByVal bModeEnabledFasteners As Boolean) As dlgFasteners
+        Dim obApp As Object
             m_cVecPosition = New ICAOCommon.ICVector4d
             m_cVecRotation = New ICAOCommon.ICVector4d
             'Get the active Part under the mouse
@@ -297,11 +309,8 @@ Public Class Placement
             ' Passing the host window as owner keeps the modeless dialog tied to the application
             ' window.
             dlgFastenerProps.Show(iwin32)
-
-        Catch ex As Exception
-            MessageBox.Show(ex.Message, "<IPROFasteners>")
-        End Try
-    End Sub
+        Return dlgFastenerProps
+    End Function
 
     ''' <summary>
     ''' Create a new IPRO Fastener component thru the drag and drop operation
