@@ -554,6 +554,12 @@ Public Class HoleNPT
             Dim objSceneUtils As ICAOCommon.SceneUtils = New ICAOCommon.SceneUtils
             objSceneUtils.DeleteShape(objHole)
         Else
+            DropAfterLicence(objHole, pDragDropHook, zBaseApp)
+        End If
+    End Sub
+
+    ''' <summary>What DropHook does once the licence check has let it on.</summary>
+    Friend Sub DropAfterLicence(ByVal objHole As Object, ByVal pDragDropHook As Object, ByVal zBaseApp As interop.ICApiIronCAD.IZBaseApp)
             Dim dlgHole As dlgHolesNPT = New dlgHolesNPT
             dlgHole.IZBaseApp = zBaseApp
             dlgHole.ShapeHole = objHole
@@ -569,7 +575,6 @@ Public Class HoleNPT
 
             ' Mostro la dialog del foro
             Call dlgHole.Show(WinIronCadIPRO)
-        End If
     End Sub
 
     ''' <summary>
@@ -631,6 +636,12 @@ Public Class HoleNPT
         If Not bLicensedVersion Then
             Return
         Else
+            DblClickAfterLicence(objShapeHole, zBaseApp)
+        End If
+    End Sub
+
+    ''' <summary>What DblClick does once the licence check has let it on.</summary>
+    Friend Sub DblClickAfterLicence(ByVal objShapeHole As Object, ByVal zBaseApp As interop.ICApiIronCAD.IZBaseApp)
             'Init dialog instance
             Dim dlgHole As dlgHolesNPT = New dlgHolesNPT
             dlgHole.IZBaseApp = zBaseApp
@@ -644,8 +655,6 @@ Public Class HoleNPT
 
             ' Mostro la dialog del foro
             Call dlgHole.Show(WinIronCadIPRO)
-
-        End If
 
     End Sub
 

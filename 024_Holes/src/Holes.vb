@@ -61,6 +61,11 @@ Public Class Holes
             m_bValidLicense = True
         End If
 
+        DropAfterLicence(objHole, pDragDropHook, appz)
+    End Sub
+
+    ''' <summary>What DropHook does once the licence check has let it on.</summary>
+    Friend Sub DropAfterLicence(objHole As Object, pDragDropHook As Object, appz As interop.ICApiIronCAD.IZBaseApp)
 
         ' resultat Tooling = 16 doubles
         ' -----------------------------
@@ -69,7 +74,7 @@ Public Class Holes
 
         Try
             ' If this throws, resultmatrix keeps the 16 zeros it was declared with.
-            resultmatrix = pDragDropHook.GetFastenerParent()
+            pDragDropHook.GetFastenerParent(resultmatrix)
         Catch ex As Exception
 
         End Try
@@ -95,7 +100,7 @@ Public Class Holes
 
         ' display formulaire
         dlgHoles.LicenseExpired = Not m_bValidLicense
-        app = pDragDropHook.application
+        Dim app = pDragDropHook.application
         Dim hwnd As Integer = app.hwnd
 
         Dim oHwnd As New Win32HWNDWrapper(New IntPtr(hwnd))

@@ -177,7 +177,7 @@ Partial Public Class dlgHoles
             OptHoleType_CheckedChanged(Nothing, Nothing)
 
             If Not OptHoleSimple.Checked Then
-                If ToggleLoadStandardAuto.Checked Then
+                If Not ToggleLoadStandardAuto.Checked Then
 
                 Else
                     LoadCBoreSettings()

@@ -72,7 +72,7 @@ Partial Public Class dlgHoles
                     Dim zLoHole As Double, zHColl As Double
                     If TabType.SelectedIndex = 0 Then
                         If ToggleToll.Checked Then
-                            zLoHole = HoleDiameter - getTollValue(HoleDiameter, ComboToll.SelectedIndex, ComboUOM.SelectedIndex) / 2.0
+                            zLoHole = (HoleDiameter - getTollValue(HoleDiameter, ComboToll.SelectedIndex, ComboUOM.SelectedIndex)) / 2.0
                         Else : zLoHole = HoleDiameter / 2.0
                         End If
                     Else : zLoHole = (HoleDiameter - Val(txtPitch.Text.Replace(",", "."))) / 2.0
@@ -90,7 +90,7 @@ Partial Public Class dlgHoles
                     Dim zLoHole As Double, zHColl As Double
                     If TabType.SelectedIndex = 0 Then
                         If ToggleToll.Checked Then
-                            zLoHole = HoleDiameter - getTollValue(HoleDiameter, ComboToll.SelectedIndex, ComboUOM.SelectedIndex) / 2.0
+                            zLoHole = (HoleDiameter - getTollValue(HoleDiameter, ComboToll.SelectedIndex, ComboUOM.SelectedIndex)) / 2.0
                         Else : zLoHole = HoleDiameter / 2.0
                         End If
                     Else : zLoHole = (HoleDiameter - Val(txtPitch.Text.Replace(",", "."))) / 2.0

@@ -1308,24 +1308,14 @@ Partial Class dlgHoles
         'TabSimple
         '
         resources.ApplyResources(Me.TabSimple, "TabSimple")
-        Me.ErrCBore.SetError(Me.TabSimple, resources.GetString("TabSimple.Error"))
-        Me.ErrorProvider.SetError(Me.TabSimple, resources.GetString("TabSimple.Error1"))
-        Me.ErrorProvider.SetIconAlignment(Me.TabSimple, CType(resources.GetObject("TabSimple.IconAlignment"), System.Windows.Forms.ErrorIconAlignment))
-        Me.ErrCBore.SetIconAlignment(Me.TabSimple, CType(resources.GetObject("TabSimple.IconAlignment1"), System.Windows.Forms.ErrorIconAlignment))
-        Me.ErrorProvider.SetIconPadding(Me.TabSimple, CType(resources.GetObject("TabSimple.IconPadding"), Integer))
-        Me.ErrCBore.SetIconPadding(Me.TabSimple, CType(resources.GetObject("TabSimple.IconPadding1"), Integer))
+        ' (No error provider settings for this tab page: Mono puts a provider's icon window beside the control, in its parent, and a TabControl takes tab pages only.)
         Me.TabSimple.Name = "TabSimple"
         Me.TabSimple.UseVisualStyleBackColor = True
         '
         'TabThread
         '
         resources.ApplyResources(Me.TabThread, "TabThread")
-        Me.ErrCBore.SetError(Me.TabThread, resources.GetString("TabThread.Error"))
-        Me.ErrorProvider.SetError(Me.TabThread, resources.GetString("TabThread.Error1"))
-        Me.ErrorProvider.SetIconAlignment(Me.TabThread, CType(resources.GetObject("TabThread.IconAlignment"), System.Windows.Forms.ErrorIconAlignment))
-        Me.ErrCBore.SetIconAlignment(Me.TabThread, CType(resources.GetObject("TabThread.IconAlignment1"), System.Windows.Forms.ErrorIconAlignment))
-        Me.ErrorProvider.SetIconPadding(Me.TabThread, CType(resources.GetObject("TabThread.IconPadding"), Integer))
-        Me.ErrCBore.SetIconPadding(Me.TabThread, CType(resources.GetObject("TabThread.IconPadding1"), Integer))
+        ' (No error provider settings for this tab page: Mono puts a provider's icon window beside the control, in its parent, and a TabControl takes tab pages only.)
         Me.TabThread.Name = "TabThread"
         Me.TabThread.UseVisualStyleBackColor = True
         '

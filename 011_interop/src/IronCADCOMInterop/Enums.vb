@@ -227,6 +227,7 @@ Namespace IronCADCOMInterop
 		eyeShapeComponentLine = 3
 		eyeShapeComponentTypeLine = 3
 		eyeShapeComponentTypeSegment = 3
+		SHCT_BaseSketch3D = 3
 		eyeShapeLineString = 3
 		eyeShapeType = 3
 		icShapeComponentTypeLineComponent = 3
@@ -319,7 +320,6 @@ Namespace IronCADCOMInterop
 		EyeProfileEditComponent = 15
 		eyeSketchComponent = 15
 		SC_COMP_SHAPE_PROFILE = 15
-		SHCT_BaseSketch3D = 15
 		triProfile = 15
 		eShapeComponentType_ParamSolid = 17
 		eyeIntlShapeSet = 17
