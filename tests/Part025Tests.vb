@@ -38,6 +38,7 @@ Public Class Part025Tests
         SaveSetting("IronPROXT-MelneTo", "Norma", "Name", "UNI")
         SaveSetting("IronPROXT-MelneTo", "Dialog", "PNMode", "0")
         SaveSetting("IronPROXT-MelneTo", "Dialog", "PartNameMode", "0")
+        SaveSetting("IronPROXT-MelneTo", "Length", "Decimals", "0")
         ' No dialog after a drop unless a test asks for one.
         SaveSetting("IronPROXT-MelneTo", "Dialog", "DropBehavior", "2")
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p025-" & Guid.NewGuid().ToString("N") & ".ics")
@@ -53,8 +54,10 @@ Public Class Part025Tests
         Dim cActions As New MelneTo.MelneToActions
         ' What the drop keeps before its licence check: the application.
         GetType(MelneTo.MelneToActions).GetField("m_cIZBaseApp", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cActions, objHook.application.ZIronCADApp)
+        Dim iUpdates As Integer = cPipe.UpdateCount
         cActions.DropAfterLicence(cPipe, objHook)
-        WaitFor(Function() cPipe.Doc Is Nothing OrElse (cPipe.BOMPartNumber <> "" AndAlso Not cPipe.BOMPartNumber.Contains("<")))
+        ' The tick reads the table and updates the shape.
+        WaitFor(Function() cPipe.UpdateCount > iUpdates)
         Return cActions
     End Function
 
@@ -186,6 +189,135 @@ Public Class Part025Tests
             Assert.Equal(0.0424, Param(cPipe, "D"), 9)
             Assert.Equal(6, Param(cPipe, "L"), 9)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub TheHostsRegenerateMovesTheSizeboxWritesThePropertiesAndRenamesAfterTheSchema()
+        Dim cDoc As HostDoc = OpenScene(MetrePipeXml(2, "Pipe").Replace("name=""L"" value=""3"" type=""1""", "name=""L"" value=""3"" type=""1"" expression=""sizebox\length"""), "m")
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        DropPipe(cDoc, cPipe)
+        Assert.Equal(3, cPipe.Size(0), 9)
+        cPipe.Params.Single(Function(p) p.Name = "L").Value = 4.0
+        cPipe.BOMPartNumber = "typed"
+
+        Program.Regenerate(cPipe)
+
+        Assert.Equal(4, cPipe.Size(0), 9)
+        Assert.Equal("4", Prop(cPipe, "L"))
+        Assert.Equal("0.003", Prop(cPipe, "S"))
+        Assert.Equal(CInt(IronCADCOMInterop.EyeEventActions.eyeUseDelegate), CInt(cPipe.FindComponent(25).FindVariable(IronCADCOMInterop.EyeBehaviorComponentVariables.eyePostUpdateAction).Value))
+        ' PostUpdate: the automatic part number comes back from the schema and names the pipe.
+        Assert.Equal("TUBE-26.9x2.6", cPipe.BOMPartNumber)
+        Assert.Equal("TUBE-26.9x2.6", cPipe.Name)
+    End Sub
+
+    <Fact>
+    Public Sub WithACustomPartNumberTheRegenerateKeepsTheTypedOne()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        SaveSetting("IronPROXT-MelneTo", "Dialog", "PNMode", "1")
+        DropPipe(cDoc, cPipe)
+        SaveSetting("IronPROXT-MelneTo", "Dialog", "PNMode", "0")
+        cPipe.BOMPartNumber = "P-100"
+
+        Program.Regenerate(cPipe)
+
+        Assert.Equal("P-100", cPipe.BOMPartNumber)
+        Assert.Equal("P-100", cPipe.Name)
+    End Sub
+
+    <Fact>
+    Public Sub DroppedOnAPartTheDialogCopiesTheParametersAndAnAxesConnectorToIt()
+        Dim cDoc As HostDoc = OpenScene(PlateXml & PipeXml(2, "Pipe", "<component type=""position""><var id=""z"" value=""0.01"" /></component><connector id=""1"" name=""PipeAxis"" type=""0"" />"))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        Dim cPlate As HostShape = cDoc.FindByName("Plate")
+        SaveSetting("IronPROXT-MelneTo", "Dialog", "DropBehavior", "0")
+        DropPipe(cDoc, cPipe, "Plate")
+        Dim dlg As MelneTo.dlgSelectComponent = OpenForm(Of MelneTo.dlgSelectComponent)()
+        Assert.True(dlg.btnSetParamsAndAttachment.Visible)
+
+        dlg.btnSetParamsAndAttachment.PerformClick()
+        dlg.btnOK.PerformClick()
+
+        Assert.Equal(26.9, Param(cPlate, "D"), 6)
+        Assert.Equal(2.6, Param(cPlate, "S"), 6)
+        Dim cConnector As HostConnector = cPlate.Connectors.Single()
+        Assert.Equal("PipeAxis", cConnector.Name)
+        Assert.Equal(CInt(interop.ICApiIronCAD.eZConnectorType.Z_CONNECTOR_AXES), cConnector.ConnectorType)
+        Assert.Equal(0.01, cConnector.Matrix(14), 9)
+        Assert.Contains(cPipe, cDoc.AllElements())
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheDropsDialogBeforeApplyDeletesThePipe()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        SaveSetting("IronPROXT-MelneTo", "Dialog", "DropBehavior", "1")
+        DropPipe(cDoc, cPipe)
+
+        OpenForm(Of MelneTo.dlgSelectComponent)().btnCancel.PerformClick()
+
+        Assert.DoesNotContain(cPipe, cDoc.AllElements())
+    End Sub
+
+    <Fact>
+    Public Sub SettingsKeepTheDropBehaviour()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        DropPipe(cDoc, cPipe)
+        Call New MelneTo.MelneToActions().DblClickAfterLicence(cPipe, cDoc.App)
+        Dim dlg As MelneTo.dlgSelectComponent = OpenForm(Of MelneTo.dlgSelectComponent)()
+
+        WhenShown(Of MelneTo.dlgSettings)(Sub(s)
+                                              Assert.Equal(2, s.ComboDropBehavior.SelectedIndex)
+                                              s.ComboDropBehavior.SelectedIndex = 1
+                                              s.btnOk.PerformClick()
+                                          End Sub)
+        dlg.btnSettings.PerformClick()
+        dlg.btnCancel.PerformClick()
+
+        Assert.Equal("1", GetSetting("IronPROXT-MelneTo", "Dialog", "DropBehavior", ""))
+        Assert.Contains(cPipe, cDoc.AllElements())
+    End Sub
+
+    <Fact>
+    Public Sub ADropWhoseKeyNoRowHoldsKeepsTheShapesParameters()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""DN"" value=""20""", "name=""DN"" value=""21"""))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+
+        DropPipe(cDoc, cPipe)
+
+        Assert.True(cPipe.UpdateCount > 0)
+        Assert.Equal(10, Param(cPipe, "D"), 6)
+        Assert.Equal(1, Param(cPipe, "S"), 6)
+        Assert.Contains(cPipe, cDoc.AllElements())
+    End Sub
+
+    <Fact>
+    Public Sub AParameterNotedKeyOfAColumnIsMatchedToThatColumn()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""DN"" value=""20"" notes=""key""", "name=""Size"" value=""25"" notes=""key[DN]"""))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+
+        DropPipe(cDoc, cPipe)
+
+        Assert.Equal(33.7, Param(cPipe, "D"), 6)
+        Assert.Equal("TUBE-33.7x3.2", cPipe.BOMPartNumber)
+    End Sub
+
+    <Fact>
+    Public Sub TheDecimalsChosenInTheDialogRoundTheLengthRowAndStayOnTheShape()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("value=""1000""", "value=""1234.56"""))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+        DropPipe(cDoc, cPipe)
+        Call New MelneTo.MelneToActions().DblClickAfterLicence(cPipe, cDoc.App)
+        Dim dlg As MelneTo.dlgSelectComponent = OpenForm(Of MelneTo.dlgSelectComponent)()
+
+        dlg.ComboRound.SelectedIndex = 1
+
+        Dim cRow As DataGridViewRow = dlg.GridParams.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "L")
+        Assert.Equal("1234.6", CStr(cRow.Cells(1).Value))
+        Assert.Equal(1, CInt(cPipe.FindComponent(34).FindVariable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableLongValue, 7).Value))
+        dlg.btnCancel.PerformClick()
     End Sub
 
 End Class
