@@ -47,12 +47,13 @@ Public Class Part003Tests
         Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
     End Function
 
-    Private Shared Function OpenScene() As HostDoc
+    ''' <summary>Assembly1 with a 0.4 m square plate (its face Top at z 0.01), and the parts given (XML) beside it.</summary>
+    Private Shared Function OpenScene(Optional ByVal strMore As String = "") As HostDoc
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p003-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Frame"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
             "<element id=""2"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.4"" /><var id=""width"" value=""0.4"" /><var id=""height"" value=""0.01"" /></component>" &
             "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element>" &
-            "</element></scene>")
+            strMore & "</element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Return cDoc
@@ -81,6 +82,12 @@ Public Class Part003Tests
 
     Private Shared Function Section(ByVal cShape As HostShape, ByVal strName As String) As HostShape
         Return cShape.Children.Single(Function(c) c.Name = strName)
+    End Function
+
+    ''' <summary>A 0.4 m square plate 0.01 thick, its bottom at the height given.</summary>
+    Private Shared Function Slab(ByVal iId As Integer, ByVal strName As String, ByVal dZ As Double) As String
+        Return "<element id=""" & iId & """ kind=""part"" name=""" & strName & """><component type=""position""><var id=""z"" value=""" & dZ.ToString(Globalization.CultureInfo.InvariantCulture) & """ /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.4"" /><var id=""width"" value=""0.4"" /><var id=""height"" value=""0.01"" /></component></element>"
     End Function
 
     Private Shared Function OpenDialog() As SelreZo.dlgCustomSteels
@@ -209,6 +216,30 @@ Public Class Part003Tests
     End Sub
 
     <Fact>
+    Public Sub TheSectionComboAppliedToTheSceneSwitchesTheSameProfileOutsideTheAssemblyToo()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+        SaveDefaults("HEA", "HEA100", "1")
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, point:={1, 0, 0}))
+        SaveDefaults("Tubes", "RHS60x40x4", "2")
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, point:={2, 0, 0}))
+        Dim cOther As HostShape = cDoc.FindByName("HEA100-1"), cOutside As HostShape = cDoc.FindByName("RHS60x40x4-2")
+        Assert.Same(cDoc.Root, cOutside.Parent)
+
+        Call New SelreZo.SelreZo().EditCustomSteel(cFirst)
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        dlg.tsApplyConfScene.PerformClick()
+        dlg.ComboIShapeActive.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+
+        Assert.True(Section(cOutside, "_RHS60x40x4").Suppressed)
+        Assert.False(Section(cOutside, "_RHS40x60x4").Suppressed)
+        Assert.Equal(2, Section(cOutside, "_RHS40x60x4").Size(2), 6)
+        Assert.False(Section(cOther, "_HEA100").Suppressed)
+        Assert.Equal("True", GetSetting("IronPROXT-CustomSteels", "Dialog", "ApplyConf2Scene", ""))
+    End Sub
+
+    <Fact>
     Public Sub ADescriptionNameStaysTheNameAfterARegeneration()
         SaveSetting("IronPROXT-CustomSteels", "Steels", "PartNameMode", "1")
         Dim cDoc As HostDoc = OpenScene()
@@ -249,35 +280,74 @@ Public Class Part003Tests
         Assert.Equal(7.9, SelreZo.DataUtils.GetMaterialDensity(RepoRoot & "/DataFiles/Materials/CustomProfiles.dat", "AISI 304"), 6)
     End Sub
 
-    ''' <summary>
-    ''' A drop near the end of a steel, as the drop's snap check leaves the placement (the
-    ''' stand-in's parts list no instance-axis sizeboxes, which that check reads): attached to
-    ''' the end, its connector 1 (the end point) over the new steel's connector 0.
-    ''' </summary>
     <Fact>
-    Public Sub ADropAtTheEndOfASteelContinuesItWithTheCutsSwapped()
-        Dim cDoc As HostDoc = OpenScene()
-        Dim cOld As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+    Public Sub TheLengthButtonMeasuresUpToTheNearestPartAheadOfTheSteel()
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", "HEA")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", "HEA100")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", "0.5")
+        Dim cDoc As HostDoc = OpenScene(Slab(3, "Roof", 1.51) & Slab(4, "Attic", 2.51))
+
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        dlg.btnCalcLen.PerformClick()
+        Assert.Equal("1.5", dlg.txtLength.Text)
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal(1.5, Section(cDoc.FindByName("Assembly1").Children.Last(), "_HEA100").Size(2), 6)
+    End Sub
+
+    <Fact>
+    Public Sub WithNothingAheadTheLengthButtonKeepsTheLength()
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", "HEA")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", "HEA100")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", "0.5")
+        Dim cDoc As HostDoc = OpenScene(Slab(3, "Floor", -1))
+
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        dlg.btnCalcLen.PerformClick()
+
+        Assert.Equal("0.5", dlg.txtLength.Text)
+        dlg.btnCancel.PerformClick()
+    End Sub
+
+    ''' <summary>A 2 m tube on the plate (its end cut as given), then a drop with the saved defaults near its top end.</summary>
+    Private Shared Function DropNearTheEnd(ByVal cDoc As HostDoc, ByVal dEndCut As Double, ByRef cPlacement As SelreZo.Placement) As HostShape
+        Dim cOld As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2")
         Dim cOldSteel As New SelreZo.SelreZo(CObj(cOld))
-        cOldSteel.EndTaperAngle = 30
+        cOldSteel.EndTaperAngle = dEndCut
         cOldSteel.EndTaperOrientation = 1
         cOldSteel.UpdatePart(cOld)
-        Dim objAssembly As Object = HostHook.Drop(cDoc).Page.shape.ChildShapes.Item(1)
-        Dim cPlacement As New SelreZo.Placement
-        For Each kv In New Dictionary(Of String, Object) From {{"m_objTPartOverDrop", objAssembly.ChildShapes.Item(2)}, {"m_objShapeParent", cDoc.FindByName("Assembly1")},
-                {"m_objPage", cDoc}, {"m_bAttachedToEnd", True}, {"m_iIdxOverDropAttachPoint", 1}, {"m_iIdxLandingAttachPoint", 0}}
-            GetType(SelreZo.Placement).GetField(kv.Key, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cPlacement, kv.Value)
-        Next
+        cPlacement = New SelreZo.Placement
+        cPlacement.CreateCustomSteel(HostHook.Drop(cDoc, cOld.Name, point:={0, 0, 1.98}, normal:={0, 0, 1}))
+        Return cOld
+    End Function
 
-        GetType(SelreZo.Placement).GetMethod("CreateComponentUsingDefaultSettings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cPlacement, Nothing)
+    <Fact>
+    Public Sub ADropNearTheEndOfASteelContinuesItFromItsEndConnector()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cPlacement As SelreZo.Placement = Nothing
+
+        Dim cOld As HostShape = DropNearTheEnd(cDoc, 0, cPlacement)
 
         Dim cNew As HostShape = cDoc.FindByName("Assembly1").Children.Last()
         Assert.NotSame(cOld, cNew)
-        Assert.Equal("RHS60x40x4", Prop(cNew, "Measure"))
-        Assert.Equal("30", Prop(cNew, "Start cut angle"))
-        Assert.Equal("0", Prop(cNew, "End cut angle"))
         Assert.Equal("IPROSteels_N", cPlacement.OverDropAttachPointName)
-        Assert.Equal(cOld.GlobalMatrix(14) + 1, cNew.GlobalMatrix(14), 6)
+        Assert.Equal({-0.03, -0.02, 2.01, 0.03, 0.02, 4.01}, cNew.BoundingBox().Select(Function(d) Math.Round(d, 6)))
+    End Sub
+
+    <Fact>
+    Public Sub ADropAtAMitredEndTurnsTheNewSteelByTwiceTheCutWithTheCutsSwapped()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cPlacement As SelreZo.Placement = Nothing
+
+        Call DropNearTheEnd(cDoc, 45, cPlacement)
+
+        Dim cNew As HostShape = cDoc.FindByName("Assembly1").Children.Last()
+        Assert.Equal("45", Prop(cNew, "Start cut angle"))
+        Assert.Equal("0", Prop(cNew, "End cut angle"))
+        ' its axis (the third row of its rotation) lies across the old one's: a right angle
+        Assert.Equal({0.0, -1.0, 0.0}, cNew.GlobalMatrix.Skip(8).Take(3).Select(Function(d) Math.Round(d, 6)))
     End Sub
 
     <Fact>

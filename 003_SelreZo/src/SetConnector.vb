@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Places a new steel against the steel it was dropped on: the new part's landing connector
-''' (Placement.LandingAttachPointIndex) is brought onto the dropped-on steel's connector
-''' (Placement.OverDropAttachPointIndex), and the two connector names are kept in the Placement
+''' (Placement.LandingAttachPointIndex) is brought face to face onto the dropped-on steel's
+''' connector (Placement.OverDropAttachPointIndex), and the two connector names are kept in the Placement
 ''' so that the dialog's Top buttons can step to the next ones.
 ''' </summary>
 Module SetConnector
@@ -15,12 +15,17 @@ Module SetConnector
             cPlacement.OverDropAttachPointName = cIZOver.GetConnectorNameByIndex(cPlacement.OverDropAttachPointIndex)
             cPlacement.LandingAttachPointName = cIZNew.GetConnectorNameByIndex(cPlacement.LandingAttachPointIndex)
 
-            ' Connector transforms are in millimetres in the part's frame: landing^-1 * over * part
+            ' Connector transforms are in millimetres in the part's frame. The two connectors meet
+            ' face to face (a steel's end connectors point out of it, the start one turned half a
+            ' turn about X): landing^-1 * half turn about X * over * part
             Dim mLanding As ICAOCommon.ICMatrix4d = GetConnectorMatrix(cIZNew, cPlacement.LandingAttachPointIndex)
             Dim mOver As ICAOCommon.ICMatrix4d = GetConnectorMatrix(cIZOver, cPlacement.OverDropAttachPointIndex)
             Dim cOverShape As New ICAOCommon.ICShape
             cOverShape.Shape = objOverDropShape
+            Dim mFaceToFace As New ICAOCommon.ICMatrix4d
+            mFaceToFace.SetRotation(1, 180)
             mLanding.Invert()
+            mLanding.MultiplySelfByMatrix(mFaceToFace)
             mLanding.MultiplySelfByMatrix(mOver)
             mLanding.MultiplySelfByMatrix(cOverShape.PositionTransform)
 

@@ -10,7 +10,7 @@ Public Module Geometry
         Public Property Distance As Double
     End Class
 
-    ''' <summary>The elements with a sizebox whose boxes the ray (a cylinder of the radius) meets, nearest first.</summary>
+    ''' <summary>The elements with a body (a sizebox, or a part's shapes) whose boxes the ray (a cylinder of the radius) meets, nearest first.</summary>
     Public Function RayTest(doc As HostDoc, p() As Double, d() As Double, Optional radius As Double = 0, Optional ignore As HostShape = Nothing) As List(Of RayHit)
         Dim hits As New List(Of RayHit)
         d = MathUtil.Normalize(d)
@@ -18,10 +18,11 @@ Public Module Geometry
             If e.Suppressed OrElse e.Hidden OrElse e Is ignore Then Continue For
             ' Bodies are hit: a shape inside a part is part of the part's body.
             If e.OwnerPart IsNot Nothing AndAlso e.OwnerPart IsNot e Then Continue For
-            Dim sz() As Double = e.Size
-            If sz(0) <= 0 AndAlso sz(1) <= 0 AndAlso sz(2) <= 0 Then Continue For
-            ' A sizebox is the body; the shapes inside (holes) do not widen it.
+            ' A sizebox is the body; the shapes inside (holes) do not widen it. A part without a
+            ' sizebox of its own is the body of its shapes, and the part is what is hit.
             Dim b() As Double = e.BoundingBox(False)
+            If b Is Nothing AndAlso e.IsPart Then b = e.BoundingBox()
+            If b Is Nothing Then Continue For
             Dim tMin As Double = Double.MinValue, tMax As Double = Double.MaxValue, axis As Integer = -1, sign As Double = 0
             Dim miss As Boolean = False
             For k As Integer = 0 To 2

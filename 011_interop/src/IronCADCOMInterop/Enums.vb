@@ -415,6 +415,8 @@ Namespace IronCADCOMInterop
 		eShapeType_Assembly = 1
 		eShapeTypeAssembly = 1
 		eyeAssembly = 1
+		' 003 walks into a chain as 018 walks into a group (the same tree search)
+		eyeChain = 1
 		EyeAssemblyShape = 1
 		eyeShapeAssembly = 1
 		eyeShapeTypeAssembly = 1
@@ -457,6 +459,8 @@ Namespace IronCADCOMInterop
 		Solid = 8
 		eShape = 9
 		eyeShape = 9
+		' an IntelliShape, whose sizebox 003's steel snap reads
+		eyeShapeSizebox = 9
 		eyeShapeComponent = 9
 		eyeHoleShape = 10
 		eyeShapeTypeRawHole = 10
@@ -470,7 +474,6 @@ Namespace IronCADCOMInterop
 		eVIShape = 17
 		eVoidIShape = 18
 		Eye_Reference = 20
-		eyeChain = 21
 		eyeCOMPONENTS = 22
 		EyeCylinderShape = 23
 		EyeHollowsShape = 24
@@ -480,7 +483,6 @@ Namespace IronCADCOMInterop
 		eyeShapeBowl = 28
 		eyeShapeComponentHollow = 29
 		eyeShapeCopy = 30
-		eyeShapeSizebox = 31
 		eyeShapeWert = 32
 		eyeSHELL = 33
 		eyeSurfaceShape = 34
