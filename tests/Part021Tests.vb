@@ -100,6 +100,129 @@ Public Class Part021Tests
         Assert.Equal("ISO 4014-M8x50-8.8", cBolt.BOMPartNumber)
         Assert.Equal("Hexagon head bolt ISO 4014 M8x50 8.8", cBolt.BOMDescription)
         Assert.Equal("Zinc plated", Prop(cBolt, "Finish"))
+        Assert.Equal(7850, cBolt.Density, 3)
+    End Sub
+
+
+    <Theory>
+    <InlineData(1, "ISO 4762", "M6", "20", "ISO 4762-M6x20-8.8", "Socket head cap screw ISO 4762 M6x20 8.8")>
+    <InlineData(2, "ISO 4026", "M8", "10", "ISO 4026-M8x10-8.8", "Set screw ISO 4026 M8x10 8.8")>
+    <InlineData(3, "ISO 7089", "M10", Nothing, "ISO 7089-M10-8.8", "Plain washer ISO 7089 M10 8.8")>
+    <InlineData(4, "ISO 4032", "M12", Nothing, "ISO 4032-M12-8.8", "Hexagon nut ISO 4032 M12 8.8")>
+    Public Sub EachFamilysTabBuildsItsOwnFastenerFromItsTable(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
+                                                              ByVal strLength As String, ByVal strPN As String, ByVal strDescr As String)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, strSize)
+        If strLength IsNot Nothing Then Pick(dlg.ComboLength, strLength)
+
+        dlg.btnApply.PerformClick()
+
+        Dim cPart As HostShape = Built(cDoc).Single()
+        Assert.Equal(strPN, cPart.BOMPartNumber)
+        Assert.Equal(strDescr, cPart.BOMDescription)
+        Assert.Equal(strPN, dlg.txtPN.Text)
+    End Sub
+
+
+    '''<summary>The dialog the last double-click opened (behind its licence check).</summary>
+    Private Shared Function Editor() As Fasteners.dlgFasteners
+        Return Application.OpenForms.OfType(Of Fasteners.dlgFasteners)().Last()
+    End Function
+
+    <Fact>
+    Public Sub ADoubleClickedBoltShowsItsDataAndTakesAnotherSizeOnOk()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        Pick(dlg.ComboNormative, "ISO 4014")
+        Pick(dlg.ComboMeasure, "M8")
+        Pick(dlg.ComboLength, "50")
+        dlg.btnOk.PerformClick()
+        Dim cBolt As HostShape = Built(cDoc).Single()
+
+        Call New Fasteners.Bolt().OpenEditor(cBolt, True)
+        Dim dlgEdit As Fasteners.dlgFasteners = Editor()
+        Assert.Equal("ISO 4014", dlgEdit.ComboNormative.Text)
+        Assert.Equal("M8", dlgEdit.ComboMeasure.Text)
+        Assert.Equal("50", dlgEdit.ComboLength.Text)
+        Pick(dlgEdit.ComboMeasure, "M10")
+        Pick(dlgEdit.ComboLength, "80")
+        dlgEdit.btnOk.PerformClick()
+
+        Assert.Same(cBolt, Built(cDoc).Single())
+        Assert.Equal("ISO 4014-M10x80-8.8", cBolt.BOMPartNumber)
+        Assert.Equal("M10", Prop(cBolt, "CUSTOM MEASURE"))
+    End Sub
+
+
+    <Theory>
+    <InlineData(1, "ISO 4762", "M6", "20", "M8", "ISO 4762-M8x20-8.8")>
+    <InlineData(2, "ISO 4026", "M8", "10", "M10", "ISO 4026-M10x10-8.8")>
+    <InlineData(3, "ISO 7089", "M10", Nothing, "M12", "ISO 7089-M12-8.8")>
+    <InlineData(4, "ISO 4032", "M12", Nothing, "M8", "ISO 4032-M8-8.8")>
+    Public Sub EachFamilysDoubleClickEditsItsOwnFastener(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
+                                                         ByVal strLength As String, ByVal strNewSize As String, ByVal strPN As String)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, strSize)
+        If strLength IsNot Nothing Then Pick(dlg.ComboLength, strLength)
+        dlg.btnOk.PerformClick()
+        Dim cPart As HostShape = Built(cDoc).Single()
+
+        Select Case iTab
+            Case 1 : Call New Fasteners.Screw().OpenEditor(cPart, True)
+            Case 2 : Call New Fasteners.ScrewNoHead().OpenEditor(cPart, True)
+            Case 3 : Call New Fasteners.Washer().OpenEditor(cPart, True)
+            Case 4 : Call New Fasteners.Nut().OpenEditor(cPart, True)
+        End Select
+        Dim dlgEdit As Fasteners.dlgFasteners = Editor()
+        Assert.Equal(iTab, dlgEdit.TabTypes.SelectedTab.Index)
+        Assert.Equal(strNorm, dlgEdit.ComboNormative.Text)
+        Assert.Equal(strSize, dlgEdit.ComboMeasure.Text)
+        Pick(dlgEdit.ComboMeasure, strNewSize)
+        If strLength IsNot Nothing Then Pick(dlgEdit.ComboLength, strLength)
+        dlgEdit.btnOk.PerformClick()
+
+        Assert.Same(cPart, Built(cDoc).Single())
+        Assert.Equal(strPN, cPart.BOMPartNumber)
+    End Sub
+
+
+    '''<summary>A bolt dropped and applied from the dialog (ISO 4014, size and length given).</summary>
+    Private Shared Function DropBolt(ByVal cDoc As HostDoc, ByVal strSize As String, ByVal strLength As String) As HostShape
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        Pick(dlg.ComboNormative, "ISO 4014")
+        Pick(dlg.ComboMeasure, strSize)
+        Pick(dlg.ComboLength, strLength)
+        dlg.btnOk.PerformClick()
+        Return Built(cDoc).Single()
+    End Function
+
+    '''<summary>The part parameters IPROCode (size number) and IPROLen (length), as a user sets them.</summary>
+    Private Shared Sub SetSizeParameters(ByVal cShape As HostShape, ByVal dCode As Double, ByVal dLen As Double)
+        If cShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.triParameters).Count = 0 Then
+            cShape.AddComponent(IronCADCOMInterop.EyeShapeComponentTypes.triParameters)
+        End If
+        cShape.Params.Clear()
+        cShape.Params.Add(New HostParam With {.Handle = 1, .Name = "IPROCode", .Value = dCode})
+        cShape.Params.Add(New HostParam With {.Handle = 2, .Name = "IPROLen", .Value = dLen})
+    End Sub
+
+    <Fact>
+    Public Sub TheHostsRegenerateRebuildsABoltToTheSizeAndLengthOfItsParameters()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = DropBolt(cDoc, "M8", "50")
+        SetSizeParameters(cBolt, 10, 80)
+
+        Program.Regenerate(cBolt)
+
+        Assert.Equal("ISO 4014-M10x80-8.8", cBolt.BOMPartNumber)
+        Assert.Equal("80", Prop(cBolt, "CUSTOM LENGTH"))
+        Assert.Equal("M10", Prop(cBolt, "CUSTOM MEASURE"))
     End Sub
 
 End Class

@@ -78,6 +78,15 @@ Partial Public Class Bolt
                 End If
             End If
 
+            OpenEditor(objPart, li_Ret)
+        End Sub
+
+        ''' <summary>
+        ''' The double-click's work after the licence check: the fastener's data read back from the
+        ''' shape and dlgFasteners opened on it (LicenseExpired when the check failed).
+        ''' </summary>
+        Friend Sub OpenEditor(ByVal objPart As Object, ByVal li_Ret As Boolean)
+            Dim oApp As Object
             m_objShapePart = objPart
             ' If the stored data or BOM information cannot be read, the method returns without
             ' showing the dialog.

@@ -506,6 +506,15 @@ ProgId("Fasteners.Nut")> Public Class Nut
             End If
         End If
 
+        OpenEditor(objPart, bIsLicensed)
+    End Sub
+
+    ''' <summary>
+    ''' The double-click's work after the licence check: the fastener's data read back from the
+    ''' shape and dlgFasteners opened on it (LicenseExpired when the check failed).
+    ''' </summary>
+    Friend Sub OpenEditor(ByVal objPart As Object, ByVal bIsLicensed As Boolean)
+        Dim objCIcApp As Object
         ' The license result never blocks the dialog. It is only passed on as LicenseExpired.
         m_objShapePart = objPart
         If GetData(objPart) Then

@@ -579,6 +579,15 @@ Partial Public Class Screw
             End If
         End If
 
+        OpenEditor(objPart, bValidLicense)
+    End Sub
+
+    ''' <summary>
+    ''' The double-click's work after the licence check: the fastener's data read back from the
+    ''' shape and dlgFasteners opened on it (LicenseExpired when the check failed).
+    ''' </summary>
+    Friend Sub OpenEditor(ByVal objPart As Object, ByVal bValidLicense As Boolean)
+        Dim objApp As Object
         m_objShapePart = objPart
         If GetData(objPart) Then
             LoadData()

@@ -540,6 +540,18 @@ Public Class ScrewNoHead
             End If
         End If
 
+        OpenEditor(objPart, bLicensed)
+    End Sub
+
+    ''' <summary>
+    ''' The double-click's work after the licence check: the fastener's data read back from the
+    ''' shape and dlgFasteners opened on it (LicenseExpired when the check failed).
+    ''' </summary>
+    Friend Sub OpenEditor(ByVal objPart As Object, ByVal bLicensed As Boolean)
+        Dim dlgFastener As dlgFasteners
+        Dim wndIC As Win32HWNDWrapper
+        Dim i As Integer
+        Dim oApp As Object
         Me.m_objShapePart = objPart
 
 

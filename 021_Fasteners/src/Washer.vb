@@ -402,6 +402,15 @@ Imports IronCADCOMInterop
             End If
         End If
 
+        OpenEditor(objPart, bIsValidLicense)
+    End Sub
+
+    ''' <summary>
+    ''' The double-click's work after the licence check: the fastener's data read back from the
+    ''' shape and dlgFasteners opened on it (LicenseExpired when the check failed).
+    ''' </summary>
+    Friend Sub OpenEditor(ByVal objPart As Object, ByVal bIsValidLicense As Boolean)
+        Dim application As Object
         m_objShapePart = objPart
         ' GetData must run first, because LoadData and GetBOMInformation depend on the fields it
         ' sets.
@@ -422,9 +431,9 @@ Imports IronCADCOMInterop
                 dlgOD.OnEdit = True
                 dlgOD.ComponentToEdit = Me
                 dlgOD.PartToEdit = objPart
+                dlgOD.LicenseExpired = Not bIsValidLicense
 
                 dlgOD.Show(winWrapper)
-                dlgOD.LicenseExpired = Not bIsValidLicense
             End If
         End If
     End Sub

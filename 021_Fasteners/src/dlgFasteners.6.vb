@@ -202,6 +202,10 @@ Partial Public Class dlgFasteners
         cComp.FileMaterial = cNorm.FileMat
         cComp.Code = ComboMeasure.Text
         cComp.Material = ComboMaterial.Text
+        ' The material's density (kg/dm3) and texture, from the normative's material file.
+        Dim strTexture As String = ""
+        cComp.Density = DataUtils.GetMaterialDensity(Utils.GetMaterialFolder() & cNorm.FileMat, ComboMaterial.Text, strTexture)
+        cComp.Texture = strTexture
         If m_iIDFamily <= 2 Then
             If txtLength.Visible Then
                 ' The bar's length is not in its table row: it goes to the shape as typed, in the
