@@ -109,12 +109,16 @@ Public Class Part025Tests
         Dim dlg As MelneTo.dlgSelectComponent = OpenForm(Of MelneTo.dlgSelectComponent)()
         Assert.Equal("20", dlg.ComboKey.SelectedItem)
         dlg.ComboKey.SelectedItem = "25"
+        ' A custom property typed into the dialog's custom grid.
+        dlg.GridCustom.Rows(24).Cells(0).Value = "Supplier"
+        dlg.GridCustom.Rows(24).Cells(1).Value = "ACME"
         dlg.btnOK.PerformClick()
 
         Assert.Equal(33.7, Param(cPipe, "D"), 6)
         Assert.Equal(3.2, Param(cPipe, "S"), 6)
         Assert.Equal("TUBE-33.7x3.2", cPipe.BOMPartNumber)
         Assert.Equal("TUBE-33.7x3.2", cPipe.Name)
+        Assert.Equal("ACME", Prop(cPipe, "Supplier"))
         Assert.Contains(cPipe, cDoc.AllElements())
     End Sub
 
@@ -318,6 +322,17 @@ Public Class Part025Tests
         Assert.Equal("1234.6", CStr(cRow.Cells(1).Value))
         Assert.Equal(1, CInt(cPipe.FindComponent(34).FindVariable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableLongValue, 7).Value))
         dlg.btnCancel.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TheRowsColourPaintsTheSurfacesOfASolidShape()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe", "<component type=""2"" /><element id=""7"" kind=""shape"" type=""34"" name=""Skin"" />").Replace("kind=""part"" name=""Pipe""", "kind=""shape"" type=""8"" name=""Pipe"""))
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+
+        DropPipe(cDoc, cPipe)
+
+        Assert.Equal(26.9, Param(cPipe, "D"), 6)
+        Assert.Equal(RGB(128, 128, 128), cDoc.FindByName("Skin").Finish.SurfaceColor)
     End Sub
 
 End Class

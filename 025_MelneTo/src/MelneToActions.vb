@@ -1683,9 +1683,10 @@ Public Class MelneToActions
                                    ByVal iRowfound As Integer)
 
         With cGridParam
-            ' Adds one row fewer than there are data columns, for example 7 rows for 8 columns.
-            ' Rows that stay unfilled have empty names and are skipped by ApplyParameterUsingGrid.
-            .Rows.Add(cGridData.Columns.Count - 1)
+            ' One row per data column (the grid's own new-row line keeps no value, so the last
+            ' column, often RGB, needs a row of its own). Rows that stay unfilled have empty names
+            ' and are skipped by ApplyParameterUsingGrid.
+            .Rows.Add(cGridData.Columns.Count)
             If iRowfound >= 0 Then
                 Dim lRowindex As Integer = 0
                 For i As Integer = 0 To cGridData.Columns.Count - 1
