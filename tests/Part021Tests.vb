@@ -225,4 +225,38 @@ Public Class Part021Tests
         Assert.Equal("M10", Prop(cBolt, "CUSTOM MEASURE"))
     End Sub
 
+
+    <Fact>
+    Public Sub ADrawingReadsTheThreadOfABoltAndOfASetScrewInSceneUnits()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = DropBolt(cDoc, "M8", "50")
+        Dim dIn, dOut, dTaper, dLen, dOff, vx, vy, vz As Double
+        Dim bHole, bTaperProj As Boolean
+
+        Dim cThread As New Fasteners.Bolt()
+        Assert.True(cThread.IC2DProjectedThreads_GetProjectedThreadInformation(cBolt, dIn, dOut, dTaper, dLen, dOff, vx, vy, vz, bHole, bTaperProj))
+        Assert.Equal(0.008, dOut, 9)
+        Assert.Equal(0.00675, dIn, 9)
+        ' The thread runs b = 22 from the tip of the 50 mm shank.
+        Assert.Equal(0.028, dLen, 9)
+        Assert.Equal(-1, vz)
+        Assert.False(bHole)
+        Assert.Equal(1, cThread.IC2DProjectedThreads_ProjectionFlags)
+
+        ' A set screw ISO 4026 M8x10: threaded between its chamfers (0.625 at the top, 1.25 at the point).
+        Dim cDoc2 As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc2)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(2)
+        Pick(dlg.ComboNormative, "ISO 4026")
+        Pick(dlg.ComboMeasure, "M8")
+        Pick(dlg.ComboLength, "10")
+        dlg.btnOk.PerformClick()
+        Dim cND As New Fasteners.ScrewNoHead()
+        Assert.True(cND.IC2DProjectedThreads_GetProjectedThreadInformation(Built(cDoc2).Single(), dIn, dOut, dTaper, dLen, dOff, vx, vy, vz, bHole, bTaperProj))
+        Assert.Equal(0.008, dOut, 9)
+        Assert.Equal(0.01 - 0.000625 - 0.00125, dLen, 9)
+        Assert.Equal(0.000625, dOff, 9)
+        Assert.False(bTaperProj)
+    End Sub
+
 End Class

@@ -34,6 +34,8 @@ Partial Public Class Bolt
         m_strPNPrefix = objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triName, 47).Value
         m_iPartNameMode = objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 48).Value
         m_iUnit = objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 50).Value
+        ' As ScrewNoHead's GetData: a bolt read back is shown in the 2D views as its own thread.
+        m_lDwgTransferFlags = 1
         Return True
     End Function
 End Class

@@ -613,9 +613,9 @@ Partial Public Class Bolt
     Private Function GetValueInSystemUnits(ByVal Value As Double) As Double
         Dim cU As New ICAOCommon.UnitUtils
 
-        ' Stored sizes are in millimetres and are converted into the page's system units. This
-        ' requires m_objShapePart to be set.
-        GetValueInSystemUnits = cU.ConvertUnits(m_objShapePart.Page, Value, ICAOCommon.UnitUtils.ICUnit.iMillimeters, _
+        ' Stored sizes are in scene units (metres, as CreateComponent converts the table's rows) and
+        ' are converted into the page's system units. This requires m_objShapePart to be set.
+        GetValueInSystemUnits = cU.ConvertUnits(m_objShapePart.Page, Value, ICAOCommon.UnitUtils.ICUnit.ic_Meter, _
         ICAOCommon.UnitUtils.ICUnit.iUnited)
         cU = Nothing
     End Function

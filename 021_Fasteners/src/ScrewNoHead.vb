@@ -329,7 +329,7 @@ Public Class ScrewNoHead
 
         OuterDiameter = GetValueInSystemUnits(m_dblD)
         ' The inner diameter is the major diameter minus one pitch, so M10 x 1.5 draws 10 and 8.5.
-        ' Both values pass through GetValueInSystemUnits, which treats its input as millimeters
+        ' Both values pass through GetValueInSystemUnits, which takes them in scene units
         ' whatever m_iUnit holds.
         InnerDiameter = GetValueInSystemUnits(m_dblD - m_dblP)
 
@@ -466,9 +466,9 @@ Public Class ScrewNoHead
     Private Function GetValueInSystemUnits(ByVal Value As Double) As Double
         Dim objUnitUtils As ICAOCommon.UnitUtils
         objUnitUtils = New ICAOCommon.UnitUtils
-        ' The source unit is always IUnMillimeters, and the page comes from m_objShapePart. This
-        ' needs a shape to be assigned first.
-        GetValueInSystemUnits = objUnitUtils.ConvertUnits(m_objShapePart.Page, Value, ICUnit.IUnMillimeters, ICUnit.IUnSysUnits)
+        ' The source unit is the scene's (metres, as CreateComponent converts the table's rows), and
+        ' the page comes from m_objShapePart. This needs a shape to be assigned first.
+        GetValueInSystemUnits = objUnitUtils.ConvertUnits(m_objShapePart.Page, Value, ICUnit.ic_Meter, ICUnit.IUnSysUnits)
         objUnitUtils = Nothing
     End Function
     '********************************************************************************************************
@@ -1420,7 +1420,8 @@ Public Class ScrewNoHead
     ' funzione che verifica quale componente devo creare e su quale layer va.
     ' è la funzione che invoca le chiamate alla libreria che crea i pezzi.
     Private Sub CreateComponent(ByVal strValues() As String, ByVal bUpdateGeometry As Boolean)
-        ' Column indexes differ per family. Hex types read the chamfer from column 8 and the
+        ' Column indexes differ per family. Hex types read the chamfer angle (degrees, kept as
+        ' read: CreaGamboViteNT and the 2D thread take degrees) from column 8 and the
         ' socket from 5 and 7. Slotted types read the chamfer from 7 and the slot from 4 and 5.
         ' All read D, L, Dp and the pitch from 1, 2, 3 and 6. Studs use their own layout.
         Select Case m_iScrewType
@@ -1428,7 +1429,7 @@ Public Class ScrewNoHead
                 ' With bUpdateGeometry False (LoadData), only the fields are refreshed from the
                 ' table row and no shapes are created.
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(8))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
                 ' Every type except the slotted conical one uses a fixed 90 degree lower chamfer.
                 Me.m_dblSmDown = 90
@@ -1451,7 +1452,7 @@ Public Class ScrewNoHead
                 End If
             Case ScrewTypes.ST_ESAGONALE_CILINDRICA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(8))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
@@ -1482,7 +1483,7 @@ Public Class ScrewNoHead
 
             Case ScrewTypes.ST_ESAGONALE_CONICA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(8))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
@@ -1503,7 +1504,7 @@ Public Class ScrewNoHead
                 End If
             Case ScrewTypes.ST_ESAGONALE_COPPA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(8))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
@@ -1530,7 +1531,7 @@ Public Class ScrewNoHead
                 End If
             Case ScrewTypes.ST_INTAGLIO_PIANA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(7))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
@@ -1551,7 +1552,7 @@ Public Class ScrewNoHead
                 End If
             Case ScrewTypes.ST_INTAGLIO_CILINDRICA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(7))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
@@ -1577,10 +1578,10 @@ Public Class ScrewNoHead
 
             Case ScrewTypes.ST_INTAGLIO_CONICA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(7))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
-                Me.m_dblSmDown = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), Me.m_iUnit)
+                Me.m_dblSmDown = Val(strValues(7))
                 Me.m_dblL = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(2)), Me.m_iUnit)
 
                 Me.m_dblLInt = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), Me.m_iUnit)
@@ -1598,7 +1599,7 @@ Public Class ScrewNoHead
                 End If
             Case ScrewTypes.ST_INTAGLIO_COPPA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
-                Me.m_dblSmUp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), Me.m_iUnit)
+                Me.m_dblSmUp = Val(strValues(7))
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
