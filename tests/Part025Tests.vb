@@ -197,18 +197,20 @@ Public Class Part025Tests
 
     <Fact>
     Public Sub TheHostsRegenerateMovesTheSizeboxWritesThePropertiesAndRenamesAfterTheSchema()
-        Dim cDoc As HostDoc = OpenScene(MetrePipeXml(2, "Pipe").Replace("name=""L"" value=""3"" type=""1""", "name=""L"" value=""3"" type=""1"" expression=""sizebox\length"""), "m")
+        ' The length drives the sizebox (millimetres in the scene, metres in the sizebox).
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""L"" value=""1000"" type=""1""", "name=""L"" value=""3000"" type=""1"" expression=""sizebox\length"""))
         Dim cPipe As HostShape = cDoc.FindByName("Pipe")
         DropPipe(cDoc, cPipe)
         Assert.Equal(3, cPipe.Size(0), 9)
-        cPipe.Params.Single(Function(p) p.Name = "L").Value = 4.0
+        cPipe.Params.Single(Function(p) p.Name = "L").Value = 4000.4
         cPipe.BOMPartNumber = "typed"
 
         Program.Regenerate(cPipe)
 
+        ' Rounded to the pipe's length decimals (none).
         Assert.Equal(4, cPipe.Size(0), 9)
-        Assert.Equal("4", Prop(cPipe, "L"))
-        Assert.Equal("0.003", Prop(cPipe, "S"))
+        Assert.Equal("4000.4", Prop(cPipe, "L"))
+        Assert.Equal("2.6", Prop(cPipe, "S"))
         Assert.Equal(CInt(IronCADCOMInterop.EyeEventActions.eyeUseDelegate), CInt(cPipe.FindComponent(25).FindVariable(IronCADCOMInterop.EyeBehaviorComponentVariables.eyePostUpdateAction).Value))
         ' PostUpdate: the automatic part number comes back from the schema and names the pipe.
         Assert.Equal("TUBE-26.9x2.6", cPipe.BOMPartNumber)
