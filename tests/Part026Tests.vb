@@ -7,7 +7,7 @@ Imports Xunit
 ''' 026 O-rings: an O-ring dropped on a circular edge is sized from the shipped table
 ''' (DataFiles/Norme/UNI/ORings/ISO3601.dat) and built as a part with its BOM data. The licence
 ''' check of the drop refuses (the stand-in), so the run starts right behind it
-''' (Placement.CreateOring).
+''' (Placement.CreateSeeger, 010's, linked).
 ''' </summary>
 Public Class Part026Tests
     Implements IDisposable
@@ -50,7 +50,7 @@ Public Class Part026Tests
     <Fact>
     Public Sub AnORingDroppedOnTheShaftRimIsSizedFromTheTableAndBuiltWithItsBOMData()
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
-        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
         Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
         Assert.Equal("1.8", dlg.ComboDiamTorus.SelectedItem)
@@ -72,7 +72,7 @@ Public Class Part026Tests
     <Fact>
     Public Sub DoubleClickingAnORingEditsItsSizeInPlace()
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
-        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
         Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
 
@@ -91,7 +91,7 @@ Public Class Part026Tests
     <Fact>
     Public Sub ApplyWithNothingChangedLeavesTheORingAsItIs()
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
-        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
         Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
 
@@ -105,7 +105,7 @@ Public Class Part026Tests
     <Fact>
     Public Sub CancelBeforeApplyDeletesThePreviewORing()
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
-        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Assert.Single(cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)))
 
         Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnCancel.PerformClick()
@@ -123,7 +123,7 @@ Public Class Part026Tests
             "<face id=""23"" name=""Mantle"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.08"" normal=""0,0,1"" /></element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
-        Call New Orings.Placement().CreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
         dlg.ComboHollowMode.SelectedIndex = 1
         dlg.btnApply.PerformClick()

@@ -4,9 +4,6 @@ Imports IronCADCOMInterop.EyeShapeTypes
 Imports IronCADCOMInterop.EyeHitElementTypes
 Imports IronCADCOMInterop.EyeGeometryTypes
 
-<Guid("85317382-CC1F-11D4-8595-00E08110F9CF"), _
-ClassInterface(ClassInterfaceType.None), _
-ProgIdAttribute("Ixtavan.Placement")> _
 Public Class Placement
 
 
