@@ -1200,9 +1200,9 @@ Public Class HoleCSink
         Dim dblDInc As Double
         Dim dblLLAvor As Double
 
-        For lngI = 1 To objSolid.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeScalarComponent).Count
+        For lngI = 1 To objSolid.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentTypeSegment).Count
 
-            objScalarInterface = objSolid.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeScalarComponent).Item(lngI)
+            objScalarInterface = objSolid.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentTypeSegment).Item(lngI)
             ' In VB, And binds tighter than Or. The loop therefore stops at the first scalar that
             ' is not a label, default label or note, or at any scalar with more than 6 curves. If
             ' none qualifies, the last one is used.

@@ -629,7 +629,8 @@ Module Utils
 
 
         ' Slot 0 is unused; 1..6 hold the unit normals +X, +Y, +Z, -X, -Y, -Z. Normals 1-3 are
-        ' paired with the box minimum corner and 4-6 with the maximum corner.
+        ' paired with the box maximum corner and 4-6 with the minimum corner: each is the outward
+        ' normal of its face, so a hit ahead of the hole that leaves the box passes the test below.
         Dim tabFaces(6) As ICAOCommon.ICVector4d
         Dim l As New ICAOCommon.SceneUtils
         Dim objShape As Object
@@ -740,10 +741,11 @@ Module Utils
 
             ' Cas où le trou a une forme personalisée
             ' On ne conserve que les cylindres
+            ' (Only the bodies that add material are measured: other holes and cuts are passed.)
             On Error Resume Next
             objSolid = objRH.Components(eyeShapeComponentTypes.eyeShapeComponentTypeSolid).Item(1)
             If Not objSolid Is Nothing Then
-                If objSolid.Variable(eyeSolidComponentVariables.eyeSolidComponentOperationType).value = eyeShapeOperationTypes.eyeShapeOperationTypeAdd Then
+                If objSolid.Variable(eyeSolidComponentVariables.eyeSolidComponentOperationType).value <> eyeShapeOperationTypes.eyeShapeOperationTypeAdd Then
                     Continue For
                 End If
             End If
@@ -776,11 +778,11 @@ Module Utils
                              objICShape.BoundingBox(ICAOCommon.ICShape.ICBoundingBoxIndices.ICBoundingBoxMinZ))
 
             For lDir = 1 To 3
-                tabPoint(lDir) = FindRayPlaneIntersection(vPosShape, vDirShape, vMin, tabFaces(lDir))
+                tabPoint(lDir) = FindRayPlaneIntersection(vPosShape, vDirShape, vMax, tabFaces(lDir))
             Next
 
             For lDir = 4 To 6
-                tabPoint(lDir) = FindRayPlaneIntersection(vPosShape, vDirShape, vMax, tabFaces(lDir))
+                tabPoint(lDir) = FindRayPlaneIntersection(vPosShape, vDirShape, vMin, tabFaces(lDir))
             Next
 
             ' Sentinel larger than any real hit, so the first valid intersection always replaces
@@ -862,13 +864,14 @@ Module Utils
             End If
         Next
 
-        ' Parts flagged as CustomSteel get an extra 0.002 in page units on top of the measured
-        ' distance.
+        ' Parts flagged as CustomSteel get an extra 0.002 (2 mm) on top of the measured distance.
         If isAnIronPROCustomSteel(objShape) Then
             distance = distance + 0.002
         End If
 
-        GetThroughHoleHeight = distance
+        ' The boxes are measured in the model's unit (metres); the callers take the height in page
+        ' units.
+        GetThroughHoleHeight = uUtils.ConvertUnits(objHole.Page, distance, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
     End Function
 
     Private Function FindRayPlaneIntersection(ByRef posRay As ICAOCommon.ICVector4d, ByRef vecRay As ICAOCommon.ICVector4d _

@@ -40,6 +40,9 @@ Public Class UnitUtils
         cadUnitMillimeter = 1
         cmm = 1
         eICData_MM = 1
+        ' 024's counterdrill tags its metric data eICData_INCH and its inch data eICData_THOU
+        ' (its Update converts page units to eICData_MM and on to eICData_INCH)
+        eICData_INCH = 1
         eICMillimeters = 1
         eICUnit_MILLIMETERS = 1
         eICUnitmm = 1
@@ -97,7 +100,6 @@ Public Class UnitUtils
         IC_UNIT_INCHES = 4
         icInches = 4
         icUnitInches = 4
-        eICData_INCH = 4
         eICUnitIn = 4
         eyeInch = 4
         ic_ImperialInches = 4
@@ -111,6 +113,7 @@ Public Class UnitUtils
         kInches = 4
         imperialDistanceUnit = 4
         icDistanceUnit2 = 4
+        eICData_THOU = 4
 
         ' feet
         Feet = 5
@@ -125,7 +128,6 @@ Public Class UnitUtils
         icInches32s = 8
 
         ' thou (a thousandth of an inch)
-        eICData_THOU = 9
         icUnitThou = 9
 
         ' the page (scene, model, document) units of the document

@@ -264,7 +264,6 @@ Namespace IronCADCOMInterop
 		eyeLookComponent = 9
 		eyeSurfaceFinishComponent = 9
 		eTriBall = 10
-		eyeScalarComponent = 13
 		eComponentTypeExtrude = 14
 		eComponentTypeShape = 14
 		eComponentTypeSolid = 14
@@ -288,6 +287,7 @@ Namespace IronCADCOMInterop
 		eyeShapeComponentFeature = 14
 		eyeShapeComponentSolid = 14
 		eyeShapeComponentTypeFromSketchFeature = 14
+		eyeProfileComponent = 14
 		eyeShapeComponentTypesBody = 14
 		eyeShapeComponentTypesExtrude = 14
 		eyeShapeComponentTypeSolid = 14
@@ -316,7 +316,6 @@ Namespace IronCADCOMInterop
 		eyeIProfileSet = 15
 		EyeOutlineShapeComponent = 15
 		eyeProfile = 15
-		eyeProfileComponent = 15
 		EyeProfileEditComponent = 15
 		eyeSketchComponent = 15
 		SC_COMP_SHAPE_PROFILE = 15
@@ -328,6 +327,7 @@ Namespace IronCADCOMInterop
 		eyeShapeComponentTypeParameter = 17
 		Parameters = 17
 		SHCT_Parameters = 17
+		eyeScalarComponent = 17
 		triParameters = 17
 		eyeShapeComponentPlates = 18
 		eyeShapeComponentTypeCADClip = 18
