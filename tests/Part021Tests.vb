@@ -259,4 +259,26 @@ Public Class Part021Tests
         Assert.False(bTaperProj)
     End Sub
 
+
+    <Fact>
+    Public Sub ATriballCopyOfABoltGetsANewIdAndItsMenuEntryDeletesIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = DropBolt(cDoc, "M8", "50")
+        Dim lID As Long = Fasteners.Utils.GetUniqueIDOfComponent(cBolt)
+        cDoc.SelectElements({cBolt})
+
+        cBolt.TriballMove({0.01, 0, 0})
+        Assert.Equal(lID, Fasteners.Utils.GetUniqueIDOfComponent(cBolt))
+        Dim cCopy As HostShape = cBolt.TriballCopy({0.05, 0, 0})
+
+        Assert.Equal(2, Built(cDoc).Count)
+        Assert.Equal(lID, Fasteners.Utils.GetUniqueIDOfComponent(cBolt))
+        Assert.NotEqual(lID, Fasteners.Utils.GetUniqueIDOfComponent(cCopy))
+        Assert.Equal("Assembly1", cBolt.Parent.Name)
+
+        Assert.Contains(cCopy.PopupMenu().Entries, Function(e) e.CommandId = 100)
+        cCopy.MenuCommand("100")
+        Assert.Same(cBolt, Built(cDoc).Single())
+    End Sub
+
 End Class

@@ -190,8 +190,9 @@ Module Utils
 
     'inizializza i valori del box per l'anello esterno
     Public Sub InitializeSizebox(ByVal shape As Object, ByVal lung As Double, ByVal Width As Double, ByVal alt As Double)
-        ' The first UDC component is used and is not added here.
-        With shape.Components(EyeShapeComponentTypes.eUDC).Item(1)
+        ' The first sizebox component is used and is not added here (the variable component, where
+        ' the fasteners keep their data, took these values before: 010's mend).
+        With shape.Components(EyeShapeComponentTypes.eSizeboxComponent).Item(1)
             .Variable(EyeSizeboxComponentVariables.eBoxLength).Value = lung
             .Variable(EyeSizeboxComponentVariables.eBoxWidth).Value = Width 'larghezza
             .Variable(EyeSizeboxComponentVariables.eBoxHeight).Value = alt 'spessore
@@ -1286,13 +1287,18 @@ Module Utils
         Return GetFamilyOfComponent(objShape) = ComponentFamily.WASHER
     End Function
 
-    ' An assembly of fasteners (bolt, washers, nut) is a group whose children share the unique id.
+    ' An assembly of fasteners (bolt, washers, nut) is a group whose children are all fasteners
+    ' sharing one unique id (a user's assembly that holds a fastener among its parts is not one).
     Public Function isAnIronPROAssemblyFastener(ByVal objShape As Object) As Boolean
         Try
-            If objShape.ChildShapes Is Nothing Then Return False
+            If objShape.ChildShapes Is Nothing OrElse objShape.ChildShapes.Count = 0 Then Return False
+            Dim lID As Long = -1
             For Each oChild As Object In objShape.ChildShapes
-                If isAnIronPROFastener(oChild) Then Return True
+                If Not isAnIronPROFastener(oChild) Then Return False
+                If lID <> -1 AndAlso GetUniqueIDOfComponent(oChild) <> lID Then Return False
+                lID = GetUniqueIDOfComponent(oChild)
             Next
+            Return True
         Catch ex As Exception
         End Try
         Return False

@@ -39,7 +39,7 @@ Partial Public Class HostShape
         Doc.Modified = True
     End Sub
 
-    ''' <summary>A TriBall copy shifted by delta: the copy carries the extension objects; Nothing when handled.</summary>
+    ''' <summary>A TriBall copy shifted by delta, then selected: the copy carries the extension objects; Nothing when handled.</summary>
     Public Function TriballCopy(delta() As Double) As HostShape
         Dim handled As Boolean = False
         For Each cb In ExtensionsOf(Of IZEDOTriballCallback)()
@@ -48,6 +48,8 @@ Partial Public Class HostShape
         If handled Then Return Nothing
         Dim c As HostShape = CloneTo(If(Parent, Me))
         c.Shift(delta(0), delta(1), delta(2))
+        ' As in IronCAD, the copy is what is selected afterwards (021's EDO takes it from there).
+        Doc.SelectElements({c})
         Dim post As Boolean = False
         For Each cb In c.ExtensionsOf(Of IZEDOTriballCallback)()
             cb.OnPostTriballCopy(c, post)
