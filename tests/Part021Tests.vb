@@ -281,4 +281,20 @@ Public Class Part021Tests
         Assert.Same(cBolt, Built(cDoc).Single())
     End Sub
 
+
+    <Fact>
+    Public Sub ANutsNewSizeGivenAsANumberIsLookedUpAsItsMetricCode()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(4)
+        Pick(dlg.ComboMeasure, "M12")
+        dlg.btnOk.PerformClick()
+        Dim cNut As Object = Built(cDoc).Single()
+
+        Assert.True(New Fasteners.Nut().ChangeMeasure(cNut, "8"))
+        Assert.Equal("ISO 4032-M8-8.8", CType(cNut, HostShape).BOMPartNumber)
+        Assert.False(New Fasteners.Nut().ChangeMeasure(cNut, "7"))
+        Assert.Equal("ISO 4032-M8-8.8", CType(cNut, HostShape).BOMPartNumber)
+    End Sub
+
 End Class

@@ -951,10 +951,10 @@ ProgId("Fasteners.Nut")> Public Class Nut
 
                 strPath = GetLibraryDataFolder(m_iIDNorma)
                 strIniFile = GetLibraryCompFolder(4)
-                ' With inch units the size key is looked up with an "M" prefix, like the codes
-                ' built in PreUpdate. "1/2" becomes "M1/2", while a key that already starts with
-                ' "M" is kept.
-                If m_iUnit = ICUnit.IC_INCH Then
+                ' With metric units the size key is looked up with an "M" prefix, like the codes
+                ' built in PreUpdate. "8" becomes "M8", while a key that already starts with "M"
+                ' is kept. (Metric rows hold the pitch, inch rows threads per inch, as in Bolt.)
+                If m_iUnit = ICUnit.icUnitMetric Then
                     If Not strNewMeasure.StartsWith("M") Then
                         strNewMeasure = "M" & strNewMeasure
                     End If
@@ -1453,7 +1453,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_dblDExt = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(5)), m_iUnit)
                 m_dblSpess = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit)
 
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1476,7 +1476,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_dblScan1 = m_dblSpess - m_dblLC
                 m_dblDC = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(9)), m_iUnit)
                 m_intCave = Val(strValues(10))
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1516,7 +1516,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 ' to 1.2 times the nominal diameter instead of 0.9.
                 blnConBordo = (Val(strValues(9)) <> 0)
 
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1538,7 +1538,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_dblD = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), m_iUnit)
                 m_dblSpess = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit)
                 m_dblBase = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(5)), m_iUnit)
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1554,7 +1554,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_dblSpess = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit)
                 m_dblBase = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), m_iUnit)
                 m_dblDInt = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(5)), m_iUnit)
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1578,7 +1578,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_hCalInt = Val(strValues(6))
                 m_rCal = Val(strValues(12))
                 m_r1Cal = Val(strValues(13))
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1603,7 +1603,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 ' The inner radius is the total height less the hexagon height and less the column
                 ' 7 value.
                 m_r1Cal = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(9)), m_iUnit) - ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit) - ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), m_iUnit)
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(11)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1626,7 +1626,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_hCal = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(10)), m_iUnit) - ConvertToSceneUnit(m_objShapePart.page, Val(strValues(11)), m_iUnit)
                 m_hCalInt = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(11)), m_iUnit) - ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit)
                 m_rCal = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(13)), m_iUnit)
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(14)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1650,7 +1650,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 Dim dblHole As Double   'Diametro dei fori
                 ' Diameter of the holes around the ring nut.
                 dblHole = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(11)), m_iUnit)
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1671,7 +1671,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 Dim HFlangia As Double
                 DiamFlangia = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), m_iUnit)
                 HFlangia = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), m_iUnit)
-                If m_iUnit = ICUnit.IC_INCH Then
+                If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
@@ -1893,8 +1893,8 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_iPartNameMode = objVariableComponent.Variable(triNumber, 48).Value
                 'Unità
                 m_iUnit = objVariableComponent.Variable(triNumber, 50).Value
-                ' A shape saved without a unit is treated as inch.
-                If m_iUnit = ICUnit.IC_NONE Then m_iUnit = ICUnit.IC_INCH
+                ' A shape saved without a unit is treated as millimetres (as ScrewNoHead does).
+                If m_iUnit = ICUnit.IC_NONE Then m_iUnit = ICUnit.icUnitMetric
 
                 Return True
             End If

@@ -63,5 +63,7 @@ Partial Public Class dlgFasteners
     Private Sub populateComboNormative()
         m_iIDFamily = TabTypes.SelectedTab.Index
         DataUtils.populateComboNormative(Utils.GetLibraryDataFolder(m_iIDNorma) & Utils.GetLibraryINIFile(m_iIDFamily), m_iIDComponent, ComboNormative)
+        ' The first norm of the type is chosen (its sizes and materials follow); Load's settings may choose another.
+        If ComboNormative.Items.Count > 0 Then ComboNormative.SelectedIndex = 0 Else ComboNormative_SelectedIndexChanged(ComboNormative, EventArgs.Empty)
     End Sub
 End Class
