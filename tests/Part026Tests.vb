@@ -76,7 +76,7 @@ Public Class Part026Tests
         Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
         Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
 
-        Call New Orings.Oring().EditOring(cRing, True)
+        Call New Orings.Seeger().EditSeeger(cRing, True)
         Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
         Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
         Assert.Equal("1.8", dlg.ComboDiamTorus.SelectedItem)
@@ -95,7 +95,7 @@ Public Class Part026Tests
         Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
         Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
 
-        Call New Orings.Oring().EditOring(cRing, True)
+        Call New Orings.Seeger().EditSeeger(cRing, True)
         Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
         dlg.btnApply.PerformClick()
 

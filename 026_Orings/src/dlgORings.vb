@@ -38,6 +38,11 @@ Public Class dlgORings
 		Call InitializeComponent()
 	End Sub
 
+	Public WriteOnly Property IDNormativa() As Integer
+		Set(ByVal value As Integer)
+			m_iIDNorma = value
+		End Set
+	End Property
 	Public WriteOnly Property LicenseExpired() As Boolean
 		Set(ByVal value As Boolean)
 			m_bLicenseExpired = value
