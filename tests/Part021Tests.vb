@@ -297,4 +297,24 @@ Public Class Part021Tests
         Assert.Equal("ISO 4032-M8-8.8", CType(cNut, HostShape).BOMPartNumber)
     End Sub
 
+
+    <Fact>
+    Public Sub TheHolesChosenInTheDialogAreKeptWithTheBoltAndComeBackOnEdit()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        Pick(dlg.ComboNormative, "ISO 4014")
+        dlg.OptFirstHole1.Checked = True
+        dlg.OptLastHole2.Checked = True
+        dlg.btnOk.PerformClick()
+        Dim cBolt As HostShape = Built(cDoc).Single()
+
+        Dim cData As New Fasteners.Bolt(CObj(cBolt))
+        Assert.Equal(1, cData.HoleTypeFirst)
+        Assert.Equal(0, cData.HoleTypeMiddle)
+        Assert.Equal(4, cData.HoleTypeLast)
+        Call New Fasteners.Bolt().OpenEditor(cBolt, True)
+        Assert.Equal(1, CInt(Editor().dropBtnHole1.Tag))
+        Assert.Equal(4, CInt(Editor().dropBtnHole3.Tag))
+    End Sub
+
 End Class

@@ -1352,9 +1352,17 @@ Module Utils
         Return dMax
     End Function
 
-    ' The length along the axis: the height of the shape's sizebox.
+    ' The length along the axis: the height of the shank's sizebox (the "Body" shape the geometry
+    ' builds, which Bolt's PreUpdate reads too), else of the shape's own.
     Public Function GetRealLengthOfScrew(ByVal objShape As Object) As Double
-        Return objShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1).Variable(EyeSizeboxComponentVariables.triHeight).Value
+        Try
+            Dim objShapes As Object = objShape.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes
+            For i As Integer = 1 To objShapes.Count
+                If objShapes.Item(i).Name = "Body" Then Return CDbl(objShapes.Item(i).Components(EyeShapeComponentTypes.triSizeBox).Item(1).Variable(EyeSizeboxComponentVariables.triHeight).Value)
+            Next
+        Catch ex As Exception
+        End Try
+        Return Val(objShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1).Variable(EyeSizeboxComponentVariables.triHeight).Value)
     End Function
 
     Public Function GetShapeAnchorZ(ByVal objShape As Object) As Double

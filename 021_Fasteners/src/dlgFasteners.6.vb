@@ -41,6 +41,10 @@ Partial Public Class dlgFasteners
                 If DataUtils.getTollLabels(cCombo, False) Then cCombo.SelectedIndex = 0
             Next
 
+            ToggleHoleAuto1.Checked = Utils.IsHoleElaborationActive()
+            ToggleHoleAuto2.Checked = ToggleHoleAuto1.Checked
+            ToggleHoleAuto3.Checked = ToggleHoleAuto1.Checked
+
             If DataUtils.populateComboNorme(ComboNorma) AndAlso ComboNorma.Items.Count > 0 Then
                 ComboNorma.SelectedIndex = 0
                 If m_bOnEdit Then
@@ -163,7 +167,7 @@ Partial Public Class dlgFasteners
 #Region "Buttons"
 
     Private Sub btnApply_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnApply.Click
-        updateComponent()
+        updateComponent(ToggleHoleAuto1.Checked)
         saveSettings()
     End Sub
 
@@ -181,7 +185,7 @@ Partial Public Class dlgFasteners
     ''' first time (the Placement's parent, position and rotation), the same shape afterwards and
     ''' when editing.
     ''' </summary>
-    Private Sub updateComponent()
+    Private Sub updateComponent(ByVal bUpdateHole As Boolean)
         Dim cNorm As NormativeData = TryCast(ComboNormative.SelectedItem, NormativeData)
         If cNorm Is Nothing OrElse ComboMeasure.Text = "" Then Exit Sub
 
@@ -249,6 +253,15 @@ Partial Public Class dlgFasteners
         End If
         m_cCompToEdit = cComp
         m_cIZElement = CType(cComp.IZElementPart, interop.ICApiIronCAD.IZElement)
+        ' The holes along the axis (bolts and screws: first, middle and last part; headless screws:
+        ' the part they sit in), when drilling is on.
+        If bUpdateHole Then
+            If m_iIDFamily <= 1 Then
+                cComp.updateFastenerHole(False)
+            ElseIf m_iIDFamily = 2 Then
+                cComp.updateHole()
+            End If
+        End If
         txtPN.Text = cComp.PartNumber
         txtDescr.Text = cComp.Description
     End Sub
@@ -265,6 +278,58 @@ Partial Public Class dlgFasteners
         Next
         Return arr
     End Function
+
+#End Region
+
+
+#Region "Holes"
+
+    ' The hole chosen for the first, middle and last part (bolts, screws) and for the headless
+    ' screw: the option's Tag is the HoleType, its picture goes to the drop-down button.
+    Private Sub OptHoles_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _
+            OptFirstHole0.CheckedChanged, OptFirstHole1.CheckedChanged, OptFirstHole2.CheckedChanged, OptFirstHole3.CheckedChanged,
+            OptInterHole0.CheckedChanged, OptInterHole1.CheckedChanged, OptInterHole2.CheckedChanged,
+            OptLastHole0.CheckedChanged, OptLastHole1.CheckedChanged, OptLastHole2.CheckedChanged, OptLastHole3.CheckedChanged,
+            OptHoleScrewND0.CheckedChanged, OptHoleScrewND1.CheckedChanged, OptHoleScrewND2.CheckedChanged
+        Dim thisOption As RadioButton = sender
+        If Not thisOption.Checked Then Exit Sub
+        Dim iType As HoleType = CType(Val(thisOption.Tag), HoleType)
+        If thisOption.Name.StartsWith("OptFirstHole") Then
+            m_iHoleStart = iType
+            dropBtnHole1.CloseUp()
+        ElseIf thisOption.Name.StartsWith("OptInterHole") Then
+            m_iHoleInter = iType
+            dropBtnHole2.CloseUp()
+        ElseIf thisOption.Name.StartsWith("OptLastHole") Then
+            m_iHoleLast = iType
+            dropBtnHole3.CloseUp()
+        Else
+            m_iHoleScrewND = iType
+            dropBtnHoleScrewND.CloseUp()
+        End If
+        UpdateHoleItesDialog()
+    End Sub
+
+    Private Sub ToggleHole1ScrewLen_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleHole1ScrewLen.CheckedChanged
+        m_bHoleLenAsScrew = ToggleHole1ScrewLen.Checked
+    End Sub
+
+    ' One drilling switch for the three tabs' toggles; the hole buttons follow it.
+    Private Sub ToggleHoleAuto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleHoleAuto1.CheckedChanged, ToggleHoleAuto2.CheckedChanged, ToggleHoleAuto3.CheckedChanged
+        Dim bOn As Boolean = CType(sender, CheckBox).Checked
+        For Each cToggle As CheckBox In New CheckBox() {ToggleHoleAuto1, ToggleHoleAuto2, ToggleHoleAuto3}
+            If cToggle.Checked <> bOn Then cToggle.Checked = bOn
+        Next
+        dropBtnHoleComp0.Enabled = bOn
+        dropBtnHoleComp1.Enabled = bOn
+        dropBtnHoleComp2.Enabled = bOn
+    End Sub
+
+    Private Sub ToggleToll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleToll1.CheckedChanged, ToggleToll2.CheckedChanged, ToggleToll3.CheckedChanged
+        ComboToll1.Visible = ToggleToll1.Checked
+        ComboToll2.Visible = ToggleToll2.Checked
+        ComboToll3.Visible = ToggleToll3.Checked
+    End Sub
 
 #End Region
 
