@@ -107,7 +107,7 @@ Public Class Part021Tests
     <Theory>
     <InlineData(1, "ISO 4762", "M6", "20", "ISO 4762-M6x20-8.8", "Socket head cap screw ISO 4762 M6x20 8.8")>
     <InlineData(2, "ISO 4026", "M8", "10", "ISO 4026-M8x10-8.8", "Set screw ISO 4026 M8x10 8.8")>
-    <InlineData(3, "ISO 7089", "M10", Nothing, "ISO 7089-M10-8.8", "Plain washer ISO 7089 M10 8.8")>
+    <InlineData(3, "ISO 7089", "10", Nothing, "ISO 7089-10-8.8", "Plain washer ISO 7089 10 8.8")>
     <InlineData(4, "ISO 4032", "M12", Nothing, "ISO 4032-M12-8.8", "Hexagon nut ISO 4032 M12 8.8")>
     Public Sub EachFamilysTabBuildsItsOwnFastenerFromItsTable(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
                                                               ByVal strLength As String, ByVal strPN As String, ByVal strDescr As String)
@@ -160,7 +160,7 @@ Public Class Part021Tests
     <Theory>
     <InlineData(1, "ISO 4762", "M6", "20", "M8", "ISO 4762-M8x20-8.8")>
     <InlineData(2, "ISO 4026", "M8", "10", "M10", "ISO 4026-M10x10-8.8")>
-    <InlineData(3, "ISO 7089", "M10", Nothing, "M12", "ISO 7089-M12-8.8")>
+    <InlineData(3, "ISO 7089", "10", Nothing, "12", "ISO 7089-12-8.8")>
     <InlineData(4, "ISO 4032", "M12", Nothing, "M8", "ISO 4032-M8-8.8")>
     Public Sub EachFamilysDoubleClickEditsItsOwnFastener(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
                                                          ByVal strLength As String, ByVal strNewSize As String, ByVal strPN As String)
@@ -315,6 +315,62 @@ Public Class Part021Tests
         Call New Fasteners.Bolt().OpenEditor(cBolt, True)
         Assert.Equal(1, CInt(Editor().dropBtnHole1.Tag))
         Assert.Equal(4, CInt(Editor().dropBtnHole3.Tag))
+    End Sub
+
+
+    <Fact>
+    Public Sub WithoutALicenceTheDropsDialogShowsItButBuildsNothing()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = New Fasteners.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top"), False)
+        Assert.True(dlg.PanelLicExpired.Visible)
+        Assert.False(dlg.btnApply.Enabled)
+        Assert.False(dlg.btnOk.Enabled)
+        dlg.btnOk.PerformClick()
+        Assert.Empty(Built(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub AThreadedBarTakesTheTypedLengthAndABoltTypeWithoutATableBuildsNothing()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.OptBolt1.Checked = True
+        Assert.Equal(0, dlg.ComboNormative.Items.Count)
+        dlg.btnApply.PerformClick()
+        Assert.Empty(Built(cDoc))
+
+        dlg.OptBolt4.Checked = True
+        Assert.True(dlg.txtLength.Visible)
+        Assert.False(dlg.ComboLength.Visible)
+        Assert.Equal("DIN 975", dlg.ComboNormative.Text)
+        Pick(dlg.ComboMeasure, "M10")
+        dlg.txtLength.Text = "500"
+        dlg.btnOk.PerformClick()
+
+        Dim cBar As HostShape = Built(cDoc).Single()
+        Assert.Equal("DIN 975-M10x500-8.8", cBar.BOMPartNumber)
+        Assert.Equal("Threaded rod DIN 975 M10x500 8.8", cBar.BOMDescription)
+    End Sub
+
+
+    <Theory>
+    <InlineData(1, "ISO 4762", "M6", "20", "ISO 4762-M8x25-8.8")>
+    <InlineData(3, "ISO 7089", "10", Nothing, "ISO 7089-8-8.8")>
+    <InlineData(4, "ISO 4032", "M12", Nothing, "ISO 4032-M8-8.8")>
+    Public Sub TheHostsRegenerateRebuildsAScrewWasherOrNutToItsParameters(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
+                                                                          ByVal strLength As String, ByVal strPN As String)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, strSize)
+        If strLength IsNot Nothing Then Pick(dlg.ComboLength, strLength)
+        dlg.btnOk.PerformClick()
+        Dim cPart As HostShape = Built(cDoc).Single()
+        SetSizeParameters(cPart, 8, 25)
+
+        Program.Regenerate(cPart)
+
+        Assert.Equal(strPN, cPart.BOMPartNumber)
     End Sub
 
 End Class
