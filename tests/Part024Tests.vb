@@ -1,21 +1,32 @@
 Imports System.IO
+Imports System.Reflection
 Imports ICStandIn
 Imports Xunit
 
 ''' <summary>
 ''' 024 holes. The drops' licence checks refuse (the stand-in), so the tries begin right behind
-''' them (DropAfterLicence); the double-click edits open the dialog whatever the licence says.
+''' them (DropAfterLicence); the double-click edits of the four ordinary holes open the dialog
+''' whatever the licence says. The scene: a plate (a 200 x 100 x 20 mm block) with the hole shape
+''' the host drops on its top at (50, 0).
 ''' </summary>
 Partial Public Class Part024Tests
 
     Private Shared ReadOnly PrefsDir As String = Path.Combine(Path.GetTempPath(), "p024prefs")
 
-    ''' <summary>A plate 200 x 100 x 20 mm (a block) with a hole shape dropped on its top at (50, 0).</summary>
+    ''' <summary>A second plate, 10 mm thick, right under the first.</summary>
+    Private Const Under As String = "<element id=""7"" kind=""part"" name=""Base""><component type=""position""><var id=""z"" value=""-0.01"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+        "<element id=""8"" kind=""shape"" name=""Block""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element></element>"
+
     Private Shared Function OpenScene(Optional ByVal strMore As String = "") As HostDoc
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) TypeOf x Is Holes.dlgHoles OrElse TypeOf x Is Holes.dlgHolesNPT).ToList()
+            f.Close()
+        Next
         Using k = SuiteKey("Software\\Prirevo\\IronPROXT\\")
             k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
             k.SetValue("PrefsDir", PrefsDir)
         End Using
+        If Directory.Exists(PrefsDir) Then Directory.Delete(PrefsDir, True)
         Directory.CreateDirectory(PrefsDir)
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\\VB and VBA Program Settings\\IronPROXT-Holes", False)
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\\VB and VBA Program Settings\\IronPROXT-HolesNPT", False)
@@ -31,22 +42,48 @@ Partial Public Class Part024Tests
         Return cDoc
     End Function
 
-    ''' <summary>A second plate, 10 mm thick, right under the first.</summary>
-    Private Const Under As String = "<element id=""7"" kind=""part"" name=""Base""><component type=""position""><var id=""z"" value=""-0.01"" /></component>" &
-        "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
-        "<element id=""8"" kind=""shape"" name=""Block""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element></element>"
-
     Private Shared Function Data(ByVal cShape As HostShape, ByVal iKind As Integer, ByVal iSlot As Integer) As Object
         Dim v = cShape.Component(34).FindVariable(iKind, iSlot)
         Return If(v Is Nothing, Nothing, v.Value)
     End Function
 
-    ''' <summary>The drop of a hole on the plate, right behind its licence check: the hole dialog.</summary>
-    Private Shared Function DropHole(ByVal cDoc As HostDoc) As Holes.dlgHoles
+    ''' <summary>Radius and depth of the profile point n (the outline the hole class draws).</summary>
+    Private Shared Function ProfilePoint(ByVal cShape As HostShape, ByVal n As Integer) As Double()
+        Dim cSketch As HostComponent = cShape.Component(14).Profile.Component(3)
+        Return {CDbl(cSketch.FindVariable(1, n).Value), CDbl(cSketch.FindVariable(2, n).Value)}
+    End Function
+
+    ''' <summary>
+    ''' The drop of a hole on the plate, right behind its licence check: the hole dialog. With
+    ''' bLicensed the drop is told the licence passed (the presets show).
+    ''' </summary>
+    Private Shared Function DropHole(ByVal cDoc As HostDoc, Optional ByVal bLicensed As Boolean = False) As Holes.dlgHoles
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
-        Call New Holes.Holes().DropAfterLicence(cDoc.FindByName("Hole"), objHook, objHook.application.ZIronCADApp)
+        Dim cHoles As New Holes.Holes
+        GetType(Holes.Holes).GetField("m_bValidLicense", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cHoles, bLicensed)
+        cHoles.DropAfterLicence(cDoc.FindByName("Hole"), objHook, objHook.application.ZIronCADApp)
         Return Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
     End Function
+
+    ''' <summary>Drops a hole and applies the given sizes: the hole the other tests start from.</summary>
+    Private Shared Function AppliedHole(ByVal cDoc As HostDoc, ByVal fill As Action(Of Holes.dlgHoles)) As HostShape
+        Dim dlg = DropHole(cDoc)
+        Try
+            fill(dlg)
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Return cDoc.FindById(5)
+    End Function
+
+    Private Shared Sub Wait(ByVal cond As Func(Of Boolean))
+        Dim t As DateTime = DateTime.Now.AddSeconds(3)
+        While DateTime.Now < t AndAlso Not cond()
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
 
     <Fact>
     Public Sub ApplySizesAndTagsASimpleHole()
@@ -54,16 +91,330 @@ Partial Public Class Part024Tests
         Dim dlg = DropHole(cDoc)
         Try
             dlg.OptHoleSimple.Checked = True
-            dlg.TabType.SelectedIndex = 0
             dlg.ComboSTDDim.Text = "10"
             dlg.ComboLength.Text = "15"
             dlg.btnApply.PerformClick()
             Dim cHole As HostShape = cDoc.FindById(5)
+            Assert.Equal("Hole  10", cHole.Name)
             Assert.Equal("IronPRO", Data(cHole, 2, 0))
             Assert.Equal("HoleSimple", Data(cHole, 2, 1))
             Assert.Equal(10.0, CDbl(Data(cHole, 1, 10)))
             Assert.Equal(15.0, CDbl(Data(cHole, 1, 11)))
+            ' The outline: radius 5, depth 15 (page units), then the 118 degree drill point.
+            Assert.Equal({5.0, -15.0}, ProfilePoint(cHole, 5))
             Assert.Equal("{88D03352-D7EE-11D4-85A2-00E08110F9CF}", cHole.Behaviour)
+        Finally
+            dlg.Close()
+        End Try
+        ' Applied, the hole stays when the dialog closes.
+        Assert.NotNull(cDoc.FindById(5))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheDialogWithoutApplyRemovesTheDroppedHole()
+        Dim cDoc As HostDoc = OpenScene()
+        DropHole(cDoc).btnCancel.PerformClick()
+        Assert.Null(cDoc.FindById(5))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutLicenceTheDropOpensNoDialogAndTheNptDropRemovesItsHole()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+        Call New Holes.Holes().DropHook(cDoc.FindById(5), objHook)
+        Assert.Empty(Application.OpenForms.OfType(Of Holes.dlgHoles)())
+        Assert.NotNull(cDoc.FindById(5))
+        Call New Holes.HoleNPT().DropHook(cDoc.FindById(5), objHook)
+        Assert.Empty(Application.OpenForms.OfType(Of Holes.dlgHolesNPT)())
+        Assert.Null(cDoc.FindById(5))
+    End Sub
+
+    <Fact>
+    Public Sub CounterHolesTakeTheirCounterSizes()
+        For Each strType In {"CBore", "CSink", "CDrill"}
+            Dim cDoc As HostDoc = OpenScene()
+            Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                           Select Case strType
+                                                               Case "CBore" : d.OptHoleCBore.Checked = True
+                                                               Case "CSink" : d.OptHoleCSink.Checked = True
+                                                               Case Else : d.OptHoleCDrill.Checked = True
+                                                           End Select
+                                                           d.ComboSTDDim.Text = "6.6"
+                                                           d.ComboLength.Text = "15"
+                                                           d.ComboCounterDiameter.Text = "11"
+                                                           d.ComboCounterDepth.Text = "6.4"
+                                                       End Sub)
+            Dim strTag As String = CStr(Data(cHole, 2, 1))
+            Assert.Equal(If(strType = "CBore", "HoleCounterbore", If(strType = "CSink", "HoleCounterSink", "HoleCounterDrill")), strTag)
+            Assert.Equal(6.6, CDbl(Data(cHole, 1, 10)))
+            Assert.Equal(11.0, CDbl(Data(cHole, 1, 16)))
+            ' The counter's rim: radius 5.5 mm, in metres for the counterbore and countersink,
+            ' in page units (mm) for the counterdrill.
+            Assert.Equal(If(strType = "CDrill", 5.5, 0.0055), ProfilePoint(cHole, 1)(0), 6)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AThreadedHoleGetsTheThreadTextureAndAPlainOneItsColour()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.TabType.SelectedIndex = 1
+                                                       d.ComboSTDDim.Text = "10"
+                                                       d.ComboLength.Text = "20"
+                                                       d.txtThreadDepth.Text = "15"
+                                                   End Sub)
+        Assert.Equal("Hole M10x1.5", cHole.Name)
+        Assert.Equal(1.5, CDbl(Data(cHole, 1, 12)))
+        Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
+        Assert.True(File.Exists(Path.Combine(RepoRoot, "Images", "3iaoftt.jpg")))
+        ' The tapping radius (10 - 1.5) / 2, the thread ends at 15.
+        Assert.Equal({4.25, 0.0}, ProfilePoint(cHole, 1))
+        Assert.Equal(-15.0, ProfilePoint(cHole, 4)(1))
+
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.ComboSTDDim.Text = "8"
+                                      d.ComboLength.Text = "10"
+                                      d.ToggleApplyColor.Checked = True
+                                      d.ComboHoleColor.Color = System.Drawing.Color.Red
+                                  End Sub)
+        Assert.Equal("", cHole.Finish.TextureFile)
+        Assert.Equal(RGB(255, 0, 0), cHole.Finish.SurfaceColor)
+    End Sub
+
+    <Fact>
+    Public Sub AThroughHoleTakesThePartsThicknessAndFollowsItOnUpdate()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.ComboSTDDim.Text = "6"
+                                                       d.ToggleThrough.Checked = True
+                                                   End Sub)
+        Assert.Equal(20.0, CDbl(Data(cHole, 1, 11)))
+        ' The plate grows to 30 mm: the host's update makes the hole follow.
+        cDoc.FindById(4).Component(Ids.CompSizebox).Variable(Ids.VarHeight).Value = 0.03
+        cDoc.FindById(4).Component(Ids.CompPosition).Variable(Ids.VarPosZ).Value = -0.01
+        Call New Holes.HoleSimple().Update(cHole)
+        Assert.Equal(30.0, CDbl(Data(cHole, 1, 11)))
+        Assert.Equal(-30.0, ProfilePoint(cHole, 5)(1))
+    End Sub
+
+    <Fact>
+    Public Sub PostUpdateAppliesTheThreadTextureAgain()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.TabType.SelectedIndex = 1
+                                                       d.ComboSTDDim.Text = "10"
+                                                       d.ComboLength.Text = "20"
+                                                   End Sub)
+        cHole.Finish.RemoveTexture()
+        Call New Holes.HoleSimple().PostUpdate(cHole)
+        Wait(Function() cHole.Finish.TextureFile <> "")
+        Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
+    End Sub
+
+    <Fact>
+    Public Sub TheProjectedThreadGivesTheDrawingTheThreadsSizes()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.TabType.SelectedIndex = 1
+                                                       d.ComboSTDDim.Text = "10"
+                                                       d.ComboLength.Text = "20"
+                                                       d.txtThreadDepth.Text = "15"
+                                                       d.ToggleCallout.Checked = True
+                                                   End Sub)
+        Dim cThread As New Holes.HoleSimple
+        Dim dIn, dOut, dTaper, dLen, dOffset, x, y, z As Double
+        Dim bHole, bTaper As Boolean
+        Assert.True(cThread.IC2DProjectedThreads_GetProjectedThreadInformation(cHole, dIn, dOut, dTaper, dLen, dOffset, x, y, z, bHole, bTaper))
+        Assert.Equal(0.0085, dIn, 9)
+        Assert.Equal(0.01, dOut, 9)
+        Assert.Equal(0.015, dLen, 9)
+        Assert.Equal({0.0, 0.0, -1.0}, {x, y, z})
+        Assert.True(bHole)
+        ' The callout the dialog made (the size; the pitch only when asked for).
+        Assert.Equal("M10", Data(cHole, 2, 6))
+        Assert.Equal("M10", cThread.IC2DProjectedThreads_Callout)
+        ' A plain shape holds no hole data: nothing to project.
+        Assert.False(cThread.IC2DProjectedThreads_Initialize(cDoc.FindById(4)))
+    End Sub
+
+    <Fact>
+    Public Sub SetHoleByParametersRebuildsTheHoleFromItsParameters()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.ComboSTDDim.Text = "10"
+                                                       d.ComboLength.Text = "15"
+                                                   End Sub)
+        cHole.AddComponent(IronCADCOMInterop.EyeShapeComponentTypes.SHCT_Parameters)
+        cHole.Params.Add(New HostParam With {.Handle = 1, .Name = "DiaM", .Value = 12.0})
+        cHole.Params.Add(New HostParam With {.Handle = 2, .Name = "L", .Value = 25.0})
+        Call New Holes.HoleSimple().SetHoleByParameters(cHole)
+        Assert.Equal("Hole  12", cHole.Name)
+        Assert.Equal(12.0, CDbl(Data(cHole, 1, 10)))
+        Assert.Equal("12", Data(cHole, 2, 14))
+        Assert.Equal({6.0, -25.0}, ProfilePoint(cHole, 5))
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickEditsTheHoleOfItsOwnType()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.OptHoleCBore.Checked = True
+                                                       d.ComboSTDDim.Text = "6.6"
+                                                       d.ComboLength.Text = "15"
+                                                   End Sub)
+        Call New Holes.HoleCBore().DblClick(cHole, 0, 0)
+        Dim dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
+        Try
+            Assert.True(dlg.OptHoleCBore.Checked)
+            Assert.Equal(6.6, Val(dlg.ComboSTDDim.Text))
+            dlg.ComboLength.Text = "25"
+            dlg.btnOk.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Assert.Same(cHole, cDoc.FindById(5))
+        Assert.Equal(25.0, CDbl(Data(cHole, 1, 11)))
+    End Sub
+
+    ''' <summary>The NPT drop right behind its licence check; its dialog.</summary>
+    Private Shared Function DropNpt(ByVal cDoc As HostDoc) As Holes.dlgHolesNPT
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+        Call New Holes.HoleNPT().DropAfterLicence(cDoc.FindById(5), objHook, objHook.application.ZIronCADApp)
+        Return Application.OpenForms.OfType(Of Holes.dlgHolesNPT)().Single()
+    End Function
+
+    <Fact>
+    Public Sub AnNptHoleTakesItsSizeFromTheStandard()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = DropNpt(cDoc)
+        Try
+            Assert.Equal("NPT (ANSI/ASME B1.20.1)", dlg.ComboNormative.Text)
+            dlg.comboNPTDim.SelectedIndex = 3
+            Assert.Equal("0.5337", dlg.ComboLength.Text)
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Dim cHole As HostShape = cDoc.FindById(5)
+        Assert.Equal("Hole NPT1/2", cHole.Name)
+        Assert.Equal("HoleNPT", Data(cHole, 2, 1))
+        Assert.Equal("1/2", Data(cHole, 2, 14))
+        Assert.Equal(0.5337, CDbl(Data(cHole, 1, 9)), 6)
+        Assert.Equal(1.7899, CDbl(Data(cHole, 1, 19)), 6)
+        Assert.Equal("{A29D69B1-77A0-4aa8-A174-03450CDF6BD2}", cHole.Behaviour)
+        Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
+    End Sub
+
+    <Fact>
+    Public Sub TheNptEditOpensBehindItsLicenceCheckWithTheHolesSize()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = DropNpt(cDoc)
+        dlg.comboNPTDim.SelectedIndex = 2
+        dlg.btnOk.PerformClick()
+        Dim cHole As HostShape = cDoc.FindById(5)
+        ' Without a licence the double-click does nothing.
+        Call New Holes.HoleNPT().DblClick(cHole, 0, 0)
+        Assert.Empty(Application.OpenForms.OfType(Of Holes.dlgHolesNPT)())
+        Call New Holes.HoleNPT().DblClickAfterLicence(cHole, cDoc.App)
+        dlg = Application.OpenForms.OfType(Of Holes.dlgHolesNPT)().Single()
+        Try
+            Assert.Equal("3/8", dlg.comboNPTDim.Text)
+        Finally
+            dlg.Close()
+        End Try
+        Assert.NotNull(cDoc.FindById(5))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsSavedByNameAreAppliedToTheNextHole()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = DropHole(cDoc, True)
+        Try
+            dlg.OptHoleCBore.Checked = True
+            dlg.ComboSTDDim.Text = "9"
+            dlg.ComboLength.Text = "30"
+            Using tick As New Timer With {.Interval = 50}
+                AddHandler tick.Tick, Sub()
+                                          For Each f In Application.OpenForms.OfType(Of Holes.dlgSettingName)().ToList()
+                                              tick.Stop()
+                                              f.txtSettingName.Text = "M8 socket"
+                                              f.btnOk.PerformClick()
+                                          Next
+                                      End Sub
+                tick.Start()
+                dlg.BtnSaveSettings.PerformClick()
+            End Using
+            Assert.Contains("M8 socket", File.ReadAllText(Path.Combine(PrefsDir, "HoleSettings.dat")))
+
+            dlg.OptHoleSimple.Checked = True
+            dlg.ComboSTDDim.Text = "5"
+            dlg.ComboSettings.SelectedIndex = dlg.ComboSettings.FindStringExact("M8 socket")
+            dlg.btnApplySetting.PerformClick()
+            Assert.True(dlg.OptHoleCBore.Checked)
+            Assert.Equal("9", dlg.ComboSTDDim.Text)
+            Assert.Equal("30", dlg.ComboLength.Text)
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheTablesGiveTheStandardValues()
+        Using k = SuiteKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
+        End Using
+        ' ISO metric coarse pitch, G thread, UNC/UNF threads per inch, H7 on 10 mm.
+        Assert.Equal(1.5, Holes.DataUtils.getPassoFilettoValue(10, 1))
+        Assert.Equal(1.25, Holes.DataUtils.getPassoFilettoValue(10, 0))
+        Assert.Equal(1.814, Holes.DataUtils.getPassoFilettoGasValue("1/2", 0))
+        Assert.Equal(20.955, Holes.DataUtils.getDiametroFilettatoGasValue("1/2", 0))
+        Dim cCombo As New ComboBox
+        Holes.DataUtils.populateComboTreadPerInches(cCombo, 0.5)
+        Assert.Equal({"13", "20"}, cCombo.Items.Cast(Of String)().ToArray())
+        Assert.True(Holes.DataUtils.getTollLabels(cCombo, 0))
+        Assert.Equal({"H7", "H8", "H11"}, cCombo.Items.Cast(Of String)().ToArray())
+        Assert.Equal(0.015, Holes.DataUtils.getTollValue(10, 0, 0))
+        ' A counterbore for the 6.6 mm clearance hole of M6, and a size between rows taking the next.
+        Dim dD, dL As Double
+        Assert.True(Holes.DataUtils.getIncassoValue(6.6, dD, dL, False, 0))
+        Assert.Equal({11.0, 6.4}, {dD, dL})
+        Assert.True(Holes.DataUtils.getIncassoValue(7, dD, dL, False, 0))
+        Assert.Equal({15.0, 8.6}, {dD, dL})
+        Assert.False(Holes.DataUtils.getIncassoValue(40, dD, dL, False, 0))
+        Assert.True(Holes.DataUtils.populateComboNorme(cCombo))
+        Dim cNorm = CType(cCombo.SelectedItem, Holes.ThreadNormative)
+        Assert.True(cNorm.IsImperial)
+        Assert.True(Holes.DataUtils.populateComboNPT(cCombo, cNorm.FileName))
+        Assert.Equal(6, cCombo.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub WithAutomaticStandardsASizeChangeLoadsTheCounterboreOfTheTable()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = DropHole(cDoc)
+        Try
+            dlg.OptHoleCBore.Checked = True
+            dlg.ToggleLoadStandardAuto.Checked = True
+            dlg.ComboLength.Text = "30"
+            ' M10's hole (the row of the 11 mm clearance hole): counterbore 18 x 10.6.
+            dlg.ComboSTDDim.SelectedIndex = dlg.ComboSTDDim.FindStringExact("10")
+            Assert.Equal(18.0, Val(dlg.ComboCounterDiameter.Text))
+            Assert.Equal(10.6, Val(dlg.ComboCounterDepth.Text))
+        Finally
+            dlg.Close()
+        End Try
+
+        ' The last values saved with automatic standards on: the next drop takes the table's
+        ' counterbore for the size, not the saved one.
+        cDoc = OpenScene()
+        For Each kv In {({"Type", "2"}), ({"Misura", "10"}), ({"Lenght", "30"}), ({"DiamCbore", "12"}), ({"LenCbore", "3"}), ({"SetCBoreSTDAuto", "1"})}
+            SaveSetting("IronPROXT-Holes", "Holes", kv(0), kv(1))
+        Next
+        dlg = DropHole(cDoc)
+        Try
+            Assert.Equal(18.0, Val(dlg.ComboCounterDiameter.Text))
+            Assert.Equal(18.0, CDbl(Data(cDoc.FindById(5), 1, 16)))
         Finally
             dlg.Close()
         End Try

@@ -789,7 +789,7 @@ Partial Public Class dlgHoles
 		' Posts F10 (virtual key 121) as WM_KEYDOWN to the CAD main window after giving it focus.
 		iWinHand = m_objShapeHole.application.HWND
 		apiSetFocus(iWinHand)
-		apiPostMessage(iWinHand, WM_KEYDOWN, 121, Nothing) ' F10 key=121
+		apiPostMessage(iWinHand, WM_KEYDOWN, 121, "") ' F10 key=121
 
 	End Sub
 

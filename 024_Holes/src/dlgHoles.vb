@@ -105,6 +105,6 @@ Partial Public Class dlgHoles
     ''' it to be handled. A nonzero result means only that it was queued. The A alias selects the
     ''' ANSI entry point, in line with the Ansi declaration.
     ''' </summary>
-    Private Declare Ansi Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As String) As Integer
+    Private Declare Ansi Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
 
 End Class

@@ -299,7 +299,7 @@ Public Class dlgHolesNPT
     Private Sub btnTriBall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTriBall.Click
         Dim hWnd As Integer = m_objShapeHole.application.HWND
         apiSetFocus(hWnd)
-        apiPostMessage(hWnd, WM_KEYDOWN, &H79, Nothing)
+        apiPostMessage(hWnd, WM_KEYDOWN, &H79, "")
     End Sub
 
     Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click

@@ -288,6 +288,8 @@ Namespace IronCADCOMInterop
 		eyeShapeComponentSolid = 14
 		eyeShapeComponentTypeFromSketchFeature = 14
 		eyeProfileComponent = 14
+		' 024's NPT hole reaches its profile through this name (its data lies in the custom component)
+		icShapeComponentTypeVariableComponent = 14
 		eyeShapeComponentTypesBody = 14
 		eyeShapeComponentTypesExtrude = 14
 		eyeShapeComponentTypeSolid = 14
@@ -377,7 +379,6 @@ Namespace IronCADCOMInterop
 		eyeVariableComponent = 34
 		eyeVariableComponents = 34
 		icShapeComponentTypeCustomComponent = 34
-		icShapeComponentTypeVariableComponent = 34
 		SEYE_SHAPE_USER_COMPONENT_TABLE = 34
 		SEYE_SHAPE_USER_VARIABLE_TABLE = 34
 		SHCT_Generic = 34
