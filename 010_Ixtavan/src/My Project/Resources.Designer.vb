@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace My.Resources
 
-    ''' <summary>The texts and images of the retaining rings (images are blank placeholders).</summary>
+    ''' <summary>The texts and images of the part (images are blank placeholders), also linked by 026; the ring images in Resources.Part.vb.</summary>
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
     Friend Module Resources
 
@@ -12,7 +12,7 @@ Namespace My.Resources
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    resourceMan = New Global.System.Resources.ResourceManager("Ixtavan.Resources", GetType(Resources).Assembly)
+                    resourceMan = New Global.System.Resources.ResourceManager(GetType(Resources).Assembly.GetName().Name & ".Resources", GetType(Resources).Assembly)
                 End If
                 Return resourceMan
             End Get
@@ -153,42 +153,6 @@ Namespace My.Resources
         Friend ReadOnly Property Warning48() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("Warning48"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property seeger01() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("seeger01"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property seeger02() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("seeger02"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property seeger03() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("seeger03"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property seeger04() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("seeger04"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property seeger05() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("seeger05"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property seeger06() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("seeger06"), System.Drawing.Bitmap)
             End Get
         End Property
 
