@@ -360,6 +360,16 @@ Public Class Placement
         ' Without a licence nothing is changed and no dialog opens.
         If bModeEnabledFasteners = False Then Exit Sub
         cIPROLic = Nothing
+        ShowCompositionDialog(pDragDropHook)
+    End Sub
+
+    ''' <summary>
+    ''' The bolt assembly drop after a passed licence check: the position from the hit, then
+    ''' dlgAssembly.
+    ''' </summary>
+    Friend Sub ShowCompositionDialog(ByVal pDragDropHook As Object)
+        Dim obApp As Object = pDragDropHook.application
+        If m_cIZBaseApp Is Nothing Then m_cIZBaseApp = obApp.ZIronCADApp
         m_cVecPosition = New ICAOCommon.ICVector4d
         m_cVecRotation = New ICAOCommon.ICVector4d
         'Get the active Part under the mouse
@@ -435,9 +445,7 @@ Public Class Placement
         Dim bModeEnabledFasteners As Boolean = False
         Dim obApp As Object
         obApp = pDragDropHook.application
-        ' This local hides the field of the same name. The field keeps whatever an earlier drop
-        ' stored there.
-        Dim m_cIZBaseApp As IZBaseApp = Nothing
+        m_cIZBaseApp = Nothing
         Try
             m_cIZBaseApp = obApp.ZIronCADApp
         Catch ex As Exception
@@ -469,6 +477,16 @@ Public Class Placement
         End If
         If bModeEnabledFasteners = False Then Exit Sub
         cIPROLic = Nothing
+        ShowGaldetecDialog(pDragDropHook)
+    End Sub
+
+    ''' <summary>
+    ''' The through-plate drop after a passed licence check: the position (and on a straight edge
+    ''' the plate thickness), then dlgAssemblyGaldetec.
+    ''' </summary>
+    Friend Sub ShowGaldetecDialog(ByVal pDragDropHook As Object)
+        Dim obApp As Object = pDragDropHook.application
+        If m_cIZBaseApp Is Nothing Then m_cIZBaseApp = obApp.ZIronCADApp
         m_cVecPosition = New ICAOCommon.ICVector4d
         m_cVecRotation = New ICAOCommon.ICVector4d
         'Get the active Part under the mouse
@@ -571,9 +589,16 @@ Public Class Placement
         End If
         cIPROLic = Nothing
         If bModeEnabledFasteners = False Then Exit Sub
+        CreateHolesOnDrop(pDragDropHook)
+    End Sub
 
-
-        obApp = pDragDropHook.application
+    ''' <summary>
+    ''' The holes drop after a passed licence check: the selected fasteners (or the one under the
+    ''' cursor) drill their holes; the right button first removes the automatic holes.
+    ''' </summary>
+    Friend Sub CreateHolesOnDrop(ByVal pDragDropHook As Object)
+        Dim obApp As Object = pDragDropHook.application
+        If m_cIZBaseApp Is Nothing Then m_cIZBaseApp = obApp.ZIronCADApp
         Dim hwnd As Integer = obApp.hwnd
         Dim iwin32 As New Win32HWNDWrapper(CType(hwnd, IntPtr))
         m_objPage = pDragDropHook.page
