@@ -168,7 +168,7 @@ Partial Public Class dlgAssembly
         apiSetFocus(lHWND)
         ' The key-down message is posted, not sent, so it is handled by the host window after this
         ' handler returns. SetFocus comes first so that window has the keyboard focus.
-        apiPostMessage(lHWND, WM_KEYDOWN, 121, Nothing)
+        apiPostMessage(lHWND, WM_KEYDOWN, 121, "")
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click

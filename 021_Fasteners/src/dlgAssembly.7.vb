@@ -57,6 +57,12 @@ Partial Public Class dlgAssembly
         Return strFolder
     End Function
 
+    ' The size as the part's table keys it: washer tables by the thread's number ("8" for M8).
+    Private Function CompCode(ByVal iComp As Integer) As String
+        If CompFamily(iComp) = ComponentFamily.WASHER And ComboMeasure.Text.StartsWith("M") Then Return ComboMeasure.Text.Substring(1)
+        Return ComboMeasure.Text
+    End Function
+
     ' The table of a part's chosen norm ("" without one).
     Private Function CompDataFile(ByVal iComp As Integer) As String
         Dim cNorm As NormativeData = TryCast(CompNormCombo(iComp).SelectedItem, NormativeData)
@@ -151,7 +157,7 @@ Partial Public Class dlgAssembly
         If ComboMeasure.Text = "" Then Return False
         Dim strFile As String = CompDataFile(iComp)
         If strFile = "" Then Return False
-        Return DataUtils.GetDiameterUsingCode(strFile, ComboMeasure.Text) <> -1
+        Return DataUtils.GetDiameterUsingCode(strFile, CompCode(iComp)) <> -1
     End Function
 
     ' On a circular edge the size is the largest of the screw's table that fits the edge.
@@ -426,7 +432,7 @@ Partial Public Class dlgAssembly
         objComp.Normative = cNorm.Name
         objComp.NormativeDescription = cNorm.Description
         objComp.Material = CompMaterialCombo(iComp).Text
-        objComp.Code = ComboMeasure.Text
+        objComp.Code = CompCode(iComp)
         objComp.AddToBOM = cBOM.Checked
         objComp.AddPrefixTOPartNumber = cPrefix.Checked
         objComp.PrefixPartNumber = txtPrefix.Text

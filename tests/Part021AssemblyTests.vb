@@ -1,0 +1,115 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 021 bolt assemblies: a bolt, washers and nut dropped on a hole rim of two stacked plates
+''' (dlgAssembly), the through-plate assembly (dlgAssemblyGaldetec) and the holes drop. The drops'
+''' licence check refuses (the stand-in), so the tries begin right behind it (Placement's
+''' ShowCompositionDialog, ShowGaldetecDialog, CreateHolesOnDrop).
+''' </summary>
+Public Class Part021AssemblyTests
+    Implements IDisposable
+
+    ' Two plates of 10 mm, one on the other; the upper one has a 9 mm hole whose rim is picked.
+    Private Const PlatesScene As String = "<scene name=""Plates"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
+        "<element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+        "<element id=""2"" kind=""part"" name=""Upper""><component type=""position""><var id=""x"" value=""0"" /><var id=""y"" value=""0"" /><var id=""z"" value=""0"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+        "<edge id=""11"" name=""HoleRim"" geometry=""circle"" point=""0,0,0.01"" normal=""0,0,1"" radius=""0.0045"" faces=""12"" />" &
+        "<face id=""12"" name=""Face"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element>" &
+        "<element id=""3"" kind=""part"" name=""Lower""><component type=""position""><var id=""x"" value=""0"" /><var id=""y"" value=""0"" /><var id=""z"" value=""-0.01"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" &
+        "</element></scene>"
+
+    Private ReadOnly m_saved As New List(Of Action)
+    Private ReadOnly m_files As New List(Of String)
+
+    Public Sub New()
+        Dim strData As String = Path.Combine(RepoRoot, "DataFiles") & "/"
+        Remember("Software\\Prirevo\\IronPROXT\\", "NormeDir", strData)
+        Remember("Software\\Prirevo\\IronPROXT\\", "MaterialDir", strData & "Materials/")
+        Remember("Software\\Prirevo\\IronPROXT\\", "PrefsDir", Path.Combine(RepoRoot, "Prefs"))
+        For Each kv In {({"Norme#0", "UNI"}), ({"Norme Dir#0", "Norme\UNI\"}), ({"Data#0", "Bolts\"}), ({"Data#1", "Screws\"}), ({"Data#3", "Washers\"}), ({"Data#4", "Nuts\"}),
+                        ({"File INI#0", "Bolts.ini"}), ({"File INI#1", "Screws.ini"}), ({"File INI#3", "Washers.ini"}), ({"File INI#4", "Nuts.ini"})}
+            Remember("Software\\Prirevo\\IronPROXT\\Fasteners\\", kv(0), kv(1))
+        Next
+        Remember("Software\Prirevo\IronPROXT\Fasteners", "HoleElaboration", "1")
+        ClearSettings()
+    End Sub
+
+    Private Sub Remember(ByVal strKey As String, ByVal strName As String, ByVal strValue As String)
+        Dim oKey As RegistryKey = Registry.CurrentUser.CreateSubKey(strKey)
+        Dim oOld As Object = oKey.GetValue(strName)
+        oKey.SetValue(strName, strValue)
+        m_saved.Add(Sub()
+                        Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(strKey)
+                        If oOld Is Nothing Then k.DeleteValue(strName, False) Else k.SetValue(strName, oOld)
+                    End Sub)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) TypeOf x Is Fasteners.dlgAssembly OrElse TypeOf x Is Fasteners.dlgAssemblyGaldetec OrElse TypeOf x Is Fasteners.dlgUpdateHoleProgress).ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+        ClearSettings()
+        For Each f In m_files
+            File.Delete(f)
+        Next
+    End Sub
+
+    Private Shared Sub ClearSettings()
+        Try
+            DeleteSetting("IronPROXT-FastenersComp")
+        Catch
+        End Try
+    End Sub
+
+    Private Function OpenScene(ByVal strXml As String) As HostDoc
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p021b-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, strXml)
+        m_files.Add(strFile)
+        Return New HostApp(True).OpenDoc(strFile)
+    End Function
+
+    Private Shared Function AssemblyDialog() As Fasteners.dlgAssembly
+        Return Application.OpenForms.OfType(Of Fasteners.dlgAssembly)().Single()
+    End Function
+
+    Private Shared Function Family(ByVal cShape As HostShape) As Integer
+        Return Fasteners.Utils.GetFamilyOfComponent(cShape)
+    End Function
+
+    ''' <summary>The drop on the rim of the upper plate's hole, right behind the licence check.</summary>
+    Private Shared Function DropOnHole(ByVal cDoc As HostDoc) As Fasteners.dlgAssembly
+        Call New Fasteners.Placement().ShowCompositionDialog(HostHook.Drop(cDoc, "Upper", edge:="HoleRim"))
+        Return AssemblyDialog()
+    End Function
+
+    <Fact>
+    Public Sub ABoltAssemblyDroppedOnAHoleClampsBothPlatesWithWashersAndNut()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
+        ' The 9 mm hole takes an M8; the two plates (20 mm) with a washer under the head, one under
+        ' the nut and the nut need 30 mm: the bolt is 40 long.
+        Assert.Equal("M8", dlg.ComboMeasure.Text)
+        dlg.btnCalcLen.PerformClick()
+        Assert.Equal("40", dlg.ComboLength.Text)
+        dlg.btnOk.PerformClick()
+
+        Dim cAss As HostShape = cDoc.AllElements().Single(Function(s) s.Name = "M8 BoltAssembly")
+        Dim lstParts As List(Of HostShape) = cAss.Children.ToList()
+        Dim cBolt As HostShape = lstParts.Single(Function(s) Family(s) = 0)
+        Dim lstWashers As List(Of HostShape) = lstParts.Where(Function(s) Family(s) = 3).ToList()
+        Dim cNut As HostShape = lstParts.Single(Function(s) Family(s) = 4)
+        Assert.Equal(2, lstWashers.Count)
+        ' Head on the washer on the upper face (z 10 mm), nut under the washer under the lower plate.
+        Assert.Equal(0.0116, cBolt.GlobalMatrix(14), 6)
+        Assert.Equal(-0.01 - 0.0016 - 0.0068, cNut.GlobalMatrix(14), 6)
+        Assert.Equal({0.01, -0.0116}, lstWashers.Select(Function(w) Math.Round(w.GlobalMatrix(14), 6)).OrderByDescending(Function(z) z).ToArray())
+    End Sub
+End Class
