@@ -67,9 +67,9 @@ Public Class Part021Tests
         Return New Fasteners.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top"), True)
     End Function
 
-    ''' <summary>The fasteners built: the elements the fastener classes bound their behaviour to.</summary>
+    ''' <summary>The fasteners built (the shapes their data tags as one of the five families).</summary>
     Private Shared Function Built(ByVal cDoc As HostDoc) As List(Of HostShape)
-        Return cDoc.AllElements().Where(Function(s) If(s.Behaviour, "") <> "").ToList()
+        Return cDoc.AllElements().Where(Function(s) Fasteners.Utils.isAnIronPROFastener(s)).ToList()
     End Function
 
     Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
@@ -299,7 +299,7 @@ Public Class Part021Tests
 
 
     <Fact>
-    Public Sub TheHolesChosenInTheDialogAreKeptWithTheBoltAndComeBackOnEdit()
+    Public Sub ABoltWithASimpleFirstHoleDrillsThePlateAndKeepsItsHoleChoices()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
         Pick(dlg.ComboNormative, "ISO 4014")
@@ -307,6 +307,9 @@ Public Class Part021Tests
         dlg.OptLastHole2.Checked = True
         dlg.btnOk.PerformClick()
         Dim cBolt As HostShape = Built(cDoc).Single()
+        Dim cHole As HostShape = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("Hole"))
+        Assert.Equal("Hole M6x1", cHole.Name)
+        Assert.Equal(6, CDbl(cHole.Components(IronCADCOMInterop.EyeShapeComponentTypes.triVariable).Item(1).Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 10).Value), 6)
 
         Dim cData As New Fasteners.Bolt(CObj(cBolt))
         Assert.Equal(1, cData.HoleTypeFirst)
@@ -371,6 +374,22 @@ Public Class Part021Tests
         Program.Regenerate(cPart)
 
         Assert.Equal(strPN, cPart.BOMPartNumber)
+    End Sub
+
+
+    <Fact>
+    Public Sub ABoltDroppedOnTheShaftsRimStandsOnTheRimsCentre()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cPlacement As New Fasteners.Placement()
+        Dim dlg As Fasteners.dlgFasteners = cPlacement.PlaceAndShowDialog(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Assert.Equal(0.02, cPlacement.EdgeDiameter, 9)
+        Pick(dlg.ComboNormative, "ISO 4014")
+        dlg.btnOk.PerformClick()
+
+        Dim dBox() As Double = Built(cDoc).Single().BoundingBox()
+        Assert.Equal(0.05, (dBox(0) + dBox(3)) / 2, 9)
+        Assert.Equal(0, (dBox(1) + dBox(4)) / 2, 9)
+        Assert.Equal(0.09, dBox(2), 9)
     End Sub
 
 End Class

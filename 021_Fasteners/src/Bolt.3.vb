@@ -138,9 +138,10 @@ Partial Public Class Bolt
             oUnitUtils = New ICAOCommon.UnitUtils
 
             'Scrivo i diametri richiesti nelle unità di misura corrente
-            objHoleDia = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
-            objHoleDepth = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
-            objAreaQueryResolution = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
+            ' (the stored sizes are in scene units, metres, as CreateComponent converts the rows)
+            objHoleDia = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
+            objHoleDepth = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
+            objAreaQueryResolution = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
             'in objHoleDepth I have the length of screw in the unit now
 
             dblLenScrew = Utils.GetRealLengthOfScrew(objBoltShape)
@@ -148,7 +149,7 @@ Partial Public Class Bolt
             ' When the measured screw length differs, m_dblL itself is overwritten, so the
             ' change outlives this call. The depth is converted again so it matches.
             If dblLenScrew <> m_dblL Then
-                objHoleDepth = oUnitUtils.ConvertUnits(objBoltShape.page, dblLenScrew, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
+                objHoleDepth = oUnitUtils.ConvertUnits(objBoltShape.page, dblLenScrew, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
                 m_dblL = dblLenScrew
             End If
 
@@ -264,14 +265,14 @@ Partial Public Class Bolt
                                     ' The counterbore is 1.2 times the washer diameter, so a
                                     ' 10 mm washer gives a 12 mm bore. Its depth is head
                                     ' height plus washer thickness.
-                                    dHeadDiam = oUnitUtils.ConvertUnits(objBoltShape.page, dWasherDiam, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit) * (1.2)
-                                    dHeadThick = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
+                                    dHeadDiam = oUnitUtils.ConvertUnits(objBoltShape.page, dWasherDiam, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit) * (1.2)
+                                    dHeadThick = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
                                     m_dblDepthHole = m_dblK
                                 Else
                                     m_dblDepthHole = m_dblK
                                     ' Without washers, the bore is sized on m_dblS times 1.2.
-                                    dHeadDiam = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit) * (1.2)
-                                    dHeadThick = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
+                                    dHeadDiam = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit) * (1.2)
+                                    dHeadThick = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
                                 End If
 
                                 ' This extends the reach used by the last and intermediate
@@ -301,7 +302,7 @@ Partial Public Class Bolt
 
                             Else
                                 Dim dHeadDia As Double
-                                dHeadDia = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter, m_iUnit)
+                                dHeadDia = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
 
 
                                 If bHoleLenAsScrew = False Then

@@ -248,7 +248,7 @@ Public Class Placement
 
             End Try
 
-            cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page)
+            cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page, True)
             If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
             pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Or _
             pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeVertex Then
@@ -393,7 +393,7 @@ Public Class Placement
 
         End Try
 
-        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page)
+        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page, True)
         If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
         pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
@@ -510,7 +510,7 @@ Public Class Placement
 
         End Try
 
-        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page)
+        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page, True)
         If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
         pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
             m_cVecPosition.X = pDragDropHook.HitElement.PointX

@@ -129,17 +129,17 @@ Partial Public Class Screw
             End If
             objUtils = New ICAOCommon.UnitUtils
 
-            ' Stored sizes are in millimetres. The hole helpers get them in the page unit m_iUnit.
-            vDim1 = objUtils.ConvertUnits(objBoltShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
-            vLength = objUtils.ConvertUnits(objBoltShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
-            vDim3 = objUtils.ConvertUnits(objBoltShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
+            ' Stored sizes are in scene units (metres). The hole helpers get them in the table unit m_iUnit.
+            vDim1 = objUtils.ConvertUnits(objBoltShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
+            vLength = objUtils.ConvertUnits(objBoltShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
+            vDim3 = objUtils.ConvertUnits(objBoltShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
 
             dblRealLength = Utils.GetRealLengthOfScrew(objBoltShape)
 
             ' A length read from the shape overrides the stored one, and m_dblL keeps it for later
             ' calls. Both are treated as millimetres.
             If dblRealLength <> m_dblL Then
-                vLength = objUtils.ConvertUnits(objBoltShape.page, dblRealLength, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
+                vLength = objUtils.ConvertUnits(objBoltShape.page, dblRealLength, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
                 m_dblL = dblRealLength
             End If
 
@@ -226,8 +226,8 @@ Partial Public Class Screw
                             If dblWasherDiameter > 0 Then
                                 ' With a washer under the head, the counterbore is 1.2 times the
                                 ' washer size (10 gives 12) and as deep as m_dblK.
-                                dblWasherToHead = objUtils.ConvertUnits(objBoltShape.page, dblWasherDiameter, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit) * 1.2
-                                dblWasherKToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
+                                dblWasherToHead = objUtils.ConvertUnits(objBoltShape.page, dblWasherDiameter, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit) * 1.2
+                                dblWasherKToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
 
                                 m_dblDepthHole = m_dblK
                             Else
@@ -236,8 +236,8 @@ Partial Public Class Screw
                                 ' m_dblK.
                                 If Not DataUtils.getIncassoValue(m_dblD, dblWasherToHead, dblWasherKToHead, bMetricShape) Then
                                     m_dblDepthHole = m_dblK
-                                    dblWasherToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit) * 1.2
-                                    dblWasherKToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
+                                    dblWasherToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit) * 1.2
+                                    dblWasherKToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
                                 Else
                                     m_dblDepthHole = dblWasherKToHead
                                 End If
@@ -264,7 +264,7 @@ Partial Public Class Screw
                             Dim dblAData As Double
                             Dim dblDData As Double
 
-                            dblRData = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, m_iUnit)
+                            dblRData = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
                             ' Degrees are turned into radians before halving the angle. For
                             ' example, m_dblK of 5 and m_dblV1 of 90 give tan 45 = 1, so dblAData
                             ' is 10 and dblDData is 20.

@@ -913,9 +913,12 @@ Module Utils
 
     End Function
 
+    ' The family (0 bolt ... 4 nut) of a fastener, -1 for anything else (an automatic hole is tagged
+    ' "IronPRO" too, with its hole type in that slot).
     Public Function GetFamilyOfComponent(ByVal objShape As Object) As Integer
         Dim strName As String = ""
-        Return GetFastenerTag(objShape, strName)
+        Dim iFamily As Integer = GetFastenerTag(objShape, strName)
+        Return If(iFamily >= 0 AndAlso iFamily <= 4, iFamily, -1)
     End Function
 
     Public Sub SelectShapeInScene(ByVal objShape As Object)
@@ -1125,7 +1128,10 @@ Module Utils
 
     End Function
 
-    Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICAOCommon.ICMatrix4d
+    ' A matrix of the host as 16 values in row order. The smart API's matrices (ZMathMatrix.Data)
+    ' hold the scene's metres and are copied; the drop hook's GetFastenerParent gives its
+    ' translation in millimetres (as 003 reads it), converted when bFromMillimetres.
+    Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object, Optional ByVal bFromMillimetres As Boolean = False) As ICAOCommon.ICMatrix4d
 
         Dim l_DblMat(3, 3) As Double
         Dim iUtils As New ICAOCommon.UnitUtils
@@ -1144,11 +1150,10 @@ Module Utils
         l_DblMat(2, 1) = mtx(9)
         l_DblMat(2, 2) = mtx(10)
         l_DblMat(2, 3) = mtx(11)
-        ' Input is 16 values in row order; only the translation in mtx(12..14) is converted from
-        ' system units to page units, the rest is copied as is.
-        l_DblMat(3, 0) = iUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
-        l_DblMat(3, 1) = iUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
-        l_DblMat(3, 2) = iUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        Dim eFrom As ICAOCommon.UnitUtils.ICUnit = If(bFromMillimetres, ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        l_DblMat(3, 0) = iUtils.ConvertUnits(Nothing, mtx(12), eFrom, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        l_DblMat(3, 1) = iUtils.ConvertUnits(Nothing, mtx(13), eFrom, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        l_DblMat(3, 2) = iUtils.ConvertUnits(Nothing, mtx(14), eFrom, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
         l_DblMat(3, 3) = mtx(15)
 
         l_Icm.SetMatrix(l_DblMat)
