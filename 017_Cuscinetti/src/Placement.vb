@@ -5,13 +5,12 @@ Imports IronCADCOMInterop.EyeHitElementTypes
 Imports IronCADCOMInterop.EyeGeometryTypes
 
 ''' <summary>
-''' The drop entry of the bearings (after 010's Placement): where a catalogue bearing is dropped
-''' (on a circular edge: its centre, axis and diameter; else the hit point) and the parent it
-''' goes into; then opens dlgBearings, which builds the new bearing there.
+''' The drop entry of the bearings (after 010's Placement), also linked by 016 for its holder rings:
+''' where a catalogue item is dropped (on a circular edge: its centre, axis and diameter; else the
+''' hit point) and the parent it goes into; then opens dlgBearings (016: dlgHolderRings, by a project
+''' import), which builds the new item there. Each part's class identity and drop with its licence
+''' check are in its Placement.Part.vb.
 ''' </summary>
-<Guid("B83D9406-0BBF-11D5-85DD-00E08110F9CF"), _
-ClassInterface(ClassInterfaceType.None), _
-ProgIdAttribute("Cuscinetti.Placement")> _
 Public Class Placement
 
     Private m_objShapeParent As Object
@@ -56,42 +55,6 @@ Public Class Placement
             Return m_dRotAngle
         End Get
     End Property
-
-    Public Sub OnDragDropCreateBearing(ByVal pDragDropHook As Object)
-        Dim cLicence As New IPROMain.IPROLic
-        Dim lValue As Long
-        Dim lRetrieveTime As Long
-        Dim bLicenseValid As Boolean = False
-
-        Dim ZApp As Object = pDragDropHook.application
-        Dim objBaseApp As interop.ICApiIronCAD.IZBaseApp = Nothing
-        Try
-            objBaseApp = ZApp.ZIronCADApp
-        Catch ex As Exception
-        End Try
-        Try
-            If objBaseApp Is Nothing Then objBaseApp = ZApp.ZInovateApp
-        Catch ex As Exception
-        End Try
-
-        Dim objOpenICWin As New IPROGetICOpenDialogs.GetICOpenWindows
-        If Not objOpenICWin.AreAllDialogsClosed(CInt(objBaseApp.GetProcessID)) Then Exit Sub
-
-        If cLicence.IsIronCADAddinVersion Then
-            cLicence.SilentMode = False
-            Select Case cLicence.VerifyIronCADAddInLicense(objBaseApp)
-                Case IPROMain.IPROLic.LicenseAddinType.IPROAddinTrial : bLicenseValid = True
-                Case IPROMain.IPROLic.LicenseAddinType.IPROAddinDongle : bLicenseValid = True
-            End Select
-        Else
-            cLicence.SilentMode = True
-            lValue = cLicence.verifyLicense(Utils.GetAppFolder & "\" & "IronPROXT.lic", "", lRetrieveTime)
-            bLicenseValid = ((lValue - lRetrieveTime) = 15061985)
-        End If
-
-        ' As on a double-click, the dialog opens either way; without a licence its data tabs stay hidden.
-        PlaceAndShowDialog(pDragDropHook, bLicenseValid)
-    End Sub
 
     ''' <summary>The drop after the licence check: the placement, then the dialog (shown, returned).</summary>
     Friend Function PlaceAndShowDialog(ByVal pDragDropHook As Object, ByVal bLicenseValid As Boolean) As dlgBearings
