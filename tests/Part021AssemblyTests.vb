@@ -23,6 +23,14 @@ Public Class Part021AssemblyTests
         "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" &
         "</element></scene>"
 
+    ' A plate of 10 mm whose upper front edge is picked (faces: the top and the front side).
+    Private Const EdgeScene As String = "<scene name=""Edge"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
+        "<element id=""2"" kind=""part"" name=""Plate""><component type=""position""><var id=""x"" value=""0"" /><var id=""y"" value=""0"" /><var id=""z"" value=""0"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+        "<edge id=""11"" name=""FrontEdge"" geometry=""line"" point=""-0.05,-0.05,0.01"" end=""0.05,-0.05,0.01"" faces=""12,13"" />" &
+        "<face id=""12"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" />" &
+        "<face id=""13"" name=""Front"" geometry=""plane"" point=""0,-0.05,0.005"" normal=""0,-1,0"" /></element></scene>"
+
     Private ReadOnly m_saved As New List(Of Action)
     Private ReadOnly m_files As New List(Of String)
 
@@ -111,5 +119,46 @@ Public Class Part021AssemblyTests
         Assert.Equal(0.0116, cBolt.GlobalMatrix(14), 6)
         Assert.Equal(-0.01 - 0.0016 - 0.0068, cNut.GlobalMatrix(14), 6)
         Assert.Equal({0.01, -0.0116}, lstWashers.Select(Function(w) Math.Round(w.GlobalMatrix(14), 6)).OrderByDescending(Function(z) z).ToArray())
+    End Sub
+    Private Shared Function GaldetecDrop(ByVal cDoc As HostDoc) As Fasteners.dlgAssemblyGaldetec
+        Call New Fasteners.Placement().ShowGaldetecDialog(HostHook.Drop(cDoc, "Plate", edge:="FrontEdge"))
+        Return Application.OpenForms.OfType(Of Fasteners.dlgAssemblyGaldetec)().Single()
+    End Function
+
+    Private Shared Function Parts(ByVal cDoc As HostDoc, ByVal iFamily As Integer) As List(Of HostShape)
+        Return cDoc.AllElements().Where(Function(s) Family(s) = iFamily).ToList()
+    End Function
+
+    <Fact>
+    Public Sub AThroughPlateAssemblyOnAStraightEdgeStandsInsideThePlateAndClampsIt()
+        Dim cDoc As HostDoc = OpenScene(EdgeScene)
+        Dim dlg As Fasteners.dlgAssemblyGaldetec = GaldetecDrop(cDoc)
+        ' M6 (the first size), 12 mm (2 d) in from the edge; 10 mm plate, two washers and the
+        ' nut need 18.4 mm: the bolt is 30 long.
+        Assert.Equal("M6", dlg.ComboMeasure.Text)
+        Assert.Equal("30", dlg.ComboLength.Text)
+        dlg.btnOk.PerformClick()
+
+        Dim cBolt As HostShape = Parts(cDoc, 0).Single()
+        Assert.Equal(-0.038, cBolt.GlobalMatrix(13), 6)
+        Assert.Equal(0.0116, cBolt.GlobalMatrix(14), 6)
+        Assert.Equal(-0.01 - 0.0016 - 0.0052 + 0.01, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
+        Assert.Equal(2, Parts(cDoc, 3).Count)
+    End Sub
+
+    <Fact>
+    Public Sub ReversedTheHeadIsUnderThePlateAndRotatedThePartsGoToTheOtherSideOfTheEdge()
+        Dim cDoc As HostDoc = OpenScene(EdgeScene)
+        Dim dlg As Fasteners.dlgAssemblyGaldetec = GaldetecDrop(cDoc)
+        dlg.btnReverse.PerformClick()
+        dlg.btnRotate.PerformClick()
+        dlg.btnOk.PerformClick()
+
+        Dim cBolt As HostShape = Parts(cDoc, 0).Single()
+        Assert.Equal(-0.062, cBolt.GlobalMatrix(13), 6)
+        Assert.Equal(-0.0016, cBolt.GlobalMatrix(14), 6)
+        ' Turned over: its axis points down.
+        Assert.Equal(-1, cBolt.GlobalMatrix(10), 6)
+        Assert.Equal(0.01 + 0.0016 + 0.0052, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
     End Sub
 End Class
