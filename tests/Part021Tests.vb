@@ -378,14 +378,19 @@ Public Class Part021Tests
 
 
     <Fact>
-    Public Sub ABoltDroppedOnTheShaftsRimStandsOnTheRimsCentre()
+    Public Sub ABoltDroppedOnTheShaftsRimStandsOnTheRimsCentreSizedToItOnAuto()
         Dim cDoc As HostDoc = OpenScene()
         Dim cPlacement As New Fasteners.Placement()
         Dim dlg As Fasteners.dlgFasteners = cPlacement.PlaceAndShowDialog(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Assert.Equal(0.02, cPlacement.EdgeDiameter, 9)
         Pick(dlg.ComboNormative, "ISO 4014")
+        ' Auto picks the largest size not above the 20 mm rim.
+        dlg.ToggleAuto.Checked = True
+        Assert.Equal("M12", dlg.ComboMeasure.Text)
+        Assert.False(dlg.ComboMeasure.Enabled)
         dlg.btnOk.PerformClick()
 
+        Assert.Equal("ISO 4014-M12x60-8.8", Built(cDoc).Single().BOMPartNumber)
         Dim dBox() As Double = Built(cDoc).Single().BoundingBox()
         Assert.Equal(0.05, (dBox(0) + dBox(3)) / 2, 9)
         Assert.Equal(0, (dBox(1) + dBox(4)) / 2, 9)

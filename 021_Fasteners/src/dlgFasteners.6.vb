@@ -52,6 +52,12 @@ Partial Public Class dlgFasteners
                 Else
                     getSettings()
                     GetHoleSettings()
+                    ' A drop on a circular edge (a hole's rim) offers the size that fits it, as
+                    ' dlgAssembly does.
+                    If m_cPlacement IsNot Nothing AndAlso m_cPlacement.EdgeDiameter > 0 Then
+                        ToggleAuto.Visible = True
+                        searchMisuraAuto()
+                    End If
                 End If
             End If
         Catch ex As Exception
@@ -133,6 +139,31 @@ Partial Public Class dlgFasteners
         StatusLabelDatFile.Text = cNorm.FileDim
         If DataUtils.populateComboMisure(DataFilePath(cNorm), ComboMeasure) Then ComboMeasure.SelectedIndex = 0
         If DataUtils.populateComboMaterial(Utils.GetMaterialFolder() & cNorm.FileMat, ComboMaterial) Then ComboMaterial.SelectedIndex = 0
+        If ToggleAuto.Visible And ToggleAuto.Checked Then searchMisuraAuto()
+    End Sub
+
+    Private Sub ToggleAuto_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToggleAuto.CheckedChanged
+        If ToggleAuto.Checked Then
+            searchMisuraAuto()
+        Else
+            ComboMeasure.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' With Auto checked, the largest size of the table whose diameter is not above the rim's
+    ''' (in the table's unit) is chosen and the size list is locked.
+    ''' </summary>
+    Private Sub searchMisuraAuto()
+        If Not ToggleAuto.Checked OrElse m_cPlacement Is Nothing OrElse m_cPlacement.EdgeDiameter <= 0 Then Exit Sub
+        Dim cNorm As NormativeData = TryCast(ComboNormative.SelectedItem, NormativeData)
+        If cNorm Is Nothing Then Exit Sub
+        Dim strFile As String = DataFilePath(cNorm)
+        Dim dDiam As Double = Math.Round(Utils.ConvertFromPageUnitToUnit(m_cPlacement.Page, m_cPlacement.EdgeDiameter, DataUtils.GetUnitOfMeasure(strFile)), 3)
+        Dim ind As Integer = ComboMeasure.FindStringExact(DataUtils.FindCodeUsingDiameter(strFile, dDiam, False))
+        If ind < 0 Then Exit Sub
+        ComboMeasure.SelectedIndex = ind
+        ComboMeasure.Enabled = False
     End Sub
 
     Private Sub ComboMeasure_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboMeasure.SelectedIndexChanged
@@ -178,6 +209,20 @@ Partial Public Class dlgFasteners
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
+    End Sub
+
+    ' TriBall on the fastener built: the host's F10, posted to its window (an empty text for the
+    ' string parameter: Mono refuses Nothing).
+    Private Sub btnTriBall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTriBall.Click
+        If m_objShapePart Is Nothing Then Exit Sub
+        Dim lHWND As Integer = m_objShapePart.application.HWND
+        apiSetFocus(lHWND)
+        apiPostMessage(lHWND, WM_KEYDOWN, 121, "")
+    End Sub
+
+    Private Sub btnInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInfo.Click
+        Dim cIPROLic As New IPROMain.IPROLic(If(m_cPlacement Is Nothing, Nothing, m_cPlacement.IZBaseApp))
+        cIPROLic.showInformations(Utils.GetAppFolder() & "\IronPROXT.lic", My.Application.Info.Title, My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision)
     End Sub
 
     ''' <summary>
