@@ -420,4 +420,24 @@ Partial Public Class Part024Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DrillingThePartsBelowAddsAThroughHoleToEachPartAlongTheAxis()
+        Dim cDoc As HostDoc = OpenScene(Under)
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.ComboSTDDim.Text = "6"
+                                                       d.ToggleThrough.Checked = True
+                                                       d.ToggleDrillParts.Checked = True
+                                                       d.ComboDrillParts.SelectedIndex = 0
+                                                   End Sub)
+        Assert.Equal(20.0, CDbl(Data(cHole, 1, 11)))
+        ' The base under the plate gets its own through hole where the axis enters it (its top,
+        ' 10 mm up in its frame), as deep as the base.
+        Dim cBaseHole As HostShape = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal("HoleSimple", Data(cBaseHole, 2, 1))
+        Assert.Equal(1, CInt(Data(cBaseHole, 1, 7)))
+        Assert.Equal(10.0, CDbl(Data(cBaseHole, 1, 11)), 6)
+        Assert.Equal({0.05, 0.0, 0.01}, cBaseHole.PositionMatrix.Skip(12).Take(3).Select(Function(v) Math.Round(v, 9)).ToArray())
+        Assert.Empty(cDoc.FindByName("Plate").Children.Where(Function(c) c.ShapeType = 10 AndAlso c IsNot cHole))
+    End Sub
+
 End Class

@@ -2,7 +2,7 @@
 ' through the global transform): a ray hits a box, two parts interfere when their boxes overlap.
 Public Module Geometry
 
-    ''' <summary>One ray hit: the element, the point where the ray enters its box, the box face's normal.</summary>
+    ''' <summary>One ray hit: the element, the point where the ray enters or leaves its box, the box face's normal.</summary>
     Public Class RayHit
         Public Property Element As HostShape
         Public Property Point As Double()
@@ -10,7 +10,7 @@ Public Module Geometry
         Public Property Distance As Double
     End Class
 
-    ''' <summary>The elements with a body (a sizebox, or a part's shapes) whose boxes the ray (a cylinder of the radius) meets, nearest first.</summary>
+    ''' <summary>The elements with a body (a sizebox, or a part's shapes) whose boxes the ray (a cylinder of the radius) meets, nearest first: where the ray enters each and where it leaves it.</summary>
     Public Function RayTest(doc As HostDoc, p() As Double, d() As Double, Optional radius As Double = 0, Optional ignore As HostShape = Nothing) As List(Of RayHit)
         Dim hits As New List(Of RayHit)
         d = MathUtil.Normalize(d)
@@ -23,7 +23,7 @@ Public Module Geometry
             Dim b() As Double = e.BoundingBox(False)
             If b Is Nothing AndAlso e.IsPart Then b = e.BoundingBox()
             If b Is Nothing Then Continue For
-            Dim tMin As Double = Double.MinValue, tMax As Double = Double.MaxValue, axis As Integer = -1, sign As Double = 0
+            Dim tMin As Double = Double.MinValue, tMax As Double = Double.MaxValue, axis As Integer = -1, sign As Double = 0, axisOut As Integer = -1, signOut As Double = 0
             Dim miss As Boolean = False
             For k As Integer = 0 To 2
                 ' The ray is a cylinder: the box grows by the radius across the ray, not along it.
@@ -38,7 +38,7 @@ Public Module Geometry
                         Dim t As Double = t1 : t1 = t2 : t2 = t : s = 1
                     End If
                     If t1 > tMin Then tMin = t1 : axis = k : sign = s
-                    If t2 < tMax Then tMax = t2
+                    If t2 < tMax Then tMax = t2 : axisOut = k : signOut = -s
                 End If
             Next
             If miss OrElse tMax < Math.Max(tMin, 0) Then Continue For
@@ -47,6 +47,14 @@ Public Module Geometry
             If axis >= 0 Then n(axis) = sign Else n = {-d(0), -d(1), -d(2)}
             hits.Add(New RayHit With {.Element = e, .Distance = t0, .Normal = n,
                      .Point = {p(0) + d(0) * t0, p(1) + d(1) * t0, p(2) + d(2) * t0}})
+            ' Where the ray leaves the body: a second hit of the same element, as each face the
+            ' ray crosses gives one.
+            If tMax > t0 + 1.0E-12 AndAlso tMax < Double.MaxValue Then
+                Dim nOut() As Double = {0, 0, 0}
+                nOut(axisOut) = signOut
+                hits.Add(New RayHit With {.Element = e, .Distance = tMax, .Normal = nOut,
+                         .Point = {p(0) + d(0) * tMax, p(1) + d(1) * tMax, p(2) + d(2) * tMax}})
+            End If
         Next
         Return hits.OrderBy(Function(h) h.Distance).ToList()
     End Function

@@ -415,6 +415,8 @@ Namespace IronCADCOMInterop
 		eAssemblyShape = 1
 		eShapeType_Assembly = 1
 		eShapeTypeAssembly = 1
+		' the containers 024's search for a part by id descends into
+		eShapeTypeInstance = 1
 		eyeAssembly = 1
 		' 003 walks into a chain as 018 walks into a group (the same tree search)
 		eyeChain = 1
@@ -469,7 +471,6 @@ Namespace IronCADCOMInterop
 		eImprintShape = 11
 		elogicalShape = 12
 		eRingsStruct = 13
-		eShapeTypeInstance = 14
 		eShapeTypeVolume = 15
 		eSyShapeUser = 16
 		eVIShape = 17
