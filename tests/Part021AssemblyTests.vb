@@ -98,6 +98,11 @@ Public Class Part021AssemblyTests
         Return AssemblyDialog()
     End Function
 
+    ' The holes the fasteners drilled into a part (tagged "IronPRO", "Hole...").
+    Private Shared Function AutomaticHoles(ByVal cDoc As HostDoc, ByVal strPart As String) As List(Of HostShape)
+        Return cDoc.FindByName(strPart).Children.Where(Function(s) s.Name.StartsWith("Hole")).ToList()
+    End Function
+
     <Fact>
     Public Sub ABoltAssemblyDroppedOnAHoleClampsBothPlatesWithWashersAndNut()
         Dim cDoc As HostDoc = OpenScene(PlatesScene)
@@ -119,6 +124,10 @@ Public Class Part021AssemblyTests
         Assert.Equal(0.0116, cBolt.GlobalMatrix(14), 6)
         Assert.Equal(-0.01 - 0.0016 - 0.0068, cNut.GlobalMatrix(14), 6)
         Assert.Equal({0.01, -0.0116}, lstWashers.Select(Function(w) Math.Round(w.GlobalMatrix(14), 6)).OrderByDescending(Function(z) z).ToArray())
+        ' OK drilled the lower plate along the bolt (drilling is on); the washer and nut under
+        ' it are the bolt's own and keep their bore.
+        Assert.NotEmpty(AutomaticHoles(cDoc, "Lower"))
+        Assert.Empty(lstWashers.Concat({cNut}).SelectMany(Function(s) s.Children).Where(Function(s) s.Name.StartsWith("Hole")))
     End Sub
     Private Shared Function GaldetecDrop(ByVal cDoc As HostDoc) As Fasteners.dlgAssemblyGaldetec
         Call New Fasteners.Placement().ShowGaldetecDialog(HostHook.Drop(cDoc, "Plate", edge:="FrontEdge"))
@@ -160,5 +169,81 @@ Public Class Part021AssemblyTests
         ' Turned over: its axis points down.
         Assert.Equal(-1, cBolt.GlobalMatrix(10), 6)
         Assert.Equal(0.01 + 0.0016 + 0.0052, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
+    End Sub
+
+    <Fact>
+    Public Sub TheHolesDropWithTheRightButtonRemovesTheAutomaticHolesAndDrillsThemAgain()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        DropOnHole(cDoc).btnOk.PerformClick()
+        Dim lstOld As List(Of HostShape) = AutomaticHoles(cDoc, "Lower")
+        Assert.NotEmpty(lstOld)
+        ' The assembly is selected (as the dialog leaves it); a right-button drop updates.
+        Assert.Single(cDoc.Selection)
+        Call New Fasteners.Placement().CreateHolesOnDrop(HostHook.Drop(cDoc, "Lower", face:="Bottom", right:=True))
+
+        Dim lstNew As List(Of HostShape) = AutomaticHoles(cDoc, "Lower")
+        Assert.Equal(lstOld.Count, lstNew.Count)
+        Assert.Empty(lstOld.Intersect(lstNew))
+        Assert.Empty(Application.OpenForms.OfType(Of Fasteners.dlgUpdateHoleProgress)())
+    End Sub
+
+    <Fact>
+    Public Sub PickingTheUpperPlateInTheCrossedPartsClampsItAloneAndTheNutComesUnderIt()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
+        dlg.dropPartIntersection.PerformClick()
+        Dim lv As Infragistics.Win.UltraWinListView.UltraListView = dlg.UltraListViewIntersection
+        Assert.Equal({"Upper", "Lower"}, lv.Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().Select(Function(i) i.Text).ToArray())
+        lv.SelectedItems.Add(lv.Items(0))
+        lv.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty})
+        dlg.btnOk.PerformClick()
+
+        ' Face at 10 mm, 10 mm clamped, a 1.6 mm washer and the 6.8 mm nut under it.
+        Assert.Equal(0.01 - 0.01 - 0.0016 - 0.0068, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
+    End Sub
+
+    <Fact>
+    Public Sub CancelBeforeApplyDeletesThePreviewAssembly()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
+        Assert.Single(Parts(cDoc, 0))
+        dlg.btnCancel.PerformClick()
+        Assert.Empty(Parts(cDoc, 0))
+        Assert.DoesNotContain(cDoc.AllElements(), Function(s) s.Name = "M8 BoltAssembly")
+    End Sub
+
+    <Fact>
+    Public Sub ANamedSettingSavedAndAppliedBringsBackItsSizeAndLength()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
+        dlg.ToggleAuto.Checked = False
+        dlg.ComboMeasure.SelectedItem = "M10"
+        dlg.ComboLength.SelectedItem = "60"
+        Dialogs.WhenShown(Of Holes.dlgSettingName)(Sub(f)
+                                                       f.Controls.Find("txtSettingName", True)(0).Text = "Long M10"
+                                                       f.btnOk.PerformClick()
+                                                   End Sub)
+        dlg.BtnSaveSettings.PerformClick()
+        Dim cSetting As Fasteners.dlgAssembly.SettingInfo = dlg.ComboSettings.Items.Cast(Of Fasteners.dlgAssembly.SettingInfo)().Single(Function(i) i.Name = "Long M10")
+
+        dlg.ComboMeasure.SelectedItem = "M6"
+        dlg.ComboSettings.SelectedItem = cSetting
+        Assert.True(dlg.btnApplySetting.Enabled)
+        dlg.btnApplySetting.PerformClick()
+        Assert.Equal("M10", dlg.ComboMeasure.Text)
+        Assert.Equal("60", dlg.ComboLength.Text)
+        Assert.Equal("M10 BoltAssembly", cDoc.AllElements().Single(Function(s) Family(s) = 0).Parent.Name)
+
+        dlg.btnDeleteSetting.PerformClick()
+        Assert.DoesNotContain(dlg.ComboSettings.Items.Cast(Of Fasteners.dlgAssembly.SettingInfo)(), Function(i) i.Name = "Long M10")
+    End Sub
+
+    <Fact>
+    Public Sub TheHolesDropOnAPartThatIsNoFastenerDrillsNothing()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        cDoc.Selection.Clear()
+        Call New Fasteners.Placement().CreateHolesOnDrop(HostHook.Drop(cDoc, "Lower", face:="Bottom"))
+        Assert.Empty(AutomaticHoles(cDoc, "Lower"))
+        Assert.Empty(Application.OpenForms.OfType(Of Fasteners.dlgUpdateHoleProgress)())
     End Sub
 End Class

@@ -1268,6 +1268,19 @@ Module HoleUtils
     ''' results for the parts to drill. Returns True when at least one part was found. It returns
     ''' False when no application object, no ray result or no matching part is found.
     ''' </summary>
+    ' The washers and nut of the fastener's own assembly (its unique id) are not drilled: the
+    ' axis runs through their bore.
+    Private Function IsOwnAssemblyPart(ByVal objFastener As Object, ByVal cHitElement As ICApiIronCAD.IZElement) As Boolean
+        Try
+            Dim objHit As Object = XformIZElementToTShape(objFastener.page, cHitElement)
+            If objHit Is Nothing Then Return False
+            Dim lID As Long = GetUniqueIDOfComponent(objFastener)
+            Return lID > 0 AndAlso GetUniqueIDOfComponent(objHit.InstanceShape) = lID
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
     Public Function RayTestForHoles(ByVal objFastener As Object, ByRef cCollZArray As Collection, ByVal cIZElement As ICApiIronCAD.IZElement, ByVal dRadius As Double) As Boolean
 
         Dim dX1, dY1, dZ1 As Double  'punto sulla superficie che interseca il RayTest
@@ -1433,6 +1446,7 @@ Module HoleUtils
                     ' Hits on the fastener are also skipped by Id, in case the ignore setting lets
                     ' them through.
                     If cIZRayResult.HitElement.Id = lngID Then Continue For
+                    If IsOwnAssemblyPart(objFastener, cIZRayResult.HitElement) Then Continue For
 
                     GetRayGlobalPosition(objFastener.application.activepage(), cIZRayResult, dX1, dY1, dZ1)
 
@@ -1535,6 +1549,7 @@ Module HoleUtils
                     lngTLS = cIZRayResult.HitElement.Id
 
                     If lngTLS = lngID Then Continue For
+                    If IsOwnAssemblyPart(objFastener, cIZRayResult.HitElement) Then Continue For
 
                     bFind = False
 

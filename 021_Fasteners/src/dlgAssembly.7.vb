@@ -528,6 +528,9 @@ Partial Public Class dlgAssembly
         m_cCompScrew.HoleLengthAsScrew = m_bHoleLenAsScrew
         Dim objScrewShape As Object = m_cCompScrew.Create(m_objShapeAssembly)
         Utils.SetShapePosition(objScrewShape, 0, 0, dZ)
+        ' The screw's anchor sits under the washers under its head, on the face: its holes are
+        ' drilled from there (HoleUtils.RayTestForHoles).
+        Utils.SetShapeAnchorPosition(objScrewShape, 0, 0, -dZ)
 
         ' Under the clamped parts: washer 2, washer 2A, the nut.
         dZ = -m_dGrip
