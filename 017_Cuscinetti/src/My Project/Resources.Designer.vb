@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace My.Resources
 
-    ''' <summary>The texts and images of the bearings (images are blank placeholders).</summary>
+    ''' <summary>The texts and images of the part (images are blank placeholders), also linked by 016; the bearings' own in Resources.Part.vb.</summary>
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
     Friend Module Resources
 
@@ -12,7 +12,7 @@ Namespace My.Resources
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    resourceMan = New Global.System.Resources.ResourceManager("Cuscinetti.Resources", GetType(Resources).Assembly)
+                    resourceMan = New Global.System.Resources.ResourceManager(GetType(Resources).Assembly.GetName().Name & ".Resources", GetType(Resources).Assembly)
                 End If
                 Return resourceMan
             End Get
@@ -78,42 +78,6 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property SN_TECH1() As String
-            Get
-                Return ResourceManager.GetString("SN_TECH1")
-            End Get
-        End Property
-
-        Friend ReadOnly Property SN_TECH2() As String
-            Get
-                Return ResourceManager.GetString("SN_TECH2")
-            End Get
-        End Property
-
-        Friend ReadOnly Property SN_TECH3() As String
-            Get
-                Return ResourceManager.GetString("SN_TECH3")
-            End Get
-        End Property
-
-        Friend ReadOnly Property SN_TECH4() As String
-            Get
-                Return ResourceManager.GetString("SN_TECH4")
-            End Get
-        End Property
-
-        Friend ReadOnly Property SN_UOM_INCH() As String
-            Get
-                Return ResourceManager.GetString("SN_UOM_INCH")
-            End Get
-        End Property
-
-        Friend ReadOnly Property SN_UOM_MM() As String
-            Get
-                Return ResourceManager.GetString("SN_UOM_MM")
-            End Get
-        End Property
-
         Friend ReadOnly Property EditTable() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("EditTable"), System.Drawing.Bitmap)
@@ -141,18 +105,6 @@ Namespace My.Resources
         Friend ReadOnly Property IpMech_06() As System.Drawing.Bitmap
             Get
                 Return CType(ResourceManager.GetObject("IpMech_06"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property NoBalls() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("NoBalls"), System.Drawing.Bitmap)
-            End Get
-        End Property
-
-        Friend ReadOnly Property iconacatalogo() As System.Drawing.Bitmap
-            Get
-                Return CType(ResourceManager.GetObject("iconacatalogo"), System.Drawing.Bitmap)
             End Get
         End Property
 
