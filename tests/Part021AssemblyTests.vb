@@ -23,6 +23,13 @@ Public Class Part021AssemblyTests
         "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" &
         "</element></scene>"
 
+    ' The same plates, the upper one with three 9 mm holes (the first one picked) and a 6 mm one.
+    Private Shared ReadOnly HolesScene As String = PlatesScene.Replace("<face id=""12""",
+        "<edge id=""13"" name=""Hole2"" geometry=""circle"" point=""0.03,0,0.01"" normal=""0,0,1"" radius=""0.0045"" faces=""12"" />" &
+        "<edge id=""14"" name=""Hole3"" geometry=""circle"" point=""0,0.03,0.01"" normal=""0,0,1"" radius=""0.0045"" faces=""12"" />" &
+        "<edge id=""15"" name=""Small"" geometry=""circle"" point=""-0.03,0,0.01"" normal=""0,0,1"" radius=""0.003"" faces=""12"" />" &
+        "<face id=""12""")
+
     ' A plate of 10 mm whose upper front edge is picked (faces: the top and the front side).
     Private Const EdgeScene As String = "<scene name=""Edge"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
         "<element id=""2"" kind=""part"" name=""Plate""><component type=""position""><var id=""x"" value=""0"" /><var id=""y"" value=""0"" /><var id=""z"" value=""0"" /></component>" &
@@ -245,5 +252,20 @@ Public Class Part021AssemblyTests
         Call New Fasteners.Placement().CreateHolesOnDrop(HostHook.Drop(cDoc, "Lower", face:="Bottom"))
         Assert.Empty(AutomaticHoles(cDoc, "Lower"))
         Assert.Empty(Application.OpenForms.OfType(Of Fasteners.dlgUpdateHoleProgress)())
+    End Sub
+
+    <Fact>
+    Public Sub OKWithPlaceOnAllHolesLinksTheAssemblyIntoEveryEqualHoleOfTheFace()
+        Dim cDoc As HostDoc = OpenScene(HolesScene)
+        Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
+        Assert.True(dlg.TogglePlaceOnAllHoles.Visible)
+        dlg.TogglePlaceOnAllHoles.Checked = True
+        dlg.btnOk.PerformClick()
+
+        ' The assembly on the picked hole and two links on the other 9 mm holes, none on the 6 mm.
+        Dim lstAss As List(Of HostShape) = cDoc.AllElements().Where(Function(s) s.Name = "M8 BoltAssembly").ToList()
+        Assert.Equal(3, lstAss.Count)
+        Assert.Equal({"0,0", "0,0.03", "0.03,0"}, lstAss.Select(Function(a) Math.Round(a.GlobalMatrix(12), 6) & "," & Math.Round(a.GlobalMatrix(13), 6)).OrderBy(Function(x) x).ToArray())
+        Assert.All(lstAss, Sub(a) Assert.Equal(0.01, a.GlobalMatrix(14), 6))
     End Sub
 End Class

@@ -682,15 +682,16 @@ Public Class Placement
                                         cIZBodyEdge.GetCircleData(iIEdgeId, bReversed, cMathPoint, cMathVector, dRadius)
                                         Dim cUnitUtils As New ICAOCommon.UnitUtils
                                         Dim dTmpRadius As Double
-                                        ' The kernel radius is in meters and converted to
-                                        ' millimetres before comparing. Both sides are rounded to
+                                        ' The kernel radius and the picked edge's diameter are
+                                        ' in meters and converted to millimetres before
+                                        ' comparing. Both sides are rounded to
                                         ' 3 decimals so floating noise does not break equality.
                                         ' Example: 0.005 m gives 5 mm and a diameter of 10.000.
                                         dTmpRadius = cUnitUtils.ConvertUnits(m_objPage, dRadius, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS)
                                         ' Centres are moved into global coordinates with the
                                         ' part's transform.
                                         cMathPoint.TransformBy(cMathMatrix)
-                                        If Math.Round(dTmpRadius * 2, 3) = Math.Round(m_dRealEdgeDiameter, 3) Then
+                                        If Math.Round(dTmpRadius * 2, 3) = Math.Round(cUnitUtils.ConvertUnits(m_objPage, m_dRealEdgeDiameter, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS), 3) Then
                                             Dim cCordinates As New ICAOCommon.ICVector4d
                                             cCordinates.SetPosition(cMathPoint.X, cMathPoint.Y, cMathPoint.Z)
                                             ReDim Preserve adTempPoints(iCounTmp)

@@ -172,8 +172,9 @@ Public Class HostBody
         Return Part.Edges.Where(Function(e) e.Faces.Contains(id)).Select(Function(e) e.Id).ToArray()
     End Function
 
+    ''' <summary>The face's inner loops: each circle (a hole's rim) bounding it is one loop.</summary>
     Public Function GetInnerEdgeIds(id As Integer) As Object Implements IZBodyFace.GetInnerEdgeIds
-        Return New Integer() {}
+        Return Part.Edges.Where(Function(e) e.Faces.Contains(id) AndAlso e.Geometry = "circle").Select(Function(e) New Integer() {e.Id}).ToArray()
     End Function
 
     Public Function GetFaceBoundingBox(id As Integer) As Object Implements IZBodyFace.GetFaceBoundingBox
