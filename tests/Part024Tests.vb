@@ -438,6 +438,19 @@ Partial Public Class Part024Tests
         Assert.Equal(10.0, CDbl(Data(cBaseHole, 1, 11)), 6)
         Assert.Equal({0.05, 0.0, 0.01}, cBaseHole.PositionMatrix.Skip(12).Take(3).Select(Function(v) Math.Round(v, 9)).ToArray())
         Assert.Empty(cDoc.FindByName("Plate").Children.Where(Function(c) c.ShapeType = 10 AndAlso c IsNot cHole))
+
+        ' A blind hole 25 deep: the base gets the 5 mm left after the plate's 20, with its point.
+        cDoc = OpenScene(Under)
+        AppliedHole(cDoc, Sub(d)
+                              d.ComboSTDDim.Text = "6"
+                              d.ComboLength.Text = "25"
+                              d.ToggleDrillParts.Checked = True
+                              d.ComboDrillParts.SelectedIndex = 0
+                          End Sub)
+        cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal(0, CInt(Data(cBaseHole, 1, 7)))
+        Assert.Equal(5.0, CDbl(Data(cBaseHole, 1, 11)), 6)
+        Assert.Equal(118.0, CDbl(Data(cBaseHole, 1, 8)))
     End Sub
 
 End Class

@@ -903,6 +903,11 @@ Module MultiHoles
         End Try
 
         dPosMtrx.GetTranslation(dGx, dGy, dGz)
+        ' The hit lies in the model's unit (metres); the distances it is measured against are in
+        ' page units.
+        dGx = cUnitUtils.ConvertUnits(objPage, dGx, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
+        dGy = cUnitUtils.ConvertUnits(objPage, dGy, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
+        dGz = cUnitUtils.ConvertUnits(objPage, dGz, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
 
     End Sub
 End Module
