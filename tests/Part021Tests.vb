@@ -308,7 +308,8 @@ Public Class Part021Tests
         dlg.btnOk.PerformClick()
         Dim cBolt As HostShape = Built(cDoc).Single()
         Dim cHole As HostShape = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("Hole"))
-        Assert.Equal("Hole M6x1", cHole.Name)
+        ' A through hole of the bolt's 6 mm (no tolerance chosen), made by 024's HoleSimple.
+        Assert.Equal("HoleSimple", CStr(cHole.Components(IronCADCOMInterop.EyeShapeComponentTypes.triVariable).Item(1).Variable(IronCADCOMInterop.EyeVariableComponentVariables.triName, 1).Value))
         Assert.Equal(6, CDbl(cHole.Components(IronCADCOMInterop.EyeShapeComponentTypes.triVariable).Item(1).Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 10).Value), 6)
 
         Dim cData As New Fasteners.Bolt(CObj(cBolt))
@@ -395,6 +396,30 @@ Public Class Part021Tests
         Assert.Equal(0.05, (dBox(0) + dBox(3)) / 2, 9)
         Assert.Equal(0, (dBox(1) + dBox(4)) / 2, 9)
         Assert.Equal(0.09, dBox(2), 9)
+    End Sub
+
+
+    <Fact>
+    Public Sub ATriballCopyOfABoltDrillsItsOwnHoleAndAMovedBoltTakesItsHoleAlong()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        Pick(dlg.ComboNormative, "ISO 4014")
+        dlg.OptFirstHole1.Checked = True
+        dlg.btnOk.PerformClick()
+        Dim cBolt As HostShape = Built(cDoc).Single()
+        Dim cPlate As HostShape = cDoc.FindByName("Plate")
+        Dim holes = Function() cPlate.Children.Where(Function(c) c.Name.StartsWith("Hole")).ToList()
+        Assert.Single(holes())
+
+        cDoc.SelectElements({cBolt})
+        Dim cCopy As HostShape = cBolt.TriballCopy({-0.05, 0, 0})
+        Assert.Equal(2, holes().Count)
+        Assert.Contains(holes(), Function(h) Math.Abs(h.GlobalMatrix(12) + 0.05) < 0.000001)
+
+        cDoc.SelectElements({cCopy})
+        cCopy.TriballMove({0, 0.02, 0})
+        Assert.Equal(2, holes().Count)
+        Assert.Contains(holes(), Function(h) Math.Abs(h.GlobalMatrix(13) - 0.02) < 0.000001)
     End Sub
 
 End Class

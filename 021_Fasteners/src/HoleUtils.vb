@@ -40,9 +40,9 @@ Module HoleUtils
 
             ' The hit coordinates are converted with the fastener's page, so dTX..dTZ share units
             ' with the moved check and SetShapePosition below.
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
             Dim dNX, dNY, dNZ As Double
 
@@ -90,9 +90,9 @@ Module HoleUtils
 
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
             ' The matrix angle is converted from degrees to radians before the stored hole
             ' rotation is compared with it or set.
@@ -327,9 +327,9 @@ Module HoleUtils
             'metodo originale basato su posizione dello schermo
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
             Dim dNX, dNY, dNZ As Double
 
@@ -372,9 +372,9 @@ Module HoleUtils
 
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
             dAngle = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dAngle, ICAOCommon.UnitUtils.ICUnit.icDegrees, ICAOCommon.UnitUtils.ICUnit.icRadians)
 
@@ -630,9 +630,9 @@ Module HoleUtils
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
             Dim dNX, dNY, dNZ As Double
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
             dNX = cZrayResult.NormalDirection.X
             dNY = cZrayResult.NormalDirection.Y
@@ -666,9 +666,9 @@ Module HoleUtils
 
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
             dAngle = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dAngle, ICAOCommon.UnitUtils.ICUnit.icDegrees, ICAOCommon.UnitUtils.ICUnit.icRadians)
 
@@ -1391,9 +1391,9 @@ Module HoleUtils
         ' The ray start is converted from page units before it is handed to the ray test. The
         ' distance check below multiplies these coordinates by 1000 to compare them with global
         ' hit positions.
-        cIZPtRayStart.X = ConvertFromPageUnitToUnit(objFastener.page, cICLinkPosition.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
-        cIZPtRayStart.Y = ConvertFromPageUnitToUnit(objFastener.page, cICLinkPosition.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
-        cIZPtRayStart.Z = ConvertFromPageUnitToUnit(objFastener.page, cICLinkPosition.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
+        cIZPtRayStart.X = ConvertFromPageUnitToUnit(objFastener.page, cICLinkPosition.X, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        cIZPtRayStart.Y = ConvertFromPageUnitToUnit(objFastener.page, cICLinkPosition.Y, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        cIZPtRayStart.Z = ConvertFromPageUnitToUnit(objFastener.page, cICLinkPosition.Z, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
         Dim cIZBaseApp As ICApiIronCAD.IZBaseApp = Nothing
 
@@ -1760,9 +1760,9 @@ f_end:
         dArrFastenerDir(2) = dTZLink
 
         cIZPtRayStart = cIZMU.CreateMathPoint(dArrFastenerDir)
-        cIZPtRayStart.X = ConvertFromPageUnitToUnit(objFastener.page, dTXLink, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
-        cIZPtRayStart.Y = ConvertFromPageUnitToUnit(objFastener.page, dTYLink, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
-        cIZPtRayStart.Z = ConvertFromPageUnitToUnit(objFastener.page, dTZLink, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
+        cIZPtRayStart.X = ConvertFromPageUnitToUnit(objFastener.page, dTXLink, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        cIZPtRayStart.Y = ConvertFromPageUnitToUnit(objFastener.page, dTYLink, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        cIZPtRayStart.Z = ConvertFromPageUnitToUnit(objFastener.page, dTZLink, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
         'carico valori da regime
         catRay.SortResults = False
@@ -1861,9 +1861,11 @@ f_end:
         Dim dPX, dPY, dPZ As Double
 
 
-        dPX = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPY = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPZ = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        ' The ray test's points are in metres, as the other parts read them (024 prints them times
+        ' 1000 as millimetres); here and in the ray tests above they were taken for millimetres.
+        dPX = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPY = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPZ = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
         Dim cICMatrix As New ICAOCommon.ICMatrix4d
         cICMatrix.SetTranslation(dPX, dPY, dPZ, False)
@@ -1895,9 +1897,9 @@ f_end:
 
         Dim dPX, dPY, dPZ As Double
 
-        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
         Dim cICMatrix As New ICAOCommon.ICMatrix4d
         cICMatrix.SetTranslation(dPX, dPY, dPZ, False)
@@ -1930,9 +1932,9 @@ f_end:
 
         Dim dPX, dPY, dPZ As Double
 
-        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
 
 
         Dim cICVector As New ICAOCommon.ICVector4d
