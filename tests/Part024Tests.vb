@@ -9,7 +9,7 @@ Imports Xunit
 ''' whatever the licence says. The scene: a plate (a 200 x 100 x 20 mm block) with the hole shape
 ''' the host drops on its top at (50, 0).
 ''' </summary>
-Partial Public Class Part024Tests
+Public Class Part024Tests
 
     Private Shared ReadOnly PrefsDir As String = Path.Combine(Path.GetTempPath(), "p024prefs")
 
@@ -451,6 +451,23 @@ Partial Public Class Part024Tests
         Assert.Equal(0, CInt(Data(cBaseHole, 1, 7)))
         Assert.Equal(5.0, CDbl(Data(cBaseHole, 1, 11)), 6)
         Assert.Equal(118.0, CDbl(Data(cBaseHole, 1, 8)))
+
+        ' A countersink adds its cone to the depth: 11 mm at 90 degrees over a 6 H7 hole (radius
+        ' (6 - 0.012) / 2) is 5.5 - 2.994 = 2.506 deeper, so the base gets 25 + 2.506 - 20.
+        cDoc = OpenScene(Under)
+        AppliedHole(cDoc, Sub(d)
+                              d.OptHoleCSink.Checked = True
+                              d.ComboSTDDim.Text = "6"
+                              d.ToggleToll.Checked = True
+                              d.ComboToll.SelectedIndex = 0
+                              d.ComboLength.Text = "25"
+                              d.ComboCounterDiameter.Text = "11"
+                              d.ComboCounterAngle.Text = "90"
+                              d.ToggleDrillParts.Checked = True
+                              d.ComboDrillParts.SelectedIndex = 0
+                          End Sub)
+        cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal(7.506, CDbl(Data(cBaseHole, 1, 11)), 6)
     End Sub
 
 End Class
