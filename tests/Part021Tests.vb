@@ -422,4 +422,20 @@ Public Class Part021Tests
         Assert.Contains(holes(), Function(h) Math.Abs(h.GlobalMatrix(13) - 0.02) < 0.000001)
     End Sub
 
+
+    <Fact>
+    Public Sub ASetScrewWithAThreadedHoleTapsThePlateUnderIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(2)
+        Pick(dlg.ComboNormative, "ISO 4026")
+        Pick(dlg.ComboMeasure, "M8")
+        dlg.OptHoleScrewND1.Checked = True
+        dlg.btnOk.PerformClick()
+
+        Dim cHole As HostShape = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("Hole"))
+        Assert.Equal("Hole M8x1.25", cHole.Name)
+        Assert.Equal(0.01, cHole.GlobalMatrix(14), 9)
+    End Sub
+
 End Class

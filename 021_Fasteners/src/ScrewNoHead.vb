@@ -1398,10 +1398,10 @@ Public Class ScrewNoHead
                                 Select Case iHoleType
                                     Case 4
                                         'gestione foro passante smussato:
-                                        HoleUtils.addThroughSimpleHoleThreadToPart(objHitResult, objBoltShape, objElement, m_dblD, m_dblP, bInvertHolesOrder, False, False)
+                                        HoleUtils.addThroughSimpleHoleThreadToPart(objHitResult, objBoltShape, objElement, Utils.ConvertFromPageUnitToUnit(objBoltShape.page, m_dblD, m_iUnit), Utils.ConvertFromPageUnitToUnit(objBoltShape.page, m_dblP, m_iUnit), bInvertHolesOrder, False, False)
                                     Case 5
                                         'gestione foro cieco smussato
-                                        Call HoleUtils.addSimpleHoleToPart(objHitResult, objBoltShape, objElement, m_dblD, m_dblP, 0, dDepth, True, dDepth, bInvertHolesOrder, False, False, False)
+                                        Call HoleUtils.addSimpleHoleToPart(objHitResult, objBoltShape, objElement, Utils.ConvertFromPageUnitToUnit(objBoltShape.page, m_dblD, m_iUnit), Utils.ConvertFromPageUnitToUnit(objBoltShape.page, m_dblP, m_iUnit), 0, dDepth, True, dDepth, bInvertHolesOrder, False, False, False)
 
                                 End Select
 
