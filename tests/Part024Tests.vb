@@ -470,4 +470,34 @@ Public Class Part024Tests
         Assert.Equal(7.506, CDbl(Data(cBaseHole, 1, 11)), 6)
     End Sub
 
+    <Fact>
+    Public Sub NptSettingsSavedByNameAreAppliedAndDeleted()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg = DropNpt(cDoc)
+        Try
+            dlg.comboNPTDim.SelectedIndex = 4
+            Using tick As New Timer With {.Interval = 50}
+                AddHandler tick.Tick, Sub()
+                                          For Each f In Application.OpenForms.OfType(Of Holes.dlgSettingName)().ToList()
+                                              tick.Stop()
+                                              f.btnOk.PerformClick()
+                                          Next
+                                      End Sub
+                tick.Start()
+                dlg.BtnSaveSettings.PerformClick()
+            End Using
+            ' The name proposed: size and length.
+            Assert.Contains("NPT 3/4x0.5457", File.ReadAllText(Path.Combine(PrefsDir, "NPTHoleSettings.dat")))
+            dlg.comboNPTDim.SelectedIndex = 0
+            dlg.ComboSettings.SelectedIndex = dlg.ComboSettings.FindStringExact("NPT 3/4x0.5457")
+            dlg.btnApplySetting.PerformClick()
+            Assert.Equal("3/4", dlg.comboNPTDim.Text)
+            dlg.btnDeleteSetting.PerformClick()
+            Assert.Equal(-1, dlg.ComboSettings.FindStringExact("NPT 3/4x0.5457"))
+            Assert.DoesNotContain("3/4", File.ReadAllText(Path.Combine(PrefsDir, "NPTHoleSettings.dat")))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
 End Class

@@ -600,15 +600,17 @@ ErrorHandler:
                             ' The first line with the requested ID wins; "#" comment lines are
                             ' skipped.
                             If Val(strEntries(0)) = iID Then
-                                comboNPTDim.Text = strEntries(1)
-                                ComboLength.Text = strEntries(2)
+                                ' Field 1 is the setting's name; the values follow it as
+                                ' SaveHoleSettings writes them.
+                                comboNPTDim.Text = strEntries(2)
+                                ComboLength.Text = strEntries(3)
                                 If ComboPitch.Items.Count > 0 Then
-                                    If Val(strEntries(3)) >= 0 Then ComboPitch.SelectedIndex = Val(strEntries(3))
+                                    If Val(strEntries(4)) >= 0 Then ComboPitch.SelectedIndex = Val(strEntries(4))
                                 End If
-                                txtPitch.Text = strEntries(4)
-                                ToggleCallout.Checked = Not (Val(strEntries(5)) = 0)
-                                txtCallout.Text = strEntries(6)
-                                ComboTaperAngle.Text = strEntries(7)
+                                txtPitch.Text = strEntries(5)
+                                ToggleCallout.Checked = Not (Val(strEntries(6)) = 0)
+                                txtCallout.Text = strEntries(7)
+                                ComboTaperAngle.Text = strEntries(8)
                                 Exit Do
                             End If
                         End If
