@@ -438,4 +438,35 @@ Public Class Part021Tests
         Assert.Equal(0.01, cHole.GlobalMatrix(14), 9)
     End Sub
 
+
+    <Fact>
+    Public Sub ANamedSettingSavedFromTheDialogIsAppliedAndDeletedByName()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        Pick(dlg.ComboNormative, "ISO 4017")
+        Pick(dlg.ComboMeasure, "M10")
+        Pick(dlg.ComboLength, "40")
+        ' The name prompt is confirmed with the name it proposes.
+        Using tick As New Timer With {.Interval = 50}
+            AddHandler tick.Tick, Sub()
+                                      For Each f In Application.OpenForms.OfType(Of Holes.dlgSettingName)().ToList()
+                                          CType(f.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                      Next
+                                  End Sub
+            tick.Start()
+            dlg.BtnSaveSettings.PerformClick()
+        End Using
+        Pick(dlg.ComboSettings, "ISO 4017 M10x40")
+
+        Pick(dlg.ComboNormative, "ISO 4014")
+        Pick(dlg.ComboMeasure, "M6")
+        dlg.btnApplySetting.PerformClick()
+        Assert.Equal("ISO 4017", dlg.ComboNormative.Text)
+        Assert.Equal("M10", dlg.ComboMeasure.Text)
+        Assert.Equal("40", dlg.ComboLength.Text)
+
+        dlg.btnDeleteSetting.PerformClick()
+        Assert.Equal(-1, dlg.ComboSettings.FindStringExact("ISO 4017 M10x40"))
+    End Sub
+
 End Class

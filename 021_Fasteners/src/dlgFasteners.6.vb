@@ -23,6 +23,8 @@ Partial Public Class dlgFasteners
             DataUtils.populateGridComboWithCustomNames(ComboCustomTitles)
             initGridCustom(GridCustom)
 
+            populateComboSettings()
+
             ComboPNMode.Items.Clear()
             ComboPNMode.Items.Add(My.Resources.SN_PARTNUMBER_AUTO)
             ComboPNMode.Items.Add(My.Resources.SN_PARTNUMBER_CUSTOM)
@@ -378,6 +380,80 @@ Partial Public Class dlgFasteners
         ComboToll1.Visible = ToggleToll1.Checked
         ComboToll2.Visible = ToggleToll2.Checked
         ComboToll3.Visible = ToggleToll3.Checked
+    End Sub
+
+#End Region
+
+
+#Region "Named settings"
+
+    ' A named setting is a copy of the dialog's saved state (section "Fasteners", as saveSettings
+    ' writes it) in section "Setting<id>", listed in section "Settings" (id = name), as dlgAssembly
+    ' keeps its own; the first entry (id 0) stands for none.
+    Private Const SETTINGS_APP As String = "IronPROXT-Fasteners"
+
+    Private Sub populateComboSettings()
+        ComboSettings.Items.Clear()
+        ComboSettings.Items.Add(New dlgAssembly.SettingInfo("", 0))
+        Dim astrSettings(,) As String = GetAllSettings(SETTINGS_APP, "Settings")
+        If astrSettings IsNot Nothing Then
+            For i As Integer = 0 To astrSettings.GetUpperBound(0)
+                ComboSettings.Items.Add(New dlgAssembly.SettingInfo(astrSettings(i, 1), CInt(Val(astrSettings(i, 0)))))
+            Next
+        End If
+        btnApplySetting.Enabled = False
+        btnDeleteSetting.Enabled = False
+    End Sub
+
+    Private Sub CopySettings(ByVal strFrom As String, ByVal strTo As String)
+        Dim astr(,) As String = GetAllSettings(SETTINGS_APP, strFrom)
+        If astr Is Nothing Then Exit Sub
+        For i As Integer = 0 To astr.GetUpperBound(0)
+            SaveSetting(SETTINGS_APP, strTo, astr(i, 0), astr(i, 1))
+        Next
+    End Sub
+
+    Private Sub ComboSettings_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSettings.SelectedIndexChanged
+        Dim cInfo As dlgAssembly.SettingInfo = TryCast(ComboSettings.SelectedItem, dlgAssembly.SettingInfo)
+        btnApplySetting.Enabled = cInfo IsNot Nothing AndAlso cInfo.ID > 0
+        btnDeleteSetting.Enabled = btnApplySetting.Enabled
+    End Sub
+
+    Private Sub BtnSaveSettings_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSaveSettings.Click
+        ' 024's name prompt; its text box is reached by name (it is Friend there).
+        Dim fName As New Holes.dlgSettingName
+        Dim txtName As Control = fName.Controls.Find("txtSettingName", True)(0)
+        txtName.Text = ComboNormative.Text & " " & ComboMeasure.Text & If(ComboLength.Visible, "x" & ComboLength.Text, "")
+        If fName.ShowDialog() = DialogResult.OK AndAlso txtName.Text.Trim() <> "" Then
+            Dim iID As Integer = 1
+            For Each cInfo As dlgAssembly.SettingInfo In ComboSettings.Items
+                If cInfo.ID >= iID Then iID = cInfo.ID + 1
+            Next
+            saveSettings()
+            CopySettings("Fasteners", "Setting" & iID)
+            SaveSetting(SETTINGS_APP, "Settings", CStr(iID), txtName.Text.Trim())
+            populateComboSettings()
+        End If
+        fName.Dispose()
+    End Sub
+
+    Private Sub btnApplySetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnApplySetting.Click
+        Dim cInfo As dlgAssembly.SettingInfo = TryCast(ComboSettings.SelectedItem, dlgAssembly.SettingInfo)
+        If cInfo Is Nothing OrElse cInfo.ID <= 0 Then Exit Sub
+        CopySettings("Setting" & cInfo.ID, "Fasteners")
+        getSettings()
+        GetHoleSettings()
+    End Sub
+
+    Private Sub btnDeleteSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDeleteSetting.Click
+        Dim cInfo As dlgAssembly.SettingInfo = TryCast(ComboSettings.SelectedItem, dlgAssembly.SettingInfo)
+        If cInfo Is Nothing OrElse cInfo.ID <= 0 Then Exit Sub
+        Try
+            DeleteSetting(SETTINGS_APP, "Settings", CStr(cInfo.ID))
+            DeleteSetting(SETTINGS_APP, "Setting" & cInfo.ID)
+        Catch ex As Exception
+        End Try
+        populateComboSettings()
     End Sub
 
 #End Region
