@@ -500,4 +500,40 @@ Public Class Part024Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ApplyChangesTheHolePickedInTheList()
+        Dim cDoc As HostDoc = OpenScene()
+        ' The host's holes cut (their solid's operation is a subtraction): the list shows those.
+        cDoc.FindById(5).Component(14).Variable(1).Value = 1
+        Dim cSecond As HostShape = cDoc.FindByName("Plate").AddChild("shape", "Hole", 10)
+        cSecond.Component(14).Variable(1).Value = 1
+        cSecond.PositionMatrix = {1, 0, 0, 0, 0, 1, 0, 0, 0, 0, 1, 0, -0.05, 0, 0.02, 1}
+        AppliedHole(cDoc, Sub(d)
+                              d.ComboSTDDim.Text = "10"
+                              d.ComboLength.Text = "15"
+                          End Sub)
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+        Dim cHoles As New Holes.Holes
+        GetType(Holes.Holes).GetField("m_bValidLicense", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cHoles, True)
+        cHoles.DropAfterLicence(cSecond, objHook, objHook.application.ZIronCADApp)
+        Dim dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
+        Try
+            dlg.btnBigDialog.PerformClick()
+            dlg.ComboSTDDim.Text = "6"
+            ' The new hole joins the list once applied.
+            dlg.btnApply.PerformClick()
+            Assert.Equal({"Hole  10", "Hole  6"}, dlg.TreeViewHoles.Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Select(Function(n) n.Text).ToArray())
+            ' Picking the first hole loads it; the change goes to it alone.
+            dlg.TreeViewHoles.Nodes(0).Selected = True
+            Assert.Equal("10", dlg.ComboSTDDim.Text)
+            dlg.ComboSTDDim.Text = "8"
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Assert.Equal(8.0, CDbl(Data(cDoc.FindById(5), 1, 10)))
+        Assert.Equal(6.0, CDbl(Data(cSecond, 1, 10)))
+        Assert.NotNull(cDoc.FindById(cSecond.Id))
+    End Sub
+
 End Class
