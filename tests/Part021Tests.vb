@@ -469,4 +469,30 @@ Public Class Part021Tests
         Assert.Equal(-1, dlg.ComboSettings.FindStringExact("ISO 4017 M10x40"))
     End Sub
 
+
+    <Fact>
+    Public Sub AShankDraggedLongerTakesTheTablesLengthOnRegenerateAndTellsOfTheBasicMode()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = DropBolt(cDoc, "M8", "50")
+        Dim cBody As HostShape = cBolt.Children.Single(Function(c) c.Name = "Body")
+        Assert.Equal(0.05, cBody.Size(2), 9)
+        cBody.Size = {0.008, 0.008, 0.063}
+
+        ' The licence stand-in refuses: the geometry follows, the basic-mode note is shown (and closed here).
+        Dim lstShown As New List(Of String)
+        Using tick As New Timer With {.Interval = 50}
+            AddHandler tick.Tick, Sub()
+                                      For Each f In Application.OpenForms.OfType(Of Fasteners.dlgToolInBasicMode)().ToList()
+                                          lstShown.Add(f.Name)
+                                          f.Close()
+                                      Next
+                                  End Sub
+            tick.Start()
+            Program.Regenerate(cBolt)
+        End Using
+
+        Assert.Equal(0.06, cBody.Size(2), 9)
+        Assert.Single(lstShown)
+    End Sub
+
 End Class

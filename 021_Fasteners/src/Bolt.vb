@@ -666,18 +666,19 @@ Partial Public Class Bolt
                             ' skipped.
                             If objSizebox.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Expression = "" Then
 
-                                Dim dblHeightUpdate As Double = objSizebox.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Value
+                                ' The height and the length are compared in the table's unit (the scene's are metres).
+                                Dim dblHeightUpdate As Double = Utils.ConvertFromPageUnitToUnit(objShape.page, objSizebox.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Value, m_iUnit)
 
                                 ' Differences of 0.1 or less count as no resize, so small
                                 ' rounding in the sizebox never triggers a rebuild. For
                                 ' example, 40.05 against 40 is ignored.
-                                If Math.Abs(dblHeightUpdate - m_dblL) > 0.1 Then
+                                If Math.Abs(dblHeightUpdate - Utils.ConvertFromPageUnitToUnit(objShape.page, m_dblL, m_iUnit)) > 0.1 Then
                                     If m_iBoltType = BoltTypes.BARRA_FILETTATA Then
                                         ' A threaded bar takes the dragged height truncated to
                                         ' a whole number, for example 57.8 becomes 57. Its
                                         ' geometry is rebuilt directly, without a catalogue
                                         ' lookup.
-                                        m_dblL = Int(dblHeightUpdate)
+                                        m_dblL = Utils.ConvertToSceneUnit(objShape.page, Int(dblHeightUpdate), m_iUnit)
                                         'IPRO-171 La geometria della Barra filettata viene aggiornata in automatico
                                         GeometryUtils.UpdateBarraFilettata(objShapeIsHistory, m_dblD, m_dblL, m_dblP)
                                     Else
@@ -725,7 +726,7 @@ Partial Public Class Bolt
                                             m_dblA = Utils.ConvertToSceneUnit(objShape.page, Val(sValues(3)), m_iUnit)
                                             m_dblL = Utils.ConvertToSceneUnit(objShape.page, Val(sValues(2)), m_iUnit)
                                             'IPRO-226 - -
-                                            If bAutomaticMode Then m_dblL = Int(dblHeightUpdate)
+                                            If bAutomaticMode Then m_dblL = Utils.ConvertToSceneUnit(objShape.page, Int(dblHeightUpdate), m_iUnit)
                                             GeometryUtils.UpdateGamboVite(objShapeIsHistory, m_dblD, m_dblL, m_dblA, m_dblP)
                                         End If
                                         'IPRO-187

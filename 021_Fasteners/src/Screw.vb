@@ -386,10 +386,11 @@ Partial Public Class Screw
             ' A height driven by an expression belongs to the user, so the whole update is skipped
             ' rather than overwriting it.
             If cB.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Expression <> "" Then Exit Sub
-            Dim dblH As Double = cB.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Value
-            ' Changes of 0.1 scene units or less are ignored. A height of 40.05 against a stored
+            ' The height and the length are compared in the table's unit (the scene's are metres).
+            Dim dblH As Double = ConvertFromPageUnitToUnit(objShape.Page, cB.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Value, m_iUnit)
+            ' Changes of 0.1 (table units) or less are ignored. A height of 40.05 against a stored
             ' length of 40 leaves the screw as it is.
-            If Math.Abs(dblH - m_dblL) > 0.1 Then
+            If Math.Abs(dblH - ConvertFromPageUnitToUnit(objShape.Page, m_dblL, m_iUnit)) > 0.1 Then
                 Dim cSLength As String() = Nothing
                 Dim sPath As String = ""
                 Dim sFolder As String = ""
@@ -418,7 +419,7 @@ Partial Public Class Screw
                     ' With Alt held, the truncated dragged height replaces the catalogue length,
                     ' so the screw keeps a length that is not in the table.
                     If bAltKey = True Then
-                        m_dblL = Int(dblH)
+                        m_dblL = ConvertToSceneUnit(objShape.Page, Int(dblH), m_iUnit)
                     End If
                     GeometryUtils.UpdateGamboVite(cBody, m_dblD, m_dblL, m_dblA, m_dblP)
                 End If
