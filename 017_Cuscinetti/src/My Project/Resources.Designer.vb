@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace My.Resources
 
-    ''' <summary>The texts and images of the part (images are blank placeholders), also linked by 016; the bearings' own in Resources.Part.vb.</summary>
+    ''' <summary>The texts and images of the part (images are blank placeholders), also linked by 010, 016 and 026; each part's own in its Resources.Part.vb (010's and 026's rings' texts in 010's Resources.Rings.vb).</summary>
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
     Friend Module Resources
 
