@@ -268,4 +268,22 @@ Public Class Part021AssemblyTests
         Assert.Equal({"0,0", "0,0.03", "0.03,0"}, lstAss.Select(Function(a) Math.Round(a.GlobalMatrix(12), 6) & "," & Math.Round(a.GlobalMatrix(13), 6)).OrderBy(Function(x) x).ToArray())
         Assert.All(lstAss, Sub(a) Assert.Equal(0.01, a.GlobalMatrix(14), 6))
     End Sub
+
+    <Fact>
+    Public Sub WithAllMaterialsTheScrewsMaterialGoesToWashersAndNutAndTheGridsToTheirParts()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
+        dlg.ToggleAllMaterial.Checked = True
+        dlg.ComboMaterialScrew.SelectedItem = "A2-70"
+        Assert.Equal("A2-70", dlg.ComboMaterialNut.Text)
+        ' The nut's grid shows the preview's data (material, size, norm); a row is added below.
+        Assert.Equal("8.8", dlg.GridCustomN.Rows(0).Cells(1).Value)
+        Dim cRow As DataGridViewRow = dlg.GridCustomN.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(0).Value Is Nothing)
+        cRow.Cells(0).Value = "Torque"
+        cRow.Cells(1).Value = "25 Nm"
+        dlg.btnOk.PerformClick()
+
+        Assert.All(cDoc.AllElements().Where(Function(s) Family(s) >= 0), Sub(s) Assert.Equal("A2-70", s.MaterialName))
+        Assert.Equal("25 Nm", CStr(Parts(cDoc, 4).Single().CustomProps.Single(Function(p) p.Name = "Torque").Value))
+    End Sub
 End Class

@@ -415,11 +415,21 @@ Partial Public Class dlgAssembly
         Return tCusData
     End Function
 
-    ' The part numbers and descriptions the component got are shown in its BOM tab.
-    Private Sub ShowBOM(ByVal objComp As Object, ByVal txtPNComp As TextBox, ByVal txtDescrComp As TextBox)
+    ' The part numbers, descriptions and custom data the component got are shown in its tabs.
+    Private Sub ShowBOM(ByVal objComp As Object, ByVal txtPNComp As TextBox, ByVal txtDescrComp As TextBox, ByVal cGrid As DataGridView)
         If objComp Is Nothing Then Exit Sub
         txtPNComp.Text = objComp.PartNumber
         txtDescrComp.Text = objComp.Description
+        Dim tCusData() As tCustomData = objComp.CustomData
+        If tCusData Is Nothing Then Exit Sub
+        Dim iRow As Integer = 0
+        For Each t As tCustomData In tCusData
+            If t.strTitle = "" Or t.strValue = "" Then Continue For
+            If iRow >= cGrid.Rows.Count Then cGrid.Rows.Add(5)
+            cGrid.Rows(iRow).Cells(0).Value = t.strTitle
+            cGrid.Rows(iRow).Cells(1).Value = t.strValue
+            iRow += 1
+        Next
     End Sub
 
     ' Norm, size, material and BOM choices of part iComp go onto its component object.
@@ -570,12 +580,12 @@ Partial Public Class dlgAssembly
             End Select
         End If
 
-        ShowBOM(m_cCompScrew, txtPN, txtDescr)
-        ShowBOM(m_cCompWasher1, txtPNW1, txtDescrW1)
-        ShowBOM(m_cCompWasher2, txtPNW2, txtDescrW2)
-        ShowBOM(m_cCompWasher1A, txtPNW1A, txtDescrW1A)
-        ShowBOM(m_cCompWasher2A, txtPNW2A, txtDescrW2A)
-        ShowBOM(m_cCompNut, txtPNN, txtDescrN)
+        ShowBOM(m_cCompScrew, txtPN, txtDescr, GridCustom)
+        ShowBOM(m_cCompWasher1, txtPNW1, txtDescrW1, GridCustomW1)
+        ShowBOM(m_cCompWasher2, txtPNW2, txtDescrW2, GridCustomW2)
+        ShowBOM(m_cCompWasher1A, txtPNW1A, txtDescrW1A, GridCustomW1A)
+        ShowBOM(m_cCompWasher2A, txtPNW2A, txtDescrW2A, GridCustomW2A)
+        ShowBOM(m_cCompNut, txtPNN, txtDescrN, GridCustomN)
         Utils.SelectShapeInScene(m_objShapeAssembly)
     End Sub
 
