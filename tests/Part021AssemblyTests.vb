@@ -286,4 +286,25 @@ Public Class Part021AssemblyTests
         Assert.All(cDoc.AllElements().Where(Function(s) Family(s) >= 0), Sub(s) Assert.Equal("A2-70", s.MaterialName))
         Assert.Equal("25 Nm", CStr(Parts(cDoc, 4).Single().CustomProps.Single(Function(p) p.Name = "Torque").Value))
     End Sub
+
+    <Fact>
+    Public Sub StoppingTheHolesUpdateLeavesTheRemovedHolesUndrilled()
+        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+        DropOnHole(cDoc).btnOk.PerformClick()
+        Assert.NotEmpty(AutomaticHoles(cDoc, "Lower"))
+        ' Stop is pressed as soon as the progress shows: the old holes are gone, none is drilled.
+        Dim tm As New Timer With {.Interval = 1}
+        AddHandler tm.Tick, Sub()
+                                For Each f In Application.OpenForms.OfType(Of Fasteners.dlgUpdateHoleProgress)().ToList()
+                                    tm.Stop()
+                                    f.btnStop.PerformClick()
+                                Next
+                            End Sub
+        tm.Start()
+        Call New Fasteners.Placement().CreateHolesOnDrop(HostHook.Drop(cDoc, "Lower", face:="Bottom", right:=True))
+        tm.Dispose()
+
+        Assert.Empty(AutomaticHoles(cDoc, "Lower"))
+        Assert.Empty(Application.OpenForms.OfType(Of Fasteners.dlgUpdateHoleProgress)())
+    End Sub
 End Class
