@@ -491,6 +491,7 @@ Partial Public Class dlgAssemblyGaldetec
         m_cIZAss.BOMPartNumber = txtAssPN.Text
         m_cIZAss.BOMDescription = txtAssDescr.Text
         m_cIZAss.IncludedInBOM = ToggleAssBOM.Checked
+        m_cIZAss.SetExpansionStateInBOM(ComboAssExpansion.SelectedIndex = 1, True)
         m_objShapeAssembly.Page.Update()
         If bUpdateHole Then
             If Utils.GetFamilyOfComponent(objScrewShape) = ComponentFamily.BOLT Then
