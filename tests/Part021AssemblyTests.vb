@@ -30,6 +30,12 @@ Public Class Part021AssemblyTests
         "<edge id=""15"" name=""Small"" geometry=""circle"" point=""-0.03,0,0.01"" normal=""0,0,1"" radius=""0.003"" faces=""12"" />" &
         "<face id=""12""")
 
+    ' The same plates, the upper one's hole made by a simple hole feature of 11 mm (its size in millimetres).
+    Private Shared ReadOnly HoleFeatureScene As String = PlatesScene.Replace("<face id=""12"" name=""Face"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" />",
+        "<face id=""12"" name=""Face"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" />" &
+        "<element id=""20"" kind=""shape"" type=""10"" name=""Hole  11""><component type=""position""><var id=""z"" value=""0.01"" /></component>" &
+        "<component type=""34""><var id=""2"" index=""1"" value=""HoleSimple"" t=""s"" /><var id=""2"" index=""14"" value=""11"" t=""s"" /></component></element>")
+
     ' A plate of 10 mm whose upper front edge is picked (faces: the top and the front side).
     Private Const EdgeScene As String = "<scene name=""Edge"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
         "<element id=""2"" kind=""part"" name=""Plate""><component type=""position""><var id=""x"" value=""0"" /><var id=""y"" value=""0"" /><var id=""z"" value=""0"" /></component>" &
@@ -136,6 +142,13 @@ Public Class Part021AssemblyTests
         Assert.NotEmpty(AutomaticHoles(cDoc, "Lower"))
         Assert.Empty(lstWashers.Concat({cNut}).SelectMany(Function(s) s.Children).Where(Function(s) s.Name.StartsWith("Hole")))
     End Sub
+    <Fact>
+    Public Sub OnTheRimOfAHoleFeatureTheSizeComesFromTheHolesOwnSize()
+        ' The feature's 11 mm (the largest size not above it: M10), not the 9 mm of the rim nor
+        ' 11 taken for metres (the largest size of the table).
+        Assert.Equal("M10", DropOnHole(OpenScene(HoleFeatureScene)).ComboMeasure.Text)
+    End Sub
+
     Private Shared Function GaldetecDrop(ByVal cDoc As HostDoc) As Fasteners.dlgAssemblyGaldetec
         Call New Fasteners.Placement().ShowGaldetecDialog(HostHook.Drop(cDoc, "Plate", edge:="FrontEdge"))
         Return Application.OpenForms.OfType(Of Fasteners.dlgAssemblyGaldetec)().Single()

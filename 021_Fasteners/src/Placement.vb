@@ -1244,6 +1244,8 @@ Public Class Placement
                         Else
                             m_dEdgeDiameter = Val(strHoleDiameter)
                         End If
+                        ' The hole's size is in its table's unit (inches when its variable 50 says so); the edge diameter is in metres.
+                        m_dEdgeDiameter = New ICAOCommon.UnitUtils().ConvertUnits(Nothing, m_dEdgeDiameter, If(CInt(objTmpVariable.Variable(EyeVariableComponentVariables.triNumber, 50).Value) = 0, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.Inch), ICAOCommon.UnitUtils.ICUnit.icMeters)
                         ' HoleLength is written only here. A drop that finds no hole keeps the
                         ' length from an earlier drop.
                         m_dLungOfHole = objTmpVariable.Variable(EyeVariableComponentVariables.triNumber, 9).Value
