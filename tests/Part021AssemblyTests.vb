@@ -176,6 +176,18 @@ Public Class Part021AssemblyTests
     End Sub
 
     <Fact>
+    Public Sub WithNoPlateCrossedTheThroughPlateBoltClampsThePlateThicknessMeasuredAtTheEdge()
+        ' 150 mm in from the edge the bolt misses the 100 mm plate: the grip is the thickness of
+        ' the plate measured at the picked edge (10 mm, the front face's height across the top,
+        ' the larger of the edge's faces also when the front one is listed first), as on the
+        ' plate itself: the M6 is 30 long.
+        SaveSetting("IronPROXT-FastenersComp", "Galdetec", "Distance", "150")
+        Dim dlg As Fasteners.dlgAssemblyGaldetec = GaldetecDrop(OpenScene(EdgeScene.Replace("faces=""12,13""", "faces=""13,12""")))
+        Assert.Equal("150", dlg.txtDist.Text)
+        Assert.Equal("30", dlg.ComboLength.Text)
+    End Sub
+
+    <Fact>
     Public Sub ReversedTheHeadIsUnderThePlateAndRotatedThePartsGoToTheOtherSideOfTheEdge()
         Dim cDoc As HostDoc = OpenScene(EdgeScene)
         Dim dlg As Fasteners.dlgAssemblyGaldetec = GaldetecDrop(cDoc)

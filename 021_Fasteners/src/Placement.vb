@@ -1317,9 +1317,9 @@ Public Class Placement
                         faceOnEdgeSelected.GetFaceMidInfo(ppvntFaceIDs(1), pntIZMathPoint, pntIZMathVectorNormal2)
                         hitPointStartFace.SetPosition(pntIZMathVectorNormal2.X, pntIZMathVectorNormal2.Y, pntIZMathVectorNormal2.Z)
                         Dim vntTmpBB2 = faceOnEdgeSelected.GetFaceBoundingBox(ppvntFaceIDs(1))
-                        m_dblSpessore = Utils.GetPointDistance(vntTmpBB2(0), vntTmpBB2(1), _
-                                        vntTmpBB2(2), vntTmpBB2(3), _
-                                         vntTmpBB2(4), vntTmpBB2(2)) * 1000
+                        ' The thickness is the other face's extent across the main face (its box's diagonal in X and Y was the face's length on a flat plate).
+                        m_dblSpessore = (Math.Abs((vntTmpBB2(3) - vntTmpBB2(0)) * pntIZMathVectorNormal1.X) + Math.Abs((vntTmpBB2(4) - vntTmpBB2(1)) * pntIZMathVectorNormal1.Y) + _
+                                         Math.Abs((vntTmpBB2(5) - vntTmpBB2(2)) * pntIZMathVectorNormal1.Z)) * 1000
                         hitPointFP.SetPosition(pntIZMathPoint.X * 1000, pntIZMathPoint.Y * 1000, pntIZMathPoint.Z * 1000)
                     Else
                         iFatherFaceID = ppvntFaceIDs(1)
@@ -1332,9 +1332,9 @@ Public Class Placement
                         faceOnEdgeSelected.GetFaceMidInfo(ppvntFaceIDs(0), pntIZMathPoint, pntIZMathVectorNormal2)
                         hitPointStartFace.SetPosition(pntIZMathVectorNormal2.X, pntIZMathVectorNormal2.Y, pntIZMathVectorNormal2.Z)
                         Dim vntTmpBB2 = faceOnEdgeSelected.GetFaceBoundingBox(ppvntFaceIDs(0))
-                        m_dblSpessore = Utils.GetPointDistance(vntTmpBB2(0), vntTmpBB2(1), _
-                                        vntTmpBB2(2), vntTmpBB2(3), _
-                                         vntTmpBB2(4), vntTmpBB2(2)) * 1000
+                        ' The thickness is the other face's extent across the main face (its box's diagonal in X and Y was the face's length on a flat plate).
+                        m_dblSpessore = (Math.Abs((vntTmpBB2(3) - vntTmpBB2(0)) * pntIZMathVectorNormal1.X) + Math.Abs((vntTmpBB2(4) - vntTmpBB2(1)) * pntIZMathVectorNormal1.Y) + _
+                                         Math.Abs((vntTmpBB2(5) - vntTmpBB2(2)) * pntIZMathVectorNormal1.Z)) * 1000
                         hitPointFP.SetPosition(pntIZMathPoint.X * 1000, pntIZMathPoint.Y * 1000, pntIZMathPoint.Z * 1000)
                     Else
                         iFatherFaceID = ppvntFaceIDs(0)

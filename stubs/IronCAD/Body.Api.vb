@@ -177,8 +177,17 @@ Public Class HostBody
         Return Part.Edges.Where(Function(e) e.Faces.Contains(id) AndAlso e.Geometry = "circle").Select(Function(e) New Integer() {e.Id}).ToArray()
     End Function
 
+    ''' <summary>The face's own box: a plane face across an axis is the body's box flattened onto its plane; any other face gets the body's box.</summary>
     Public Function GetFaceBoundingBox(id As Integer) As Object Implements IZBodyFace.GetFaceBoundingBox
-        Return GetBoundingBox()
+        Dim b() As Double = CType(CType(GetBoundingBox(), Double()).Clone(), Double())
+        Dim f As HostEntity = Face(id)
+        If f Is Nothing OrElse f.Geometry <> "plane" Then Return b
+        Dim n As ZMathVector = GV(f.Normal), p As ZMathPoint = GP(f.Point)
+        Dim dN() As Double = {n.X, n.Y, n.Z}, dP() As Double = {p.X, p.Y, p.Z}
+        For k As Integer = 0 To 2
+            If Math.Abs(Math.Abs(dN(k)) - 1) < 0.000001 Then b(k) = dP(k) : b(k + 3) = dP(k)
+        Next
+        Return b
     End Function
 
     Public ReadOnly Property SurfaceType(id As Integer) As eZSurfaceType Implements IZBodyFace.SurfaceType
