@@ -140,6 +140,8 @@ Public Class Part021AssemblyTests
         ' OK drilled the lower plate along the bolt (drilling is on); the washer and nut under
         ' it are the bolt's own and keep their bore.
         Assert.NotEmpty(AutomaticHoles(cDoc, "Lower"))
+        ' Each hole starts at the face the bolt enters (the top of each plate, 10 mm in its part).
+        Assert.All(AutomaticHoles(cDoc, "Lower").Concat(AutomaticHoles(cDoc, "Upper")), Sub(h) Assert.Equal(0.01, h.PositionMatrix(14), 9))
         Assert.Empty(lstWashers.Concat({cNut}).SelectMany(Function(s) s.Children).Where(Function(s) s.Name.StartsWith("Hole")))
     End Sub
     <Fact>
