@@ -137,9 +137,11 @@ Public Class Part021AssemblyTests
         Assert.Equal(0.0116, cBolt.GlobalMatrix(14), 6)
         Assert.Equal(-0.01 - 0.0016 - 0.0068, cNut.GlobalMatrix(14), 6)
         Assert.Equal({0.01, -0.0116}, lstWashers.Select(Function(w) Math.Round(w.GlobalMatrix(14), 6)).OrderByDescending(Function(z) z).ToArray())
-        ' OK drilled the lower plate along the bolt (drilling is on); the washer and nut under
-        ' it are the bolt's own and keep their bore.
-        Assert.NotEmpty(AutomaticHoles(cDoc, "Lower"))
+        ' OK drilled the plates along the bolt (drilling is on), one hole each: the lower one is
+        ' the last part, the upper one between (the intermediate holes leave the last part to
+        ' its own); the washer and nut under the lower one are the bolt's own and keep their bore.
+        Assert.Single(AutomaticHoles(cDoc, "Lower"))
+        Assert.Single(AutomaticHoles(cDoc, "Upper"))
         ' Each hole starts at the face the bolt enters (the top of each plate, 10 mm in its part).
         Assert.All(AutomaticHoles(cDoc, "Lower").Concat(AutomaticHoles(cDoc, "Upper")), Sub(h) Assert.Equal(0.01, h.PositionMatrix(14), 9))
         Assert.Empty(lstWashers.Concat({cNut}).SelectMany(Function(s) s.Children).Where(Function(s) s.Name.StartsWith("Hole")))

@@ -323,6 +323,22 @@ Public Class Part021Tests
 
 
     <Fact>
+    Public Sub AScrewWithMiddleAndLastHolesDrillsThePlateOnce()
+        ' The plate is the last part the screw reaches: the intermediate holes leave it to the last hole.
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+        Pick(dlg.ComboNormative, "ISO 4762")
+        Pick(dlg.ComboMeasure, "M6")
+        Pick(dlg.ComboLength, "20")
+        dlg.OptInterHole1.Checked = True
+        dlg.OptLastHole1.Checked = True
+        dlg.btnOk.PerformClick()
+        Assert.Single(cDoc.FindByName("Plate").Children.Where(Function(c) c.Name.StartsWith("Hole")))
+    End Sub
+
+
+    <Fact>
     Public Sub WithoutALicenceTheDropsDialogShowsItButBuildsNothing()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Fasteners.dlgFasteners = New Fasteners.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top"), False)

@@ -331,6 +331,8 @@ Partial Public Class Bolt
                 End If
             End If
 
+            ' The intermediate holes are looked for in the hits before the last part's (all when it has none).
+            iHoleLast = cColl.Count
             If iHoleLastType > 0 Then 'Foro di arrivo
                 'Ricerco il foro più vicino all'asse della vite
                 'come prima parallelo alla proiezione della vite in quanto la vite ha verso risultante
@@ -456,7 +458,7 @@ Partial Public Class Bolt
             If iHoleInterType > 0 Then 'Foro di arrivo/partenza
 
                 'Ricerco gli eventuali fori d'intersezione
-                For iNoBoolean = 1 To cColl.Count
+                For iNoBoolean = 1 To iHoleLast
                     cIZRayResult = cColl.Item(iNoBoolean)
 
                     bOnlyClearHole = False

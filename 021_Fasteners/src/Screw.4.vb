@@ -291,6 +291,7 @@ Partial Public Class Screw
 
             ' Last part: the hits are scanned from the far end. The first one facing the axis
             ' direction and within reach gets the end hole, and Exit For keeps it to one part.
+            iLoop = colHolesPart.Count
             If iHoleLastType > 0 Then
 
                 lHolesPart = colHolesPart.Count
@@ -368,10 +369,10 @@ Partial Public Class Screw
 
             End If
             ' Intermediate parts: every remaining hit facing the axis direction and within reach
-            ' gets a hole. Start-part hits removed above are not seen here.
+            ' gets a hole. Start-part hits removed above are not seen here, nor the last part's (iLoop).
             If iHoleInterType > 0 Then
 
-                For i = 1 To colHolesPart.Count
+                For i = 1 To iLoop
                     cIZRayResult = colHolesPart.Item(i)
                     bIdElemInclude = False
 
