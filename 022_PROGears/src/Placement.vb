@@ -109,7 +109,12 @@ Public Class Placement
         If bIsLic = False Then
             Exit Sub
         End If
+        CreateGears(pDragDropHook)
+    End Sub
 
+    ''' <summary>The gear drop after its licence check: meshes two selected spurs or opens dlgGears.</summary>
+    Friend Sub CreateGears(ByVal pDragDropHook As Object)
+        Dim objICApp As Object
 
         m_cVecPosition = New ICVector4d
         m_cVecRotation = New ICVector4d
@@ -228,8 +233,12 @@ Public Class Placement
         If bIsLic = False Then
             Exit Sub
         End If
+        CreatePulley(pDragDropHook)
+    End Sub
 
-
+    ''' <summary>The pulley drop after its licence check: opens dlgGears on the pulley tab.</summary>
+    Friend Sub CreatePulley(ByVal pDragDropHook As Object)
+        Dim objICApp As Object
         m_cVecPosition = New ICVector4d
         m_cVecRotation = New ICVector4d
         m_objTPartOverDrop = Nothing
@@ -446,8 +455,11 @@ Public Class Placement
         If bIsLic = False Then
             Exit Sub
         End If
+        CreateBelt(pDragDropHook, objICApp1)
+    End Sub
 
-        If bIsLic = True Then
+    ''' <summary>The belt drop after its licence check: starts the belt command on the selected pulleys.</summary>
+    Friend Sub CreateBelt(ByVal pDragDropHook As Object, ByVal objICApp1 As IZBaseApp)
             Dim objApplic As Object = pDragDropHook.application
             ' The belt command needs the application and the page set before it starts. The
             ' right-button state is passed through.
@@ -455,7 +467,6 @@ Public Class Placement
             objBelt.IZBaseApp = objICApp1
             objBelt.ICPage = pDragDropHook.page
             objBelt.StartBeltPlacementCMD(pDragDropHook.Page.SelectedItems(SITYPE_SHAPE), pDragDropHook.RightButtonDown)
-        End If
 
     End Sub
     ''' <summary>

@@ -857,8 +857,8 @@ Public Class Rack
         m_tDCustoms(3).strValue = m_dblH
         m_tDCustoms(4).strTitle = My.Resources.CUSTOM_THICKNESS
         m_tDCustoms(4).strValue = m_dblB
-        m_tDCustoms(4).strTitle = My.Resources.CUSTOM_LENGTH
-        m_tDCustoms(4).strValue = m_dblL
+        m_tDCustoms(0).strTitle = My.Resources.CUSTOM_LENGTH
+        m_tDCustoms(0).strValue = m_dblL
         m_tDCustoms(5).strTitle = My.Resources.CUSTOM_MATERIAL
         m_tDCustoms(5).strValue = m_strMaterial
 

@@ -1450,7 +1450,7 @@ Public Class Spur
         cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_TEETH, m_intZ, True)
         cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_MODULUS, m_dblM, True)
         cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_PDIAM, m_dblD, True)
-        cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_ODIAM, m_dblA, True)
+        cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_ODIAM, DiamTesta, True)
         cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_THICKNESS, m_dblLen, True)
         cIZCustomPropMgr.AddCustomProp(My.Resources.CUSTOM_MATERIAL, m_strMaterial, True)
 
@@ -1462,7 +1462,7 @@ Public Class Spur
         m_tDCustoms(2).strTitle = My.Resources.CUSTOM_PDIAM
         m_tDCustoms(2).strValue = m_dblD
         m_tDCustoms(3).strTitle = My.Resources.CUSTOM_ODIAM
-        m_tDCustoms(3).strValue = m_dblA
+        m_tDCustoms(3).strValue = DiamTesta
         m_tDCustoms(4).strTitle = My.Resources.CUSTOM_THICKNESS
         m_tDCustoms(4).strValue = m_dblLen
         m_tDCustoms(5).strTitle = My.Resources.CUSTOM_MATERIAL

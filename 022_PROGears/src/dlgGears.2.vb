@@ -389,7 +389,7 @@ Partial Public Class dlgGears
         apiSetFocus(lPageHWND)
         ' Posts key code 121 as a key-down to the application window after giving that window
         ' focus.
-        apiPostMessage(lPageHWND, WM_KEYDOWN, 121, vbNullString)
+        apiPostMessage(lPageHWND, WM_KEYDOWN, 121, "")
     End Sub
 
 

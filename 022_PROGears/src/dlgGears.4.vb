@@ -32,7 +32,7 @@ Partial Public Class dlgGears
         m_cSprocket.NumeroCorone = oNormativeData.PlateNum
         m_cSprocket.CodeConf = oNormativeData.CodeConf
         m_cSprocket.Description = oNormativeData.Description
-        ComboSpurMaterial.Text = oNormativeData.Material
+        ComboSprocketMaterial.Text = oNormativeData.Material
         m_cSprocket.Material = oNormativeData.Material
         m_cSprocket.Density = oNormativeData.Density
 

@@ -141,7 +141,7 @@ Partial Public Class dlgGears
                 End If
 
 
-                If m_cRack.Material <> Me.ComboSpurMaterial.SelectedItem Then
+                If m_cRack.Material <> Me.ComboRackMaterial.SelectedItem Then
                     Return 2
                 End If
 

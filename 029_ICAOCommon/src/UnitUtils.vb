@@ -137,7 +137,6 @@ Public Class UnitUtils
         ICUnitSystemPageUnit = 10
         ICPage = 10
         icPageUnit = 10
-        icSceneUnit = 10
         icUserPageUnits = 10
         kPageUnits = 10
         Document = 10
@@ -151,6 +150,7 @@ Public Class UnitUtils
         icModelUnitsNoScale = 11
         UNIT_SYSTEM_LENGTH_UNITS = 11
         UNIT_IRONCADSCENEUNITS = 11
+        icSceneUnit = 11
         ICUnitSystemUnit = 11
         icSystemUnit = 11
         icSystemSetting = 11

@@ -508,6 +508,7 @@ Namespace IronCADCOMInterop
 		eBoxWidth = 2
 		eSboxCompVarWidth = 2
 		eSizeboxComponentWidth = 2
+		eyeSizeboxComponentHeight = 2
 		eyeSizeboxComponentVariableWidth = 2
 		eyeSizeboxSizeY = 2
 		eyeSizeboxWidth = 2
@@ -518,7 +519,6 @@ Namespace IronCADCOMInterop
 		eSizeBoxComponent_Height = 3
 		eSizeboxComponentHeight = 3
 		EyeSizeboxComponentDepth = 3
-		eyeSizeboxComponentHeight = 3
 		eyeSizeboxComponentVariableDepth = 3
 		eyeSizeboxHeight = 3
 		eyeSizeboxHeightVariable = 3

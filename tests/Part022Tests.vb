@@ -1,0 +1,105 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports ICStandIn
+Imports Xunit
+
+''' <summary>
+''' 022 gears: spur gears, racks, bevels, sprockets and pulleys from the shipped tables
+''' (DataFiles/Norme/Gears), meshing two spurs, belts round pulleys. The drops' licence checks
+''' refuse (the stand-in), so the tries begin right behind them (Placement.CreateGears, ...).
+''' </summary>
+Public Class Part022Tests
+    Implements IDisposable
+
+    Private ReadOnly m_saved As New List(Of Action)
+
+    Public Sub New()
+        For Each kv In {({"NormeDir", RepoRoot & "/DataFiles/"}), ({"MaterialDir", RepoRoot & "/DataFiles/Materials/"})}
+            Dim strOld As Object = CodeKey().GetValue(kv(0))
+            Dim strName As String = kv(0)
+            CodeKey().SetValue(strName, kv(1))
+            m_saved.Add(Sub()
+                            If strOld Is Nothing Then CodeKey().DeleteValue(strName, False) Else CodeKey().SetValue(strName, strOld)
+                        End Sub)
+        Next
+        Registry.CurrentUser.DeleteSubKeyTree("Software\\VB and VBA Program Settings\\IronPROXT-Gears", False)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Assembly Is GetType(PROGears.Placement).Assembly).ToList()
+            f.Dispose()
+        Next
+        For i As Integer = m_saved.Count - 1 To 0 Step -1
+            m_saved(i)()
+        Next
+    End Sub
+
+    Private Shared Function CodeKey() As RegistryKey
+        Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+    End Function
+
+    Private Shared Function OpenScene() As HostDoc
+        Return New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+    End Function
+
+    Private Shared Function Dialog() As PROGears.dlgGears
+        Return Application.OpenForms.OfType(Of PROGears.dlgGears)().Single()
+    End Function
+
+    Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
+        Return CStr(cShape.CustomProps.Single(Function(p) p.Name = strName).Value)
+    End Function
+
+    Private Shared Function Named(ByVal cDoc As HostDoc, ByVal strName As String) As HostShape
+        Return cDoc.AllElements().Single(Function(s) s.Name = strName)
+    End Function
+
+    Private Shared Function Rounded(ByVal d As IEnumerable(Of Double)) As Double()
+        Return d.Select(Function(x) Math.Round(x, 6)).ToArray()
+    End Function
+
+    ''' <summary>Drops a gear on the plate's top face at (50, 20) mm, right behind the licence check.</summary>
+    Private Shared Function DropOnPlate(ByVal cDoc As HostDoc) As PROGears.dlgGears
+        Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.05, 0.02, 0.01}))
+        Return Dialog()
+    End Function
+
+    <Fact>
+    Public Sub ASpurDroppedOnThePlateIsBuiltFromTheTableWithItsBOMData()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.ComboSpurM.SelectedItem = "2"
+        dlg.ComboSpurZ.SelectedItem = "30"
+        dlg.btnOk.PerformClick()
+
+        Dim cGear As HostShape = Named(cDoc, "SG-M2-Z30")
+        Assert.Equal("Spur gear with hub, 20 deg pressure angle", cGear.BOMDescription)
+        Assert.Equal("C45", cGear.MaterialName)
+        Assert.Equal(7850, cGear.Density, 3)
+        Assert.Equal("60", Prop(cGear, "Pitch diameter"))
+        Assert.Equal("64", Prop(cGear, "Outside diameter"))
+        ' The toothed body spans the tip diameter and the face width, the hub sits on it, at the picked point.
+        Assert.Equal({0.064, 0.064, 0.02}, Rounded(cGear.Children.Single(Function(s) s.Name = "Spur Gear").Size))
+        Assert.Equal(0.02, cGear.Children.Single(Function(s) s.Name = "Side Hub").PositionMatrix(14), 6)
+        Assert.Equal({0.05, 0.02, 0.01}, Rounded(cGear.GlobalMatrix.Skip(12).Take(3)))
+    End Sub
+
+    <Fact>
+    Public Sub CancelBeforeApplyDeletesThePreviewGear()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        Assert.Single(cDoc.AllElements().Where(Function(s) s.Name = "SG-M1-Z20"))
+        dlg.btnCancel.PerformClick()
+        Assert.Empty(cDoc.AllElements().Where(Function(s) s.Name.StartsWith("SG-")))
+    End Sub
+
+    <Fact>
+    Public Sub TheCentreDistanceOfTwoSpursIsHalfTheModuleTimesTheirTeeth()
+        Dim cSpur As New PROGears.Spur With {.NumeroDenti = 20, .Modulo = 2}
+        Assert.Equal(60, cSpur.CalcInterasse(40), 9)
+        Assert.Equal(0.5, cSpur.CalcRapportoTrasmissioneUsingDenti(40), 9)
+        Assert.Equal(20, cSpur.CalcDentiRuotaCondotta(40))
+        cSpur.Interno = True
+        Assert.Equal(-20, cSpur.CalcInterasse(40), 9)
+    End Sub
+End Class
