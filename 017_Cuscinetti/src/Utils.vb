@@ -6,7 +6,8 @@ Imports IronCADCOMInterop
 ''' are taken from index 1, so the first component of each type is the one used throughout.
 ''' </summary>
 ' Linked also by 003, 010, 014, 016, 026 and 028, which keep their own helpers in another Partial Module Utils;
-' the library helpers stand in Utils.Library.vb, the bearings' own in Utils.Bearings.vb.
+' the library helpers stand in Utils.Library.vb, the custom data's unique id in Utils.UniqueID.vb, the
+' bearings' own in Utils.Bearings.vb.
 Module Utils
     'Serve ad impostare la lingua attiva, di default è impostata E_us, nella funzione set non dobbiamo effettuare controlli particolari, ma impostare semplicemente
     ' la lingua corrente.
@@ -510,18 +511,6 @@ Module Utils
         End If
     End Sub
 
-    Public Function GetUniqueIDOfComponent(ByVal objShape As Object) As Long
-        Dim lComponentID As Long = -1
-        If (objShape.Components(EyeShapeComponentTypes.eExternalVariables).Count > 0) Then
-            Dim objCustomData As Object = objShape.Components(EyeShapeComponentTypes.eExternalVariables).Item(1)
-            ' The ID comes from the name slot at index 2 and must convert to Long. -1 means the
-            ' shape has no custom data.
-            lComponentID = CLng(objCustomData.Variable(EyeVariableComponentVariables.eVariableName, 2).Value)
-        Else
-            ' Non ci sono Custom Data....
-        End If
-        Return lComponentID
-    End Function
     ' vers nuova che fa riferimento alla globale
     Public Sub GetShapeGlobalPosition(ByVal shape As Object, ByRef dx As Double, ByRef dy As Double, ByRef dz As Double)
 
