@@ -5,7 +5,7 @@ Imports IronCADCOMInterop
 ''' Shared helpers for the bearing add-in. Shapes are passed as late-bound objects, and components
 ''' are taken from index 1, so the first component of each type is the one used throughout.
 ''' </summary>
-' Linked also by 003, 010, 014, 016, 026 and 028, which keep their own helpers in another Partial Module Utils;
+' Linked also by 003, 010, 014, 016, 021, 026 and 028, which keep their own helpers in another Partial Module Utils;
 ' the library helpers stand in Utils.Library.vb, the custom data's unique id in Utils.UniqueID.vb, the
 ' bearings' own in Utils.Bearings.vb.
 Module Utils
