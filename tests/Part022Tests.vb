@@ -102,4 +102,24 @@ Public Class Part022Tests
         cSpur.Interno = True
         Assert.Equal(-20, cSpur.CalcInterasse(40), 9)
     End Sub
+
+    <Fact>
+    Public Sub DroppingOnTwoSelectedSpursMovesTheSecondToTheirCentreDistance()
+        Dim cDoc As HostDoc = OpenScene()
+        DropOnPlate(cDoc).btnOk.PerformClick()
+        Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.15, 0.03, 0.01}))
+        Dialog().ComboSpurZ.SelectedItem = "40"
+        Dialog().btnOk.PerformClick()
+        Dim cFirst As HostShape = Named(cDoc, "SG-M1-Z20")
+        Dim cSecond As HostShape = Named(cDoc, "SG-M1-Z40")
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({cFirst, cSecond})
+
+        Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "Plate", face:="Top"))
+
+        ' m (z1 + z2) / 2 = 30 mm along the reference gear's X, the side the second gear lay on.
+        Assert.Empty(Application.OpenForms.OfType(Of PROGears.dlgGears)())
+        Assert.Equal({0.08, 0.02, 0.01}, Rounded(cSecond.GlobalMatrix.Skip(12).Take(3)))
+        Assert.Equal({0.05, 0.02, 0.01}, Rounded(cFirst.GlobalMatrix.Skip(12).Take(3)))
+    End Sub
 End Class

@@ -306,7 +306,7 @@ Public Class Placement
 
                 Dim siTeeth As Integer = cSpur.GetTeethNumbers(objPDown)
                 Dim dModule As Double = cSpur.GetModule(objPDown)
-                Dim dInterax As Double = cSpur.CalcInterasse(siTeeth)
+                Dim dInterax As Double = Utils.ConvertToSceneUnit(pDragDropHook.Page, cSpur.CalcInterasse(siTeeth), cSpur.UnitOfMeasure)
                 ' The modules are compared as exact doubles. Any difference shows a warning and
                 ' returns False without moving anything.
                 If dModule <> cSpur.Modulo Then
