@@ -122,4 +122,25 @@ Public Class Part022Tests
         Assert.Equal({0.08, 0.02, 0.01}, Rounded(cSecond.GlobalMatrix.Skip(12).Take(3)))
         Assert.Equal({0.05, 0.02, 0.01}, Rounded(cFirst.GlobalMatrix.Skip(12).Take(3)))
     End Sub
+
+    <Fact>
+    Public Sub DoubleClickingASpurAndApplyingOtherTeethRebuildsItInPlace()
+        Dim cDoc As HostDoc = OpenScene()
+        DropOnPlate(cDoc).btnOk.PerformClick()
+        Dim cGear As HostShape = Named(cDoc, "SG-M1-Z20")
+
+        Call New PROGears.Spur().EditGear(cGear)
+        Dim dlg As PROGears.dlgGears = Dialog()
+        Assert.Equal("1", dlg.ComboSpurM.SelectedItem)
+        Assert.Equal("20", dlg.ComboSpurZ.SelectedItem)
+        dlg.ComboSpurZ.SelectedItem = "40"
+        dlg.btnApply.PerformClick()
+
+        Assert.Same(cGear, cDoc.AllElements().Single(Function(s) s.Name.StartsWith("SG-")))
+        Assert.Equal("SG-M1-Z40", cGear.Name)
+        Assert.Equal("42", Prop(cGear, "Outside diameter"))
+        Assert.Equal({0.042, 0.042, 0.01}, Rounded(cGear.Children.Single(Function(s) s.Name = "Spur Gear").Size))
+        dlg.btnOk.PerformClick()
+        Assert.Same(cGear, Named(cDoc, "SG-M1-Z40"))
+    End Sub
 End Class

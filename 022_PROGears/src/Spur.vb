@@ -683,8 +683,12 @@ Public Class Spur
         If bIsValidLic = False Then
             Exit Sub
         End If
+        EditGear(objPart)
+    End Sub
 
-
+    ''' <summary>The double-click after its licence check: dlgGears edits the part.</summary>
+    Friend Sub EditGear(ByVal objPart As Object)
+        Dim ipTestApp As Object
         'recupera lo shape parte contenente il pignone
         m_objShapePart = objPart
         Dim dlgEdit As New PROGears.dlgGears
