@@ -143,4 +143,21 @@ Public Class Part022Tests
         dlg.btnOk.PerformClick()
         Assert.Same(cGear, Named(cDoc, "SG-M1-Z40"))
     End Sub
+
+    <Fact>
+    Public Sub APulleyDroppedOnThePlateIsBuiltFromTheHTDTable()
+        Dim cDoc As HostDoc = OpenScene()
+        Call New PROGears.Placement().CreatePulley(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.05, 0.02, 0.01}))
+        Dim dlg As PROGears.dlgGears = Dialog()
+        Assert.Equal(4, dlg.TabTypes.SelectedTab.Index)
+        dlg.ComboPulleyZ.SelectedItem = "24"
+        dlg.btnOk.PerformClick()
+
+        Dim cPulley As HostShape = Named(cDoc, "HTD5M-24-15")
+        Assert.Equal("HTD 5M timing pulley for 15 mm belts", cPulley.BOMDescription)
+        Assert.Equal("24-5M-15", Prop(cPulley, "Type"))
+        ' The toothed body of the outside diameter and pulley width, the flanges of the flange table.
+        Assert.Equal({0.03706, 0.03706, 0.021}, Rounded(cPulley.Children.Single(Function(s) s.Name = "Pulley").Size))
+        Assert.Equal({0.044, 0.044, 0.021}, Rounded(cPulley.Children.Single(Function(s) s.Name = "Flanges").Size))
+    End Sub
 End Class
