@@ -160,4 +160,35 @@ Public Class Part022Tests
         Assert.Equal({0.03706, 0.03706, 0.021}, Rounded(cPulley.Children.Single(Function(s) s.Name = "Pulley").Size))
         Assert.Equal({0.044, 0.044, 0.021}, Rounded(cPulley.Children.Single(Function(s) s.Name = "Flanges").Size))
     End Sub
+
+    ''' <summary>Drops a 24-tooth HTD 5M pulley on the plate at (x, 20) mm and applies it.</summary>
+    Private Shared Function DropPulley(ByVal cDoc As HostDoc, ByVal dX As Double) As HostShape
+        Call New PROGears.Placement().CreatePulley(HostHook.Drop(cDoc, "Plate", face:="Top", point:={dX, 0.02, 0.01}))
+        Dialog().ComboPulleyZ.SelectedItem = "24"
+        Dialog().btnOk.PerformClick()
+        Dim cPulley As HostShape = cDoc.AllElements().Last(Function(s) s.Name = "HTD5M-24-15")
+        cPulley.Name = "Pulley" & dX
+        Return cPulley
+    End Function
+
+    <Fact>
+    Public Sub ARightDropOnTwoSelectedPulleysWrapsABeltRoundThem()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
+        Dim cSecond As HostShape = DropPulley(cDoc, 0.15)
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({cFirst, cSecond})
+
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
+        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
+        Dim dlg As PROGears.dlgPulleyBelt = Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single()
+        dlg.btnOk.PerformClick()
+
+        ' Two straight spans of the centre distance and half a turn round each pulley (outside
+        ' diameter 37.06 mm and 0.2 mm clearance): 2 x 100 + pi x 37.46 = 317.68 mm.
+        Dim cBelt As HostShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-"))
+        Assert.Equal("HTD-317.68-5M-15", cBelt.Name)
+        Assert.Equal("HTD 5M timing belt 15 mm", cBelt.BOMDescription)
+        Assert.Equal({0.05, 0.02, 0.01}, Rounded(cBelt.GlobalMatrix.Skip(12).Take(3)))
+    End Sub
 End Class

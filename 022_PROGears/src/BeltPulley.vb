@@ -261,7 +261,7 @@ Public Class BeltPulley
     Public Function isPulley(ByVal objShape As Object) As Boolean
         Dim bRet As Boolean = False
         Dim objCmp As Object
-        If objShape.Type = IronCADCOMInterop.EyeShapeTypes.eyeShapeTypeAssembly Then
+        If objShape.Type = IronCADCOMInterop.EyeShapeTypes.eyeShapeTypePart Then
             If objShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentVariables).Count > 0 Then
                 objCmp = objShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentVariables).Item(1)
                 If objCmp.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableComponentVariableDefinition, 1).Value = "PROGears.Pulley" Then
@@ -517,7 +517,7 @@ Public Class BeltPulley
 
         ' Centres the belt across the pulley face: pulley width 30 and belt width 20 shift it by 5
         ' along Z.
-        Utils.SetShapePosition(objSPart, 0, 0, (obj.LarghezzaPuleggia - obj.LarghezzaCinghia) / 2)
+        Utils.SetShapePosition(objSPart, 0, 0, Utils.ConvertToSceneUnit(m_objPage, (obj.LarghezzaPuleggia - obj.LarghezzaCinghia) / 2, m_iUnit))
         Dim cPulleyElement As interop.ICApiIronCAD.IZElement = obj.IZElementPart
         ' Each circle radius is DiamEsterno / 2 plus 0.2, so DiamEsterno 100 gives 50.2.
         Dim cCircle As New Circle(0, 0, (diamEsterno / 2 + 0.2), cPulleyElement.Id, False)
@@ -538,8 +538,9 @@ Public Class BeltPulley
             Dim singlePulley As New Pulley(m_objPulleys(i))
             cPulleyElement = singlePulley.IZElementPart
             Dim dbl_Diam As Double = singlePulley.DiamEsterno
-            Dim x As Double = cMoves.X
-            Dim y As Double = cMoves.Y
+            ' The offsets are in system units, the radii in the table's unit.
+            Dim x As Double = New UnitUtils().ConvertUnits(m_objPage, cMoves.X, UnitUtils.ICUnit.icSystemUnit, m_iUnit)
+            Dim y As Double = New UnitUtils().ConvertUnits(m_objPage, cMoves.Y, UnitUtils.ICUnit.icSystemUnit, m_iUnit)
 
 
             'aggiunge una posizione in vettore
