@@ -191,4 +191,21 @@ Public Class Part022Tests
         Assert.Equal("HTD 5M timing belt 15 mm", cBelt.BOMDescription)
         Assert.Equal({0.05, 0.02, 0.01}, Rounded(cBelt.GlobalMatrix.Skip(12).Take(3)))
     End Sub
+
+    <Fact>
+    Public Sub ARackFromTheRackTabIsBuiltFromTheTable()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+        dlg.ComboRackM.SelectedItem = "2"
+        dlg.txtRackLength.Text = "100"
+        dlg.btnOk.PerformClick()
+
+        Dim cRack As HostShape = Named(cDoc, "RK-M2")
+        Assert.Equal("Straight tooth rack, 20 deg pressure angle", cRack.BOMDescription)
+        Assert.Equal("18", Prop(cRack, "Pitch height"))
+        Assert.Equal("100", Prop(cRack, "Length"))
+        Assert.Equal("20", Prop(cRack, "Thickness"))
+        Assert.Equal(0.1, cRack.Children.Single(Function(s) s.Name = "SpurGear Rack").Size(0), 6)
+    End Sub
 End Class
