@@ -208,4 +208,20 @@ Public Class Part022Tests
         Assert.Equal("20", Prop(cRack, "Thickness"))
         Assert.Equal(0.1, cRack.Children.Single(Function(s) s.Name = "SpurGear Rack").Size(0), 6)
     End Sub
+
+    <Fact>
+    Public Sub ASprocketFromTheSprocketTabIsBuiltFromTheTable()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(3)
+        dlg.ComboSprocketZ.SelectedItem = "15"
+        dlg.btnOk.PerformClick()
+
+        Dim cSprocket As HostShape = Named(cDoc, "SP08B1-Z15")
+        Assert.Equal("61.08", Prop(cSprocket, "Pitch diameter"))
+        Assert.Equal("12.7", Prop(cSprocket, "Chain pitch"))
+        ' The toothed plate of the outside diameter and tooth width, the hub and its bore.
+        Assert.Equal({0.0674, 0.0674, 0.0072}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Sprocket").Size))
+        Assert.Equal({0.042, 0.042, 0.025}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Side Hub").Size))
+    End Sub
 End Class
