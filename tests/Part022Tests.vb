@@ -224,4 +224,26 @@ Public Class Part022Tests
         Assert.Equal({0.0674, 0.0674, 0.0072}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Sprocket").Size))
         Assert.Equal({0.042, 0.042, 0.025}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Side Hub").Size))
     End Sub
+
+    <Fact>
+    Public Sub DoubleClickingABeltRebuildsItRoundItsMovedPulleys()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
+        Dim cSecond As HostShape = DropPulley(cDoc, 0.15)
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({cFirst, cSecond})
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
+        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
+        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
+        Dim cBelt As HostShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-"))
+        cSecond.PositionMatrix = cSecond.PositionMatrix.Select(Function(d, i) If(i = 12, 0.2, d)).ToArray()
+
+        Dim cRebuild As New PROGears.BeltPulley
+        GetType(PROGears.BeltPulley).GetField("m_cIZBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cRebuild, objHook.application.ZIronCADApp)
+        cRebuild.RebuildBelt(cBelt)
+
+        ' 50 mm further apart: two straight spans 100 mm longer.
+        Assert.Equal("HTD-417.68-5M-15", cBelt.Name)
+        Assert.Single(cDoc.AllElements().Where(Function(s) s.Name.StartsWith("HTD-")))
+    End Sub
 End Class

@@ -363,7 +363,11 @@ Public Class BeltPulley
         If bLic = False Then
             Exit Sub
         End If
+        RebuildBelt(objPart)
+    End Sub
 
+    ''' <summary>The double-click after its licence check (m_cIZBase set): rebuilds the belt round its pulleys.</summary>
+    Friend Sub RebuildBelt(ByVal objPart As Object)
         m_objShapePart = objPart
         m_objPage = m_objShapePart.page
 
