@@ -246,4 +246,27 @@ Public Class Part022Tests
         Assert.Equal("HTD-417.68-5M-15", cBelt.Name)
         Assert.Single(cDoc.AllElements().Where(Function(s) s.Name.StartsWith("HTD-")))
     End Sub
+
+    <Fact>
+    Public Sub ALeftDropAsksForThePulleysThenWrapsTheBelt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
+        Dim cSecond As HostShape = DropPulley(cDoc, 0.15)
+        cDoc.Selection.Clear()
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
+        Dim dlgPick As PROGears.dlgSelectPulleys = Application.OpenForms.OfType(Of PROGears.dlgSelectPulleys)().Single()
+
+        ' The user picks the two pulleys and comes back to the dialog, which then enables Next.
+        cDoc.Selection.AddRange({cFirst, cSecond})
+        Assert.False(dlgPick.btnNext.Enabled)
+        dlgPick.Activate()
+        Application.DoEvents()
+        Assert.True(dlgPick.btnNext.Enabled)
+        dlgPick.btnNext.PerformClick()
+        dlgPick.btnOk.PerformClick()
+        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
+
+        Assert.Equal("HTD-317.68-5M-15", cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-")).Name)
+    End Sub
 End Class
