@@ -269,4 +269,19 @@ Public Class Part022Tests
 
         Assert.Equal("HTD-317.68-5M-15", cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-")).Name)
     End Sub
+
+    <Fact>
+    Public Sub DoubleClickingAPulleyAndApplyingOtherTeethRebuildsIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cPulley As HostShape = DropPulley(cDoc, 0.05)
+
+        Call New PROGears.Pulley().EditPulley(cPulley)
+        Dim dlg As PROGears.dlgGears = Dialog()
+        Assert.Equal("24", dlg.ComboPulleyZ.SelectedItem)
+        dlg.ComboPulleyZ.SelectedItem = "30"
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal("HTD5M-30-15", cPulley.Name)
+        Assert.Equal({0.04661, 0.04661, 0.021}, Rounded(cPulley.Children.Single(Function(s) s.Name = "Pulley").Size))
+    End Sub
 End Class

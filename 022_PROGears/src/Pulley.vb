@@ -465,6 +465,13 @@ Public Class Pulley
         End If
 
         If bVerifyLic = True Then
+            EditPulley(objPart)
+        End If
+    End Sub
+
+    ''' <summary>The double-click after its licence check: dlgGears edits the pulley.</summary>
+    Friend Sub EditPulley(ByVal objPart As Object)
+        Dim appIC As Object
             m_objShapePart = objPart
             Dim dlg As New dlgGears
 
@@ -481,7 +488,6 @@ Public Class Pulley
             dlg.PartToEdit = objPart
             dlg.Show(pWin)
 
-        End If
     End Sub
 
     Public Function Create(ByVal objParent As Object) As Object
