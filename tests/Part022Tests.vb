@@ -284,4 +284,35 @@ Public Class Part022Tests
         Assert.Equal("HTD5M-30-15", cPulley.Name)
         Assert.Equal({0.04661, 0.04661, 0.021}, Rounded(cPulley.Children.Single(Function(s) s.Name = "Pulley").Size))
     End Sub
+
+    <Fact>
+    Public Sub DoubleClickingARackOrASprocketOpensItsTabOnIt()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+        dlg.ComboRackM.SelectedItem = "2"
+        dlg.txtRackLength.Text = "100"
+        dlg.btnOk.PerformClick()
+        Dim cRack As HostShape = Named(cDoc, "RK-M2")
+
+        Call New PROGears.Rack().EditRack(cRack)
+        dlg = Dialog()
+        Assert.Equal(1, dlg.TabTypes.SelectedTab.Index)
+        Assert.Equal("2", dlg.ComboRackM.SelectedItem)
+        dlg.ComboRackM.SelectedItem = "3"
+        dlg.btnOk.PerformClick()
+        Assert.Equal("RK-M3", cRack.Name)
+        Assert.Equal("27", Prop(cRack, "Pitch height"))
+
+        dlg = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(3)
+        dlg.btnOk.PerformClick()
+        Dim cSprocket As HostShape = Named(cDoc, "SP08B1-Z12")
+        Call New PROGears.Sprocket().EditSprocket(cSprocket)
+        dlg = Dialog()
+        Assert.Equal(3, dlg.TabTypes.SelectedTab.Index)
+        dlg.ComboSprocketZ.SelectedItem = "20"
+        dlg.btnOk.PerformClick()
+        Assert.Equal("SP08B1-Z20", cSprocket.Name)
+    End Sub
 End Class

@@ -481,7 +481,12 @@ Public Class Rack
         End If
 
         If Not bValidLic Then Exit Sub
+        EditRack(objPart)
+    End Sub
 
+    ''' <summary>The double-click after its licence check: dlgGears edits the rack.</summary>
+    Friend Sub EditRack(ByVal objPart As Object)
+        Dim objApp As Object
         m_objShapePart = objPart
         Dim frmGear As New dlgGears
 

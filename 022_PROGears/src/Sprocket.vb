@@ -506,6 +506,12 @@
         End If
         '=================================================
         If bVerify = False Then Exit Sub
+        EditSprocket(objPart)
+    End Sub
+
+    ''' <summary>The double-click after its licence check: dlgGears edits the sprocket.</summary>
+    Friend Sub EditSprocket(ByVal objPart As Object)
+        Dim objApp As Object
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         m_objShapePart = objPart
         'Apro il dialogo di modifica
