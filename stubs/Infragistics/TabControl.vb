@@ -289,6 +289,12 @@ Namespace Infragistics.Win.UltraWinTabControl
                 Dim want As New List(Of TabPage)
                 For Each t As UltraTab In Tabs
                     If t.Visible AndAlso t.TabPage IsNot Nothing Then want.Add(t.TabPage)
+                    ' A tab shows its appearance's picture (some tabs show nothing else).
+                    If t.TabPage IsNot Nothing AndAlso t.TabPage.ImageIndex < 0 AndAlso t.Appearance IsNot Nothing AndAlso TypeOf t.Appearance.Image Is Image Then
+                        If ImageList Is Nothing Then ImageList = New ImageList()
+                        ImageList.Images.Add(DirectCast(t.Appearance.Image, Image))
+                        t.TabPage.ImageIndex = ImageList.Images.Count - 1
+                    End If
                 Next
                 Dim same As Boolean = (want.Count = TabPages.Count)
                 If same Then
