@@ -315,4 +315,23 @@ Public Class Part022Tests
         dlg.btnOk.PerformClick()
         Assert.Equal("SP08B1-Z20", cSprocket.Name)
     End Sub
+
+    <Fact>
+    Public Sub ABevelPairFromTheBevelTabIsBuiltFromTheTable()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(2)
+        dlg.ComboBevelM.SelectedItem = "2"
+        dlg.btnOk.PerformClick()
+
+        ' A crown and its pinion (1:1), the pinion's axis at right angles to the crown's.
+        Dim cPair As List(Of HostShape) = cDoc.AllElements().Where(Function(s) s.Name = "BG-M2-Z20").ToList()
+        Assert.Equal(2, cPair.Count)
+        For Each cGear As HostShape In cPair
+            Assert.Equal({0.04283, 0.04283, 0.022}, Rounded(cGear.Children.Single(Function(s) s.Name = "Bevel Gear").Size))
+        Next
+        Dim dAxis1 As Double() = cPair(0).GlobalMatrix.Skip(8).Take(3).ToArray()
+        Dim dAxis2 As Double() = cPair(1).GlobalMatrix.Skip(8).Take(3).ToArray()
+        Assert.Equal(0, dAxis1(0) * dAxis2(0) + dAxis1(1) * dAxis2(1) + dAxis1(2) * dAxis2(2), 6)
+    End Sub
 End Class

@@ -153,9 +153,11 @@ Public Class HostComponent
         Return s.CloneTo(Owner, False)
     End Function
 
-    Public Sub InsertSection(n As Object)
+    ''' <summary>Inserts a section (a loft's cross-section sketch, n its place) into the owner and returns it.</summary>
+    Public Function InsertSection(n As Object) As HostShape
         Record("section", CDbl(n))
-    End Sub
+        Return Owner.AddChild(Ids.KindOfShapeType(2), "Section " & CStr(n), 2)
+    End Function
 
     Public Sub Update(Optional flag As Object = Nothing)
         Owner.Update(flag)
