@@ -333,5 +333,11 @@ Public Class Part022Tests
         Dim dAxis1 As Double() = cPair(0).GlobalMatrix.Skip(8).Take(3).ToArray()
         Dim dAxis2 As Double() = cPair(1).GlobalMatrix.Skip(8).Take(3).ToArray()
         Assert.Equal(0, dAxis1(0) * dAxis2(0) + dAxis1(1) * dAxis2(1) + dAxis1(2) * dAxis2(2), 6)
+
+        ' A double-click opens the bevel tab on the crown.
+        Call New PROGears.Bevel().EditBevel(cPair(0))
+        dlg = Dialog()
+        Assert.Equal(2, dlg.TabTypes.SelectedTab.Index)
+        Assert.Equal("2", dlg.ComboBevelM.SelectedItem)
     End Sub
 End Class

@@ -572,7 +572,12 @@ Dim lYear As Long
             End If
         End If
         If bLic = False Then Exit Sub
+        EditBevel(objPart)
+    End Sub
 
+    ''' <summary>The double-click after its licence check: dlgGears edits the bevel gear.</summary>
+    Friend Sub EditBevel(ByVal objPart As Object)
+        Dim objZIronCADApp As Object
 ' The clicked part becomes this object's current part before the dialog opens.
 m_objShapePart = objPart
         Dim objGDlg As dlgGears
