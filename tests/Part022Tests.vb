@@ -193,6 +193,21 @@ Public Class Part022Tests
     End Sub
 
     <Fact>
+    Public Sub TheToolbarBeltCommandWrapsTheSelectedPulleys()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
+        Dim cSecond As HostShape = DropPulley(cDoc, 0.15)
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({cFirst, cSecond})
+
+        ' The host clicks the toolbar command (no licence check on this path).
+        cDoc.Application.ClickCommand("PROGears.CmdCreateBelt")
+        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
+
+        Assert.Equal("HTD-317.68-5M-15", cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-")).Name)
+    End Sub
+
+    <Fact>
     Public Sub ARackFromTheRackTabIsBuiltFromTheTable()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)

@@ -254,6 +254,16 @@ Public Class BeltPulley
         f2.Show(w32Parent)
     End Sub
     ''' <summary>
+    ''' The toolbar's belt command: the running host's active page and its selected shapes. Two or
+    ''' more selected pulleys are wrapped directly; otherwise the pulley selection dialog opens.
+    ''' </summary>
+    Public Sub BeltCommand()
+        Dim objApp As Object = CreateObject("IronCAD.Application")
+        m_cIZBase = objApp.ZIronCADApp
+        m_objPage = objApp.ActivePage
+        StartBeltPlacementCMD(m_objPage.SelectedItems(SITYPE_SHAPE), True)
+    End Sub
+    ''' <summary>
     ''' True only for an assembly whose first variables component holds "PROGears.Pulley" in
     ''' definition slot 1. Belts store "PROGears.PulleyBelt" in that slot, so a belt is never taken
     ''' as a pulley.

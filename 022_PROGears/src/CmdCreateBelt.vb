@@ -9,7 +9,7 @@ Partial Public Class CmdCreateBelt
     Public Overrides Sub [Call]()
         Try
             Dim MyBelt As New BeltPulley
-            MyBelt.CreateBeltCmd()
+            MyBelt.BeltCommand()
         Catch ex As Exception
             ' Any error from the belt command ends here as a message box and is not rethrown.
             MsgBox(ex.Message)

@@ -53,7 +53,7 @@ Partial Public Class HostApp
 
     ''' <summary>
     ''' Clicks a command: one added by name, or a ZCommandHandler field of a loaded server named so
-    ''' (with or without its "cButton" prefix). OnUpdate runs first; a disabled command is not clicked.
+    ''' (with or without its "cButton" prefix), or a toolbar command class named so. OnUpdate runs first; a disabled command is not clicked.
     ''' </summary>
     Public Sub ClickCommand(name As String)
         Dim h As ZCommandHandler = Nothing
@@ -67,6 +67,11 @@ Partial Public Class HostApp
                     End If
                 Next
             Next
+        End If
+        If h Is Nothing Then
+            ' A toolbar command class of a loaded add-in, by its full name: made new, then Call.
+            Dim t As Type = AddinLoader.FindClass(name)
+            If t IsNot Nothing AndAlso t.GetMethod("Call") IsNot Nothing Then CallByName(Activator.CreateInstance(t), "Call", CallType.Method) : Return
         End If
         If h Is Nothing Then Throw New ArgumentException("no command " & name)
         h.RaiseOnUpdate()
