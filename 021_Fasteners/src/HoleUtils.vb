@@ -2602,4 +2602,57 @@ f_end:
 
     End Function
 
+    ''' <summary>
+    ''' The parts a ray from dP along dD crosses, nearest first: the part, the distance to where the
+    ''' ray enters it and the thickness it runs through (scene units). Parts bSkip names are left out.
+    ''' </summary>
+    Friend Function CrossedParts(ByVal cDocUtility As ICApiIronCAD.IZSceneDocUtility, ByVal dP() As Double, ByVal dD() As Double, ByVal bSkip As Func(Of ICApiIronCAD.IZElement, Boolean)) As List(Of Tuple(Of ICApiIronCAD.IZElement, Double, Double))
+        Dim lst As New List(Of Tuple(Of ICApiIronCAD.IZElement, Double, Double))
+        Const FAR_AWAY As Double = 10.0
+        Dim dFar() As Double = {dP(0) + dD(0) * FAR_AWAY, dP(1) + dD(1) * FAR_AWAY, dP(2) + dD(2) * FAR_AWAY}
+        ' The way back from far along the axis meets each part where the axis leaves it.
+        Dim lstBack As List(Of ICApiIronCAD.IZRayTestResult) = RayTest(cDocUtility, dFar, {-dD(0), -dD(1), -dD(2)})
+        For Each r As ICApiIronCAD.IZRayTestResult In RayTest(cDocUtility, dP, dD)
+            Dim cElement As ICApiIronCAD.IZElement = r.HitElement
+            If cElement Is Nothing OrElse cElement.Type <> ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then Continue For
+            If bSkip(cElement) Then Continue For
+            Dim rBack As ICApiIronCAD.IZRayTestResult = lstBack.FirstOrDefault(Function(b) b.HitElement Is cElement)
+            If rBack Is Nothing Then Continue For
+            Dim dIn As Double = Distance(dP, GlobalHitPoint(r))
+            Dim dOut As Double = FAR_AWAY - Distance(dFar, GlobalHitPoint(rBack))
+            If dOut > dIn Then lst.Add(Tuple.Create(cElement, dIn, dOut - dIn))
+        Next
+        Return lst
+    End Function
+
+    Private Function RayTest(ByVal cDocUtility As ICApiIronCAD.IZSceneDocUtility, ByVal p() As Double, ByVal d() As Double) As List(Of ICApiIronCAD.IZRayTestResult)
+        Dim ctx As New ICApiIronCAD.ZRayTestContext
+        ctx.SortResults = True
+        ctx.MaxHitNumber = 100
+        ctx.RayPoint = New ICApiIronCAD.ZMathPoint(p(0), p(1), p(2))
+        ctx.RayDirection = New ICApiIronCAD.ZMathVector(d(0), d(1), d(2))
+        ctx.RayRadius = 0.000001
+        ctx.RayTestRequestTypes = 22
+        Dim res As New List(Of ICApiIronCAD.IZRayTestResult)
+        Dim cArr As ICApiIronCAD.IZArray = cDocUtility.RayTest(ctx)
+        Dim lCount As Integer = 0
+        If cArr IsNot Nothing Then cArr.Count(lCount)
+        For i As Integer = 0 To lCount - 1
+            Dim r As ICApiIronCAD.IZRayTestResult = Nothing
+            cArr.Get(i, r)
+            res.Add(r)
+        Next
+        Return res
+    End Function
+
+    ' Hit points come in the hit part's coordinates.
+    Private Function GlobalHitPoint(ByVal r As ICApiIronCAD.IZRayTestResult) As ICApiIronCAD.ZMathPoint
+        Dim cPoint As New ICApiIronCAD.ZMathPoint(r.HitPoint.X, r.HitPoint.Y, r.HitPoint.Z)
+        cPoint.TransformBy(CType(r.HitElement, ICApiIronCAD.IZSceneElement).GetTransformToGlobal())
+        Return cPoint
+    End Function
+
+    Private Function Distance(ByVal p() As Double, ByVal q As ICApiIronCAD.ZMathPoint) As Double
+        Return Math.Sqrt((p(0) - q.X) ^ 2 + (p(1) - q.Y) ^ 2 + (p(2) - q.Z) ^ 2)
+    End Function
 End Module

@@ -604,52 +604,7 @@ Partial Public Class dlgAssembly
         Dim m() As Double = CType(cAssElement, IZSceneElement).GetTransformToGlobal().Data
         Dim dP() As Double = {m(12), m(13), m(14)}
         Dim dD() As Double = {-m(8), -m(9), -m(10)}
-        Const FAR_AWAY As Double = 10.0
-        Dim dFar() As Double = {dP(0) + dD(0) * FAR_AWAY, dP(1) + dD(1) * FAR_AWAY, dP(2) + dD(2) * FAR_AWAY}
-        ' The way back from far along the axis meets each part where the axis leaves it.
-        Dim lstBack As List(Of IZRayTestResult) = RayTest(cDocUtility, dFar, {-dD(0), -dD(1), -dD(2)})
-        For Each r As IZRayTestResult In RayTest(cDocUtility, dP, dD)
-            Dim cElement As IZElement = r.HitElement
-            If cElement Is Nothing OrElse cElement.Type <> eZElementType.Z_ELEMENT_PART Then Continue For
-            If IsInAssembly(cElement, cAssElement) Then Continue For
-            Dim rBack As IZRayTestResult = lstBack.FirstOrDefault(Function(b) b.HitElement Is cElement)
-            If rBack Is Nothing Then Continue For
-            Dim dIn As Double = Distance(dP, GlobalHitPoint(r))
-            Dim dOut As Double = FAR_AWAY - Distance(dFar, GlobalHitPoint(rBack))
-            If dOut > dIn Then lst.Add(Tuple.Create(cElement, dIn, dOut - dIn))
-        Next
-        Return lst
-    End Function
-
-    Private Shared Function RayTest(ByVal cDocUtility As IZSceneDocUtility, ByVal p() As Double, ByVal d() As Double) As List(Of IZRayTestResult)
-        Dim ctx As New ZRayTestContext
-        ctx.SortResults = True
-        ctx.MaxHitNumber = 100
-        ctx.RayPoint = New ZMathPoint(p(0), p(1), p(2))
-        ctx.RayDirection = New ZMathVector(d(0), d(1), d(2))
-        ctx.RayRadius = 0.000001
-        ctx.RayTestRequestTypes = 22
-        Dim res As New List(Of IZRayTestResult)
-        Dim cArr As IZArray = cDocUtility.RayTest(ctx)
-        Dim lCount As Integer = 0
-        If cArr IsNot Nothing Then cArr.Count(lCount)
-        For i As Integer = 0 To lCount - 1
-            Dim r As IZRayTestResult = Nothing
-            cArr.Get(i, r)
-            res.Add(r)
-        Next
-        Return res
-    End Function
-
-    ' Hit points come in the hit part's coordinates.
-    Private Shared Function GlobalHitPoint(ByVal r As IZRayTestResult) As ZMathPoint
-        Dim cPoint As New ZMathPoint(r.HitPoint.X, r.HitPoint.Y, r.HitPoint.Z)
-        cPoint.TransformBy(CType(r.HitElement, IZSceneElement).GetTransformToGlobal())
-        Return cPoint
-    End Function
-
-    Private Shared Function Distance(ByVal p() As Double, ByVal q As ZMathPoint) As Double
-        Return Math.Sqrt((p(0) - q.X) ^ 2 + (p(1) - q.Y) ^ 2 + (p(2) - q.Z) ^ 2)
+        Return HoleUtils.CrossedParts(cDocUtility, dP, dD, Function(cElement) IsInAssembly(cElement, cAssElement))
     End Function
 
     Private Shared Function IsInAssembly(ByVal cElement As IZElement, ByVal cAssElement As IZElement) As Boolean
