@@ -3,9 +3,57 @@ Imports ICAOCommon.UnitUtils
 
 ''' <summary>
 ''' The catalogue readers the fasteners share with the retaining rings (010, 026 link this file):
-''' size codes, custom data, materials, BOM templates, units and the combos they fill.
+''' the norm list (under the part's key, PartKey), size codes, custom data, materials, BOM
+''' templates, units and the combos they fill.
 ''' </summary>
 Partial Module DataUtils
+    ''' <summary>
+    ''' Reads the registry values Norme#0, Norme#1 and so on until the first missing or empty one. A
+    ''' gap ends the list, so Norme#2 is never read when Norme#1 is absent. Without the key, two
+    ''' fixed entries are listed instead.
+    ''' </summary>
+    Public Function populateComboNorme(ByVal cCombo As ComboBox) As Boolean
+
+        cCombo.Items.Clear()
+
+        Try
+            Dim regEtr As Microsoft.Win32.RegistryKey
+            regEtr = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\" & PartKey & "\\")
+
+            If regEtr IsNot Nothing Then
+                Dim ik As Integer = 0
+                Dim strNorm As String
+
+                While 1 = 1
+                    strNorm = ""
+                    ' A missing value comes back as Nothing, which VB string comparison treats as
+                    ' "", so it ends the loop.
+                    strNorm = regEtr.GetValue("Norme#" & ik)
+                    If strNorm <> "" Then
+                        cCombo.Items.Add(strNorm)
+                    Else
+                        Exit While
+                    End If
+                    ik += 1
+                End While
+            Else
+
+                cCombo.Items.Add("UNI")
+                cCombo.Items.Add("DIN")
+
+            End If
+
+            ' True means only that no exception occurred. An existing key with no Norme#0 value
+            ' leaves the combo empty.
+            Return True
+
+        Catch ex As Exception
+            Return False
+        End Try
+
+
+    End Function
+
     ''' <summary>
     ''' Returns "" when nothing qualifies or the file is missing or unreadable.
     ''' </summary>

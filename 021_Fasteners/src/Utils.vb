@@ -9,6 +9,9 @@ Imports IronCADCOMInterop
 ''' first component of each type is the one used throughout.
 ''' </summary>
 Partial Module Utils
+    ' The fasteners' key under the suite's, where the shared norm list reader looks.
+    Friend Const PartKey As String = "Fasteners"
+
     Public Function GetLibraryDataFolder(ByVal iIDNorma As Integer) As String
         Dim strNormeFolder As String = GetNormeFolder()
         Dim folder As String = ""
