@@ -33,22 +33,6 @@ Partial Module Utils
         Debug.Print("")
     End Sub
 
-    Public Function GetMaterialFolder() As String
-        Dim strMaterialPath As String
-        strMaterialPath = ""
-        Dim oKey As Microsoft.Win32.RegistryKey
-        oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If Not oKey Is Nothing Then
-            strMaterialPath = CStr(oKey.GetValue("MaterialDir"))
-        End If
-        If strMaterialPath = "" Then
-            ' The suffix is appended directly, so NormeDir or ApplDir must end with a backslash.
-            ' The built-in default does.
-            strMaterialPath = GetNormeFolder() + "Norme\Materials\"
-        End If
-        GetMaterialFolder = strMaterialPath
-    End Function
-
     ''' <summary>
     ''' mtx must hold at least 16 values in row order. Only the translation row (indices 12 to 14)
     ''' is converted from system to scene units. The rotation and scale terms and index 15 are

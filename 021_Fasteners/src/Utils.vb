@@ -80,24 +80,6 @@ Partial Module Utils
         Return If(iFamily >= 0 AndAlso iFamily <= 4, iFamily, -1)
     End Function
 
-    Function GetLibraryDBFolder() As String
-        Dim sz As String = GetNormeFolder()
-        ' Adds the separator only when absent, e.g. "D:\X" becomes "D:\X\Norme".
-        If sz.EndsWith("\") = False Then
-            sz = sz & "\"
-        End If
-        GetLibraryDBFolder = sz & "Norme"
-    End Function
-
-    Public Sub ResetSurfaceFinish(ByVal objShape As Object)
-
-        Dim cSurfFinish As New ICSurfaceFinish
-        cSurfFinish.Shape = objShape
-        cSurfFinish.AssignDefaults()
-        cSurfFinish = Nothing
-
-    End Sub
-
     Public Sub SetSurfaceFinishThread(ByVal objIShape As Object, _
                                        ByVal dblXPoint As Double, _
                                        ByVal dblYPoint As Double, _
@@ -178,33 +160,6 @@ Partial Module Utils
 
     End Sub
 
-    Function XFormTShapeToIZElement(ByVal TreeShape As Object) As interop.ICApiIronCAD.IZElement
-
-        XFormTShapeToIZElement = Nothing
-
-        If Not TreeShape Is Nothing Then
-            Dim objApp As Object
-            Dim l_pID As Long
-
-            l_pID = TreeShape.TSID
-            On Error Resume Next
-            objApp = TreeShape.Application.ZIronCADApp
-            If objApp Is Nothing Then
-                objApp = TreeShape.Application.ZInovateApp
-            End If
-            If objApp Is Nothing Then
-                Exit Function
-            End If
-            Dim l_pIApp As interop.ICApiIronCAD.IZBaseApp = objApp
-            Dim l_pSceneDoc As interop.ICApiIronCAD.IZSceneDoc = l_pIApp.ActiveDoc
-            Dim l_pSceneDocUtility As interop.ICApiIronCAD.IZSceneDocUtility = l_pSceneDoc
-            If l_pID > 0 Then
-                XFormTShapeToIZElement = l_pSceneDocUtility.GetElementById(l_pID)
-            End If
-        End If
-
-    End Function
-
     ' A matrix of the host as 16 values in row order. The smart API's matrices (ZMathMatrix.Data)
     ' hold the scene's metres and are copied; the drop hook's GetFastenerParent gives its
     ' translation in millimetres (as 003 reads it), converted when bFromMillimetres.
@@ -236,22 +191,6 @@ Partial Module Utils
         l_Icm.SetMatrix(l_DblMat)
         GetMatrix4dFromArray = l_Icm
 
-    End Function
-
-    Public Function GetMaterialFolder() As String
-        Dim strMaterialPath As String
-        strMaterialPath = ""
-        Dim oKey As Microsoft.Win32.RegistryKey
-        oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If Not oKey Is Nothing Then
-            strMaterialPath = CStr(oKey.GetValue("MaterialDir"))
-        End If
-        If strMaterialPath = "" Then
-            ' The suffix is appended directly, so NormeDir or ApplDir must end with a backslash.
-            ' The built-in default does.
-            strMaterialPath = GetNormeFolder() + "Norme\Materials\"
-        End If
-        GetMaterialFolder = strMaterialPath
     End Function
 
    Public Sub SetSurfaceFinish(ByVal cIZPart As IZPart, ByVal strTexture As String)

@@ -12,7 +12,7 @@ Imports System.IO
 ''' Shared helpers for the gear add-in. Shapes are passed late-bound as Object, so member names are
 ''' resolved at run time and a wrong name fails only when that line runs.
 ''' </summary>
-Friend Module Utils
+Partial Friend Module Utils
 
     Private Const FILE_THREAD_TEXTURE As String = "3iaoftt.jpg"
 
@@ -96,22 +96,6 @@ Friend Module Utils
             strNormePath = GetAppFolder()
         End If
         GetNormeFolder = strNormePath
-    End Function
-
-    Public Function GetMaterialFolder() As String
-        Dim strMaterialPath As String
-        strMaterialPath = ""
-        Dim oKey As Microsoft.Win32.RegistryKey
-        oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If Not oKey Is Nothing Then
-            strMaterialPath = CStr(oKey.GetValue("MaterialDir"))
-        End If
-        If strMaterialPath = "" Then
-            ' The suffix is appended directly, so NormeDir or ApplDir must end with a backslash.
-            ' The built-in default does.
-            strMaterialPath = GetNormeFolder() + "Norme\Materials\"
-        End If
-        GetMaterialFolder = strMaterialPath
     End Function
 
     Public Sub InitializeSizebox(ByVal shape As Object, _
@@ -256,15 +240,6 @@ Friend Module Utils
         InchesToPageUnits = cUnit.ConvertUnits(objPage, dblValue, ICUnit.icMMUnit, ICUnit.icSceneUnit)
 
     End Function
-
-    Public Sub ResetSurfaceFinish(ByVal objShape As Object)
-
-        Dim cSurfFinish As New ICSurfaceFinish
-        cSurfFinish.Shape = objShape
-        cSurfFinish.AssignDefaults()
-        cSurfFinish = Nothing
-
-    End Sub
 
     Public Sub SetGearBehavior(ByVal objShape As Object, ByVal strClassID As String)
 
