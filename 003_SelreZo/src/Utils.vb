@@ -8,50 +8,6 @@ Imports IronCADCOMInterop
 ''' late-bound objects, and the first component of each type is used.
 ''' </summary>
 Partial Module UTILS
-    Public Function GetLibraryFolder() As String
-        Dim ret As String = ""
-
-        Try
-            Dim regkey As Microsoft.Win32.RegistryKey
-            regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-            If regkey IsNot Nothing Then
-                ret = regkey.GetValue("MelneToDir")
-            End If
-        Catch ex As Exception
-            Return ""
-        End Try
-
-        Return ret
-    End Function
-
-    Public Function GetMaterialFolder() As String
-
-        Dim ret As String = ""
-
-        Dim regkey As Microsoft.Win32.RegistryKey
-        regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        ' Returns Nothing when the value is absent but the key exists.
-        If regkey IsNot Nothing Then
-            ret = regkey.GetValue("MaterialDir")
-        End If
-
-        Return ret
-    End Function
-
-    Public Sub GetShapeAnchorPosition(ByVal shape As Object, ByRef X As Double, ByRef y As Double, ByRef z As Double)
-        'primo component della shape
-        Dim comp As Object
-        comp = shape.Components(CType(5, IronCADCOMInterop.EyeShapeComponentTypes)).Item(1)
-
-
-        'leggo i valori
-
-        X = comp.Variable(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentXPosition).Value
-        y = comp.Variable(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentYPosition).Value
-        z = comp.Variable(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentZPosition).Value
-
-    End Sub
-
     Public Function CalcPointDistance(ByVal dblX1 As Double, ByVal dblY1 As Double, ByVal dblZ1 As Double, ByVal dblX2 As Double, ByVal dblY2 As Double, ByVal dblZ2 As Double) As Double
         Dim dblXDiff As Double
         Dim dblYDiff As Double

@@ -6,7 +6,7 @@ Imports System.IO
 Imports System.Drawing.Bitmap
 Imports IronCADCOMInterop
 
-Friend Module Utils
+Partial Friend Module Utils
 
     ''' <summary>
     ''' Only the UI culture is changed. Number formatting still follows CurrentCulture, so ToString
@@ -73,22 +73,6 @@ Friend Module Utils
         Return ret
     End Function
 
-    Public Function GetLibraryFolder() As String
-        Dim ret As String = ""
-
-        Try
-            Dim regkey As Microsoft.Win32.RegistryKey
-            regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-            If regkey IsNot Nothing Then
-                ret = regkey.GetValue("MelneToDir")
-            End If
-        Catch ex As Exception
-            Return ""
-        End Try
-
-        Return ret
-    End Function
-
     Public Function GetPipeLibraryFolder() As String
 
         Dim ret As String = ""
@@ -104,20 +88,6 @@ Friend Module Utils
         Catch ex As Exception
             Return ""
         End Try
-
-        Return ret
-    End Function
-
-    Public Function GetMaterialFolder() As String
-
-        Dim ret As String = ""
-
-        Dim regkey As Microsoft.Win32.RegistryKey
-        regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        ' Returns Nothing when the value is absent but the key exists.
-        If regkey IsNot Nothing Then
-            ret = regkey.GetValue("MaterialDir")
-        End If
 
         Return ret
     End Function
