@@ -6,7 +6,7 @@ Imports IronCADCOMInterop
 Imports interop
 Imports Microsoft
 
-Module Utils
+Partial Module Utils
 
     'es kann passieren, daß ein Kickstartdokument keine Konfiguration enthält
     'in diesem Fall faehrt das Kickstartdokument trotzdem im Landscapemodus hoch, egal was die eigentliche Programmkonfiguration fuer diese Einstellung festlegt
@@ -32,23 +32,6 @@ Module Utils
         End Try
 
     End Sub
-
-    ''' <summary>
-    ''' Liest aus Registry das Anwendungsverzeichnis aus
-    ''' </summary>
-    ''' <returns>String Anwendungsverzeichnis</returns>
-    ''' <remarks></remarks>
-    Function GetAppFolder() As String
-        Dim sAppFolder As String = ""
-        Dim objSubKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If Not objSubKey Is Nothing Then
-            sAppFolder = objSubKey.GetValue("ApplDir")
-        End If
-        ' A missing key or value also ends here: Nothing compares equal to an empty string, so the
-        ' fixed default folder is used.
-        If sAppFolder = "" Then sAppFolder = "C:\IronPROXT\"
-        Return sAppFolder
-    End Function
 
     ''' <summary>
     ''' Liest aus Registry das Archivierungsverzeichnis aus

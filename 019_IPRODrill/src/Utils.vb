@@ -4,16 +4,6 @@ Imports ICAOCommon
 ''' <summary>The helpers IPRODrill calls through Utils, which this part did not hold.</summary>
 Module Utils
 
-    Function GetAppFolder() As String
-        Dim sAppFolder As String = ""
-        Dim objSubKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If Not objSubKey Is Nothing Then
-            sAppFolder = objSubKey.GetValue("ApplDir")
-        End If
-        If sAppFolder = "" Then sAppFolder = "C:\IronPROXT\"
-        Return sAppFolder
-    End Function
-
     ''' <summary>Removes the expressions of the shape's position, so the values written next stay.</summary>
     Sub ClearShapeExpressionPosition(ByVal objShape As Object)
         Dim oPositions As Object = objShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)

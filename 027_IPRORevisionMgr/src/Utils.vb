@@ -1,16 +1,6 @@
 ''' <summary>The helpers the revision manager calls through Utils, which this part did not hold.</summary>
 Module Utils
 
-    Function GetAppFolder() As String
-        Dim sAppFolder As String = ""
-        Dim objSubKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If Not objSubKey Is Nothing Then
-            sAppFolder = objSubKey.GetValue("ApplDir")
-        End If
-        If sAppFolder = "" Then sAppFolder = "C:\IronPROXT\"
-        Return sAppFolder
-    End Function
-
     ''' <summary>The image's bytes in its own format; Nothing when it cannot be saved.</summary>
     Public Function ConvertImageToByteArray(ByVal imageToConvert As Image) As Byte()
         Try
