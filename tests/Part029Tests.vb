@@ -84,7 +84,8 @@ Public Class Part029Tests
         p.SetPosition(1, 0, 0)
         Dim q As ICVector4d = cShape.SizeboxToParentTransform.MultiplyByPoint(p)
         Assert.Equal(10.0, q.X, 9) : Assert.Equal(1.0, q.Y, 9) : Assert.Equal(0.0, q.Z, 9)
-        Assert.Equal(10.0, CType(part, HostShape).GlobalMatrix(12), 9)
+        ' the host's model keeps metres: 10 inches of the page are 0.254 m
+        Assert.Equal(0.254, CType(part, HostShape).GlobalMatrix(12), 9)
 
         ' page units are the document's: 2 inches of the page are 50.8 mm
         Assert.Equal(50.8, cScene.ConvertUnits(CType(part, HostShape).Page, 2, UnitUtils.ICUnit.icPageUnit, UnitUtils.ICUnit.MM), 9)

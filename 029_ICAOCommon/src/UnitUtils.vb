@@ -137,20 +137,19 @@ Public Class UnitUtils
         ICUnitSystemPageUnit = 10
         ICPage = 10
         icPageUnit = 10
+        icSceneUnit = 10
         icUserPageUnits = 10
         kPageUnits = 10
         Document = 10
         eICUnitDocument = 10
         DefaultUnit = 10
+        ICModelUnits = 10
+        icModelUnitsNoScale = 10
         Length = 10
 
-        ' IronCAD's system length unit (metres), the unit of its API and of its model (010, 024
-        ' give shape positions and sizes in model units)
-        ICModelUnits = 11
-        icModelUnitsNoScale = 11
+        ' IronCAD's system length unit (metres), the unit of its API
         UNIT_SYSTEM_LENGTH_UNITS = 11
         UNIT_IRONCADSCENEUNITS = 11
-        icSceneUnit = 11
         ICUnitSystemUnit = 11
         icSystemUnit = 11
         icSystemSetting = 11

@@ -1,7 +1,7 @@
 ' Part of the IronCAD stand-in (see Program.vb): a component of a shape in the old automation API.
 ' One class plays every component type: it holds variables (Variable(id[, index])), the shapes under
 ' its owner (Shapes), a profile (Profile), the curves of a path or line component (SetStartPoint,
-' AddLineTo, ...), and passes parameter-set calls on to its owner.
+' AddLineTo, ...: given in page units, kept in metres), and passes parameter-set calls on to its owner.
 Public Class HostComponent
 
     Public Property Owner As HostShape
@@ -34,7 +34,7 @@ Public Class HostComponent
             Dim i As Integer = CInt(id), k As Integer = If(index Is Nothing, 0, CInt(index))
             Dim v As HostVariable = FindVariable(i, k)
             If v Is Nothing Then
-                v = New HostVariable With {.Id = i, .Index = k}
+                v = New HostVariable With {.Id = i, .Index = k, .LengthOf = If(Ids.IsLength(Type, i, k), Owner, Nothing)}
                 Vars.Add(v)
             End If
             Return v
@@ -50,8 +50,9 @@ Public Class HostComponent
         Return v.AsDouble
     End Function
 
+    ''' <summary>Sets a value as the model keeps it (a length in metres).</summary>
     Public Sub SetValue(id As Integer, value As Object)
-        Variable(id).Value = value
+        CType(Variable(id), HostVariable).ModelValue = value
     End Sub
 
     Public ReadOnly Property Application As HostApp
@@ -111,27 +112,32 @@ Public Class HostComponent
         Curves.Add(New HostCurve With {.Kind = name, .Args = args.Select(Function(a) Convert.ToDouble(a)).ToArray()})
     End Sub
 
+    ''' <summary>A length the add-in gives in page units, as the curves keep it (metres).</summary>
+    Private Function M(pageValue As Double) As Double
+        Return Owner.Doc.ToMetres(pageValue)
+    End Function
+
     Public Sub SetStartPoint(x As Double, y As Double, Optional z As Object = Nothing)
-        Record("start", x, y)
+        Record("start", M(x), M(y))
     End Sub
 
     Public Sub AddLineTo(x As Double, y As Double, Optional z As Object = Nothing)
-        Record("line", x, y)
+        Record("line", M(x), M(y))
     End Sub
 
     Public Sub AddArcTo(x As Double, y As Double, Optional bulge As Double = 0)
-        Record("arc", x, y, bulge)
+        Record("arc", M(x), M(y), bulge)
     End Sub
 
     Public Sub AddFilletAt(vertex As Double, radius As Double)
-        Record("fillet", vertex, radius)
+        Record("fillet", vertex, M(radius))
     End Sub
 
     Public Sub AddEllipse(x As Double, y As Double, r1 As Double, Optional r2 As Object = Nothing, Optional angle As Object = Nothing)
         If r2 Is Nothing Then
-            Record("circle", x, y, r1)
+            Record("circle", M(x), M(y), M(r1))
         Else
-            Record("ellipse", x, y, r1, CDbl(r2), If(angle Is Nothing, 0, CDbl(angle)))
+            Record("ellipse", M(x), M(y), M(r1), M(CDbl(r2)), If(angle Is Nothing, 0, CDbl(angle)))
         End If
     End Sub
 
@@ -163,12 +169,13 @@ Public Class HostComponent
         Owner.Update(flag)
     End Sub
 
+    ''' <summary>The owner's sheet thickness in page units.</summary>
     Public Property SheetThickness As Double
         Get
-            Return Owner.SheetThickness
+            Return Owner.Doc.ToPage(Owner.SheetThickness)
         End Get
         Set(value As Double)
-            Owner.SheetThickness = value
+            Owner.SheetThickness = Owner.Doc.ToMetres(value)
         End Set
     End Property
 

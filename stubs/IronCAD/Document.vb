@@ -46,6 +46,32 @@ Partial Public Class HostDoc
         End Set
     End Property
 
+    ''' <summary>
+    ''' The page unit (Units: mm, cm, m, in, ft, yd) in metres, as a fraction {numerator,
+    ''' denominator}: millimetres and centimetres convert by exact powers of ten. The model is in
+    ''' metres; the old automation objects give and take lengths in page units (ToPage, ToMetres).
+    ''' </summary>
+    Private ReadOnly Property PageUnit As Double()
+        Get
+            Select Case Units.ToLowerInvariant()
+                Case "cm" : Return {1, 100}
+                Case "m" : Return {1, 1}
+                Case "in" : Return {254, 10000}
+                Case "ft" : Return {3048, 10000}
+                Case "yd" : Return {9144, 10000}
+                Case Else : Return {1, 1000}
+            End Select
+        End Get
+    End Property
+
+    Public Function ToMetres(pageValue As Double) As Double
+        Return pageValue * PageUnit(0) / PageUnit(1)
+    End Function
+
+    Public Function ToPage(metres As Double) As Double
+        Return metres * PageUnit(1) / PageUnit(0)
+    End Function
+
     Public Sub Register(s As HostShape)
         m_byId(s.Id) = s
         If s.Id >= m_nextId Then m_nextId = s.Id + 1

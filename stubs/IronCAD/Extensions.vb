@@ -31,7 +31,7 @@ Partial Public Class HostShape
         For Each cb In ExtensionsOf(Of IZEDOTriballCallback)()
             cb.OnPreTriballMove(Me, handled)
         Next
-        If Not handled Then Shift(delta(0), delta(1), delta(2))
+        If Not handled Then MoveBy(delta)
         Dim post As Boolean = False
         For Each cb In ExtensionsOf(Of IZEDOTriballCallback)()
             cb.OnPostTriballMove(Me, post)
@@ -47,7 +47,7 @@ Partial Public Class HostShape
         Next
         If handled Then Return Nothing
         Dim c As HostShape = CloneTo(If(Parent, Me))
-        c.Shift(delta(0), delta(1), delta(2))
+        c.MoveBy(delta)
         ' As in IronCAD, the copy is what is selected afterwards (021's EDO takes it from there).
         Doc.SelectElements({c})
         Dim post As Boolean = False

@@ -1,7 +1,9 @@
 ' Part of the IronCAD stand-in (see Program.vb): the drag-and-drop hook a catalogue add-in receives
 ' (OnDragDropXxx(hook), DropHook(shape, hook)) and the element it was dropped on. Points, normals
 ' and directions of the hit element are in the coordinates of the hit part; HitPoint/HitNormal(level)
-' are in the coordinates of the parent of ShapePath(level) (level 1: the scene's). Lengths in metres.
+' are in the coordinates of the parent of ShapePath(level) (level 1: the scene's). The hook keeps
+' metres; the hit data it gives (HitPoint*, the hit element's Point*, PickPoint*, MajorRadius) are
+' in page units, GetFastenerParent's matrix in metres as the smart API's.
 Public Class HostHook
 
     Public Property App As HostApp
@@ -103,19 +105,19 @@ Public Class HostHook
 
     Public ReadOnly Property HitPointX(Optional level As Object = Nothing) As Double
         Get
-            Return PointAt(level)(0)
+            Return Doc.ToPage(PointAt(level)(0))
         End Get
     End Property
 
     Public ReadOnly Property HitPointY(Optional level As Object = Nothing) As Double
         Get
-            Return PointAt(level)(1)
+            Return Doc.ToPage(PointAt(level)(1))
         End Get
     End Property
 
     Public ReadOnly Property HitPointZ(Optional level As Object = Nothing) As Double
         Get
-            Return PointAt(level)(2)
+            Return Doc.ToPage(PointAt(level)(2))
         End Get
     End Property
 
@@ -140,7 +142,7 @@ Public Class HostHook
     ''' <summary>
     ''' The shape a fastener dropped here goes into: the parent of the part hit (the scene's top
     ''' shape for a drop on nothing). mtx gets the part's transform to that parent, 16 doubles row
-    ''' by row, the translation (elements 12 to 14) in millimetres.
+    ''' by row, the translation (elements 12 to 14) in metres.
     ''' </summary>
     Public Function GetFastenerParent(ByRef mtx As Object) As HostShape
         Dim part As HostShape = PartOfHit
@@ -152,7 +154,7 @@ Public Class HostHook
             arr = d
         End If
         For i As Integer = 0 To 15
-            arr.SetValue(If(i >= 12 AndAlso i <= 14, m(i) * 1000, m(i)), i)
+            arr.SetValue(m(i), i)
         Next
         If part Is Nothing OrElse part.Parent Is Nothing Then Return Doc.Root
         Return part.Parent
@@ -166,7 +168,14 @@ Public Class HostHit
     Public Property Entity As HostEntity
     ''' <summary>An EyeGeometryTypes value.</summary>
     Public Property GeometryType As Integer
-    Public Property MajorRadius As Double
+    ''' <summary>The radius of the circle or cylinder hit, in metres (MajorRadius gives it in page units).</summary>
+    Public Property Radius As Double
+
+    Public ReadOnly Property MajorRadius As Double
+        Get
+            Return Hook.Doc.ToPage(Radius)
+        End Get
+    End Property
 
     ''' <summary>The part hit (both arguments give the part that owns the element).</summary>
     Public ReadOnly Property Part(Optional topLevel As Object = Nothing) As HostShape
@@ -211,37 +220,37 @@ Public Class HostHit
 
     Public ReadOnly Property PointX As Double
         Get
-            Return Pt(0)
+            Return Hook.Doc.ToPage(Pt(0))
         End Get
     End Property
 
     Public ReadOnly Property PointY As Double
         Get
-            Return Pt(1)
+            Return Hook.Doc.ToPage(Pt(1))
         End Get
     End Property
 
     Public ReadOnly Property PointZ As Double
         Get
-            Return Pt(2)
+            Return Hook.Doc.ToPage(Pt(2))
         End Get
     End Property
 
     Public ReadOnly Property PickPointX As Double
         Get
-            Return Hook.PickPoint(0)
+            Return Hook.Doc.ToPage(Hook.PickPoint(0))
         End Get
     End Property
 
     Public ReadOnly Property PickPointY As Double
         Get
-            Return Hook.PickPoint(1)
+            Return Hook.Doc.ToPage(Hook.PickPoint(1))
         End Get
     End Property
 
     Public ReadOnly Property PickPointZ As Double
         Get
-            Return Hook.PickPoint(2)
+            Return Hook.Doc.ToPage(Hook.PickPoint(2))
         End Get
     End Property
 

@@ -32,6 +32,12 @@ Public Module Ids
     Public VarLength As Integer = EyeSizeboxComponentVariables.eSizeboxComponentLength
     Public VarWidth As Integer = EyeSizeboxComponentVariables.eSizeboxComponentWidth
     Public VarHeight As Integer = EyeSizeboxComponentVariables.eSizeboxComponentHeight
+    ''' <summary>Whether the variable is a length the host interprets (given in page units).</summary>
+    Public Function IsLength(compType As Integer, id As Integer, index As Integer) As Boolean
+        If index <> 0 Then Return False
+        If compType = CompPosition OrElse compType = CompAnchor Then Return id = VarPosX OrElse id = VarPosY OrElse id = VarPosZ
+        Return compType = CompSizebox AndAlso (id = VarLength OrElse id = VarWidth OrElse id = VarHeight)
+    End Function
     ' Variable of the add-on component that names the add-in class (EyeAddOnComponentVariables).
     Public VarClassID As Integer = EyeAddOnComponentVariables.eClassID
 
@@ -67,6 +73,9 @@ Public Module Ids
         If name IsNot Nothing AndAlso GeometryTypes.TryGetValue(name, t) Then Return t
         Return 0
     End Function
+
+    ' The parameter type of a length (EyeParameterTypes, as eZParamType's): the old API gives its value in page units.
+    Public ParamLength As Integer = EyeParameterTypes.eyeLengthUnits
 
     ' Selection actions that add to the selection (EyeSelectActionType); the others replace it.
     Public SelectAddActions As New HashSet(Of Integer) From {EyeSelectActionType.eAddToSelection}

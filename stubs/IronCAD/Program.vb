@@ -282,7 +282,7 @@ Public Module Program
             If o.TryGetValue("-normal", v) Then hook.PickNormal = ParseVec(v)
             hook.Target = s
             hook.Hit = New HostHit With {.Hook = hook, .Element = s, .Entity = ent,
-                .GeometryType = If(ent Is Nothing, 0, Ids.GeometryTypeOf(ent.Geometry)), .MajorRadius = If(ent Is Nothing, 0, ent.Radius)}
+                .GeometryType = If(ent Is Nothing, 0, Ids.GeometryTypeOf(ent.Geometry)), .Radius = If(ent Is Nothing, 0, ent.Radius)}
         Else
             If o.TryGetValue("-point", v) Then hook.PickPoint = ParseVec(v)
             If o.TryGetValue("-normal", v) Then hook.PickNormal = ParseVec(v)

@@ -113,11 +113,17 @@ Partial Public Class HostShape
         If b IsNot Nothing Then Size = {b(3) - b(0), b(4) - b(1), b(5) - b(2)}
     End Sub
 
+    ''' <summary>Moves the shape by dx, dy, dz in page units.</summary>
     Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional local As Object = Nothing)
+        MoveBy({Doc.ToMetres(dx), Doc.ToMetres(dy), Doc.ToMetres(dz)})
+    End Sub
+
+    ''' <summary>Moves the shape by d (metres).</summary>
+    Public Sub MoveBy(d() As Double)
         Dim c As HostComponent = Component(CompPosition)
-        c.SetValue(VarPosX, c.GetDouble(VarPosX) + dx)
-        c.SetValue(VarPosY, c.GetDouble(VarPosY) + dy)
-        c.SetValue(VarPosZ, c.GetDouble(VarPosZ) + dz)
+        c.SetValue(VarPosX, c.GetDouble(VarPosX) + d(0))
+        c.SetValue(VarPosY, c.GetDouble(VarPosY) + d(1))
+        c.SetValue(VarPosZ, c.GetDouble(VarPosZ) + d(2))
     End Sub
 
     ''' <summary>
@@ -161,10 +167,14 @@ Partial Public Class HostShape
         Return Doc.FindById(CInt(id))
     End Function
 
-    ''' <summary>Sizebox to parent: the position transform (16 doubles).</summary>
+    ''' <summary>Sizebox to parent: the position transform (16 doubles, the translation in page units).</summary>
     Public ReadOnly Property SizeboxToParentTransform As Double()
         Get
-            Return PositionMatrix
+            Dim m() As Double = PositionMatrix
+            For i As Integer = 12 To 14
+                m(i) = Doc.ToPage(m(i))
+            Next
+            Return m
         End Get
     End Property
 
@@ -274,7 +284,7 @@ Partial Public Class HostShape
 
     Public ReadOnly Property AnalysisData As HostAnalysis
         Get
-            Return New HostAnalysis(Me)
+            Return New HostAnalysis(Me, True)
         End Get
     End Property
 
@@ -299,14 +309,22 @@ Partial Public Class HostShape
         End Set
     End Property
 
+    ''' <summary>A length parameter's value in page units (the model keeps metres); others as set.</summary>
     Public Property ParameterValue(handle As Integer) As Object
         Get
-            Return FindParam(handle)?.Value
+            Dim p As HostParam = FindParam(handle)
+            If p Is Nothing Then Return Nothing
+            Return If(IsLengthValue(p.ParamType, p.Value), Doc.ToPage(CDbl(p.Value)), p.Value)
         End Get
         Set(value As Object)
-            FindParam(handle).Value = value
+            Dim p As HostParam = FindParam(handle)
+            p.Value = If(IsLengthValue(p.ParamType, value), Doc.ToMetres(CDbl(value)), value)
         End Set
     End Property
+
+    Private Shared Function IsLengthValue(paramType As Integer, v As Object) As Boolean
+        Return paramType = Ids.ParamLength AndAlso v IsNot Nothing AndAlso Not TypeOf v Is Boolean AndAlso IsNumeric(v)
+    End Function
 
     Public Property ParameterExpression(handle As Integer) As String
         Get
@@ -337,7 +355,7 @@ Partial Public Class HostShape
     End Property
 
     Public Function CreateNewParameter(paramType As Object, name As String, Optional value As Object = Nothing) As Integer
-        Return AddParam(name, value, CInt(paramType)).Handle
+        Return AddParam(name, If(IsLengthValue(CInt(paramType), value), Doc.ToMetres(CDbl(value)), value), CInt(paramType)).Handle
     End Function
 
     Public Sub DeleteParameter(handle As Integer)
@@ -346,12 +364,13 @@ Partial Public Class HostShape
 
 End Class
 
-''' <summary>Mass analysis of a shape: the centre of gravity is the centre of its box.</summary>
+''' <summary>Mass analysis of a shape: the centre of gravity is the centre of its box (in page units for the old API).</summary>
 Public Class HostAnalysis
     Private ReadOnly m_box() As Double
 
-    Public Sub New(s As HostShape)
+    Public Sub New(s As HostShape, Optional inPageUnits As Boolean = False)
         m_box = If(s.BoundingBox(), New Double() {0, 0, 0, 0, 0, 0})
+        If inPageUnits Then m_box = m_box.Select(Function(v) s.Doc.ToPage(v)).ToArray()
     End Sub
 
     Public ReadOnly Property CenterOfGravityX As Double

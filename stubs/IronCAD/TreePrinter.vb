@@ -91,7 +91,7 @@ Public Module TreePrinter
         Dim tn As String = Ids.ComponentNames().Where(Function(kv) kv.Value = c.Type).Select(Function(kv) kv.Key).FirstOrDefault()
         Dim vn As Dictionary(Of String, Integer) = Ids.VariableNames(c.Type)
         Dim vars As String = String.Join(" ", c.Vars.Select(Function(v) If(vn.Where(Function(kv) kv.Value = v.Id).Select(Function(kv) kv.Key).FirstOrDefault(), CStr(v.Id)) &
-            If(v.Index <> 0, "[" & v.Index & "]", "") & "=" & Show(v.Value) & If(v.Expression <> "", "(" & v.Expression & ")", "") & If(v.Lock, "!", "")))
+            If(v.Index <> 0, "[" & v.Index & "]", "") & "=" & Show(v.ModelValue) & If(v.Expression <> "", "(" & v.Expression & ")", "") & If(v.Lock, "!", "")))
         w.WriteLine(ind & "component " & If(tn, CStr(c.Type)) & If(vars <> "", ": " & vars, ""))
         For Each cv In c.Curves
             w.WriteLine(ind & "  " & cv.Kind & " " & Fv(cv.Args))
