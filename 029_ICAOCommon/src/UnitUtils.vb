@@ -86,7 +86,6 @@ Public Class UnitUtils
         UN_m = 3
         eUnitMeters = 3
         eyeMeters = 3
-        ic_Meter = 3
         icMeters = 3
 
         ' inches
@@ -145,6 +144,8 @@ Public Class UnitUtils
         DefaultUnit = 10
         ICModelUnits = 10
         icModelUnitsNoScale = 10
+        ' 017's scene helpers (ConvertToSceneUnit, ConvertMMtoScene, PageUnitsToCent, ...)
+        ic_Meter = 10
         Length = 10
 
         ' IronCAD's system length unit (metres), the unit of its API
@@ -197,7 +198,13 @@ Public Class UnitUtils
         Dim eT As ICUnit = Resolve(objPage, eTo)
         If eF = eT Then Return dValue
         If IsAngle(eF) <> IsAngle(eT) Then Return dValue
-        Return dValue * UnitFactor(eF) / UnitFactor(eT)
+        ' Whole powers of ten are multiplied or divided as such, so that 0.3 m gives 300 mm exactly.
+        Dim dMetres As Double = If(IsDecimal(eF), dValue / (1 / UnitFactor(eF)), dValue * UnitFactor(eF))
+        Return If(IsDecimal(eT), dMetres * (1 / UnitFactor(eT)), dMetres / UnitFactor(eT))
+    End Function
+
+    Private Shared Function IsDecimal(ByVal eUnit As ICUnit) As Boolean
+        Return eUnit = ICUnit.MM OrElse eUnit = ICUnit.IC_Centimeters
     End Function
 
     ''' <summary>The length unit of the page's document (millimetres if it has none).</summary>
