@@ -94,6 +94,17 @@ Public Class Part007Tests
     End Sub
 
     <Fact>
+    Public Sub CapturesPartsOfDifferentAssembliesWithoutWhatTheirSiblingsHold()
+        Dim stand = m_doc.Root.AddChild("assembly", "Stand")
+        stand.AddChild("part", "Leg")
+        stand.AddChild("assembly", "Feet").AddChild("part", "Foot")
+        Dim dlg = OpenImageManager()
+        m_doc.Selection.AddRange({m_doc.FindByName("Plate"), m_doc.FindByName("Leg")})
+        dlg.tsSelection.PerformClick()
+        Assert.EndsWith(": Frame, Plate, Stand, Leg", m_doc.Outputs.Last())
+    End Sub
+
+    <Fact>
     Public Sub CapturesTheHostWindowFromTheScreen()
         Dim dlg = OpenImageManager()
         m_app.FrameForm.SetBounds(10, 10, 320, 200)

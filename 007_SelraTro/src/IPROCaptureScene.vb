@@ -333,6 +333,14 @@ Imports IPROMain
                         cIZSceneDoc.SelectionMgr.RemoveElementFromSelection(cSelectElem)
                         ManageSelectionElements(cSelectElem, cIZSceneDoc)
                     Next
+                    ' A later element's pass selects the siblings on its path, among them an earlier
+                    ' element in another branch or its assemblies: every chosen path leaves the
+                    ' selection again.
+                    For i As Integer = 0 To iSelectedCount - 1 Step 1
+                        cIZArray.Get(i, cSelectElem)
+                        cIZSceneDoc.SelectionMgr.RemoveElementFromSelection(cSelectElem)
+                        FixParentSelectionStatus(cSelectElem, cIZSceneDoc)
+                    Next
 
                     'Hide elements, internally linked (i.e Proe/Catia/Pro/E/SW...) and their each child if hidden
                     Try
