@@ -23,8 +23,30 @@ Public Class Part014Tests
             "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element></element></scene>"))
     End Function
 
-    Private Shared Function LibraryPart() As String
-        Return MakeFile("Valve.ics", "<scene name=""Valve"" units=""mm""><element id=""1"" kind=""part"" name=""Valve"" /></scene>")
+    ''' <summary>Runs the action with the library folder (MelneToDir) at a folder Valves of two models; gives it Valve's path.</summary>
+    Private Shared Sub WithLibrary(ByVal act As Action(Of String))
+        Dim strFile As String = MakeFile(Path.Combine("Valves", "Valve.ics"), "<scene name=""Valve"" units=""mm""><element id=""1"" kind=""part"" name=""Valve"" /></scene>")
+        File.WriteAllText(Path.Combine(Path.GetDirectoryName(strFile), "Tee.ics"), "<scene name=""Tee"" units=""mm""><element id=""1"" kind=""part"" name=""Tee"" /></scene>")
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            Dim objOld As Object = k.GetValue("MelneToDir")
+            k.SetValue("MelneToDir", Path.GetDirectoryName(Path.GetDirectoryName(strFile)) & "/")
+            Try
+                act(strFile)
+            Finally
+                If objOld Is Nothing Then k.DeleteValue("MelneToDir", False) Else k.SetValue("MelneToDir", objOld)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>The user's pick in the open dialog: the folder Valves in the folder tree, then Valve in the list (a double-click activates it).</summary>
+    Private Shared Function PickValve() As IPROInsert.dlgInsert
+        Dim dlg As IPROInsert.dlgInsert = Application.OpenForms.OfType(Of IPROInsert.dlgInsert)().Single()
+        dlg.DropBtnFolders.DropDown()
+        dlg.TreeFolders.Nodes(0).Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Single(Function(n) n.Text = "Valves").Selected = True
+        dlg.dropBtnModels.DropDown()
+        dlg.UltraListViewModels.Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().Single(Function(i) i.Text = "Valve").Activate()
+        GetType(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg.UltraListViewModels, {EventArgs.Empty})
+        Return dlg
     End Function
 
     Private Shared Function InsertOf(ByVal objHook As Object) As IPROInsert.IPROInsert
@@ -44,44 +66,43 @@ Public Class Part014Tests
     End Function
 
     <Fact>
-    Public Sub ACatalogueEntryHoldsAProxyOfTheLibraryFile()
+    Public Sub AModelPickedInTheCatalogueDialogMakesAnEntryHoldingItsPath()
         Dim cApp As New HostApp(True)
         Dim cDoc As HostDoc = OpenScene(cApp)
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate")
-        Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
-        Dim strFile As String = LibraryPart()
-        Try
-            cInsert.ShowCatalogEntryDialog(objHook)
-            Assert.Single(Application.OpenForms.OfType(Of IPROInsert.dlgInsert)())
+        WithLibrary(Sub(strFile)
+                        Try
+                            InsertOf(objHook).ShowCatalogEntryDialog(objHook)
+                            PickValve().btnOk.PerformClick()
 
-            cInsert.CreateCatalogEntry(strFile)
-
-            Dim cEntry = Assert.Single(cApp.Main.CatalogEntries)
-            Assert.Equal(strFile, NameVariable(cEntry.Item))
-            Assert.Null(cDoc.FindByName("TEMP-Shape"))
-        Finally
-            CloseDialogs()
-        End Try
+                            Dim cEntry = Assert.Single(cApp.Main.CatalogEntries)
+                            Assert.Equal(strFile, NameVariable(cEntry.Item))
+                            Assert.Null(cDoc.FindByName("TEMP-Shape"))
+                        Finally
+                            CloseDialogs()
+                        End Try
+                    End Sub)
     End Sub
 
     <Fact>
-    Public Sub InsertingPlacesTheLibraryFileInTheSceneWithItsPath()
+    Public Sub AModelPickedInTheInsertDialogIsInsertedOnTheFaceWithItsPath()
         Dim cApp As New HostApp(True)
         Dim cDoc As HostDoc = OpenScene(cApp)
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
         Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
-        Dim strFile As String = LibraryPart()
-        Try
-            cInsert.ShowInsertDialog(objHook)
+        WithLibrary(Sub(strFile)
+                        Try
+                            cInsert.ShowInsertDialog(objHook)
+                            PickValve().btnOk.PerformClick()
 
-            Dim cElement As interop.ICApiIronCAD.IZElement = cInsert.InsertElement(strFile, False)
-
-            Assert.NotNull(cElement)
-            Dim objShape As Object = cDoc.FindById(cElement.Id)
-            Assert.Equal(strFile, NameVariable(objShape))
-        Finally
-            CloseDialogs()
-        End Try
+                            Dim objShape As Object = cDoc.FindById(cInsert.IZElement.Id)
+                            Assert.Equal("Valve", objShape.Name)
+                            Assert.Equal(strFile, NameVariable(objShape))
+                            Assert.Equal(0.01, CType(objShape, HostShape).PositionMatrix(14), 6)
+                        Finally
+                            CloseDialogs()
+                        End Try
+                    End Sub)
     End Sub
 
 End Class

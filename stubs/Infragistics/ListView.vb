@@ -272,13 +272,14 @@ Namespace Infragistics.Win.UltraWinListView
             AddHandler m_appearance.Changed, AddressOf OnAppearanceChanged
         End Sub
 
-        Public Sub New(ByVal value As Object)
+        Public Sub New(ByVal key As String)
             Me.New()
-            Me.Value = value
+            Me.Key = key
         End Sub
 
         Public Sub New(ByVal value As Object, ByVal subItems() As UltraListViewSubItem)
-            Me.New(value)
+            Me.New()
+            Me.Value = value
             If subItems IsNot Nothing Then
                 For Each s As UltraListViewSubItem In subItems
                     If s Is Nothing Then s = New UltraListViewSubItem()
@@ -289,7 +290,8 @@ Namespace Infragistics.Win.UltraWinListView
         End Sub
 
         Public Sub New(ByVal value As Object, ByVal subItemValues() As Object)
-            Me.New(value)
+            Me.New()
+            Me.Value = value
             If subItemValues IsNot Nothing Then
                 For Each v As Object In subItemValues
                     m_subItems.Items.Add(New UltraListViewSubItem(v) With {.Item = Me})
@@ -417,8 +419,8 @@ Namespace Infragistics.Win.UltraWinListView
         End Function
 
         Public Function Add(ByVal key As String, ByVal value As Object) As UltraListViewItem
-            Dim it As New UltraListViewItem(value)
-            it.Key = key
+            Dim it As New UltraListViewItem(key)
+            it.Value = value
             Return Add(it)
         End Function
 
