@@ -99,6 +99,16 @@ Public Class Part013Tests
     End Sub
 
     <Fact>
+    Public Sub PrintOfAMissingDrawingReportsItAndWritesNothing()
+        Dim strDrawing = Path.Combine(m_strDir, "Missing.icd")
+        Dim strReport = RunBatch({"PRINT", "0", "PDF", "2", "1", "3", "True", "True", "True", strDrawing})
+
+        Assert.Contains("Impossible to open " & strDrawing, strReport)
+        Assert.DoesNotContain("File Opened", strReport)
+        Assert.Empty(Directory.GetFiles(m_strDir))
+    End Sub
+
+    <Fact>
     Public Sub Export3DWritesEachCheckedFormat()
         Dim strScene = MakeScene()
         Dim strOut = Path.Combine(m_strDir, "out")
@@ -136,8 +146,8 @@ Public Class Part013Tests
 
     ''' <summary>One EXPORT2D setting: 24 lines in the order ParseExport2DCMDFile reads them.</summary>
     Private Shared Function Setting2D(ByVal strTypeName As String, ByVal iType As Integer, ByVal strExt As String, ByVal strFolder As String,
-                                      ByVal bJoin As Boolean, ByVal strSheets As String) As String()
-        Return {strTypeName, "True", CStr(iType), "1", "80", CStr(strSheets = ""), "True", "False", "False", "False", strExt, strFolder, "False",
+                                      ByVal bJoin As Boolean, ByVal strSheets As String, Optional ByVal bOnlyJoined As Boolean = False) As String()
+        Return {strTypeName, "True", CStr(iType), "1", "80", CStr(strSheets = ""), "True", "False", "False", CStr(bOnlyJoined), strExt, strFolder, "False",
                 "1", "2", CStr(bJoin), "0", "True", strSheets, "", "False", "True", "Top", "False"}
     End Function
 
@@ -171,6 +181,23 @@ Public Class Part013Tests
     End Sub
 
     <Fact>
+    Public Sub Export2DOfOnlyTheJoinedFileLeavesItForOneSheetAndForThree()
+        Dim strOne = MakeFile("One.icd", "<drawing name=""One"" units=""mm""><sheet label=""S1""><view label=""Front"" scale=""0.5"" /></sheet></drawing>")
+        Dim strThree = MakeFile("Three.icd", "<drawing name=""Three"" units=""mm""><sheet label=""S1"" /><sheet label=""S2"" /><sheet label=""S3"" /></drawing>")
+        Dim strFolder = Path.Combine(m_strDir, "dxf")
+        Dim lines As New List(Of String) From {"EXPORT2D", "1"}
+        lines.AddRange(Setting2D("R2000", 18, "DXF", strFolder, True, "", True))
+        lines.AddRange({strOne, strThree})
+
+        RunBatch(lines)
+
+        Assert.Equal({"One(R2000).DXF", "Three(R2000).DXF"}, Directory.GetFiles(strFolder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n))
+        Assert.NotEmpty(WW.Cad.IO.DxfReader.Read(Path.Combine(strFolder, "One(R2000).DXF")).Entities)
+        Dim inserts = WW.Cad.IO.DxfReader.Read(Path.Combine(strFolder, "Three(R2000).DXF")).Entities.OfType(Of WW.Cad.Model.Entities.DxfInsert)()
+        Assert.Equal(3, inserts.Count())
+    End Sub
+
+    <Fact>
     Public Sub Import3DMakesAScenePerModelOrOneSceneOfAll()
         Dim strScene = MakeScene()
         Dim strStep = MakeFile("bolt.stp", "ISO-10303-21;")
@@ -185,6 +212,17 @@ Public Class Part013Tests
         Dim strText = File.ReadAllText(strAll)
         Assert.Contains("name=""Bracket:Asm""", strText)
         Assert.Contains("name=""bolt""", strText)
+    End Sub
+
+    <Fact>
+    Public Sub Import3DOfAMissingModelReportsItAndWritesNothing()
+        Dim strModel = Path.Combine(m_strDir, "missing.stp")
+        Dim strOut = Path.Combine(m_strDir, "imported")
+
+        Dim strReport = RunBatch({"IMPORT3D", "False", strOut, "False", strModel})
+
+        Assert.Contains("Unable to create :" & strOut & "\missing.ics", strReport)
+        Assert.Empty(Directory.GetFiles(strOut))
     End Sub
 
     <Fact>

@@ -1298,16 +1298,16 @@ Public Class IPROBatchMgr
                                     cDirInfo = New DirectoryInfo(cES.TEMPFolder)
                                     Dim cFileInfo() As System.IO.FileInfo
                                     cFileInfo = cDirInfo.GetFiles("*.*")
+                                    ' The joined file is named after the drawing and placed
+                                    ' in this setting's folder (beside the drawing when it
+                                    ' exports into the same folder).
+                                    strFolderPath = If(cES.ExportInTheSameFolder, System.IO.Path.GetDirectoryName(strNextLine), cES.FolderName)
                                     ' Joining runs only when at least two sheets were staged for
                                     ' this setting.
                                     If cFileInfo.Length > 1 Then
                                         Try
 
                                             Dim sJS As String
-                                            ' The joined file is named after the drawing and placed
-                                            ' in this setting's folder (beside the drawing when it
-                                            ' exports into the same folder).
-                                            strFolderPath = If(cES.ExportInTheSameFolder, System.IO.Path.GetDirectoryName(strNextLine), cES.FolderName)
                                             sJS = joinSheetFiles(cES.FileExtension, cES.TEMPFolder, strFileName, cES.JoinMode, cES.JoinRowCol)
                                             If sJS <> "" Then
 
@@ -1320,6 +1320,10 @@ Public Class IPROBatchMgr
                                             MessageBox.Show(ex.Message)
                                         End Try
 
+                                    ElseIf cFileInfo.Length = 1 And cES.ExportOnlyJoinedFile Then
+                                        ' A single staged sheet, moved out of the folder, is the
+                                        ' joined file itself.
+                                        File.Copy(cFileInfo(0).FullName, strFolderPath & "\" & strFileName & "(" & cES.TypeName & ")." & cES.FileExtension, True)
                                     End If
 
                                     ' The staging folder is removed whether or not a join

@@ -98,6 +98,7 @@ Partial Public Class HostApp
 
     Private Function ZOpenFile2(file As String, readOnly_ As Boolean, visible_ As Boolean, ByRef alreadyOpen As Boolean) As IZDoc Implements IZBaseApp.OpenFile2
         alreadyOpen = Main.Docs.Any(Function(d) String.Equals(d.Path, file, StringComparison.OrdinalIgnoreCase))
+        If Not IO.File.Exists(file) Then Throw New IO.FileNotFoundException("cannot open " & file, file)
         Return OpenDoc(file)
     End Function
 
@@ -142,6 +143,7 @@ Partial Public Class HostApp
     End Function
 
     Private Function ZOpenFile(file As String, readOnly_ As Boolean) As IZDoc Implements IZBaseApp.OpenFile
+        If Not IO.File.Exists(file) Then Throw New IO.FileNotFoundException("cannot open " & file, file)
         Return OpenDoc(file)
     End Function
 

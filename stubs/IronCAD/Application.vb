@@ -69,6 +69,7 @@ Partial Public Class HostApp
     ''' <summary>
     ''' Opens a document: a file in the stand-in's scene format is loaded; a missing or other file
     ''' gives an empty document named after it (a drawing for .icd, else a scene). It becomes active.
+    ''' The API's OpenFile and ModelBooks.Add fail on a missing file, as IronCAD's do.
     ''' </summary>
     Public Function OpenDoc(file As String) As HostDoc
         Dim h As HostApp = Main
@@ -168,6 +169,7 @@ Public Class HostBooks
     End Sub
 
     Public Function Add(file As String, Optional visible As Object = Nothing) As HostDoc
+        If Not IO.File.Exists(file) Then Throw New IO.FileNotFoundException("cannot open " & file, file)
         Return m_app.OpenDoc(file)
     End Function
 End Class

@@ -27,8 +27,9 @@ Partial Public Class HostDoc
         End Get
     End Property
 
-    ''' <summary>The document takes the new file, as IronCAD's Save As does.</summary>
+    ''' <summary>The document takes the new file, as IronCAD's Save As does (a closed one fails).</summary>
     Private Sub ZSaveAs(file As String) Implements IZDoc.SaveAs
+        If Not App.Docs.Contains(Me) Then Throw New InvalidOperationException("the document is closed")
         SceneFile.Save(Me, file)
         Path = file
         Modified = False

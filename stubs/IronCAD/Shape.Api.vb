@@ -242,9 +242,10 @@ Partial Public Class HostShape
 
     ''' <summary>
     ''' Adds the top elements of a scene file in the stand-in's format as children (a part named
-    ''' after any other file); linked ones remember the file.
+    ''' after any other file; a missing file fails as IronCAD's import does); linked ones remember the file.
     ''' </summary>
     Public Function AddFromFile(file As String, linked As Boolean) As HostShape
+        If Not IO.File.Exists(file) Then Throw New IO.FileNotFoundException("cannot import " & file, file)
         Dim src As HostDoc = SceneFile.TryLoad(Doc.App, file)
         Dim top As HostShape
         If src IsNot Nothing AndAlso src.Root.Children.Count = 1 Then
