@@ -8,10 +8,10 @@ Imports Xunit
 ''' </summary>
 Public Class Part019Tests
 
-    Private Shared Function OpenScene(ByVal strPlateName As String) As HostDoc
+    Private Shared Function OpenScene(ByVal strPlateName As String, Optional ByVal strMoreParts As String = "") As HostDoc
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p019-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Drill"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
-            "<element id=""2"" kind=""part"" name=""" & strPlateName & """><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" &
+            "<element id=""2"" kind=""part"" name=""" & strPlateName & """><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" & strMoreParts &
             "<element id=""3"" kind=""part"" name=""Drills"">" &
             DrillXml(4, "DRILL_1", 0.05) & DrillXml(5, "DRILL+2", -0.05) &
             "</element></element></scene>")
@@ -53,6 +53,19 @@ Public Class Part019Tests
 
         cDrill.RemoveDrillHolesOfSelection(HostHook.Drop(cDoc))
         Assert.Empty(HolesIn(cDoc, "Plate"))
+    End Sub
+
+    <Fact>
+    Public Sub DrillingASelectedAssemblyDrillsEveryPartTheDrillsCross()
+        Dim cDoc As HostDoc = OpenScene("Plate", "<element id=""6"" kind=""part"" name=""Cover""><component type=""position""><var id=""z"" value=""0.01"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.005"" /></component></element>")
+        cDoc.SelectElements({cDoc.FindByName("Assembly1")})
+
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        DrillOf(objHook).StartDrillElaboration(objHook)
+
+        Assert.Equal(2, HolesIn(cDoc, "Plate").Count)
+        Assert.Equal(2, HolesIn(cDoc, "Cover").Count)
     End Sub
 
     <Fact>

@@ -180,6 +180,7 @@ Public Class IPRODrill
     ''' <summary>
     ''' No licence check is made here. Without a dialog, m_cProgressBar is Nothing and
     ''' ApplyHolesToElement skips all progress updates. Nothing entries in the array are skipped.
+    ''' The container's drills are suppressed at the end.
     ''' </summary>
     Public Sub ApplyDrillHoles(ByVal objTShapeDrilling As Object, ByVal objTShapesToDrill() As Object)
         m_objPage = objTShapeDrilling.instanceshape.page
@@ -189,6 +190,7 @@ Public Class IPRODrill
                 ApplyHolesToElement(objItem, objTShapeDrilling)
             End If
         Next
+        getArrayOfDrillingTShapes(objTShapeDrilling.childshapes)
 
     End Sub
 #End Region
@@ -483,10 +485,8 @@ Public Class IPRODrill
 
     End Sub
     Private Sub ApplyHolesToElement(ByVal objTPartToDrill As Object, ByVal objTDrillingPart As Object)
-        ' Building this list also suppresses the drill children again, although
-        ' getCollOfTShapesDrill unsuppressed them for the interference checks. Any copy inserted
-        ' below therefore starts from a suppressed source.
-        Dim arrayDrillElementTShapes As ArrayList = getArrayOfDrillingTShapes(objTDrillingPart.childshapes)
+        ' The drills stay as they are: the next part's interference check must still see them.
+        Dim arrayDrillElementTShapes As ArrayList = getArrayOfDrillingTShapes(objTDrillingPart.childshapes, False)
 
         Dim bNoActionWithPB As Boolean = True
         If Not m_cProgressBar Is Nothing Then bNoActionWithPB = False
@@ -633,7 +633,7 @@ Public Class IPRODrill
                         ' RemoveDrillHolesCreatedByTShape later finds holes by comparing this
                         ' value with a container tsid.
                         Call Utils.SetIDData(objDrillPartShapeO, sShapeID, objTDrillingPart.tsid)
-                        ' The source drill is suppressed at this point, so the inserted copy can
+                        ' The source drill can be suppressed (by an earlier run), so the inserted copy can
                         ' arrive suppressed and must be switched back on.
                         If objDrillPartShapeO.Suppressed = True Then objDrillPartShapeO.Suppressed = False
                         '--------------------------------------------------------------------
@@ -856,10 +856,11 @@ Public Class IPRODrill
         If bAtLeastOnceSuppressed Then m_objPage.updatedisplay()
     End Sub
     ''' <summary>
-    ''' Returns every drill child, whether or not its name starts with "#". As a side effect, it
-    ''' suppresses the drills without that prefix and leaves "#" drills in their current state.
+    ''' Returns every drill child, whether or not its name starts with "#". As a side effect (unless
+    ''' bSuppress is False), it suppresses the drills without that prefix and leaves "#" drills in
+    ''' their current state.
     ''' </summary>
-    Private Function getArrayOfDrillingTShapes(ByVal pChildShapes As Object) As ArrayList
+    Private Function getArrayOfDrillingTShapes(ByVal pChildShapes As Object, Optional ByVal bSuppress As Boolean = True) As ArrayList
         Dim childAttributes As Object
         Dim i As Integer
         Dim cArrayOfDrilling As New ArrayList
@@ -883,7 +884,7 @@ Public Class IPRODrill
 
                             'I want to consider elements already suppressed. Principal reason to use of the hash at the begin of the name.
 
-                        Else
+                        ElseIf bSuppress Then
                             pChildShapes.Item(CInt(i)).instanceshape.suppressed = True
                         End If
 
@@ -1035,7 +1036,7 @@ Public Class IPRODrill
                         If pChildShapes.Item(CInt(i)).InstanceShape.Type > 0 Then
                             If isShapeADrill(pChildShapes.Item(CInt(i))) Then
                                 ' Drills are unsuppressed so the interference checks can see them.
-                                ' getArrayOfDrillingTShapes suppresses them again later.
+                                ' suppressAllHWDrills suppresses them again at the end.
                                 pChildShapes.Item(CInt(i)).instanceshape.suppressed = False
                                 ' Parameters are refreshed on the drill's parent before
                                 ' interference is checked.
