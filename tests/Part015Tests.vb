@@ -4,9 +4,9 @@ Imports Microsoft.Win32
 Imports Xunit
 
 ''' <summary>
-''' 015 boss thread: dropped on a circular edge the boss dialog opens (the drop's licence result
-''' does not stop it: the dialog is told the licence expired); Apply builds the boss on the part, a
-''' second Apply updates it. The cosmetic-thread callbacks that 2D drawings call read the boss's data
+''' 015 boss thread: dropped on a circular edge the boss dialog opens, told the drop's licence
+''' result (without a licence Apply and OK stay disabled; the tries begin behind the check,
+''' PShape.DropAfterLicence); Apply builds the boss on the part, a second Apply updates it. The cosmetic-thread callbacks that 2D drawings call read the boss's data
 ''' back; 005's update rebuilds it from its parameters.
 ''' </summary>
 Public Class Part015Tests
@@ -24,7 +24,7 @@ Public Class Part015Tests
 
     Private Shared Function OpenDialog(ByVal cDoc As HostDoc, Optional ByVal cBoss As BossThread.PShape = Nothing) As BossThread.dlgBossThread1
         If cBoss Is Nothing Then cBoss = New BossThread.PShape
-        cBoss.OnDragDropCreateBossThreadType1(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
+        cBoss.DropAfterLicence(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
         Return Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single()
     End Function
 
@@ -76,18 +76,22 @@ Public Class Part015Tests
     End Sub
 
     <Fact>
-    Public Sub TheDropWithoutLicenceOpensTheDialogToldSo()
+    Public Sub WithoutLicenceBothDropsOpenTheDialogThatBuildsNothing()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cBoss As New BossThread.PShape
-        cBoss.OnDragDropCreateBossThread(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
-        Dim dlg = Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single()
-        Try
-            Assert.True(dlg.LicenseExpired)
-            Assert.Equal(0.02, cBoss.DiameterSelEdge, 6)
-            Assert.Empty(Bosses(cDoc))
-        Finally
-            dlg.Close()
-        End Try
+        For Each strDrop In {"OnDragDropCreateBossThread", "OnDragDropCreateBossThreadType1"}
+            CallByName(New BossThread.PShape, strDrop, CallType.Method, HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
+            Dim dlg = Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single()
+            Try
+                Assert.True(dlg.LicenseExpired)
+                Fill(dlg)
+                Assert.False(dlg.btnApply.Enabled)
+                Assert.False(dlg.btnOk.Enabled)
+                dlg.btnOk.PerformClick()
+                Assert.Empty(Bosses(cDoc))
+            Finally
+                dlg.Close()
+            End Try
+        Next
     End Sub
 
     <Fact>

@@ -69,11 +69,15 @@ Public Class Part020Tests
         Return dlg
     End Function
 
+    ''' <summary>A saved checked format and a listed file do not enable Export again after the refusal.</summary>
     <Fact>
     Public Sub LicenceRefusalDisablesTheControls()
+        SaveSetting("IronPROXT-IPROExport", "DlgExport", "Type2", "1")
         Dim dlg As New dlgExport3D
         dlg.Show()
         Application.DoEvents()
+        dlg.LvFilesToExport.Items.Add(MakeScene("a.ics"))
+        dlg.TabFormat.SelectedIndex = 5
         Assert.False(dlg.ListFormat.Enabled)
         Assert.False(dlg.TabFormat.Enabled)
         Assert.False(dlg.btnExport.Enabled)

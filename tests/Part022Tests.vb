@@ -200,11 +200,23 @@ Public Class Part022Tests
         cDoc.Selection.Clear()
         cDoc.Selection.AddRange({cFirst, cSecond})
 
-        ' The host clicks the toolbar command (no licence check on this path).
-        cDoc.Application.ClickCommand("PROGears.CmdCreateBelt")
+        ' The toolbar command behind its licence check, on the running host.
+        Call New PROGears.BeltPulley With {.IZBaseApp = cDoc.Application}.BeltCommandAfterLicence(cDoc.Application)
         Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
 
         Assert.Equal("HTD-317.68-5M-15", cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-")).Name)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutLicenceTheToolbarBeltCommandBuildsNothing()
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({DropPulley(cDoc, 0.05), DropPulley(cDoc, 0.15)})
+
+        cDoc.Application.ClickCommand("PROGears.CmdCreateBelt")
+
+        Assert.Empty(Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)())
+        Assert.Empty(cDoc.AllElements().Where(Function(s) s.Name.StartsWith("HTD-")))
     End Sub
 
     <Fact>

@@ -60,7 +60,11 @@ Partial Public Class PShape
         End If
         cGARSAVIKCmd = Nothing
         'verifica la licenza
+        DropAfterLicence(pDragDropHook, bLicenzaOK)
+    End Sub
 
+    ''' <summary>The Type1 drop after its licence check: the dialog is told the check's result.</summary>
+    Friend Sub DropAfterLicence(ByVal pDragDropHook As Object, ByVal bLicenzaOK As Boolean)
         Me.iBossThreadType = 1
         If pDragDropHook.HitElementType = IronCADCOMInterop.EyeHitElementTypes.iEyeHitElementType_ShapeComponent Then
             If pDragDropHook.HitElement.GeometryType = IronCADCOMInterop.EyeGeometryTypes.iEyeTypeCircle Then
@@ -80,11 +84,12 @@ Partial Public Class PShape
                 m_objPage = pDragDropHook.page
                 Dim dlgForm As dlgBossThread1
                 dlgForm = New dlgBossThread1
-                objApplication = pDragDropHook.application
+                Dim objApplication As Object = pDragDropHook.application
                 Dim hWnd As Integer = objApplication.hwnd
                 Dim MyAppHwndWrapper = New Win32HWNDWrapper(hWnd)
                 ' OnEdit False opens the dialog for a new thread. The dialog is modeless and owned
                 ' by the application window.
+                dlgForm.LicenseExpired = Not bLicenzaOK
                 dlgForm.OnEdit = False
                 dlgForm.Boss = Me
                 dlgForm.Show(MyAppHwndWrapper)

@@ -1,6 +1,6 @@
 Partial Public Class dlgBossThread1
 
-    ''' <summary>Set by the drop when no licence was found; the dialog opens all the same.</summary>
+    ''' <summary>Set by the drop when no licence was found; the dialog opens with Apply and OK disabled.</summary>
     Public Property LicenseExpired As Boolean
 
     ''' <summary>The unit system of the boss (threads per inch on inch pages): picks the presets file.</summary>

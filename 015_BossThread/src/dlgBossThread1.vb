@@ -68,6 +68,10 @@ Public Class dlgBossThread1
             Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
         End If
 
+        ' Without a licence the dialog only shows its data: nothing can be built.
+        btnApply.Enabled = Not LicenseExpired
+        btnOk.Enabled = Not LicenseExpired
+
         ' While this flag is set the validators return at once. Without it, each value filled in
         ' below would raise errors and disable Apply/OK partway through loading.
         ' txtDiameter_TextChanged has no such guard, so the pitch list and callout are still
@@ -490,8 +494,8 @@ Public Class dlgBossThread1
         dBodyDiam = Val(ComboCylDiam.Text.Replace(",", "."))
 
         ErrorProvider.SetError(ComboRunOutDiam, "")
-        btnApply.Enabled = True
-        btnOk.Enabled = True
+        btnApply.Enabled = Not LicenseExpired
+        btnOk.Enabled = Not LicenseExpired
 
         If dRunOutDiam >= dDiam Or dRunOutDiam >= dBodyDiam Then
             ErrorProvider.SetError(ComboRunOutDiam, My.Resources.MSG_RunOutDiamGreatherThanDiam)
@@ -542,8 +546,8 @@ Public Class dlgBossThread1
         dLength = Val(ComboLength.Text.Replace(",", "."))
 
 
-        btnApply.Enabled = True
-        btnOk.Enabled = True
+        btnApply.Enabled = Not LicenseExpired
+        btnOk.Enabled = Not LicenseExpired
 
         If (dRunOutLength < 2) Then
             ErrorProvider.SetError(ComboRunOutLength, My.Resources.MSG_WrongValue)

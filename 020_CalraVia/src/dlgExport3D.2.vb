@@ -169,13 +169,13 @@ Partial Public Class dlgExport3D
         ' ListFormat.
         populateListFormat()
         getDialogSettings(0)
-        ' Export is enabled only when at least one format is checked and at least one file is
-        ' listed. The tab of the first checked format is shown. With nothing checked, the export
-        ' button and the tab are left as they are.
+        ' Export is enabled only when the licence check passed, at least one format is checked and
+        ' at least one file is listed. The tab of the first checked format is shown. With nothing
+        ' checked, the export button and the tab are left as they are.
         Dim numItems As Integer = ListFormat.Items.Count - 1
         For ind As Integer = 0 To numItems
             If ListFormat.GetItemCheckState(ind) = CheckState.Checked Then
-                If LvFilesToExport.Items.Count > 0 Then btnExport.Enabled = True
+                If LvFilesToExport.Items.Count > 0 Then btnExport.Enabled = bLicPassed
                 TabFormat.SelectedIndex = ind
                 Exit For
             End If
@@ -220,13 +220,13 @@ Partial Public Class dlgExport3D
         TabFormat.SelectedIndex = ListFormat.SelectedIndex
 
         ' Export is re-evaluated from scratch: it stays off unless a format is checked and a file
-        ' is listed.
+        ' is listed, and the licence check passed (only a passed check leaves ListFormat enabled).
         btnExport.Enabled = False
 
         Dim numItems As Integer = ListFormat.Items.Count - 1
         For ind As Integer = 0 To numItems
             If ListFormat.GetItemCheckState(ind) = CheckState.Checked Then
-                If LvFilesToExport.Items.Count > 0 Then btnExport.Enabled = True
+                If LvFilesToExport.Items.Count > 0 Then btnExport.Enabled = ListFormat.Enabled
                 Exit For
             End If
         Next
@@ -242,7 +242,7 @@ Partial Public Class dlgExport3D
         Dim numItems As Integer = ListFormat.Items.Count - 1
         For ind2 As Integer = 0 To numItems
             If ListFormat.GetItemCheckState(ind2) = CheckState.Checked Then
-                If LvFilesToExport.Items.Count > 0 Then btnExport.Enabled = True
+                If LvFilesToExport.Items.Count > 0 Then btnExport.Enabled = ListFormat.Enabled
                 Exit For
             End If
         Next

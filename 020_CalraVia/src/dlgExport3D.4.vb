@@ -806,13 +806,14 @@ Partial Public Class dlgExport3D
         btnExport.Enabled = False
 
         ' Export is enabled only when at least one format is checked and at least one file is
-        ' listed. The loop stops at the first checked format.
+        ' listed, and the licence check left ListFormat enabled. The loop stops at the first
+        ' checked format.
         For i As Integer = 0 To ListFormat.Items.Count - 1
 
             If ListFormat.GetItemCheckState(i) = CheckState.Checked Then
 
                 If LvFilesToExport.Items.Count > 0 Then
-                    btnExport.Enabled = True
+                    btnExport.Enabled = ListFormat.Enabled
                 End If
                 Exit For
 

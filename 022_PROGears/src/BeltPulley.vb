@@ -254,12 +254,37 @@ Public Class BeltPulley
         f2.Show(w32Parent)
     End Sub
     ''' <summary>
-    ''' The toolbar's belt command: the running host's active page and its selected shapes. Two or
-    ''' more selected pulleys are wrapped directly; otherwise the pulley selection dialog opens.
+    ''' The toolbar's belt command: the licence check of the belt drop (Placement.OnDragDropCreateBelt),
+    ''' then the running host's active page and its selected shapes. Two or more selected pulleys
+    ''' are wrapped directly; otherwise the pulley selection dialog opens.
     ''' </summary>
     Public Sub BeltCommand()
         Dim objApp As Object = CreateObject("IronCAD.Application")
         m_cIZBase = objApp.ZIronCADApp
+        Dim cIPROLic As New IPROMain.IPROLic
+        Dim lRet As Long
+        Dim lProcessBits As Long
+        Dim bIsLic As Boolean = False
+        If cIPROLic.IsIronCADAddinVersion Then
+            cIPROLic.SilentMode = False
+            Select Case cIPROLic.VerifyIronCADAddInLicense(m_cIZBase)
+                Case IPROMain.IPROLic.LicenseAddinType.Of_Pro_Lic, IPROMain.IPROLic.LicenseAddinType.Of_Pro_XT_Lic
+                    bIsLic = True
+            End Select
+        Else
+            cIPROLic.SilentMode = False
+            lRet = cIPROLic.verifyLicense(Utils.GetAppFolder() & "\IronPROXT.lic", "", lProcessBits)
+            bIsLic = (lRet - lProcessBits) = 15061985
+        End If
+        cIPROLic = Nothing
+        If bIsLic = False Then
+            Exit Sub
+        End If
+        BeltCommandAfterLicence(objApp)
+    End Sub
+
+    ''' <summary>The toolbar's belt command after its licence check (m_cIZBase set).</summary>
+    Friend Sub BeltCommandAfterLicence(ByVal objApp As Object)
         m_objPage = objApp.ActivePage
         StartBeltPlacementCMD(m_objPage.SelectedItems(SITYPE_SHAPE), True)
     End Sub
