@@ -173,6 +173,30 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub UndoTakesACellEditBackAndRedoMakesItAgain()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As New NorveNix.dlgSetData
+        dlg.Shape = cDoc.FindByName("Bolt")
+        dlg.Show()
+        Try
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = GridOf(dlg)
+            Dim oDS As Infragistics.Win.UltraWinDataSource.UltraDataSource = grid.DataSource
+            grid.ActiveCell = grid.Rows(2).Cells("\Length\")
+            grid.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.EnterEditMode)
+            grid.EditingControl.Text = "35"
+            grid.PerformAction(Infragistics.Win.UltraWinGrid.UltraGridAction.ExitEditMode)
+            Assert.Equal("35", CStr(oDS.Rows(2).GetCellValue("\Length\")))
+
+            dlg.UndoToolStripMenuItem.PerformClick()
+            Assert.Equal("40", CStr(oDS.Rows(2).GetCellValue("\Length\")))
+            dlg.RedoToolStripMenuItem.PerformClick()
+            Assert.Equal("35", CStr(oDS.Rows(2).GetCellValue("\Length\")))
+        Finally
+            dlg.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub APartWithoutTableStartsWithItsParametersAndKeepsAtLeastOneRow()
         Dim cDoc As HostDoc = OpenScene()
         Dim cBolt As HostShape = cDoc.FindByName("Bolt")
@@ -341,8 +365,31 @@ Public Class Part005Tests
 
         Assert.Equal("excel(""" & strFile & """,""Params"",""R1C2"") * 0.01", cPlate.Params.First(Function(p) p.Name = "Width").Expression)
         Assert.Equal("excel(""" & strFile & """,""Params"",""R2C2"") * PI() / 180", cPlate.Params.First(Function(p) p.Name = "Angle").Expression)
+        Assert.Equal(0.25, ParamOf(cPlate, "Width"), 9)
+        Assert.Equal(Math.PI / 6, ParamOf(cPlate, "Angle"), 9)
         Assert.False(cAdd.EvaluateParameterName("2Width"))
         Assert.False(cAdd.EvaluateParameterName("Wi dth"))
+    End Sub
+
+    <Fact>
+    Public Sub TheUpdateMenuReadsAChangedCellIntoItsParameter()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        Dim strFile As String = MakeWorkbook(strFolder, 40)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cAdd As New NorveNix.GARSAVIKAddExcelParams
+        GetType(NorveNix.GARSAVIKAddExcelParams).GetField("m_cIZElement", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cAdd, cBolt)
+        Try
+            Assert.True(cAdd.CreateParameterOnElement(strFile, "Sizes", "Length", "B2", "mm"))
+            Assert.Equal(0.04, ParamOf(cBolt, "Length"), 9)
+
+            MakeWorkbook(strFolder, 45)
+            cBolt.AttachExtension("IPROActivePart.EDOUpdateByExcel", False)
+            cBolt.MenuCommand("Update parameters from Excel")
+            Assert.Equal(0.045, ParamOf(cBolt, "Length"), 9)
+        Finally
+            Directory.Delete(strFolder, True)
+        End Try
     End Sub
 
     Private Shared Function FindGrid(ByVal c As Control) As DataGridView

@@ -1164,6 +1164,11 @@ Namespace Infragistics.Win.UltraWinGrid
         Private m_mouseDown As Boolean
         Private m_editRequest As Boolean
         Private m_pendingClick As UltraGridCell
+        ' The cell edits the grid makes (an edit, a paste, a cut or delete: a step each), as
+        ' {row, column name, old value, new value}, for Undo and Redo.
+        Private ReadOnly m_undo As New Stack(Of List(Of Object()))
+        Private ReadOnly m_redo As New Stack(Of List(Of Object()))
+        Private m_editOld As Object
 
         Public Event AfterEnterEditMode As EventHandler
         Public Event AfterExitEditMode As EventHandler
@@ -1407,6 +1412,9 @@ Namespace Infragistics.Win.UltraWinGrid
         End Sub
 
         Protected Overrides Sub OnCellEndEdit(ByVal e As DataGridViewCellEventArgs)
+            Dim s As New List(Of Object())
+            KeepEdit(s, MyBase.Rows(e.RowIndex).Cells(e.ColumnIndex), m_editOld)
+            KeepStep(s)
             MyBase.OnCellEndEdit(e)
             m_editControl = Nothing
             RaiseEvent AfterExitEditMode(Me, EventArgs.Empty)
@@ -1444,6 +1452,7 @@ Namespace Infragistics.Win.UltraWinGrid
 
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             If Not m_editRequest Then e.Cancel = True : Return
+            m_editOld = MyBase.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
             MyBase.OnCellBeginEdit(e)
         End Sub
 
@@ -1542,6 +1551,10 @@ Namespace Infragistics.Win.UltraWinGrid
                     If d IsNot Nothing Then Clipboard.SetDataObject(d) : done = ClearSelectedCells()
                 Case UltraGridAction.DeleteCells
                     done = ClearSelectedCells()
+                Case UltraGridAction.Undo
+                    done = UndoStep(m_undo, m_redo, True)
+                Case UltraGridAction.Redo
+                    done = UndoStep(m_redo, m_undo, False)
             End Select
             RaiseEvent AfterPerformAction(Me, New AfterUltraGridPerformActionEventArgs(action))
             Return done
@@ -1556,12 +1569,40 @@ Namespace Infragistics.Win.UltraWinGrid
             If cells.Count = 0 AndAlso CurrentCell IsNot Nothing Then cells.Add(CurrentCell)
             If IsCurrentCellInEditMode Then EndEdit()
             Dim done As Boolean = False
+            Dim s As New List(Of Object())
             For Each c In cells
                 If c.ReadOnly Then Continue For
+                Dim old As Object = c.Value
                 c.Value = DBNull.Value
+                KeepEdit(s, c, old)
                 done = True
             Next
+            KeepStep(s)
             Return done
+        End Function
+
+        Private Sub KeepEdit(ByVal s As List(Of Object()), ByVal c As DataGridViewCell, ByVal old As Object)
+            If Not Equals(If(old, DBNull.Value), If(c.Value, DBNull.Value)) Then s.Add({c.RowIndex, c.OwningColumn.Name, old, c.Value})
+        End Sub
+
+        ''' <summary>A step of edits goes on the undo stack; what was undone can no longer be redone.</summary>
+        Private Sub KeepStep(ByVal s As List(Of Object()))
+            If s.Count = 0 Then Return
+            m_undo.Push(s)
+            m_redo.Clear()
+        End Sub
+
+        ''' <summary>Takes the last step back (its old values) or again (its new values) and moves it to the other stack.</summary>
+        Private Function UndoStep(ByVal from As Stack(Of List(Of Object())), ByVal [to] As Stack(Of List(Of Object())), ByVal back As Boolean) As Boolean
+            If IsCurrentCellInEditMode Then EndEdit()
+            If from.Count = 0 Then Return False
+            Dim s As List(Of Object()) = from.Pop()
+            For i As Integer = 0 To s.Count - 1
+                Dim d() As Object = s(If(back, s.Count - 1 - i, i))
+                If CInt(d(0)) < MyBase.Rows.Count AndAlso Columns.Contains(CStr(d(1))) Then CellOf(MyBase.Rows(CInt(d(0))).Cells(CStr(d(1)))).Value = If(back, d(2), d(3))
+            Next
+            [to].Push(s)
+            Return True
         End Function
 
         ''' <summary>Ends the edit of the active cell: its value goes to the data source.</summary>
@@ -1598,6 +1639,7 @@ Namespace Infragistics.Win.UltraWinGrid
             If start Is Nothing Then Return False
             Dim lines As New List(Of String)(text.Replace(vbCr, "").Split(ChrW(10)))
             If lines.Count > 0 AndAlso lines(lines.Count - 1) = "" Then lines.RemoveAt(lines.Count - 1)
+            Dim s As New List(Of Object())
             Try
                 If start.RowIndex + lines.Count > Rows.Count Then
                     Throw New InvalidOperationException("The paste needs more rows than the grid has.")
@@ -1608,7 +1650,10 @@ Namespace Infragistics.Win.UltraWinGrid
                     For j As Integer = 0 To parts.Length - 1
                         Dim ci As Integer = start.ColumnIndex + j
                         If ci >= Columns.Count Then Exit For
-                        CellOf(MyBase.Rows(start.RowIndex + i).Cells(ci)).Value = parts(j)
+                        Dim c As DataGridViewCell = MyBase.Rows(start.RowIndex + i).Cells(ci)
+                        Dim old As Object = c.Value
+                        CellOf(c).Value = parts(j)
+                        KeepEdit(s, c, old)
                     Next
                 Next
                 Return True
@@ -1616,6 +1661,8 @@ Namespace Infragistics.Win.UltraWinGrid
                 Dim ee As New ErrorEventArgs(ex.Message, New MultiCellOperationErrorInfo(MultiCellOperation.Paste, ex))
                 RaiseEvent [Error](Me, ee)
                 Return False
+            Finally
+                KeepStep(s)
             End Try
         End Function
 

@@ -173,8 +173,13 @@ Partial Public Class HostDoc
         Modified = True
     End Sub
 
-    ''' <summary>Updates the parameters tied to a spreadsheet: counted as an update of the scene.</summary>
+    ''' <summary>Reads again the cells of the parameters tied to a spreadsheet (excel(...)), then updates the scene.</summary>
     Private Sub ZUpdateExcel() Implements IZSceneDocUtility.UpdateExcel
+        For Each s In AllElements()
+            For Each p In s.Params
+                p.ReadExcel()
+            Next
+        Next
         Update()
     End Sub
 

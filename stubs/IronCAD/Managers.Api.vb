@@ -257,8 +257,35 @@ Partial Public Class HostParam
             Expression = If(v, "")
             Dim d As Double
             If Double.TryParse(Expression, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) Then Value = d
+            ReadExcel()
         End Set
     End Property
+
+    ''' <summary>
+    ''' An expression excel("file","sheet","cell") reads the cell (A1 or R1C1) of the workbook
+    ''' through NPOI, times or divided by the factors that follow it (numbers, PI()); a workbook,
+    ''' sheet or cell that cannot be read leaves the value.
+    ''' </summary>
+    Friend Sub ReadExcel()
+        Dim m = Text.RegularExpressions.Regex.Match(Expression, "^\s*excel\(\s*""([^""]*)""\s*,\s*""([^""]*)""\s*,\s*""([^""]*)""\s*\)(.*)$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+        If Not m.Success Then Return
+        Dim d As Double
+        Try
+            Using fs As New IO.FileStream(m.Groups(1).Value, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                Dim rc = Text.RegularExpressions.Regex.Match(m.Groups(3).Value, "^R(\d+)C(\d+)$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                Dim ref = If(rc.Success, New NPOI.SS.Util.CellReference(CInt(rc.Groups(1).Value) - 1, CInt(rc.Groups(2).Value) - 1), New NPOI.SS.Util.CellReference(m.Groups(3).Value))
+                Dim c = NPOI.SS.UserModel.WorkbookFactory.Create(fs).GetSheet(m.Groups(2).Value).GetRow(ref.Row).GetCell(ref.Col)
+                d = If(c.CellType = NPOI.SS.UserModel.CellType.String, Double.Parse(c.StringCellValue, Globalization.CultureInfo.InvariantCulture), c.NumericCellValue)
+            End Using
+        Catch
+            Return
+        End Try
+        For Each f As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(m.Groups(4).Value, "([*/])\s*(PI\(\)|[0-9.]+(E[+-]?[0-9]+)?)", Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Dim x As Double = If(f.Groups(2).Value.ToUpper() = "PI()", Math.PI, Double.Parse(f.Groups(2).Value, Globalization.CultureInfo.InvariantCulture))
+            d = If(f.Groups(1).Value = "*", d * x, d / x)
+        Next
+        Value = d
+    End Sub
 End Class
 
 Partial Public Class HostFinish
