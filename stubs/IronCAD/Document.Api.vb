@@ -27,8 +27,9 @@ Partial Public Class HostDoc
         End Get
     End Property
 
-    ''' <summary>The document takes the new file, as IronCAD's Save As does.</summary>
+    ''' <summary>The document takes the new file, as IronCAD's Save As does (a closed one fails).</summary>
     Private Sub ZSaveAs(file As String) Implements IZDoc.SaveAs
+        If Not App.Docs.Contains(Me) Then Throw New InvalidOperationException("the document is closed")
         SceneFile.Save(Me, file)
         Path = file
         Modified = False
@@ -120,7 +121,7 @@ Partial Public Class HostDoc
                 hidden.Add(CInt(i))
             Next
         End If
-        WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, AllElements().Where(Function(e) Not e.Hidden AndAlso Not hidden.Contains(e.Id)))
+        WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, AllElements().Where(Function(e) Not AllElements().Any(Function(a) a.Hidden AndAlso a.Descendants(True).Contains(e)) AndAlso Not hidden.Contains(e.Id)))
     End Sub
 
     Private Sub ZRedraw() Implements IZSceneDoc.Redraw
@@ -173,8 +174,13 @@ Partial Public Class HostDoc
         Modified = True
     End Sub
 
-    ''' <summary>Updates the parameters tied to a spreadsheet: counted as an update of the scene.</summary>
+    ''' <summary>Reads again the cells of the parameters tied to a spreadsheet (excel(...)), then updates the scene.</summary>
     Private Sub ZUpdateExcel() Implements IZSceneDocUtility.UpdateExcel
+        For Each s In AllElements()
+            For Each p In s.Params
+                p.ReadExcel()
+            Next
+        Next
         Update()
     End Sub
 
@@ -560,7 +566,7 @@ Public Class HostWindow
     End Sub
 
     Public Sub ExportImage(file As String, format As eZImageFormat, w As Integer, h As Integer) Implements IZPane.ExportImage
-        m_doc.WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, m_doc.AllElements().Where(Function(e) Not e.Hidden))
+        m_doc.WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, m_doc.AllElements().Where(Function(e) Not m_doc.AllElements().Any(Function(a) a.Hidden AndAlso a.Descendants(True).Contains(e))))
     End Sub
 
     ''' <summary>The pane's size in pixels (the view coordinates XformViewToModel takes).</summary>
