@@ -12,7 +12,7 @@ Imports Xunit
 ''' </summary>
 Public Class Part023Tests
 
-    ''' <summary>A shaft of diameter 20 and length 80 (scene in mm) holding its cylinder; its edge at z = 50.</summary>
+    ''' <summary>A shaft of diameter 20 and length 80 (scene in mm, file in metres) holding its cylinder; its edge at z = 50.</summary>
     Private Shared Function OpenScene() As HostDoc
         Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
             k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
@@ -21,10 +21,10 @@ Public Class Part023Tests
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p023-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Grooves"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
             "<element id=""2"" kind=""part"" name=""Shaft"">" &
-            "<component type=""sizebox""><var id=""length"" value=""20"" /><var id=""width"" value=""20"" /><var id=""height"" value=""80"" /></component>" &
-            "<edge id=""21"" name=""Shoulder"" geometry=""circle"" point=""0,0,50"" normal=""0,0,1"" radius=""10"" />" &
-            "<face id=""24"" name=""End"" geometry=""plane"" point=""0,0,50"" normal=""0,0,1"" />" &
-            "<element id=""3"" kind=""shape"" name=""Cylinder""><component type=""sizebox""><var id=""length"" value=""20"" /><var id=""width"" value=""20"" /><var id=""height"" value=""80"" /></component></element>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component>" &
+            "<edge id=""21"" name=""Shoulder"" geometry=""circle"" point=""0,0,0.05"" normal=""0,0,1"" radius=""0.01"" />" &
+            "<face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.05"" normal=""0,0,1"" />" &
+            "<element id=""3"" kind=""shape"" name=""Cylinder""><component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component></element>" &
             "</element></element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
@@ -67,6 +67,9 @@ Public Class Part023Tests
             Assert.Equal(20.0, CDbl(Data(cGroove, 1, 10)))
             Assert.Equal(2.5, CDbl(Data(cGroove, 1, 13)))
             Assert.Equal(3, CInt(Data(cGroove, 1, 9)))
+            ' The model in metres: at the shoulder 50 mm up, as wide as b 2.5 mm.
+            Assert.Equal(0.05, cGroove.PositionMatrix(14), 9)
+            Assert.Equal(0.0025, cGroove.Size(2), 9)
         Finally
             dlg.Close()
         End Try
@@ -103,7 +106,7 @@ Public Class Part023Tests
     Public Sub UpdateFollowsTheCylindersNewDiameter()
         Dim cDoc As HostDoc = OpenScene()
         Dim cGroove As HostShape = ApplyGroove(cDoc)
-        cDoc.FindByName("Cylinder").Size = New Double() {100, 100, 80}
+        cDoc.FindByName("Cylinder").Size = New Double() {0.1, 0.1, 0.08}
 
         Dim cHost As New LanteVo.Grooves
         cHost.Update(cGroove)
