@@ -69,10 +69,10 @@ Public Class Part003Tests
         SaveSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", "1")
     End Sub
 
-    ''' <summary>A profile dropped with the saved defaults on the plate's top face.</summary>
-    Private Shared Function DropWithDefaults(ByVal cDoc As HostDoc, ByVal strGroup As String, ByVal strElement As String, ByVal strLength As String) As HostShape
+    ''' <summary>A profile dropped with the saved defaults on the plate's top face (at the point given).</summary>
+    Private Shared Function DropWithDefaults(ByVal cDoc As HostDoc, ByVal strGroup As String, ByVal strElement As String, ByVal strLength As String, Optional ByVal dPoint As Double() = Nothing) As HostShape
         SaveDefaults(strGroup, strElement, strLength)
-        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
+        Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top", point:=dPoint))
         Return cDoc.FindByName("Assembly1").Children.Last()
     End Function
 
@@ -98,11 +98,11 @@ Public Class Part003Tests
     Public Sub ADropWithTheSavedDefaultsBuildsTheProfileOnTheFace()
         Dim cDoc As HostDoc = OpenScene()
 
-        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1.5")
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1500")
 
-        Assert.Equal("HEA100-1.5", cSteel.Name)
-        Assert.Equal("HEA100-1.5", cSteel.BOMPartNumber)
-        Assert.Equal("HEA HEA100 L=1.5 S235JR", cSteel.BOMDescription)
+        Assert.Equal("HEA100-1500", cSteel.Name)
+        Assert.Equal("HEA100-1500", cSteel.BOMPartNumber)
+        Assert.Equal("HEA HEA100 L=1500 S235JR", cSteel.BOMDescription)
         Assert.Equal("S235JR", cSteel.MaterialName)
         Assert.Equal(7850, cSteel.Density)
         Assert.Equal(1.5, Section(cSteel, "_HEA100").Size(2), 6)
@@ -122,17 +122,17 @@ Public Class Part003Tests
         Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
         Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
         Assert.Equal(2, cDoc.FindByName("Assembly1").Children.Count)
-        dlg.txtLength.Text = "0.8"
+        dlg.txtLength.Text = "800"
         dlg.ComboMaterial.SelectedItem = "S355JR"
         dlg.btnOk.PerformClick()
 
         Assert.Empty(Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels))
         Dim cSteel As HostShape = cDoc.FindByName("Assembly1").Children.Last()
-        Assert.Equal("RHS60x40x4-0.8", cSteel.BOMPartNumber)
-        Assert.Equal("Tube RHS60x40x4 L=0.8 S355JR cut 0/0", cSteel.BOMDescription)
+        Assert.Equal("RHS60x40x4-800", cSteel.BOMPartNumber)
+        Assert.Equal("Tube RHS60x40x4 L=800 S355JR cut 0/0", cSteel.BOMDescription)
         Assert.Equal(0.8, Section(cSteel, "_RHS60x40x4").Size(2), 6)
         Assert.Equal("S355JR", cSteel.MaterialName)
-        Assert.Equal("0.8", GetSetting("IronPROXT-CustomSteels", "Steels", "Length", ""))
+        Assert.Equal("800", GetSetting("IronPROXT-CustomSteels", "Steels", "Length", ""))
     End Sub
 
     <Fact>
@@ -151,18 +151,18 @@ Public Class Part003Tests
     <Fact>
     Public Sub ADoubleClickEditsTheProfileLengthAndStartCut()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cSteel As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1000")
 
         Call New SelreZo.SelreZo().EditCustomSteel(cSteel)
         Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
-        Assert.Equal("1", dlg.txtLength.Text)
-        dlg.txtLength.Text = "1.2"
+        Assert.Equal("1000", dlg.txtLength.Text)
+        dlg.txtLength.Text = "1200"
         dlg.ToggleStartSection.Checked = True
         dlg.txtAngleStart.Text = "45"
         dlg.btnOk.PerformClick()
 
-        Assert.Equal("RHS60x40x4-1.2", cSteel.BOMPartNumber)
-        Assert.Equal("Tube RHS60x40x4 L=1.2 S235JR cut 45/0", cSteel.BOMDescription)
+        Assert.Equal("RHS60x40x4-1200", cSteel.BOMPartNumber)
+        Assert.Equal("Tube RHS60x40x4 L=1200 S235JR cut 45/0", cSteel.BOMDescription)
         Assert.Equal(1.2, Section(cSteel, "_RHS60x40x4").Size(2), 6)
         Assert.Equal("45", Prop(cSteel, "Start cut angle"))
     End Sub
@@ -170,20 +170,20 @@ Public Class Part003Tests
     <Fact>
     Public Sub ASizeboxEditOfTheSectionUpdatesLengthAndBOMData()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1.5")
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1500")
         Section(cSteel, "_HEA100").Size = {0.1, 0.096, 2.25}
 
         Call New SelreZo.SelreZo().UpdateCustomSteel(cSteel)
 
-        Assert.Equal("HEA100-2.25", cSteel.BOMPartNumber)
-        Assert.Equal("HEA HEA100 L=2.25 S235JR", cSteel.BOMDescription)
-        Assert.Equal("2.25", Prop(cSteel, "Length"))
+        Assert.Equal("HEA100-2250", cSteel.BOMPartNumber)
+        Assert.Equal("HEA HEA100 L=2250 S235JR", cSteel.BOMDescription)
+        Assert.Equal("2250", Prop(cSteel, "Length"))
     End Sub
 
     <Fact>
     Public Sub TheSectionComboSwitchesTheActiveSection()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cSteel As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1000")
 
         Call New SelreZo.SelreZo().EditCustomSteel(cSteel)
         Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
@@ -198,8 +198,8 @@ Public Class Part003Tests
     <Fact>
     Public Sub TheSectionComboAppliedToTheAssemblySwitchesEverySteelInIt()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cFirst As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
-        Dim cSecond As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2")
+        Dim cFirst As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1000")
+        Dim cSecond As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2000")
 
         Call New SelreZo.SelreZo().EditCustomSteel(cFirst)
         Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
@@ -218,12 +218,12 @@ Public Class Part003Tests
     <Fact>
     Public Sub TheSectionComboAppliedToTheSceneSwitchesTheSameProfileOutsideTheAssemblyToo()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cFirst As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1")
-        SaveDefaults("HEA", "HEA100", "1")
+        Dim cFirst As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "1000")
+        SaveDefaults("HEA", "HEA100", "1000")
         Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, point:={1, 0, 0}))
-        SaveDefaults("Tubes", "RHS60x40x4", "2")
+        SaveDefaults("Tubes", "RHS60x40x4", "2000")
         Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, point:={2, 0, 0}))
-        Dim cOther As HostShape = cDoc.FindByName("HEA100-1"), cOutside As HostShape = cDoc.FindByName("RHS60x40x4-2")
+        Dim cOther As HostShape = cDoc.FindByName("HEA100-1000"), cOutside As HostShape = cDoc.FindByName("RHS60x40x4-2000")
         Assert.Same(cDoc.Root, cOutside.Parent)
 
         Call New SelreZo.SelreZo().EditCustomSteel(cFirst)
@@ -243,13 +243,13 @@ Public Class Part003Tests
     Public Sub ADescriptionNameStaysTheNameAfterARegeneration()
         SaveSetting("IronPROXT-CustomSteels", "Steels", "PartNameMode", "1")
         Dim cDoc As HostDoc = OpenScene()
-        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1.5")
-        Assert.Equal("HEA HEA100 L=1.5 S235JR", cSteel.Name)
+        Dim cSteel As HostShape = DropWithDefaults(cDoc, "HEA", "HEA100", "1500")
+        Assert.Equal("HEA HEA100 L=1500 S235JR", cSteel.Name)
         Section(cSteel, "_HEA100").Size = {0.1, 0.096, 2}
 
         Call New SelreZo.SelreZo().UpdateCustomSteel(cSteel)
 
-        Assert.Equal("HEA HEA100 L=2 S235JR", cSteel.Name)
+        Assert.Equal("HEA HEA100 L=2000 S235JR", cSteel.Name)
     End Sub
 
     <Fact>
@@ -284,13 +284,13 @@ Public Class Part003Tests
     Public Sub TheLengthButtonMeasuresUpToTheNearestPartAheadOfTheSteel()
         SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", "HEA")
         SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", "HEA100")
-        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", "0.5")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", "500")
         Dim cDoc As HostDoc = OpenScene(Slab(3, "Roof", 1.51) & Slab(4, "Attic", 2.51))
 
         Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
         Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
         dlg.btnCalcLen.PerformClick()
-        Assert.Equal("1.5", dlg.txtLength.Text)
+        Assert.Equal("1500", dlg.txtLength.Text)
         dlg.btnOk.PerformClick()
 
         Assert.Equal(1.5, Section(cDoc.FindByName("Assembly1").Children.Last(), "_HEA100").Size(2), 6)
@@ -300,20 +300,20 @@ Public Class Part003Tests
     Public Sub WithNothingAheadTheLengthButtonKeepsTheLength()
         SaveSetting("IronPROXT-CustomSteels", "Steels", "Group", "HEA")
         SaveSetting("IronPROXT-CustomSteels", "Steels", "Element", "HEA100")
-        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", "0.5")
+        SaveSetting("IronPROXT-CustomSteels", "Steels", "Length", "500")
         Dim cDoc As HostDoc = OpenScene(Slab(3, "Floor", -1))
 
         Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
         Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
         dlg.btnCalcLen.PerformClick()
 
-        Assert.Equal("0.5", dlg.txtLength.Text)
+        Assert.Equal("500", dlg.txtLength.Text)
         dlg.btnCancel.PerformClick()
     End Sub
 
-    ''' <summary>A 2 m tube on the plate (its end cut as given), then a drop with the saved defaults near its top end.</summary>
+    ''' <summary>A 2 m tube on the plate away from the origin (its end cut as given), then a drop with the saved defaults near its top end.</summary>
     Private Shared Function DropNearTheEnd(ByVal cDoc As HostDoc, ByVal dEndCut As Double, ByRef cPlacement As SelreZo.Placement) As HostShape
-        Dim cOld As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2")
+        Dim cOld As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2000", {0.1, 0.1, 0.01})
         Dim cOldSteel As New SelreZo.SelreZo(CObj(cOld))
         cOldSteel.EndTaperAngle = dEndCut
         cOldSteel.EndTaperOrientation = 1
@@ -333,7 +333,7 @@ Public Class Part003Tests
         Dim cNew As HostShape = cDoc.FindByName("Assembly1").Children.Last()
         Assert.NotSame(cOld, cNew)
         Assert.Equal("IPROSteels_N", cPlacement.OverDropAttachPointName)
-        Assert.Equal({-0.03, -0.02, 2.01, 0.03, 0.02, 4.01}, cNew.BoundingBox().Select(Function(d) Math.Round(d, 6)))
+        Assert.Equal({0.07, 0.08, 2.01, 0.13, 0.12, 4.01}, cNew.BoundingBox().Select(Function(d) Math.Round(d, 6)))
     End Sub
 
     <Fact>
@@ -352,7 +352,7 @@ Public Class Part003Tests
 
     <Fact>
     Public Sub ASteelWithoutConnectorsRegeneratesToo()
-        SaveDefaults("HEA", "HEA120", "1")
+        SaveDefaults("HEA", "HEA120", "1000")
         SaveSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", "0")
         Dim cDoc As HostDoc = OpenScene()
         Call New SelreZo.Placement().CreateCustomSteel(HostHook.Drop(cDoc, "Plate", face:="Top"))
@@ -363,7 +363,7 @@ Public Class Part003Tests
 
         Call New SelreZo.SelreZo().UpdateCustomSteel(cSteel)
 
-        Assert.Equal("HEA120-0.75", cSteel.BOMPartNumber)
+        Assert.Equal("HEA120-750", cSteel.BOMPartNumber)
         Assert.True(cSteel.UpdateCount > nUpdates)
     End Sub
 

@@ -7,8 +7,8 @@ Public Class Part029Tests
     <Fact>
     Public Sub ConvertsLengthsBetweenUnitsAndPageUnits()
         Dim cUnits As New UnitUtils
-        Assert.Equal(1.0, cUnits.ConvertUnits(Nothing, 25.4, UnitUtils.ICUnit.ICUN_MILLIMETER, UnitUtils.ICUnit.UN_inch), 9)
-        Assert.Equal(304.8, cUnits.ConvertUnits(Nothing, 1, UnitUtils.ICUnit.icFeet, UnitUtils.ICUnit.eyeMillimeters), 9)
+        Assert.Equal(1.0, cUnits.ConvertUnits(Nothing, 25.4, UnitUtils.ICUnit.ICU_Millimeter, UnitUtils.ICUnit.UN_inch), 9)
+        Assert.Equal(304.8, cUnits.ConvertUnits(Nothing, 1, UnitUtils.ICUnit.icFeet, UnitUtils.ICUnit.icMillimeters), 9)
         ' page units come from the page's document: 12 mm are 1.2 cm, 0.012 m in system units
         Dim doc As HostDoc = New HostApp(True).NewDoc()
         doc.Units = "cm"

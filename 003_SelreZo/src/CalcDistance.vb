@@ -65,8 +65,11 @@ Module CalcDistance
         pValues(0) = px
         pValues(1) = py
         pValues(2) = pz
-        ' The ray test takes system units (metres), those of the shape's position.
         pMathPoint = pIZMathUtility.CreateMathPoint(pValues)
+        ' convert to system units (metres), those of the ray test
+        pMathPoint.X = ConvertFromPageUnitToUnit(objPart.page, px, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
+        pMathPoint.Y = ConvertFromPageUnitToUnit(objPart.page, py, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
+        pMathPoint.Z = ConvertFromPageUnitToUnit(objPart.page, pz, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
 
         objPart.GetNormal(dx, dy, dz)
 
@@ -87,8 +90,8 @@ Module CalcDistance
         Dim dDepth As Double = sizebox.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.eyeSizeboxComponentVariableDepth).Value
 
         Dim dRadius As Double
-        ' The ray radius is half of the larger sizebox side, e.g. width 0.2 and depth 0.12 give
-        ' 0.1.
+        ' The ray radius is half of the larger sizebox side, e.g. width 200 and depth 120 give
+        ' 100 page units before the conversion to system units.
         If dWidth > dDepth Then
             dRadius = dWidth / 2
         Else
@@ -102,7 +105,7 @@ Module CalcDistance
 
         pRayTestContext.RayPoint = pMathPoint
 
-        pRayTestContext.RayRadius = dRadius
+        pRayTestContext.RayRadius = ConvertFromPageUnitToUnit(objPart.page, dRadius, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
 
 
         ' The hit point is needed for getGlobalHitPoint. Here the normal data is only printed.
@@ -154,9 +157,16 @@ Module CalcDistance
                             ' is always excluded.
                             If (crossvettor < 45.0) And (pSS.GetColinearStatus(pPosition) <> ICAOCommon.ICVector4d.ICColinearStatus.COLINEAR_ANTIPARALLEL) Then
 
-                                ' The ray point and the global hit point are both in system
-                                ' units, as the length is.
-                                Dim dDistanceSection As Double = Math.Sqrt((px - pHitX) ^ 2 + (py - pHitY) ^ 2 + (pz - pHitZ) ^ 2)
+                                Dim pUnitutils As New ICAOCommon.UnitUtils
+                                ' The ray point was set in system units for the ray test, so it
+                                ' is converted back to page units to match the hit point from
+                                ' getGlobalHitPoint before the distances are compared.
+                                Dim dGxmm = pUnitutils.ConvertUnits(objPart.application.activePage, pMathPoint.X, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter, ICAOCommon.UnitUtils.ICUnit.eyeInch)
+
+                                Dim dGymm = pUnitutils.ConvertUnits(objPart.application.activePage, pMathPoint.Y, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter, ICAOCommon.UnitUtils.ICUnit.eyeInch)
+                                Dim dGzmm = pUnitutils.ConvertUnits(objPart.application.activePage, pMathPoint.Z, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter, ICAOCommon.UnitUtils.ICUnit.eyeInch)
+
+                                Dim dDistanceSection As Double = Math.Sqrt((dGxmm - pHitX) ^ 2 + (dGymm - pHitY) ^ 2 + (dGzmm - pHitZ) ^ 2)
 
                                 ' Distances that round to zero at three decimals are ignored,
                                 ' e.g. 0.0004 becomes 0.000. Zero also marks "no distance
@@ -227,7 +237,7 @@ Module CalcDistance
         pValues(1) = cPosition.Y
         pValues(2) = cPosition.Z
         pMathPoint = pIZMathUtility.CreateMathPoint(pValues)
-        ' convert to Millimeters
+        ' convert to system units
         pMathPoint.X = ConvertFromPageUnitToUnit(objPage, cPosition.X, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
         pMathPoint.Y = ConvertFromPageUnitToUnit(objPage, cPosition.Y, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
         pMathPoint.Z = ConvertFromPageUnitToUnit(objPage, cPosition.Z, ICAOCommon.UnitUtils.ICUnit.eyeMillimeter)
@@ -376,11 +386,24 @@ Module CalcDistance
 
         Dim pICShape As Object = pShape.instanceshape
 
-        ' Hit points come back in system units (metres) in the hit part's frame, the units of
-        ' the transforms below, so the returned global point is in system units.
-        Dim x = cZrayResult.HitPoint.X
-        Dim y = cZrayResult.HitPoint.Y
-        Dim z = cZrayResult.HitPoint.Z
+        Dim pUnitUtils As New ICAOCommon.UnitUtils
+
+
+
+        ' Hit points come back in system units and are converted to page units, those of the
+        ' shapes' transforms below, so the returned global point is in page units.
+        Dim x = pUnitUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X,
+                                        ICAOCommon.UnitUtils.ICUnit.eyeMillimeter,
+                                        ICAOCommon.UnitUtils.ICUnit.eyeInch)
+
+        Dim y = pUnitUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y,
+                                        ICAOCommon.UnitUtils.ICUnit.eyeMillimeter,
+                                        ICAOCommon.UnitUtils.ICUnit.eyeInch)
+
+
+        Dim z = pUnitUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z,
+                                        ICAOCommon.UnitUtils.ICUnit.eyeMillimeter,
+                                        ICAOCommon.UnitUtils.ICUnit.eyeInch)
 
         Dim html = New ICAOCommon.ICTransform
         html.SetPosition(x, y, z)

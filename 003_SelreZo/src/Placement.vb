@@ -232,7 +232,7 @@ Public Class Placement
             m_objShapeParent = pDragDropHook.GetFastenerParent(mtxMtrx)
         Catch ex As Exception
         End Try
-        ' The parent matrix is held in metres, like every position computed below.
+        ' The parent matrix is held in page units, like every position computed below.
         m_cMtrxParent = GetMatrix4dFromArray(mtxMtrx, pDragDropHook.Page)
 
         If pDragDropHook.HitElementType = IronCADCOMInterop.EyeHitElementTypes.eyeHitVertex Then
@@ -287,7 +287,7 @@ Public Class Placement
 
     ''' <summary>
     ''' Turns a 16-element row-major array into a 4x4 matrix. Only the translation row, elements 12
-    ''' to 14, is converted from millimetres to metres per the unit enums, so 250 becomes 0.25.
+    ''' to 14, is converted from system units (metres) to page units, so 0.25 becomes 250 in mm.
     ''' Rotation terms and element 15 are copied as they are.
     ''' </summary>
     Private Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICAOCommon.ICMatrix4d
@@ -540,7 +540,7 @@ Public Class Placement
                         For i = 0 To cIZMasterConnMgr.GetConnectorsCount - 1
                             vecConnectorPos = GetConnectorPositionByIndex(cIZMasterConnMgr, i)
                             If Not (vecConnectorPos Is Nothing) Then
-                                ' Connector positions come back in metres, the same units as the
+                                ' Connector positions come back in page units, the same units as the
                                 ' pick point.
                                 dDist = Math.Sqrt((vecConnectorPos.X - cVecPoint.X) ^ 2 + (vecConnectorPos.Y - cVecPoint.Y) ^ 2 + (vecConnectorPos.Z - cVecPoint.Z) ^ 2)
                                 If dDist < dMinDist Then
@@ -624,7 +624,7 @@ Public Class Placement
     End Sub
 
     ''' <summary>
-    ''' Returns the connector translation in metres. It returns Nothing when the transform is
+    ''' Returns the connector translation in page units. It returns Nothing when the transform is
     ''' missing or any call raises, and the caller skips Nothing.
     ''' </summary>
     Private Function GetConnectorPositionByIndex(ByVal cIZMasterConnMgr As interop.ICApiIronCAD.IZConnectorMgr, ByVal iIndex As Integer) As ICAOCommon.ICVector4d

@@ -6,7 +6,7 @@ Partial Public Class SelreZo
    ''' <summary>
    ''' Lateral connector near the start end for face iIdx 1..4: 1 is the +X side, 2 the +Y side,
    ''' 3 the -X side and 4 the -Y side, each rotated 90 degrees about its own axis. The result is
-   ''' in millimetres. Any other iIdx leaves the matrix as constructed.
+   ''' in system units. Any other iIdx leaves the matrix as constructed.
    ''' </summary>
    Private Function getBottomLatMatrix(ByVal iIdx As Integer) As ZMathMatrix
 

@@ -756,7 +756,7 @@ Public Class SelreZo
                   ' Existing features are removed from the last index down so the remaining
                   ' indices stay valid. Before each removal, the translation of unsuppressed
                   ' features is captured, so the lowest-index unsuppressed feature wins. Its
-                  ' values are converted from millimetres to scene units and later used to
+                  ' values are converted from system units to scene units and later used to
                   ' place the I-shapes. With no unsuppressed feature, X, Y, Z stay 0. Any error
                   ' silently ends the removal at that point.
                   For K As Integer = NC To 1 Step -1

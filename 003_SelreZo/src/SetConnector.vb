@@ -15,11 +15,12 @@ Module SetConnector
             cPlacement.OverDropAttachPointName = cIZOver.GetConnectorNameByIndex(cPlacement.OverDropAttachPointIndex)
             cPlacement.LandingAttachPointName = cIZNew.GetConnectorNameByIndex(cPlacement.LandingAttachPointIndex)
 
-            ' Connector transforms are in millimetres in the part's frame. The two connectors meet
-            ' face to face (a steel's end connectors point out of it, the start one turned half a
-            ' turn about X): landing^-1 * half turn about X * over * part
-            Dim mLanding As ICAOCommon.ICMatrix4d = GetConnectorMatrix(cIZNew, cPlacement.LandingAttachPointIndex)
-            Dim mOver As ICAOCommon.ICMatrix4d = GetConnectorMatrix(cIZOver, cPlacement.OverDropAttachPointIndex)
+            ' Connector transforms are in system units in the part's frame, taken to page units as
+            ' the part's position is. The two connectors meet face to face (a steel's end
+            ' connectors point out of it, the start one turned half a turn about X):
+            ' landing^-1 * half turn about X * over * part
+            Dim mLanding As ICAOCommon.ICMatrix4d = GetConnectorMatrix(cIZNew, cPlacement.LandingAttachPointIndex, objNewPart.Page)
+            Dim mOver As ICAOCommon.ICMatrix4d = GetConnectorMatrix(cIZOver, cPlacement.OverDropAttachPointIndex, objNewPart.Page)
             Dim cOverShape As New ICAOCommon.ICShape
             cOverShape.Shape = objOverDropShape
             Dim mFaceToFace As New ICAOCommon.ICMatrix4d
@@ -40,7 +41,7 @@ Module SetConnector
         End Try
     End Function
 
-    Private Function GetConnectorMatrix(ByVal cConnMgr As interop.ICApiIronCAD.IZConnectorMgr, ByVal iIndex As Integer) As ICAOCommon.ICMatrix4d
+    Private Function GetConnectorMatrix(ByVal cConnMgr As interop.ICApiIronCAD.IZConnectorMgr, ByVal iIndex As Integer, ByVal objPage As Object) As ICAOCommon.ICMatrix4d
         Dim cIZMatrix As interop.ICApiIronCAD.IZMathMatrix = cConnMgr.GetConnectorTransformByIndex(iIndex)
         Dim dData() As Double = cIZMatrix.Data
         Dim dValues(3, 3) As Double
@@ -50,7 +51,7 @@ Module SetConnector
             Next
         Next
         For j As Integer = 0 To 2
-            dValues(3, j) = dValues(3, j) / 1000.0
+            dValues(3, j) = UTILS.ConvertToSceneUnit(objPage, dValues(3, j), ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
         Next
         Dim cMatrix As New ICAOCommon.ICMatrix4d
         cMatrix.SetMatrix(dValues)

@@ -32,7 +32,6 @@ Public Class UnitUtils
         ICMM = 1
         ICU_MM = 1
         ICU_Millimeter = 1
-        ICUN_MILLIMETER = 1
         ICUnit_Millimeter = 1
         ICUnitMM = 1
         UN_mm = 1
@@ -48,8 +47,6 @@ Public Class UnitUtils
         eICUnitmm = 1
         eIMillimeter = 1
         eUnitMillimeters = 1
-        eyeMillimeter = 1
-        eyeMillimeters = 1
         ic_mm = 1
         ic_MMMillimeters = 1
         icDistanceMM = 1
@@ -85,7 +82,6 @@ Public Class UnitUtils
         IC_UNIT_METERS = 3
         UN_m = 3
         eUnitMeters = 3
-        eyeMeters = 3
         icMeters = 3
 
         ' inches
@@ -100,7 +96,6 @@ Public Class UnitUtils
         icInches = 4
         icUnitInches = 4
         eICUnitIn = 4
-        eyeInch = 4
         ic_ImperialInches = 4
         ic_inches = 4
         ic_INCHInches = 4
@@ -147,6 +142,9 @@ Public Class UnitUtils
         ' 017's scene helpers (ConvertToSceneUnit, ConvertMMtoScene, PageUnitsToCent, ...)
         ic_Meter = 10
         Length = 10
+        ' 003's targets of its hook and connector translations, ray hits (Placement, CalcDistance)
+        eyeMeters = 10
+        eyeInch = 10
 
         ' IronCAD's system length unit (metres), the unit of its API
         UNIT_SYSTEM_LENGTH_UNITS = 11
@@ -163,6 +161,10 @@ Public Class UnitUtils
         iUnited = 11
         UNIT = 11
         UnitMeasure = 11
+        ' 003's units of the hook matrix, connectors and ray tests (Placement, CalcDistance, SelreZo)
+        eyeMillimeter = 11
+        eyeMillimeters = 11
+        ICUN_MILLIMETER = 11
 
         ' angles
         ANGLE_DEGREES = 12
