@@ -494,9 +494,25 @@ Public Class Part004Tests
         cCoords.GetCoordinatesOfDrop(objHook)
         Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
         Dim cRow = dlg.UltraDataSource.Rows(dlg.UltraDataSource.Rows.Count - 1)
-        ' The local point is the pick point on the part; the row names the part's path.
-        Assert.Equal({0.005, 0.002, 0.08}, {"LX", "LY", "LZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
+        ' The local point is the pick point on the part, the global one the part's placement (x 50,
+        ' z 10) plus it, both in the page's millimetres; the row names the part's path.
+        Assert.Equal({5.0, 2, 80}, {"LX", "LY", "LZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
+        Assert.Equal({55.0, 2, 90}, {"GX", "GY", "GZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
         Assert.Equal("Assembly1\Shaft", CStr(cRow("ELM")))
+        cCoords.Terminate()
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub APickOnASphericalFaceGivesTheSpheresCentre()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("units=""mm""", "units=""in""").Replace("<element id=""5"" kind=""shape"" name=""Block"">", "<face id=""11"" name=""Ball"" geometry=""sphere"" point=""0.0508,0.0254,0.0127"" radius=""0.005"" /><element id=""5"" kind=""shape"" name=""Block"">"))
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Ball", point:={0.0508, 0.0254, 0.0177})
+        Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(objHook), "m_objPage", objHook.page, "m_objICAppl", objHook.application)
+        cCoords.GetCoordinatesOfDrop(objHook)
+        Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
+        Dim cRow = dlg.UltraDataSource.Rows(dlg.UltraDataSource.Rows.Count - 1)
+        ' The centre (metres in the smart API) in the page's inches, on the plate at the origin.
+        Assert.Equal({2.0, 1, 0.5, 2, 1, 0.5}, {"LX", "LY", "LZ", "GX", "GY", "GZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
         cCoords.Terminate()
         dlg.Close()
     End Sub
@@ -512,11 +528,9 @@ Public Class Part004Tests
         dlg.btnOk.PerformClick()
         Dim cPins = cDoc.AllElements().Where(Function(e) e.Name = "Pin").ToList()
         Assert.Equal(4, cPins.Count)
-        ' The three links sit at the start, the middle and the end of the wire, evenly spaced on X.
+        ' The three links sit at the start, the middle and the end of the 0.1 m wire (the model's metres).
         Dim dX = cPins.Skip(1).Select(Function(e) e.PositionMatrix(12)).ToArray()
-        Assert.Equal(0, dX(0))
-        Assert.Equal(dX(1) * 2, dX(2), 6)
-        Assert.True(dX(1) > 0)
+        Assert.Equal({0, 0.05, 0.1}, dX.Select(Function(d) Math.Round(d, 6)).ToArray())
         Assert.All(cPins.Skip(1), Sub(e) Assert.Equal(0, e.PositionMatrix(13)))
     End Sub
 
@@ -624,8 +638,8 @@ Public Class Part004Tests
     Public Sub CoordinatesWithShiftListEverySelectedShape()
         Dim cDoc As HostDoc = OpenScene()
         SelectNames(cDoc, "Shaft", "Pin")
-        Shape(cDoc, "Sub").Component(4).Variable(1).Value = 0.02
-        Shape(cDoc, "Pin").Component(4).Variable(2).Value = 0.005
+        Shape(cDoc, "Sub").Component(4).Variable(1).Value = 20
+        Shape(cDoc, "Pin").Component(4).Variable(2).Value = 5
         Dim cHook As HostHook = HostHook.Drop(cDoc, "Plate")
         cHook.ShiftPressed = True
         Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(cHook), "m_objPage", cHook.Page, "m_objICAppl", cHook.Application)

@@ -233,11 +233,12 @@ Public Class IPROSceneCoordinates
                             If cBodyFace.SurfaceType(aFaceIds(i)) = eZSurfaceType.Z_SURFACE_SPHERE Then
                                 cBodyFace.GetSphereData(aFaceIds(i), bReversed, cPtCenter, dRadius)
 
-                                ' The factor 1000 takes metres to millimetres, so for a sphere hit
-                                ' the local values are in mm, for example 0.025 m gives 25.
-                                dLocCoordX = cPtCenter.X * 1000  'm to mm
-                                dLocCoordY = cPtCenter.Y * 1000 'm to mm
-                                dLocCoordZ = cPtCenter.Z * 1000 'm to mm
+                                ' The centre is in system units (metres) and goes to page units,
+                                ' for example 0.025 m gives 25 in a scene in mm.
+                                Dim cUnits As New IPROUnits(cIZElement)
+                                dLocCoordX = cUnits.ConvertUnits(Nothing, cPtCenter.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                                dLocCoordY = cUnits.ConvertUnits(Nothing, cPtCenter.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                                dLocCoordZ = cUnits.ConvertUnits(Nothing, cPtCenter.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
 
                                 ' The hook's hit normal is still used here, so only the point
