@@ -12,19 +12,19 @@ Imports Xunit
 ''' </summary>
 Public Class Part025Tests
 
-    ''' <summary>A pipe as the catalogue drops it: its INI in the comment component, DN its key.</summary>
+    ''' <summary>A pipe as the catalogue drops it: its INI in the comment component, DN its key (lengths in metres).</summary>
     Private Shared Function PipeXml(ByVal iId As Integer, ByVal strName As String, Optional ByVal strMore As String = "") As String
         Return "<element id=""" & iId & """ kind=""part"" name=""" & strName & """>" &
             "<component type=""sizebox""><var id=""length"" value=""1"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.02"" /></component>" &
             "<component type=""addon""><var id=""classId"" value=""MelneTo.MelneToActions"" t=""s"" /></component><component type=""behavior"" />" &
             "<component type=""17"" /><component type=""34""><var id=""2"" index=""1"" value=""MelneTo"" t=""s"" /><var id=""2"" index=""2"" value=""Pipes\Pipes.ini"" t=""s"" /></component>" &
-            "<parameter handle=""1"" name=""DN"" value=""20"" notes=""key"" /><parameter handle=""2"" name=""D"" value=""10"" type=""1"" />" &
-            "<parameter handle=""3"" name=""S"" value=""1"" type=""1"" /><parameter handle=""4"" name=""L"" value=""1000"" type=""1"" />" & strMore & "</element>"
+            "<parameter handle=""1"" name=""DN"" value=""20"" notes=""key"" /><parameter handle=""2"" name=""D"" value=""0.01"" type=""1"" />" &
+            "<parameter handle=""3"" name=""S"" value=""0.001"" type=""1"" /><parameter handle=""4"" name=""L"" value=""1"" type=""1"" />" & strMore & "</element>"
     End Function
 
     ''' <summary>A pipe of a scene in metres, keyed by its outside diameter (a length in the scene's unit), 3 m long.</summary>
     Private Shared Function MetrePipeXml(ByVal iId As Integer, ByVal strName As String) As String
-        Return PipeXml(iId, strName).Replace(" notes=""key""", "").Replace("name=""D"" value=""10""", "name=""D"" value=""0.0269"" notes=""key""").Replace("value=""1000""", "value=""3""")
+        Return PipeXml(iId, strName).Replace(" notes=""key""", "").Replace("name=""D"" value=""0.01""", "name=""D"" value=""0.0269"" notes=""key""").Replace("name=""L"" value=""1""", "name=""L"" value=""3""")
     End Function
 
     Private Const PlateXml As String = "<element id=""1"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
@@ -78,8 +78,11 @@ Public Class Part025Tests
         Return Application.OpenForms.OfType(Of T)().Single()
     End Function
 
+    ''' <summary>A parameter as the job reads it (005's ParamUtils): a length in the scene's unit.</summary>
     Private Shared Function Param(ByVal cShape As HostShape, ByVal strName As String) As Double
-        Return CDbl(cShape.Params.Single(Function(p) p.Name = strName).Value)
+        Dim dValue As Double
+        NorveNix.ParamUtils.GetParamInShape(cShape, strName, dValue)
+        Return dValue
     End Function
 
     Private Shared Function Prop(ByVal cShape As HostShape, ByVal strName As String) As String
@@ -141,7 +144,7 @@ Public Class Part025Tests
     ''' <summary>A flange of 005's active parts (bound by its class id), keyed by its D in its own table.</summary>
     Private Const FlangeXml As String = "<element id=""5"" kind=""part"" name=""Flange"">" &
         "<component type=""addon""><var id=""classId"" value=""{FA748AB7-1C1B-4F4A-B29B-7779DD4C786A}"" t=""s"" /></component>" &
-        "<component type=""17"" /><parameter handle=""1"" name=""D"" value=""26.9"" notes=""key"" type=""1"" />" &
+        "<component type=""17"" /><parameter handle=""1"" name=""D"" value=""0.0269"" notes=""key"" type=""1"" />" &
         "<attributes name=""IPROActivePart"">" &
         "<attribute name=""IColumns"" value=""IColumns"" t=""s""><attributes name=""IColumns"">" &
         "<attribute name=""Columns"" value=""PartNumber;\PartNumber\;PartNumber|D;\D\;Parameter|"" t=""s"" />" &
@@ -197,12 +200,12 @@ Public Class Part025Tests
 
     <Fact>
     Public Sub TheHostsRegenerateMovesTheSizeboxWritesThePropertiesAndRenamesAfterTheSchema()
-        ' The length drives the sizebox (millimetres in the scene, metres in the sizebox).
-        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""L"" value=""1000"" type=""1""", "name=""L"" value=""3000"" type=""1"" expression=""sizebox\length"""))
+        ' The length drives the sizebox (millimetres in the scene, metres in the model).
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""L"" value=""1"" type=""1""", "name=""L"" value=""3"" type=""1"" expression=""sizebox\length"""))
         Dim cPipe As HostShape = cDoc.FindByName("Pipe")
         DropPipe(cDoc, cPipe)
         Assert.Equal(3, cPipe.Size(0), 9)
-        cPipe.Params.Single(Function(p) p.Name = "L").Value = 4000.4
+        cPipe.Params.Single(Function(p) p.Name = "L").Value = 4.0004
         cPipe.BOMPartNumber = "typed"
 
         Program.Regenerate(cPipe)
@@ -312,7 +315,7 @@ Public Class Part025Tests
 
     <Fact>
     Public Sub TheDecimalsChosenInTheDialogRoundTheLengthRowAndStayOnTheShape()
-        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("value=""1000""", "value=""1234.56"""))
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""L"" value=""1""", "name=""L"" value=""1.23456"""))
         Dim cPipe As HostShape = cDoc.FindByName("Pipe")
         DropPipe(cDoc, cPipe)
         Call New MelneTo.MelneToActions().DblClickAfterLicence(cPipe, cDoc.App)

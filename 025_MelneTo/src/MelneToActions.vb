@@ -494,8 +494,6 @@ Public Class MelneToActions
                     If m_iNumOfDecimals >= 0 Then
                         dValue = Math.Round(cPar.Parametervalue(lParam), m_iNumOfDecimals)
                     End If
-                    ' The parameter is in the scene's unit, the sizebox in the system's.
-                    dValue = New ICAOCommon.UnitUtils().ConvertUnits(objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, UnitUtils.ICUnit.UnitMeasure)
                     Select Case strName
                         Case "height"
                             cSizebox.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Value = dValue
@@ -935,8 +933,7 @@ Public Class MelneToActions
                                     Dim dval As Double
                                     dval = Val(strValue.Replace(",", "."))
                                     Dim cUnitConv As New ICAOCommon.UnitUtils
-                                    ' Into the sizebox, which holds the system's unit.
-                                    dval = cUnitConv.ConvertUnits(m_objShape.page, dval, m_iUnit, UnitUtils.ICUnit.UnitMeasure)
+                                    dval = cUnitConv.ConvertUnits(m_objShape.page, dval, m_iUnit, UnitUtils.ICUnit.DefaultUnit)
 
                                     Dim strParName As String = cPar.ParameterExpression(lParam)
                                     strParName = strParName.ToString.Trim.ToLower
