@@ -52,10 +52,15 @@ Public Class Part015Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg = OpenDialog(cDoc)
         Try
+            ' The rim of radius 0.01 m shows as its diameter in the page's millimetres.
+            Assert.Equal("20", dlg.txtDiameter.Text)
             Fill(dlg)
             dlg.btnApply.PerformClick()
             Dim cBoss As HostShape = Assert.Single(Bosses(cDoc))
             Assert.Equal("Shaft", cBoss.Parent.Name)
+            ' On the rim, 0.08 m up the shaft, its box half the thread's diameter by its length (metres).
+            Assert.Equal(0.08, cBoss.PositionMatrix(14), 9)
+            Assert.Equal({0.005, 0.005, 0.02}, cBoss.Size.Select(Function(d) Math.Round(d, 9)).ToArray())
             Assert.Equal("IronPRO", Data(cBoss, 2, 0))
             Assert.Equal("BossThread", Data(cBoss, 2, 1))
             Assert.Equal(10.0, CDbl(Data(cBoss, 1, 10)))

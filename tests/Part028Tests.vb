@@ -16,6 +16,7 @@ Public Class Part028Tests
             k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
             k.SetValue("MaterialDir", Path.Combine(RepoRoot, "DataFiles", "Materials") & "/")
         End Using
+        Registry.CurrentUser.DeleteSubKeyTree("Software\VB and VBA Program Settings\IronPROXT-SplinedShaft", False)
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p028-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Shafts"" units=""mm""><element id=""1"" kind=""part"" name=""Plate"">" &
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
@@ -50,6 +51,20 @@ Public Class Part028Tests
         Assert.Equal("Splined shaft 6x23x26 C45", cShaft.BOMDescription)
         Assert.Equal("C45", cShaft.MaterialName)
         Assert.Equal(7850, cShaft.Density, 3)
+    End Sub
+
+    <Fact>
+    Public Sub TheSectionHasTheRadiiOfTheChosenRow()
+        Dim cDoc As HostDoc = OpenScene(New HostApp(True))
+        Dim dlg = OpenDialog(cDoc)
+        dlg.ComboDiam.SelectedIndex = 2
+        dlg.btnOk.PerformClick()
+
+        Dim cShaft As HostShape = Assert.Single(Shafts(cDoc))
+        Assert.Equal("SSH 8x32x36 L100", cShaft.Name)
+        Dim cSection As HostShape = cShaft.Children.Single().Comps.Single(Function(c) c.HasProfile).Profile
+        ' The tip and root arcs of the 8x32x36 row: radii 18 and 16 mm, in the model's metres.
+        Assert.Equal({0.016, 0.018}, cSection.Comps.SelectMany(Function(c) c.Curves).Where(Function(c) c.Kind = "arc2").Select(Function(c) Math.Round(c.Args(2), 9)).Distinct().OrderBy(Function(d) d).ToArray())
     End Sub
 
     <Fact>
