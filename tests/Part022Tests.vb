@@ -38,8 +38,15 @@ Public Class Part022Tests
         Return Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
     End Function
 
-    Private Shared Function OpenScene() As HostDoc
-        Return New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+    Private Shared Function OpenScene(Optional ByVal strUnits As String = "mm") As HostDoc
+        Dim strScene As String = Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics")
+        If strUnits = "mm" Then Return New HostApp(True).OpenDoc(strScene)
+        ' The same scene in other page units (its lengths stay metres).
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p022-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, File.ReadAllText(strScene).Replace("units=""mm""", "units=""" & strUnits & """"))
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Return cDoc
     End Function
 
     Private Shared Function Dialog() As PROGears.dlgGears
@@ -67,6 +74,9 @@ Public Class Part022Tests
     <Fact>
     Public Sub ASpurDroppedOnThePlateIsBuiltFromTheTableWithItsBOMData()
         Dim cDoc As HostDoc = OpenScene()
+        ' The plate 100 mm along X: the hook's parent matrix (metres) places the picked point.
+        Dim cPlate As HostShape = Named(cDoc, "Plate")
+        cPlate.PositionMatrix = cPlate.PositionMatrix.Select(Function(d, i) If(i = 12, 0.1, d)).ToArray()
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
         dlg.ComboSpurM.SelectedItem = "2"
         dlg.ComboSpurZ.SelectedItem = "30"
@@ -81,7 +91,7 @@ Public Class Part022Tests
         ' The toothed body spans the tip diameter and the face width, the hub sits on it, at the picked point.
         Assert.Equal({0.064, 0.064, 0.02}, Rounded(cGear.Children.Single(Function(s) s.Name = "Spur Gear").Size))
         Assert.Equal(0.02, cGear.Children.Single(Function(s) s.Name = "Side Hub").PositionMatrix(14), 6)
-        Assert.Equal({0.05, 0.02, 0.01}, Rounded(cGear.GlobalMatrix.Skip(12).Take(3)))
+        Assert.Equal({0.15, 0.02, 0.01}, Rounded(cGear.GlobalMatrix.Skip(12).Take(3)))
     End Sub
 
     <Fact>
@@ -238,7 +248,7 @@ Public Class Part022Tests
 
     <Fact>
     Public Sub ASprocketFromTheSprocketTabIsBuiltFromTheTable()
-        Dim cDoc As HostDoc = OpenScene()
+        Dim cDoc As HostDoc = OpenScene("in")
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
         dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(3)
         dlg.ComboSprocketZ.SelectedItem = "15"
@@ -250,6 +260,13 @@ Public Class Part022Tests
         ' The toothed plate of the outside diameter and tooth width, the hub and its bore.
         Assert.Equal({0.0674, 0.0674, 0.0072}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Sprocket").Size))
         Assert.Equal({0.042, 0.042, 0.025}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Side Hub").Size))
+        ' The set screw (a scene in inches): an M6 thread (024's hole) from the hub's rim (radius
+        ' 21 mm) to the keyway, 21 - 6 - 1.8 = 13.2 mm deep; its outline in page units (inches).
+        Dim cScrew As HostShape = cSprocket.Children.Single(Function(s) s.ShapeType = 10 AndAlso s.Name.StartsWith("Hole M"))
+        Assert.Equal("Hole M6x.5", cScrew.Name)
+        Assert.Equal(0.021, cScrew.PositionMatrix(12), 6)
+        Dim cOutline As HostComponent = cScrew.Component(14).Profile.Component(3)
+        Assert.Equal(-13.2 / 25.4, CDbl(cOutline.FindVariable(2, 5).Value), 9)
     End Sub
 
     <Fact>
@@ -272,6 +289,26 @@ Public Class Part022Tests
         ' 50 mm further apart: two straight spans 100 mm longer.
         Assert.Equal("HTD-417.68-5M-15", cBelt.Name)
         Assert.Single(cDoc.AllElements().Where(Function(s) s.Name.StartsWith("HTD-")))
+    End Sub
+
+    <Fact>
+    Public Sub ABeltRoundThreePulleysCarriesTheLengthOfItsOutline()
+        ' A scene in inches: the belt's length stays in the pulley table's millimetres.
+        Dim cDoc As HostDoc = OpenScene("in")
+        Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
+        Dim cSecond As HostShape = DropPulley(cDoc, 0.11)
+        Dim cThird As HostShape = DropPulley(cDoc, 0.05)
+        cThird.PositionMatrix = cThird.PositionMatrix.Select(Function(d, i) If(i = 13, 0.1, d)).ToArray()
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({cFirst, cSecond, cThird})
+
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
+        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
+        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
+
+        ' Straight spans along the 60, 80, 100 mm triangle of the centres and a whole turn
+        ' round a pulley (37.06 mm and 0.2 mm clearance): 240 + pi x 37.46 = 357.68 mm.
+        Assert.Equal("HTD-357.68-5M-15", cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-")).Name)
     End Sub
 
     <Fact>

@@ -148,9 +148,8 @@ Public Class Part024Tests
             Assert.Equal(If(strType = "CBore", "HoleCounterbore", If(strType = "CSink", "HoleCounterSink", "HoleCounterDrill")), strTag)
             Assert.Equal(6.6, CDbl(Data(cHole, 1, 10)))
             Assert.Equal(11.0, CDbl(Data(cHole, 1, 16)))
-            ' The counter's rim: radius 5.5 mm, in metres for the counterbore and countersink,
-            ' in page units (mm) for the counterdrill.
-            Assert.Equal(If(strType = "CDrill", 5.5, 0.0055), ProfilePoint(cHole, 1)(0), 6)
+            ' The counter's rim: radius 5.5 mm, in page units for all three.
+            Assert.Equal(5.5, ProfilePoint(cHole, 1)(0), 6)
         Next
     End Sub
 
@@ -191,8 +190,8 @@ Public Class Part024Tests
                                                    End Sub)
         Assert.Equal(20.0, CDbl(Data(cHole, 1, 11)))
         ' The plate grows to 30 mm: the host's update makes the hole follow.
-        cDoc.FindById(4).Component(Ids.CompSizebox).Variable(Ids.VarHeight).Value = 0.03
-        cDoc.FindById(4).Component(Ids.CompPosition).Variable(Ids.VarPosZ).Value = -0.01
+        cDoc.FindById(4).Component(Ids.CompSizebox).Variable(Ids.VarHeight).Value = 30
+        cDoc.FindById(4).Component(Ids.CompPosition).Variable(Ids.VarPosZ).Value = -10
         Call New Holes.HoleSimple().Update(cHole)
         Assert.Equal(30.0, CDbl(Data(cHole, 1, 11)))
         Assert.Equal(-30.0, ProfilePoint(cHole, 5)(1))
@@ -302,6 +301,8 @@ Public Class Part024Tests
         Assert.Equal("1/2", Data(cHole, 2, 14))
         Assert.Equal(0.5337, CDbl(Data(cHole, 1, 9)), 6)
         Assert.Equal(1.7899, CDbl(Data(cHole, 1, 19)), 6)
+        ' The profile in page units, as a simple hole's: 0.5337 in deep is 13.55598 mm.
+        Assert.Equal(-13.55598, ProfilePoint(cHole, 5)(1), 6)
         Assert.Equal("{A29D69B1-77A0-4aa8-A174-03450CDF6BD2}", cHole.Behaviour)
         Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
     End Sub

@@ -577,9 +577,9 @@ Public Class BeltPulley
             Dim singlePulley As New Pulley(m_objPulleys(i))
             cPulleyElement = singlePulley.IZElementPart
             Dim dbl_Diam As Double = singlePulley.DiamEsterno
-            ' The offsets are in system units, the radii in the table's unit.
-            Dim x As Double = New UnitUtils().ConvertUnits(m_objPage, cMoves.X, UnitUtils.ICUnit.icSystemUnit, m_iUnit)
-            Dim y As Double = New UnitUtils().ConvertUnits(m_objPage, cMoves.Y, UnitUtils.ICUnit.icSystemUnit, m_iUnit)
+            ' The offsets are in scene units (GetElementGlobalMatrix), the radii in the table's unit.
+            Dim x As Double = New UnitUtils().ConvertUnits(m_objPage, cMoves.X, UnitUtils.ICUnit.icSceneUnit, m_iUnit)
+            Dim y As Double = New UnitUtils().ConvertUnits(m_objPage, cMoves.Y, UnitUtils.ICUnit.icSceneUnit, m_iUnit)
 
 
             'aggiunge una posizione in vettore
@@ -1361,9 +1361,9 @@ Public Class BeltPulley
             ' Remembered as the start of the next arc, which lies on circle ii.
             T_Pt_Start_X = Pt_Center_Start_X
             T_Pt_Start_Y = Pt_Center_Start_Y
-            ' P1 and P2 are already in system units, so the straight length is converted back with
-            ' ConvertToSceneUnit before it is added.
-            m_dblBeltLength = m_dblBeltLength + Utils.ConvertToSceneUnit(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)), UnitUtils.ICUnit.icSystemUnit)
+            ' P1 and P2 are already in system units, so the straight length is converted back to
+            ' the pulley unit m_iUnit of the arcs before it is added.
+            m_dblBeltLength = m_dblBeltLength + New UnitUtils().ConvertUnits(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)), UnitUtils.ICUnit.icSystemUnit, m_iUnit)
 
             'fine parte relativa al primo arco tangente + linea + raggio esterno se c'è -------------------------------------------------
 
@@ -1510,7 +1510,7 @@ Public Class BeltPulley
             T_Pt_Start_X = Pt_Center_Start_X
             T_Pt_Start_Y = Pt_Center_Start_Y
 
-            m_dblBeltLength = m_dblBeltLength + Utils.ConvertToSceneUnit(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)), UnitUtils.ICUnit.icSystemUnit)
+            m_dblBeltLength = m_dblBeltLength + New UnitUtils().ConvertUnits(m_objPage, Utils.GetPointDistance(P1(0), P1(1), P2(0), P2(1)), UnitUtils.ICUnit.icSystemUnit, m_iUnit)
 
             'fine parte relativa al primo arco tangente + linea + raggio esterno se c'è -------------------------------------------------
 

@@ -8,9 +8,10 @@ Public Module GearDefs
     Public Const SITYPE_SHAPE As Integer = EyeSelectedItemsTypes.eyeSelectedItemsShapes
     ' Shape type of a part.
     Public Const SHTYPE_PART As Integer = EyeShapeTypes.ePartShape
-    ' Length units of GetMatrix4dFromArray.
-    Public Const eLenMM As UnitUtils.ICUnit = UnitUtils.ICUnit.IC_MILLIMETER
-    Public Const eLenIN As UnitUtils.ICUnit = UnitUtils.ICUnit.IC_INCH
+    ' Length units of Placement.GetMatrix4dFromArray: the hook's parent matrix, in system units,
+    ' to the scene's units, as Utils.GetMatrix4dFromArray converts.
+    Public Const eLenMM As UnitUtils.ICUnit = UnitUtils.ICUnit.icSystemUnit
+    Public Const eLenIN As UnitUtils.ICUnit = UnitUtils.ICUnit.icSceneUnit
 
     ''' <summary>Family codes returned by Utils.GetFamilyOfComponent.</summary>
     Public Enum GearFamily

@@ -471,7 +471,7 @@ Public Class Placement
     End Sub
     ''' <summary>
     ''' This builds a matrix from a 16-element row-major array. The translation sits in row 3 and is
-    ''' converted from millimetres to inches. Rows 0 to 2 and element 15 are copied unchanged.
+    ''' converted from system to scene units. Rows 0 to 2 and element 15 are copied unchanged.
     ''' </summary>
     Private Function GetMatrix4dFromArray(ByVal mtx As Double(), ByVal objPage As Object) As ICMatrix4d
         Dim p(3, 3) As Double

@@ -1160,9 +1160,10 @@
         Dim dblDW As Double, objF As Object, dblDia As Double, dblD As Double, dblDSS As Double, dblDPPGB As Double, dblDPPG As Double
         '*************************************************************************
         dblD = ConvertToSceneUnit(m_objShapePart.page, m_dblDm, m_iUnit) 'Diametro del mozzo
-        dblDSS = ConvertToSceneUnit(m_objShapePart.page, m_dblD1, m_iUnit) 'Diametro foro
-        dblDW = ConvertToSceneUnit(m_objShapePart.page, m_dblPCava, m_iUnit) 'Profondita' cava
-        dblDia = ConvertToSceneUnit(m_objShapePart.page, m_dForoVite, m_iUnit)
+        ' HoleSimple takes its sizes in millimetres (inches when imperial): the table's values.
+        dblDSS = m_dblD1 'Diametro foro
+        dblDW = m_dblPCava 'Profondita' cava
+        dblDia = m_dForoVite
         dblDPPG = ConvertToSceneUnit(m_objShapePart.page, m_dblA, m_iUnit)
         dblDPPGB = ConvertToSceneUnit(m_objShapePart.page, m_dblB1, m_iUnit)
         objI.isThrough = False
@@ -1170,7 +1171,7 @@
         objI.Diameter = dblDia
         ' The blind depth runs from the hub surface to the keyway bottom. For example, Dm = 60, D1
         ' = 30 and PCava = 3.3 give 30 − 15 − 3.3 = 11.7. The thread covers the whole depth.
-        objI.Depth = (dblD / 2) - (dblDSS / 2) - dblDW
+        objI.Depth = (m_dblDm / 2) - (dblDSS / 2) - dblDW
         objI.ThreadDepth = objI.Depth
         objI.ThreadPitch = 0.5
         objF = objI.CreateInPart(objParent)

@@ -12,7 +12,7 @@ Public Class HoleCBore
 
     ''' <summary>
     ''' Lengths are in mm, or in the imperial distance unit when m_bIsImperial is set. They are
-    ''' converted to metres for the profile and to inches for the drawing module.
+    ''' converted to page units for the profile and to inches for the drawing module.
     ''' </summary>
     Private m_dblD As Double 'Diametro
     Private m_dblL As Double 'Profondità del foro
@@ -728,8 +728,8 @@ Public Class HoleCBore
         Try
             If Not GetHoleData(shape) Then Exit Sub 'Just exit if the shape is not recognized as one of ours
             If m_bIsThrough Then
-                ' The through height comes back in metres. It is converted metre to cm to mm, or
-                ' to the imperial unit, so 0.025 m becomes 25 mm.
+                ' The through height comes back in page units. It is converted to cm and on to mm,
+                ' or to the imperial unit, matching m_dblL.
                 Dim dblLength As Double = GetThroughHoleHeight(shape)
 
                 Dim UU As New UnitUtils
@@ -1087,7 +1087,7 @@ Public Class HoleCBore
 
         If Not m_bIsImperial Then
 
-            ' Profile values must be in metres. Stored lengths are millimetres, or the imperial
+            ' Profile values are in page units. Stored lengths are millimetres, or the imperial
             ' distance unit when m_bIsImperial is set.
             diam = UU.ConvertUnits(objShape.page, m_dblD, UnitUtils.ICUnit.UN_mm, UnitUtils.ICUnit.UN_m)
             l = UU.ConvertUnits(objShape.page, m_dblL, UnitUtils.ICUnit.UN_mm, UnitUtils.ICUnit.UN_m)
@@ -1127,7 +1127,7 @@ Public Class HoleCBore
             dInitialOffset = (l) * Math.Tan((Math.PI / 180) * m_dblTaperAngle)
         End If
         ' The first index 1 holds the radius and index 2 holds the depth, negative downward, both
-        ' in metres. The second index is the vertex number: 0 is the axis top, 1 and 2 the
+        ' in page units. The second index is the vertex number: 0 is the axis top, 1 and 2 the
         ' counterbore wall, 3 the step into the hole, 4 and 5 the hole wall, 6 the tip on the
         ' axis.
         objVariable.Variable(1, 0).Value = 0

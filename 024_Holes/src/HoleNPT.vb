@@ -719,7 +719,7 @@ Public Class HoleNPT
                     Dim minDiameter As Double
 
                     ' Diameter and pitch follow IsImperial while depths follow UnitLenght, so
-                    ' they may start in different units. All of them end up in thou.
+                    ' they may start in different units. All of them end up in page units.
                     If m_bIsImperial Then
                         width = myUtils.ConvertUnits(shape.page, m_dblD, UnitUtils.ICUnit.icUnitInch, UnitUtils.ICUnit.icUnitThou)
                         minDiameter = myUtils.ConvertUnits(shape.page, m_dblP, UnitUtils.ICUnit.icUnitInch, UnitUtils.ICUnit.icUnitThou)
@@ -737,8 +737,8 @@ Public Class HoleNPT
                     End If
 
                     ' Without a Radius parameter, the start X is half of the diameter minus
-                    ' the pitch, plus the taper offset. Using 840, 71.4, a 500 thou depth and
-                    ' 1.79 degrees gives 384.3 + 15.6 = 399.9. With a Radius parameter, the
+                    ' the pitch, plus the taper offset. On an inch page, 0.84, 0.0714, a 0.5 depth
+                    ' and 1.79 degrees give 0.3843 + 0.0156 = 0.3999. With a Radius parameter, the
                     ' full half-diameter is used and the taper is ignored.
                     If Not bThreadFound Then
                         If Not Me.m_dblTaperAngle = 0 Then
@@ -992,7 +992,7 @@ Public Class HoleNPT
     ''' <summary>
     ''' Writes seven profile points, indices 0 to 6, into one line component. Variable(1, i)
     ''' takes the X value derived from the diameter, and Variable(2, i) the depth, which is
-    ''' negative going into the hole. All lengths are converted to thou first.
+    ''' negative going into the hole. All lengths are converted to page units first.
     ''' </summary>
     Private Sub setProfileDimensions(ByVal objShape As Object)
         Dim objVariable As Object
@@ -1042,12 +1042,12 @@ Public Class HoleNPT
             dMinTmp = myUtils.ConvertUnits(objShape.page, m_dblL, UnitUtils.ICUnit.icUnitMillimeter, UnitUtils.ICUnit.icUnitThou)
             dThreadTmp = myUtils.ConvertUnits(objShape.page, m_dblLF, UnitUtils.ICUnit.icUnitMillimeter, UnitUtils.ICUnit.icUnitThou)
         End If
-        ' Half of the diameter minus one pitch: 840 thou with a 71.4 thou pitch gives 384.3.
+        ' Half of the diameter minus one pitch: on an inch page, 0.84 with a 0.0714 pitch gives 0.3843.
         dblMaxX = (dMaxTmp - dExtrude) / 2
 
         If Not Me.m_dblTaperAngle = 0 Then
-            ' Widening over the full depth. A 500 thou depth and a 1.79 degree taper give 500
-            ' × tan(1.79°) ≈ 15.6, so point 1 sits at 399.9.
+            ' Widening over the full depth. A 0.5 depth and a 1.79 degree taper give 0.5
+            ' × tan(1.79°) ≈ 0.0156, so point 1 sits at 0.3999.
             dblOffset = dMinTmp * Math.Tan(m_dblTaperAngle * (Math.PI / 180))
         End If
 
@@ -1066,9 +1066,9 @@ Public Class HoleNPT
         ' the thread depth and the hole depth convert to the same number.
         If dMinTmp <> dThreadTmp Then
             If Not Me.m_dblTaperAngle = 0 Then
-                ' With the same numbers and a 300 thou thread depth, the offset over the
-                ' remaining 200 thou is 6.25. Point 4 then lands at (384.3 + 6.25) × 0.9995 ≈
-                ' 390.35, at depth -300.
+                ' With the same numbers and a 0.3 thread depth, the offset over the
+                ' remaining 0.2 is 0.00625. Point 4 then lands at (0.3843 + 0.00625) × 0.9995 ≈
+                ' 0.39035, at depth -0.3.
                 dblOffset = (dMinTmp - dThreadTmp) * Math.Tan(m_dblTaperAngle * (Math.PI / 180))
                 plcPoints.Variable(1, 4).Value = (dblMaxX + dblOffset) * 0.9995
                 plcPoints.Variable(2, 4).Value = -dThreadTmp

@@ -457,7 +457,7 @@ Module MultiHoles
         setth.isThrough = True
         ' The depth is the part's bounding size along the hole axis, so the hole always covers the
         ' whole part along that axis.
-        ' (measured in the model's unit, the hole's depth in millimetres or inches)
+        ' (measured in page units, the hole's depth in millimetres or inches)
         setth.Depth = New ICAOCommon.UnitUtils().ConvertUnits(objPart.Page, getValueOfThrough(objPart, cIZDir.X, cIZDir.Y, cIZDir.Z), ICAOCommon.UnitUtils.ICUnit.ICModelUnits, If(iuom = 0, ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICInch))
         setth.ThreadDepth = setth.Depth
 
@@ -593,12 +593,6 @@ Module MultiHoles
         Dim pmatrix As ICAOCommon.ICMatrix4d
         cshape.Shape = shape
         pmatrix = cshape.PositionTransform
-        ' The transform comes in the model's unit (metres); the parent matrix it is composed with
-        ' and the ray's start take page units.
-        Dim dX, dY, dZ As Double
-        Dim cUnits As New ICAOCommon.UnitUtils
-        pmatrix.GetTranslation(dX, dY, dZ)
-        pmatrix.SetTranslation(cUnits.ConvertUnits(shape.page, dX, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage), cUnits.ConvertUnits(shape.page, dY, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage), cUnits.ConvertUnits(shape.page, dZ, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage))
         Return pmatrix
     End Function
     '********************************************
@@ -903,11 +897,6 @@ Module MultiHoles
         End Try
 
         dPosMtrx.GetTranslation(dGx, dGy, dGz)
-        ' The hit lies in the model's unit (metres); the distances it is measured against are in
-        ' page units.
-        dGx = cUnitUtils.ConvertUnits(objPage, dGx, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
-        dGy = cUnitUtils.ConvertUnits(objPage, dGy, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
-        dGz = cUnitUtils.ConvertUnits(objPage, dGz, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
 
     End Sub
 End Module

@@ -832,14 +832,13 @@ Partial Module Utils
             End If
         Next
 
-        ' Parts flagged as CustomSteel get an extra 0.002 (2 mm) on top of the measured distance.
+        ' Parts flagged as CustomSteel get an extra 0.002 in page units on top of the measured
+        ' distance.
         If isAnIronPROCustomSteel(objShape) Then
             distance = distance + 0.002
         End If
 
-        ' The boxes are measured in the model's unit (metres); the callers take the height in page
-        ' units.
-        GetThroughHoleHeight = uUtils.ConvertUnits(objHole.Page, distance, ICAOCommon.UnitUtils.ICUnit.ICModelUnits, ICAOCommon.UnitUtils.ICUnit.ICPage)
+        GetThroughHoleHeight = distance
     End Function
 
     Private Function FindRayPlaneIntersection(ByRef posRay As ICAOCommon.ICVector4d, ByRef vecRay As ICAOCommon.ICVector4d _

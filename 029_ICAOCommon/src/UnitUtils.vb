@@ -2,7 +2,7 @@ Imports interop.ICApiIronCAD
 
 ''' <summary>
 ''' Unit conversion for the suite's shapes. A length is converted between millimetres,
-''' centimetres, metres, inches, feet and thou, the page (scene) units of the document the shapes
+''' centimetres, metres, inches and feet, the page (scene) units of the document the shapes
 ''' are on, and the system units of IronCAD's API (metres); an angle between degrees and radians
 ''' (the system angle unit).
 ''' </summary>
@@ -83,7 +83,6 @@ Public Class UnitUtils
         METER = 3
         DISTANCE_M = 3
         IC_UNIT_METERS = 3
-        UN_m = 3
         eUnitMeters = 3
         eyeMeters = 3
         icMeters = 3
@@ -126,9 +125,6 @@ Public Class UnitUtils
         icFTin16s = 7
         icInches32s = 8
 
-        ' thou (a thousandth of an inch)
-        icUnitThou = 9
-
         ' the page (scene, model, document) units of the document
         UNIT_PAGEUNITS = 10
         eICUnit_PAGEUNITS = 10
@@ -147,6 +143,11 @@ Public Class UnitUtils
         ' 017's scene helpers (ConvertToSceneUnit, ConvertMMtoScene, PageUnitsToCent, ...)
         ic_Meter = 10
         Length = 10
+        ' 024's hole profiles and heights: HoleCBore (UN_m), HoleNPT (icUnitThou), and MultiHoles'
+        ' IZ hit points turned into hole positions (DISTANCE_M to ANGLE_DEGREES)
+        UN_m = 10
+        icUnitThou = 10
+        ANGLE_DEGREES = 10
 
         ' IronCAD's system length unit (metres), the unit of its API
         UNIT_SYSTEM_LENGTH_UNITS = 11
@@ -165,7 +166,6 @@ Public Class UnitUtils
         UnitMeasure = 11
 
         ' angles
-        ANGLE_DEGREES = 12
         UNIT_DEGREES = 12
         icDegrees = 12
         UNIT_SYSTEM_ANGLE_UNITS = 13
@@ -234,7 +234,7 @@ Public Class UnitUtils
     End Function
 
     Private Shared Function IsAngle(ByVal eUnit As ICUnit) As Boolean
-        Return eUnit = ICUnit.ANGLE_DEGREES OrElse eUnit = ICUnit.UNIT_SYSTEM_ANGLE_UNITS
+        Return eUnit = ICUnit.icDegrees OrElse eUnit = ICUnit.UNIT_SYSTEM_ANGLE_UNITS
     End Function
 
     ''' <summary>Size of one unit in metres (lengths) or radians (angles).</summary>
@@ -246,8 +246,7 @@ Public Class UnitUtils
             Case ICUnit.Inch, ICUnit.icFTin16s, ICUnit.icInches32s : Return 0.0254
             Case ICUnit.Feet : Return 0.3048
             Case YARDS : Return 0.9144
-            Case ICUnit.icUnitThou : Return 0.0000254
-            Case ICUnit.ANGLE_DEGREES : Return Math.PI / 180.0
+            Case ICUnit.icDegrees : Return Math.PI / 180.0
             Case ICUnit.UNIT_SYSTEM_ANGLE_UNITS : Return 1.0
             Case Else : Return 0.001
         End Select
