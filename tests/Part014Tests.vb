@@ -17,10 +17,10 @@ Public Class Part014Tests
         Return strFile
     End Function
 
-    Private Shared Function OpenScene(ByVal cApp As HostApp) As HostDoc
+    Private Shared Function OpenScene(ByVal cApp As HostApp, Optional ByVal strConnectors As String = "") As HostDoc
         Return cApp.OpenDoc(MakeFile("Base.ics", "<scene name=""Base"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
             "<element id=""2"" kind=""part"" name=""Plate""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
-            "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element></element></scene>"))
+            "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" />" & strConnectors & "</element></element></scene>"))
     End Function
 
     ''' <summary>Runs the action with the library folder (MelneToDir) at a folder Valves of two models; gives it Valve's path.</summary>
@@ -99,6 +99,26 @@ Public Class Part014Tests
                             Assert.Equal("Valve", objShape.Name)
                             Assert.Equal(strFile, NameVariable(objShape))
                             Assert.Equal(0.01, CType(objShape, HostShape).PositionMatrix(14), 6)
+                        Finally
+                            CloseDialogs()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnInsertedModelSnapsOntoTheConnectorNearestTheDrop()
+        Dim cApp As New HostApp(True)
+        Dim cDoc As HostDoc = OpenScene(cApp, "<connector id=""1"" name=""Pin_M"" matrix=""1,0,0,0,0,1,0,0,0,0,1,0,0.02,0,0.01,1"" />" &
+                                              "<connector id=""2"" name=""Pin_M"" matrix=""1,0,0,0,0,1,0,0,0,0,1,0,0.18,0,0.01,1"" />")
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.02, 0, 0.01})
+        Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
+        WithLibrary(Sub(strFile)
+                        File.WriteAllText(strFile, "<scene name=""Valve"" units=""mm""><element id=""1"" kind=""part"" name=""Valve""><connector id=""1"" name=""Pin_F"" /></element></scene>")
+                        Try
+                            cInsert.ShowInsertDialog(objHook)
+                            PickValve().btnOk.PerformClick()
+
+                            Assert.Equal(0.02, CType(cDoc.FindById(cInsert.IZElement.Id), HostShape).PositionMatrix(12), 6)
                         Finally
                             CloseDialogs()
                         End Try

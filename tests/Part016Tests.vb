@@ -98,7 +98,7 @@ Public Class Part016Tests
 
         Assert.Same(cRing, Rings(cDoc).Single())
         Assert.Equal("20x40x7", Prop(cRing, "Measure"))
-        Assert.Equal(0.04, New AnelliTenuta.AnTenuta(cRing).RingDiameter, 6)
+        Assert.Equal(40, New AnelliTenuta.AnTenuta(cRing).RingDiameter, 6)
         ' The ring keeps its automatic part number and name (its own mode, restored by the edit).
         Assert.Equal("AT20x40x7", cRing.BOMPartNumber)
         Assert.Equal("Seal DIN 3760 A 20x40x7", cRing.Name)

@@ -56,12 +56,12 @@ Friend Module HoleUtils
 
 		Dim dblXYZ(0 To 3) As Double			'Temporary location holder for coordinates.
 		dblXYZ(0) = dblOriginX : dblXYZ(1) = dblOriginY : dblXYZ(2) = dblOriginZ
-		' The point is seeded from the array, then set to the origin in the API's unit (metres),
-		' the unit the ray test takes.
+		' The point is seeded from the page-unit array, then set to the origin in the API's unit
+		' (metres), the unit the ray test takes.
 		cIZMathPointCenterOfHead = cIZMathUtility.CreateMathPoint(dblXYZ)
-		cIZMathPointCenterOfHead.X = dblOriginX
-		cIZMathPointCenterOfHead.Y = dblOriginY
-		cIZMathPointCenterOfHead.Z = dblOriginZ
+		cIZMathPointCenterOfHead.X = ConvertFromPageUnitToUnit(objShapeGallelin.page, dblOriginX, ICAOCommon.UnitUtils.ICUnit.icLengthMM)
+		cIZMathPointCenterOfHead.Y = ConvertFromPageUnitToUnit(objShapeGallelin.page, dblOriginY, ICAOCommon.UnitUtils.ICUnit.icLengthMM)
+		cIZMathPointCenterOfHead.Z = ConvertFromPageUnitToUnit(objShapeGallelin.page, dblOriginZ, ICAOCommon.UnitUtils.ICUnit.icLengthMM)
 
 		' Reuses the coordinate array only to create the vector; its components are replaced
 		' next.
@@ -200,10 +200,11 @@ Friend Module HoleUtils
 		Mtx33(2, 2) = mtx(10)
 		Mtx33(2, 3) = mtx(11)
 
-		' The translation stays in the API's unit (metres), as GetTransformToGlobal gives it.
-		Mtx33(3, 0) = mtx(12)
-		Mtx33(3, 1) = mtx(13)
-		Mtx33(3, 2) = mtx(14)
+		' Only the translation row is converted, from the API's unit (metres, as
+		' GetTransformToGlobal gives it) to page units; the rotation entries are copied unchanged.
+		Mtx33(3, 0) = cUnit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.icLengthMM, ICAOCommon.UnitUtils.ICUnit.icLengthInches)
+		Mtx33(3, 1) = cUnit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.icLengthMM, ICAOCommon.UnitUtils.ICUnit.icLengthInches)
+		Mtx33(3, 2) = cUnit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.icLengthMM, ICAOCommon.UnitUtils.ICUnit.icLengthInches)
 		Mtx33(3, 3) = mtx(15)
 
 		' Ge the matlib friendly 4x4 matrix into an object (matlib) 

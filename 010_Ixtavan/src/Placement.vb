@@ -217,8 +217,8 @@ Public Class Placement
 
     ''' <summary>
     ''' Builds an ICMatrix4d from 16 values in row order. Elements 0 to 11 and 15 are copied
-    ''' unchanged. Elements 12 to 14 are converted from mm to model units; with inch model units,
-    ''' 25.4 becomes 1.0.
+    ''' unchanged. Elements 12 to 14 are converted from system units (metres) to model (page)
+    ''' units; with inch model units, 0.0254 becomes 1.0.
     ''' </summary>
     Private Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICAOCommon.ICMatrix4d
         ' this will take a Matrix from a PartProperty
@@ -231,8 +231,8 @@ Public Class Placement
         UnitUtils.Page = objPage
 
         ' The first 12 values are correct
-        ' The translation values are in mm and not in local Unit, so they need to be 
-        ' converted to model units.
+        ' The translation values are in system units (metres) and not in local Unit, so they
+        ' need to be converted to model units.
         dContents(0, 0) = mtx(0)
         dContents(0, 1) = mtx(1)
         dContents(0, 2) = mtx(2)
@@ -250,9 +250,9 @@ Public Class Placement
 
 
         ' The translation sits in the last row, dContents(3, 0 to 2), not in the last column.
-        dContents(3, 0) = UnitUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
-        dContents(3, 1) = UnitUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
-        dContents(3, 2) = UnitUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
+        dContents(3, 0) = UnitUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.icSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
+        dContents(3, 1) = UnitUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.icSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
+        dContents(3, 2) = UnitUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.icSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
 
         dContents(3, 3) = mtx(15)
 
@@ -438,9 +438,9 @@ Public Class Placement
                 vPntInWordCoord.Z = cPntCenter.Z
 
 
-                ptClose.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.X, ICAOCommon.UnitUtils.ICUnit.ICMM)
-                ptClose.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Y, ICAOCommon.UnitUtils.ICUnit.ICMM)
-                ptClose.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Z, ICAOCommon.UnitUtils.ICUnit.ICMM)
+                ptClose.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.X, ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
+                ptClose.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Y, ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
+                ptClose.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Z, ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
 
                 body.FindClosestToPoint(ptClose, dist, ptOnEdge, entype, id, vectNormal)
                 Debug.Print(ptOnEdge.X * 1000 & "   " & ptOnEdge.Y * 1000 & "   " & ptOnEdge.Z * 1000 & "   Dist: " & dist * 1000)
@@ -471,14 +471,14 @@ Public Class Placement
                 vPntInWordCoord.Z = cPntCenter.Z
 
 
-                ptClose.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.X, ICAOCommon.UnitUtils.ICUnit.ICMM)
-                ptClose.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Y, ICAOCommon.UnitUtils.ICUnit.ICMM)
-                ptClose.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Z, ICAOCommon.UnitUtils.ICUnit.ICMM)
+                ptClose.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.X, ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
+                ptClose.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Y, ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
+                ptClose.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, vPntInWordCoord.Z, ICAOCommon.UnitUtils.ICUnit.icSystemUnit)
                 body.FindClosestToPoint(ptClose, dist, ptOnEdge, entype, id, vectNormal)
                 Debug.Print(ptOnEdge.X * 1000 & "   " & ptOnEdge.Y * 1000 & "   " & ptOnEdge.Z * 1000 & "   Dist: " & dist * 1000)
-                ' dist is converted from mm to model units so it can be compared with
-                ' m_dEdgeDiameter.
-                dist = Utils.ConvertUnit(m_objPartOverDrop.page, dist, ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
+                ' dist is converted from system units (metres) to model units so it can be
+                ' compared with m_dEdgeDiameter.
+                dist = Utils.ConvertUnit(m_objPartOverDrop.page, dist, ICAOCommon.UnitUtils.ICUnit.icSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
                 dist = Math.Round(dist, 6)
                 If entype = interop.ICApiIronCAD.eZEntityType.Z_ENTITY_FACE Then
                     Dim fc As interop.ICApiIronCAD.IZBodyFace = body

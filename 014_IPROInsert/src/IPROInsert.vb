@@ -1010,8 +1010,8 @@ Public Class IPROInsert
     End Function
     ''' <summary>
     ''' mtx holds 16 values in row order. The rotation part is copied as is, and only the
-    ''' translation row (entries 12 to 14) is converted from inches to page units; for example, 1
-    ''' inch becomes 25.4 on a millimetre page.
+    ''' translation row (entries 12 to 14) is converted from system units (metres) to page units;
+    ''' for example, 0.0254 becomes 25.4 on a millimetre page.
     ''' </summary>
     Private Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICMatrix4d
 
@@ -1145,8 +1145,8 @@ Public Class IPROInsert
                     cIZMtxConnector.GetTranslation(dPosX, dPosY, dPosZ)
                     Dim cICUnit As New UnitUtils
                     cICUnit.Page = m_objPage
-                    ' The translation is read in inches and converted so it compares with the drop
-                    ' coordinates.
+                    ' The translation is read in system units (metres) and converted so it compares
+                    ' with the drop coordinates.
                     dPosX = cICUnit.ConvertUnits(Nothing, dPosX, UnitUtils.ICUnit.kInches, UnitUtils.ICUnit.kPageUnits)
                     dPosY = cICUnit.ConvertUnits(Nothing, dPosY, UnitUtils.ICUnit.kInches, UnitUtils.ICUnit.kPageUnits)
                     dPosZ = cICUnit.ConvertUnits(Nothing, dPosZ, UnitUtils.ICUnit.kInches, UnitUtils.ICUnit.kPageUnits)

@@ -111,7 +111,7 @@ Public Class Placement
             Next
         Next
         For j As Integer = 0 To 2
-            dContents(3, j) = cUnitUtils.ConvertUnits(Nothing, mtx(12 + j), ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
+            dContents(3, j) = cUnitUtils.ConvertUnits(m_objPage, mtx(12 + j), ICAOCommon.UnitUtils.ICUnit.icSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICModelUnits)
         Next
         MatrixTemp.SetMatrix(dContents)
         Return MatrixTemp

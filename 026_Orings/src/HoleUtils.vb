@@ -76,9 +76,9 @@ Module HoleUtils
 
         'Convert the units to global
 
-        mathPt.X = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posX, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
-        mathPt.Y = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posY, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
-        mathPt.Z = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posZ, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        mathPt.X = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posX, ICAOCommon.UnitUtils.ICUnit.icDistanceMM)
+        mathPt.Y = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posY, ICAOCommon.UnitUtils.ICUnit.icDistanceMM)
+        mathPt.Z = Utils.ConvertFromPageUnitToUnit(objShapeSeeger.page, posZ, ICAOCommon.UnitUtils.ICUnit.icDistanceMM)
 
         '==== Create the vector using ID vector direction
 

@@ -52,8 +52,6 @@ Public Class UnitUtils
         eyeMillimeters = 1
         ic_mm = 1
         ic_MMMillimeters = 1
-        icDistanceMM = 1
-        icLengthMM = 1
         icMetricMillimeters = 1
         icMillimeters = 1
         icMillimeter = 1
@@ -105,11 +103,9 @@ Public Class UnitUtils
         ic_inches = 4
         ic_INCHInches = 4
         icInch = 4
-        icLengthInches = 4
         icUnitInch = 4
         iINCHES = 4
         IUnInches = 4
-        kInches = 4
         imperialDistanceUnit = 4
         icDistanceUnit2 = 4
         eICData_THOU = 4
@@ -144,6 +140,10 @@ Public Class UnitUtils
         DefaultUnit = 10
         ICModelUnits = 10
         icModelUnitsNoScale = 10
+        ' 010 HoleUtils: the target of its groove search's matrix translation
+        icLengthInches = 10
+        ' 010 Seeger: the 9 and 170 mm limits of the ring builders, compared with page-unit diameters
+        eInternalUnit = 10
         ' 017's scene helpers (ConvertToSceneUnit, ConvertMMtoScene, PageUnitsToCent, ...)
         ic_Meter = 10
         Length = 10
@@ -153,12 +153,16 @@ Public Class UnitUtils
         UNIT_IRONCADSCENEUNITS = 11
         ICUnitSystemUnit = 11
         icSystemUnit = 11
+        ' 010 HoleUtils and 026 HoleUtils: the groove search's ray point (and 010's matrix)
+        icLengthMM = 11
+        icDistanceMM = 11
+        ' 014 IPROInsert: GetFastenerParent's and the connectors' translations
+        kInches = 11
         icSystemSetting = 11
         icUnitSystemMillimeter = 11
         IC_INTERNAL_UNITS = 11
         ICInternal = 11
         icInternalUnit = 11
-        eInternalUnit = 11
         IUnSysUnits = 11
         iUnited = 11
         UNIT = 11
