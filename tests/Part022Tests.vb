@@ -235,15 +235,16 @@ Public Class Part022Tests
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
         dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
         dlg.ComboRackM.SelectedItem = "2"
-        dlg.txtRackLength.Text = "100"
+        ' A new rack keeps the length typed (not the 100 it gets with none).
+        dlg.txtRackLength.Text = "150"
         dlg.btnOk.PerformClick()
 
         Dim cRack As HostShape = Named(cDoc, "RK-M2")
         Assert.Equal("Straight tooth rack, 20 deg pressure angle", cRack.BOMDescription)
         Assert.Equal("18", Prop(cRack, "Pitch height"))
-        Assert.Equal("100", Prop(cRack, "Length"))
+        Assert.Equal("150", Prop(cRack, "Length"))
         Assert.Equal("20", Prop(cRack, "Thickness"))
-        Assert.Equal(0.1, cRack.Children.Single(Function(s) s.Name = "SpurGear Rack").Size(0), 6)
+        Assert.Equal(0.15, cRack.Children.Single(Function(s) s.Name = "SpurGear Rack").Size(0), 6)
     End Sub
 
     <Fact>

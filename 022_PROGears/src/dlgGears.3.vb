@@ -421,9 +421,9 @@ Partial Public Class dlgGears
     End Sub
 
     Private Sub txtRackLength_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtRackLength.TextChanged
-        ' A length of 0 or less in m_cRack puts "100" in the box. Assigning text equal to the
-        ' current text raises no TextChanged, so this re-enters at most once.
-        If m_cRack.Lunghezza <= 0.0 Then
+        ' A length of 0 or less in m_cRack (until Apply) and in the box puts "100" in the box.
+        ' Assigning text equal to the current text raises no TextChanged: this re-enters at most once.
+        If m_cRack.Lunghezza <= 0.0 And Val(txtRackLength.Text.Replace(",", ".")) <= 0.0 Then
             txtRackLength.Text = "100"
         End If
         dialogRackUpdate()
