@@ -12,20 +12,21 @@ Imports Xunit
 ''' </summary>
 Public Class Part023Tests
 
-    ''' <summary>A shaft of diameter 20 and length 80 (scene in mm, file in metres) holding its cylinder; its edge at z = 50.</summary>
-    Private Shared Function OpenScene() As HostDoc
+    ''' <summary>A shaft: a cylinder of diameter 20, 30 long, on a collar of diameter 30, 50 high (scene in mm, file in metres); its shoulder edge at z = 50.</summary>
+    Private Const SHAFT As String = "<element id=""2"" kind=""part"" name=""Shaft"">" &
+        "<edge id=""21"" name=""Shoulder"" geometry=""circle"" point=""0,0,0.05"" normal=""0,0,1"" radius=""0.01"" />" &
+        "<face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.05"" normal=""0,0,1"" />" &
+        "<element id=""4"" kind=""shape"" type=""23"" name=""Collar""><component type=""sizebox""><var id=""length"" value=""0.03"" /><var id=""width"" value=""0.03"" /><var id=""height"" value=""0.05"" /></component></element>" &
+        "<element id=""3"" kind=""shape"" type=""23"" name=""Cylinder""><component type=""position""><var id=""z"" value=""0.05"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.03"" /></component></element></element>"
+
+    Private Shared Function OpenScene(Optional ByVal strPart As String = SHAFT) As HostDoc
         Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
             k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
         End Using
         Registry.CurrentUser.DeleteSubKeyTree("Software\\VB and VBA Program Settings\\IronPROXT-Groove", False)
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p023-" & Guid.NewGuid().ToString("N") & ".ics")
-        File.WriteAllText(strFile, "<scene name=""Grooves"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
-            "<element id=""2"" kind=""part"" name=""Shaft"">" &
-            "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component>" &
-            "<edge id=""21"" name=""Shoulder"" geometry=""circle"" point=""0,0,0.05"" normal=""0,0,1"" radius=""0.01"" />" &
-            "<face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.05"" normal=""0,0,1"" />" &
-            "<element id=""3"" kind=""shape"" name=""Cylinder""><component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component></element>" &
-            "</element></element></scene>")
+        File.WriteAllText(strFile, "<scene name=""Grooves"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" & strPart & "</element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Return cDoc
@@ -38,8 +39,8 @@ Public Class Part023Tests
         cGroove.OnDropLicensed(objHook)
     End Sub
 
-    Private Shared Function OpenDialog(ByVal cDoc As HostDoc) As LanteVo.dlgGroove
-        DropBehindLicence(HostHook.Drop(cDoc, "Shaft", edge:="Shoulder"))
+    Private Shared Function OpenDialog(ByVal cDoc As HostDoc, Optional ByVal strPart As String = "Shaft", Optional ByVal strEdge As String = "Shoulder") As LanteVo.dlgGroove
+        DropBehindLicence(HostHook.Drop(cDoc, strPart, edge:=strEdge))
         Return Application.OpenForms.OfType(Of LanteVo.dlgGroove)().Single()
     End Function
 
@@ -49,6 +50,12 @@ Public Class Part023Tests
 
     Private Shared Function Data(ByVal cShape As HostShape, ByVal iKind As Integer, ByVal iSlot As Integer) As Object
         Return cShape.Component(34).FindVariable(iKind, iSlot).Value
+    End Function
+
+    ''' <summary>The radii the groove's cut profile runs between (metres).</summary>
+    Private Shared Function ProfileRadii(ByVal cShape As HostShape) As Double()
+        Dim x = cShape.Comps.Where(Function(c) c.HasProfile).SelectMany(Function(c) c.Profile.Comps).SelectMany(Function(c) c.Curves).Where(Function(c) c.Kind <> "fillet").Select(Function(c) c.Args(0)).ToList()
+        Return {Math.Round(x.Min(), 6), Math.Round(x.Max(), 6)}
     End Function
 
     <Fact>
@@ -70,6 +77,9 @@ Public Class Part023Tests
             ' The model in metres: at the shoulder 50 mm up, as wide as b 2.5 mm.
             Assert.Equal(0.05, cGroove.PositionMatrix(14), 9)
             Assert.Equal(0.0025, cGroove.Size(2), 9)
+            ' On a shaft: outer, a ring cut t 0.3 deep under radius 10.
+            Assert.Equal(0, CInt(Data(cGroove, 1, 5)))
+            Assert.Equal({0.0097, 0.016}, ProfileRadii(cGroove))
         Finally
             dlg.Close()
         End Try
@@ -169,6 +179,49 @@ Public Class Part023Tests
             Assert.Same(cGroove, Assert.Single(Grooves(cDoc)))
             Assert.StartsWith("Groove DIN 509 F 0.1x45", cGroove.Name)
             Assert.Equal(0.1, CDbl(Data(cGroove, 1, 16)))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ADin76GrooveOnAStudIsOuterAndCutsTheTablesDepth()
+        ' A stud of diameter 10 on a body of diameter 16; its shoulder edge at z = 20.
+        Dim cDoc As HostDoc = OpenScene("<element id=""2"" kind=""part"" name=""Stud"">" &
+            "<edge id=""21"" name=""Shoulder"" geometry=""circle"" point=""0,0,0.02"" normal=""0,0,1"" radius=""0.005"" />" &
+            "<element id=""3"" kind=""shape"" type=""23"" name=""Body""><component type=""sizebox""><var id=""length"" value=""0.016"" /><var id=""width"" value=""0.016"" /><var id=""height"" value=""0.02"" /></component></element>" &
+            "<element id=""4"" kind=""shape"" type=""23"" name=""Thread""><component type=""position""><var id=""z"" value=""0.02"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.01"" /><var id=""width"" value=""0.01"" /><var id=""height"" value=""0.025"" /></component></element></element>")
+        Dim dlg = OpenDialog(cDoc, "Stud")
+        Try
+            dlg.ComboNormative.Text = "DIN 76"
+            dlg.btnApply.PerformClick()
+
+            ' The outer row 10-12: b 5.2, t 2.3 across the diameter, so the ring is cut from radius 3.85.
+            Dim cGroove As HostShape = Assert.Single(Grooves(cDoc))
+            Assert.Equal(0, CInt(Data(cGroove, 1, 5)))
+            Assert.Equal(5.2, CDbl(Data(cGroove, 1, 13)))
+            Assert.Equal({0.00385, 0.011}, ProfileRadii(cGroove))
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AGrooveInABoreIsInner()
+        ' A plate 10 thick with a bore of diameter 20 through it; the bore's edge on the top face.
+        Dim cDoc As HostDoc = OpenScene("<element id=""2"" kind=""part"" name=""Plate"">" &
+            "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+            "<edge id=""21"" name=""Bore"" geometry=""circle"" point=""0,0,0.01"" normal=""0,0,1"" radius=""0.01"" faces=""23"" />" &
+            "<face id=""23"" name=""BoreWall"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /></element>")
+        Dim dlg = OpenDialog(cDoc, "Plate", "Bore")
+        Try
+            dlg.btnApply.PerformClick()
+
+            ' The inner profile runs from the axis out past the bore by t 0.3.
+            Dim cGroove As HostShape = Assert.Single(Grooves(cDoc))
+            Assert.NotEqual(0, CInt(Data(cGroove, 1, 5)))
+            Assert.Equal({0.0, 0.0103}, ProfileRadii(cGroove))
         Finally
             dlg.Close()
         End Try

@@ -1,5 +1,6 @@
 ' Part of the IronCAD stand-in (see Program.vb): plain geometry. Elements are their boxes (sizebox
-' through the global transform): a ray hits a box, two parts interfere when their boxes overlap.
+' through the global transform): a ray hits a box, two parts interfere when their boxes overlap
+' and, where a body is round (a cylinder, a ring, a bore), when a point lies inside both.
 Public Module Geometry
 
     ''' <summary>One ray hit: the element, the point where the ray enters or leaves its box, the box face's normal.</summary>
@@ -59,15 +60,92 @@ Public Module Geometry
         Return hits.OrderBy(Function(h) h.Distance).ToList()
     End Function
 
-    ''' <summary>True when the two boxes overlap with a positive volume.</summary>
+    ''' <summary>
+    ''' True when the two bodies share a volume: their boxes overlap, each box without the other
+    ''' (a probe added under the part it probes is not tested against itself), and where a body is
+    ''' round, a point of the overlap lies inside both.
+    ''' </summary>
     Public Function Interfere(a As HostShape, b As HostShape) As Boolean
         If a Is Nothing OrElse b Is Nothing OrElse a Is b Then Return False
-        Dim ba() As Double = a.BoundingBox(), bb() As Double = b.BoundingBox()
+        Dim ba() As Double = a.BoundingBox(True, b), bb() As Double = b.BoundingBox(True, a)
         If ba Is Nothing OrElse bb Is Nothing Then Return False
+        Dim o(5) As Double
         For k As Integer = 0 To 2
-            If Math.Min(ba(k + 3), bb(k + 3)) - Math.Max(ba(k), bb(k)) <= 1.0E-12 Then Return False
+            o(k) = Math.Max(ba(k), bb(k)) : o(k + 3) = Math.Min(ba(k + 3), bb(k + 3))
+            If o(k + 3) - o(k) <= 1.0E-12 Then Return False
         Next
-        Return True
+        Dim pa As List(Of Solid) = Solids(a, b), pb As List(Of Solid) = Solids(b, a)
+        If Not pa.Concat(pb).Any(Function(p) p.Circles.Count > 0) Then Return True
+        ' Some 100000 points across the overlap, in cells about as deep as wide.
+        Dim s As Double = Math.Pow((o(3) - o(0)) * (o(4) - o(1)) * (o(5) - o(2)) / 100000.0, 1 / 3)
+        Dim n() As Integer = {0, 1, 2}.Select(Function(k) CInt(Math.Max(1, Math.Min(400, Math.Ceiling((o(k + 3) - o(k)) / s))))).ToArray()
+        For i As Integer = 0 To n(0) - 1
+            For j As Integer = 0 To n(1) - 1
+                For k As Integer = 0 To n(2) - 1
+                    Dim g() As Double = {o(0) + (i + 0.5) * (o(3) - o(0)) / n(0), o(1) + (j + 0.5) * (o(4) - o(1)) / n(1), o(2) + (k + 0.5) * (o(5) - o(2)) / n(2)}
+                    If pa.Any(Function(p) p.Holds(g)) AndAlso pb.Any(Function(p) p.Holds(g)) Then Return True
+                Next
+            Next
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' A solid of a body: a sizebox in its element's coordinates, round where the element is a
+    ''' cylinder shape or its profile is all circles (a ring of two), or where a cylindrical face
+    ''' along its Z axis spans the box; a narrower cylindrical face is a bore through it.
+    ''' </summary>
+    Private Class Solid
+        Public ToLocal As Double(), Size As Double(), Round As Boolean
+        ''' <summary>The circles (x, y, r): a point within an odd number of them is in a round solid, within an even number in a box.</summary>
+        Public Circles As New List(Of Double())
+
+        Public Sub New(e As HostShape)
+            ToLocal = MathUtil.Invert(e.GlobalMatrix)
+            Size = e.Size
+            Dim curves = e.Comps.Where(Function(c) c.HasProfile).SelectMany(Function(c) c.Profile.Comps).SelectMany(Function(c) c.Curves).ToList()
+            If e.ShapeType = IronCADCOMInterop.EyeShapeTypes.EyeCylinderShape Then
+                Circles.Add({0, 0, Size(0) / 2})
+            ElseIf curves.All(Function(c) c.Kind = "circle" OrElse c.Kind = "start") Then
+                Circles.AddRange(curves.Where(Function(c) c.Kind = "circle").Select(Function(c) c.Args))
+            End If
+            Round = Circles.Count > 0
+            For Each f In e.Faces.Where(Function(x) x.Geometry = "cylinder" AndAlso Math.Abs(x.Normal(2)) > 0.999)
+                Dim bSpans As Boolean = 2 * f.Radius >= Math.Min(Size(0), Size(1)) - 1.0E-9
+                If Not (bSpans AndAlso Round) Then Circles.Add({f.Point(0), f.Point(1), f.Radius})
+                Round = Round OrElse bSpans
+            Next
+        End Sub
+
+        ''' <summary>Whether the global point lies inside, clear of the surface.</summary>
+        Public Function Holds(g() As Double) As Boolean
+            Const e As Double = 0.000000001
+            Dim q() As Double = MathUtil.TransformPoint(ToLocal, g)
+            If Math.Abs(q(0)) > Size(0) / 2 - e OrElse Math.Abs(q(1)) > Size(1) / 2 - e Then Return False
+            If q(2) < Math.Min(0, Size(2)) + e OrElse q(2) > Math.Max(0, Size(2)) - e Then Return False
+            Dim iIn As Integer = If(Round, 0, 1)
+            For Each c In Circles
+                Dim d As Double = Math.Sqrt((q(0) - c(0)) ^ 2 + (q(1) - c(1)) ^ 2)
+                If Math.Abs(d - c(2)) < e Then Return False
+                If d < c(2) Then iIn += 1
+            Next
+            Return iIn Mod 2 = 1
+        End Function
+    End Class
+
+    ''' <summary>The solids of a body, leftOut's not: its sizebox, or without one those of the elements under it (as a ray meets it).</summary>
+    Private Function Solids(e As HostShape, leftOut As HostShape) As List(Of Solid)
+        Dim l As New List(Of Solid)
+        If e Is leftOut OrElse e.Suppressed Then Return l
+        Dim sz() As Double = e.Size
+        If sz(0) > 0 OrElse sz(1) > 0 OrElse sz(2) > 0 Then
+            l.Add(New Solid(e))
+        Else
+            For Each c In e.Children
+                l.AddRange(Solids(c, leftOut))
+            Next
+        End If
+        Return l
     End Function
 
 End Module

@@ -230,9 +230,9 @@ Partial Public Class HostShape
     ''' <summary>
     ''' The box in global coordinates (min x,y,z, max x,y,z): the sizebox, centred on the anchor in
     ''' length and width and rising from it in height, through the global transform; an element
-    ''' without a sizebox takes the box around its children. Nothing when there is none.
+    ''' without a sizebox takes the box around its children (leftOut not). Nothing when there is none.
     ''' </summary>
-    Public Function BoundingBox(Optional withChildren As Boolean = True) As Double()
+    Public Function BoundingBox(Optional withChildren As Boolean = True, Optional leftOut As HostShape = Nothing) As Double()
         Dim sz() As Double = Size
         Dim box() As Double = Nothing
         If sz(0) > 0 OrElse sz(1) > 0 OrElse sz(2) > 0 Then
@@ -250,8 +250,8 @@ Partial Public Class HostShape
             Next
         End If
         For Each c In Children
-            If c.Suppressed OrElse Not withChildren Then Continue For
-            Dim cb() As Double = c.BoundingBox()
+            If c.Suppressed OrElse Not withChildren OrElse c Is leftOut Then Continue For
+            Dim cb() As Double = c.BoundingBox(True, leftOut)
             If cb Is Nothing Then Continue For
             If box Is Nothing Then
                 box = cb
