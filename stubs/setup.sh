@@ -5,7 +5,8 @@
 ROOT=$(cd "$(dirname "$0")/.." && pwd)
 csharp -e "
 var suite = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@\"Software\\Prirevo\\IronPROXT\");
-suite.SetValue(\"ApplDir\", @\"$ROOT/\");
+// ApplDir ends with a backslash, as the installer writes it (see its machine-wide values below).
+suite.SetValue(\"ApplDir\", @\"$ROOT\\\");
 suite.SetValue(\"PrefsDir\", @\"$ROOT/Prefs\");
 suite.SetValue(\"TemplateDir\", @\"$ROOT/Templates\");
 suite.SetValue(\"NumberingDir\", @\"$ROOT/Prefs/Numbering\");
@@ -59,3 +60,6 @@ ln -sfn ../../bin "$ROOT/stubs/IronCAD/Bin"
 ln -sfn bin "$ROOT/Bin"
 # Windows Paint, which the image manager (007) starts: a stand-in that keeps the picture in ~/Paint.
 ln -sfn "$ROOT/stubs/MSPaint" /usr/local/bin/MSPaint
+# The desktop's opener, which opens 031's attachments: where the machine has none (Debian's
+# xdg-utils), a stand-in that records the file in ~/Opened.log.
+[ -x /usr/bin/xdg-open ] || ln -sfn "$ROOT/stubs/xdg-open" /usr/local/bin/xdg-open

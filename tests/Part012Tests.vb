@@ -136,11 +136,14 @@ Public Class Part012Tests
     ' ---- the start ------------------------------------------------------------------------------
 
     <Fact>
-    Public Sub StartCopiesTheInstallersValuesAndTheShippedDataAndRegistersTheThreads()
+    Public Sub StartCopiesTheInstallersValuesAndEveryShippedFolderAndRegistersTheThreads()
         Dim matDir As String = Path.Combine(m_temp, "Materials") & "/"
         SetValue(Registry.LocalMachine, "Software\Prirevo\IronPROXT", "MaterialDir", matDir)
-        SetValue(Registry.CurrentUser, "Software\Prirevo\IronPROXT", "MaterialDir", Nothing)
-        SetValue(Registry.CurrentUser, "Software\Prirevo\IronPROXT", "NameVersion", Nothing)
+        SetValue(Registry.LocalMachine, "Software\Prirevo\IronPROXT", "MelneToDir", m_temp & "/Library/")
+        SetValue(Registry.LocalMachine, "Software\Prirevo\IronPROXT", "NormeDir", m_temp & "/")
+        For Each name In {"MaterialDir", "MelneToDir", "NormeDir", "NameVersion"}
+            SetValue(Registry.CurrentUser, "Software\Prirevo\IronPROXT", name, Nothing)
+        Next
 
         Dim app As New HostApp(True)
         app.NewDoc()
@@ -149,6 +152,8 @@ Public Class Part012Tests
         Assert.Equal(matDir, Read(Registry.CurrentUser, "Software\Prirevo\IronPROXT", "MaterialDir"))
         Assert.Equal("XT", Read(Registry.CurrentUser, "Software\Prirevo\IronPROXT", "NameVersion"))
         Assert.True(File.Exists(matDir & "Materials.dat"))
+        Assert.True(File.Exists(m_temp & "/Library/Profiles/HEA.dat"))
+        Assert.True(File.Exists(m_temp & "/Norme/UNI/Bolts.ini"))
         Dim thread As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\\IronCAD\\IronCAD 19.0\\Tool Settings\\Cosmetic Threads\\{32DEF6D4-00BA-11D5-85CD-00E08110F9CF}")
         Assert.Equal("IronPRO_Bolt", thread.GetValue("Description"))
         app.ClickCommand("Purge2DStyles")
@@ -350,6 +355,20 @@ Public Class Part012Tests
     End Sub
 
     <Fact>
+    Public Sub ReplaceKeepsALinkedElementLinked()
+        Dim linked As String = TempFile("Nut.ics", "<scene name=""Nut"" units=""mm""><element id=""1"" kind=""part"" name=""Nut"" /></scene>")
+        Dim other As String = TempFile("Nut2.ics", "<scene name=""Nut2"" units=""mm""><element id=""1"" kind=""part"" name=""Nut2"" /></scene>")
+        m_doc.Root.AddFromFile(linked, True)
+        SelectOnly("Nut")
+        ClickWithDialog(Of dlgToolFile)("IPROReplaceElms", Sub(d)
+                                                               d.txtPath.Text = other
+                                                               d.btnOK.PerformClick()
+                                                           End Sub)
+        Assert.Equal(other, Shape("Nut2").ExternalFile)
+        ClickWithDialog(Of dlgToolFile)("IPROSaveExtLinks", Sub(d) d.btnCancel.PerformClick())
+    End Sub
+
+    <Fact>
     Public Sub KernelManagerKeepsTheKernelPicked()
         Dim key As String = "Software\IronCAD\IRONCAD 19.0\General"
         SetValue(Registry.CurrentUser, key, "ModelingKernel", "ACIS")
@@ -397,6 +416,22 @@ Public Class Part012Tests
         m_app.ClickCommand("Purge2DStyles")
         Dim field As KeyValuePair(Of String, String) = Assert.Single(IPROTitleBlock.TitleBlockEditor.ReadFields(drawing))
         Assert.Equal("Pump", field.Value)
+    End Sub
+
+    <Fact>
+    Public Sub ADrawingsTitleBlockShowsInTheEditorAndSurvivesSaving()
+        Dim file As String = TempFile("Pump.icd", "<drawing name=""Pump"" units=""mm""><sheet label=""Sheet1"" />" &
+                                      "<attributes name=""IPRO_TitleBlock""><attribute name=""Project"" value=""Pump"" t=""s"" /></attributes></drawing>")
+        m_app.OpenDoc(file)
+        ClickWithDialog(Of dlgToolTable)("TitleBlock", Sub(d)
+                                                           Assert.Equal("Project", d.grid.Rows(0).Cells(0).Value)
+                                                           d.grid.Rows.Add("Scale", "1:2")
+                                                           d.btnOK.PerformClick()
+                                                       End Sub)
+        Dim saved As String = Path.Combine(m_temp, "Saved.icd")
+        SceneFile.Save(m_app.ActiveDoc_, saved)
+        Dim fields = IPROTitleBlock.TitleBlockEditor.ReadFields(m_app.OpenDoc(saved))
+        Assert.Equal({"Project=Pump", "Scale=1:2"}, fields.Select(Function(f) f.Key & "=" & f.Value))
     End Sub
 
     <Fact>
@@ -448,6 +483,20 @@ Public Class Part012Tests
                                                                   Assert.Equal(file, d.lstItems.Items(0))
                                                                   d.btnCancel.PerformClick()
                                                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnAttachmentOpensInTheProgramTheDesktopHasForIt()
+        Dim file As String = TempFile("Datasheet.txt", "bearing data")
+        CType(Shape("Shaft"), IZElement).AttributeMgr.CreateAttributeSet("IPRO_Attachments").Add("Attachment_1", file, False)
+        Dim log As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Opened.log")
+        SelectOnly("Shaft")
+        ClickWithDialog(Of dlgToolList)("IPROOpenAttachment", Sub(d) d.btnOK.PerformClick())
+        Dim waited As Integer = 0
+        Do Until (IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file)) OrElse waited > 5000
+            Threading.Thread.Sleep(100) : waited += 100
+        Loop
+        Assert.Contains(file, IO.File.ReadAllLines(log))
     End Sub
 
     ' ---- the events and the shutdown ------------------------------------------------------------

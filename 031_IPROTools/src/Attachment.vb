@@ -30,7 +30,16 @@ Namespace IPROAttachment
                 If dlg.ShowDialog() = DialogResult.OK AndAlso dlg.lstItems.SelectedIndex >= 0 Then
                     Dim strFile As String = cFiles(dlg.lstItems.SelectedIndex)
                     If File.Exists(strFile) Then
-                        Process.Start(New ProcessStartInfo(strFile) With {.UseShellExecute = True})
+                        Try
+                            Process.Start(New ProcessStartInfo(strFile) With {.UseShellExecute = True})
+                        Catch ex As System.ComponentModel.Win32Exception
+                            ' Mono's shell open starts programs only: a data file goes to the desktop's opener.
+                            Try
+                                Process.Start("xdg-open", """" & strFile & """")
+                            Catch
+                                MessageBox.Show("No program opens " & strFile & ".", "Attachments", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            End Try
+                        End Try
                     Else
                         MessageBox.Show("The file " & strFile & " no longer exists.", "Attachments", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If

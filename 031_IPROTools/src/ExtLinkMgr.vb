@@ -75,18 +75,19 @@ Namespace IPROExtLinkMgr
         End Sub
 
         ''' <summary>
-        ''' Inserts the file under the element's parent, at the element's position, and removes the
-        ''' element. Returns the new element.
+        ''' Inserts the file under the element's parent, at the element's position (linked when the
+        ''' element was), and removes the element. Returns the new element.
         ''' </summary>
         Friend Shared Function ReplaceElement(ByVal cElement As ICApiIronCAD.IZElement, ByVal strFile As String) As ICApiIronCAD.IZElement
             If Not File.Exists(strFile) Then Throw New FileNotFoundException("File not found.", strFile)
             Dim cTransform As ICApiIronCAD.IZMathMatrix = CType(cElement, ICApiIronCAD.IZSceneElement).GetTransformToParent
             Dim cParent As ICApiIronCAD.IZElement = cElement.GetParent
             Dim cNew As ICApiIronCAD.IZElement
+            Dim bLinked As Boolean = GetLinkedFile(cElement) <> ""
             If cParent IsNot Nothing AndAlso cParent.Type = ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then
-                cNew = CType(cParent, ICApiIronCAD.IZAssembly).AddChildFromExternalFile(strFile, False)
+                cNew = CType(cParent, ICApiIronCAD.IZAssembly).AddChildFromExternalFile(strFile, bLinked)
             Else
-                cNew = cElement.OwningDoc.ImportModel(strFile, False)
+                cNew = cElement.OwningDoc.ImportModel(strFile, bLinked)
             End If
             CType(cNew, ICApiIronCAD.IZSceneElement).SetTransformToParent(cTransform)
             cElement.Remove()

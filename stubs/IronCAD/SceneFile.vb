@@ -1,7 +1,7 @@
 ' Part of the IronCAD stand-in (see Program.vb): the stand-in's own scene file, plain XML of the
 ' model (IronCAD's .ics/.icd formats are not read). A <scene> holds the camera, configurations,
-' selection and the element tree; a <drawing> its sheets, views and linked scenes. Lengths are in
-' metres, angles in degrees. See README.md for an example.
+' selection and the element tree; a <drawing> its sheets, views, linked scenes and its own
+' attribute sets (the title block). Lengths are in metres, angles in degrees. See README.md for an example.
 Imports System.Xml
 
 Public Module SceneFile
@@ -44,7 +44,7 @@ Public Module SceneFile
                 Case "link"
                     d.LinkedScenes.Add(Attr(e, "path"))
                 Case "attributes"
-                    d.Root.AttributeSets.Add(ReadAttributeSet(e))
+                    If d.Kind = "drawing" Then d.DocAttributeSets.Add(ReadAttributeSet(e)) Else d.Root.AttributeSets.Add(ReadAttributeSet(e))
             End Select
         Next
         Dim sel As XElement = r.Element("selection")
@@ -149,6 +149,9 @@ Public Module SceneFile
             Next
             For Each l In d.LinkedScenes
                 r.Add(New XElement("link", New XAttribute("path", l)))
+            Next
+            For Each a In d.DocAttributeSets
+                r.Add(WriteAttributeSet(a))
             Next
         Else
             Dim c As HostCamera = d.Camera
