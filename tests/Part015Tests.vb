@@ -5,8 +5,8 @@ Imports Xunit
 
 ''' <summary>
 ''' 015 boss thread: dropped on a circular edge the boss dialog opens, told the drop's licence
-''' result (without a licence Apply and OK stay disabled; the tries begin behind the check,
-''' PShape.DropAfterLicence); Apply builds the boss on the part, a second Apply updates it. The cosmetic-thread callbacks that 2D drawings call read the boss's data
+''' result (without a licence Apply and OK stay disabled; the tries begin behind the checks,
+''' PShape.BossDropAfterLicence and PShape.DropAfterLicence); Apply builds the boss on the part, a second Apply updates it. The cosmetic-thread callbacks that 2D drawings call read the boss's data
 ''' back; 005's update rebuilds it from its parameters.
 ''' </summary>
 Public Class Part015Tests
@@ -73,6 +73,9 @@ Public Class Part015Tests
             dlg.btnApply.PerformClick()
             Assert.Same(cBoss, Assert.Single(Bosses(cDoc)))
             Assert.Equal(25.0, CDbl(Data(cBoss, 1, 26)))
+            ' The profile follows: its vertices' heights (m), body 30, run-out 2, thread now 25.
+            Dim cSketch As HostComponent = cBoss.Component(15).Profile.Component(0)
+            Assert.Equal({0, 0, 0.03, 0.03, 0.032, 0.032, 0.057, 0.057, 0.057}, cSketch.Curves.Where(Function(c) c.Kind <> "fillet").Select(Function(c) Math.Round(c.Args(1), 9)).ToArray())
             ' The left-hand thread chosen in the dialog reaches the boss.
             Assert.Equal(1, CInt(Data(cBoss, 1, 18)))
         Finally
@@ -194,6 +197,28 @@ Public Class Part015Tests
 
         ' A shape that is no boss thread gives no thread.
         Assert.False(New BossThread.PShape().IC2DProjectedThreads_Initialize(cDoc.FindByName("Shaft")))
+    End Sub
+
+    <Fact>
+    Public Sub TheFirstDropsBossIsStoredAsTheTypeItsDialogBuilt()
+        Dim cDoc As HostDoc = OpenScene()
+        Call New BossThread.PShape().BossDropAfterLicence(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Dim dlg = Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single()
+        Try
+            Fill(dlg)
+            dlg.btnApply.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Dim cShape As HostShape = Bosses(cDoc).Single()
+        Assert.Equal(1, CInt(Data(cShape, 1, 21)))
+
+        Dim dInner, dOuter, dTaper, dLen, dOffset, vx, vy, vz As Double
+        Dim bHole, bTaperProj As Boolean
+        Assert.True(New BossThread.PShape().IC2DProjectedThreads_GetProjectedThreadInformation(cShape, dInner, dOuter, dTaper, dLen, dOffset, vx, vy, vz, bHole, bTaperProj))
+        ' The thread starts above body 30 and run-out 2 (m).
+        Assert.Equal(0.02, dLen, 6)
+        Assert.Equal(0.032, dOffset, 6)
     End Sub
 
     <Fact>

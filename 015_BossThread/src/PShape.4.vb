@@ -30,6 +30,9 @@ Partial Public Class PShape
         objShape.name = "BossThread"
         ' Kept so UpdateBossThreadType1 can edit this shape later.
         m_objIShape = objShape
+        ' Stored with the shape by SetData: the type of the geometry built here, whichever drop
+        ' opened the dialog.
+        iBossThreadType = 1
         SetShapePosition(objShape, m_dCenterX, m_dCenterY, m_dCenterZ)
         SetShapeRotation(objShape, x, y, z, a)
         SetShapeAnchorRotation(objShape, 0, 0, 0, 0)

@@ -701,7 +701,12 @@ Partial Public Class PShape
             End If
         End If
         lLicense = Nothing
+        BossDropAfterLicence(pDragDropHook, bLicensed)
+    End Sub
 
+    ''' <summary>The drop after its licence check: the dialog is told the check's result.</summary>
+    Friend Sub BossDropAfterLicence(ByVal pDragDropHook As Object, ByVal bLicensed As Boolean)
+        Dim cIronCADApp As Object
         Dim objUtil As New UnitUtils
         Dim pgUnit As UnitUtils.ICUnit = objUtil.GetPageLengthUnits(pDragDropHook.page)
         ' Only sets the flag, so a True left from an earlier page stays.

@@ -145,6 +145,22 @@ Public Class HostComponent
         Record("match", a, b)
     End Sub
 
+    ''' <summary>
+    ''' Moves a sketch's curves to its point variables (Variable(1, i) x, Variable(2, i) y of point i,
+    ''' page units): the points are the vertices in order, a filleted one (AddFilletAt's vertex,
+    ''' counted from 1) twice, as the fillet's two ends.
+    ''' </summary>
+    Public Sub ApplyPoints()
+        Dim pts As New List(Of HostCurve)
+        For Each cv In Curves
+            If cv.Kind = "start" OrElse cv.Kind = "line" OrElse cv.Kind = "arc" Then pts.Add(cv)
+            If cv.Kind = "fillet" AndAlso cv.Args(0) >= 1 AndAlso cv.Args(0) <= pts.Count Then pts.Insert(CInt(cv.Args(0)), pts(CInt(cv.Args(0)) - 1))
+        Next
+        For Each v In Vars
+            If (v.Id = 1 OrElse v.Id = 2) AndAlso v.Index < pts.Count AndAlso IsNumeric(v.Value) Then pts(v.Index).Args(v.Id - 1) = M(CDbl(v.Value))
+        Next
+    End Sub
+
     ''' <summary>The surface finish of the owner shape.</summary>
     Public ReadOnly Property SurfaceFinish As HostFinish
         Get

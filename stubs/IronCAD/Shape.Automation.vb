@@ -92,9 +92,15 @@ Partial Public Class HostShape
         Return Parent
     End Function
 
-    ''' <summary>Regenerates the shape (counted; the add-in's own Update is the host's regenerate).</summary>
+    ''' <summary>
+    ''' Regenerates the shape (counted; the add-in's own Update is the host's regenerate): the
+    ''' sketches of its profiles follow their point variables.
+    ''' </summary>
     Public Sub Update(Optional flag As Object = Nothing)
         UpdateCount += 1
+        For Each c In Comps.Where(Function(x) x.HasProfile)
+            c.Profile.ComponentsOf(IronCADCOMInterop.EyeSketchComponentTypes.SC_SKETCH_COMP_TYPE_SKETCHED_PRIMITIVES).ForEach(Sub(s) s.ApplyPoints())
+        Next
     End Sub
 
     Public Sub Regenerate()
