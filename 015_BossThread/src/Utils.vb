@@ -129,7 +129,7 @@ Module Utils
     End Sub
 
     ''' <summary>
-    ''' The input is taken as millimeters, so 25 gives 2.5.
+    ''' Page units to centimetres: 25 mm gives 2.5.
     ''' </summary>
     Public Function PageUnitsToCent(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim unitUtils As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils()
@@ -139,7 +139,7 @@ Module Utils
     End Function
 
     ''' <summary>
-    ''' Converts to millimeters, so 2 gives 50.8.
+    ''' Inches to page units: 2 gives 50.8 in a scene in millimetres.
     ''' </summary>
     Public Function InchesToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim unitUtils As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils()

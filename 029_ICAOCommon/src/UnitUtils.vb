@@ -55,7 +55,6 @@ Public Class UnitUtils
         icMillimiter = 1
         icMMUnit = 1
         icUnitMillimeter = 1
-        icUnitMillimeters = 1
         iMILLIMETERS = 1
         IUnMillimeters = 1
         icMetricUnit = 1
@@ -146,6 +145,8 @@ Public Class UnitUtils
         UN_m = 10
         icUnitThou = 10
         ANGLE_DEGREES = 10
+        ' 015's PageUnitsToCent and InchesToPageUnits (Utils)
+        icUnitMillimeters = 10
 
         ' IronCAD's system length unit (metres), the unit of its API
         UNIT_SYSTEM_LENGTH_UNITS = 11
