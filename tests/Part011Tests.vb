@@ -19,8 +19,8 @@ Public Class Part011Tests
             "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.002"" normal=""0,0,1"" /><face id=""12"" name=""Side"" geometry=""plane"" point=""0,-0.05,0.001"" normal=""0,-1,0"" /></element>" &
             "<element id=""3"" kind=""sheetmetal"" name=""Wall"" sheetThickness=""0.003""><component type=""position""><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
-            "<element id=""4"" kind=""sheetmetal"" name=""PlateLink"" linkOf=""2"" sheetThickness=""0.002""><component type=""position""><var id=""x"" value=""1"" /></component>" &
-            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.002"" /></component></element>" &
+            "<element id=""4"" kind=""sheetmetal"" name=""Wall2"" sheetThickness=""0.003""><component type=""position""><var id=""x"" value=""1"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
             "</element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
@@ -47,8 +47,13 @@ Public Class Part011Tests
         Return If(cSet Is Nothing, "", CStr(cSet.Item("TabID").AttributeValue))
     End Function
 
-    Private Shared Function Slots(ByVal cDoc As HostDoc) As List(Of HostShape)
-        Return cDoc.FindByName("Assembly1/Wall").Children.Where(Function(c) c.AttributeSets.Any(Function(a) a.Name = "IPRODrillSlots")).ToList()
+    Private Shared Function Slots(ByVal cDoc As HostDoc, Optional ByVal strWall As String = "Wall") As List(Of HostShape)
+        Return cDoc.FindByName("Assembly1/" & strWall).Children.Where(Function(c) c.AttributeSets.Any(Function(a) a.Name = "IPRODrillSlots")).ToList()
+    End Function
+
+    ''' <summary>The PartID of each slot in the wall: the part whose tab cut it.</summary>
+    Private Shared Function PartIDs(ByVal cDoc As HostDoc, ByVal strWall As String) As Integer()
+        Return Slots(cDoc, strWall).Select(Function(c) CInt(c.AttributeSets.First(Function(a) a.Name = "IPRODrillSlots").Items.First(Function(i) i.Name = "PartID").Value)).ToArray()
     End Function
 
     ''' <summary>Drops on the front edge and picks Tab20 in the dialog.</summary>
@@ -65,13 +70,25 @@ Public Class Part011Tests
         Return cDoc.FindByName("Assembly1/Plate").Children.Where(Function(f) f.Name = "Tab").Select(Function(f) Math.Round(f.PositionMatrix(12), 4)).OrderBy(Function(x) x).ToArray()
     End Function
 
-    ''' <summary>Drops Tab20 on the front edge with the dialog: copies, mode 0, OK.</summary>
-    Private Shared Sub CreateTabs(ByVal cDoc As HostDoc, ByVal iCopies As Integer)
+    ''' <summary>
+    ''' Drops Tab20 on the front edge with the dialog: copies, mode 0, OK. With bLink the plate gets a
+    ''' linked copy over Wall2 before OK, holding the tabs placed (as the host's links hold the part's
+    ''' features; the stand-in copies them when the link is made). Returns the link's id.
+    ''' </summary>
+    Private Shared Function CreateTabs(ByVal cDoc As HostDoc, ByVal iCopies As Integer, Optional ByVal bLink As Boolean = False) As Integer
         Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
         dlg.cmbMode.SelectedIndex = 0
         dlg.txtCopies.Value = iCopies
+        Dim iLink As Integer = 0
+        If bLink Then
+            dlg.btnApply.PerformClick()
+            Dim cMove As New interop.ICApiIronCAD.ZMathMatrix
+            cMove.SetTranslation(1, 0, 0)
+            iLink = CType(cDoc.FindByName("Assembly1/Plate"), interop.ICApiIronCAD.IZSceneElement).CreateLinks(1, cMove)(0).Id
+        End If
         dlg.btnOK.PerformClick()
-    End Sub
+        Return iLink
+    End Function
 
     <Fact>
     Public Sub DroppingATabOnAnEdgePlacesTheCopiesAndCutsTheirSlots()
@@ -82,7 +99,16 @@ Public Class Part011Tests
         Dim strTabID As String = cFeatures.Select(Function(f) TabIdOf(f)).Distinct().Single()
         Assert.NotEqual("", strTabID)
         Assert.Equal(New Double() {-0.1, -0.01, 0.08}, TabStarts(cDoc))
-        Assert.Equal(3, Slots(cDoc).Count)
+        Assert.Equal(New Integer() {2, 2, 2}, PartIDs(cDoc, "Wall"))
+    End Sub
+
+    ''' <summary>The slots are cut for the part and for its linked copy, each under its own id.</summary>
+    <Fact>
+    Public Sub DroppingATabOnALinkedPartCutsTheSlotsOfThePartAndOfItsLink()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim iLink As Integer = CreateTabs(cDoc, 3, True)
+        Assert.Equal(New Integer() {2, 2, 2}, PartIDs(cDoc, "Wall"))
+        Assert.Equal(New Integer() {iLink, iLink, iLink}, PartIDs(cDoc, "Wall2"))
     End Sub
 
     <Fact>
@@ -103,6 +129,20 @@ Public Class Part011Tests
     End Sub
 
     <Fact>
+    Public Sub EditingTheTabsOfALinkedPartCutsTheSlotsOfBoth()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim iLink As Integer = CreateTabs(cDoc, 3, True)
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        cTabs.EditTabs(TabFeatures(cDoc).First())
+        Dim dlg As dlgTabsAndSlots = OpenDialog()
+        dlg.txtCopies.Value = 2
+        dlg.btnOK.PerformClick()
+        Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
+        Assert.Equal(New Integer() {iLink, iLink}, PartIDs(cDoc, "Wall2"))
+        Assert.DoesNotContain(cDoc.FindByName("Assembly1/Plate").Children, Function(c) c.Name.StartsWith("||"))
+    End Sub
+
+    <Fact>
     Public Sub DeletingFromTheTabMenuRemovesTheTabsAndTheirSlots()
         Dim cDoc As HostDoc = OpenScene()
         CreateTabs(cDoc, 2)
@@ -110,6 +150,16 @@ Public Class Part011Tests
         cTab.MenuCommand("Delete Tabs")
         Assert.Empty(TabFeatures(cDoc))
         Assert.Empty(Slots(cDoc))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTheTabsOfALinkedPartRemovesTheSlotsOfBoth()
+        Dim cDoc As HostDoc = OpenScene()
+        CreateTabs(cDoc, 2, True)
+        TabFeatures(cDoc).First().MenuCommand("Delete Tabs")
+        Assert.Empty(TabFeatures(cDoc))
+        Assert.Empty(Slots(cDoc))
+        Assert.Empty(Slots(cDoc, "Wall2"))
     End Sub
 
     <Fact>
@@ -123,6 +173,18 @@ Public Class Part011Tests
         TabsOf(objHook).UpdateAllSlots(objHook)
         Assert.Equal(2, Slots(cDoc).Count)
         Assert.Equal(4, TabFeatures(cDoc).Count)
+    End Sub
+
+    ''' <summary>The update ends with the tabs of the part it updated shown again, not those of its link.</summary>
+    <Fact>
+    Public Sub UpdatingALinkedPartShowsItsTabsAgainAndCutsTheSlotsOfBoth()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim iLink As Integer = CreateTabs(cDoc, 2, True)
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        TabsOf(objHook).UpdateAllSlots(objHook)
+        Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
+        Assert.Equal(New Integer() {iLink, iLink}, PartIDs(cDoc, "Wall2"))
+        Assert.DoesNotContain(cDoc.FindByName("Assembly1/Plate").Children, Function(c) c.Name.StartsWith("||") OrElse c.Suppressed)
     End Sub
 
     <Fact>

@@ -350,8 +350,9 @@ Partial Public Class HostShape
         Return Doc.AllElements().Where(Function(e) e IsNot Me AndAlso (e.Id = src OrElse e.LinkSource = src)).ToList()
     End Function
 
+    ''' <summary>The element itself first, then the elements linked with it.</summary>
     Private Function ZGetInternallyLinkedElements() As Object Implements IZSceneElement.GetInternallyLinkedElements
-        Return LinkedElements().Cast(Of Object)().ToArray()
+        Return {Me}.Concat(LinkedElements()).Cast(Of Object)().ToArray()
     End Function
 
     Private Function ZGetInternallyLinkedElementsCount() As Integer Implements IZSceneElement.GetInternallyLinkedElementsCount

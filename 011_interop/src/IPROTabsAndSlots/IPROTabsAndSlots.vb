@@ -907,6 +907,8 @@ Public Class IPROTabsAndSlots
                     m_strTabID = strTabID
                     'UPDATE THE ELEMENTS OF THIS TAB
                     UpdateElement(cIZElm, m_strTabID)
+                    ' ConfirmPlacement leaves m_cIZElement on the last linked element: back to this part.
+                    m_cIZElement = cIZElement
                     Array.Resize(strElaborated, iNumElab + 1)
                     strElaborated(iNumElab) = m_strTabID
                     iNumElab += 1
@@ -995,9 +997,9 @@ Public Class IPROTabsAndSlots
                     Dim omni As Object = cSElm.GetInternallyLinkedElements
                     If omni IsNot Nothing Then
                         For i As Integer = 0 To omni.length - 1
-                            ' ApplyDrills replaces m_cIZElement and m_cTabs with those of the
-                            ' linked element, so after this loop they refer to the last linked
-                            ' element.
+                            ' The list holds the part itself first, then its links. ApplyDrills
+                            ' replaces m_cIZElement and m_cTabs with those of each element, so
+                            ' after this loop they refer to the last one.
                             ApplyDrills(omni(i))
                         Next
                     End If
