@@ -144,6 +144,67 @@ Public Class Part006Tests
     End Sub
 
     <Fact>
+    Public Sub ReservesInTheSeriesChosenInTheNumberingDialog()
+        WhenShown(Of dlgSetPartNumber)(Sub(d)
+                                           d.ComboSerial.SelectedIndex = 2
+                                           WhenShown(Of dlgReserveNumbers)(Sub(r)
+                                                                               Assert.Equal("24-100-D00500-00", r.txtFileNumber.Text)
+                                                                               r.NumQuantity.Value = 3
+                                                                               r.btnOk.PerformClick()
+                                                                           End Sub)
+                                           d.btnReserveNumbers.PerformClick()
+                                           Assert.Equal("24-100-D00503-00", d.txtFileNumber.Text)
+                                           d.Close()
+                                       End Sub)
+        TalreNia.TalreNia.ApplyNumberingToElements(Nothing)
+        Assert.Equal({"Demo project" & vbTab & "Drawings" & vbTab & "502"}, Lines("Counters.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub SetsTheCounterOfTheProjectAndSeriesChosenInTheNumberingDialog()
+        DataUtils.SetFileNumbering("Pump line", "Assemblies", 20, "test")
+        WhenShown(Of dlgSetPartNumber)(Sub(d)
+                                           d.ComboProject.SelectedIndex = 1
+                                           d.ComboSerial.SelectedIndex = 1
+                                           WhenShown(Of dlgSetNumber)(Sub(s)
+                                                                          Assert.Equal(20D, s.NumQuantity.Value)
+                                                                          s.NumQuantity.Value = 12
+                                                                          ' the next number follows the value chosen
+                                                                          Assert.Equal("24-200-A013", s.txtNumberNext.Text)
+                                                                          s.btnOk.PerformClick()
+                                                                      End Sub)
+                                           d.btnSetNewValue.PerformClick()
+                                           Assert.Equal("24-200-A013", d.txtFileNumber.Text)
+                                           d.Close()
+                                       End Sub)
+        TalreNia.TalreNia.ApplyNumberingToElements(Nothing)
+        Assert.Equal({"Pump line" & vbTab & "Assemblies" & vbTab & "12"}, Lines("Counters.dat"))
+    End Sub
+
+    <Fact>
+    Public Sub ASeriesWithAnEmptyPostfixIsSavedAndNumbersParts()
+        Dim app As New ICStandIn.HostApp(True)
+        Dim part = app.NewDoc().Root.AddChild("part", "Casting")
+        WhenShown(Of dlgSetPartNumber)(Sub(d)
+                                           WhenShown(Of dlgFileNumbering)(Sub(f)
+                                                                              f.TabControl.SelectedIndex = 1
+                                                                              ' a new series, its postfix cell never edited
+                                                                              For c = 0 To 4
+                                                                                  f.GridDataSeries.Rows(3).Cells(c).Value = {"Castings", "1", "2", "0", "C"}(c)
+                                                                              Next
+                                                                              f.tsBtnSave.PerformClick()
+                                                                              f.Close()
+                                                                          End Sub)
+                                           d.btnSetNumbering.PerformClick()
+                                           d.ComboSerial.SelectedIndex = 3
+                                           d.btnOk.PerformClick()
+                                       End Sub)
+        TalreNia.TalreNia.ApplyNumberingToElements({part})
+        Assert.Equal("Castings" & vbTab & "1" & vbTab & "2" & vbTab & "0" & vbTab & "C" & vbTab, Lines("Series.dat")(3))
+        Assert.Equal("24-100-C01", part.BOMPartNumber)
+    End Sub
+
+    <Fact>
     Public Sub EditsTheCategoriesFile()
         WhenShown(Of dlgSetPartNumber)(Sub(d)
                                            WhenShown(Of dlgCategories)(Sub(c)

@@ -163,7 +163,7 @@ Friend Module DataUtils
             If CStr(row.Cells(0).Value) <> "" Then
                 Dim fields(grid.ColumnCount - 1) As String
                 For c As Integer = 0 To grid.ColumnCount - 1
-                    fields(c) = CStr(row.Cells(c).Value).Trim
+                    fields(c) = Trim(CStr(row.Cells(c).Value))
                 Next
                 rows.Add(fields)
             End If

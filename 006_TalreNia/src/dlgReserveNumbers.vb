@@ -12,9 +12,8 @@ Public Class dlgReserveNumbers
 
     Private Sub dlgReserveNumbers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        ' Position and selected indexes share the "Dialog" section with dlgSetNumber, so either
-        ' dialog opens where the other last stored them. With nothing stored, the current position
-        ' is kept.
+        ' Position and selected indexes come from the "Dialog" section, where dlgSetPartNumber
+        ' stores them before opening this dialog. With nothing stored, the current position is kept.
         Me.Top = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Left", Me.Left))
 

@@ -12,8 +12,8 @@ Public Class dlgSetNumber
 
     Private Sub dlgSetNumber_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
-        ' Shares the "Dialog" settings with dlgReserveNumbers, so position and selected indexes
-        ' carry over between the two dialogs.
+        ' Position and selected indexes come from the "Dialog" settings, where dlgSetPartNumber
+        ' stores them before opening this dialog.
         Me.Top = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Left", Me.Left))
 
@@ -68,14 +68,23 @@ Public Class dlgSetNumber
             Dim strSerial As String = GetSerialNumberString(numProgetto.Name, numTitolo.Name)
             Me.ComboSerial.Tag = Val(strSerial)
 
-            ' The next free number while the counter keeps the preselected value.
-            Me.txtNumberNext.Text = numProgetto.Number & TalreNia.GetSerialNumberCount(numProgetto.Name, numTitolo.Name, 0)
-
             Me.NumQuantity.Maximum = inizio
             Me.NumQuantity.Minimum = fine
-            ' No ValueChanged handler exists here, so this assignment does not re-enter
-            ' UpdateNumber.
+            ' The ValueChanged handler does not re-enter UpdateNumber; it only shows the next number.
             Me.NumQuantity.Value = inizio
+            ' The next free number once the counter is set to the chosen value.
+            Me.txtNumberNext.Text = numProgetto.Number & TalreNia.FormatSerial(numTitolo.Name, Me.NumQuantity.Value + 1)
+        End If
+
+    End Sub
+
+    Private Sub NumQuantity_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles NumQuantity.ValueChanged
+
+        Dim numProgetto As ComboNumbering = Me.ComboProject.SelectedItem
+        Dim numTitolo As ComboNumbering = Me.ComboSerial.SelectedItem
+
+        If numProgetto IsNot Nothing And numTitolo IsNot Nothing Then
+            Me.txtNumberNext.Text = numProgetto.Number & TalreNia.FormatSerial(numTitolo.Name, Me.NumQuantity.Value + 1)
         End If
 
     End Sub

@@ -253,6 +253,14 @@ Public Class dlgSetPartNumber
         SaveSetting("IronPROXT-TalreNia", "Dialog", "Top", Me.Top)
         SaveSetting("IronPROXT-TalreNia", "Dialog", "Left", Me.Left)
 
+        'save last selection
+        If Me.ComboProject.SelectedIndex >= 0 Then
+            SaveSetting("IronPROXT-TalreNia", "Dialog", "ProjectIndex", Me.ComboProject.SelectedIndex)
+        End If
+        If Me.ComboSerial.SelectedIndex >= 0 Then
+            SaveSetting("IronPROXT-TalreNia", "Dialog", "SerialIndex", Me.ComboSerial.SelectedIndex)
+        End If
+
         Dim dlg As dlgReserveNumbers = New dlgReserveNumbers
 
         ' Reserving moves the next free serial, so the shown number is rebuilt from the counter.
@@ -284,6 +292,14 @@ Public Class dlgSetPartNumber
         'save dialog position
         SaveSetting("IronPROXT-TalreNia", "Dialog", "Top", Me.Top)
         SaveSetting("IronPROXT-TalreNia", "Dialog", "Left", Me.Left)
+
+        'save last selection
+        If Me.ComboProject.SelectedIndex >= 0 Then
+            SaveSetting("IronPROXT-TalreNia", "Dialog", "ProjectIndex", Me.ComboProject.SelectedIndex)
+        End If
+        If Me.ComboSerial.SelectedIndex >= 0 Then
+            SaveSetting("IronPROXT-TalreNia", "Dialog", "SerialIndex", Me.ComboSerial.SelectedIndex)
+        End If
 
         Dim dlg As dlgSetNumber = New dlgSetNumber
 
