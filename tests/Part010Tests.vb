@@ -80,16 +80,14 @@ Public Class Part010Tests
         dlg.btnOk.PerformClick()
 
         Dim cRing As HostShape = Rings(cDoc).Single()
-        ' getEdgeType's probe beside the picked rim point lies in the plane of the shaft's end face
-        ' (the stand-in's plane faces are unbounded), so the rim reads as a bore's.
-        Assert.Equal("Ring DIN 472 20", cRing.Name)
-        Assert.Equal("SGH20-67", cRing.BOMPartNumber)
-        Assert.Equal("Retaining ring DIN 472 20 Spring steel C67S", cRing.BOMDescription)
+        Assert.Equal("Ring DIN 471 20", cRing.Name)
+        Assert.Equal("SG20-67", cRing.BOMPartNumber)
+        Assert.Equal("Retaining ring DIN 471 20 Spring steel C67S", cRing.BOMDescription)
         Assert.Equal("C67S", cRing.MaterialName)
         Assert.Equal(7850, cRing.Density, 3)
         Assert.Equal("Phosphated", Prop(cRing, "Finish"))
         Assert.Equal("Seeger-Orbis", Prop(cRing, "Supplier"))
-        Assert.Equal("DIN 472", Prop(cRing, "Norm"))
+        Assert.Equal("DIN 471", Prop(cRing, "Norm"))
         Dim dPos() As Double = cRing.PositionMatrix
         Assert.Equal(0.05, dPos(12), 6)
         Assert.Equal(0.09, dPos(14), 6)
@@ -108,8 +106,8 @@ Public Class Part010Tests
         dlg.btnOk.PerformClick()
 
         Assert.Same(cRing, Rings(cDoc).Single())
-        Assert.Equal("Ring DIN 472 25", cRing.Name)
-        Assert.Equal("SGH25-67", cRing.BOMPartNumber)
+        Assert.Equal("Ring DIN 471 25", cRing.Name)
+        Assert.Equal("SG25-67", cRing.BOMPartNumber)
         Assert.Equal("25", Prop(cRing, "Measure"))
     End Sub
 
@@ -178,7 +176,7 @@ Public Class Part010Tests
 
         Dim cGroove As HostShape = cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger"))
         Assert.Equal(0.08, cGroove.PositionMatrix(14), 6)
-        Assert.Equal("Ring DIN 472 20", cDoc.FindByName("Ring DIN 472 20").Name)
+        Assert.Equal("Ring DIN 471 20", cDoc.FindByName("Ring DIN 471 20").Name)
     End Sub
 
     <Fact>
@@ -201,14 +199,14 @@ Public Class Part010Tests
     End Sub
 
     <Fact>
-    Public Sub ASavedBoreTypeIsTakenAgainOnABoreEdge()
-        SaveSetting("IronPROXT-Ixtavan", "Ixtavan", "ComponentAct", "6")
+    Public Sub ASavedShaftTypeIsTakenAgainOnAShaftEdge()
+        SaveSetting("IronPROXT-Ixtavan", "Ixtavan", "ComponentAct", "5")
         Dim cDoc As HostDoc = OpenScene()
         DropOnShaft(cDoc).btnOk.PerformClick()
 
         Dim cRing As HostShape = Rings(cDoc).Single()
-        Assert.Equal("Ring DIN 984 20", cRing.Name)
-        Assert.Equal("SGKH20-67", cRing.BOMPartNumber)
+        Assert.Equal("Ring DIN 983 20", cRing.Name)
+        Assert.Equal("SGK20-67", cRing.BOMPartNumber)
     End Sub
 
     <Fact>

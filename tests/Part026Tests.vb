@@ -61,7 +61,7 @@ Public Class Part026Tests
 
         Dim cRing As HostShape = cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single()
         Assert.Equal("O-ring ISO 3601-1 20x2.65", cRing.Name)
-        Assert.Equal("ORH20x2.65-N70", cRing.BOMPartNumber)
+        Assert.Equal("OR20x2.65-N70", cRing.BOMPartNumber)
         Assert.Equal("O-ring ISO 3601-1 20x2.65 Nitrile rubber NBR 70", cRing.BOMDescription)
         Assert.Equal("NBR 70", cRing.MaterialName)
         Assert.Equal("Parker", CStr(cRing.CustomProps.Single(Function(p) p.Name = "Supplier").Value))
@@ -85,7 +85,7 @@ Public Class Part026Tests
 
         Assert.Same(cRing, cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single())
         Assert.Equal("O-ring ISO 3601-1 20x3.55", cRing.Name)
-        Assert.Equal("ORH20x3.55-N70", cRing.BOMPartNumber)
+        Assert.Equal("OR20x3.55-N70", cRing.BOMPartNumber)
     End Sub
 
     <Fact>

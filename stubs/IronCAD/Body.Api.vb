@@ -1,5 +1,10 @@
 ' Part of the IronCAD stand-in (see Program.vb): the body of a part (IZBody, IZBodyEdge, IZBodyFace)
-' built from the edges and faces the scene file lists for it, in global coordinates.
+' built from the edges and faces the scene file lists for it, in global coordinates. Faces are
+' bounded as a body's are, by the circle edges the scene gives them (faces="..."): a plane face lies
+' inside a circle the body lies within (its box across the circle's axis is no wider than the
+' circle: a shaft's end disk) and outside any other (a plate round a bore); a face answers a
+' closest-point query only where the point's foot on its surface lies on it, else the point is
+' nearest to an edge. A point as near to a face as to an edge of it is on the face.
 Imports interop.ICApiIronCAD
 
 Public Class HostBody
@@ -48,15 +53,16 @@ Public Class HostBody
         Return If(Part.BoundingBox(), New Double() {0, 0, 0, 0, 0, 0})
     End Function
 
-    ''' <summary>The edge or face whose point lies nearest (a circle's nearest rim point).</summary>
+    ''' <summary>The face or edge whose point lies nearest (a circle's nearest rim point); faces first, an edge wins only when nearer.</summary>
     Public Sub FindClosestToPoint(p As IZMathPoint, ByRef distance As Double, ByRef closest As ZMathPoint, ByRef entityType As eZEntityType, ByRef entityId As Integer, ByRef normal As ZMathVector) Implements IZBody.FindClosestToPoint
         Dim q() As Double = {p.X, p.Y, p.Z}
         distance = Double.MaxValue
-        For Each isEdge In {True, False}
+        For Each isEdge In {False, True}
             For Each e In If(isEdge, Part.Edges, Part.Faces)
                 Dim c() As Double = ClosestOn(e, q)
+                If c Is Nothing Then Continue For
                 Dim d As Double = MathUtil.Length({c(0) - q(0), c(1) - q(1), c(2) - q(2)})
-                If d < distance Then
+                If d < distance - 0.000000001 Then
                     distance = d
                     closest = New ZMathPoint(c(0), c(1), c(2))
                     entityType = If(isEdge, eZEntityType.Z_ENTITY_EDGE, eZEntityType.Z_ENTITY_FACE)
@@ -68,7 +74,7 @@ Public Class HostBody
         If distance = Double.MaxValue Then distance = 0
     End Sub
 
-    ''' <summary>The nearest point of the entity to q (global): circles by their rim, planes by projection.</summary>
+    ''' <summary>The nearest point of the entity to q (global): circles by their rim, planes by projection (Nothing off the face).</summary>
     Private Function ClosestOn(e As HostEntity, q() As Double) As Double()
         Dim g() As Double = Part.GlobalMatrix
         Dim c() As Double = MathUtil.TransformPoint(g, e.Point)
@@ -92,7 +98,18 @@ Public Class HostBody
                 Return {c(0) + ab(0) * t, c(1) + ab(1) * t, c(2) + ab(2) * t}
             Case "plane"
                 Dim h As Double = MathUtil.Dot(d, n)
-                Return {q(0) - n(0) * h, q(1) - n(1) * h, q(2) - n(2) * h}
+                Dim f() As Double = {q(0) - n(0) * h, q(1) - n(1) * h, q(2) - n(2) * h}
+                Dim box() As Double = CType(GetBoundingBox(), Double())
+                For Each b In Part.Edges.Where(Function(x) x.Geometry = "circle" AndAlso x.Faces.Contains(e.Id))
+                    Dim bc() As Double = MathUtil.TransformPoint(g, b.Point)
+                    Dim bn() As Double = MathUtil.Normalize(MathUtil.TransformVector(g, b.Normal))
+                    Dim bd() As Double = {f(0) - bc(0), f(1) - bc(1), f(2) - bc(2)}
+                    Dim bh As Double = MathUtil.Dot(bd, bn)
+                    Dim rd As Double = MathUtil.Length({bd(0) - bn(0) * bh, bd(1) - bn(1) * bh, bd(2) - bn(2) * bh})
+                    Dim bWithin As Boolean = Enumerable.Range(0, 3).All(Function(k) Math.Abs(bn(k)) > 0.5 OrElse box(k + 3) - box(k) <= 2 * b.Radius + 0.000000001)
+                    If If(bWithin, rd > b.Radius + 0.000000001, rd < b.Radius - 0.000000001) Then Return Nothing
+                Next
+                Return f
             Case Else
                 Return c
         End Select
