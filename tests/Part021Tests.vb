@@ -399,7 +399,7 @@ Public Class Part021Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim cPlacement As New Fasteners.Placement()
         Dim dlg As Fasteners.dlgFasteners = cPlacement.PlaceAndShowDialog(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
-        Assert.Equal(0.02, cPlacement.EdgeDiameter, 9)
+        Assert.Equal(20, cPlacement.EdgeDiameter, 9)
         Pick(dlg.ComboNormative, "ISO 4014")
         ' Auto picks the largest size not above the 20 mm rim.
         dlg.ToggleAuto.Checked = True
@@ -452,6 +452,25 @@ Public Class Part021Tests
         Dim cHole As HostShape = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("Hole"))
         Assert.Equal("Hole M8x1.25", cHole.Name)
         Assert.Equal(0.01, cHole.GlobalMatrix(14), 9)
+    End Sub
+
+
+    <Fact>
+    Public Sub AnM10SocketScrewsCounterboreComesFromTheM10Row()
+        ' In a scene in inches, as the table is looked up in its own unit (millimetres).
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Units = "in"
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+        Pick(dlg.ComboNormative, "ISO 4762")
+        Pick(dlg.ComboMeasure, "M10")
+        dlg.OptFirstHole2.Checked = True
+        dlg.btnOk.PerformClick()
+
+        ' CDiameters.dat: the M10's 11 mm clearance row, 18 x 10.6 (not the first row's 6.5 x 3.4).
+        Dim cVars As Object = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("CBHole")).Components(IronCADCOMInterop.EyeShapeComponentTypes.triVariable).Item(1)
+        Assert.Equal(18, CDbl(cVars.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 16).Value), 9)
+        Assert.Equal(10.6, CDbl(cVars.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 17).Value), 9)
     End Sub
 
 

@@ -138,7 +138,7 @@ Partial Public Class Bolt
             oUnitUtils = New ICAOCommon.UnitUtils
 
             'Scrivo i diametri richiesti nelle unità di misura corrente
-            ' (the stored sizes are in scene units, metres, as CreateComponent converts the rows)
+            ' (the stored sizes are in page units, as CreateComponent converts the rows)
             objHoleDia = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
             objHoleDepth = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
             objAreaQueryResolution = oUnitUtils.ConvertUnits(objBoltShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)

@@ -613,7 +613,7 @@ Partial Public Class Bolt
     Private Function GetValueInSystemUnits(ByVal Value As Double) As Double
         Dim cU As New ICAOCommon.UnitUtils
 
-        ' Stored sizes are in scene units (metres, as CreateComponent converts the table's rows) and
+        ' Stored sizes are in page units (as CreateComponent converts the table's rows) and
         ' are converted into the page's system units. This requires m_objShapePart to be set.
         GetValueInSystemUnits = cU.ConvertUnits(m_objShapePart.Page, Value, ICAOCommon.UnitUtils.ICUnit.ic_Meter, _
         ICAOCommon.UnitUtils.ICUnit.iUnited)
@@ -666,7 +666,7 @@ Partial Public Class Bolt
                             ' skipped.
                             If objSizebox.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Expression = "" Then
 
-                                ' The height and the length are compared in the table's unit (the scene's are metres).
+                                ' The height and the length are compared in the table's unit (the scene's are page units).
                                 Dim dblHeightUpdate As Double = Utils.ConvertFromPageUnitToUnit(objShape.page, objSizebox.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Value, m_iUnit)
 
                                 ' Differences of 0.1 or less count as no resize, so small

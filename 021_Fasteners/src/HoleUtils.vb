@@ -40,9 +40,9 @@ Module HoleUtils
 
             ' The hit coordinates are converted with the fastener's page, so dTX..dTZ share units
             ' with the moved check and SetShapePosition below.
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
             Dim dNX, dNY, dNZ As Double
 
@@ -90,9 +90,9 @@ Module HoleUtils
 
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
             ' The matrix angle is converted from degrees to radians before the stored hole
             ' rotation is compared with it or set.
@@ -327,9 +327,9 @@ Module HoleUtils
             'metodo originale basato su posizione dello schermo
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
             Dim dNX, dNY, dNZ As Double
 
@@ -372,9 +372,9 @@ Module HoleUtils
 
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
             dAngle = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dAngle, ICAOCommon.UnitUtils.ICUnit.icDegrees, ICAOCommon.UnitUtils.ICUnit.icRadians)
 
@@ -630,9 +630,9 @@ Module HoleUtils
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
             Dim dNX, dNY, dNZ As Double
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page,cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
             dNX = cZrayResult.NormalDirection.X
             dNY = cZrayResult.NormalDirection.Y
@@ -666,9 +666,9 @@ Module HoleUtils
 
             Dim cuniUnitUtils As New ICAOCommon.UnitUtils
 
-            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dTX = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dX11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTY = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dY11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+            dTZ = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dZ11, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
             dAngle = cuniUnitUtils.ConvertUnits(objShapeFastener.page, dAngle, ICAOCommon.UnitUtils.ICUnit.icDegrees, ICAOCommon.UnitUtils.ICUnit.icRadians)
 
@@ -1861,11 +1861,11 @@ f_end:
         Dim dPX, dPY, dPZ As Double
 
 
-        ' The ray test's points are in metres, as the other parts read them (024 prints them times
-        ' 1000 as millimetres); here and in the ray tests above they were taken for millimetres.
-        dPX = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPY = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPZ = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        ' The ray test's points are in metres (system units), taken to page units as the matrix's
+        ' translation is (GetMatrix4dFromArray); so are those of the ray tests above.
+        dPX = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        dPY = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        dPZ = cuniUtils.ConvertUnits(objICPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
         Dim cICMatrix As New ICAOCommon.ICMatrix4d
         cICMatrix.SetTranslation(dPX, dPY, dPZ, False)
@@ -1897,9 +1897,9 @@ f_end:
 
         Dim dPX, dPY, dPZ As Double
 
-        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
         Dim cICMatrix As New ICAOCommon.ICMatrix4d
         cICMatrix.SetTranslation(dPX, dPY, dPZ, False)
@@ -1932,9 +1932,9 @@ f_end:
 
         Dim dPX, dPY, dPZ As Double
 
-        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+        dPX = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        dPY = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        dPZ = cuniUtils.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
 
 
         Dim cICVector As New ICAOCommon.ICVector4d
@@ -2604,10 +2604,11 @@ f_end:
 
     ''' <summary>
     ''' The parts a ray from dP along dD crosses, nearest first: the part, the distance to where the
-    ''' ray enters it and the thickness it runs through (scene units). Parts bSkip names are left out.
+    ''' ray enters it and the thickness it runs through (page units; dP in metres). Parts bSkip names are left out.
     ''' </summary>
     Friend Function CrossedParts(ByVal cDocUtility As ICApiIronCAD.IZSceneDocUtility, ByVal dP() As Double, ByVal dD() As Double, ByVal bSkip As Func(Of ICApiIronCAD.IZElement, Boolean)) As List(Of Tuple(Of ICApiIronCAD.IZElement, Double, Double))
         Dim lst As New List(Of Tuple(Of ICApiIronCAD.IZElement, Double, Double))
+        Dim cUnits As New ICAOCommon.UnitUtils
         Const FAR_AWAY As Double = 10.0
         Dim dFar() As Double = {dP(0) + dD(0) * FAR_AWAY, dP(1) + dD(1) * FAR_AWAY, dP(2) + dD(2) * FAR_AWAY}
         ' The way back from far along the axis meets each part where the axis leaves it.
@@ -2620,7 +2621,7 @@ f_end:
             If rBack Is Nothing Then Continue For
             Dim dIn As Double = Distance(dP, GlobalHitPoint(r))
             Dim dOut As Double = FAR_AWAY - Distance(dFar, GlobalHitPoint(rBack))
-            If dOut > dIn Then lst.Add(Tuple.Create(cElement, dIn, dOut - dIn))
+            If dOut > dIn Then lst.Add(Tuple.Create(cElement, cUnits.ConvertUnits(cDocUtility, dIn, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit), cUnits.ConvertUnits(cDocUtility, dOut - dIn, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)))
         Next
         Return lst
     End Function

@@ -248,7 +248,7 @@ Public Class Placement
 
             End Try
 
-            cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page, True)
+            cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page)
             If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
             pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Or _
             pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeVertex Then
@@ -393,7 +393,7 @@ Public Class Placement
 
         End Try
 
-        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page, True)
+        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page)
         If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
         pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
@@ -510,7 +510,7 @@ Public Class Placement
 
         End Try
 
-        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page, True)
+        cMatrix4d = Utils.GetMatrix4dFromArray(adPart, pDragDropHook.Page)
         If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
         pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
@@ -682,16 +682,16 @@ Public Class Placement
                                         cIZBodyEdge.GetCircleData(iIEdgeId, bReversed, cMathPoint, cMathVector, dRadius)
                                         Dim cUnitUtils As New ICAOCommon.UnitUtils
                                         Dim dTmpRadius As Double
-                                        ' The kernel radius and the picked edge's diameter are
-                                        ' in meters and converted to millimetres before
+                                        ' The kernel radius is in meters and converted to page
+                                        ' units, as the picked edge's diameter is, before
                                         ' comparing. Both sides are rounded to
                                         ' 3 decimals so floating noise does not break equality.
                                         ' Example: 0.005 m gives 5 mm and a diameter of 10.000.
-                                        dTmpRadius = cUnitUtils.ConvertUnits(m_objPage, dRadius, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS)
+                                        dTmpRadius = cUnitUtils.ConvertUnits(m_objPage, dRadius, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.ICUnit_Page)
                                         ' Centres are moved into global coordinates with the
                                         ' part's transform.
                                         cMathPoint.TransformBy(cMathMatrix)
-                                        If Math.Round(dTmpRadius * 2, 3) = Math.Round(cUnitUtils.ConvertUnits(m_objPage, m_dRealEdgeDiameter, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS), 3) Then
+                                        If Math.Round(dTmpRadius * 2, 3) = Math.Round(m_dRealEdgeDiameter, 3) Then
                                             Dim cCordinates As New ICAOCommon.ICVector4d
                                             cCordinates.SetPosition(cMathPoint.X, cMathPoint.Y, cMathPoint.Z)
                                             ReDim Preserve adTempPoints(iCounTmp)
@@ -1244,8 +1244,8 @@ Public Class Placement
                         Else
                             m_dEdgeDiameter = Val(strHoleDiameter)
                         End If
-                        ' The hole's size is in its table's unit (inches when its variable 50 says so); the edge diameter is in metres.
-                        m_dEdgeDiameter = New ICAOCommon.UnitUtils().ConvertUnits(Nothing, m_dEdgeDiameter, If(CInt(objTmpVariable.Variable(EyeVariableComponentVariables.triNumber, 50).Value) = 0, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.Inch), ICAOCommon.UnitUtils.ICUnit.icMeters)
+                        ' The hole's size is in its table's unit (inches when its variable 50 says so); the edge diameter is in page units.
+                        m_dEdgeDiameter = New ICAOCommon.UnitUtils().ConvertUnits(m_objPage, m_dEdgeDiameter, If(CInt(objTmpVariable.Variable(EyeVariableComponentVariables.triNumber, 50).Value) = 0, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.Inch), ICAOCommon.UnitUtils.ICUnit.ICUnit_Page)
                         ' HoleLength is written only here. A drop that finds no hole keeps the
                         ' length from an earlier drop.
                         m_dLungOfHole = objTmpVariable.Variable(EyeVariableComponentVariables.triNumber, 9).Value

@@ -129,7 +129,7 @@ Partial Public Class Screw
             End If
             objUtils = New ICAOCommon.UnitUtils
 
-            ' Stored sizes are in scene units (metres). The hole helpers get them in the table unit m_iUnit.
+            ' Stored sizes are in page units. The hole helpers get them in the table unit m_iUnit.
             vDim1 = objUtils.ConvertUnits(objBoltShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
             vLength = objUtils.ConvertUnits(objBoltShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
             vDim3 = objUtils.ConvertUnits(objBoltShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)
@@ -234,7 +234,7 @@ Partial Public Class Screw
                                 ' Without a washer the counterbore comes from the table. When the
                                 ' lookup fails it falls back to 1.2 times m_dblS, with depth
                                 ' m_dblK.
-                                If Not DataUtils.getIncassoValue(m_dblD, dblWasherToHead, dblWasherKToHead, bMetricShape) Then
+                                If Not DataUtils.getIncassoValue(vDim1, dblWasherToHead, dblWasherKToHead, bMetricShape) Then
                                     m_dblDepthHole = m_dblK
                                     dblWasherToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblS, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit) * 1.2
                                     dblWasherKToHead = objUtils.ConvertUnits(objBoltShape.page, m_dblK, ICAOCommon.UnitUtils.ICUnit.ic_Meter, m_iUnit)

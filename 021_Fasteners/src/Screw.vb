@@ -386,7 +386,7 @@ Partial Public Class Screw
             ' A height driven by an expression belongs to the user, so the whole update is skipped
             ' rather than overwriting it.
             If cB.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Expression <> "" Then Exit Sub
-            ' The height and the length are compared in the table's unit (the scene's are metres).
+            ' The height and the length are compared in the table's unit (the scene's are page units).
             Dim dblH As Double = ConvertFromPageUnitToUnit(objShape.Page, cB.Variable(IronCADCOMInterop.EyeSizeboxComponentVariables.triHeight).Value, m_iUnit)
             ' Changes of 0.1 (table units) or less are ignored. A height of 40.05 against a stored
             ' length of 40 leaves the screw as it is.

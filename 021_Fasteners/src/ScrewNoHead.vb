@@ -466,7 +466,7 @@ Public Class ScrewNoHead
     Private Function GetValueInSystemUnits(ByVal Value As Double) As Double
         Dim objUnitUtils As ICAOCommon.UnitUtils
         objUnitUtils = New ICAOCommon.UnitUtils
-        ' The source unit is the scene's (metres, as CreateComponent converts the table's rows), and
+        ' The source unit is the scene's (page units, as CreateComponent converts the table's rows), and
         ' the page comes from m_objShapePart. This needs a shape to be assigned first.
         GetValueInSystemUnits = objUnitUtils.ConvertUnits(m_objShapePart.Page, Value, ICUnit.ic_Meter, ICUnit.IUnSysUnits)
         objUnitUtils = Nothing

@@ -160,10 +160,7 @@ Partial Module Utils
 
     End Sub
 
-    ' A matrix of the host as 16 values in row order. The smart API's matrices (ZMathMatrix.Data)
-    ' hold the scene's metres and are copied; the drop hook's GetFastenerParent gives its
-    ' translation in millimetres (as 003 reads it), converted when bFromMillimetres.
-    Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object, Optional ByVal bFromMillimetres As Boolean = False) As ICAOCommon.ICMatrix4d
+    Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICAOCommon.ICMatrix4d
 
         Dim l_DblMat(3, 3) As Double
         Dim iUtils As New ICAOCommon.UnitUtils
@@ -182,10 +179,11 @@ Partial Module Utils
         l_DblMat(2, 1) = mtx(9)
         l_DblMat(2, 2) = mtx(10)
         l_DblMat(2, 3) = mtx(11)
-        Dim eFrom As ICAOCommon.UnitUtils.ICUnit = If(bFromMillimetres, ICAOCommon.UnitUtils.ICUnit.ICMM, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
-        l_DblMat(3, 0) = iUtils.ConvertUnits(Nothing, mtx(12), eFrom, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
-        l_DblMat(3, 1) = iUtils.ConvertUnits(Nothing, mtx(13), eFrom, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
-        l_DblMat(3, 2) = iUtils.ConvertUnits(Nothing, mtx(14), eFrom, ICAOCommon.UnitUtils.ICUnit.ic_Meter)
+        ' Input is 16 values in row order; only the translation in mtx(12..14) is converted from
+        ' system units to page units, the rest is copied as is.
+        l_DblMat(3, 0) = iUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        l_DblMat(3, 1) = iUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
+        l_DblMat(3, 2) = iUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemPageUnit)
         l_DblMat(3, 3) = mtx(15)
 
         l_Icm.SetMatrix(l_DblMat)
