@@ -158,14 +158,17 @@ Public Class Part010Tests
         Assert.Equal("C67S", cRing.MaterialName)
     End Sub
 
-    <Fact>
-    Public Sub AGrooveIsCutIntoTheShaftOnceHoweverOftenItIsApplied()
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub AGrooveIsCutIntoAPlainShaftOnceHoweverOftenItIsAppliedAndEditsToTheNewSize(ByVal bInAssembly As Boolean)
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p010-" & Guid.NewGuid().ToString("N") & ".ics")
-        File.WriteAllText(strFile, "<scene name=""Groove"" units=""mm""><element id=""3"" kind=""part"" name=""Shaft"">" &
-            "<component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.01"" /></component>" &
+        File.WriteAllText(strFile, "<scene name=""Groove"" units=""mm"">" & If(bInAssembly, "<element id=""1"" kind=""assembly"" name=""Assembly1"">", "") &
+            "<element id=""3"" kind=""part"" name=""Shaft""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.01"" /></component>" &
             "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component>" &
-            "<component type=""15"" /><edge id=""21"" name=""TopRim"" geometry=""circle"" point=""0,0,0.08"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
-            "<face id=""23"" name=""Mantle"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.08"" normal=""0,0,1"" /></element></scene>")
+            "<edge id=""21"" name=""TopRim"" geometry=""circle"" point=""0,0,0.08"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
+            "<face id=""23"" name=""Mantle"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.08"" normal=""0,0,1"" /></element>" &
+            If(bInAssembly, "</element>", "") & "</scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Call New Ixtavan.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
@@ -173,10 +176,15 @@ Public Class Part010Tests
         dlg.ComboHollowMode.SelectedIndex = 1
         dlg.btnApply.PerformClick()
         dlg.btnApply.PerformClick()
-
+        dlg.btnOk.PerformClick()
         Dim cGroove As HostShape = cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger"))
         Assert.Equal(0.08, cGroove.PositionMatrix(14), 6)
-        Assert.Equal("Ring DIN 471 20", cDoc.FindByName("Ring DIN 471 20").Name)
+
+        Call New Ixtavan.Seeger().EditSeeger(cDoc.FindByName("Ring DIN 471 20"), True)
+        OpenDialog().ComboMeasure.SelectedItem = "25"
+        OpenDialog().btnOk.PerformClick()
+
+        Assert.Equal("HSeeger 25", cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger")).Name)
     End Sub
 
     <Fact>

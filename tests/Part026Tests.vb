@@ -103,6 +103,41 @@ Public Class Part026Tests
     End Sub
 
     <Fact>
+    Public Sub AnORingDroppedOnABoreIsABoreORing()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p026-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, "<scene name=""Bore"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1""><element id=""2"" kind=""part"" name=""Plate"">" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+            "<edge id=""21"" name=""Bore"" geometry=""circle"" point=""0,0,0.01"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
+            "<face id=""23"" name=""BoreWall"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element></element></scene>")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Plate", edge:="Bore"), True)
+        Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
+
+        Assert.Equal("ORH20x1.8-N70", cDoc.FindByName("Assembly1").Children.Single(Function(s) Orings.Utils.isAnIronPROOring(s)).BOMPartNumber)
+    End Sub
+
+    <Fact>
+    Public Sub ADropOnAFlatFaceShowsTheBadSelectionDialogAndBuildsNoORing()
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+        Dim strText As String = Nothing
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f In Application.OpenForms.OfType(Of Orings.dlgBadSelection)().ToList()
+                                     strText = f.lblInfo.Text
+                                     f.Close()
+                                 Next
+                             End Sub
+        tmr.Start()
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Plate", face:="Top"), True)
+        tmr.Dispose()
+
+        Assert.Equal("Drop the ring on a circular edge (circle or arc) of a shaft or a bore.", strText)
+        Assert.Empty(Application.OpenForms.OfType(Of Orings.dlgORings)())
+        Assert.Empty(cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)))
+    End Sub
+
+    <Fact>
     Public Sub CancelBeforeApplyDeletesThePreviewORing()
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
         Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
@@ -113,14 +148,17 @@ Public Class Part026Tests
         Assert.Empty(cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)))
     End Sub
 
-    <Fact>
-    Public Sub AGrooveIsCutIntoTheShaftOnceHoweverOftenItIsApplied()
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub AGrooveIsCutIntoAPlainShaftOnceHoweverOftenItIsAppliedAndEditsToTheNewSize(ByVal bInAssembly As Boolean)
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p026-" & Guid.NewGuid().ToString("N") & ".ics")
-        File.WriteAllText(strFile, "<scene name=""Groove"" units=""mm""><element id=""3"" kind=""part"" name=""Shaft"">" &
-            "<component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.01"" /></component>" &
+        File.WriteAllText(strFile, "<scene name=""Groove"" units=""mm"">" & If(bInAssembly, "<element id=""1"" kind=""assembly"" name=""Assembly1"">", "") &
+            "<element id=""3"" kind=""part"" name=""Shaft""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.01"" /></component>" &
             "<component type=""sizebox""><var id=""length"" value=""0.02"" /><var id=""width"" value=""0.02"" /><var id=""height"" value=""0.08"" /></component>" &
-            "<component type=""15"" /><edge id=""21"" name=""TopRim"" geometry=""circle"" point=""0,0,0.08"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
-            "<face id=""23"" name=""Mantle"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.08"" normal=""0,0,1"" /></element></scene>")
+            "<edge id=""21"" name=""TopRim"" geometry=""circle"" point=""0,0,0.08"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
+            "<face id=""23"" name=""Mantle"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""End"" geometry=""plane"" point=""0,0,0.08"" normal=""0,0,1"" /></element>" &
+            If(bInAssembly, "</element>", "") & "</scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
@@ -128,9 +166,17 @@ Public Class Part026Tests
         dlg.ComboHollowMode.SelectedIndex = 1
         dlg.btnApply.PerformClick()
         dlg.btnApply.PerformClick()
-
+        dlg.btnOk.PerformClick()
         ' The groove geometry is 010's (GeometryUtils, linked), which names it "HSeeger <diameter>".
         Dim cGroove As HostShape = cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger"))
         Assert.Equal(0.08, cGroove.PositionMatrix(14), 6)
+
+        Call New Orings.Seeger().EditSeeger(cDoc.FindByName("O-ring ISO 3601-1 20x1.8"), True)
+        dlg = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        dlg.ComboDiamShaft.SelectedItem = "25"
+        dlg.ComboHollowMode.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal("HSeeger 25", cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger")).Name)
     End Sub
 End Class

@@ -150,7 +150,7 @@ Friend Module HoleUtils
 		If pChildShapes IsNot Nothing Then
 			For j = 1 To pChildShapes.Count 'one based
 				'Regular CAD Part
-				If pChildShapes.Item(j).InstanceShape.Type = EyeShapeTypes.Eye_1StChild Then
+				If pChildShapes.Item(j).InstanceShape.Type = EyeShapeTypes.Eye_1StChild Or pChildShapes.Item(j).InstanceShape.Type = EyeShapeTypes.eAssembly Then
 					getCollectionOfHolesUsingID(pChildShapes.Item(j).ChildShapes, lID, objHoleCollection)
 					'Reference CAD Part 
 				ElseIf pChildShapes.Item(j).InstanceShape.Type = EyeShapeTypes.Eye_Reference Then

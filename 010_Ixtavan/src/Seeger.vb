@@ -935,8 +935,9 @@ Public Class Seeger
             'IronCAD entities
             Dim objHistory2D As Object = Utils.XformIZElementToTShape(objSeegerPart.application.activepage, hole2d_ize)
 
-            ' The groove is added as a solid inside the target's first profile component. Without
-            ' one, nothing is created.
+            ' The groove is added as a solid under the target part's history component
+            ' (eProfileComponent is 23, the component the ring bodies are added under). Without one,
+            ' nothing is created.
             If objHistory2D.InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eProfileComponent).Count > 0 Then
                 Dim objYourProfileComp As Object = objHistory2D.InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eProfileComponent).Item(1)
                 Dim objShapes As Object = objYourProfileComp.Shapes(IronCADCOMInterop.EyeShapeTypes.eSolid2)

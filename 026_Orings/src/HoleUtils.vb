@@ -184,9 +184,9 @@ Module HoleUtils
             Dim vVarVariables As Object
             ' Child shape items are one-based.
             For iIndex = 1 To pChildShapes.Count ' Iterate through list of child shapes
-                ' Regular parts and variable shapes are containers, so only their children are
-                ' searched. Types of 0 or below are skipped.
-                If pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.Eye_1StChild Then
+                ' Assemblies, regular parts and variable shapes are containers, so only their
+                ' children are searched. Types of 0 or below are skipped.
+                If pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.Eye_1StChild Or pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.eAssembly Then
                     getCollectionOfHolesUsingID(pChildShapes.Item(iIndex).ChildShapes, lID, objHoleCollection)
                 ElseIf pChildShapes.Item(iIndex).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.icShapeVariable Then
                     getCollectionOfHolesUsingID(pChildShapes.Item(iIndex).ChildShapes, lID, objHoleCollection)

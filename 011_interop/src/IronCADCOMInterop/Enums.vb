@@ -311,7 +311,6 @@ Namespace IronCADCOMInterop
 		Solids = 14
 		triPathSweep = 14
 		triSweep = 14
-		eProfileComponent = 15
 		eSCTProfile = 15
 		eSyProfileComponent = 15
 		eyeBoundaryType = 15
@@ -346,6 +345,8 @@ Namespace IronCADCOMInterop
 		eyeShapeComponentTypePart = 23
 		eyeShapeComponentTypesFrame = 23
 		Features = 23
+		' the component of a part 010's groove is added under (Item(1).Shapes(8).Add, as its ring bodies under Components(23))
+		eProfileComponent = 23
 		icShapeComponentTypePartComponent = 23
 		triHistory = 23
 		eBehavior = 25
