@@ -237,8 +237,9 @@ Public Class Part021Tests
         Assert.True(cThread.IC2DProjectedThreads_GetProjectedThreadInformation(cBolt, dIn, dOut, dTaper, dLen, dOff, vx, vy, vz, bHole, bTaperProj))
         Assert.Equal(0.008, dOut, 9)
         Assert.Equal(0.00675, dIn, 9)
-        ' The thread runs b = 22 from the tip of the 50 mm shank.
-        Assert.Equal(0.028, dLen, 9)
+        ' The thread runs b = 22 from the tip of the 50 mm shank, 28 under the head.
+        Assert.Equal(0.022, dLen, 9)
+        Assert.Equal(0.028, dOff, 9)
         Assert.Equal(-1, vz)
         Assert.False(bHole)
         Assert.Equal(1, cThread.IC2DProjectedThreads_ProjectionFlags)
@@ -257,6 +258,85 @@ Public Class Part021Tests
         Assert.Equal(0.01 - 0.000625 - 0.00125, dLen, 9)
         Assert.Equal(0.000625, dOff, 9)
         Assert.False(bTaperProj)
+    End Sub
+
+
+    <Theory>
+    <InlineData(0, "ISO 4014", "M10", "50", 26)>
+    <InlineData(0, "ISO 4014", "M10", "100", 26)>
+    <InlineData(0, "ISO 4017", "M10", "25", 25)>
+    <InlineData(0, "ISO 4017", "M10", "40", 40)>
+    <InlineData(1, "ISO 4762", "M8", "25", 25)>
+    <InlineData(1, "ISO 4762", "M8", "40", 28)>
+    Public Sub EachStandardsShankIsThreadedItsThreadLengthFromTheTip(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
+                                                                    ByVal strLength As String, ByVal dThread As Double)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, strSize)
+        Pick(dlg.ComboLength, strLength)
+        dlg.btnOk.PerformClick()
+
+        ' The body's profile keeps the full diameter from the tip up to the thread's end (b; ISO
+        ' 4017 and the short ISO 4762 are threaded up to the head), the plain shank above it.
+        Dim cBody As HostShape = Built(cDoc).Single().Descendants(False).First(Function(c) c.Name = "Body")
+        Dim cPath As HostComponent = cBody.Components(IronCADCOMInterop.EyeShapeComponentTypes.triProfile).Item(1).Profile.Components(IronCADCOMInterop.EyeShapeComponentTypes.triPath).Item(1)
+        Dim dR As Double = Val(strSize.Substring(1)) / 2000
+        Assert.Equal(dThread / 1000, cPath.Curves.Where(Function(c) c.Kind = "line" AndAlso Math.Abs(c.Args(0) - dR) < 0.000000001).Max(Function(c) c.Args(1)), 9)
+    End Sub
+
+
+    ' An upper plate of 15 mm on a lower one of 8 mm, each a part with its body.
+    Private Const TwoPlatesScene As String = "<scene name=""Plates"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+        "<element id=""2"" kind=""part"" name=""Lower""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.008"" /></component>" &
+        "<element id=""3"" kind=""shape"" name=""Block""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.008"" /></component></element></element>" &
+        "<element id=""4"" kind=""part"" name=""Upper""><component type=""position""><var id=""z"" value=""0.008"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.015"" /></component>" &
+        "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.015"" normal=""0,0,1"" />" &
+        "<element id=""5"" kind=""shape"" name=""Block""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.015"" /></component></element></element>" &
+        "</element></scene>"
+
+    <Fact>
+    Public Sub ABoltThroughTwoPlatesHasEachHoleAsDeepAsItsPlate()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p021-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, TwoPlatesScene)
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Dim dlg As Fasteners.dlgFasteners = New Fasteners.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Upper", face:="Top"), True)
+        Pick(dlg.ComboNormative, "ISO 4014")
+        Pick(dlg.ComboMeasure, "M8")
+        Pick(dlg.ComboLength, "50")
+        dlg.OptFirstHole1.Checked = True
+        dlg.OptLastHole1.Checked = True
+        dlg.btnOk.PerformClick()
+
+        ' The depth each through hole keeps (HoleSimple's data, millimetres), found when the scene regenerates it.
+        For Each kv In {({"Upper", 15}), ({"Lower", 8})}
+            Dim cHole As HostShape = cDoc.FindByName(CStr(kv(0))).Children.Single(Function(c) c.Name.StartsWith("Hole"))
+            Assert.Equal(CDbl(kv(1)), CDbl(cHole.Components(IronCADCOMInterop.EyeShapeComponentTypes.SHCT_Generic).Item(1).Variable(IronCADCOMInterop.EyeVariableComponentVariables.VARC_Value, 11).Value), 9)
+        Next
+    End Sub
+
+
+    <Fact>
+    Public Sub AMetricScrewsTapHoleInAnInchSceneHasItsTablesPitch()
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Units = "in"
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+        Pick(dlg.ComboNormative, "ISO 4762")
+        Pick(dlg.ComboMeasure, "M10")
+        Pick(dlg.ComboLength, "40")
+        dlg.OptLastHole3.Checked = True
+        ' The last hole's index (1) picks the pitch column of ThreadDiameters.dat: the coarse one.
+        dlg.ToggleToll3.Checked = True
+        dlg.ComboToll3.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+
+        ' The M10 row's 1.5 (the first row's 0.5 when the diameter was looked up in inches).
+        Dim cHole As HostShape = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("Hole"))
+        Assert.Equal("Hole M10x1.5", cHole.Name)
     End Sub
 
 

@@ -435,7 +435,7 @@ Partial Public Class Bolt
                                 If bIsInch = False Then
                                     'I can change the value of screw lenght
                                     'decide if write custom pitch or not
-                                    dThreadPitch = DataUtils.getPassoFilettoValue(m_dblD, iTollIdx3)
+                                    dThreadPitch = DataUtils.getPassoFilettoValue(objHoleDia, iTollIdx3)
 
                                 End If
                                 'experimental impact on output to fix SF screw cut (non toolkit cut)
@@ -522,7 +522,7 @@ Partial Public Class Bolt
                                     If bIsInch = False Then
                                         'I can change the value of screw lenght
                                         'decide if write custom pitch or not
-                                        dThreadPitch = DataUtils.getPassoFilettoValue(m_dblD, iTollIdx2)
+                                        dThreadPitch = DataUtils.getPassoFilettoValue(objHoleDia, iTollIdx2)
                                     End If
 
                                     If bHoleLenAsScrew = False Then

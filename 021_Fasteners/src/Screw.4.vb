@@ -352,7 +352,7 @@ Partial Public Class Screw
                                         dblPassoFilettoT = vDim3
                                         bIsBoltHole = False
                                         If iTollIdx3 = 0 Then bIsBoltHole = True
-                                        If Not bMetricShape Then dblPassoFilettoT = DataUtils.getPassoFilettoValue(m_dblD, iTollIdx3)
+                                        If Not bMetricShape Then dblPassoFilettoT = DataUtils.getPassoFilettoValue(vDim1, iTollIdx3)
                                         dblDistanceAssie = System.Math.Round(dblThreadLen - dblDistBtwHoles2, 2)
                                         ' This type drills 3.5 pitches past the thread. For
                                         ' example, a pitch of 1.5 adds 5.25.
@@ -405,7 +405,7 @@ Partial Public Class Screw
                                         ' As in the start pass, a tolerance index of 0 marks a
                                         ' bolt hole.
                                         If iTollIdx2 = 0 Then bPersioneFilettoAssie = True
-                                        If Not bMetricShape Then dblPasso = DataUtils.getPassoFilettoValue(m_dblD, iTollIdx2)
+                                        If Not bMetricShape Then dblPasso = DataUtils.getPassoFilettoValue(vDim1, iTollIdx2)
 
                                         If Not bHoleLenAsScrew Then
                                             HoleUtils.addThroughSimpleHoleThreadToPart(cIZRayResult, objBoltShape, cIZBoltElem, vDim1, dblPasso, bMetricShape, bPersioneFilettoAssie, False)

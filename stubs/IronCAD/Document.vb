@@ -201,11 +201,32 @@ Partial Public Class HostDoc
         Return Geometry.Interfere(TryCast(a, HostShape), TryCast(b, HostShape))
     End Function
 
+    ''' <summary>
+    ''' Regenerates the scene after a change: a shape an add-in bound regenerates through its class
+    ''' (PreUpdate, Update, PostUpdate, as -regen), the others are counted; an update asked for
+    ''' while those calls run only counts.
+    ''' </summary>
     Public Sub Update(Optional flag As Object = Nothing)
-        For Each e In AllElements()
+        Dim bound As List(Of HostShape) = AllElements().Where(Function(e) e.Behaviour <> "" AndAlso Not m_regenerating).ToList()
+        For Each e In AllElements().Except(bound)
             e.UpdateCount += 1
         Next
+        If bound.Count = 0 Then Return
+        m_regenerating = True
+        Try
+            For Each e In bound.Where(Function(x) FindById(x.Id) Is x)
+                Try
+                    Program.Regenerate(e)
+                Catch ex As Exception
+                    Console.Error.WriteLine("IronCAD: regenerate " & e.Name & ": " & If(ex.InnerException, ex).Message)
+                End Try
+            Next
+        Finally
+            m_regenerating = False
+        End Try
     End Sub
+
+    Private m_regenerating As Boolean
 
     Public Sub UpdateDisplay(Optional flag As Object = Nothing)
     End Sub

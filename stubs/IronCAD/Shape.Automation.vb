@@ -119,9 +119,10 @@ Partial Public Class HostShape
         If b IsNot Nothing Then Size = {b(3) - b(0), b(4) - b(1), b(5) - b(2)}
     End Sub
 
-    ''' <summary>Moves the shape by dx, dy, dz in page units.</summary>
+    ''' <summary>Moves the shape by dx, dy, dz in page units; the scene regenerates after the move.</summary>
     Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional local As Object = Nothing)
         MoveBy({Doc.ToMetres(dx), Doc.ToMetres(dy), Doc.ToMetres(dz)})
+        Doc.Update()
     End Sub
 
     ''' <summary>Moves the shape by d (metres).</summary>
