@@ -505,21 +505,22 @@ Public Class Part004Tests
 
     <Fact>
     Public Sub APickOnASphericalFaceGivesTheSpheresCentre()
-        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("units=""mm""", "units=""in""").Replace("<element id=""5"" kind=""shape"" name=""Block"">", "<face id=""11"" name=""Ball"" geometry=""sphere"" point=""0.0508,0.0254,0.0127"" radius=""0.005"" /><element id=""5"" kind=""shape"" name=""Block"">"))
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("units=""mm""", "units=""in""").Replace("<element id=""5"" kind=""shape"" name=""Block"">", "<component type=""position""><var id=""x"" value=""0.1016"" /><var id=""y"" value=""0.0508"" /></component><face id=""11"" name=""Ball"" geometry=""sphere"" point=""0.0508,0.0254,0.0127"" radius=""0.005"" /><element id=""5"" kind=""shape"" name=""Block"">"))
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Ball", point:={0.0508, 0.0254, 0.0177})
         Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(objHook), "m_objPage", objHook.page, "m_objICAppl", objHook.application)
         cCoords.GetCoordinatesOfDrop(objHook)
         Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
         Dim cRow = dlg.UltraDataSource.Rows(dlg.UltraDataSource.Rows.Count - 1)
-        ' The centre (metres in the smart API) in the page's inches, on the plate at the origin.
-        Assert.Equal({2.0, 1, 0.5, 2, 1, 0.5}, {"LX", "LY", "LZ", "GX", "GY", "GZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
+        ' The centre (metres in the smart API, the part's coordinates) in the page's inches, and
+        ' through the plate's placement at (4, 2, 0) in.
+        Assert.Equal({2.0, 1, 0.5, 6, 3, 0.5}, {"LX", "LY", "LZ", "GX", "GY", "GZ"}.Select(Function(c) CDbl(cRow(c))).ToArray())
         cCoords.Terminate()
         dlg.Close()
     End Sub
 
     <Fact>
     Public Sub PlacingAlongAWireCopiesTheSelectedPartAlongIt()
-        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><component type=""position""><var id=""x"" value=""0.1"" /><var id=""y"" value=""0.05"" /></component><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
         SelectNames(cDoc, "Pin", "Path")
         Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
         Dim dlg = OpenForm(Of LorraRia.dlgShapeAlongWire)()
@@ -528,10 +529,11 @@ Public Class Part004Tests
         dlg.btnOk.PerformClick()
         Dim cPins = cDoc.AllElements().Where(Function(e) e.Name = "Pin").ToList()
         Assert.Equal(4, cPins.Count)
-        ' The three links sit at the start, the middle and the end of the 0.1 m wire (the model's metres).
+        ' The three links sit at the start, the middle and the end of the 0.1 m wire placed at
+        ' (0.1, 0.05) (the model's metres).
         Dim dX = cPins.Skip(1).Select(Function(e) e.PositionMatrix(12)).ToArray()
-        Assert.Equal({0, 0.05, 0.1}, dX.Select(Function(d) Math.Round(d, 6)).ToArray())
-        Assert.All(cPins.Skip(1), Sub(e) Assert.Equal(0, e.PositionMatrix(13)))
+        Assert.Equal({0.1, 0.15, 0.2}, dX.Select(Function(d) Math.Round(d, 6)).ToArray())
+        Assert.All(cPins.Skip(1), Sub(e) Assert.Equal(0.05, e.PositionMatrix(13), 6))
     End Sub
 
     <Fact>

@@ -219,9 +219,10 @@ Public Class Part010Tests
 
     <Fact>
     Public Sub ARingDroppedOnABoreIsABoreRingOfTheBoreSize()
+        ' The plate 50 mm above the origin: the rim probe is in its coordinates, as its body's faces.
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p010-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Bore"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1""><element id=""2"" kind=""part"" name=""Plate"">" &
-            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
+            "<component type=""position""><var id=""z"" value=""0.05"" /></component><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
             "<edge id=""21"" name=""Bore"" geometry=""circle"" point=""0,0,0.01"" normal=""0,0,1"" radius=""0.01"" faces=""23,24"" />" &
             "<face id=""23"" name=""BoreWall"" geometry=""cylinder"" point=""0,0,0"" normal=""0,0,1"" radius=""0.01"" /><face id=""24"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" /></element></element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)

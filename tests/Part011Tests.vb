@@ -11,15 +11,16 @@ Imports IPROTabsAndSlots
 Public Class Part011Tests
 
     Private Shared Function OpenScene() As HostDoc
+        ' The plate and the walls 50 mm off the origin in X: the edge's points are in the plate's coordinates.
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p011-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Tabs"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
-            "<element id=""2"" kind=""sheetmetal"" name=""Plate"" sheetThickness=""0.002""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.002"" /></component>" &
+            "<element id=""2"" kind=""sheetmetal"" name=""Plate"" sheetThickness=""0.002""><component type=""position""><var id=""x"" value=""0.05"" /></component><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.002"" /></component>" &
             "<edge id=""21"" name=""Front"" geometry=""line"" point=""-0.1,-0.05,0.002"" end=""0.1,-0.05,0.002"" faces=""12,11"" />" &
             "<edge id=""22"" name=""Corner"" geometry=""circle"" point=""0.1,0.05,0"" normal=""0,0,1"" radius=""0.001"" faces=""11"" />" &
             "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.002"" normal=""0,0,1"" /><face id=""12"" name=""Side"" geometry=""plane"" point=""0,-0.05,0.001"" normal=""0,-1,0"" /></element>" &
-            "<element id=""3"" kind=""sheetmetal"" name=""Wall"" sheetThickness=""0.003""><component type=""position""><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
+            "<element id=""3"" kind=""sheetmetal"" name=""Wall"" sheetThickness=""0.003""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
-            "<element id=""4"" kind=""sheetmetal"" name=""Wall2"" sheetThickness=""0.003""><component type=""position""><var id=""x"" value=""1"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
+            "<element id=""4"" kind=""sheetmetal"" name=""Wall2"" sheetThickness=""0.003""><component type=""position""><var id=""x"" value=""1.05"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
             "</element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)

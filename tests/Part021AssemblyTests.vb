@@ -285,7 +285,8 @@ Public Class Part021AssemblyTests
 
     <Fact>
     Public Sub OKWithPlaceOnAllHolesLinksTheAssemblyIntoEveryEqualHoleOfTheFace()
-        Dim cDoc As HostDoc = OpenScene(HolesScene)
+        ' The plates away from the origin, at (100, 50) mm.
+        Dim cDoc As HostDoc = OpenScene(HolesScene.Replace("<var id=""x"" value=""0"" /><var id=""y"" value=""0"" />", "<var id=""x"" value=""0.1"" /><var id=""y"" value=""0.05"" />"))
         Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
         Assert.True(dlg.TogglePlaceOnAllHoles.Visible)
         dlg.TogglePlaceOnAllHoles.Checked = True
@@ -294,7 +295,7 @@ Public Class Part021AssemblyTests
         ' The assembly on the picked hole and two links on the other 9 mm holes, none on the 6 mm.
         Dim lstAss As List(Of HostShape) = cDoc.AllElements().Where(Function(s) s.Name = "M8 BoltAssembly").ToList()
         Assert.Equal(3, lstAss.Count)
-        Assert.Equal({"0,0", "0,0.03", "0.03,0"}, lstAss.Select(Function(a) Math.Round(a.GlobalMatrix(12), 6) & "," & Math.Round(a.GlobalMatrix(13), 6)).OrderBy(Function(x) x).ToArray())
+        Assert.Equal({"0.1,0.05", "0.1,0.08", "0.13,0.05"}, lstAss.Select(Function(a) Math.Round(a.GlobalMatrix(12), 6) & "," & Math.Round(a.GlobalMatrix(13), 6)).OrderBy(Function(x) x).ToArray())
         Assert.All(lstAss, Sub(a) Assert.Equal(0.01, a.GlobalMatrix(14), 6))
     End Sub
 

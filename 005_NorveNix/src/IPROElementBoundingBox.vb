@@ -1,7 +1,7 @@
 Imports interop.ICApiIronCAD
 
 ''' <summary>
-''' The extent of an element along the global axes, in the page units of its document: DistX is
+''' The extent of an element along its own axes, in the page units of its document: DistX is
 ''' the length, DistY the width and DistZ the height (the SB_L, SB_W and SB_H tags).
 ''' </summary>
 Public Class IPROElementBoundingBox
@@ -16,7 +16,8 @@ Public Class IPROElementBoundingBox
     End Sub
 
     ''' <summary>
-    ''' Reads the box of the element's body (min X, Y, Z, max X, Y, Z in the system length unit).
+    ''' Reads the box of the element's body (min X, Y, Z, max X, Y, Z in the system length unit, in
+    ''' the part's coordinates).
     ''' False when the element has no body or the box cannot be read.
     ''' </summary>
     Public Function CalculateBoundingBox() As Boolean

@@ -1,5 +1,6 @@
 ' Part of the IronCAD stand-in (see Program.vb): the body of a part (IZBody, IZBodyEdge, IZBodyFace)
-' built from the edges and faces the scene file lists for it, in global coordinates. Faces are
+' built from the edges and faces the scene file lists for it, in the part's coordinates (as the
+' hook's hit data; the callers carry points to global through the part's transform). Faces are
 ' bounded as a body's are, by the circle edges the scene gives them (faces="..."): a plane face lies
 ' inside a circle the body lies within (its box across the circle's axis is no wider than the
 ' circle: a shaft's end disk) and outside any other (a plate round a bore); a face answers a
@@ -25,12 +26,11 @@ Public Class HostBody
     End Function
 
     Private Function GP(p() As Double) As ZMathPoint
-        Dim g() As Double = MathUtil.TransformPoint(Part.GlobalMatrix, p)
-        Return New ZMathPoint(g(0), g(1), g(2))
+        Return New ZMathPoint(p(0), p(1), p(2))
     End Function
 
     Private Function GV(v() As Double) As ZMathVector
-        Dim g() As Double = MathUtil.Normalize(MathUtil.TransformVector(Part.GlobalMatrix, v))
+        Dim g() As Double = MathUtil.Normalize(v)
         Return New ZMathVector(g(0), g(1), g(2))
     End Function
 
@@ -49,8 +49,18 @@ Public Class HostBody
         Return New HostArray(Part.Edges.Select(Function(e) CObj(New HostEdgeCurve(Me, e))))
     End Function
 
+    ''' <summary>The part's box (global) brought into the part's coordinates.</summary>
     Public Function GetBoundingBox() As Object Implements IZBody.GetBoundingBox
-        Return If(Part.BoundingBox(), New Double() {0, 0, 0, 0, 0, 0})
+        Dim g() As Double = Part.BoundingBox(), m() As Double = MathUtil.Invert(Part.GlobalMatrix)
+        If g Is Nothing Then Return New Double() {0, 0, 0, 0, 0, 0}
+        Dim b() As Double = {Double.MaxValue, Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue, Double.MinValue}
+        For i As Integer = 0 To 7
+            Dim p() As Double = MathUtil.TransformPoint(m, {g(If((i And 1) = 0, 0, 3)), g(If((i And 2) = 0, 1, 4)), g(If((i And 4) = 0, 2, 5))})
+            For k As Integer = 0 To 2
+                b(k) = Math.Min(b(k), p(k)) : b(k + 3) = Math.Max(b(k + 3), p(k))
+            Next
+        Next
+        Return b
     End Function
 
     ''' <summary>The face or edge whose point lies nearest (a circle's nearest rim point); faces first, an edge wins only when nearer.</summary>
@@ -74,11 +84,10 @@ Public Class HostBody
         If distance = Double.MaxValue Then distance = 0
     End Sub
 
-    ''' <summary>The nearest point of the entity to q (global): circles by their rim, planes by projection (Nothing off the face).</summary>
+    ''' <summary>The nearest point of the entity to q (the part's coordinates): circles by their rim, planes by projection (Nothing off the face).</summary>
     Private Function ClosestOn(e As HostEntity, q() As Double) As Double()
-        Dim g() As Double = Part.GlobalMatrix
-        Dim c() As Double = MathUtil.TransformPoint(g, e.Point)
-        Dim n() As Double = MathUtil.Normalize(MathUtil.TransformVector(g, e.Normal))
+        Dim c() As Double = e.Point
+        Dim n() As Double = MathUtil.Normalize(e.Normal)
         Dim d() As Double = {q(0) - c(0), q(1) - c(1), q(2) - c(2)}
         Select Case e.Geometry
             Case "circle", "arc", "cylinder"
@@ -91,7 +100,7 @@ Public Class HostBody
                 If e.Geometry = "cylinder" Then Return {onRim(0) + n(0) * h, onRim(1) + n(1) * h, onRim(2) + n(2) * h}
                 Return onRim
             Case "line"
-                Dim b() As Double = MathUtil.TransformPoint(g, e.End)
+                Dim b() As Double = e.End
                 Dim ab() As Double = {b(0) - c(0), b(1) - c(1), b(2) - c(2)}
                 Dim l2 As Double = MathUtil.Dot(ab, ab)
                 Dim t As Double = If(l2 > 0, Math.Max(0, Math.Min(1, MathUtil.Dot(d, ab) / l2)), 0)
@@ -101,8 +110,8 @@ Public Class HostBody
                 Dim f() As Double = {q(0) - n(0) * h, q(1) - n(1) * h, q(2) - n(2) * h}
                 Dim box() As Double = CType(GetBoundingBox(), Double())
                 For Each b In Part.Edges.Where(Function(x) x.Geometry = "circle" AndAlso x.Faces.Contains(e.Id))
-                    Dim bc() As Double = MathUtil.TransformPoint(g, b.Point)
-                    Dim bn() As Double = MathUtil.Normalize(MathUtil.TransformVector(g, b.Normal))
+                    Dim bc() As Double = b.Point
+                    Dim bn() As Double = MathUtil.Normalize(b.Normal)
                     Dim bd() As Double = {f(0) - bc(0), f(1) - bc(1), f(2) - bc(2)}
                     Dim bh As Double = MathUtil.Dot(bd, bn)
                     Dim rd As Double = MathUtil.Length({bd(0) - bn(0) * bh, bd(1) - bn(1) * bh, bd(2) - bn(2) * bh})
