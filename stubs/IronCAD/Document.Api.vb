@@ -121,7 +121,7 @@ Partial Public Class HostDoc
                 hidden.Add(CInt(i))
             Next
         End If
-        WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, AllElements().Where(Function(e) Not AllElements().Any(Function(a) a.Hidden AndAlso a.Descendants(True).Contains(e)) AndAlso Not hidden.Contains(e.Id)))
+        WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, AllElements().Where(Function(e) e.Shown AndAlso Not hidden.Contains(e.Id)))
     End Sub
 
     Private Sub ZRedraw() Implements IZSceneDoc.Redraw
@@ -566,7 +566,7 @@ Public Class HostWindow
     End Sub
 
     Public Sub ExportImage(file As String, format As eZImageFormat, w As Integer, h As Integer) Implements IZPane.ExportImage
-        m_doc.WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, m_doc.AllElements().Where(Function(e) Not m_doc.AllElements().Any(Function(a) a.Hidden AndAlso a.Descendants(True).Contains(e))))
+        m_doc.WriteImage(file, "image " & format.ToString() & " " & w & "x" & h, w, h, m_doc.AllElements().Where(Function(e) e.Shown))
     End Sub
 
     ''' <summary>The pane's size in pixels (the view coordinates XformViewToModel takes).</summary>

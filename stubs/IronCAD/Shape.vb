@@ -102,6 +102,13 @@ Partial Public Class HostShape
         Next
     End Function
 
+    ''' <summary>Shown: neither the element nor any element holding it is hidden (a hidden assembly hides what it holds).</summary>
+    Public ReadOnly Property Shown As Boolean
+        Get
+            Return Not Hidden AndAlso (Parent Is Nothing OrElse Parent.Shown)
+        End Get
+    End Property
+
     Public ReadOnly Property IsRoot As Boolean
         Get
             Return Kind = "scene"
