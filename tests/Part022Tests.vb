@@ -172,6 +172,16 @@ Public Class Part022Tests
     End Sub
 
     ''' <summary>Drops a 24-tooth HTD 5M pulley on the plate at (x, 20) mm and applies it.</summary>
+    ''' <summary>A right drop on the plate with the pulleys selected, then OK in the belt dialog: the belt built.</summary>
+    Private Shared Function RightDropBelt(ByVal cDoc As HostDoc, ByVal ParamArray cPulleys() As HostShape) As HostShape
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange(cPulleys)
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
+        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
+        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
+        Return cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-"))
+    End Function
+
     Private Shared Function DropPulley(ByVal cDoc As HostDoc, ByVal dX As Double) As HostShape
         Call New PROGears.Placement().CreatePulley(HostHook.Drop(cDoc, "Plate", face:="Top", point:={dX, 0.02, 0.01}))
         Dialog().ComboPulleyZ.SelectedItem = "24"
@@ -184,19 +194,10 @@ Public Class Part022Tests
     <Fact>
     Public Sub ARightDropOnTwoSelectedPulleysWrapsABeltRoundThem()
         Dim cDoc As HostDoc = OpenScene()
-        Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
-        Dim cSecond As HostShape = DropPulley(cDoc, 0.15)
-        cDoc.Selection.Clear()
-        cDoc.Selection.AddRange({cFirst, cSecond})
-
-        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
-        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
-        Dim dlg As PROGears.dlgPulleyBelt = Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single()
-        dlg.btnOk.PerformClick()
+        Dim cBelt As HostShape = RightDropBelt(cDoc, DropPulley(cDoc, 0.05), DropPulley(cDoc, 0.15))
 
         ' Two straight spans of the centre distance and half a turn round each pulley (outside
         ' diameter 37.06 mm and 0.2 mm clearance): 2 x 100 + pi x 37.46 = 317.68 mm.
-        Dim cBelt As HostShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-"))
         Assert.Equal("HTD-317.68-5M-15", cBelt.Name)
         Assert.Equal("HTD 5M timing belt 15 mm", cBelt.BOMDescription)
         Assert.Equal({0.05, 0.02, 0.01}, Rounded(cBelt.GlobalMatrix.Skip(12).Take(3)))
@@ -275,16 +276,11 @@ Public Class Part022Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim cFirst As HostShape = DropPulley(cDoc, 0.05)
         Dim cSecond As HostShape = DropPulley(cDoc, 0.15)
-        cDoc.Selection.Clear()
-        cDoc.Selection.AddRange({cFirst, cSecond})
-        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
-        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
-        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
-        Dim cBelt As HostShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-"))
+        Dim cBelt As HostShape = RightDropBelt(cDoc, cFirst, cSecond)
         cSecond.PositionMatrix = cSecond.PositionMatrix.Select(Function(d, i) If(i = 12, 0.2, d)).ToArray()
 
         Dim cRebuild As New PROGears.BeltPulley
-        GetType(PROGears.BeltPulley).GetField("m_cIZBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cRebuild, objHook.application.ZIronCADApp)
+        GetType(PROGears.BeltPulley).GetField("m_cIZBase", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cRebuild, cDoc.Application.ZIronCADApp)
         cRebuild.RebuildBelt(cBelt)
 
         ' 50 mm further apart: two straight spans 100 mm longer.
@@ -300,16 +296,10 @@ Public Class Part022Tests
         Dim cSecond As HostShape = DropPulley(cDoc, 0.11)
         Dim cThird As HostShape = DropPulley(cDoc, 0.05)
         cThird.PositionMatrix = cThird.PositionMatrix.Select(Function(d, i) If(i = 13, 0.1, d)).ToArray()
-        cDoc.Selection.Clear()
-        cDoc.Selection.AddRange({cFirst, cSecond, cThird})
-
-        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
-        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
-        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
 
         ' Straight spans along the 60, 80, 100 mm triangle of the centres and a whole turn
         ' round a pulley (37.06 mm and 0.2 mm clearance): 240 + pi x 37.46 = 357.68 mm.
-        Assert.Equal("HTD-357.68-5M-15", cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-")).Name)
+        Assert.Equal("HTD-357.68-5M-15", RightDropBelt(cDoc, cFirst, cSecond, cThird).Name)
     End Sub
 
     <Fact>
