@@ -138,6 +138,21 @@ Public Class Part026Tests
     End Sub
 
     <Fact>
+    Public Sub TheRefusedDropKeepsNoGrooveAndTheManualPartNumberOverTheSavedSettings()
+        SaveSetting("IronPROXT-ORings", "ORings", "IDHollowMode", "1")
+        SaveSetting("IronPROXT-ORings", "ORings", "PNMode", "0")
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
+        Call New Orings.Placement().OnDragDropCreateOring(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"))
+        Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        Assert.Equal(0, dlg.ComboHollowMode.SelectedIndex)
+        Assert.Equal(1, dlg.ComboPNMode.SelectedIndex)
+        dlg.btnOk.PerformClick()
+
+        Assert.DoesNotContain(cDoc.FindByName("Shaft").Descendants(False), Function(s) s.Name.StartsWith("HSeeger"))
+        Assert.Equal("", cDoc.FindByName("Assembly1").Children.Single(Function(s) Orings.Utils.isAnIronPROOring(s)).BOMPartNumber)
+    End Sub
+
+    <Fact>
     Public Sub CancelBeforeApplyDeletesThePreviewORing()
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics"))
         Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)

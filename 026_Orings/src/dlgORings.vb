@@ -943,11 +943,12 @@ Public Class dlgORings
 			ComboDiamShaft.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "IDShaftDiam", CStr(0))))
 			ComboDiamTorus.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "IDTorusDiam", CStr(0))))
 			ComboMaterial.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "IDMaterial", CStr(0))))
-      ComboHollowMode.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "IDHollowMode", CStr(0))))
+      ' Without a licence the groove and the automatic part number stay off (set on load).
+      If Not m_bLicenseExpired Then ComboHollowMode.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "IDHollowMode", CStr(0))))
       TogglePNPrefix.Checked = Val(GetSetting("IronPROXT-ORings", "ORings", "AddPrefix", CStr(0))) <> 0
 			'inizialmente true
 			ToggleBOM.Checked = Val(GetSetting("IronPROXT-ORings", "ORings", "AddToBOM", CStr(1))) <> 0
-			ComboPNMode.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "PNMode", CStr(0))))
+			If Not m_bLicenseExpired Then ComboPNMode.SelectedIndex = CInt(Val(GetSetting("IronPROXT-ORings", "ORings", "PNMode", CStr(0))))
 			txtBOMPrefix.Text = GetSetting("IronPROXT-ORings", "ORings", "PNPrefix", "")
 			ComboPartName.SelectedIndex = CInt(GetSetting("IronPROXT-ORings", "ORings", "PartNameMode", CStr(0)))
 		Catch ex As Exception
