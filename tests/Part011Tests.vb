@@ -10,7 +10,7 @@ Imports IPROTabsAndSlots
 ''' </summary>
 Public Class Part011Tests
 
-    Private Shared Function OpenScene() As HostDoc
+    Private Shared Function OpenScene(Optional ByVal strMore As String = "") As HostDoc
         ' The plate and the walls 50 mm off the origin in X: the edge's points are in the plate's coordinates.
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p011-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Tabs"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
@@ -22,7 +22,7 @@ Public Class Part011Tests
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
             "<element id=""4"" kind=""sheetmetal"" name=""Wall2"" sheetThickness=""0.003""><component type=""position""><var id=""x"" value=""1.05"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""-0.05"" /></component>" &
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>" &
-            "</element></scene>")
+            strMore & "</element></scene>")
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Return cDoc
@@ -73,8 +73,8 @@ Public Class Part011Tests
 
     ''' <summary>
     ''' Drops Tab20 on the front edge with the dialog: copies, mode 0, OK. With bLink the plate gets a
-    ''' linked copy over Wall2 before OK, holding the tabs placed (as the host's links hold the part's
-    ''' features; the stand-in copies them when the link is made). Returns the link's id.
+    ''' linked copy over Wall2 before OK, holding the tabs placed (a link holds its part's features).
+    ''' Returns the link's id.
     ''' </summary>
     Private Shared Function CreateTabs(ByVal cDoc As HostDoc, ByVal iCopies As Integer, Optional ByVal bLink As Boolean = False) As Integer
         Dim dlg As dlgTabsAndSlots = DropTab20(cDoc)
@@ -110,6 +110,27 @@ Public Class Part011Tests
         Dim iLink As Integer = CreateTabs(cDoc, 3, True)
         Assert.Equal(New Integer() {2, 2, 2}, PartIDs(cDoc, "Wall"))
         Assert.Equal(New Integer() {iLink, iLink, iLink}, PartIDs(cDoc, "Wall2"))
+    End Sub
+
+    ''' <summary>A link the scene file holds has its part's tabs: each cuts the wall beside it under its own id, edited and deleted with the part's.</summary>
+    <Fact>
+    Public Sub ALinkFromTheSceneFileCutsItsOwnWallThroughCreateEditAndDelete()
+        Dim cDoc As HostDoc = OpenScene("<element id=""5"" kind=""sheetmetal"" name=""PlateUp"" linkOf=""2"" sheetThickness=""0.002""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.5"" /></component></element>" &
+            "<element id=""6"" kind=""sheetmetal"" name=""WallUp""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""0.45"" /></component>" &
+            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>")
+        CreateTabs(cDoc, 4)
+        Assert.Equal(New Integer() {2, 2, 2, 2}, PartIDs(cDoc, "Wall"))
+        Assert.Equal(New Integer() {5, 5, 5, 5}, PartIDs(cDoc, "WallUp"))
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        cTabs.EditTabs(TabFeatures(cDoc).First())
+        Dim dlg As dlgTabsAndSlots = OpenDialog()
+        dlg.txtCopies.Value = 2
+        dlg.btnOK.PerformClick()
+        Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
+        Assert.Equal(New Integer() {5, 5}, PartIDs(cDoc, "WallUp"))
+        TabFeatures(cDoc).First().MenuCommand("Delete Tabs")
+        Assert.Empty(Slots(cDoc, "WallUp"))
+        Assert.Empty(CType(cDoc.FindByName("Assembly1/PlateUp"), interop.ICApiIronCAD.IZElement).GetChildren)
     End Sub
 
     <Fact>

@@ -469,6 +469,21 @@ Public Class Part012Tests
     End Sub
 
     <Fact>
+    Public Sub ASavedDrawingOpensWithItsTextsForTheNextField()
+        Dim drawing As HostDoc = m_app.OpenDoc(TempFile("Frame.icd", "<drawing name=""Frame"" units=""in""><sheet label=""Sheet1"" />" &
+                                                        "<element id=""1"" kind=""text"" name=""Title"" /><element id=""2"" kind=""text"" name=""DrawnBy"" /></drawing>"))
+        drawing.Selection.Add(drawing.FindByName("Title"))
+        m_app.ClickCommand("TitleBlockField")
+        SceneFile.Save(drawing, Path.Combine(m_temp, "Saved.icd"))
+        m_app.CloseDoc(drawing)
+        Dim saved As HostDoc = m_app.OpenDoc(Path.Combine(m_temp, "Saved.icd"))
+        saved.Selection.Clear()
+        saved.Selection.Add(saved.FindByName("DrawnBy"))
+        m_app.ClickCommand("TitleBlockField")
+        Assert.Equal({"Title", "DrawnBy"}, IPROTitleBlock.TitleBlockEditor.ReadFields(saved).Select(Function(f) f.Key))
+    End Sub
+
+    <Fact>
     Public Sub AttachmentsAreAddedToTheFirstSelectedPartAndOpenOnlyWhenThereAreSome()
         Dim file As String = TempFile("Datasheet.txt", "bearing data")
         SelectOnly("Shaft", "Plate")

@@ -58,7 +58,7 @@ Public Class HostShapeList
     Private ReadOnly m_type As Integer
 
     Public Sub New(owner As HostShape, shapeType As Integer)
-        MyBase.New(owner.Children)
+        MyBase.New(owner.Features)
         m_owner = owner
         m_type = shapeType
     End Sub

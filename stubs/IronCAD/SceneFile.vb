@@ -1,7 +1,8 @@
 ' Part of the IronCAD stand-in (see Program.vb): the stand-in's own scene file, plain XML of the
 ' model (IronCAD's .ics/.icd formats are not read). A <scene> holds the camera, configurations,
-' selection and the element tree; a <drawing> its sheets, views, linked scenes and its own
-' attribute sets (the title block). Lengths are in metres, angles in degrees. See README.md for an example.
+' selection and the element tree; a <drawing> its sheets, views, linked scenes, its own attribute
+' sets (the title block), selection and elements (texts, ...). Lengths are in metres, angles in
+' degrees. See README.md for an example.
 Imports System.Xml
 
 Public Module SceneFile
@@ -54,6 +55,7 @@ Public Module SceneFile
                 If s IsNot Nothing Then d.Selection.Add(s)
             Next
         End If
+        d.SyncLinks()
         d.Modified = False
         Return d
     End Function
@@ -137,6 +139,7 @@ Public Module SceneFile
     ' ---- saving --------------------------------------------------------------------------------
 
     Public Sub Save(d As HostDoc, file As String)
+        d.SyncLinks()
         Dim r As New XElement(d.Kind, New XAttribute("name", d.Name), New XAttribute("units", d.Units))
         If d.Kind = "drawing" Then
             For Each s In d.Sheets_
@@ -162,14 +165,14 @@ Public Module SceneFile
                 r.Add(New XElement("configuration", New XAttribute("id", cf.Id), New XAttribute("name", cf.Name),
                       New XAttribute("default", If(cf.IsDefault, "true", "false")), New XAttribute("active", If(cf.Active, "true", "false"))))
             Next
-            If d.Selection.Count > 0 Then r.Add(New XElement("selection", New XAttribute("ids", String.Join(" ", d.Selection.Select(Function(e) e.Id)))))
             For Each a In d.Root.AttributeSets
                 r.Add(WriteAttributeSet(a))
             Next
-            For Each e In d.Root.Children
-                r.Add(WriteElement(e))
-            Next
         End If
+        If d.Selection.Count > 0 Then r.Add(New XElement("selection", New XAttribute("ids", String.Join(" ", d.Selection.Select(Function(e) e.Id)))))
+        For Each e In d.Root.Children
+            r.Add(WriteElement(e))
+        Next
         Dim settings As New XmlWriterSettings With {.Indent = True, .IndentChars = "  ", .Encoding = New Text.UTF8Encoding(False)}
         Using w As XmlWriter = XmlWriter.Create(file, settings)
             Call New XDocument(New XDeclaration("1.0", "utf-8", Nothing), r).Save(w)

@@ -94,15 +94,16 @@ Partial Public Class HostShape
     End Function
 
     Private Function ZGetChildren() As Object Implements IZElement.GetChildren
-        Return Children.Cast(Of Object)().ToArray()
+        Return Features.Cast(Of Object)().ToArray()
     End Function
 
     Private Function ZGetChildrenCount() As Integer Implements IZElement.GetChildrenCount
-        Return Children.Count
+        Return Features.Count
     End Function
 
     Private Function ZGetFirstChild() As IZElement Implements IZElement.GetFirstChild
         m_childCursor = 0
+        Doc.SyncLinks()
         Return ZGetNextChild()
     End Function
 
@@ -493,11 +494,11 @@ Partial Public Class HostShape
     End Property
 
     Private Function ZGetFeaturesCount() As Integer Implements IZPartFeatureMgr.GetFeaturesCount
-        Return Children.Count
+        Return Features.Count
     End Function
 
     Private Function ZGetFeatureAt(i As Integer) As IZElement Implements IZPartFeatureMgr.GetFeatureAt
-        If i < 0 OrElse i >= Children.Count Then Return Nothing
+        If i < 0 OrElse i >= Features.Count Then Return Nothing
         Return Children(i)
     End Function
 

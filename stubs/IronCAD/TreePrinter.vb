@@ -3,6 +3,7 @@
 Public Module TreePrinter
 
     Public Sub Print(d As HostDoc, w As IO.TextWriter)
+        d.SyncLinks()
         w.WriteLine(d.Kind & " """ & d.Name & """" & If(d.Path <> "", " file " & d.Path, "") & If(d.Modified, " (modified)", ""))
         If d.Kind = "drawing" Then
             For Each s In d.Sheets_
@@ -17,11 +18,11 @@ Public Module TreePrinter
             For Each cf In d.Configurations
                 w.WriteLine("  configuration " & cf.Id & " """ & cf.Name & """" & If(cf.IsDefault, " default", "") & If(cf.Active, " active", "") & If(cf.SuppressedIds.Count > 0, " suppresses " & String.Join(",", cf.SuppressedIds), ""))
             Next
-            If d.Selection.Count > 0 Then w.WriteLine("  selection: " & String.Join(", ", d.Selection.Select(Function(e) e.Name & " #" & e.Id)))
-            For Each e In d.Root.Children
-                PrintElement(e, w, "  ")
-            Next
         End If
+        If d.Selection.Count > 0 Then w.WriteLine("  selection: " & String.Join(", ", d.Selection.Select(Function(e) e.Name & " #" & e.Id)))
+        For Each e In d.Root.Children
+            PrintElement(e, w, "  ")
+        Next
         For Each a In d.DocAttributeSets
             w.WriteLine("  attributes " & a.Name & ": " & String.Join(", ", a.Items.Select(Function(x) x.Name & "=" & Show(x.Value))))
         Next
