@@ -135,6 +135,33 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub AnInchSceneMeetsItsMillimetreTableInTheTablesUnit()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
+        ' The bolt's length parameters (metres in the file) read in inches; its table is in mm (UOM 0).
+        Dim cDoc As HostDoc = OpenScene(BoltScene.Replace("units=""mm""", "units=""in""").Replace("value=""30"" notes", "value=""0.03"" type=""1"" notes").Replace("value=""5"" />", "value=""0.005"" type=""1"" />"))
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        ActivePartOf(cDoc).DropActivePart(cBolt, HostHook.Drop(cDoc, "Plate", face:="Top"))
+        WaitForTheTimer(cBolt)
+        Assert.Equal("B-30", cBolt.BOMPartNumber)
+        Assert.Equal(0.008, ParamOf(cBolt, "Diameter"), 9)
+
+        ActivePartOf(cDoc).EditActivePart(cBolt)
+        Dim dlg As NorveNix.dlgSelectData = OpenForm(Of NorveNix.dlgSelectData)()
+        Assert.Equal({"30", "8"}, dlg.GridParams.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)))
+        For i As Integer = 1 To 30
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+        ' The dialog's own match of the part against the rows (TimerUpdate).
+        Assert.Equal("B-30", dlg.ComboCode.Text)
+        dlg.ComboCode.SelectedIndex = 3
+        dlg.btnOK.PerformClick()
+        Assert.Equal(0.04, ParamOf(cBolt, "Length"), 9)
+        Assert.Equal(0.01, ParamOf(cBolt, "Diameter"), 9)
+    End Sub
+
+    <Fact>
     Public Sub TheTableEditorWritesColumnsAndRowsTheDropReadsBack()
         Dim cDoc As HostDoc = OpenScene()
         Dim cBolt As HostShape = cDoc.FindByName("Bolt")

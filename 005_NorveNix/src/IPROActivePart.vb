@@ -292,9 +292,10 @@ Public Class IPROActivePart
     End Sub
 
     ''' <summary>
-    ''' Collects every parameter whose notes read "key" in any case, with its value rounded to
-    ''' m_iPrecision decimals. For example, 12.34567 with precision 3 gives 12.346. Returns False
-    ''' and leaves both arrays Nothing when no key parameter exists.
+    ''' Collects every parameter whose notes read "key" in any case, with its value taken from page
+    ''' units to the table's unit (GetUOM + 1) and rounded to m_iPrecision decimals. For example,
+    ''' 12.34567 with precision 3 gives 12.346. Returns False and leaves both arrays Nothing when no
+    ''' key parameter exists.
     ''' </summary>
     Private Function GetKeyParameters(ByRef strName() As String, ByRef dblVal() As Double) As Boolean
         Dim bRes As Boolean
@@ -329,7 +330,7 @@ Public Class IPROActivePart
                     Array.Resize(strName, iNumVariables + 1)
                     Array.Resize(dblVal, iNumVariables + 1)
                     strName(iNumVariables) = strParamName
-                    dblVal(iNumVariables) = Math.Round(objWBIZP.ParameterValue(idParamPositionLng), m_iPrecision)
+                    dblVal(iNumVariables) = Math.Round(New IPROUnits(m_cIZElement).ConvertUnits(Nothing, objWBIZP.ParameterValue(idParamPositionLng), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1), m_iPrecision)
                     iNumVariables += 1
                 End If
             Next i
@@ -421,7 +422,8 @@ Public Class IPROActivePart
                             Dim dParVal As Double
 
                             If Double.TryParse(cDataSource.Rows(iRow).GetCellValue(lCol), dParVal) Then
-                                ParamUtils.SetLengthParamInShape(m_objShape, strColumnKey, dParVal, "")
+                                ' The table's unit to page units, as Utils.updateParameterValue writes a row.
+                                ParamUtils.SetLengthParamInShape(m_objShape, strColumnKey, New IPROUnits(m_cIZElement).ConvertUnits(Nothing, dParVal, GetUOM(m_cIZElement) + 1, IPROUnits.ICUnit.UNIT_PAGEUNITS), "")
                             End If
                         End If
                     End If
@@ -1672,7 +1674,8 @@ NothingFound:
                                         ' SearchParams reads only a dot as the decimal separator.
                                         ' For example, 12,5 under a comma culture is stored as
                                         ' L|12.5 and read back as 12.5.
-                                        arrParamsVap(attrIndex - 1) = strCellIronCAD & "|" & Val(vtVaue).ToString.Replace(",", ".")
+                                        ' SearchParams compares the value in the table's unit.
+                                        arrParamsVap(attrIndex - 1) = strCellIronCAD & "|" & cIPROUnits.ConvertUnits(Nothing, Val(vtVaue), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(cIZElement) + 1).ToString.Replace(",", ".")
                                     End If
                                 End If
 

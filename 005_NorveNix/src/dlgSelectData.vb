@@ -485,10 +485,10 @@ Public Class dlgSelectData
 #Region "Methods"
 
     ''' <summary>
-    ''' Writes every named row of GridParams to the shape. Val reads only a dot as the decimal point
-    ''' and stops at the first other character, so "12,5" is turned into "12.5" first; without that
-    ''' the value would be 12. A parameter that fails, including a row with an empty value, is
-    ''' skipped.
+    ''' Writes every named row of GridParams to the shape, from the table's unit to page units. Val
+    ''' reads only a dot as the decimal point and stops at the first other character, so "12,5" is
+    ''' turned into "12.5" first; without that the value would be 12. A parameter that fails,
+    ''' including a row with an empty value, is skipped.
     ''' </summary>
     Private Sub UpdateParameters()
         For iRow As Integer = 0 To GridParams.RowCount - 1
@@ -497,7 +497,7 @@ Public Class dlgSelectData
 
             If strParam <> "" Then
                 Try
-                    ParamUtils.SetParamValueInShape(m_objShape, strParam, Val(strValue.Replace(",", ".")))
+                    ParamUtils.SetParamValueInShape(m_objShape, strParam, New IPROUnits(m_cIZElement).ConvertUnits(Nothing, Val(strValue.Replace(",", ".")), GetUOM(m_cIZElement) + 1, IPROUnits.ICUnit.UNIT_PAGEUNITS))
                 Catch ex As Exception
 
                 End Try
@@ -845,8 +845,8 @@ Public Class dlgSelectData
     End Sub
 
     ''' <summary>
-    ''' Lists the table's parameter columns with their current values in page units, rounded to
-    ''' DialogPrecision. All value cells start read-only; UpdateDialogByRow unlocks the variable
+    ''' Lists the table's parameter columns with their current values in the table's unit, rounded
+    ''' to DialogPrecision. All value cells start read-only; UpdateDialogByRow unlocks the variable
     ''' ones.
     ''' </summary>
     Private Sub initGridParams()
@@ -885,7 +885,7 @@ Public Class dlgSelectData
                         Dim dblValue As Double = GetParameterValue(m_objShape, strTitle)
                         Dim iUOM As Integer = GetUOM(m_cIZElement) + 1
                         Dim cIPROUnits As New IPROUnits(m_cIZElement)
-                        Dim dblConvValue As Double = cIPROUnits.ConvertUnits(Nothing, dblValue, iUOM, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                        Dim dblConvValue As Double = cIPROUnits.ConvertUnits(Nothing, dblValue, IPROUnits.ICUnit.UNIT_PAGEUNITS, iUOM)
                         ' Adds a row whenever the counter catches up, giving exactly one row per
                         ' parameter.
                         If iRowCounter >= .Rows.Count Then .Rows.Add(1)
@@ -988,7 +988,7 @@ Public Class dlgSelectData
                                 strBuf = strBuf.Replace("]", "")
                                 Dim separators() As Char = {";"c}
                                 Dim strStrs() As String = strBuf.Split(separators)
-                                Dim strValueParam As String = GetParameterValue(m_objShape, strColumn).ToString.Replace(",", ".")
+                                Dim strValueParam As String = GetParameterValueInTableUnit(strColumn).ToString.Replace(",", ".")
                                 ' When rows are switched by hand, the grid's current choice is
                                 ' kept if the new list contains it. Example: the grid shows 8; a
                                 ' new row "[8;12]" keeps 8, while a new row "[5;6]" falls back to
@@ -1027,7 +1027,7 @@ Public Class dlgSelectData
                                 If strValue.Length > 1 Then
                                     GridParams.Rows(iIndP).Cells(1).Value = strValue.Substring(1)
                                 Else
-                                    GridParams.Rows(iIndP).Cells(1).Value = GetParameterValue(m_objShape, strColumn).ToString.Replace(",", ".")
+                                    GridParams.Rows(iIndP).Cells(1).Value = GetParameterValueInTableUnit(strColumn).ToString.Replace(",", ".")
                                 End If
 
                                 GridParams.Rows(iIndP).Cells(1).Tag = "@"
@@ -1037,7 +1037,7 @@ Public Class dlgSelectData
                                 strBuf = strBuf.Replace(">", "")
                                 Dim separators() As Char = {";"c}
                                 Dim strStrs() As String = strBuf.Split(separators)
-                                Dim strValueParam As String = GetParameterValue(m_objShape, strColumn).ToString.Replace(",", ".")
+                                Dim strValueParam As String = GetParameterValueInTableUnit(strColumn).ToString.Replace(",", ".")
                                 ' A range cell shows the shape's value. Only when bUseParamvalue
                                 ' is False is an out-of-range value replaced by the minimum.
                                 ' Example: "<10;50>" with a value of 60 shows 10.
@@ -1421,8 +1421,8 @@ Public Class dlgSelectData
                     Dim dblValue As Double = GetParameterValue(m_objShape, strColumn)
                     Dim iUOM As Integer = GetUOM(m_cIZElement) + 1
                     Dim cIPROUnits As New IPROUnits(m_cIZElement)
-                    ' Compared in page units, the same units initGridParams shows.
-                    Dim dblPgUnitsParameterValue As Double = cIPROUnits.ConvertUnits(Nothing, dblValue, iUOM, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                    ' Compared in the table's unit, the one initGridParams shows.
+                    Dim dblPgUnitsParameterValue As Double = cIPROUnits.ConvertUnits(Nothing, dblValue, IPROUnits.ICUnit.UNIT_PAGEUNITS, iUOM)
                     Dim strValue As Object = dsMgr.Rows(iIndR).GetCellValue(iIndex)
                     If Not strValue Is Nothing Then
                         If Not IsDBNull(strValue) Then
@@ -1706,10 +1706,15 @@ Public Class dlgSelectData
         m_objShape.page.update()
     End Sub
 
+    ''' <summary>A parameter of the shape (page units) in the table's unit, as the grid shows it.</summary>
+    Private Function GetParameterValueInTableUnit(ByVal strName As String) As Double
+        Return New IPROUnits(m_cIZElement).ConvertUnits(Nothing, GetParameterValue(m_objShape, strName), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1)
+    End Function
+
     ''' <summary>
-    ''' Refreshes the value cells from the shape, rounded to DialogPrecision. A decimal comma from
-    ''' the current culture becomes a dot so that list entries compare as text. Example: 12.5 in a
-    ''' culture using a decimal comma gives "12,5", then "12.5".
+    ''' Refreshes the value cells from the shape, in the table's unit, rounded to DialogPrecision. A
+    ''' decimal comma from the current culture becomes a dot so that list entries compare as text.
+    ''' Example: 12.5 in a culture using a decimal comma gives "12,5", then "12.5".
     ''' </summary>
     Private Sub UpdateGridParameters()
         Dim cOptions As interop.ICApiIronCAD.IZBaseAppOptions = m_cIZBaseApp
@@ -1722,7 +1727,7 @@ Public Class dlgSelectData
                 Try
                     Dim strUnits As String = ""
                     ParamUtils.GetParamInShape(m_objShape, strParam, dblValue, strUnits)
-                    GridParams.Rows(iIndR).Cells(1).Value = Math.Round(dblValue, nPrecision).ToString.Replace(",", ".")
+                    GridParams.Rows(iIndR).Cells(1).Value = Math.Round(New IPROUnits(m_cIZElement).ConvertUnits(Nothing, dblValue, IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1), nPrecision).ToString.Replace(",", ".")
                 Catch ex As Exception
 
                 End Try
