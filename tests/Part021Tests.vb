@@ -319,6 +319,40 @@ Public Class Part021Tests
     End Sub
 
 
+    ' A 12 mm Cover lying on an 18 mm Base, the Cover's origin at (10, 5) mm.
+    Private Const CoverOnBaseScene As String = "<scene name=""Cover"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+        "<element id=""2"" kind=""part"" name=""Base""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.018"" /></component></element>" &
+        "<element id=""3"" kind=""part"" name=""Cover""><component type=""position""><var id=""x"" value=""0.01"" /><var id=""y"" value=""0.005"" /><var id=""z"" value=""0.018"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.012"" /></component>" &
+        "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.012"" normal=""0,0,1"" /></element></element></scene>"
+
+    <Theory>
+    <InlineData(0, "ISO 4014", "50", "mm")>
+    <InlineData(1, "ISO 4762", "40", "in")>
+    Public Sub AFastenerDroppedAwayFromItsPartsOriginDrillsThatPartAndThePartBelow(ByVal iTab As Integer, ByVal strNorm As String, ByVal strLength As String, ByVal strUnits As String)
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p021-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, CoverOnBaseScene)
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        cDoc.Units = strUnits
+        ' At Cover-local (-20, 10) mm the face hit under the head comes back within round-off of the ray start.
+        Dim dlg As Fasteners.dlgFasteners = New Fasteners.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Cover", face:="Top", point:={-0.02, 0.01, 0.012}), True)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, "M10")
+        Pick(dlg.ComboLength, strLength)
+        dlg.OptFirstHole1.Checked = True
+        dlg.OptLastHole1.Checked = True
+        dlg.btnOk.PerformClick()
+
+        ' The Cover's first hole and the Base's, each on its top face under the head (global (-10, 15) mm).
+        For Each kv In {({"Cover", 0.03}), ({"Base", 0.018})}
+            Dim cHole As HostShape = cDoc.FindByName(CStr(kv(0))).Children.Single(Function(c) c.Name.StartsWith("Hole"))
+            Assert.Equal({-0.01, 0.015, CDbl(kv(1))}, cHole.GlobalMatrix.Skip(12).Take(3).Select(Function(d) Math.Round(d, 9)))
+        Next
+    End Sub
+
+
     <Fact>
     Public Sub AMetricScrewsTapHoleInAnInchSceneHasItsTablesPitch()
         Dim cDoc As HostDoc = OpenScene()

@@ -1455,14 +1455,15 @@ Module HoleUtils
                     Dim cVecDir As New ICAOCommon.ICVector4d
 
                     cVecHit.SetPositionFromPoints(cICLinkPosition.X, dX1, cICLinkPosition.Y, dY1, cICLinkPosition.Z, dZ1)
+                    Dim dHitDist As Double = cVecHit.Length
                     cVecHit.Normalize()
 
                     cVecDir.SetPosition(cIZRayDir.X, cIZRayDir.Y, cIZRayDir.Z)
 
-                    ' A hit that lies exactly on the start point normalizes to a zero vector. Such
-                    ' a hit, or one exactly colinear with the ray, is taken at once and ends the
+                    ' A hit that lies on the start point (within round-off of it, far below any
+                    ' model length), or one colinear with the ray, is taken at once and ends the
                     ' first pass without the nearest-distance search.
-                    If (cVecHit.X = 0 And cVecHit.Y = 0 And cVecHit.Z = 0) Or cVecHit.GetColinearStatus(cVecDir) = ICAOCommon.ICVector4d.ICColinearStatus.cvcIsColinear Then
+                    If dHitDist < 0.000001 Or cVecHit.GetColinearStatus(cVecDir) = ICAOCommon.ICVector4d.ICColinearStatus.cvcIsColinear Then
                         cCollZArray.Add(cIZRayResult)
                         bRes = True
                         Exit For
