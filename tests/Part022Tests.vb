@@ -263,12 +263,13 @@ Public Class Part022Tests
         Assert.Equal({0.0674, 0.0674, 0.0072}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Sprocket").Size))
         Assert.Equal({0.042, 0.042, 0.025}, Rounded(cSprocket.Children.Single(Function(s) s.Name = "Side Hub").Size))
         ' The set screw (a scene in inches): an M6 thread (024's hole) from the hub's rim (radius
-        ' 21 mm) to the keyway, 21 - 6 - 1.8 = 13.2 mm deep; its outline in page units (inches).
+        ' 21 mm) to the keyway, 21 - 6 - 1.8 = 13.2 mm deep; its outline (metres in the model) of
+        ' the tapping radius (6 - 0.5) / 2 = 2.75 mm down to that depth.
         Dim cScrew As HostShape = cSprocket.Children.Single(Function(s) s.ShapeType = 10 AndAlso s.Name.StartsWith("Hole M"))
         Assert.Equal("Hole M6x.5", cScrew.Name)
         Assert.Equal(0.021, cScrew.PositionMatrix(12), 6)
         Dim cOutline As HostComponent = cScrew.Component(14).Profile.Component(3)
-        Assert.Equal(-13.2 / 25.4, CDbl(cOutline.FindVariable(2, 5).Value), 9)
+        Assert.Equal({0.00275, -0.0132}, Rounded(cOutline.Curves(5).Args))
     End Sub
 
     <Fact>

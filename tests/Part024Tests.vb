@@ -100,8 +100,10 @@ Public Class Part024Tests
             Assert.Equal("HoleSimple", Data(cHole, 2, 1))
             Assert.Equal(10.0, CDbl(Data(cHole, 1, 10)))
             Assert.Equal(15.0, CDbl(Data(cHole, 1, 11)))
-            ' The outline: radius 5, depth 15 (page units), then the 118 degree drill point.
+            ' The outline: radius 5, depth 15 (page units), then the 118 degree drill point; the
+            ' host's sketch follows it (metres).
             Assert.Equal({5.0, -15.0}, ProfilePoint(cHole, 5))
+            Assert.Equal({0.005, -0.015}, cHole.Component(14).Profile.Component(3).Curves(5).Args)
             Assert.Equal("{88D03352-D7EE-11D4-85A2-00E08110F9CF}", cHole.Behaviour)
         Finally
             dlg.Close()

@@ -203,13 +203,13 @@ Partial Public Class HostDoc
 
     ''' <summary>
     ''' Regenerates the scene after a change: a shape an add-in bound regenerates through its class
-    ''' (PreUpdate, Update, PostUpdate, as -regen), the others are counted; an update asked for
-    ''' while those calls run only counts.
+    ''' (PreUpdate, Update, PostUpdate, as -regen), the others by their own Update; an update asked
+    ''' for while those calls run regenerates no class.
     ''' </summary>
     Public Sub Update(Optional flag As Object = Nothing)
         Dim bound As List(Of HostShape) = AllElements().Where(Function(e) e.Behaviour <> "" AndAlso Not m_regenerating).ToList()
         For Each e In AllElements().Except(bound)
-            e.UpdateCount += 1
+            e.Update()
         Next
         If bound.Count = 0 Then Return
         m_regenerating = True

@@ -202,7 +202,7 @@ Public Module Program
         Return AddinLoader.CreateAddinObject(s.Behaviour)
     End Function
 
-    ''' <summary>Regenerates a shape: PreUpdate, Update and PostUpdate of its behaviour (those it has).</summary>
+    ''' <summary>Regenerates a shape: PreUpdate, Update and PostUpdate of its behaviour (those it has), then its own Update.</summary>
     Public Sub Regenerate(s As HostShape)
         If s.Behaviour <> "" Then
             Dim obj As Object = BehaviourOf(s)
@@ -212,7 +212,7 @@ Public Module Program
                 End If
             Next
         End If
-        s.UpdateCount += 1
+        s.Update()
     End Sub
 
     Private Class DropSpec

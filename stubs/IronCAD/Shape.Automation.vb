@@ -99,7 +99,7 @@ Partial Public Class HostShape
     Public Sub Update(Optional flag As Object = Nothing)
         UpdateCount += 1
         For Each c In Comps.Where(Function(x) x.HasProfile)
-            c.Profile.ComponentsOf(IronCADCOMInterop.EyeSketchComponentTypes.SC_SKETCH_COMP_TYPE_SKETCHED_PRIMITIVES).ForEach(Sub(s) s.ApplyPoints())
+            c.Profile.Comps.ForEach(Sub(s) s.ApplyPoints())
         Next
     End Sub
 
