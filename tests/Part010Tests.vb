@@ -180,11 +180,12 @@ Public Class Part010Tests
         Dim cGroove As HostShape = cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger"))
         Assert.Equal(0.08, cGroove.PositionMatrix(14), 6)
 
+        ' Edited to a ring that still meets the 20 mm shaft (a 25 mm ring's bore clears it).
         Call New Ixtavan.Seeger().EditSeeger(cDoc.FindByName("Ring DIN 471 20"), True)
-        OpenDialog().ComboMeasure.SelectedItem = "25"
+        OpenDialog().ComboMeasure.SelectedItem = "17"
         OpenDialog().btnOk.PerformClick()
 
-        Assert.Equal("HSeeger 25", cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger")).Name)
+        Assert.Equal("HSeeger 17", cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger")).Name)
     End Sub
 
     <Fact>
@@ -218,7 +219,7 @@ Public Class Part010Tests
     End Sub
 
     <Fact>
-    Public Sub ARingDroppedOnABoreIsABoreRingOfTheBoreSize()
+    Public Sub ARingDroppedOnABoreIsABoreRingOfTheBoreSizeAndGroovesTheBore()
         ' The plate 50 mm above the origin: the rim probe is in its coordinates, as its body's faces.
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p010-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Bore"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1""><element id=""2"" kind=""part"" name=""Plate"">" &
@@ -228,11 +229,14 @@ Public Class Part010Tests
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Call New Ixtavan.Placement().CreateSeeger(HostHook.Drop(cDoc, "Plate", edge:="Bore"), True)
+        OpenDialog().ComboHollowMode.SelectedIndex = 1
         OpenDialog().btnOk.PerformClick()
 
         Dim cRing As HostShape = Rings(cDoc).Single()
         Assert.Equal("Ring DIN 472 20", cRing.Name)
         Assert.Equal("SGH20-67", cRing.BOMPartNumber)
+        ' The ring (21.5 mm across) reaches into the plate round the bore: its groove is cut there.
+        Assert.Single(cDoc.FindByName("Plate").Descendants(False), Function(s) s.Name = "HSeeger 20")
     End Sub
 
 End Class

@@ -103,7 +103,7 @@ Public Class Part026Tests
     End Sub
 
     <Fact>
-    Public Sub AnORingDroppedOnABoreIsABoreORing()
+    Public Sub AnORingDroppedOnABoreIsABoreORingAndGroovesTheBore()
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p026-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Bore"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1""><element id=""2"" kind=""part"" name=""Plate"">" &
             "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" &
@@ -112,9 +112,13 @@ Public Class Part026Tests
         Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
         File.Delete(strFile)
         Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Plate", edge:="Bore"), True)
-        Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
+        Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        dlg.ComboHollowMode.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
 
         Assert.Equal("ORH20x1.8-N70", cDoc.FindByName("Assembly1").Children.Single(Function(s) Orings.Utils.isAnIronPROOring(s)).BOMPartNumber)
+        ' The O-ring lies in the plate round the bore: its groove is cut there.
+        Assert.Single(cDoc.FindByName("Plate").Descendants(False), Function(s) s.Name = "HSeeger 20")
     End Sub
 
     <Fact>
@@ -173,10 +177,11 @@ Public Class Part026Tests
 
         Call New Orings.Seeger().EditSeeger(cDoc.FindByName("O-ring ISO 3601-1 20x1.8"), True)
         dlg = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
-        dlg.ComboDiamShaft.SelectedItem = "25"
+        ' An O-ring that still meets the 20 mm shaft (a 25 mm one clears it).
+        dlg.ComboDiamShaft.SelectedItem = "18"
         dlg.ComboHollowMode.SelectedIndex = 1
         dlg.btnOk.PerformClick()
 
-        Assert.Equal("HSeeger 25", cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger")).Name)
+        Assert.Equal("HSeeger 18", cDoc.FindByName("Shaft").Descendants(False).Single(Function(s) s.Name.StartsWith("HSeeger")).Name)
     End Sub
 End Class

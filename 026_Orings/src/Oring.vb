@@ -49,7 +49,8 @@ Partial Public Class Seeger
         m_dblMS = m_dblM
         m_dblH = m_dblS * 0.8
         If bUpdateGeometry Then
-            ' The ring is a circle of the torus diameter spun about the Z axis.
+            ' The ring is a circle of the torus diameter spun about the Z axis, lying in the place of
+            ' its groove (m_dblH into the shaft, or out of the bore) as 010's rings lie in theirs.
             ' It sits just under the edge it was dropped on, as the ring body of 010 does.
             Dim objSpin As Object = m_objShapePart.Components(CType(23, EyeShapeComponentTypes)).Item(1).Shapes(EyeShapeTypes.eSpin).Add
             objSpin.Name = "Body"
@@ -62,9 +63,10 @@ Partial Public Class Seeger
                 objAccess = objSpin.Components(EyeShapeComponentTypes.eAcespines).Item(1)
             End If
             Dim objPath As Object = objAccess.Profile.Components(EyeShapeComponentTypes.eAcePolyline).Add()
-            objPath.SetStartPoint(m_dblD1 / 2, m_dblS / 2)
-            objPath.AddArcTo(m_dblD1 / 2 + m_dblS, m_dblS / 2, 1)
-            objPath.AddArcTo(m_dblD1 / 2, m_dblS / 2, 1)
+            Dim dR As Double = If(HOLE_GROOVE_TYPES.Contains(m_iSeegerType), m_dblD1 / 2 + m_dblH - m_dblS, m_dblD1 / 2 - m_dblH)
+            objPath.SetStartPoint(dR, m_dblS / 2)
+            objPath.AddArcTo(dR + m_dblS, m_dblS / 2, 0.5)
+            objPath.AddArcTo(dR, m_dblS / 2, 0.5)
         End If
     End Sub
 

@@ -1,6 +1,7 @@
-' Part of the IronCAD stand-in (see Program.vb): plain geometry. Elements are their boxes (sizebox
-' through the global transform): a ray hits a box, two parts interfere when their boxes overlap
-' and, where a body is round (a cylinder, a ring, a bore), when a point lies inside both.
+' Part of the IronCAD stand-in (see Program.vb): plain geometry. Elements are their boxes (sizebox,
+' or the outline a shape is drawn with, through the global transform): a ray hits a box, two parts
+' interfere when their boxes overlap and, where a body is round (a cylinder, a ring, a bore) or
+' drawn, when a point lies inside both.
 Public Module Geometry
 
     ''' <summary>One ray hit: the element, the point where the ray enters or leaves its box, the box face's normal.</summary>
@@ -75,7 +76,7 @@ Public Module Geometry
             If o(k + 3) - o(k) <= 1.0E-12 Then Return False
         Next
         Dim pa As List(Of Solid) = Solids(a, b), pb As List(Of Solid) = Solids(b, a)
-        If Not pa.Concat(pb).Any(Function(p) p.Circles.Count > 0) Then Return True
+        If Not pa.Concat(pb).Any(Function(p) p.Circles.Count > 0 OrElse p.Loops.Count > 0) Then Return True
         ' Some 100000 points across the overlap, in cells about as deep as wide.
         Dim s As Double = Math.Pow((o(3) - o(0)) * (o(4) - o(1)) * (o(5) - o(2)) / 100000.0, 1 / 3)
         Dim n() As Integer = {0, 1, 2}.Select(Function(k) CInt(Math.Max(1, Math.Min(400, Math.Ceiling((o(k + 3) - o(k)) / s))))).ToArray()
@@ -93,16 +94,22 @@ Public Module Geometry
     ''' <summary>
     ''' A solid of a body: a sizebox in its element's coordinates, round where the element is a
     ''' cylinder shape or its profile is all circles (a ring of two), or where a cylindrical face
-    ''' along its Z axis spans the box; a narrower cylindrical face is a bore through it.
+    ''' along its Z axis spans the box; a narrower cylindrical face is a bore through it. A shape
+    ''' drawn with an outline is that outline over its height, a spin the outline turned about Z.
     ''' </summary>
     Private Class Solid
-        Public ToLocal As Double(), Size As Double(), Round As Boolean
+        Public ToLocal As Double(), Size As Double(), Round As Boolean, Box As Double(), Spin As Boolean
         ''' <summary>The circles (x, y, r): a point within an odd number of them is in a round solid, within an even number in a box.</summary>
         Public Circles As New List(Of Double())
+        ''' <summary>The outlines drawn: a point within an odd number of them is in the solid.</summary>
+        Public Loops As List(Of List(Of Double()))
 
         Public Sub New(e As HostShape)
             ToLocal = MathUtil.Invert(e.GlobalMatrix)
             Size = e.Size
+            Loops = Outlines(e)
+            Box = LocalBox(e)
+            Spin = e.ShapeType = IronCADCOMInterop.EyeShapeTypes.eSpin
             Dim curves = e.Comps.Where(Function(c) c.HasProfile).SelectMany(Function(c) c.Profile.Comps).SelectMany(Function(c) c.Curves).ToList()
             If e.ShapeType = IronCADCOMInterop.EyeShapeTypes.EyeCylinderShape Then
                 Circles.Add({0, 0, Size(0) / 2})
@@ -121,8 +128,10 @@ Public Module Geometry
         Public Function Holds(g() As Double) As Boolean
             Const e As Double = 0.000000001
             Dim q() As Double = MathUtil.TransformPoint(ToLocal, g)
-            If Math.Abs(q(0)) > Size(0) / 2 - e OrElse Math.Abs(q(1)) > Size(1) / 2 - e Then Return False
-            If q(2) < Math.Min(0, Size(2)) + e OrElse q(2) > Math.Max(0, Size(2)) - e Then Return False
+            For k As Integer = 0 To 2
+                If q(k) < Box(k) + e OrElse q(k) > Box(k + 3) - e Then Return False
+            Next
+            If Loops.Count > 0 Then Return Within(Loops, If(Spin, {Math.Sqrt(q(0) ^ 2 + q(1) ^ 2), q(2)}, q))
             Dim iIn As Integer = If(Round, 0, 1)
             For Each c In Circles
                 Dim d As Double = Math.Sqrt((q(0) - c(0)) ^ 2 + (q(1) - c(1)) ^ 2)
@@ -132,6 +141,73 @@ Public Module Geometry
             Return iIn Mod 2 = 1
         End Function
     End Class
+
+    ''' <summary>
+    ''' The closed outlines of the paths a shape's profiles are drawn with (points x, y in metres, arcs
+    ''' in steps of some 5 degrees: AddArcTo's bulge is depth over chord, the arc swelling to the left
+    ''' of its way when positive; a circle among them is an outline of its own); none where the
+    ''' profiles are all circles, which make the round bodies above, nor for a cut, which adds nothing.
+    ''' </summary>
+    Public Function Outlines(e As HostShape) As List(Of List(Of Double()))
+        Dim l As New List(Of List(Of Double()))
+        Dim op As HostComponent = e.FindComponent(IronCADCOMInterop.EyeShapeComponentTypes.eyeOperation)
+        If op IsNot Nothing AndAlso op.GetDouble(IronCADCOMInterop.EyeSolidComponentVariables.eyesolOperationType) = IronCADCOMInterop.EyeShapeOperationTypes.eyeOperationSubtract Then Return l
+        Dim paths = e.Comps.Where(Function(c) c.HasProfile).SelectMany(Function(c) c.Profile.Comps).Where(Function(c) c.Curves.Count > 0).ToList()
+        If paths.SelectMany(Function(c) c.Curves).All(Function(c) c.Kind = "circle" OrElse c.Kind = "start") Then Return l
+        For Each c In paths
+            Dim pts As New List(Of Double())
+            For Each cv In c.Curves
+                Dim a() As Double = cv.Args
+                If cv.Kind = "circle" Then
+                    l.Add(Enumerable.Range(0, 72).Select(Function(i) New Double() {a(0) + a(2) * Math.Cos(i * Math.PI / 36), a(1) + a(2) * Math.Sin(i * Math.PI / 36)}).ToList())
+                ElseIf cv.Kind = "arc" AndAlso pts.Count > 0 AndAlso a(2) <> 0 Then
+                    Dim p0() As Double = pts.Last(), dx As Double = a(0) - p0(0), dy As Double = a(1) - p0(1)
+                    Dim ch As Double = Math.Sqrt(dx * dx + dy * dy), sg As Double = Math.Abs(a(2)) * ch, sn As Double = Math.Sign(a(2))
+                    If ch = 0 Then Continue For
+                    ' The centre lies r - s behind the chord's middle, seen from the arc's top.
+                    Dim r As Double = ch * ch / (8 * sg) + sg / 2
+                    Dim cx As Double = (p0(0) + a(0)) / 2 - sn * (sg - r) * dy / ch, cy As Double = (p0(1) + a(1)) / 2 + sn * (sg - r) * dx / ch
+                    Dim a0 As Double = Math.Atan2(p0(1) - cy, p0(0) - cx), sweep As Double = 4 * Math.Atan(2 * sg / ch)
+                    Dim n As Integer = CInt(Math.Ceiling(sweep / (Math.PI / 36)))
+                    For i As Integer = 1 To n
+                        pts.Add({cx + r * Math.Cos(a0 - sn * sweep * i / n), cy + r * Math.Sin(a0 - sn * sweep * i / n)})
+                    Next
+                ElseIf cv.Kind = "start" OrElse cv.Kind = "line" OrElse cv.Kind = "arc" Then
+                    pts.Add({a(0), a(1)})
+                End If
+            Next
+            If pts.Count > 2 Then l.Add(pts)
+        Next
+        Return l
+    End Function
+
+    ''' <summary>Whether the point (x, y) lies within an odd number of the outlines.</summary>
+    Private Function Within(loops As List(Of List(Of Double())), p() As Double) As Boolean
+        Dim bIn As Boolean = False
+        For Each pts In loops
+            For i As Integer = 0 To pts.Count - 1
+                Dim a() As Double = pts(i), b() As Double = pts((i + 1) Mod pts.Count)
+                If (a(1) > p(1)) <> (b(1) > p(1)) AndAlso p(0) < a(0) + (p(1) - a(1)) * (b(0) - a(0)) / (b(1) - a(1)) Then bIn = Not bIn
+            Next
+        Next
+        Return bIn
+    End Function
+
+    ''' <summary>
+    ''' A shape's box in its own coordinates (min x,y,z, max x,y,z): its sizebox, centred in length and
+    ''' width and rising in height; a drawn shape's outlines over the sizebox height, a spin's turned
+    ''' about Z (the outline's x the radius, its y the height).
+    ''' </summary>
+    Public Function LocalBox(e As HostShape) As Double()
+        Dim sz() As Double = e.Size
+        Dim pts As List(Of Double()) = Outlines(e).SelectMany(Function(x) x).ToList()
+        If pts.Count = 0 Then Return {-sz(0) / 2, -sz(1) / 2, Math.Min(0, sz(2)), sz(0) / 2, sz(1) / 2, Math.Max(0, sz(2))}
+        If e.ShapeType = IronCADCOMInterop.EyeShapeTypes.eSpin Then
+            Dim r As Double = pts.Max(Function(p) Math.Abs(p(0)))
+            Return {-r, -r, pts.Min(Function(p) p(1)), r, r, pts.Max(Function(p) p(1))}
+        End If
+        Return {pts.Min(Function(p) p(0)), pts.Min(Function(p) p(1)), Math.Min(0, sz(2)), pts.Max(Function(p) p(0)), pts.Max(Function(p) p(1)), Math.Max(0, sz(2))}
+    End Function
 
     ''' <summary>The solids of a body, leftOut's not: its sizebox, or without one those of the elements under it (as a ray meets it).</summary>
     Private Function Solids(e As HostShape, leftOut As HostShape) As List(Of Solid)

@@ -236,18 +236,19 @@ Partial Public Class HostShape
 
     ''' <summary>
     ''' The box in global coordinates (min x,y,z, max x,y,z): the sizebox, centred on the anchor in
-    ''' length and width and rising from it in height, through the global transform; an element
-    ''' without a sizebox takes the box around its children (leftOut not). Nothing when there is none.
+    ''' length and width and rising from it in height (a drawn shape's outline, Geometry.LocalBox),
+    ''' through the global transform; an element without a sizebox takes the box around its children
+    ''' (leftOut not). Nothing when there is none.
     ''' </summary>
     Public Function BoundingBox(Optional withChildren As Boolean = True, Optional leftOut As HostShape = Nothing) As Double()
         Dim sz() As Double = Size
         Dim box() As Double = Nothing
         If sz(0) > 0 OrElse sz(1) > 0 OrElse sz(2) > 0 Then
-            Dim g() As Double = GlobalMatrix
+            Dim g() As Double = GlobalMatrix, lb() As Double = Geometry.LocalBox(Me)
             box = New Double() {Double.MaxValue, Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue, Double.MinValue}
-            For Each dx In {-sz(0) / 2, sz(0) / 2}
-                For Each dy In {-sz(1) / 2, sz(1) / 2}
-                    For Each dz In {0.0, sz(2)}
+            For Each dx In {lb(0), lb(3)}
+                For Each dy In {lb(1), lb(4)}
+                    For Each dz In {lb(2), lb(5)}
                         Dim p() As Double = MathUtil.TransformPoint(g, New Double() {dx, dy, dz})
                         For k As Integer = 0 To 2
                             box(k) = Math.Min(box(k), p(k)) : box(k + 3) = Math.Max(box(k + 3), p(k))
