@@ -183,6 +183,9 @@ Public Class Part025Tests
         Dim cPipes() As HostShape = {cDoc.FindByName("Pipe1"), cDoc.FindByName("Pipe2")}
         DropPipe(cDoc, cPipes(0))
         DropPipe(cDoc, cPipes(1))
+        ' Their length is their sizebox's, which the re-keying writes.
+        cPipes(0).Params.Single(Function(p) p.Name = "L").Expression = "sizebox\length"
+        cPipes(1).Params.Single(Function(p) p.Name = "L").Expression = "sizebox\length"
         cDoc.SelectElements(cPipes)
 
         Call New MelneTo.MelneToActions().ModifySelectionAfterLicence(HostHook.Drop(cDoc), cDoc.App)
@@ -192,27 +195,29 @@ Public Class Part025Tests
         dlg.ComboSubKey1.Text = "6000.0"
         dlg.btnOK.PerformClick()
 
+        ' The host's regenerate keeps the new length.
         For Each cPipe In cPipes
+            Program.Regenerate(cPipe)
             Assert.Equal(0.0424, Param(cPipe, "D"), 9)
             Assert.Equal(6, Param(cPipe, "L"), 9)
+            Assert.Equal(6, cPipe.Size(0), 9)
         Next
     End Sub
 
     <Fact>
-    Public Sub TheHostsRegenerateMovesTheSizeboxWritesThePropertiesAndRenamesAfterTheSchema()
-        ' The length drives the sizebox (millimetres in the scene, metres in the model).
-        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""L"" value=""1"" type=""1""", "name=""L"" value=""3"" type=""1"" expression=""sizebox\length"""))
+    Public Sub TheHostsRegenerateKeepsAStretchedSizeboxWritesThePropertiesAndRenamesAfterTheSchema()
+        ' The length is the sizebox's (millimetres in the scene, metres in the model).
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""L"" value=""1"" type=""1""", "name=""L"" value=""1"" type=""1"" expression=""sizebox\length"""))
         Dim cPipe As HostShape = cDoc.FindByName("Pipe")
         DropPipe(cDoc, cPipe)
-        Assert.Equal(3, cPipe.Size(0), 9)
-        cPipe.Params.Single(Function(p) p.Name = "L").Value = 4.0004
+        cPipe.SizeboxEdit({4.2004, 0.02, 0.02})
         cPipe.BOMPartNumber = "typed"
 
         Program.Regenerate(cPipe)
 
         ' Rounded to the pipe's length decimals (none).
-        Assert.Equal(4, cPipe.Size(0), 9)
-        Assert.Equal("4000.4", Prop(cPipe, "L"))
+        Assert.Equal(4.2, cPipe.Size(0), 9)
+        Assert.Equal("4200", Prop(cPipe, "L"))
         Assert.Equal("2.6", Prop(cPipe, "S"))
         Assert.Equal(CInt(IronCADCOMInterop.EyeEventActions.eyeUseDelegate), CInt(cPipe.FindComponent(25).FindVariable(IronCADCOMInterop.EyeBehaviorComponentVariables.eyePostUpdateAction).Value))
         ' PostUpdate: the automatic part number comes back from the schema and names the pipe.

@@ -316,11 +316,16 @@ Partial Public Class HostShape
         End Set
     End Property
 
-    ''' <summary>A length parameter's value in page units (the model keeps metres); others as set.</summary>
+    ''' <summary>
+    ''' A length parameter's value in page units (the model keeps metres); others as set. One whose
+    ''' expression is sizebox\length, width or height takes that dimension of the shape's sizebox.
+    ''' </summary>
     Public Property ParameterValue(handle As Integer) As Object
         Get
             Dim p As HostParam = FindParam(handle)
             If p Is Nothing Then Return Nothing
+            Dim k As Integer = Array.IndexOf({"sizebox\length", "sizebox\width", "sizebox\height"}, If(p.Expression, "").Trim().ToLowerInvariant())
+            If k >= 0 Then p.Value = If(p.ParamType = Ids.ParamLength, Size(k), Doc.ToPage(Size(k)))
             Return If(IsLengthValue(p.ParamType, p.Value), Doc.ToPage(CDbl(p.Value)), p.Value)
         End Get
         Set(value As Object)
