@@ -134,12 +134,17 @@ Public Class Part005Tests
         Assert.NotNull(cDoc.FindByName(cBolt.Name))
     End Sub
 
+    ''' <summary>The bolt scene in inches (a bolt of 30 x 5 mm), its table still in mm.</summary>
+    Private Shared Function InchBoltScene() As String
+        Return BoltScene.Replace("units=""mm""", "units=""in""").Replace("value=""30"" notes", "value=""0.03"" type=""1"" notes").Replace("value=""5"" />", "value=""0.005"" type=""1"" />")
+    End Function
+
     <Fact>
     Public Sub AnInchSceneMeetsItsMillimetreTableInTheTablesUnit()
         SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
         SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
         ' The bolt's length parameters (metres in the file) read in inches; its table is in mm (UOM 0).
-        Dim cDoc As HostDoc = OpenScene(BoltScene.Replace("units=""mm""", "units=""in""").Replace("value=""30"" notes", "value=""0.03"" type=""1"" notes").Replace("value=""5"" />", "value=""0.005"" type=""1"" />"))
+        Dim cDoc As HostDoc = OpenScene(InchBoltScene())
         Dim cBolt As HostShape = cDoc.FindByName("Bolt")
         ActivePartOf(cDoc).DropActivePart(cBolt, HostHook.Drop(cDoc, "Plate", face:="Top"))
         WaitForTheTimer(cBolt)
@@ -159,6 +164,61 @@ Public Class Part005Tests
         dlg.btnOK.PerformClick()
         Assert.Equal(0.04, ParamOf(cBolt, "Length"), 9)
         Assert.Equal(0.01, ParamOf(cBolt, "Diameter"), 9)
+    End Sub
+
+    <Fact>
+    Public Sub AnActiveAssemblyInAnInchSceneGivesItsChildTheRowOfItsMillimetreTable()
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameMode", "0")
+        ' Assembly1 gets a table of its own (one row, no parameter); the bolt, 30 x 8 mm, keeps its own.
+        Dim cDoc As HostDoc = OpenScene(InchBoltScene().Replace("value=""0.005"" type", "value=""0.008"" type").Replace("name=""Assembly1"">", "name=""Assembly1""><component type=""addon""><var id=""classId"" value=""NorveNix.IPROActivePart"" t=""s"" /></component>" &
+            "<attributes name=""IPROActivePart""><attribute name=""IColumns"" value=""IColumns"" t=""s""><attributes name=""IColumns""><attribute name=""Columns"" value=""PartNumber;\PartNumber\;PartNumber|"" t=""s"" />" &
+            "<attribute name=""Positions"" value=""0|"" t=""s"" /></attributes></attribute><attribute name=""IRows"" value=""IRows"" t=""s""><attributes name=""IRows""><attribute name=""Row0"" value=""A-1|"" t=""s"" /></attributes></attribute>" &
+            "<attribute name=""UOM"" value=""0"" t=""i"" /></attributes>"))
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        ' The assembly's row matches at once (TimerUpdate), and its Apply takes each child to its own row.
+        ActivePartOf(cDoc).EditActivePart(cDoc.FindByName("Assembly1"))
+        WaitForTheTimer(cBolt)
+        OpenForm(Of NorveNix.dlgSelectData)().Close()
+        Assert.Equal("B-30", cBolt.BOMPartNumber)
+        Assert.Equal("Black", CustomOf(cBolt, "Finish"))
+    End Sub
+
+    <Fact>
+    Public Sub ACodeColumnOfAParameterMarksTheRowOfThePartsValueInTheTablesUnit()
+        ' Length (30 mm) is the table's first column, the one ComboCode lists; a diameter of 5 mm fits no row.
+        Dim strScene As String = InchBoltScene().Replace("Length;\Length\;Parameter|", "").Replace("value=""PartNumber;", "value=""Length;\Length\;Parameter|PartNumber;")
+        Dim cDoc As HostDoc = OpenScene(Text.RegularExpressions.Regex.Replace(strScene, "value=""(B-\d+\|[^|]*)\|(\d+)\|", "value=""$2|$1|"))
+        ActivePartOf(cDoc).EditActivePart(cDoc.FindByName("Bolt"))
+        Dim dlg As NorveNix.dlgSelectData = OpenForm(Of NorveNix.dlgSelectData)()
+        Try
+            For i As Integer = 1 To 30
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            Next
+            Dim grid As Infragistics.Win.UltraWinGrid.UltraGrid = GetType(NorveNix.dlgSelectData).GetProperty("ultraGridData", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
+            ' No row fits (TimerUpdate), and the row of the part's code stays marked in the table.
+            Assert.Equal("", dlg.ComboCode.Text)
+            Assert.Equal(1, grid.Selected.Rows(0).Index)
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ANewTableInAnInchSceneStartsWithThePartsValuesInMillimetres()
+        Dim cDoc As HostDoc = OpenScene(InchBoltScene())
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        cBolt.AttributeSets.Clear()
+        Dim dlg As New NorveNix.dlgSetData
+        dlg.Shape = cBolt
+        dlg.Show()
+        Try
+            Dim oDS As Infragistics.Win.UltraWinDataSource.UltraDataSource = GridOf(dlg).DataSource
+            Assert.Equal(0, dlg.ComboUOM.SelectedIndex)
+            Assert.Equal({"30", "5"}, {CStr(oDS.Rows(0).GetCellValue("\Length\")), CStr(oDS.Rows(0).GetCellValue("\Diameter\"))})
+        Finally
+            dlg.Dispose()
+        End Try
     End Sub
 
     <Fact>

@@ -1448,9 +1448,10 @@ Partial Friend Module Utils
 
 
     ''' <summary>
-    ''' Finds the table row whose Parameter cells all equal the shape's current parameter values. It
-    ''' then writes that row's PartNumber, Description and Custom values and regenerates. Returns
-    ''' True only when a row matched.
+    ''' Finds the table row whose Parameter cells all equal the shape's current parameter values,
+    ''' taken from page units to the table's unit (GetUOM + 1). It then writes that row's
+    ''' PartNumber, Description and Custom values and regenerates. Returns True only when a row
+    ''' matched.
     ''' </summary>
     Public Function UpdateBOMAndCustomsUsingParameters(ByVal objPage As Object, ByVal cIZElement As interop.ICApiIronCAD.IZElement, ByVal bUpdateNamePart As Boolean, ByVal iPartNameMode As Integer) As Boolean
         UpdateBOMAndCustomsUsingParameters = False
@@ -1485,7 +1486,7 @@ Partial Friend Module Utils
                             Dim strColName As String = cUDColumn.Key.Replace("\", "")
                             ' A parameter missing from the shape reads as 0, so it matches a cell
                             ' of 0 or an empty cell.
-                            Dim dValParam As Double = GetParameterValue(objTShape, strColName)
+                            Dim dValParam As Double = New IPROUnits(cIZElement).ConvertUnits(Nothing, GetParameterValue(objTShape, strColName), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(cIZElement) + 1)
                             Dim dValCell As Double = Val(cRowDS.Rows(i).GetCellValue(j))
                             ' Each shape value is rounded to the application's dialog precision
                             ' before comparison. For example, at precision 2, 10.004 matches a

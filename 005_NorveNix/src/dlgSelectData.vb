@@ -819,8 +819,8 @@ Public Class dlgSelectData
                     strType = cPart.BOMDescription
                 End If
             Case "Parameter"
-                ' Compared as text, with a decimal comma turned into a dot.
-                strType = GetParameterValue(m_objShape, strType).ToString.Replace(",", ".")
+                ' Compared as text in the table's unit, with a decimal comma turned into a dot.
+                strType = GetParameterValueInTableUnit(strType).ToString.Replace(",", ".")
             Case "Custom"
                 Dim cIZCustomMgr As interop.ICApiIronCAD.IZCustomPropMgr
                 cIZCustomMgr = m_cIZElement.CustomPropMgr(0)

@@ -25,7 +25,8 @@ Partial Public Class dlgSetData
     ''' <summary>
     ''' Fills the grid from the element's table. An element without one starts with a part number,
     ''' a description and a column for every parameter the shape has, and MIN_ROWS rows holding
-    ''' the shape's current values.
+    ''' the shape's current values taken from page units to the table's unit, millimetres for a new
+    ''' table.
     ''' </summary>
     Private Sub PopulateDataGrid()
         m_bOnInit = True
@@ -52,7 +53,7 @@ Partial Public Class dlgSetData
                 Dim oRow As UltraDataRow = dsMgr.Rows.Add()
                 For iCol As Integer = 0 To dsMgr.Band.Columns.Count - 1
                     If dsMgr.Band.Columns(iCol).Tag = "Parameter" Then
-                        oRow.SetCellValue(iCol, GetParameterValue(m_objShape, dsMgr.Band.Columns(iCol).Key.Replace("\", "")).ToString.Replace(",", "."))
+                        oRow.SetCellValue(iCol, New IPROUnits(m_cIZElement).ConvertUnits(Nothing, GetParameterValue(m_objShape, dsMgr.Band.Columns(iCol).Key.Replace("\", "")), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1).ToString.Replace(",", "."))
                     End If
                 Next
             Next
