@@ -55,6 +55,8 @@ Namespace Infragistics.Win.Misc
             If m_popupControl Is Nothing OrElse IsDisplayed Then Return
             m_oldParent = m_popupControl.Parent
             m_oldLocation = m_popupControl.Location
+            ' The host keeps the control's place on its form: it goes to the drop-down's corner.
+            m_popupControl.Location = Point.Empty
             ' The control keeps the font it had on its form.
             m_popupControl.Font = m_popupControl.Font
             Dim sz As Size = If(PreferredDropDownSize.IsEmpty, m_popupControl.Size, PreferredDropDownSize)
@@ -91,7 +93,12 @@ Namespace Infragistics.Win.Misc
                     RaiseEvent AfterDropDownResize(Me, EventArgs.Empty)
                 End If
             End If
-            If dd IsNot Nothing Then dd.Dispose()
+            ' Mono's host disposes the control it holds, and the drop-down still takes the rest of
+            ' the click that closed it: the host lets the control go, both are left to the collector.
+            If dd IsNot Nothing Then
+                dd.Items.Remove(m_host)
+                GC.SuppressFinalize(m_host)
+            End If
             RaiseEvent Closed(Me, EventArgs.Empty)
         End Sub
     End Class
