@@ -38,12 +38,18 @@ Public Class Part014Tests
         End Using
     End Sub
 
-    ''' <summary>The user's pick in the open dialog: the folder Valves in the folder tree, then Valve in the list (a double-click activates it).</summary>
-    Private Shared Function PickValve() As IPROInsert.dlgInsert
+    ''' <summary>The user's pick in the open dialog: the folder Valves in the folder tree, then the list of its models opened.</summary>
+    Private Shared Function OpenValves() As IPROInsert.dlgInsert
         Dim dlg As IPROInsert.dlgInsert = Application.OpenForms.OfType(Of IPROInsert.dlgInsert)().Single()
         dlg.DropBtnFolders.DropDown()
         dlg.TreeFolders.Nodes(0).Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Single(Function(n) n.Text = "Valves").Selected = True
         dlg.dropBtnModels.DropDown()
+        Return dlg
+    End Function
+
+    ''' <summary>Valve double-clicked in the list of the folder Valves.</summary>
+    Private Shared Function PickValve() As IPROInsert.dlgInsert
+        Dim dlg As IPROInsert.dlgInsert = OpenValves()
         dlg.UltraListViewModels.Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().Single(Function(i) i.Text = "Valve").Activate()
         GetType(ListView).GetMethod("OnItemActivate", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg.UltraListViewModels, {EventArgs.Empty})
         Return dlg
@@ -77,6 +83,7 @@ Public Class Part014Tests
 
                             Dim cEntry = Assert.Single(cApp.Main.CatalogEntries)
                             Assert.Equal(strFile, NameVariable(cEntry.Item))
+                            Assert.Equal("Valves", cEntry.Name)
                             Assert.Null(cDoc.FindByName("TEMP-Shape"))
                         Finally
                             CloseDialogs()
@@ -99,6 +106,32 @@ Public Class Part014Tests
                             Assert.Equal("Valve", objShape.Name)
                             Assert.Equal(strFile, NameVariable(objShape))
                             Assert.Equal(0.01, CType(objShape, HostShape).PositionMatrix(14), 6)
+                        Finally
+                            CloseDialogs()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AModelClickedInTheListIsTheOneInsertedAndTheListOpensAgain()
+        Dim cApp As New HostApp(True)
+        Dim cDoc As HostDoc = OpenScene(cApp)
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+        Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
+        WithLibrary(Sub(strFile)
+                        Try
+                            cInsert.ShowInsertDialog(objHook)
+                            Dim dlg As IPROInsert.dlgInsert = OpenValves()
+                            ' Not the first model, which the folder's pick chose.
+                            Dim cItem = dlg.UltraListViewModels.Items(1)
+                            cItem.Activate()
+                            Assert.False(dlg.dropBtnModels.IsDroppedDown)
+                            dlg.dropBtnModels.DropDown()
+                            Assert.True(dlg.dropBtnModels.IsDroppedDown)
+                            dlg.dropBtnModels.CloseUp()
+                            dlg.btnOk.PerformClick()
+
+                            Assert.Equal(cItem.Text, CType(cDoc.FindById(cInsert.IZElement.Id), HostShape).Name)
                         Finally
                             CloseDialogs()
                         End Try

@@ -261,6 +261,9 @@ Partial Public Class dlgCustomSteels
     Private Sub updateDialog()
         Dim strMsgError As String
         Dim index As Integer
+        ' Activating the group's and the steel's profile below sets their default material; the
+        ' steel keeps its own.
+        Dim strMaterial As String = m_cCompToEdit.Material
         ' A group missing from the combo shows an error and disables the apply buttons. The
         ' profile lookup below sets the buttons again.
         index = Me.ComboGroup.FindStringExact(m_cCompToEdit.ProfilGroup)
@@ -314,6 +317,7 @@ Partial Public Class dlgCustomSteels
 
         End If
 
+        m_cCompToEdit.Material = strMaterial
         index = Me.ComboMaterial.FindStringExact(m_cCompToEdit.Material)
         If index >= 0 Then
             ComboMaterial.SelectedIndex = index

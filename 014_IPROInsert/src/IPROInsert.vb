@@ -925,7 +925,7 @@ Public Class IPROInsert
             ' The entry is added before the proxy is deleted from the scene.
             cIZCatEntry = cIZActiveCatalog.AddEntry(objTshape)
             ' The entry is named after the file's folder: "Lib\Valves\v1" gives "Valves".
-            strparts = Split(Path.GetDirectoryName(m_strFileName), "\")
+            strparts = Split(Path.GetDirectoryName(m_strFileName), Path.DirectorySeparatorChar)
             cIZCatEntry.Name = strparts(strparts.Length - 1)
             Dim cSceneUtils As New SceneUtils
 

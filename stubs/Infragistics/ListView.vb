@@ -365,6 +365,7 @@ Namespace Infragistics.Win.UltraWinListView
         Public Sub Activate()
             Focused = True
             EnsureVisible()
+            If Owner IsNot Nothing Then Owner.OnActiveItemChanged()
         End Sub
 
         ''' <summary>A hidden item stays in the Items collection but leaves the ListView.</summary>
@@ -795,6 +796,7 @@ Namespace Infragistics.Win.UltraWinListView
         Private ReadOnly m_sources As New List(Of Image)
         Private ReadOnly m_sourceIndex As New Dictionary(Of Image, Integer)
         Private ReadOnly m_userIndex As New Dictionary(Of String, Integer)
+        Private m_activeItem As UltraListViewItem
 
         Public Event ItemActivated(ByVal sender As Object, ByVal e As ItemActivatedEventArgs)
 
@@ -966,6 +968,18 @@ Namespace Infragistics.Win.UltraWinListView
                 If it.Visible Then MyBase.Items.Add(it)
             Next
             EndUpdate()
+        End Sub
+
+        ''' <summary>Raises ItemActivated when the active item changed (a click, the arrow keys, Activate()).</summary>
+        Friend Sub OnActiveItemChanged()
+            If ActiveItem Is m_activeItem Then Return
+            m_activeItem = ActiveItem
+            If m_activeItem IsNot Nothing Then RaiseEvent ItemActivated(Me, New ItemActivatedEventArgs(m_activeItem))
+        End Sub
+
+        Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+            MyBase.OnSelectedIndexChanged(e)
+            OnActiveItemChanged()
         End Sub
 
         Protected Overrides Sub OnItemActivate(ByVal e As EventArgs)

@@ -60,15 +60,19 @@ Namespace Infragistics.Win.Misc
             Dim sz As Size = If(PreferredDropDownSize.IsEmpty, m_popupControl.Size, PreferredDropDownSize)
             m_popupControl.Size = sz
             m_popupControl.Visible = True
-            m_host = New ToolStripControlHost(m_popupControl)
-            m_host.AutoSize = False
+            ' One drop-down and host serve every opening: disposing them would dispose the control.
+            If m_host Is Nothing Then
+                m_host = New ToolStripControlHost(m_popupControl)
+                m_host.AutoSize = False
+                m_host.Margin = Padding.Empty
+                m_host.Padding = Padding.Empty
+                m_dropDown = New ToolStripDropDown()
+                m_dropDown.Padding = Padding.Empty
+                AddHandler m_dropDown.Closed, AddressOf OnDropDownClosed
+            End If
             m_host.Size = sz
-            m_host.Margin = Padding.Empty
-            m_host.Padding = Padding.Empty
-            m_dropDown = New ToolStripDropDown()
-            m_dropDown.Padding = Padding.Empty
+            ' Adding the host puts the control into the drop-down.
             m_dropDown.Items.Add(m_host)
-            AddHandler m_dropDown.Closed, AddressOf OnDropDownClosed
             m_dropDown.Show(owner, New Point(0, owner.Height))
         End Sub
 
@@ -77,8 +81,7 @@ Namespace Infragistics.Win.Misc
         End Sub
 
         Private Sub OnDropDownClosed(ByVal sender As Object, ByVal e As ToolStripDropDownClosedEventArgs)
-            Dim dd As ToolStripDropDown = m_dropDown
-            m_dropDown = Nothing
+            m_dropDown.Items.Remove(m_host)
             If m_popupControl IsNot Nothing Then
                 Dim sz As Size = m_popupControl.Size
                 m_popupControl.Visible = False
@@ -91,7 +94,6 @@ Namespace Infragistics.Win.Misc
                     RaiseEvent AfterDropDownResize(Me, EventArgs.Empty)
                 End If
             End If
-            If dd IsNot Nothing Then dd.Dispose()
             RaiseEvent Closed(Me, EventArgs.Empty)
         End Sub
     End Class
