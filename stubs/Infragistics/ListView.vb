@@ -982,6 +982,16 @@ Namespace Infragistics.Win.UltraWinListView
             OnActiveItemChanged()
         End Sub
 
+        ''' <summary>
+        ''' The arrow keys move the active item. Mono's ListView moves it when the message loop
+        ''' pre-processes the key, which a loop of DoEvents (the host's) does not: then it is done here.
+        ''' </summary>
+        Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+            If ActiveItem Is m_activeItem AndAlso IsInputKey(e.KeyCode) Then MyBase.PreProcessMessage(Message.Create(Handle, &H100, New IntPtr(e.KeyCode), IntPtr.Zero))
+            MyBase.OnKeyDown(e)
+            OnActiveItemChanged()
+        End Sub
+
         Protected Overrides Sub OnItemActivate(ByVal e As EventArgs)
             MyBase.OnItemActivate(e)
             Dim it As UltraListViewItem = TryCast(FocusedItem, UltraListViewItem)
