@@ -19,6 +19,10 @@ Namespace Infragistics.Win.Misc
         Private m_host As ToolStripControlHost
         Private m_oldParent As Control
         Private m_oldLocation As Point
+        Private m_ownerBounds As Rectangle
+        ' The drop-downs open, in the order they opened (one can open from a control in another).
+        Private Shared ReadOnly s_open As New List(Of UltraPopupControlContainer)
+        Private Shared ReadOnly s_closer As New Closer()
 
         Public Event AfterDropDownResize As EventHandler
         Friend Event Closed As EventHandler
@@ -53,6 +57,7 @@ Namespace Infragistics.Win.Misc
         ''' <summary>Opens the drop-down under the owner control.</summary>
         Friend Sub Show(ByVal owner As Control)
             If m_popupControl Is Nothing OrElse IsDisplayed Then Return
+            m_ownerBounds = owner.RectangleToScreen(owner.ClientRectangle)
             m_oldParent = m_popupControl.Parent
             m_oldLocation = m_popupControl.Location
             ' The host keeps the control's place on its form: it goes to the drop-down's corner.
@@ -76,6 +81,8 @@ Namespace Infragistics.Win.Misc
             ' Adding the host puts the control into the drop-down.
             m_dropDown.Items.Add(m_host)
             m_dropDown.Show(owner, New Point(0, owner.Height))
+            s_open.Add(Me)
+            If s_open.Count = 1 Then Application.AddMessageFilter(s_closer)
         End Sub
 
         Friend Sub Close()
@@ -84,6 +91,8 @@ Namespace Infragistics.Win.Misc
 
         Private Sub OnDropDownClosed(ByVal sender As Object, ByVal e As ToolStripDropDownClosedEventArgs)
             m_dropDown.Items.Remove(m_host)
+            s_open.Remove(Me)
+            If s_open.Count = 0 Then Application.RemoveMessageFilter(s_closer)
             If m_popupControl IsNot Nothing Then
                 Dim sz As Size = m_popupControl.Size
                 m_popupControl.Visible = False
@@ -98,6 +107,39 @@ Namespace Infragistics.Win.Misc
             End If
             RaiseEvent Closed(Me, EventArgs.Empty)
         End Sub
+
+        ''' <summary>
+        ''' Closes the drop-downs on a click outside them or on Escape. Mono's ToolStripDropDown
+        ''' closes so only in Application.Run's loop, which raises its app click and gives it the
+        ''' keys; a loop of DoEvents (the host's) runs the message filters alone.
+        ''' </summary>
+        Private Class Closer
+            Implements IMessageFilter
+
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                Const WM_KEYDOWN As Integer = &H100, WM_LBUTTONDOWN As Integer = &H201, WM_RBUTTONDOWN As Integer = &H204, WM_MBUTTONDOWN As Integer = &H207
+                If m.Msg = WM_KEYDOWN AndAlso m.WParam.ToInt32() = Keys.Escape Then
+                    s_open(s_open.Count - 1).Close()
+                    Return True
+                End If
+                If m.Msg <> WM_LBUTTONDOWN AndAlso m.Msg <> WM_RBUTTONDOWN AndAlso m.Msg <> WM_MBUTTONDOWN Then Return False
+                ' A click leaves open the drop-down it is in or whose button it is on (or over, as a
+                ' text editor's arrow), and those opened before; one in a list of its own (a
+                ' combo's) leaves all open.
+                Dim keep As Integer = s_open.FindLastIndex(Function(p) p.m_ownerBounds.Contains(Control.MousePosition))
+                Dim c As Control = Control.FromHandle(m.HWnd)
+                While c IsNot Nothing
+                    Dim ctl As Control = c
+                    keep = Math.Max(keep, s_open.FindIndex(Function(p) p.m_dropDown Is ctl))
+                    If c.Parent Is Nothing AndAlso Not TypeOf c Is Form AndAlso keep < 0 Then keep = s_open.Count - 1
+                    c = c.Parent
+                End While
+                For i As Integer = s_open.Count - 1 To keep + 1 Step -1
+                    s_open(i).Close()
+                Next
+                Return False
+            End Function
+        End Class
     End Class
 
     ''' <summary>A button that opens its popup (an UltraPopupControlContainer's control) below itself.</summary>
@@ -106,6 +148,7 @@ Namespace Infragistics.Win.Misc
 
         Private m_provider As UltraPopupControlContainer
         Private ReadOnly m_appearance As New Appearance
+        Private m_onArrow As Boolean
 
         Public Event ClosedUp As EventHandler
         Public Event DroppingDown As CancelEventHandler
@@ -164,9 +207,17 @@ Namespace Infragistics.Win.Misc
             If m_provider IsNot Nothing Then m_provider.Close()
         End Sub
 
+        ''' <summary>A split button's arrow part, its right 16 pixels, drops it down; the rest clicks as a button.</summary>
+        Protected Overrides Sub OnMouseUp(ByVal mevent As MouseEventArgs)
+            m_onArrow = Style <> SplitButtonDisplayStyle.DropDownButtonOnly AndAlso Style <> SplitButtonDisplayStyle.WithoutDropDown AndAlso mevent.X >= Width - 16
+            ' Raises the click.
+            MyBase.OnMouseUp(mevent)
+            m_onArrow = False
+        End Sub
+
         Protected Overrides Sub OnClick(ByVal e As EventArgs)
-            MyBase.OnClick(e)
-            If Style = SplitButtonDisplayStyle.DropDownButtonOnly Then
+            If Not m_onArrow Then MyBase.OnClick(e)
+            If m_onArrow OrElse Style = SplitButtonDisplayStyle.DropDownButtonOnly Then
                 If IsDroppedDown Then CloseUp() Else DropDown()
             End If
         End Sub
@@ -179,6 +230,7 @@ Namespace Infragistics.Win.Misc
         Protected Overrides Sub OnPaint(ByVal pevent As PaintEventArgs)
             MyBase.OnPaint(pevent)
             If Style = SplitButtonDisplayStyle.WithoutDropDown Then Return
+            If Style <> SplitButtonDisplayStyle.DropDownButtonOnly Then pevent.Graphics.DrawLine(SystemPens.ControlDark, Width - 16, 4, Width - 16, Height - 5)
             Dim x As Integer = Width - 12, y As Integer = Height \ 2 - 2
             pevent.Graphics.FillPolygon(If(Enabled, Brushes.Black, Brushes.Gray), New Point() {New Point(x, y), New Point(x + 7, y), New Point(x + 3, y + 4)})
         End Sub
