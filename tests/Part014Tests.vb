@@ -139,6 +139,28 @@ Public Class Part014Tests
     End Sub
 
     <Fact>
+    Public Sub TheInsertDialogOpensAgainOnTheModelLastChosen()
+        Dim cApp As New HostApp(True)
+        Dim cDoc As HostDoc = OpenScene(cApp)
+        WithLibrary(Sub(strFile)
+                        Try
+                            Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+                            InsertOf(objHook).ShowInsertDialog(objHook)
+                            PickValve().btnOk.PerformClick()
+                            ' The next drop's dialog starts on Valve: OK alone inserts it.
+                            objHook = HostHook.Drop(cDoc, "Plate", face:="Top")
+                            Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
+                            cInsert.ShowInsertDialog(objHook)
+                            Application.OpenForms.OfType(Of IPROInsert.dlgInsert)().Single().btnOk.PerformClick()
+
+                            Assert.Equal(strFile, NameVariable(cDoc.FindById(cInsert.IZElement.Id)))
+                        Finally
+                            CloseDialogs()
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AnInsertedModelSnapsOntoTheConnectorNearestTheDrop()
         Dim cApp As New HostApp(True)
         Dim cDoc As HostDoc = OpenScene(cApp, "<connector id=""1"" name=""Pin_M"" matrix=""1,0,0,0,0,1,0,0,0,0,1,0,0.02,0,0.01,1"" />" &

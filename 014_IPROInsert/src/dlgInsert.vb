@@ -688,9 +688,9 @@ Public Class dlgInsert
         Dim cDirectoryInfo As DirectoryInfo
         Dim strLibraryDirectory As String = Utils.GetUserLibraryFolder
 
-        ' The trailing backslash makes StartsWith match only a whole library folder and leaves no
+        ' The trailing separator makes StartsWith match only a whole library folder and leaves no
         ' leading separator after Replace.
-        If Not strLibraryDirectory.EndsWith("\") Then strLibraryDirectory &= "\"
+        If Not strLibraryDirectory.EndsWith(Path.DirectorySeparatorChar) Then strLibraryDirectory &= Path.DirectorySeparatorChar
         If m_strSelectedFile.StartsWith(strLibraryDirectory) Then
 
             ' From here m_strSelectedFile holds the path relative to the library, for example
@@ -699,7 +699,7 @@ Public Class dlgInsert
             m_strSelectedFile = m_strSelectedFile.Replace(strLibraryDirectory, "")
 
             Try
-                Dim aPECollection As String() = m_strSelectedFile.Split("\")
+                Dim aPECollection As String() = m_strSelectedFile.Split(Path.DirectorySeparatorChar)
                 Dim strSubFolder As String = ""
                 ' The tree must already hold the root from PopulateTreeFolder, so
                 ' PopulateTreeFolder has to run first.
@@ -718,7 +718,7 @@ Public Class dlgInsert
                         If cNode IsNot Nothing Then
                             PopulateNodesCollection(cNode)
                             If i <= aPECollection.Length - 1 Then
-                                strSubFolder &= "\" & aPECollection(i)
+                                strSubFolder &= Path.DirectorySeparatorChar & aPECollection(i)
                             End If
                         End If
                     Next i
