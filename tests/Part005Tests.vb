@@ -134,6 +134,29 @@ Public Class Part005Tests
         Assert.NotNull(cDoc.FindByName(cBolt.Name))
     End Sub
 
+    <Fact>
+    Public Sub TheAtCellOfTheRowPickedTakesTheValueTypedInIt()
+        ' A fourth row whose length ("@") is typed in the dialog.
+        Dim cDoc As HostDoc = OpenScene(BoltScene.Replace("</attributes></attribute><attribute name=""UOM""", "<attribute name=""Row3"" value=""B-X|Bolt M8|@|8|Zinc|"" t=""s"" /></attributes></attribute><attribute name=""UOM"""))
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        ActivePartOf(cDoc).EditActivePart(cBolt)
+        Dim dlg As NorveNix.dlgSelectData = OpenForm(Of NorveNix.dlgSelectData)()
+        dlg.ComboCode.SelectedIndex = 4
+
+        ' Row 0 is the length, row 1 the diameter, fixed in every row.
+        Dim cGrid As DataGridView = dlg.GridParams
+        cGrid.CurrentCell = cGrid.Rows(1).Cells(1)
+        Assert.False(cGrid.BeginEdit(False))
+        cGrid.CurrentCell = cGrid.Rows(0).Cells(1)
+        Assert.True(cGrid.BeginEdit(False))
+        cGrid.EditingControl.Text = "35"
+        cGrid.EndEdit()
+        dlg.btnOK.PerformClick()
+
+        Assert.Equal("B-X", cBolt.BOMPartNumber)
+        Assert.Equal(35.0, ParamOf(cBolt, "Length"))
+    End Sub
+
     ''' <summary>The bolt scene in inches (a bolt of 30 x 5 mm), its table still in mm.</summary>
     Private Shared Function InchBoltScene() As String
         Return BoltScene.Replace("units=""mm""", "units=""in""").Replace("value=""30"" notes", "value=""0.03"" type=""1"" notes").Replace("value=""5"" />", "value=""0.005"" type=""1"" />")

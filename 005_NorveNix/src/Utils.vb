@@ -959,6 +959,20 @@ Partial Friend Module Utils
     End Sub
 
     ''' <summary>
+    ''' Called before a cell is unlocked: if its column is read-only, the lock goes from the column
+    ''' onto each of the column's cells, as .NET's DataGridView does itself on the unlock.
+    ''' </summary>
+    Public Sub MoveColumnLockToCells(ByVal cCell As DataGridViewCell)
+        ' Mono's DataGridView edits no cell of a read-only column, whatever the cell's own ReadOnly.
+        If cCell.OwningColumn.ReadOnly Then
+            cCell.OwningColumn.ReadOnly = False
+            For Each cRow As DataGridViewRow In cCell.DataGridView.Rows
+                cRow.Cells(cCell.ColumnIndex).ReadOnly = True
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Returns a boxed Boolean: True when a value-driven parameter named strName exists on the
     ''' shape. Parameters with expressions do not count.
     ''' </summary>

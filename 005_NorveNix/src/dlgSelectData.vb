@@ -1011,6 +1011,7 @@ Public Class dlgSelectData
                                 Else
                                     GridParams.Rows(iIndP).Cells(1).Value = strValueParam
                                 End If
+                                MoveColumnLockToCells(GridParams.Rows(iIndP).Cells(1))
                                 GridParams.Rows(iIndP).Cells(1).ReadOnly = False
                                 GridParams.Rows(iIndP).Cells(0).Style.Font = New Font(GridParams.Font, FontStyle.Bold)
                                 GridParams.Rows(iIndP).Cells(1).Style.Font = New Font(GridParams.Font, FontStyle.Bold)
@@ -1019,6 +1020,7 @@ Public Class dlgSelectData
                                 ' reads it.
                                 GridParams.Rows(iIndP).Cells(1).Tag = strValue
                             ElseIf strValue.StartsWith("@") Then
+                                MoveColumnLockToCells(GridParams.Rows(iIndP).Cells(1))
                                 GridParams.Rows(iIndP).Cells(1).ReadOnly = False
                                 GridParams.Rows(iIndP).Cells(0).Style.Font = New Font(GridParams.Font, FontStyle.Bold)
                                 GridParams.Rows(iIndP).Cells(1).Style.Font = New Font(GridParams.Font, FontStyle.Bold)
@@ -1049,6 +1051,7 @@ Public Class dlgSelectData
                                 End If
                                 GridParams.Rows(iIndP).Cells(0).Style.Font = New Font(GridParams.Font, FontStyle.Bold)
                                 GridParams.Rows(iIndP).Cells(1).Style.Font = New Font(GridParams.Font, FontStyle.Bold)
+                                MoveColumnLockToCells(GridParams.Rows(iIndP).Cells(1))
                                 GridParams.Rows(iIndP).Cells(1).ReadOnly = False
                                 GridParams.Rows(iIndP).Cells(1).Tag = strValue
                             Else

@@ -721,6 +721,7 @@ Public Class dlgModify
                                     If Val(.Rows(j).Cells(1).Value) = 0 Then
                                         .Rows(j).Cells(1).Value = GridData.Rows(iPos).Cells(i).Value
                                     End If
+                                    MoveColumnLockToCells(.Rows(j).Cells(1))
                                     .Rows(j).Cells(1).ReadOnly = False
                                     .Rows(j).Cells(1).Style.Font = New Font(.Font, FontStyle.Bold)
                                     j = j + 1

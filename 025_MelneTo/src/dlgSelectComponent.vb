@@ -1791,6 +1791,7 @@ Public Class dlgSelectComponent
                             End If
 
                             'Il campo custom è editabile
+                            MoveColumnLockToCells(gridView.Rows(indexROWGrid).Cells(1))
                             gridView.Rows(indexROWGrid).Cells(1).ReadOnly = False
 
                             ' Editable cells are shown in bold to set them apart from the
