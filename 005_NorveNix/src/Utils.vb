@@ -1500,7 +1500,7 @@ Partial Friend Module Utils
                             Dim strColName As String = cUDColumn.Key.Replace("\", "")
                             ' A parameter missing from the shape reads as 0, so it matches a cell
                             ' of 0 or an empty cell.
-                            Dim dValParam As Double = New IPROUnits(cIZElement).ConvertUnits(Nothing, GetParameterValue(objTShape, strColName), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(cIZElement) + 1)
+                            Dim dValParam As Double = GetParameterValueInTableUnit(objTShape, cIZElement, strColName)
                             Dim dValCell As Double = Val(cRowDS.Rows(i).GetCellValue(j))
                             ' Each shape value is rounded to the application's dialog precision
                             ' before comparison. For example, at precision 2, 10.004 matches a
@@ -1710,6 +1710,11 @@ Partial Friend Module Utils
 
             Next
         End If
+    End Function
+
+    ''' <summary>GetParameterValue taken from page units to the unit of the element's table (GetUOM + 1).</summary>
+    Public Function GetParameterValueInTableUnit(ByVal objShape As Object, ByVal cIZElement As interop.ICApiIronCAD.IZElement, ByVal strName As String) As Double
+        Return New IPROUnits(cIZElement).ConvertUnits(Nothing, GetParameterValue(objShape, strName), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(cIZElement) + 1)
     End Function
 
     ''' <summary>

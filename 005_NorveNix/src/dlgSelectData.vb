@@ -820,7 +820,7 @@ Public Class dlgSelectData
                 End If
             Case "Parameter"
                 ' Compared as text in the table's unit, with a decimal comma turned into a dot.
-                strType = GetParameterValueInTableUnit(strType).ToString.Replace(",", ".")
+                strType = GetParameterValueInTableUnit(m_objShape, m_cIZElement, strType).ToString.Replace(",", ".")
             Case "Custom"
                 Dim cIZCustomMgr As interop.ICApiIronCAD.IZCustomPropMgr
                 cIZCustomMgr = m_cIZElement.CustomPropMgr(0)
@@ -988,7 +988,7 @@ Public Class dlgSelectData
                                 strBuf = strBuf.Replace("]", "")
                                 Dim separators() As Char = {";"c}
                                 Dim strStrs() As String = strBuf.Split(separators)
-                                Dim strValueParam As String = GetParameterValueInTableUnit(strColumn).ToString.Replace(",", ".")
+                                Dim strValueParam As String = GetParameterValueInTableUnit(m_objShape, m_cIZElement, strColumn).ToString.Replace(",", ".")
                                 ' When rows are switched by hand, the grid's current choice is
                                 ' kept if the new list contains it. Example: the grid shows 8; a
                                 ' new row "[8;12]" keeps 8, while a new row "[5;6]" falls back to
@@ -1029,7 +1029,7 @@ Public Class dlgSelectData
                                 If strValue.Length > 1 Then
                                     GridParams.Rows(iIndP).Cells(1).Value = strValue.Substring(1)
                                 Else
-                                    GridParams.Rows(iIndP).Cells(1).Value = GetParameterValueInTableUnit(strColumn).ToString.Replace(",", ".")
+                                    GridParams.Rows(iIndP).Cells(1).Value = GetParameterValueInTableUnit(m_objShape, m_cIZElement, strColumn).ToString.Replace(",", ".")
                                 End If
 
                                 GridParams.Rows(iIndP).Cells(1).Tag = "@"
@@ -1039,7 +1039,7 @@ Public Class dlgSelectData
                                 strBuf = strBuf.Replace(">", "")
                                 Dim separators() As Char = {";"c}
                                 Dim strStrs() As String = strBuf.Split(separators)
-                                Dim strValueParam As String = GetParameterValueInTableUnit(strColumn).ToString.Replace(",", ".")
+                                Dim strValueParam As String = GetParameterValueInTableUnit(m_objShape, m_cIZElement, strColumn).ToString.Replace(",", ".")
                                 ' A range cell shows the shape's value. Only when bUseParamvalue
                                 ' is False is an out-of-range value replaced by the minimum.
                                 ' Example: "<10;50>" with a value of 60 shows 10.
@@ -1708,11 +1708,6 @@ Public Class dlgSelectData
         m_objShape.update()
         m_objShape.page.update()
     End Sub
-
-    ''' <summary>A parameter of the shape (page units) in the table's unit, as the grid shows it.</summary>
-    Private Function GetParameterValueInTableUnit(ByVal strName As String) As Double
-        Return New IPROUnits(m_cIZElement).ConvertUnits(Nothing, GetParameterValue(m_objShape, strName), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1)
-    End Function
 
     ''' <summary>
     ''' Refreshes the value cells from the shape, in the table's unit, rounded to DialogPrecision. A

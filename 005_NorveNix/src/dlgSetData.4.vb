@@ -53,7 +53,7 @@ Partial Public Class dlgSetData
                 Dim oRow As UltraDataRow = dsMgr.Rows.Add()
                 For iCol As Integer = 0 To dsMgr.Band.Columns.Count - 1
                     If dsMgr.Band.Columns(iCol).Tag = "Parameter" Then
-                        oRow.SetCellValue(iCol, New IPROUnits(m_cIZElement).ConvertUnits(Nothing, GetParameterValue(m_objShape, dsMgr.Band.Columns(iCol).Key.Replace("\", "")), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1).ToString.Replace(",", "."))
+                        oRow.SetCellValue(iCol, GetParameterValueInTableUnit(m_objShape, m_cIZElement, dsMgr.Band.Columns(iCol).Key.Replace("\", "")).ToString.Replace(",", "."))
                     End If
                 Next
             Next
