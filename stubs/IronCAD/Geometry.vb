@@ -108,7 +108,7 @@ Public Module Geometry
             ToLocal = MathUtil.Invert(e.GlobalMatrix)
             Size = e.Size
             Loops = Outlines(e)
-            Box = LocalBox(e)
+            Box = LocalBox(e, Loops)
             Spin = e.ShapeType = IronCADCOMInterop.EyeShapeTypes.eSpin
             Dim curves = e.Comps.Where(Function(c) c.HasProfile).SelectMany(Function(c) c.Profile.Comps).SelectMany(Function(c) c.Curves).ToList()
             If e.ShapeType = IronCADCOMInterop.EyeShapeTypes.EyeCylinderShape Then
@@ -196,11 +196,11 @@ Public Module Geometry
     ''' <summary>
     ''' A shape's box in its own coordinates (min x,y,z, max x,y,z): its sizebox, centred in length and
     ''' width and rising in height; a drawn shape's outlines over the sizebox height, a spin's turned
-    ''' about Z (the outline's x the radius, its y the height).
+    ''' about Z (the outline's x the radius, its y the height). loops: the outlines, where known.
     ''' </summary>
-    Public Function LocalBox(e As HostShape) As Double()
+    Public Function LocalBox(e As HostShape, Optional loops As List(Of List(Of Double())) = Nothing) As Double()
         Dim sz() As Double = e.Size
-        Dim pts As List(Of Double()) = Outlines(e).SelectMany(Function(x) x).ToList()
+        Dim pts As List(Of Double()) = If(loops, Outlines(e)).SelectMany(Function(x) x).ToList()
         If pts.Count = 0 Then Return {-sz(0) / 2, -sz(1) / 2, Math.Min(0, sz(2)), sz(0) / 2, sz(1) / 2, Math.Max(0, sz(2))}
         If e.ShapeType = IronCADCOMInterop.EyeShapeTypes.eSpin Then
             Dim r As Double = pts.Max(Function(p) Math.Abs(p(0)))
