@@ -91,6 +91,15 @@ Public Class Part011Tests
         Return iLink
     End Function
 
+    ''' <summary>Edits the first tab set (its double-click's dialog) to iCopies copies, OK.</summary>
+    Private Shared Sub EditCopies(ByVal cDoc As HostDoc, ByVal iCopies As Integer)
+        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
+        cTabs.EditTabs(TabFeatures(cDoc).First())
+        Dim dlg As dlgTabsAndSlots = OpenDialog()
+        dlg.txtCopies.Value = iCopies
+        dlg.btnOK.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub DroppingATabOnAnEdgePlacesTheCopiesAndCutsTheirSlots()
         Dim cDoc As HostDoc = OpenScene()
@@ -121,11 +130,7 @@ Public Class Part011Tests
         CreateTabs(cDoc, 4)
         Assert.Equal(New Integer() {2, 2, 2, 2}, PartIDs(cDoc, "Wall"))
         Assert.Equal(New Integer() {5, 5, 5, 5}, PartIDs(cDoc, "WallUp"))
-        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
-        cTabs.EditTabs(TabFeatures(cDoc).First())
-        Dim dlg As dlgTabsAndSlots = OpenDialog()
-        dlg.txtCopies.Value = 2
-        dlg.btnOK.PerformClick()
+        EditCopies(cDoc, 2)
         Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
         Assert.Equal(New Integer() {5, 5}, PartIDs(cDoc, "WallUp"))
         TabFeatures(cDoc).First().MenuCommand("Delete Tabs")
@@ -154,11 +159,7 @@ Public Class Part011Tests
     Public Sub EditingTheTabsOfALinkedPartCutsTheSlotsOfBoth()
         Dim cDoc As HostDoc = OpenScene()
         Dim iLink As Integer = CreateTabs(cDoc, 3, True)
-        Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
-        cTabs.EditTabs(TabFeatures(cDoc).First())
-        Dim dlg As dlgTabsAndSlots = OpenDialog()
-        dlg.txtCopies.Value = 2
-        dlg.btnOK.PerformClick()
+        EditCopies(cDoc, 2)
         Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
         Assert.Equal(New Integer() {iLink, iLink}, PartIDs(cDoc, "Wall2"))
         Assert.DoesNotContain(cDoc.FindByName("Assembly1/Plate").Children, Function(c) c.Name.StartsWith("||"))

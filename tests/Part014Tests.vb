@@ -23,7 +23,7 @@ Public Class Part014Tests
             "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.01"" normal=""0,0,1"" />" & strConnectors & "</element></element></scene>"))
     End Function
 
-    ''' <summary>Runs the action with the library folder (MelneToDir) at a folder Valves of two models; gives it Valve's path.</summary>
+    ''' <summary>Runs the action with the library folder (MelneToDir) at a folder Valves of two models; gives it Valve's path, then closes the dialogs left open.</summary>
     Private Shared Sub WithLibrary(ByVal act As Action(Of String))
         Dim strFile As String = MakeFile(Path.Combine("Valves", "Valve.ics"), "<scene name=""Valve"" units=""mm""><element id=""1"" kind=""part"" name=""Valve"" /></scene>")
         File.WriteAllText(Path.Combine(Path.GetDirectoryName(strFile), "Tee.ics"), "<scene name=""Tee"" units=""mm""><element id=""1"" kind=""part"" name=""Tee"" /></scene>")
@@ -33,6 +33,7 @@ Public Class Part014Tests
             Try
                 act(strFile)
             Finally
+                CloseDialogs()
                 If objOld Is Nothing Then k.DeleteValue("MelneToDir", False) Else k.SetValue("MelneToDir", objOld)
             End Try
         End Using
@@ -77,17 +78,13 @@ Public Class Part014Tests
         Dim cDoc As HostDoc = OpenScene(cApp)
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate")
         WithLibrary(Sub(strFile)
-                        Try
-                            InsertOf(objHook).ShowCatalogEntryDialog(objHook)
-                            PickValve().btnOk.PerformClick()
+                        InsertOf(objHook).ShowCatalogEntryDialog(objHook)
+                        PickValve().btnOk.PerformClick()
 
-                            Dim cEntry = Assert.Single(cApp.Main.CatalogEntries)
-                            Assert.Equal(strFile, NameVariable(cEntry.Item))
-                            Assert.Equal("Valves", cEntry.Name)
-                            Assert.Null(cDoc.FindByName("TEMP-Shape"))
-                        Finally
-                            CloseDialogs()
-                        End Try
+                        Dim cEntry = Assert.Single(cApp.Main.CatalogEntries)
+                        Assert.Equal(strFile, NameVariable(cEntry.Item))
+                        Assert.Equal("Valves", cEntry.Name)
+                        Assert.Null(cDoc.FindByName("TEMP-Shape"))
                     End Sub)
     End Sub
 
@@ -98,17 +95,13 @@ Public Class Part014Tests
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
         Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
         WithLibrary(Sub(strFile)
-                        Try
-                            cInsert.ShowInsertDialog(objHook)
-                            PickValve().btnOk.PerformClick()
+                        cInsert.ShowInsertDialog(objHook)
+                        PickValve().btnOk.PerformClick()
 
-                            Dim objShape As Object = cDoc.FindById(cInsert.IZElement.Id)
-                            Assert.Equal("Valve", objShape.Name)
-                            Assert.Equal(strFile, NameVariable(objShape))
-                            Assert.Equal(0.01, CType(objShape, HostShape).PositionMatrix(14), 6)
-                        Finally
-                            CloseDialogs()
-                        End Try
+                        Dim objShape As Object = cDoc.FindById(cInsert.IZElement.Id)
+                        Assert.Equal("Valve", objShape.Name)
+                        Assert.Equal(strFile, NameVariable(objShape))
+                        Assert.Equal(0.01, CType(objShape, HostShape).PositionMatrix(14), 6)
                     End Sub)
     End Sub
 
@@ -119,22 +112,18 @@ Public Class Part014Tests
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
         Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
         WithLibrary(Sub(strFile)
-                        Try
-                            cInsert.ShowInsertDialog(objHook)
-                            Dim dlg As IPROInsert.dlgInsert = OpenValves()
-                            ' Not the first model, which the folder's pick chose.
-                            Dim cItem = dlg.UltraListViewModels.Items(1)
-                            cItem.Activate()
-                            Assert.False(dlg.dropBtnModels.IsDroppedDown)
-                            dlg.dropBtnModels.DropDown()
-                            Assert.True(dlg.dropBtnModels.IsDroppedDown)
-                            dlg.dropBtnModels.CloseUp()
-                            dlg.btnOk.PerformClick()
+                        cInsert.ShowInsertDialog(objHook)
+                        Dim dlg As IPROInsert.dlgInsert = OpenValves()
+                        ' Not the first model, which the folder's pick chose.
+                        Dim cItem = dlg.UltraListViewModels.Items(1)
+                        cItem.Activate()
+                        Assert.False(dlg.dropBtnModels.IsDroppedDown)
+                        dlg.dropBtnModels.DropDown()
+                        Assert.True(dlg.dropBtnModels.IsDroppedDown)
+                        dlg.dropBtnModels.CloseUp()
+                        dlg.btnOk.PerformClick()
 
-                            Assert.Equal(cItem.Text, CType(cDoc.FindById(cInsert.IZElement.Id), HostShape).Name)
-                        Finally
-                            CloseDialogs()
-                        End Try
+                        Assert.Equal(cItem.Text, CType(cDoc.FindById(cInsert.IZElement.Id), HostShape).Name)
                     End Sub)
     End Sub
 
@@ -143,20 +132,16 @@ Public Class Part014Tests
         Dim cApp As New HostApp(True)
         Dim cDoc As HostDoc = OpenScene(cApp)
         WithLibrary(Sub(strFile)
-                        Try
-                            Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
-                            InsertOf(objHook).ShowInsertDialog(objHook)
-                            PickValve().btnOk.PerformClick()
-                            ' The next drop's dialog starts on Valve: OK alone inserts it.
-                            objHook = HostHook.Drop(cDoc, "Plate", face:="Top")
-                            Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
-                            cInsert.ShowInsertDialog(objHook)
-                            Application.OpenForms.OfType(Of IPROInsert.dlgInsert)().Single().btnOk.PerformClick()
+                        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+                        InsertOf(objHook).ShowInsertDialog(objHook)
+                        PickValve().btnOk.PerformClick()
+                        ' The next drop's dialog starts on Valve: OK alone inserts it.
+                        objHook = HostHook.Drop(cDoc, "Plate", face:="Top")
+                        Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
+                        cInsert.ShowInsertDialog(objHook)
+                        Application.OpenForms.OfType(Of IPROInsert.dlgInsert)().Single().btnOk.PerformClick()
 
-                            Assert.Equal(strFile, NameVariable(cDoc.FindById(cInsert.IZElement.Id)))
-                        Finally
-                            CloseDialogs()
-                        End Try
+                        Assert.Equal(strFile, NameVariable(cDoc.FindById(cInsert.IZElement.Id)))
                     End Sub)
     End Sub
 
@@ -169,14 +154,10 @@ Public Class Part014Tests
         Dim cInsert As IPROInsert.IPROInsert = InsertOf(objHook)
         WithLibrary(Sub(strFile)
                         File.WriteAllText(strFile, "<scene name=""Valve"" units=""mm""><element id=""1"" kind=""part"" name=""Valve""><connector id=""1"" name=""Pin_F"" /></element></scene>")
-                        Try
-                            cInsert.ShowInsertDialog(objHook)
-                            PickValve().btnOk.PerformClick()
+                        cInsert.ShowInsertDialog(objHook)
+                        PickValve().btnOk.PerformClick()
 
-                            Assert.Equal(0.02, CType(cDoc.FindById(cInsert.IZElement.Id), HostShape).PositionMatrix(12), 6)
-                        Finally
-                            CloseDialogs()
-                        End Try
+                        Assert.Equal(0.02, CType(cDoc.FindById(cInsert.IZElement.Id), HostShape).PositionMatrix(12), 6)
                     End Sub)
     End Sub
 
