@@ -39,8 +39,8 @@ Public Class Part011Tests
         Return Application.OpenForms.OfType(Of dlgTabsAndSlots)().LastOrDefault()
     End Function
 
-    Private Shared Function TabFeatures(ByVal cDoc As HostDoc) As List(Of HostShape)
-        Return cDoc.FindByName("Assembly1/Plate").Children.Where(Function(c) TabIdOf(c) <> "").ToList()
+    Private Shared Function TabFeatures(ByVal cDoc As HostDoc, Optional ByVal strPart As String = "Plate") As List(Of HostShape)
+        Return cDoc.FindByName("Assembly1/" & strPart).Children.Where(Function(c) TabIdOf(c) <> "").ToList()
     End Function
 
     Private Shared Function TabIdOf(ByVal cElm As interop.ICApiIronCAD.IZElement) As String
@@ -91,10 +91,10 @@ Public Class Part011Tests
         Return iLink
     End Function
 
-    ''' <summary>Edits the first tab set (its double-click's dialog) to iCopies copies, OK.</summary>
-    Private Shared Sub EditCopies(ByVal cDoc As HostDoc, ByVal iCopies As Integer)
+    ''' <summary>Edits the first tab set of the part (its double-click's dialog) to iCopies copies, OK.</summary>
+    Private Shared Sub EditCopies(ByVal cDoc As HostDoc, ByVal iCopies As Integer, Optional ByVal strPart As String = "Plate")
         Dim cTabs As New IPROTabsAndSlots.IPROTabsAndSlots
-        cTabs.EditTabs(TabFeatures(cDoc).First())
+        cTabs.EditTabs(TabFeatures(cDoc, strPart).First())
         Dim dlg As dlgTabsAndSlots = OpenDialog()
         dlg.txtCopies.Value = iCopies
         dlg.btnOK.PerformClick()
@@ -121,12 +121,15 @@ Public Class Part011Tests
         Assert.Equal(New Integer() {iLink, iLink, iLink}, PartIDs(cDoc, "Wall2"))
     End Sub
 
+    ''' <summary>A link of the plate in the scene file (no body of its own), over a wall of its own.</summary>
+    Private Const PlateUpAndWallUp As String = "<element id=""5"" kind=""sheetmetal"" name=""PlateUp"" linkOf=""2"" sheetThickness=""0.002""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.5"" /></component></element>" &
+        "<element id=""6"" kind=""sheetmetal"" name=""WallUp""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""0.45"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>"
+
     ''' <summary>A link the scene file holds has its part's tabs: each cuts the wall beside it under its own id, edited and deleted with the part's.</summary>
     <Fact>
     Public Sub ALinkFromTheSceneFileCutsItsOwnWallThroughCreateEditAndDelete()
-        Dim cDoc As HostDoc = OpenScene("<element id=""5"" kind=""sheetmetal"" name=""PlateUp"" linkOf=""2"" sheetThickness=""0.002""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""z"" value=""0.5"" /></component></element>" &
-            "<element id=""6"" kind=""sheetmetal"" name=""WallUp""><component type=""position""><var id=""x"" value=""0.05"" /><var id=""y"" value=""-0.051"" /><var id=""z"" value=""0.45"" /></component>" &
-            "<component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.002"" /><var id=""height"" value=""0.1"" /></component></element>")
+        Dim cDoc As HostDoc = OpenScene(PlateUpAndWallUp)
         CreateTabs(cDoc, 4)
         Assert.Equal(New Integer() {2, 2, 2, 2}, PartIDs(cDoc, "Wall"))
         Assert.Equal(New Integer() {5, 5, 5, 5}, PartIDs(cDoc, "WallUp"))
@@ -163,6 +166,20 @@ Public Class Part011Tests
         Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
         Assert.Equal(New Integer() {iLink, iLink}, PartIDs(cDoc, "Wall2"))
         Assert.DoesNotContain(cDoc.FindByName("Assembly1/Plate").Children, Function(c) c.Name.StartsWith("||"))
+    End Sub
+
+    ''' <summary>The edit begun on the link's tab holds in both members: two tabs each, none left suppressed, each wall cut under its own part's id.</summary>
+    <Fact>
+    Public Sub EditingTheTabsFromTheLinksTabCutsTheSlotsOfBoth()
+        Dim cDoc As HostDoc = OpenScene(PlateUpAndWallUp)
+        CreateTabs(cDoc, 4)
+        EditCopies(cDoc, 2, "PlateUp")
+        Assert.Equal(New Integer() {2, 2}, PartIDs(cDoc, "Wall"))
+        Assert.Equal(New Integer() {5, 5}, PartIDs(cDoc, "WallUp"))
+        For Each strPart In {"Plate", "PlateUp"}
+            Assert.Equal(4, TabFeatures(cDoc, strPart).Count)
+            Assert.DoesNotContain(TabFeatures(cDoc, strPart), Function(c) c.Name.StartsWith("||") OrElse c.Suppressed)
+        Next
     End Sub
 
     <Fact>

@@ -1,8 +1,9 @@
 ' Part of the IronCAD stand-in (see Program.vb): internal links. The members of a link group (an
 ' element and the elements that are links of it) hold the same features: what was added to,
 ' changed in or removed from one member is brought to the others when the model is next looked at
-' (the children read through the API, a save, a printed tree), each member keeping its own ids and
-' its own transform. A feature of a link is a link of the source's feature, as CreateLinks makes it.
+' (the children read through the API, a link's attributes reached, a save, a printed tree), each
+' member keeping its own ids and its own transform. A feature of a link is a link of the source's
+' feature, as CreateLinks makes it.
 Imports System.Xml.Linq
 
 Partial Public Class HostDoc

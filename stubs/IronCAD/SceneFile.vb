@@ -55,6 +55,11 @@ Public Module SceneFile
                 If s IsNot Nothing Then d.Selection.Add(s)
             Next
         End If
+        ' A link has its source's body, as CreateLinks copies it.
+        For Each s In d.AllElements().Where(Function(e) e.LinkSource <> 0 AndAlso e.LinkSource <> e.Id AndAlso d.FindById(e.LinkSource) IsNot Nothing).ToList()
+            s.Edges.Clear() : s.Edges.AddRange(d.FindById(s.LinkSource).Edges)
+            s.Faces.Clear() : s.Faces.AddRange(d.FindById(s.LinkSource).Faces)
+        Next
         d.SyncLinks()
         d.Modified = False
         Return d

@@ -57,10 +57,14 @@ Partial Public Class HostShape
         End Get
     End Property
 
-    ''' <summary>Linked elements share the attributes of the element they are links of.</summary>
+    ''' <summary>
+    ''' Linked elements share the attributes of the element they are links of; the link groups are
+    ''' brought in line first, so a write through a link's member holds with that member's changes.
+    ''' </summary>
     Private ReadOnly Property ZAttributeMgr As ZAttributeMgr Implements IZElement.AttributeMgr
         Get
             Dim src As HostShape = If(LinkSource <> 0, Doc.FindById(LinkSource), Nothing)
+            If src IsNot Nothing Then Doc.SyncLinks()
             Return New HostAttributeMgr(If(src, Me).AttributeSets, Doc)
         End Get
     End Property
