@@ -387,6 +387,24 @@ Public Class Part004Tests
         Assert.False(cDoc.AllElements().Any(Function(e) e.Suppressed))
     End Sub
 
+    <Fact>
+    Public Sub TitlesEditorKeepsTheFirstTitleWhenAnotherRowIsClicked()
+        Call New LorraRia.ShapeUtils().StartConfigUsingCustoms(HostHook.Drop(OpenScene()))
+        Dim dlg = OpenForm(Of LorraRia.dlgConfigUsingCustoms)()
+        Dim strLines() As String = Nothing
+        WithPrefs(Sub(d)
+                      WhenShown(Of LorraRia.dlgCustoms)(Sub(c)
+                                                            c.GridData.CurrentCell = c.GridData.Rows(2).Cells(0)
+                                                            c.tsBtnSave.PerformClick()
+                                                            c.Close()
+                                                        End Sub)
+                      dlg.ComboCustomTitles.SelectedIndex = 0
+                      strLines = File.ReadAllLines(Path.Combine(d, "Customs", "Titles.dat"))
+                  End Sub)
+        dlg.Close()
+        Assert.Equal({"Norm", "Supplier", "Finish"}, strLines)
+    End Sub
+
     ''' <summary>What the public drop sets before its licence check: the fields it keeps from the hook.</summary>
     Private Shared Function WithFields(Of T)(ByVal obj As T, ParamArray fields() As Object) As T
         For i As Integer = 0 To fields.Length - 1 Step 2

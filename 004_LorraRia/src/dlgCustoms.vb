@@ -57,6 +57,8 @@ Public Class dlgCustoms
         ' With no title set, nothing is loaded, and the save button does nothing.
         If m_strCustoms <> "" Then
             Me.populateGrid(m_strCustoms)
+            ' With EditOnEnter the first cell is already in edit, and its editor takes the loaded text.
+            GridData.RefreshEdit()
             StatusLabel.Text = m_strCustoms
         End If
 
