@@ -36,6 +36,11 @@ Public Class Part021AssemblyTests
         "<element id=""20"" kind=""shape"" type=""10"" name=""Hole  11""><component type=""position""><var id=""z"" value=""0.01"" /></component>" &
         "<component type=""34""><var id=""2"" index=""1"" value=""HoleSimple"" t=""s"" /><var id=""2"" index=""14"" value=""11"" t=""s"" /></component></element>")
 
+    ' The same plates with a third one of 7.5 mm between them.
+    Private Shared ReadOnly StackScene As String = PlatesScene.Replace("<var id=""z"" value=""-0.01"" />", "<var id=""z"" value=""-0.0175"" />").Replace("<element id=""3""",
+        "<element id=""4"" kind=""part"" name=""Middle""><component type=""position""><var id=""z"" value=""-0.0075"" /></component>" &
+        "<component type=""sizebox""><var id=""length"" value=""0.1"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.0075"" /></component></element><element id=""3""")
+
     ' A plate of 10 mm whose upper front edge is picked (faces: the top and the front side).
     Private Const EdgeScene As String = "<scene name=""Edge"" units=""mm""><configuration id=""1"" name=""Default"" default=""true"" active=""true"" />" &
         "<element id=""2"" kind=""part"" name=""Plate""><component type=""position""><var id=""x"" value=""0"" /><var id=""y"" value=""0"" /><var id=""z"" value=""0"" /></component>" &
@@ -224,18 +229,19 @@ Public Class Part021AssemblyTests
     End Sub
 
     <Fact>
-    Public Sub PickingTheUpperPlateInTheCrossedPartsClampsItAloneAndTheNutComesUnderIt()
-        Dim cDoc As HostDoc = OpenScene(PlatesScene)
+    Public Sub TheCrossedPartsOfAStackAreListedOnceEachAndPickingTheMiddleOneClampsDownToIt()
+        Dim cDoc As HostDoc = OpenScene(StackScene)
         Dim dlg As Fasteners.dlgAssembly = DropOnHole(cDoc)
         dlg.dropPartIntersection.PerformClick()
         Dim lv As Infragistics.Win.UltraWinListView.UltraListView = dlg.UltraListViewIntersection
-        Assert.Equal({"Upper", "Lower"}, lv.Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().Select(Function(i) i.Text).ToArray())
-        lv.SelectedItems.Add(lv.Items(0))
+        ' Each part once, with its thickness in mm (the ray also hits each where it leaves it).
+        Assert.Equal({"Upper 10", "Middle 7.5", "Lower 10"}, lv.Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().Select(Function(i) i.Text & " " & CStr(i.SubItems(0).Value)).ToArray())
+        lv.SelectedItems.Add(lv.Items(1))
         lv.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty})
         dlg.btnOk.PerformClick()
 
-        ' Face at 10 mm, 10 mm clamped, a 1.6 mm washer and the 6.8 mm nut under it.
-        Assert.Equal(0.01 - 0.01 - 0.0016 - 0.0068, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
+        ' Face at 10 mm, 17.5 mm clamped, a 1.6 mm washer and the 6.8 mm nut under it.
+        Assert.Equal(0.01 - 0.0175 - 0.0016 - 0.0068, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
     End Sub
 
     <Fact>

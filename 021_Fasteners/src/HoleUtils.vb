@@ -2617,7 +2617,8 @@ f_end:
         For Each r As ICApiIronCAD.IZRayTestResult In RayTest(cDocUtility, dP, dD)
             Dim cElement As ICApiIronCAD.IZElement = r.HitElement
             If cElement Is Nothing OrElse cElement.Type <> ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then Continue For
-            If bSkip(cElement) Then Continue For
+            ' A part is hit where the ray enters it and again where it leaves it: the first hit is taken.
+            If bSkip(cElement) OrElse lst.Any(Function(t) t.Item1 Is cElement) Then Continue For
             Dim rBack As ICApiIronCAD.IZRayTestResult = lstBack.FirstOrDefault(Function(b) b.HitElement Is cElement)
             If rBack Is Nothing Then Continue For
             Dim dIn As Double = Distance(dP, GlobalHitPoint(r))
