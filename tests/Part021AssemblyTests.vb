@@ -175,6 +175,8 @@ Public Class Part021AssemblyTests
         ' nut need 18.4 mm: the bolt is 30 long.
         Assert.Equal("M6", dlg.ComboMeasure.Text)
         Assert.Equal("30", dlg.ComboLength.Text)
+        ' The axis 12 mm in from the edge crosses the plate.
+        Assert.Equal({"Plate"}, dlg.GetIntersections().Select(Function(t) t.Item1.Name).ToArray())
         dlg.btnOk.PerformClick()
 
         Dim cBolt As HostShape = Parts(cDoc, 0).Single()

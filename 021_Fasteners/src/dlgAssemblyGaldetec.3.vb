@@ -513,7 +513,7 @@ Partial Public Class dlgAssemblyGaldetec
         Dim cDocUtility As IZSceneDocUtility = cBaseApp.ActiveDoc
         Dim cAssElement As IZElement = Utils.XformShapeToIZElement(m_objShapeAssembly)
         Dim m() As Double = CType(cAssElement, IZSceneElement).GetTransformToGlobal().Data
-        Dim dDist As Double = m_dSide * Utils.ConvertToSceneUnit(m_cPlacement.Page, Val(txtDist.Text), ICAOCommon.UnitUtils.ICUnit.ic_mm)
+        Dim dDist As Double = m_dSide * New ICAOCommon.UnitUtils().ConvertUnits(m_cPlacement.Page, Val(txtDist.Text), ICAOCommon.UnitUtils.ICUnit.ic_mm, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit)
         Dim dP() As Double = {m(12) + m(4) * dDist, m(13) + m(5) * dDist, m(14) + m(6) * dDist}
         Dim dD() As Double = {-m(8), -m(9), -m(10)}
         Return HoleUtils.CrossedParts(cDocUtility, dP, dD, Function(cElement) Utils.isAnIronPROFastener(Utils.XformIZElementToTShape(m_objShapeAssembly.Page, cElement)))
