@@ -76,7 +76,7 @@ Partial Module DataUtils
             Case 3
                 UpdateUIIcons = UpdateUIIconsWasher(strPathFileINI, cDialog)
             Case 4
-                UpdateUIIcons = UpdateUIIconsNut(strPathFileINI, cDialog)
+                UpdateUIIcons = UpdateUIIconsNut(strPathFileINI, cDialog.UltraListViewNuts, {cDialog.OptNut0, cDialog.OptNut1, cDialog.OptNut2, cDialog.OptNut3, cDialog.OptNut4, cDialog.OptNut5, cDialog.OptNut6, cDialog.OptNut7, cDialog.OptNut8, cDialog.OptNut9})
         End Select
 
     End Function
@@ -460,7 +460,22 @@ Partial Module DataUtils
 
     End Function
 
-    Private Function UpdateUIIconsNut(ByVal strPathFileINI As String, ByVal cDialog As dlgFasteners) As Boolean
+    ''' <summary>A nut list: one item per section of the norm's Nuts.ini, its type in the Tag (UpdateUIIconsNut labels them).</summary>
+    Friend Sub populateListNuts(ByVal cList As UltraListView, ByVal strIni As String)
+        cList.Items.Clear()
+        If Not My.Computer.FileSystem.FileExists(strIni) Then Exit Sub
+        For Each strLine As String In IO.File.ReadAllLines(strIni, System.Text.Encoding.Default)
+            If strLine.StartsWith("[") And strLine.Contains("]") Then
+                Dim iType As Integer = CInt(Val(strLine.Substring(1)))
+                Dim cItem As New UltraListViewItem(My.Resources.SN_NUT & " " & iType, Nothing)
+                cItem.Tag = iType
+                cList.Items.Add(cItem)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The nut types of dlgFasteners (its option buttons and list) or of a list alone (aOpt Nothing).</summary>
+    Friend Function UpdateUIIconsNut(ByVal strPathFileINI As String, ByVal cList As UltraListView, ByVal aOpt() As RadioButton) As Boolean
 
         UpdateUIIconsNut = True
 
@@ -511,44 +526,12 @@ Partial Module DataUtils
                         ' The label is replaced only for a shown row with a non-empty field 2.
                         ' Hidden rows keep whatever text the list item already had.
                         If bVisOpt And strLabel <> "" Then
-                            ' UltraListViewNuts must already hold one item per section number. An
-                            ' index past its count throws, the empty Catch ends the walk, and
-                            ' later icons stay as they were.
-                            cDialog.UltraListViewNuts.Items(iNum - 1).Value = strLabel
+                            ' The list holds one item per section (populateListNuts).
+                            cList.Items(iNum - 1).Value = strLabel
                         End If
 
-                        Select Case iNum
-                            Case 1
-                                cDialog.OptNut0.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(0).Visible = bVisOpt
-                            Case 2
-                                cDialog.OptNut1.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(1).Visible = bVisOpt
-                            Case 3
-                                cDialog.OptNut2.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(2).Visible = bVisOpt
-                            Case 4
-                                cDialog.OptNut3.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(3).Visible = bVisOpt
-                            Case 5
-                                cDialog.OptNut4.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(4).Visible = bVisOpt
-                            Case 6
-                                cDialog.OptNut5.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(5).Visible = bVisOpt
-                            Case 7
-                                cDialog.OptNut6.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(6).Visible = bVisOpt
-                            Case 8
-                                cDialog.OptNut7.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(7).Visible = bVisOpt
-                            Case 9
-                                cDialog.OptNut8.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(8).Visible = bVisOpt
-                            Case 10
-                                cDialog.OptNut9.Visible = bVisOpt
-                                cDialog.UltraListViewNuts.Items(9).Visible = bVisOpt
-                        End Select
+                        If aOpt IsNot Nothing Then aOpt(iNum - 1).Visible = bVisOpt
+                        cList.Items(iNum - 1).Visible = bVisOpt
 
                         iNum += 1
                         If iNum > 10 Then Exit While

@@ -96,19 +96,12 @@ Partial Public Class dlgAssemblyGaldetec
         cCombo.SelectedIndex = If(ind < 0, 0, ind)
     End Sub
 
-    ' The nut types of the norm INI (its sections), as the nut list offers them.
+    ' The nut types of the norm INI (its sections), as the nut list offers them: labelled, those
+    ' without a table hidden, as in dlgFasteners.
     Private Sub populateListNuts()
-        UltraListViewNuts.Items.Clear()
         Dim strIni As String = LibraryFolder() & Utils.GetLibraryINIFile(ComponentFamily.NUT)
-        If Not My.Computer.FileSystem.FileExists(strIni) Then Exit Sub
-        For Each strLine As String In IO.File.ReadAllLines(strIni, System.Text.Encoding.Default)
-            If strLine.StartsWith("[") And strLine.Contains("]") Then
-                Dim iType As Integer = CInt(Val(strLine.Substring(1)))
-                Dim cItem As New Infragistics.Win.UltraWinListView.UltraListViewItem(My.Resources.SN_NUT & " " & iType, Nothing)
-                cItem.Tag = iType
-                UltraListViewNuts.Items.Add(cItem)
-            End If
-        Next
+        DataUtils.populateListNuts(UltraListViewNuts, strIni)
+        DataUtils.UpdateUIIconsNut(strIni, UltraListViewNuts, Nothing)
     End Sub
 
     ' The parts the axis crosses below the drop; the grip runs down to the one chosen.
