@@ -96,19 +96,12 @@ Partial Public Class dlgAssemblyGaldetec
         cCombo.SelectedIndex = If(ind < 0, 0, ind)
     End Sub
 
-    ' The nut types of the norm INI (its sections), as the nut list offers them.
+    ' The nut types of the norm INI (its sections), as the nut list offers them: labelled, those
+    ' without a table hidden, as in dlgFasteners.
     Private Sub populateListNuts()
-        UltraListViewNuts.Items.Clear()
         Dim strIni As String = LibraryFolder() & Utils.GetLibraryINIFile(ComponentFamily.NUT)
-        If Not My.Computer.FileSystem.FileExists(strIni) Then Exit Sub
-        For Each strLine As String In IO.File.ReadAllLines(strIni, System.Text.Encoding.Default)
-            If strLine.StartsWith("[") And strLine.Contains("]") Then
-                Dim iType As Integer = CInt(Val(strLine.Substring(1)))
-                Dim cItem As New Infragistics.Win.UltraWinListView.UltraListViewItem(My.Resources.SN_NUT & " " & iType, Nothing)
-                cItem.Tag = iType
-                UltraListViewNuts.Items.Add(cItem)
-            End If
-        Next
+        DataUtils.populateListNuts(UltraListViewNuts, strIni)
+        DataUtils.UpdateUIIconsNut(strIni, UltraListViewNuts, Nothing)
     End Sub
 
     ' The parts the axis crosses below the drop; the grip runs down to the one chosen.
@@ -513,7 +506,7 @@ Partial Public Class dlgAssemblyGaldetec
         Dim cDocUtility As IZSceneDocUtility = cBaseApp.ActiveDoc
         Dim cAssElement As IZElement = Utils.XformShapeToIZElement(m_objShapeAssembly)
         Dim m() As Double = CType(cAssElement, IZSceneElement).GetTransformToGlobal().Data
-        Dim dDist As Double = m_dSide * Utils.ConvertToSceneUnit(m_cPlacement.Page, Val(txtDist.Text), ICAOCommon.UnitUtils.ICUnit.ic_mm)
+        Dim dDist As Double = m_dSide * New ICAOCommon.UnitUtils().ConvertUnits(m_cPlacement.Page, Val(txtDist.Text), ICAOCommon.UnitUtils.ICUnit.ic_mm, ICAOCommon.UnitUtils.ICUnit.ICUnitSystemUnit)
         Dim dP() As Double = {m(12) + m(4) * dDist, m(13) + m(5) * dDist, m(14) + m(6) * dDist}
         Dim dD() As Double = {-m(8), -m(9), -m(10)}
         Return HoleUtils.CrossedParts(cDocUtility, dP, dD, Function(cElement) Utils.isAnIronPROFastener(Utils.XformIZElementToTShape(m_objShapeAssembly.Page, cElement)))
