@@ -103,6 +103,18 @@ Public Class Part025Tests
     End Sub
 
     <Fact>
+    Public Sub InAnInchSceneAPlainNumberKeyIsReadAsWritten()
+        Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe").Replace("name=""DN"" value=""20""", "name=""DN"" value=""25"""), "in")
+        Dim cPipe As HostShape = cDoc.FindByName("Pipe")
+
+        DropPipe(cDoc, cPipe)
+
+        Assert.Equal(25, Param(cPipe, "DN"), 6)
+        Assert.Equal(33.7 / 25.4, Param(cPipe, "D"), 6)
+        Assert.Equal("TUBE-33.7x3.2", cPipe.BOMPartNumber)
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickEditsThePipeWithAnotherKey()
         Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
         Dim cPipe As HostShape = cDoc.FindByName("Pipe")

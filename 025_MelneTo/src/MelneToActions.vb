@@ -1557,8 +1557,12 @@ Public Class MelneToActions
                                 ReDim Preserve dArrayValue(ParCount)
                                 iColArray(ParCount) = l
                                 Dim dValue As Double = cPar.ParameterValue(lParam)
-                                Dim cUnitConv As New ICAOCommon.UnitUtils
-                                dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                ' Read as ApplyParameterUsingGrid writes it: only a linear
+                                ' parameter is in page units, any other (a DN) as the table has it.
+                                If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+                                    Dim cUnitConv As New ICAOCommon.UnitUtils
+                                    dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                End If
                                 dArrayValue(ParCount) = dValue
                                 Debug.Print("PArametro = " & dArrayValue(ParCount))
                                 ParCount = ParCount + 1
@@ -1579,8 +1583,10 @@ Public Class MelneToActions
                                     ReDim Preserve dArrayValue(ParCount)
                                     iColArray(ParCount) = l
                                     Dim dValue As Double = cPar.ParameterValue(lParam)
-                                    Dim cUnitConv As New ICAOCommon.UnitUtils
-                                    dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                    If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+                                        Dim cUnitConv As New ICAOCommon.UnitUtils
+                                        dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                    End If
                                     dArrayValue(ParCount) = dValue
                                     Debug.Print("PArametro = " & dArrayValue(ParCount))
                                     ParCount = ParCount + 1
