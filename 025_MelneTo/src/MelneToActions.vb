@@ -1762,8 +1762,14 @@ Public Class MelneToActions
                                         If cPar.ParameterExpression(lParam) = "" Then
                                             Dim dval As String = cGridParam.Rows(i).Cells(1).Value.ToString
                                             ' For the list "[10;12;16]", a current value of 12
-                                            ' stays 12 and a current value of 14 becomes 10.
-                                            Dim dVal1 As Double = GetParamValue(dval, cPar.ParameterValue(lParam))
+                                            ' stays 12 and a current value of 14 becomes 10. A
+                                            ' linear parameter is first taken to the table's unit.
+                                            Dim dCurrent As Double = cPar.ParameterValue(lParam)
+                                            If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+                                                Dim cUnitConv As New ICAOCommon.UnitUtils
+                                                dCurrent = cUnitConv.ConvertUnits(m_objShape.page, dCurrent, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                            End If
+                                            Dim dVal1 As Double = GetParamValue(dval, dCurrent)
 
                                             cGridParam.Rows(i).Cells(1).Value = dVal1.ToString.Replace(",", ".")
                                             Select Case iCount

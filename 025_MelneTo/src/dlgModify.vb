@@ -740,9 +740,9 @@ Public Class dlgModify
 
     End Sub
     ''' <summary>
-    ''' Stored numeric sub-keys are in page units and get converted to the dialog unit before
-    ''' matching. "," is replaced because Val only reads "." as the decimal sign. Editable combos
-    ''' get the stored text unconverted. An exception leaves the remaining sub-keys unset.
+    ''' Stored numeric sub-keys are in the table's unit, as the sub-key combos and the drop write
+    ''' them, and are matched as they are. "," is replaced because Val only reads "." as the decimal
+    ''' sign. Editable combos get the stored text. An exception leaves the remaining sub-keys unset.
     ''' </summary>
     Private Sub UpdateDialogItems()
 
@@ -756,7 +756,6 @@ Public Class dlgModify
                         Dim iPos As Integer
 
                         dValue = Val(m_cLibActions.SubKeyCode1.Replace(",", ".")) 'convert the system decimal separator to '.'
-                        dValue = (New UnitUtils().ConvertUnits(m_cLibActions.Shape.page, dValue, ICUnit.icPage, m_cLibActions.UnitOfMeasure))
 
                         iPos = SynchCombo(ComboSubKey1, dValue)
                         If iPos >= 0 Then
@@ -774,7 +773,6 @@ Public Class dlgModify
                         Dim iPos As Integer
 
                         dValue = Val(m_cLibActions.SubKeyCode2.Replace(",", ".")) 'convert the system decimal separator to '.'
-                        dValue = (New UnitUtils().ConvertUnits(m_cLibActions.Shape.page, dValue, ICUnit.icPage, m_cLibActions.UnitOfMeasure))
 
                         iPos = SynchCombo(ComboSubKey2, dValue)
 
@@ -793,7 +791,6 @@ Public Class dlgModify
                         Dim iPos As Integer
 
                         dValue = Val(m_cLibActions.SubKeyCode3.Replace(",", ".")) 'convert the system decimal separator to '.'
-                        dValue = (New UnitUtils().ConvertUnits(m_cLibActions.Shape.page, dValue, ICUnit.icPage, m_cLibActions.UnitOfMeasure))
 
 
                         iPos = SynchCombo(ComboSubKey3, dValue)

@@ -515,16 +515,11 @@ Public Class dlgSelectComponent
                     'Controllo che la lista della subkey sia diversa da nulla
                     If (ComboSubKey1.Items.Count > 0) Then
 
-                        'Carico il valore della subkey memorizzato nello shape in millimetri
+                        ' The sub-key stored on the shape, in the table's unit as its combo wrote it
                         Dim dValue As Double = Val(m_cLibActions.SubKeyCode1.Replace(",", "."))
 
                         '----------- Recupero i dati dell'elemento
                         '2014-08-19 allineamento sottokey su tutti gli elementi
-                        Dim unitTools As New UnitUtils
-                        ' The subkey is stored on the shape in millimetres and is converted to the
-                        ' dialog unit before it is matched against the list. For example, 25.4 mm
-                        ' becomes 1 when the dialog uses inches.
-                        dValue = unitTools.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
                         '----------
 
                         'Provo a cercare il valore in combo
@@ -555,13 +550,11 @@ Public Class dlgSelectComponent
                     'Controllo che la lista della subkey sia diversa da nulla
                     If (ComboSubKey2.Items.Count > 0) Then
 
-                        'Carico il valore della subkey memorizzato nello shape in millimetri
+                        ' The sub-key stored on the shape, in the table's unit as its combo wrote it
                         Dim dValue As Double = Val(m_cLibActions.SubKeyCode2.Replace(",", "."))
 
                         '----------- Recupero i dati dell'elemento
                         '2014-08-19 allineamento sottokey su tutti gli elementi
-                        Dim unitTools As New UnitUtils
-                        dValue = unitTools.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
                         '----------
 
                         'Provo a cercare il valore in combo
@@ -592,13 +585,11 @@ Public Class dlgSelectComponent
                     'Controllo che la lista della subkey sia diversa da nulla
                     If (ComboSubKey3.Items.Count > 0) Then
 
-                        'Carico il valore della subkey memorizzato nello shape in millimetri
+                        ' The sub-key stored on the shape, in the table's unit as its combo wrote it
                         Dim dValue As Double = Val(m_cLibActions.SubKeyCode3.Replace(",", "."))
 
                         '----------- Recupero i dati dell'elemento
                         '2014-08-19 allineamento sottokey su tutti gli elementi
-                        Dim unitTools As New UnitUtils
-                        dValue = unitTools.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
                         '----------
 
                         'Provo a cercare il valore in combo
