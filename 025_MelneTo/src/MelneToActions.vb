@@ -1557,8 +1557,12 @@ Public Class MelneToActions
                                 ReDim Preserve dArrayValue(ParCount)
                                 iColArray(ParCount) = l
                                 Dim dValue As Double = cPar.ParameterValue(lParam)
-                                Dim cUnitConv As New ICAOCommon.UnitUtils
-                                dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                ' Read as ApplyParameterUsingGrid writes it: only a linear
+                                ' parameter is in page units, any other (a DN) as the table has it.
+                                If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+                                    Dim cUnitConv As New ICAOCommon.UnitUtils
+                                    dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                End If
                                 dArrayValue(ParCount) = dValue
                                 Debug.Print("PArametro = " & dArrayValue(ParCount))
                                 ParCount = ParCount + 1
@@ -1579,8 +1583,10 @@ Public Class MelneToActions
                                     ReDim Preserve dArrayValue(ParCount)
                                     iColArray(ParCount) = l
                                     Dim dValue As Double = cPar.ParameterValue(lParam)
-                                    Dim cUnitConv As New ICAOCommon.UnitUtils
-                                    dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                    If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+                                        Dim cUnitConv As New ICAOCommon.UnitUtils
+                                        dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                    End If
                                     dArrayValue(ParCount) = dValue
                                     Debug.Print("PArametro = " & dArrayValue(ParCount))
                                     ParCount = ParCount + 1
@@ -1756,8 +1762,14 @@ Public Class MelneToActions
                                         If cPar.ParameterExpression(lParam) = "" Then
                                             Dim dval As String = cGridParam.Rows(i).Cells(1).Value.ToString
                                             ' For the list "[10;12;16]", a current value of 12
-                                            ' stays 12 and a current value of 14 becomes 10.
-                                            Dim dVal1 As Double = GetParamValue(dval, cPar.ParameterValue(lParam))
+                                            ' stays 12 and a current value of 14 becomes 10. A
+                                            ' linear parameter is first taken to the table's unit.
+                                            Dim dCurrent As Double = cPar.ParameterValue(lParam)
+                                            If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+                                                Dim cUnitConv As New ICAOCommon.UnitUtils
+                                                dCurrent = cUnitConv.ConvertUnits(m_objShape.page, dCurrent, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+                                            End If
+                                            Dim dVal1 As Double = GetParamValue(dval, dCurrent)
 
                                             cGridParam.Rows(i).Cells(1).Value = dVal1.ToString.Replace(",", ".")
                                             Select Case iCount
