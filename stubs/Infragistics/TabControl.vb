@@ -311,6 +311,8 @@ Namespace Infragistics.Win.UltraWinTabControl
                     If sel IsNot Nothing AndAlso want.Contains(sel) Then MyBase.SelectedTab = sel
                     ResumeLayout()
                 End If
+                ' Mono takes the tabs' height from the first tab's text: without text they were 3 px high.
+                If TabPages.Count > 0 AndAlso TabPages(0).Text = "" Then ItemSize = New Size(0, Math.Max(TextRenderer.MeasureText("a", Font).Height, If(ImageList Is Nothing, 0, ImageList.ImageSize.Height)))
             Finally
                 m_rebuilding = False
             End Try
