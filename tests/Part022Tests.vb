@@ -316,6 +316,8 @@ Public Class Part022Tests
         ' The user picks the two pulleys and comes back to the dialog, which then enables Next.
         cDoc.Selection.AddRange({cFirst, cSecond})
         Assert.False(dlgPick.btnNext.Enabled)
+        ' Under Xvfb (no window manager) the focus follows the pointer: it comes back onto the dialog.
+        Cursor.Position = dlgPick.PointToScreen(New Point(4, 4))
         dlgPick.Activate()
         Application.DoEvents()
         Assert.True(dlgPick.btnNext.Enabled)
