@@ -1556,14 +1556,7 @@ Public Class MelneToActions
                                 ReDim Preserve iColArray(ParCount)
                                 ReDim Preserve dArrayValue(ParCount)
                                 iColArray(ParCount) = l
-                                Dim dValue As Double = cPar.ParameterValue(lParam)
-                                ' Read as ApplyParameterUsingGrid writes it: only a linear
-                                ' parameter is in page units, any other (a DN) as the table has it.
-                                If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
-                                    Dim cUnitConv As New ICAOCommon.UnitUtils
-                                    dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
-                                End If
-                                dArrayValue(ParCount) = dValue
+                                dArrayValue(ParCount) = ParameterValueInTableUnit(cPar, lParam)
                                 Debug.Print("PArametro = " & dArrayValue(ParCount))
                                 ParCount = ParCount + 1
                                 bColumnFound = True
@@ -1582,12 +1575,7 @@ Public Class MelneToActions
                                     ReDim Preserve iColArray(ParCount)
                                     ReDim Preserve dArrayValue(ParCount)
                                     iColArray(ParCount) = l
-                                    Dim dValue As Double = cPar.ParameterValue(lParam)
-                                    If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
-                                        Dim cUnitConv As New ICAOCommon.UnitUtils
-                                        dValue = cUnitConv.ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
-                                    End If
-                                    dArrayValue(ParCount) = dValue
+                                    dArrayValue(ParCount) = ParameterValueInTableUnit(cPar, lParam)
                                     Debug.Print("PArametro = " & dArrayValue(ParCount))
                                     ParCount = ParCount + 1
                                     bColumnFound = True
@@ -1762,14 +1750,8 @@ Public Class MelneToActions
                                         If cPar.ParameterExpression(lParam) = "" Then
                                             Dim dval As String = cGridParam.Rows(i).Cells(1).Value.ToString
                                             ' For the list "[10;12;16]", a current value of 12
-                                            ' stays 12 and a current value of 14 becomes 10. A
-                                            ' linear parameter is first taken to the table's unit.
-                                            Dim dCurrent As Double = cPar.ParameterValue(lParam)
-                                            If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
-                                                Dim cUnitConv As New ICAOCommon.UnitUtils
-                                                dCurrent = cUnitConv.ConvertUnits(m_objShape.page, dCurrent, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
-                                            End If
-                                            Dim dVal1 As Double = GetParamValue(dval, dCurrent)
+                                            ' stays 12 and a current value of 14 becomes 10.
+                                            Dim dVal1 As Double = GetParamValue(dval, ParameterValueInTableUnit(cPar, lParam))
 
                                             cGridParam.Rows(i).Cells(1).Value = dVal1.ToString.Replace(",", ".")
                                             Select Case iCount
@@ -1791,6 +1773,18 @@ Public Class MelneToActions
             End If
         End With
     End Sub
+
+    ''' <summary>
+    ''' A parameter's value as the table has it, read as ApplyParameterUsingGrid writes it: only a
+    ''' linear parameter is in page units, any other (a DN) is passed as it is.
+    ''' </summary>
+    Private Function ParameterValueInTableUnit(ByVal cPar As Object, ByVal lParam As Long) As Double
+        Dim dValue As Double = cPar.ParameterValue(lParam)
+        If cPar.ParameterType(lParam) = EyeParameterTypes.eyeLinearParameter Then
+            dValue = New ICAOCommon.UnitUtils().ConvertUnits(m_objShape.page, dValue, UnitUtils.ICUnit.DefaultUnit, m_iUnit)
+        End If
+        Return dValue
+    End Function
 
     ''' <summary>
     ''' Items are compared after rounding to 5 decimals, and items are read with Val, which expects
