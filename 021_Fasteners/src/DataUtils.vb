@@ -461,7 +461,7 @@ Partial Module DataUtils
     End Function
 
     ''' <summary>A nut list: one item per section of the norm's Nuts.ini, its type in the Tag (UpdateUIIconsNut labels them).</summary>
-    Friend Sub populateListNuts(ByVal cList As UltraListView, ByVal strIni As String)
+    Private Sub populateListNuts(ByVal cList As UltraListView, ByVal strIni As String)
         cList.Items.Clear()
         If Not My.Computer.FileSystem.FileExists(strIni) Then Exit Sub
         For Each strLine As String In IO.File.ReadAllLines(strIni, System.Text.Encoding.Default)
@@ -474,10 +474,11 @@ Partial Module DataUtils
         Next
     End Sub
 
-    ''' <summary>The nut types of dlgFasteners (its option buttons and list) or of a list alone (aOpt Nothing).</summary>
+    ''' <summary>The nut types of dlgFasteners (its option buttons and list) or of a list alone (aOpt Nothing); the list is filled first (populateListNuts).</summary>
     Friend Function UpdateUIIconsNut(ByVal strPathFileINI As String, ByVal cList As UltraListView, ByVal aOpt() As RadioButton) As Boolean
 
         UpdateUIIconsNut = True
+        populateListNuts(cList, strPathFileINI)
 
         If My.Computer.FileSystem.FileExists(strPathFileINI) Then
 

@@ -99,9 +99,7 @@ Partial Public Class dlgAssemblyGaldetec
     ' The nut types of the norm INI (its sections), as the nut list offers them: labelled, those
     ' without a table hidden, as in dlgFasteners.
     Private Sub populateListNuts()
-        Dim strIni As String = LibraryFolder() & Utils.GetLibraryINIFile(ComponentFamily.NUT)
-        DataUtils.populateListNuts(UltraListViewNuts, strIni)
-        DataUtils.UpdateUIIconsNut(strIni, UltraListViewNuts, Nothing)
+        DataUtils.UpdateUIIconsNut(LibraryFolder() & Utils.GetLibraryINIFile(ComponentFamily.NUT), UltraListViewNuts, Nothing)
     End Sub
 
     ' The parts the axis crosses below the drop; the grip runs down to the one chosen.

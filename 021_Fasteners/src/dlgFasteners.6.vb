@@ -81,9 +81,7 @@ Partial Public Class dlgFasteners
 
     Private Sub ComboNorma_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboNorma.SelectedIndexChanged
         m_iIDNorma = ComboNorma.SelectedIndex
-        ' Only the types the norm's INIs give a table for are offered (UpdateUIIcons hides the rest),
-        ' in the nut list too, which has one item per section of Nuts.ini.
-        DataUtils.populateListNuts(UltraListViewNuts, Utils.GetLibraryDataFolder(m_iIDNorma) & Utils.GetLibraryINIFile(ComponentFamily.NUT))
+        ' Only the types the norm's INIs give a table for are offered (UpdateUIIcons hides the rest).
         For iFamily As Integer = 0 To 4
             DataUtils.UpdateUIIcons(Utils.GetLibraryDataFolder(m_iIDNorma) & Utils.GetLibraryINIFile(iFamily), iFamily, Me)
         Next
