@@ -46,7 +46,8 @@ Namespace Infragistics.Win.UltraWinListView
     ''' <summary>The main column or a sub-item column: header text, width and sort comparer.</summary>
     Public MustInherit Class UltraListViewColumnBase
         Friend Owner As UltraListView
-        Friend Header As New System.Windows.Forms.ColumnHeader
+        ' Mono's header says "ColumnHeader" until a text is set.
+        Friend Header As New System.Windows.Forms.ColumnHeader With {.Text = ""}
         Private m_text As String = ""
 
         Public Property Key As String

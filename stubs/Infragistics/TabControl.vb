@@ -312,7 +312,8 @@ Namespace Infragistics.Win.UltraWinTabControl
                     ResumeLayout()
                 End If
                 ' Mono takes the tabs' height from the first tab's text: without text they were 3 px high.
-                If TabPages.Count > 0 AndAlso TabPages(0).Text = "" Then ItemSize = New Size(0, Math.Max(TextRenderer.MeasureText("a", Font).Height, If(ImageList Is Nothing, 0, ImageList.ImageSize.Height)))
+                ' Set, the height stays when texts arrive, so it is the usual one: a line (or image) and the padding.
+                If TabPages.Count > 0 AndAlso TabPages(0).Text = "" Then ItemSize = New Size(0, Math.Max(TextRenderer.MeasureText("a", Font).Height, If(ImageList Is Nothing, 0, ImageList.ImageSize.Height)) + 2 * Padding.Y)
             Finally
                 m_rebuilding = False
             End Try
