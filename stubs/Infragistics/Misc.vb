@@ -215,9 +215,10 @@ Namespace Infragistics.Win.Misc
             m_onArrow = False
         End Sub
 
+        ''' <summary>A button without the drop-down arrow drops its popup down wherever it is clicked.</summary>
         Protected Overrides Sub OnClick(ByVal e As EventArgs)
             If Not m_onArrow Then MyBase.OnClick(e)
-            If m_onArrow OrElse Style = SplitButtonDisplayStyle.DropDownButtonOnly Then
+            If m_onArrow OrElse Style = SplitButtonDisplayStyle.DropDownButtonOnly OrElse Style = SplitButtonDisplayStyle.WithoutDropDown Then
                 If IsDroppedDown Then CloseUp() Else DropDown()
             End If
         End Sub
