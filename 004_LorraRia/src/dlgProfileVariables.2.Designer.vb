@@ -6,8 +6,7 @@ Partial Class dlgProfileVariables
     'btnOk and btnCancel take their texts, sizes and places from the resources once, before the
     'first Load restores the saved size (they keep their Top, Right anchor). The resources are in
     'the designer's units (6 x 13) and the form has already been scaled to its font, so the two
-    'buttons are scaled the same way. The form never gets smaller than it was designed, also when
-    'Load restores a smaller saved size (Mono does not hold that back to the minimum).
+    'buttons are scaled the same way.
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         If Not m_bTextsApplied Then
             Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgProfileVariables))
@@ -16,10 +15,8 @@ Partial Class dlgProfileVariables
             resources.ApplyResources(Me.btnCancel, "btnCancel")
             Me.btnOk.Scale(factor)
             Me.btnCancel.Scale(factor)
-            Me.MinimumSize = Me.Size
             m_bTextsApplied = True
         End If
         MyBase.OnLoad(e)
-        Me.Size = New System.Drawing.Size(Math.Max(Me.Width, Me.MinimumSize.Width), Math.Max(Me.Height, Me.MinimumSize.Height))
     End Sub
 End Class
