@@ -90,6 +90,7 @@ Namespace Infragistics.Win.UltraWinEditors
         Implements ISupportInitialize
 
         Private m_color As Color = Color.Black
+        Private m_text As String = ""
 
         Public Event ColorChanged As EventHandler
 
@@ -100,8 +101,20 @@ Namespace Infragistics.Win.UltraWinEditors
             Set(ByVal value As Color)
                 If value = m_color Then Return
                 m_color = value
+                m_text = ""
                 Invalidate()
                 RaiseEvent ColorChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        ''' <summary>The name shown beside the swatch: the colour's own until one is set (a new colour clears it).</summary>
+        Public Overrides Property Text As String
+            Get
+                Return m_text
+            End Get
+            Set(ByVal value As String)
+                m_text = If(value, "")
+                Invalidate()
             End Set
         End Property
 
@@ -113,14 +126,15 @@ Namespace Infragistics.Win.UltraWinEditors
             End Using
         End Sub
 
+        ''' <summary>The button's face, the swatch and one name beside it (not the button's own centred text as well).</summary>
         Protected Overrides Sub OnPaint(ByVal pevent As PaintEventArgs)
-            MyBase.OnPaint(pevent)
+            ControlPaint.DrawButton(pevent.Graphics, ClientRectangle, If(Enabled, ButtonState.Normal, ButtonState.Inactive))
             Dim r As New Rectangle(4, 4, Math.Max(1, Height - 8), Math.Max(1, Height - 8))
             Using b As New SolidBrush(m_color)
                 pevent.Graphics.FillRectangle(b, r)
             End Using
             pevent.Graphics.DrawRectangle(Pens.Black, r)
-            TextRenderer.DrawText(pevent.Graphics, m_color.Name, Font, New Point(r.Right + 4, (Height - Font.Height) \ 2), ForeColor)
+            TextRenderer.DrawText(pevent.Graphics, If(m_text = "", m_color.Name, m_text), Font, New Point(r.Right + 4, (Height - Font.Height) \ 2), If(Enabled, ForeColor, SystemColors.GrayText))
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
