@@ -77,7 +77,8 @@ Namespace Infragistics.Win.UltraWinTabControl
                 m_page = value
                 If value IsNot Nothing Then
                     value.Tab = Me
-                    value.Text = m_text
+                    ' A tab whose code gives it no text shows its page's (the page's resources set it first).
+                    If m_text = "" Then m_text = value.Text Else value.Text = m_text
                 End If
                 If Owner IsNot Nothing Then Owner.RebuildPages()
             End Set
