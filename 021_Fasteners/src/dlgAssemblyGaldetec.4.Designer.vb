@@ -1,0 +1,139 @@
+Partial Class dlgAssemblyGaldetec
+    Inherits System.Windows.Forms.Form
+
+    ' The labels of the fields that have none in InitializeComponent (dlgAssemblyGaldetec.Designer.vb),
+    ' made as the designer makes its controls, their text and place in dlgAssemblyGaldetec.resx; the
+    ' labels of the crossed parts and of the distance are shared controls of TabTypes, as their fields.
+    Public Sub New()
+        ' This call is required by the designer.
+        InitializeComponent()
+
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgAssemblyGaldetec))
+        Me.lblPartsIntersection = New System.Windows.Forms.Label()
+        Me.lblDist = New System.Windows.Forms.Label()
+        Me.lblNorma = New System.Windows.Forms.Label()
+        Me.lblSettings = New System.Windows.Forms.Label()
+        Me.lblAssExpansion = New System.Windows.Forms.Label()
+        Me.lblPNMode = New System.Windows.Forms.Label()
+        Me.lblPNModeW1 = New System.Windows.Forms.Label()
+        Me.lblPNModeW2 = New System.Windows.Forms.Label()
+        Me.lblPNModeN = New System.Windows.Forms.Label()
+        Me.lblPitch2 = New System.Windows.Forms.Label()
+        Me.lblPitch3 = New System.Windows.Forms.Label()
+        Me.UltraTabSharedControlsPage1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'lblPartsIntersection
+        '
+        resources.ApplyResources(Me.lblPartsIntersection, "lblPartsIntersection")
+        Me.lblPartsIntersection.Name = "lblPartsIntersection"
+        '
+        'lblDist
+        '
+        resources.ApplyResources(Me.lblDist, "lblDist")
+        Me.lblDist.Name = "lblDist"
+        '
+        'lblNorma
+        '
+        resources.ApplyResources(Me.lblNorma, "lblNorma")
+        Me.lblNorma.Name = "lblNorma"
+        '
+        'lblSettings
+        '
+        resources.ApplyResources(Me.lblSettings, "lblSettings")
+        Me.lblSettings.Name = "lblSettings"
+        '
+        'lblAssExpansion
+        '
+        resources.ApplyResources(Me.lblAssExpansion, "lblAssExpansion")
+        Me.lblAssExpansion.Name = "lblAssExpansion"
+        '
+        'lblPNMode
+        '
+        resources.ApplyResources(Me.lblPNMode, "lblPNMode")
+        Me.lblPNMode.Name = "lblPNMode"
+        '
+        'lblPNModeW1
+        '
+        resources.ApplyResources(Me.lblPNModeW1, "lblPNModeW1")
+        Me.lblPNModeW1.Name = "lblPNModeW1"
+        '
+        'lblPNModeW2
+        '
+        resources.ApplyResources(Me.lblPNModeW2, "lblPNModeW2")
+        Me.lblPNModeW2.Name = "lblPNModeW2"
+        '
+        'lblPNModeN
+        '
+        resources.ApplyResources(Me.lblPNModeN, "lblPNModeN")
+        Me.lblPNModeN.Name = "lblPNModeN"
+        '
+        'lblPitch2
+        '
+        resources.ApplyResources(Me.lblPitch2, "lblPitch2")
+        Me.lblPitch2.Name = "lblPitch2"
+        '
+        'lblPitch3
+        '
+        resources.ApplyResources(Me.lblPitch3, "lblPitch3")
+        Me.lblPitch3.Name = "lblPitch3"
+        '
+        'TabTypes
+        '
+        Me.TabTypes.SharedControls.AddRange(New System.Windows.Forms.Control() {Me.lblPartsIntersection, Me.lblDist})
+        '
+        'UltraTabSharedControlsPage1
+        '
+        Me.UltraTabSharedControlsPage1.Controls.Add(Me.lblPartsIntersection)
+        Me.UltraTabSharedControlsPage1.Controls.Add(Me.lblDist)
+        '
+        'GroupSettings
+        '
+        Me.GroupSettings.Controls.Add(Me.lblSettings)
+        '
+        'TabPageBOMAss
+        '
+        Me.TabPageBOMAss.Controls.Add(Me.lblAssExpansion)
+        '
+        'TabPageBOM
+        '
+        Me.TabPageBOM.Controls.Add(Me.lblPNMode)
+        '
+        'TabPage1
+        '
+        Me.TabPage1.Controls.Add(Me.lblPNModeW1)
+        '
+        'TabPage5
+        '
+        Me.TabPage5.Controls.Add(Me.lblPNModeW2)
+        '
+        'TabPage3
+        '
+        Me.TabPage3.Controls.Add(Me.lblPNModeN)
+        '
+        'GroupBoxHoles1
+        '
+        Me.GroupBoxHoles1.Controls.Add(Me.lblPitch2)
+        Me.GroupBoxHoles1.Controls.Add(Me.lblPitch3)
+        '
+        'dlgAssemblyGaldetec
+        '
+        Me.Controls.Add(Me.lblNorma)
+        Me.UltraTabSharedControlsPage1.ResumeLayout(False)
+        Me.UltraTabSharedControlsPage1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Friend WithEvents lblPartsIntersection As System.Windows.Forms.Label
+    Friend WithEvents lblDist As System.Windows.Forms.Label
+    Friend WithEvents lblNorma As System.Windows.Forms.Label
+    Friend WithEvents lblSettings As System.Windows.Forms.Label
+    Friend WithEvents lblAssExpansion As System.Windows.Forms.Label
+    Friend WithEvents lblPNMode As System.Windows.Forms.Label
+    Friend WithEvents lblPNModeW1 As System.Windows.Forms.Label
+    Friend WithEvents lblPNModeW2 As System.Windows.Forms.Label
+    Friend WithEvents lblPNModeN As System.Windows.Forms.Label
+    Friend WithEvents lblPitch2 As System.Windows.Forms.Label
+    Friend WithEvents lblPitch3 As System.Windows.Forms.Label
+End Class
