@@ -1,16 +1,20 @@
 Partial Class dlgSettingName
     Inherits System.Windows.Forms.Form
 
-    'The label of the name box (txtSettingName), which the designer code leaves without one.
-    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-        If Not Me.txtSettingName.Parent.Controls.ContainsKey("lblSettingName") Then
+    'The label of the name box (txtSettingName). The form's Sub New and InitializeComponent are the
+    'first designer's, so it is built here, once, when the form first loads.
+    Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        If Me.lblSettingName Is Nothing Then
             Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgSettingName))
-            Dim lblSettingName As System.Windows.Forms.Label = New System.Windows.Forms.Label()
-            resources.ApplyResources(lblSettingName, "lblSettingName")
-            lblSettingName.Name = "lblSettingName"
-            Me.txtSettingName.Parent.Controls.Add(lblSettingName)
+            Me.lblSettingName = New System.Windows.Forms.Label()
+            '
+            'lblSettingName
+            '
+            resources.ApplyResources(Me.lblSettingName, "lblSettingName")
+            Me.lblSettingName.Name = "lblSettingName"
+            Me.txtSettingName.Parent.Controls.Add(Me.lblSettingName)
         End If
         MyBase.OnLoad(e)
     End Sub
-
+    Friend WithEvents lblSettingName As System.Windows.Forms.Label
 End Class

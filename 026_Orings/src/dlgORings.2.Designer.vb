@@ -1,16 +1,20 @@
 Partial Class dlgORings
-  Inherits System.Windows.Forms.Form
+	Inherits System.Windows.Forms.Form
 
-  'The label of the standards library list (ComboNorma), which the designer code leaves without one.
-  Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-		If Not Me.ComboNorma.Parent.Controls.ContainsKey("lblNorma") Then
+	'The label of the standards library list (ComboNorma). The form's Sub New and InitializeComponent are the
+	'first designer's, so it is built here, once, when the form first loads.
+	Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+		If Me.lblNorma Is Nothing Then
 			Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgORings))
-			Dim lblNorma As System.Windows.Forms.Label = New System.Windows.Forms.Label
-			resources.ApplyResources(lblNorma, "lblNorma")
-			lblNorma.Name = "lblNorma"
-			Me.ComboNorma.Parent.Controls.Add(lblNorma)
+			Me.lblNorma = New System.Windows.Forms.Label()
+			'
+			'lblNorma
+			'
+			resources.ApplyResources(Me.lblNorma, "lblNorma")
+			Me.lblNorma.Name = "lblNorma"
+			Me.ComboNorma.Parent.Controls.Add(Me.lblNorma)
 		End If
 		MyBase.OnLoad(e)
-  End Sub
-
+	End Sub
+	Friend WithEvents lblNorma As System.Windows.Forms.Label
 End Class
