@@ -94,6 +94,7 @@ Public Class Part016Tests
         Dim dlg As AnelliTenuta.dlgHolderRings = OpenDialog()
         Assert.Equal("35", dlg.ComboDiamRing.SelectedItem)
         dlg.ComboDiamRing.SelectedItem = "40"
+        dlg.TogglePNPrefix.Checked = True ' a size changed with BOM data still rebuilds the ring (issue 78)
         dlg.btnApply.PerformClick()
 
         Assert.Same(cRing, Rings(cDoc).Single())

@@ -136,10 +136,12 @@ Public Class Part017Tests
         Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True)))
         Assert.Equal("6204", dlgEdit.txtCode.Text)
         dlgEdit.ComboDiamInt.SelectedItem = "25"
+        dlgEdit.TogglePNPrefix.Checked = True ' a size changed with BOM data still rebuilds the bearing (issue 78)
         dlgEdit.btnOk.PerformClick()
 
         Assert.Same(cBearing, Bearings(cDoc).Single())
         Assert.Equal("BB6205", cBearing.Name)
+        Assert.Equal(0.0125, cBearing.Children(0).Children(0).Component(3).Profile.Component(3).Curves(0).Args(0), 9) ' the bore's radius
         Assert.Equal("6205", Prop(cBearing, "Measure"))
         Assert.Equal({"Inside Ring", "Outside Ring"}, Names(cBearing))
     End Sub

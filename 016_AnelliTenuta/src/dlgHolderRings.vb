@@ -660,9 +660,9 @@ Public Class dlgHolderRings
 
     ''' <summary>
     ''' Returns 0 when nothing differs, 1 when the part must be rebuilt from the data file
-    ''' (CreateInPart), and 2 when only the BOM fields need rewriting (setBOMInformations). The
-    ''' first differing field decides the result, so the order of these checks sets which rule wins
-    ''' when several fields changed at once.
+    ''' (CreateInPart), and 2 when only the BOM fields need rewriting (setBOMInformations). Every
+    ''' check that returns 1 comes before the first that returns 2, so a rebuild wins when several
+    ''' fields changed at once.
     ''' </summary>
     Private Function GetUpdateMode() As Integer
         If m_objShapePart Is Nothing Then Return 1
@@ -672,14 +672,14 @@ Public Class dlgHolderRings
         If Not m_cCompToEdit.IDNormativa = m_iIDNorma Then Return 1
         If Not m_cCompToEdit.IDTypeComponent = m_iIDComponent Then Return 1
         If Not m_cCompToEdit.FileData = strDBFile Then Return 1
+        If Not m_cCompToEdit.Code = txtCode.Text Then Return 1
+        If Not m_cCompToEdit.Normative = oRecord.Name Then Return 1
         If Not m_cCompToEdit.FileMaterial = oRecord.FileMat Then Return 2
         If Not m_cCompToEdit.AddPrefixTOPartNumber = TogglePNPrefix.Checked Then Return 2
         If Not m_cCompToEdit.AddToBOM = ToggleBOM.Checked Then Return 2
-        If Not m_cCompToEdit.Code = txtCode.Text Then Return 1
         If Not m_cCompToEdit.PartNumberAuto = ComboPNMode.SelectedIndex Then Return 2
         If Not m_cCompToEdit.PartNameMode = ComboPartName.SelectedIndex Then Return 2
 
-        If Not m_cCompToEdit.Normative = oRecord.Name Then Return 1
         If Not m_cCompToEdit.PartNumber = txtPN.Text Then Return 2
         If Not m_cCompToEdit.Description = txtDescr.Text Then Return 2
         If Not m_cCompToEdit.PrefixPartNumber = txtBOMPrefix.Text Then Return 2

@@ -845,15 +845,15 @@ Public Class dlgBearings
         'Se cambiano qualcosa del componente lo ricreo
         If (m_cCompToEdit.IDTypeComponent <> m_iIDComponent) Then Return 1
         If (m_cCompToEdit.FileData <> sFileComp) Then Return 1
+        If (m_cCompToEdit.Code <> Me.txtCode.Text) Then Return 1
+        If (m_cCompToEdit.Normative <> cNormativeData.Name) Then Return 1
         If (m_cCompToEdit.FileMaterial <> cNormativeData.FileMat) Then Return 2
 
         'Se cambiano qualcosa delle impostazioni basic devo solo updatare
         'Dati DB PN / BOM 
         If (m_cCompToEdit.AddPrefixTOPartNumber <> TogglePNPrefix.Checked) Then Return 2
         If (m_cCompToEdit.AddToBOM <> ToggleBOM.Checked) Then Return 2
-        If (m_cCompToEdit.Code <> Me.txtCode.Text) Then Return 1
         If (m_cCompToEdit.PartNumberAuto <> Me.ComboPNMode.SelectedIndex) Then Return 2
-        If (m_cCompToEdit.Normative <> cNormativeData.Name) Then Return 1
         If (m_cCompToEdit.PartNumber <> Me.txtPN.Text) Then Return 2
         If (m_cCompToEdit.Description <> Me.txtDescr.Text) Then Return 2
         If (m_cCompToEdit.PrefixPartNumber <> Me.txtBOMPrefix.Text) Then Return 2
