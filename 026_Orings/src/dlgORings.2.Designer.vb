@@ -1,8 +1,8 @@
 Partial Class dlgORings
 	Inherits System.Windows.Forms.Form
 
-	'The label of the standards library list (ComboNorma). The form's Sub New and InitializeComponent are the
-	'first designer's, so it is built here, once, when the form first loads.
+	'The labels of the standards library list (ComboNorma) and of the part number mode list (ComboPNMode). The form's
+	'Sub New and InitializeComponent are the first designer's, so they are built here, once, when the form first loads.
 	Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 		If Me.lblNorma Is Nothing Then
 			Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgORings))
@@ -13,8 +13,16 @@ Partial Class dlgORings
 			resources.ApplyResources(Me.lblNorma, "lblNorma")
 			Me.lblNorma.Name = "lblNorma"
 			Me.ComboNorma.Parent.Controls.Add(Me.lblNorma)
+			Me.lblPNMode = New System.Windows.Forms.Label()
+			'
+			'lblPNMode
+			'
+			resources.ApplyResources(Me.lblPNMode, "lblPNMode")
+			Me.lblPNMode.Name = "lblPNMode"
+			Me.TabPageBOM.Controls.Add(Me.lblPNMode)
 		End If
 		MyBase.OnLoad(e)
 	End Sub
 	Friend WithEvents lblNorma As System.Windows.Forms.Label
+	Friend WithEvents lblPNMode As System.Windows.Forms.Label
 End Class
