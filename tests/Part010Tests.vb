@@ -103,12 +103,15 @@ Public Class Part010Tests
         Dim dlg As Ixtavan.dlgIxtavan = OpenDialog()
         Assert.Equal("20", dlg.ComboMeasure.SelectedItem)
         dlg.ComboMeasure.SelectedItem = "25"
+        dlg.TogglePNPrefix.Checked = True
         dlg.btnOk.PerformClick()
 
         Assert.Same(cRing, Rings(cDoc).Single())
         Assert.Equal("Ring DIN 471 25", cRing.Name)
         Assert.Equal("SG25-67", cRing.BOMPartNumber)
         Assert.Equal("25", Prop(cRing, "Measure"))
+        ' The size changed with the prefix in one Ok: the body is rebuilt too (DIN 471 25).
+        Assert.Equal(0.0137425, cRing.Children.Single(Function(c) c.Name = "Body").Size(0), 7)
     End Sub
 
     <Fact>

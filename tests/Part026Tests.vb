@@ -81,11 +81,14 @@ Public Class Part026Tests
         Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
         Assert.Equal("1.8", dlg.ComboDiamTorus.SelectedItem)
         dlg.ComboDiamTorus.SelectedItem = "3.55"
+        dlg.TogglePNPrefix.Checked = True
         dlg.btnOk.PerformClick()
 
         Assert.Same(cRing, cDoc.FindByName("Assembly1").Children.Where(Function(s) Orings.Utils.isAnIronPROOring(s)).Single())
         Assert.Equal("O-ring ISO 3601-1 20x3.55", cRing.Name)
         Assert.Equal("OR20x3.55-N70", cRing.BOMPartNumber)
+        ' The size changed with the prefix in one Ok: the body is rebuilt too (a 3.55 mm section).
+        Assert.Equal(0.00355, cRing.Children.Single(Function(c) c.Name = "Body").Size(2), 7)
     End Sub
 
     <Fact>

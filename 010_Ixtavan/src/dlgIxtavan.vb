@@ -996,6 +996,12 @@ Public Class dlgIxtavan
     ElseIf (Not m_cCompToEdit.FileData = strFileDat) Then
       GetUpdateMode = iModifyModes.fxMDModeCreate
       Exit Function
+    ElseIf m_cCompToEdit.Code <> ComboMeasure.SelectedItem Then
+      GetUpdateMode = iModifyModes.fxMDModeCreate
+      Exit Function
+    ElseIf (Not m_cCompToEdit.Normative = cNorm.Name) Then
+      GetUpdateMode = iModifyModes.fxMDModeCreate
+      Exit Function
     ElseIf (Not (m_cCompToEdit.FileMaterial = cNorm.FileMat)) Then
       GetUpdateMode = iModifyModes.fxMDModePartUpdate
       Exit Function
@@ -1005,9 +1011,6 @@ Public Class dlgIxtavan
     ElseIf Not m_cCompToEdit.AddToBOM = ToggleBOM.Checked Then
       GetUpdateMode = iModifyModes.fxMDModePartUpdate
       Exit Function
-    ElseIf m_cCompToEdit.Code <> ComboMeasure.SelectedItem Then
-      GetUpdateMode = iModifyModes.fxMDModeCreate
-      Exit Function
     ElseIf Not m_cCompToEdit.PartNumberAuto = ComboPNMode.SelectedIndex Then
       GetUpdateMode = iModifyModes.fxMDModePartUpdate
       Exit Function
@@ -1016,9 +1019,6 @@ Public Class dlgIxtavan
       Exit Function
     ElseIf m_cCompToEdit.Material <> ComboMaterial.SelectedItem Then
       GetUpdateMode = iModifyModes.fxMDModePartUpdate
-      Exit Function
-    ElseIf (Not m_cCompToEdit.Normative = cNorm.Name) Then
-      GetUpdateMode = iModifyModes.fxMDModeCreate
       Exit Function
     ElseIf (Not (m_cCompToEdit.PartNumber = txtPN.Text)) Then
       GetUpdateMode = iModifyModes.fxMDModePartUpdate

@@ -1026,6 +1026,13 @@ Public Class dlgORings
 		If m_cCompToEdit.FileData <> szFile Then
 			Return 1
 		End If
+		'controlla se è cambiato qualche dato di configurazione...
+		If m_cCompToEdit.Code <> ComboCode.SelectedItem Then
+      Return 1
+    End If
+		If m_cCompToEdit.Normative <> szComp.Name Then
+			Return 1
+		End If
 		If m_cCompToEdit.FileMaterial <> szComp.FileMat Then
 			Return 2
 		End If
@@ -1037,10 +1044,6 @@ Public Class dlgORings
 		If m_cCompToEdit.AddToBOM <> ToggleBOM.Checked Then
 			Return 2
 		End If
-		'controlla se è cambiato qualche dato di configurazione...
-		If m_cCompToEdit.Code <> ComboCode.SelectedItem Then
-      Return 1
-    End If
 		If m_cCompToEdit.PartNumberAuto <> ComboPNMode.SelectedIndex Then
 			Return 2
 		End If
@@ -1049,9 +1052,6 @@ Public Class dlgORings
 		End If
 		If m_cCompToEdit.Material <> ComboMaterial.SelectedItem Then
 			Return 2
-		End If
-		If m_cCompToEdit.Normative <> szComp.Name Then
-			Return 1
 		End If
 		If m_cCompToEdit.PartNumber <> txtPN.Text Then
 			Return 2
