@@ -118,11 +118,23 @@ Partial Class dlgAssembly
         Me.GroupBoxHoles1.Controls.Add(Me.lblPitch2)
         Me.GroupBoxHoles1.Controls.Add(Me.lblPitch3)
         '
+        'ComboPitch2, ComboPitch3
+        '
+        AddHandler Me.ComboPitch2.VisibleChanged, AddressOf Me.ComboPitch_VisibleChanged
+        AddHandler Me.ComboPitch3.VisibleChanged, AddressOf Me.ComboPitch_VisibleChanged
+        '
         'dlgAssembly
         '
         Me.Controls.Add(Me.lblNorma)
         Me.ResumeLayout(False)
         Me.PerformLayout()
+    End Sub
+
+    ' Each Thread pitch label shows and hides with its pitch list, which the code shows or hides
+    ' after the hole type (both start hidden, dlgAssembly.resx).
+    Private Sub ComboPitch_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.lblPitch2.Visible = Me.ComboPitch2.Visible
+        Me.lblPitch3.Visible = Me.ComboPitch3.Visible
     End Sub
 
     Friend WithEvents lblNorma As System.Windows.Forms.Label

@@ -60,11 +60,25 @@ Partial Class dlgFasteners
         Me.GroupBoxHoles1.Controls.Add(Me.lblPitch2)
         Me.GroupBoxHoles1.Controls.Add(Me.lblPitch3)
         '
+        'ComboPitch1, ComboPitch2, ComboPitch3
+        '
+        AddHandler Me.ComboPitch1.VisibleChanged, AddressOf Me.ComboPitch_VisibleChanged
+        AddHandler Me.ComboPitch2.VisibleChanged, AddressOf Me.ComboPitch_VisibleChanged
+        AddHandler Me.ComboPitch3.VisibleChanged, AddressOf Me.ComboPitch_VisibleChanged
+        '
         'dlgFasteners
         '
         Me.Controls.Add(Me.lblNorma)
         Me.ResumeLayout(False)
         Me.PerformLayout()
+    End Sub
+
+    ' Each Thread pitch label shows and hides with its pitch list, which the code shows or hides
+    ' after the hole type (both start hidden, dlgFasteners.resx).
+    Private Sub ComboPitch_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.lblPitch1.Visible = Me.ComboPitch1.Visible
+        Me.lblPitch2.Visible = Me.ComboPitch2.Visible
+        Me.lblPitch3.Visible = Me.ComboPitch3.Visible
     End Sub
 
     Friend WithEvents lblNorma As System.Windows.Forms.Label
