@@ -172,13 +172,17 @@ Public Class Part022Tests
     End Sub
 
     ''' <summary>Drops a 24-tooth HTD 5M pulley on the plate at (x, 20) mm and applies it.</summary>
-    ''' <summary>A right drop on the plate with the pulleys selected, then OK in the belt dialog: the belt built.</summary>
+    ''' <summary>A right drop on the plate with the pulleys selected, then Apply and OK in the belt dialog: the belt built.</summary>
     Private Shared Function RightDropBelt(ByVal cDoc As HostDoc, ByVal ParamArray cPulleys() As HostShape) As HostShape
         cDoc.Selection.Clear()
         cDoc.Selection.AddRange(cPulleys)
         Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
         Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
-        Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single().btnOk.PerformClick()
+        ' Apply on the belt the drop built builds nothing, and shows no Error.
+        Dim dlg As PROGears.dlgPulleyBelt = Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)().Single()
+        dlg.btnApply.PerformClick()
+        Assert.False(dlg.PanelError.Visible)
+        dlg.btnOk.PerformClick()
         Return cDoc.AllElements().Single(Function(s) s.Name.StartsWith("HTD-"))
     End Function
 

@@ -342,7 +342,7 @@ Public Class dlgPulleyBelt
             End If
         End If
 
-        If Not bDone Then
+        If nUpdateMode = 1 And Not bDone Then
             PanelError.Location = New System.Drawing.Point(PicturePreview.Location.X, PicturePreview.Location.Y)
             PicturePreview.Visible = False
             PanelError.Visible = True
