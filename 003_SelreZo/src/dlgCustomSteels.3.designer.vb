@@ -1,6 +1,6 @@
 Partial Class dlgCustomSteels
 
-    'The labels of the group, profile and section lists. The form's Sub New and
+    'The labels of the group, profile, section and part number mode lists. The form's Sub New and
     'InitializeComponent are the first designer's, so they are built here, once, when the form
     'first loads.
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
@@ -9,6 +9,7 @@ Partial Class dlgCustomSteels
             Me.lblGroup = New System.Windows.Forms.Label()
             Me.lblProfile = New System.Windows.Forms.Label()
             Me.lblSection = New System.Windows.Forms.Label()
+            Me.lblPNMode = New System.Windows.Forms.Label()
             '
             'lblGroup
             '
@@ -25,6 +26,15 @@ Partial Class dlgCustomSteels
             resources.ApplyResources(Me.lblSection, "lblSection")
             Me.lblSection.Name = "lblSection"
             '
+            'lblPNMode
+            '
+            resources.ApplyResources(Me.lblPNMode, "lblPNMode")
+            Me.lblPNMode.Name = "lblPNMode"
+            '
+            'TabPageBOM
+            '
+            Me.TabPageBOM.Controls.Add(Me.lblPNMode)
+            '
             'dlgCustomSteels
             '
             Me.Controls.Add(Me.lblGroup)
@@ -36,4 +46,5 @@ Partial Class dlgCustomSteels
     Friend WithEvents lblGroup As System.Windows.Forms.Label
     Friend WithEvents lblProfile As System.Windows.Forms.Label
     Friend WithEvents lblSection As System.Windows.Forms.Label
+    Friend WithEvents lblPNMode As System.Windows.Forms.Label
 End Class
