@@ -1,7 +1,7 @@
 Partial Class dlgHoles
 
-    'The label of the unit list. The form's Sub New and InitializeComponent are the first
-    'designer's, so it is built here, once, when the form first loads.
+    'The labels of the unit list and of the pitch list. The form's Sub New and InitializeComponent
+    'are the first designer's, so they are built here, once, when the form first loads.
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         If Me.lblUOM Is Nothing Then
             Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgHoles))
@@ -15,8 +15,24 @@ Partial Class dlgHoles
             'PanelHole
             '
             Me.PanelHole.Controls.Add(Me.lblUOM)
+            Me.lblPitch = New System.Windows.Forms.Label()
+            '
+            'lblPitch
+            '
+            resources.ApplyResources(Me.lblPitch, "lblPitch")
+            Me.lblPitch.Name = "lblPitch"
+            '
+            'GroupData
+            '
+            Me.GroupData.Controls.Add(Me.lblPitch)
         End If
         MyBase.OnLoad(e)
     End Sub
     Friend WithEvents lblUOM As System.Windows.Forms.Label
+    Friend WithEvents lblPitch As System.Windows.Forms.Label
+
+    'Pitch names the pitch list while it shows without Thread Per Inch (in mm).
+    Private Sub ShowPitchLabel(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboPitch.VisibleChanged, lblThreadPerInch.VisibleChanged
+        If Me.lblPitch IsNot Nothing Then Me.lblPitch.Visible = Me.ComboPitch.Visible AndAlso Not Me.lblThreadPerInch.Visible
+    End Sub
 End Class
