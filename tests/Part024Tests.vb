@@ -181,6 +181,22 @@ Public Class Part024Tests
                                   End Sub)
         Assert.Equal("", cHole.Finish.TextureFile)
         Assert.Equal(RGB(255, 0, 0), cHole.Finish.SurfaceColor)
+
+        ' Inch on the Thread tab lists the thread sizes with their threads per inch (0.19: 24, 32),
+        ' Apply drills the tap size 0.1483 in; reopened (inch saved) the list holds them again.
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.TabType.SelectedIndex = 1
+                                      d.ComboUOM.SelectedIndex = 1
+                                      Assert.Equal({"24", "32"}, d.ComboPitch.Items.Cast(Of String)())
+                                  End Sub)
+        Assert.Equal("Hole.19x24", cHole.Name)
+        Assert.Equal(1.88341, ProfilePoint(cHole, 1)(0), 5)
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top")
+        Call New Holes.Holes().DropAfterLicence(cHole, objHook, objHook.application.ZIronCADApp)
+        Dim dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
+        Assert.Equal({"24", "32"}, dlg.ComboPitch.Items.Cast(Of String)())
+        dlg.Close()
     End Sub
 
     <Fact>

@@ -48,7 +48,7 @@ Partial Public Class dlgHoles
 
     Private Sub ComboUOM_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboUOM.SelectedIndexChanged
         Try
-            DataUtils.populateDiameterCombo(Me.ComboSTDDim, ComboUOM.SelectedIndex)
+            If TabType.SelectedIndex = 1 Then DataUtils.populateThreadDiameterCombo(Me.ComboSTDDim, ComboUOM.SelectedIndex) Else DataUtils.populateDiameterCombo(Me.ComboSTDDim, ComboUOM.SelectedIndex)
             DataUtils.populateLenghtCombo(Me.ComboLength, ComboUOM.SelectedIndex)
             DataUtils.populateDiameterGas(Me.comboGasDim, ComboUOM.SelectedIndex)
             DataUtils.populateCBoreDiam(Me.ComboCounterDiameter, OptHoleCSink.Checked, ComboUOM.SelectedIndex)
