@@ -167,6 +167,24 @@ Public Class Part015Tests
         Finally
             dlg.Close()
         End Try
+
+        ' In inches the pitches are threads per inch and the proposals and the 2 mm limit are
+        ' millimetres in inches: run-out 0.787 - 4 mm, 0.08 in accepted; the boss in metres.
+        cDoc = OpenScene()
+        cDoc.Units = "in"
+        dlg = OpenDialog(cDoc)
+        Try
+            Assert.Equal({"9", "14"}, dlg.ComboPitch.Items.Cast(Of String)())
+            Assert.Equal(0.62952, Val(dlg.ComboRunOutDiam.Text), 5)
+            dlg.ComboRunOutLength.Text = "0.08"
+            Assert.True(dlg.btnApply.Enabled)
+            dlg.btnApply.PerformClick()
+            Dim cBoss As HostShape = Assert.Single(Bosses(cDoc))
+            Assert.Equal(0.1, cBoss.Size(2), 9)
+            Assert.Equal(0.0009, cBoss.Component(15).Profile.Component(0).Curves.Last().Args(1), 9)
+        Finally
+            dlg.Close()
+        End Try
     End Sub
 
     <Fact>

@@ -65,6 +65,10 @@ Partial Public Class PShape
 
     ''' <summary>The Type1 drop after its licence check: the dialog is told the check's result.</summary>
     Friend Sub DropAfterLicence(ByVal pDragDropHook As Object, ByVal bLicenzaOK As Boolean)
+        Dim objUtil As New ICAOCommon.UnitUtils
+        Dim pgUnit As ICAOCommon.UnitUtils.ICUnit = objUtil.GetPageLengthUnits(pDragDropHook.page)
+        ' As the other drop: an inch page makes the boss English (threads per inch).
+        If pgUnit = ICAOCommon.UnitUtils.ICUnit.icFTin16s Or pgUnit = ICAOCommon.UnitUtils.ICUnit.icInches Or pgUnit = ICAOCommon.UnitUtils.ICUnit.icInches32s Then m_bIsEnglisUnit = True
         Me.iBossThreadType = 1
         If pDragDropHook.HitElementType = IronCADCOMInterop.EyeHitElementTypes.iEyeHitElementType_ShapeComponent Then
             If pDragDropHook.HitElement.GeometryType = IronCADCOMInterop.EyeGeometryTypes.iEyeTypeCircle Then

@@ -61,8 +61,8 @@ Partial Public Class PShape
         End If
         ' Fillet positions are vertex indices of the profile just drawn, so these calls must
         ' follow the last AddLineTo.
-        objSketch.AddFilletAt(4, 0.9)
-        objSketch.AddFilletAt(6, 0.9)
+        objSketch.AddFilletAt(4, MillimetersToPageUnits(m_objPage, 0.9))
+        objSketch.AddFilletAt(6, MillimetersToPageUnits(m_objPage, 0.9))
         objShape.Update()
         ' Size box is reset after Update so it fits the regenerated geometry.
         objShape.ResetSizeBox()

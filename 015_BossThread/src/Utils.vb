@@ -148,6 +148,13 @@ Module Utils
         Return ret
     End Function
 
+    ''' <summary>
+    ''' Millimetres to page units: 2 gives 0.0787 in a scene in inches.
+    ''' </summary>
+    Public Function MillimetersToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
+        Return New ICAOCommon.UnitUtils().ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icUserPageUnits)
+    End Function
+
     Public Function GetLibraryDBFolder() As String
         Dim strFolder As String = GetNormeFolder()
 

@@ -416,13 +416,14 @@ Public Class dlgBossThread1
 
 
             txtDiameter.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "Diameter", txtDiameter.Text)
-            ComboLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "Length", 100)
-            ' The default run-out diameter is 4 below the diameter, for example 12 gives 8. Any
-            ' exception ends the whole block, and the remaining fields keep their current values.
-            ComboRunOutDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamRunOut", Val(CDbl(txtDiameter.Text) - 4))
-            ComboRunOutLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenRunOut", 2)
+            ComboLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "Length", MillimetersToPageUnits(m_cBossThread.Page, 100))
+            ' The defaults are millimetres in page units: the run-out diameter is 4 mm below the
+            ' diameter, for example 12 gives 8 in a scene in mm. Any exception ends the whole
+            ' block, and the remaining fields keep their current values.
+            ComboRunOutDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamRunOut", Val(CDbl(txtDiameter.Text) - MillimetersToPageUnits(m_cBossThread.Page, 4)))
+            ComboRunOutLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenRunOut", MillimetersToPageUnits(m_cBossThread.Page, 2))
             ComboCylDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamCyl", txtDiameter.Text)
-            ComboCylLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenCyl", 50)
+            ComboCylLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenCyl", MillimetersToPageUnits(m_cBossThread.Page, 50))
             ComboPitch.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "Pitch", ComboPitch.Text)
 
             ' The flags are stored by saveSettings as CInt, True as -1 and False as 0, and are
@@ -523,8 +524,8 @@ Public Class dlgBossThread1
     End Sub
 
     ''' <summary>
-    ''' The run-out length must be at least 2, and the cylinder and thread lengths must be greater
-    ''' than 0. Empty fields read as 0 and fail.
+    ''' The run-out length must be at least 2 mm (in page units), and the cylinder and thread
+    ''' lengths must be greater than 0. Empty fields read as 0 and fail.
     ''' </summary>
     Private Sub verifyBossLength()
 
@@ -549,7 +550,7 @@ Public Class dlgBossThread1
         btnApply.Enabled = Not LicenseExpired
         btnOk.Enabled = Not LicenseExpired
 
-        If (dRunOutLength < 2) Then
+        If (dRunOutLength < MillimetersToPageUnits(m_cBossThread.Page, 2)) Then
             ErrorProvider.SetError(ComboRunOutLength, My.Resources.MSG_WrongValue)
             btnApply.Enabled = False
             btnOk.Enabled = False
