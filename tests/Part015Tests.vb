@@ -178,10 +178,17 @@ Public Class Part015Tests
             Assert.Equal(0.62952, Val(dlg.ComboRunOutDiam.Text), 5)
             dlg.ComboRunOutLength.Text = "0.08"
             Assert.True(dlg.btnApply.Enabled)
+            dlg.ComboChamfer.SelectedIndex = 1
             dlg.btnApply.PerformClick()
             Dim cBoss As HostShape = Assert.Single(Bosses(cDoc))
             Assert.Equal(0.1, cBoss.Size(2), 9)
             Assert.Equal(0.0009, cBoss.Component(15).Profile.Component(0).Curves.Last().Args(1), 9)
+            ' Chamfer on top: the tip lies half a pitch of 1/9 in (then 1/14 in) in from the 0.787 in rim (m).
+            Dim fTip = Function() cBoss.Component(15).Profile.Component(0).Curves.Where(Function(c) c.Kind <> "fillet")(7).Args(0)
+            Assert.Equal((0.787 - 1 / 9) / 2 * 0.0254, fTip(), 9)
+            dlg.ComboPitch.Text = "14"
+            dlg.btnApply.PerformClick()
+            Assert.Equal((0.787 - 1 / 14) / 2 * 0.0254, fTip(), 9)
         Finally
             dlg.Close()
         End Try

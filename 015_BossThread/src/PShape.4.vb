@@ -48,6 +48,7 @@ Partial Public Class PShape
         objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut)
         ' Zero gives a flat tip; otherwise the tip is chamfered by P/2, e.g. D = 10, P = 1.5 puts
         ' the tip edge at radius 4.25, 0.75 below the top.
+        Dim dblPitch As Double = If(m_bIsEnglisUnit, Utils.InchesToPageUnits(m_objPage, 1 / m_dblP), m_dblP)
         If m_intSm = 0 Then
             objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut + m_dblL)
             ' Both branches add three segments, so the vertex indices written by
@@ -55,8 +56,8 @@ Partial Public Class PShape
             objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut + m_dblL)
             objSketch.AddLineTo(0, dblLenCyl + dblLenROut + m_dblL)
         Else
-            objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut + m_dblL - m_dblP / 2)
-            objSketch.AddLineTo(m_dblD / 2 - m_dblP / 2, dblLenCyl + dblLenROut + m_dblL)
+            objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut + m_dblL - dblPitch / 2)
+            objSketch.AddLineTo(m_dblD / 2 - dblPitch / 2, dblLenCyl + dblLenROut + m_dblL)
             objSketch.AddLineTo(0, dblLenCyl + dblLenROut + m_dblL)
         End If
         ' Fillet positions are vertex indices of the profile just drawn, so these calls must
@@ -128,6 +129,7 @@ Partial Public Class PShape
         objSketch.Variable(2, 6).Value = dblLenCyl + dblLenROut
         objSketch.Variable(1, 7).Value = m_dblD / 2
         objSketch.Variable(2, 7).Value = dblLenCyl + dblLenROut
+        Dim dblPitch As Double = If(m_bIsEnglisUnit, Utils.InchesToPageUnits(m_objPage, 1 / m_dblP), m_dblP)
         If m_intSm = 0 Then
             objSketch.Variable(1, 8).Value = m_dblD / 2
             objSketch.Variable(2, 8).Value = dblLenCyl + dblLenROut + m_dblL
@@ -137,8 +139,8 @@ Partial Public Class PShape
             objSketch.Variable(2, 10).Value = dblLenCyl + dblLenROut + m_dblL
         Else
             objSketch.Variable(1, 8).Value = m_dblD / 2
-            objSketch.Variable(2, 8).Value = dblLenCyl + dblLenROut + m_dblL - m_dblP / 2
-            objSketch.Variable(1, 9).Value = m_dblD / 2 - m_dblP / 2
+            objSketch.Variable(2, 8).Value = dblLenCyl + dblLenROut + m_dblL - dblPitch / 2
+            objSketch.Variable(1, 9).Value = m_dblD / 2 - dblPitch / 2
             objSketch.Variable(2, 9).Value = dblLenCyl + dblLenROut + m_dblL
             objSketch.Variable(1, 10).Value = 0
             objSketch.Variable(2, 10).Value = dblLenCyl + dblLenROut + m_dblL
