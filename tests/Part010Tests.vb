@@ -102,6 +102,7 @@ Public Class Part010Tests
         Call New Ixtavan.Seeger().EditSeeger(cRing, True)
         Dim dlg As Ixtavan.dlgIxtavan = OpenDialog()
         Assert.Equal("20", dlg.ComboMeasure.SelectedItem)
+        Assert.False(dlg.ToggleAuto.Visible)
         dlg.ComboMeasure.SelectedItem = "25"
         dlg.TogglePNPrefix.Checked = True
         dlg.btnOk.PerformClick()

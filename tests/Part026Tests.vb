@@ -79,6 +79,7 @@ Public Class Part026Tests
         Call New Orings.Seeger().EditSeeger(cRing, True)
         Dim dlg As Orings.dlgORings = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
         Assert.Equal("20", dlg.ComboDiamShaft.SelectedItem)
+        Assert.False(dlg.ToggleAuto.Visible)
         Assert.Equal("1.8", dlg.ComboDiamTorus.SelectedItem)
         dlg.ComboDiamTorus.SelectedItem = "3.55"
         dlg.TogglePNPrefix.Checked = True
