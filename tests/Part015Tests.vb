@@ -189,6 +189,10 @@ Public Class Part015Tests
             dlg.ComboPitch.Text = "14"
             dlg.btnApply.PerformClick()
             Assert.Equal((0.787 - 1 / 14) / 2 * 0.0254, fTip(), 9)
+            ' No pitch, as over the inch table's last row (1 in): the tip stays on the rim, as in mm.
+            dlg.ComboPitch.Text = ""
+            dlg.btnApply.PerformClick()
+            Assert.Equal(0.787 / 2 * 0.0254, fTip(), 9)
         Finally
             dlg.Close()
         End Try

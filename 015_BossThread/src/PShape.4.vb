@@ -48,7 +48,7 @@ Partial Public Class PShape
         objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut)
         ' Zero gives a flat tip; otherwise the tip is chamfered by P/2, e.g. D = 10, P = 1.5 puts
         ' the tip edge at radius 4.25, 0.75 below the top.
-        Dim dblPitch As Double = If(m_bIsEnglisUnit, Utils.InchesToPageUnits(m_objPage, 1 / m_dblP), m_dblP)
+        Dim dblPitch As Double = If(m_bIsEnglisUnit AndAlso m_dblP <> 0, Utils.InchesToPageUnits(m_objPage, 1 / m_dblP), m_dblP)
         If m_intSm = 0 Then
             objSketch.AddLineTo(m_dblD / 2, dblLenCyl + dblLenROut + m_dblL)
             ' Both branches add three segments, so the vertex indices written by
@@ -129,7 +129,7 @@ Partial Public Class PShape
         objSketch.Variable(2, 6).Value = dblLenCyl + dblLenROut
         objSketch.Variable(1, 7).Value = m_dblD / 2
         objSketch.Variable(2, 7).Value = dblLenCyl + dblLenROut
-        Dim dblPitch As Double = If(m_bIsEnglisUnit, Utils.InchesToPageUnits(m_objPage, 1 / m_dblP), m_dblP)
+        Dim dblPitch As Double = If(m_bIsEnglisUnit AndAlso m_dblP <> 0, Utils.InchesToPageUnits(m_objPage, 1 / m_dblP), m_dblP)
         If m_intSm = 0 Then
             objSketch.Variable(1, 8).Value = m_dblD / 2
             objSketch.Variable(2, 8).Value = dblLenCyl + dblLenROut + m_dblL
