@@ -189,10 +189,15 @@ Public Class Part015Tests
             dlg.ComboPitch.Text = "14"
             dlg.btnApply.PerformClick()
             Assert.Equal((0.787 - 1 / 14) / 2 * 0.0254, fTip(), 9)
-            ' No pitch, as over the inch table's last row (1 in): the tip stays on the rim, as in mm.
+            ' No pitch: the tip stays on the rim, as in mm.
             dlg.ComboPitch.Text = ""
             dlg.btnApply.PerformClick()
             Assert.Equal(0.787 / 2 * 0.0254, fTip(), 9)
+            ' The inch table runs to 2 in as the metric one to 48 mm: 1.5 in is offered 6 and 12 TPI.
+            dlg.txtDiameter.Text = "1.5"
+            Assert.Equal({"6", "12"}, dlg.ComboPitch.Items.Cast(Of String)())
+            dlg.btnApply.PerformClick()
+            Assert.Equal((1.5 - 1 / 6) / 2 * 0.0254, fTip(), 9)
         Finally
             dlg.Close()
         End Try
@@ -271,6 +276,23 @@ Public Class Part015Tests
         Assert.Equal(16.0, CDbl(Data(cShape, 1, 10)))
         Assert.Equal(2.0, CDbl(Data(cShape, 1, 12)))
         Assert.Equal("BossThread M16x2", cShape.Name)
+
+        ' In inches p is threads per inch: the inch boss (9 TPI, chamfered, 100 mm) is rebuilt as in mm,
+        ' its box 100 mm + 1/18 in, its thread radius (0.787 - 0.1 / 9) / 2 in (m).
+        cDoc = OpenScene()
+        cDoc.Units = "in"
+        dlg = OpenDialog(cDoc)
+        dlg.ComboChamfer.SelectedIndex = 1
+        dlg.btnApply.PerformClick()
+        dlg.Close()
+        cShape = Bosses(cDoc).Single()
+        Call New BossThread.PShape().SetBossByParameters(cShape)
+        Assert.Equal(0.1 + 0.0254 / 18, cShape.Size(2), 9)
+        Assert.Equal((0.787 - 0.1 / 9) / 2 * 0.0254, cShape.Component(15).Profile.Component(3).Curves.Last().Args(2), 9)
+        ' A boss kept without a pitch is rebuilt without one, as in mm (not with 1/0 in).
+        cShape.Component(34).FindVariable(1, 12).Value = 0.0
+        Call New BossThread.PShape().SetBossByParameters(cShape)
+        Assert.Equal(0.1, cShape.Size(2), 9)
     End Sub
 
 End Class

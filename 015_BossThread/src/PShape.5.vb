@@ -94,7 +94,7 @@ Partial Public Class PShape
             ' With English units the pitch is entered as threads per inch, so 1/m_dblP gives the
             ' lead in inches before it is converted; for example, 20 threads per inch becomes 0.05
             ' inch.
-            If m_bIsEnglisUnit Then dblRealLb = Utils.InchesToPageUnits(m_objPage, 1 / m_dblP)
+            If m_bIsEnglisUnit AndAlso m_dblP <> 0 Then dblRealLb = Utils.InchesToPageUnits(m_objPage, 1 / m_dblP)
         Else
             dblRealD = unitUtils.ConvertUnits(m_objPage, m_dblD, ICAOCommon.UnitUtils.ICUnit.icInch, ICAOCommon.UnitUtils.ICUnit.icUserPageUnits)
             dblReal2Sw = unitUtils.ConvertUnits(m_objPage, m_dG2, ICAOCommon.UnitUtils.ICUnit.icInch, ICAOCommon.UnitUtils.ICUnit.icUserPageUnits)
@@ -119,8 +119,9 @@ Partial Public Class PShape
 
         objSolidParent = m_objIShape.Components(CType(15, EyeShapeComponentTypes)).Item(1).profile
         Dim dblSizeLine As Double = unitUtils.ConvertUnits(m_objPage, 0.1, CType(1, ICAOCommon.UnitUtils.ICUnit), ICAOCommon.UnitUtils.ICUnit.icUserPageUnits)
-        ' The inner diameter is the nominal diameter reduced by the pitch times dblSizeLine.
-        Dim dblExttD As Double = dblRealD - dblSizeLine * dblRealLb
+        ' The inner diameter is the nominal diameter reduced by the pitch times dblSizeLine per
+        ' millimetre (a tenth of the pitch in any page unit).
+        Dim dblExttD As Double = dblRealD - dblSizeLine * dblRealLb / MillimetersToPageUnits(m_objPage, 1)
         objSolidChild = objSolidParent.Components(EyeShapeComponentTypes.eyeShapeComponentTypeLine).Add
         objSolidChild.SetStartPoint(0, 0)
         objSolidChild.AddEllipse(0, 0, dblExttD / 2)

@@ -17,6 +17,9 @@ Partial Public Class PShape
 
         If m_objPartSelected Is Nothing Then m_objPartSelected = New SceneUtils().GetShapeParent(m_objIShape)
         If m_objPage Is Nothing Then m_objPage = m_objIShape.Page
+        ' As the drops: an inch page makes the boss English (threads per inch).
+        Dim pgUnit As UnitUtils.ICUnit = New UnitUtils().GetPageLengthUnits(m_objPage)
+        If pgUnit = UnitUtils.ICUnit.icFTin16s Or pgUnit = UnitUtils.ICUnit.icInches Or pgUnit = UnitUtils.ICUnit.icInches32s Then m_bIsEnglisUnit = True
 
         Dim objData As Object = m_objIShape.Components(EyeShapeComponentTypes.eyeData).Item(1)
         m_bCallout = (CInt(objData.Variable(eyeDataVariable_Callout, 6).Value) = ICAOCommon.DisplayMode.eyeDM_Call_UserString)
