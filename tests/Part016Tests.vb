@@ -144,4 +144,21 @@ Public Class Part016Tests
         Assert.Equal(0.02, dPos(12), 6)
         Assert.Equal(0.01, dPos(13), 6)
     End Sub
+
+    ''' <summary>Section A3 (metal case): its 0.6 mm lip stays 0.6 mm in an inch scene, so the profile in metres is the mm scene's (issue 86).</summary>
+    <Fact>
+    Public Sub AMetalCaseRingInAnInchSceneHasTheProfileOfTheMillimetreScene()
+        Dim fProfile = Function(strUnits As String)
+                           Dim cDoc As HostDoc = OpenScene()
+                           cDoc.Units = strUnits
+                           Dim dlg As AnelliTenuta.dlgHolderRings = DropOnShaft(cDoc)
+                           dlg.dropBtnHRing.DropDown()
+                           dlg.OptHRing3.Checked = True
+                           dlg.btnOk.PerformClick()
+                           Return Rings(cDoc).Single().Children(0).Component(15).Profile.Component(3).Curves.SelectMany(Function(c) c.Args).Select(Function(d) Math.Round(d, 12)).ToArray()
+                       End Function
+        Dim dMM() As Double = fProfile("mm")
+        Assert.Equal({0.0169, 0.0006}, dMM.Skip(19).Take(2)) ' 20x35x7: the lip 0.6 mm in from the 17.5 mm rim, 0.6 mm up
+        Assert.Equal(dMM, fProfile("in"))
+    End Sub
 End Class

@@ -150,9 +150,9 @@ Module GeometryUtils
         Dim x_passo_angolo1 As Double = dblSpess / 6.0
         Dim x_inizio_z As Double = dblSpess / 3.0 * 2.0
         Dim x_passo_angolo2 As Double = (dblSpess - x_inizio_z) / 3.0
-        ' This is an absolute 0.6, not scaled with size. The pocket stays open only while dblSpess
-        ' > 1.2 and dblDExt/2 - 0.6 > dblDInt/2 + z_passo_fondo.
-        Dim z_sbalzo_finale As Double = 0.6
+        ' This is an absolute 0.6 mm in page units, not scaled with size. The pocket stays open
+        ' only while dblSpess > 1.2 mm and dblDExt/2 - 0.6 mm > dblDInt/2 + z_passo_fondo.
+        Dim z_sbalzo_finale As Double = ConvertToSceneUnit(parent.page, 0.6, UnitUtils.ICUnit.eIMillimeter)
         'Profilo
         BodyLine.SetStartPoint(dblDExt / 2, dblSpess)
         BodyLine.AddLineTo(dblDExt / 2, 0)
