@@ -222,6 +222,23 @@ Public Class Part017Tests
         Assert.Equal("51105", Prop(Bearings(cDoc).Single(), "Measure"))
     End Sub
 
+    ''' <summary>A double direction thrust bearing (type 2) in an inch scene has the middle ring of the mm scene, in metres.</summary>
+    <Fact>
+    Public Sub ADoubleDirectionThrustBearingInAnInchSceneHasTheMillimetreMiddleRing()
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Component3", "2")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "2")
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p017-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, File.ReadAllText(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics")).Replace("units=""mm""", "units=""in"""))
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Dim cBearing As HostShape = DropAndOk(cDoc, "2")
+        Assert.Equal("TD51104", cBearing.BOMPartNumber)
+        ' The groove arc of the middle ring's lower face, as in the mm scene (inside the 0.01-0.0175 m ring).
+        Dim cCurves = cBearing.Children(1).Children(0).Component(3).Profile.Component(3).Curves
+        Assert.Equal(0.0142022655737, cCurves(1).Args(0), 9)
+        Assert.Equal(0.0155477344263, cCurves(2).Args(0), 9)
+    End Sub
+
     ''' <summary>A bearing built as a part is one of the suite's bearings: selecting it while another is edited moves the editor to it.</summary>
     <Fact>
     Public Sub SelectingAnotherBearingPartWhileEditingMovesTheEditorToIt()

@@ -352,8 +352,9 @@ Module BearingsThrust
         ' ball top 12 and face 11 give 1.
         dblUsefulHeight = dblBallDiameter - dblBallOffset + dblZArcBallOffset - _
                           ((dblHeight / 2) - (dblMiddleRingThickness / 2))
-        dblMiddleArcRadius = (((dblBallDiameter / 2) ^ 0.5) - _
-                             (((dblBallDiameter / 2) - dblUsefulHeight) ^ 0.5)) ^ 0.5
+        ' The radius takes roots of lengths: it is worked out in millimetres and given in page units.
+        dblMiddleArcRadius = Utils.ConvertMMtoScene(Parent.page, ((Utils.ConvertFromPageUnitToUnit(Parent.page, dblBallDiameter / 2, ICAOCommon.UnitUtils.ICUnit.ic_Millimeters) ^ 0.5) - _
+                             (Utils.ConvertFromPageUnitToUnit(Parent.page, (dblBallDiameter / 2) - dblUsefulHeight, ICAOCommon.UnitUtils.ICUnit.ic_Millimeters) ^ 0.5)) ^ 0.5)
         ' Same bulge convention as the outer rings: depth divided by chord.
         dblMiddleBulge = dblUsefulHeight / (dblMiddleArcRadius * 2)
 
