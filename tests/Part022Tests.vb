@@ -240,6 +240,8 @@ Public Class Part022Tests
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
         dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
         dlg.ComboRackM.SelectedItem = "2"
+        ' A new rack starts with a length in its box.
+        Assert.Equal("100", dlg.txtRackLength.Text)
         ' A new rack keeps the length typed (not the 100 it gets with none).
         dlg.txtRackLength.Text = "150"
         dlg.btnOk.PerformClick()
@@ -362,6 +364,11 @@ Public Class Part022Tests
         Assert.Equal(1, dlg.TabTypes.SelectedTab.Index)
         Assert.Equal("2", dlg.ComboRackM.SelectedItem)
         dlg.ComboRackM.SelectedItem = "3"
+        dlg.btnApply.PerformClick()
+        ' A length typed after an Apply is built on the next Apply.
+        dlg.txtRackLength.Text = "120"
+        dlg.btnApply.PerformClick()
+        Assert.Equal(0.12, cRack.Children.Single(Function(s) s.Name = "SpurGear Rack").Size(0), 6)
         dlg.btnOk.PerformClick()
         Assert.Equal("RK-M3", cRack.Name)
         Assert.Equal("27", Prop(cRack, "Pitch height"))

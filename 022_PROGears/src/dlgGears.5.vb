@@ -127,7 +127,7 @@ Partial Public Class dlgGears
                 If Not Val(Me.txtRackB.Text.Replace(",", ".")) = m_cRack.Spessore Then
                     Return 1
                 End If
-                If Not Val(Me.txtRackL.Text.Replace(",", ".")) = m_cRack.Lunghezza Then
+                If Not Val(Me.txtRackLength.Text.Replace(",", ".")) = m_cRack.Lunghezza Then
                     Return 1
                 End If
 

@@ -19,6 +19,8 @@ Partial Public Class dlgGears
             Catch ex As Exception
             End Try
         Next
+        ' The rack's length box, empty for a new rack, gets its start length from its handler.
+        txtRackLength_TextChanged(txtRackLength, New System.EventArgs)
     End Sub
 
     ''' <summary>Stores the dialog position, the BOM and part number options and the catalogue entries
