@@ -196,6 +196,13 @@ Public Class Part024Tests
         Call New Holes.Holes().DropAfterLicence(cHole, objHook, objHook.application.ZIronCADApp)
         Dim dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
         Assert.Equal({"24", "32"}, dlg.ComboPitch.Items.Cast(Of String)())
+        ' A kept size as the tab switch writes it back (.375, listed as 0.375): the Thread tab finds it, its TPI follow.
+        dlg.TabType.SelectedIndex = 0
+        dlg.ComboSTDDim.Text = ".375"
+        dlg.TabType.SelectedIndex = 1
+        Assert.Equal({"16", "24"}, dlg.ComboPitch.Items.Cast(Of String)())
+        dlg.btnApply.PerformClick()
+        Assert.Equal("Hole.375x16", cHole.Name)
         dlg.Close()
     End Sub
 

@@ -37,6 +37,8 @@ Partial Class dlgHoles
             Me.GroupData.Controls.Add(Me.lblSTDDim)
         End If
         MyBase.OnLoad(e)
+        'Added after the Load, so it runs after ClickOnTypeTab on each tab switch.
+        AddHandler Me.TabType.SelectedIndexChanged, AddressOf FindSTDDim
     End Sub
     Friend WithEvents lblUOM As System.Windows.Forms.Label
     Friend WithEvents lblPitch As System.Windows.Forms.Label
@@ -50,5 +52,14 @@ Partial Class dlgHoles
     'd names the size list while the code hides lblDiam (in inches, on both tabs).
     Private Sub ShowSTDDimLabel(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboSTDDim.VisibleChanged, lblDiam.VisibleChanged
         If Me.lblSTDDim IsNot Nothing Then Me.lblSTDDim.Visible = Me.ComboSTDDim.Visible AndAlso Not Me.lblDiam.Visible
+    End Sub
+
+    'The tab switch writes the kept size back as Str gives it (".375") where the inch lists hold "0.375": the
+    'listed size of that value is selected, as a size written as listed is (8 in mm), so its threads per inch follow.
+    Private Sub FindSTDDim(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Me.ComboSTDDim.SelectedIndex >= 0 Then Exit Sub
+        For Each strItem As String In Me.ComboSTDDim.Items
+            If Val(strItem) = Val(Me.ComboSTDDim.Text) Then Me.ComboSTDDim.SelectedItem = strItem : Exit For
+        Next
     End Sub
 End Class
