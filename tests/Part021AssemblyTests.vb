@@ -177,6 +177,9 @@ Public Class Part021AssemblyTests
         Assert.Equal("30", dlg.ComboLength.Text)
         ' The axis 12 mm in from the edge crosses the plate.
         Assert.Equal({"Plate"}, dlg.GetIntersections().Select(Function(t) t.Item1.Name).ToArray())
+        ' Apply shows each part's PN and description; Apply then OK leaves one hole, the bolt's.
+        dlg.btnApply.PerformClick()
+        Assert.Equal("Hexagon nut ISO 4032 M6 8.8", dlg.txtDescrN.Text)
         dlg.btnOk.PerformClick()
 
         Dim cBolt As HostShape = Parts(cDoc, 0).Single()
@@ -184,6 +187,10 @@ Public Class Part021AssemblyTests
         Assert.Equal(0.0116, cBolt.GlobalMatrix(14), 6)
         Assert.Equal(-0.01 - 0.0016 - 0.0052 + 0.01, Parts(cDoc, 4).Single().GlobalMatrix(14), 6)
         Assert.Equal(2, Parts(cDoc, 3).Count)
+        Assert.True(Parts(cDoc, 4).Single().IncludedInBOM)
+        Assert.Single(AutomaticHoles(cDoc, "Plate"))
+        cBolt.MenuCommand("100")
+        Assert.Empty(AutomaticHoles(cDoc, "Plate"))
     End Sub
 
     <Fact>

@@ -416,7 +416,7 @@ Partial Public Class dlgAssembly
     End Function
 
     ' The part numbers, descriptions and custom data the component got are shown in its tabs.
-    Private Sub ShowBOM(ByVal objComp As Object, ByVal txtPNComp As TextBox, ByVal txtDescrComp As TextBox, ByVal cGrid As DataGridView)
+    Friend Shared Sub ShowBOM(ByVal objComp As Object, ByVal txtPNComp As TextBox, ByVal txtDescrComp As TextBox, ByVal cGrid As DataGridView)
         If objComp Is Nothing Then Exit Sub
         txtPNComp.Text = objComp.PartNumber
         txtDescrComp.Text = objComp.Description
@@ -455,10 +455,10 @@ Partial Public Class dlgAssembly
     End Sub
 
     ' The automatic holes of the assembly's screw go with it, then every part of the assembly.
-    Private Sub RemoveAssemblyComponents()
+    Friend Shared Sub RemoveAssemblyComponents(ByVal objShapeAssembly As Object)
         Dim oScene As New ICAOCommon.SceneUtils
         Dim lst As New List(Of Object)
-        For Each oChild As Object In oScene.GetShapeHistory(m_objShapeAssembly).Shapes
+        For Each oChild As Object In oScene.GetShapeHistory(objShapeAssembly).Shapes
             lst.Add(oChild)
         Next
         For Each oChild As Object In lst
@@ -504,7 +504,7 @@ Partial Public Class dlgAssembly
             m_lAssemblyID = Utils.GenerateUniqueID()
             FillIntersections()
         Else
-            RemoveAssemblyComponents()
+            RemoveAssemblyComponents(m_objShapeAssembly)
         End If
         m_cIZAss = Utils.XformShapeToIZElement(m_objShapeAssembly)
 

@@ -25,6 +25,10 @@ Partial Public Class dlgAssemblyGaldetec
         Return {ComboMaterialScrew, ComboMaterialWasher1, ComboMaterialWasher2, ComboMaterialNut}(iComp)
     End Function
 
+    Private Function CompBOMCheck(ByVal iComp As Integer) As CheckBox
+        Return {ToggleBOM, ToggleBOMW1, ToggleBOMW2, ToggleBOMN}(iComp)
+    End Function
+
     Private Function CompFamily(ByVal iComp As Integer) As Integer
         Select Case iComp
             Case 0 : Return If(m_iBoltType > 0, ComponentFamily.BOLT, ComponentFamily.SCREW)
@@ -121,6 +125,9 @@ Partial Public Class dlgAssemblyGaldetec
                 cCombo.Items.AddRange(New Object() {My.Resources.SN_PARTNUMBER_AUTO, My.Resources.SN_PARTNUMBER_CUSTOM, My.Resources.SN_PARTNUMBER_CUSTOM1, My.Resources.SN_PARTNUMBER_CUSTOM2})
                 cCombo.SelectedIndex = 0
             Next
+            For iComp As Integer = 0 To 3
+                CompBOMCheck(iComp).Checked = Val(GetSetting(SETTINGS_APP, "Galdetec", "AddToBOM" & iComp, "1")) <> 0
+            Next
             For Each cGrid As DataGridView In {GridCustom, GridCustomW1, GridCustomW2, GridCustomN}
                 cGrid.ColumnCount = 2
                 cGrid.AllowUserToAddRows = False
@@ -204,6 +211,9 @@ Partial Public Class dlgAssemblyGaldetec
         SaveSetting(SETTINGS_APP, "Galdetec", "NutType", CStr(m_iNutType))
         SaveSetting(SETTINGS_APP, "Galdetec", "Measure", ComboMeasure.Text)
         SaveSetting(SETTINGS_APP, "Galdetec", "Distance", txtDist.Text)
+        For iComp As Integer = 0 To 3
+            SaveSetting(SETTINGS_APP, "Galdetec", "AddToBOM" & iComp, CStr(CInt(CompBOMCheck(iComp).Checked)))
+        Next
     End Sub
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click
@@ -355,7 +365,9 @@ Partial Public Class dlgAssemblyGaldetec
         updateComponent(False)
     End Sub
 
-    Private Sub txtDist_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDist.Validated
+    ' A typed distance moves the parts when the box is left (Validated came again on closing,
+    ' which validates every control, and rebuilt the parts OK had just drilled with).
+    Private Sub txtDist_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDist.Leave
         If Not m_bOnInit Then updateComponent(False)
     End Sub
 #End Region
@@ -429,13 +441,7 @@ Partial Public Class dlgAssemblyGaldetec
             Utils.SetShapeRotation(m_objShapeAssembly, m_cPlacement.VecRotation.X, m_cPlacement.VecRotation.Y, m_cPlacement.VecRotation.Z, m_cPlacement.AngleRotation)
             m_lAssemblyID = Utils.GenerateUniqueID()
         Else
-            Dim lst As New List(Of Object)
-            For Each oChild As Object In oScene.GetShapeHistory(m_objShapeAssembly).Shapes
-                lst.Add(oChild)
-            Next
-            For Each oChild As Object In lst
-                oScene.DeleteShape(oChild)
-            Next
+            dlgAssembly.RemoveAssemblyComponents(m_objShapeAssembly)
         End If
         m_cIZAss = Utils.XformShapeToIZElement(m_objShapeAssembly)
         m_cCompWasher1 = Nothing : m_cCompWasher2 = Nothing : m_cCompNut = Nothing
@@ -491,8 +497,10 @@ Partial Public Class dlgAssemblyGaldetec
                 Call New Screw(objScrewShape, Utils.XformShapeToIZElement(objScrewShape)).updateFastenerHole(False)
             End If
         End If
-        txtPN.Text = m_cCompScrew.PartNumber
-        txtDescr.Text = m_cCompScrew.Description
+        dlgAssembly.ShowBOM(m_cCompScrew, txtPN, txtDescr, GridCustom)
+        dlgAssembly.ShowBOM(m_cCompWasher1, txtPNW1, txtDescrW1, GridCustomW1)
+        dlgAssembly.ShowBOM(m_cCompWasher2, txtPNW2, txtDescrW2, GridCustomW2)
+        dlgAssembly.ShowBOM(m_cCompNut, txtPNN, txtDescrN, GridCustomN)
     End Sub
 
     ' The parts the assembly's axis (its -Z at the parts' offset) crosses, nearest first: the
