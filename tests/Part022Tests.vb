@@ -134,6 +134,26 @@ Public Class Part022Tests
     End Sub
 
     <Fact>
+    Public Sub ASpurDroppedOnAPlacedSpurStartsFromTheSavedSettings()
+        Dim cDoc As HostDoc = OpenScene("in")
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.ComboSpurM.SelectedItem = "2"
+        dlg.btnOk.PerformClick()
+
+        ' The placed spur's module; the BOM box and the rack's length as for any new part.
+        Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "SG-M2-Z20", point:={0, 0.02, 0.02}))
+        dlg = Dialog()
+        Assert.Equal("2", dlg.txtSpurM.Text)
+        Assert.True(dlg.ToggleBOM.Checked)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+        Assert.Equal("100", dlg.txtRackLength.Text)
+        dlg.btnOk.PerformClick()
+        Dim cRack As HostShape = Named(cDoc, "RK-M1")
+        Assert.True(cRack.IncludedInBOM)
+        Assert.Equal(0.1, cRack.Children.Single(Function(s) s.Name = "SpurGear Rack").Size(0), 6)
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickingASpurAndApplyingOtherTeethRebuildsItInPlace()
         Dim cDoc As HostDoc = OpenScene()
         DropOnPlate(cDoc).btnOk.PerformClick()

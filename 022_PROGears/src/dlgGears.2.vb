@@ -122,9 +122,9 @@ Partial Public Class dlgGears
         populateComboBevelType(Me.ComboBevelType)
         populateComboPulleyFamily(Me.ComboPulleyFamily)
 
-        ' Without OnEdit, new part modules are created and the dialog is filled from the part
-        ' dropped on, or from saved settings. With OnEdit, UpdateDialog fills it from the existing
-        ' part.
+        ' Without OnEdit, new part modules are created and the dialog is filled from saved
+        ' settings, then on a spur dropped on from that part. With OnEdit, UpdateDialog fills it
+        ' from the existing part.
         If Not m_bOnEdit Then
             'init modules
             m_cSpur = New Spur
@@ -138,6 +138,8 @@ Partial Public Class dlgGears
                     ' When dropped onto an existing spur, the Spur tab opens, the module is shown
                     ' as text instead of the combo, and the type is taken from that shape.
                     If m_cSpur.IsSpurShape(m_cPlacement.PartOverDrop.instanceshape) Then
+                        ' The saved settings first, as for any new part; the spur's type follows.
+                        getSettings()
                         TabTypes.Tabs(0).Selected = True
                         Me.ComboSpurM.Visible = False
                         txtSpurM.Visible = True
