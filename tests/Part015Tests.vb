@@ -189,10 +189,15 @@ Public Class Part015Tests
             dlg.ComboPitch.Text = "14"
             dlg.btnApply.PerformClick()
             Assert.Equal((0.787 - 1 / 14) / 2 * 0.0254, fTip(), 9)
-            ' No pitch: the tip stays on the rim, as in mm.
+            ' No pitch: the tip stays on the rim and the 2D thread's inner diameter is its outer one, as in mm.
             dlg.ComboPitch.Text = ""
             dlg.btnApply.PerformClick()
             Assert.Equal(0.787 / 2 * 0.0254, fTip(), 9)
+            Dim dInner, dOuter As Double
+            Dim cThreads As New BossThread.PShape
+            cThreads.IC2DProjectedThreads_Initialize(cBoss)
+            cThreads.IC2DProjectedThreads_GetDiameters(dInner, dOuter)
+            Assert.Equal(0.787 * 0.0254, dInner, 9)
             ' The inch table runs to 2 in as the metric one to 48 mm: 1.5 in is offered 6 and 12 TPI.
             dlg.txtDiameter.Text = "1.5"
             Assert.Equal({"6", "12"}, dlg.ComboPitch.Items.Cast(Of String)())

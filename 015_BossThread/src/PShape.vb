@@ -438,11 +438,11 @@ Partial Public Class PShape
         ' here.
         If pgUnit = UnitUtils.ICUnit.icFTin16s Or pgUnit = UnitUtils.ICUnit.icInches Or pgUnit = UnitUtils.ICUnit.icInches32s Then m_bIsEnglisUnit = True
         Dim dPitch As Double = Me.m_dblP
-        If m_bIsEnglisUnit Then
+        If m_bIsEnglisUnit AndAlso Me.m_dblP <> 0 Then
 
             ' On an inch page the pitch is taken as threads per inch and turned into a lead in
-            ' page units: P = 20 gives 1/20 = 0.05 in. A pitch of 0 gives an infinite Double
-            ' here rather than an exception.
+            ' page units: P = 20 gives 1/20 = 0.05 in. A pitch of 0 is kept as 0, as in mm, so
+            ' the inner diameter is the outer one.
             dPitch = Utils.InchesToPageUnits(m_objIShape.page,
                                            1 / Me.m_dblP)
         End If
