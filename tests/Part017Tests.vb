@@ -237,6 +237,16 @@ Public Class Part017Tests
         Dim cCurves = cBearing.Children(1).Children(0).Component(3).Profile.Component(3).Curves
         Assert.Equal(0.0142022655737, cCurves(1).Args(0), 9)
         Assert.Equal(0.0155477344263, cCurves(2).Args(0), 9)
+
+        ' Edited to bore 25 (TD51105): the bottom ring's groove (bulge times chord) stays above its lower face.
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
+        dlgEdit.ComboDiamInt.SelectedItem = "25"
+        dlgEdit.btnApply.PerformClick()
+        dlgEdit.Close()
+        Assert.Equal("TD51105", Bearings(cDoc).Single().BOMPartNumber)
+        cCurves = Bearings(cDoc).Single().Children(0).Children(0).Component(3).Profile.Component(3).Curves
+        Assert.InRange(cCurves(2).Args(1) - cCurves(4).Args(2) * (cCurves(3).Args(0) - cCurves(4).Args(0)), 0.0, cCurves(2).Args(1))
     End Sub
 
     ''' <summary>A bearing built as a part is one of the suite's bearings: selecting it while another is edited moves the editor to it.</summary>
