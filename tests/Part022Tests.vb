@@ -145,6 +145,11 @@ Public Class Part022Tests
         dlg = Dialog()
         Assert.Equal("2", dlg.txtSpurM.Text)
         Assert.True(dlg.ToggleBOM.Checked)
+        ' Its preview meshes with it: m (z1 + z2) / 2 = 40 mm between the centres, the axes parallel.
+        Dim cGears As HostShape() = cDoc.AllElements().Where(Function(s) s.Name = "SG-M2-Z20").ToArray()
+        Dim dGap As Double() = {12, 13, 14}.Select(Function(i) cGears(1).GlobalMatrix(i) - cGears(0).GlobalMatrix(i)).ToArray()
+        Assert.Equal(0.04, Math.Sqrt(dGap.Sum(Function(d) d * d)), 6)
+        Assert.Equal(Rounded(cGears(0).GlobalMatrix.Skip(8).Take(3)), Rounded(cGears(1).GlobalMatrix.Skip(8).Take(3)))
         dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
         Assert.Equal("100", dlg.txtRackLength.Text)
         dlg.btnOk.PerformClick()

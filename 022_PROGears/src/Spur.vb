@@ -1642,9 +1642,9 @@ Public Class Spur
 
         cICUtils.Page = objPartGear.page
 
-        ' The centre distance is converted from millimetres to centimetres before it is used as a
-        ' shift.
-        dInterax = cICUtils.ConvertUnits(Nothing, dInterax, ICAOCommon.UnitUtils.ICUnit.IC_Millimeters, ICAOCommon.UnitUtils.ICUnit.IC_Centimeters)
+        ' The centre distance is converted from millimetres to the page units of the position it
+        ' shifts (the page set above).
+        dInterax = cICUtils.ConvertUnits(Nothing, dInterax, ICAOCommon.UnitUtils.ICUnit.IC_Millimeters, ICAOCommon.UnitUtils.ICUnit.icSceneUnit)
 
         Dim objPos0 As ICAOCommon.ICTransform
         Dim objPos As ICAOCommon.ICTransform

@@ -159,7 +159,8 @@ Namespace IronCADCOMInterop
 		ePositionAndAnchorComponentMirroredAboutPlane = 9
 		eyePositionAndAnchorVariableMirror = 9
 		triMirror = 9
-		eyeAndAnchor = 10
+		' 022's meshing spur turns about its Z axis with it, as Placement's meshing passes 3 to Rotate
+		eyeAndAnchor = 3
 	End Enum
 
 	Public Enum EyeScalarBTypes As Integer
