@@ -181,6 +181,15 @@ Public Class Part024Tests
                                   End Sub)
         Assert.Equal("", cHole.Finish.TextureFile)
         Assert.Equal(RGB(255, 0, 0), cHole.Finish.SurfaceColor)
+        ' Reopened (mm saved) and switched to Thread, the plain 8 proposes the coarse pitch, as a new hole does.
+        Call New Holes.HoleSimple().DblClick(cHole, 0, 0)
+        With Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
+            .TabType.SelectedIndex = 1
+            .btnApply.PerformClick()
+            .Close()
+        End With
+        Assert.Equal("Hole M8x1.25", cHole.Name)
+        Assert.Equal({3.375, 0.0}, ProfilePoint(cHole, 1))
 
         ' Inch on the Thread tab lists the thread sizes with their threads per inch (0.19: 24, 32),
         ' Apply drills the tap size 0.1483 in; reopened (inch saved) the list holds them again.

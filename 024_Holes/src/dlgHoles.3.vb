@@ -129,6 +129,8 @@ Partial Public Class dlgHoles
                 Case 4 'C Drill
                     initEditHoleCDrill()
             End Select
+            ' A plain mm hole proposes the coarse pitch for the Thread tab, as a new hole does.
+            If TabType.SelectedIndex = 0 And ComboUOM.SelectedIndex = 0 Then ComboPitch.SelectedIndex = 1
 
             UpdateDialogSize()
             ToggleDrillParts.Visible = False
