@@ -213,6 +213,15 @@ Public Class Part024Tests
         dlg.btnApply.PerformClick()
         Assert.Equal("Hole.375x16", cHole.Name)
         dlg.Close()
+        ' Inch picked on the Plain tab, then Thread and 0.5: the thread starts as deep as the hole (5 in), as in mm.
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.ComboUOM.SelectedIndex = 1
+                                      d.TabType.SelectedIndex = 1
+                                      d.ComboSTDDim.SelectedIndex = d.ComboSTDDim.FindStringExact("0.5")
+                                  End Sub)
+        Assert.Equal("Hole.5x13", cHole.Name)
+        Assert.Equal(-127.0, ProfilePoint(cHole, 4)(1), 9)
     End Sub
 
     <Fact>

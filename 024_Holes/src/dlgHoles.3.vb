@@ -449,7 +449,7 @@ Partial Public Class dlgHoles
 
             If ComboUOM.SelectedIndex = 0 Then
 
-                ' Thread depth starts equal to the hole length only for index 0 units.
+                ' Thread depth starts equal to the hole length, in either unit.
                 txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
                 txtPitch.Text = getpassofilettovalue(Val(ComboSTDDim.Text.Replace(",", ".")), ComboPitch.SelectedIndex)
 
@@ -459,6 +459,7 @@ Partial Public Class dlgHoles
                 lblThreadPerInch.Visible = False
             Else
                 lblThreadPerInch.Visible = True
+                txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
                 Try
                     txtPitch.Text = Math.Round(1 / (Val(ComboPitch.SelectedItem)), 4)
                 Catch exErr As Exception
