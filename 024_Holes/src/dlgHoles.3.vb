@@ -129,6 +129,8 @@ Partial Public Class dlgHoles
                 Case 4 'C Drill
                     initEditHoleCDrill()
             End Select
+            ' A plain mm hole proposes the coarse pitch for the Thread tab, as a new hole does.
+            If TabType.SelectedIndex = 0 And ComboUOM.SelectedIndex = 0 Then ComboPitch.SelectedIndex = 1
 
             UpdateDialogSize()
             ToggleDrillParts.Visible = False
@@ -447,7 +449,7 @@ Partial Public Class dlgHoles
 
             If ComboUOM.SelectedIndex = 0 Then
 
-                ' Thread depth starts equal to the hole length only for index 0 units.
+                ' Thread depth starts equal to the hole length, in either unit.
                 txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
                 txtPitch.Text = getpassofilettovalue(Val(ComboSTDDim.Text.Replace(",", ".")), ComboPitch.SelectedIndex)
 
@@ -457,6 +459,7 @@ Partial Public Class dlgHoles
                 lblThreadPerInch.Visible = False
             Else
                 lblThreadPerInch.Visible = True
+                txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
                 Try
                     txtPitch.Text = Math.Round(1 / (Val(ComboPitch.SelectedItem)), 4)
                 Catch exErr As Exception
