@@ -280,6 +280,22 @@ Public Class Part022Tests
     End Sub
 
     <Fact>
+    Public Sub ASpurDroppedOnAPlacedRackMeetsItsPitchLine()
+        For Each strUnits As String In {"mm", "in"}
+            Dim cDoc As HostDoc = OpenScene(strUnits)
+            Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+            dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
+            dlg.btnOk.PerformClick()
+            Dim cRack As HostShape = Named(cDoc, "RK-M1")
+            Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "RK-M1", point:={0.01, 0.005, 0.015}))
+            ' The preview's pitch circle (20 mm) on the rack's pitch line (14 mm up): its axis 24 mm up the rack.
+            Dim cGear As HostShape = Named(cDoc, "SG-M1-Z20")
+            Assert.Equal(0.024, {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(4 + i)), 6)
+            Dialog().btnCancel.PerformClick()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ASprocketFromTheSprocketTabIsBuiltFromTheTable()
         Dim cDoc As HostDoc = OpenScene("in")
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)

@@ -1702,8 +1702,9 @@ Public Class Spur
 
         cICUtils.Page = objPartGear.page
 
-        ' The height is converted from millimetres to centimetres.
-        dHeight = cICUtils.ConvertUnits(Nothing, dHeight, ICAOCommon.UnitUtils.ICUnit.IC_Millimeters, ICAOCommon.UnitUtils.ICUnit.IC_Centimeters)
+        ' The height is converted from millimetres to the page units of the position it shifts
+        ' (the page set above).
+        dHeight = cICUtils.ConvertUnits(Nothing, dHeight, ICAOCommon.UnitUtils.ICUnit.IC_Millimeters, ICAOCommon.UnitUtils.ICUnit.icSceneUnit)
 
         Dim objPos0 As ICAOCommon.ICTransform
         Dim objPos As ICAOCommon.ICTransform
