@@ -447,10 +447,10 @@ Partial Public Class dlgHoles
             ComboSTDDim.Text = Trim(Str(dblStdDim))
 
 
+            ' Thread depth starts equal to the hole length, in either unit.
+            txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
             If ComboUOM.SelectedIndex = 0 Then
 
-                ' Thread depth starts equal to the hole length, in either unit.
-                txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
                 txtPitch.Text = getpassofilettovalue(Val(ComboSTDDim.Text.Replace(",", ".")), ComboPitch.SelectedIndex)
 
                 ToggleGas_CheckedChanged(ToggleGas, New System.EventArgs)
@@ -459,7 +459,6 @@ Partial Public Class dlgHoles
                 lblThreadPerInch.Visible = False
             Else
                 lblThreadPerInch.Visible = True
-                txtThreadDepth.Text = ComboLength.Text.Replace(",", ".")
                 Try
                     txtPitch.Text = Math.Round(1 / (Val(ComboPitch.SelectedItem)), 4)
                 Catch exErr As Exception
