@@ -180,6 +180,15 @@ Public Class Part017Tests
         Assert.Equal("Polyamide", Prop(cBearing, "Cage"))
     End Sub
 
+    ''' <summary>Opens the thrust bearing's editor (licensed), picks another bore and applies.</summary>
+    Private Shared Sub ApplyThrustBore(ByVal cBearing As HostShape, ByVal strBore As String)
+        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
+        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
+        dlgEdit.ComboDiamInt.SelectedItem = strBore
+        dlgEdit.btnApply.PerformClick()
+        dlgEdit.Close()
+    End Sub
+
     Private Shared Function DropAndOk(ByVal cDoc As HostDoc, ByVal strFamily As String) As HostShape
         SaveSetting("IronPROXT-Bearings", "Bearings", "Family", strFamily)
         Dim dlg As Cuscinetti.dlgBearings = Nothing
@@ -212,11 +221,7 @@ Public Class Part017Tests
         Dim cBearing As HostShape = DropAndOk(cDoc, "2")
         Assert.Equal("TB51104", cBearing.BOMPartNumber)
 
-        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
-        dlgEdit.ComboDiamInt.SelectedItem = "25"
-        dlgEdit.btnApply.PerformClick()
-        dlgEdit.Close()
+        ApplyThrustBore(cBearing, "25")
 
         Assert.Equal("TB51105", Bearings(cDoc).Single().BOMPartNumber)
         Assert.Equal("51105", Prop(Bearings(cDoc).Single(), "Measure"))
@@ -239,11 +244,7 @@ Public Class Part017Tests
         Assert.Equal(0.0155477344263, cCurves(2).Args(0), 9)
 
         ' Edited to bore 25 (TD51105): the bottom ring's groove (bulge times chord) stays above its lower face.
-        Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
-        dlgEdit.ComboDiamInt.SelectedItem = "25"
-        dlgEdit.btnApply.PerformClick()
-        dlgEdit.Close()
+        ApplyThrustBore(cBearing, "25")
         Assert.Equal("TD51105", Bearings(cDoc).Single().BOMPartNumber)
         cCurves = Bearings(cDoc).Single().Children(0).Children(0).Component(3).Profile.Component(3).Curves
         Assert.InRange(cCurves(2).Args(1) - cCurves(4).Args(2) * (cCurves(3).Args(0) - cCurves(4).Args(0)), 0.0, cCurves(2).Args(1))
