@@ -287,10 +287,14 @@ Public Class Part022Tests
             dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(1)
             dlg.btnOk.PerformClick()
             Dim cRack As HostShape = Named(cDoc, "RK-M1")
+            ' The rack stands 50 mm along the plate; in inches it is turned a quarter about Z too.
+            If strUnits = "in" Then cRack.PositionMatrix = {0, 1, 0, 0, -1, 0, 0, 0, 0, 0, 1, 0, 0.05, 0.02, 0.01, 1}
             Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "RK-M1", point:={0.01, 0.005, 0.015}))
-            ' The preview's pitch circle (20 mm) on the rack's pitch line (14 mm up): its axis 24 mm up the rack.
+            ' The preview's pitch circle (20 mm) on the rack's pitch line (14 mm up): its axis 24 mm up the rack,
+            ' 10 mm along it, where it was picked.
             Dim cGear As HostShape = Named(cDoc, "SG-M1-Z20")
             Assert.Equal(0.024, {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(4 + i)), 6)
+            Assert.Equal(0.01, {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(i)), 6)
             Dialog().btnCancel.PerformClick()
         Next
     End Sub

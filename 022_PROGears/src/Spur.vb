@@ -1694,7 +1694,7 @@ Public Class Spur
     End Sub
     ''' <summary>
     ''' Computes where to place this gear on a rack. The height is given in millimetres and applied
-    ''' along the rack's local Y, at the picked X.
+    ''' along the rack's local Y, at the picked point's place along the rack.
     ''' </summary>
     Public Sub setGearPositionRespectRack(ByVal objPartGear As Object, ByVal dHeight As Double, ByVal dPickPointX As Double, ByVal dPickPointY As Double, ByRef dPosX As Double, ByRef dPosY As Double, ByRef dPosZ As Double)
 
@@ -1732,12 +1732,14 @@ Public Class Spur
         objPos.ShiftLocal(dPickPointX, dPickPointY, 0)
         objPos.GetPosition(dPosX, dPosY, dPosZ)
 
-        dX = dPickPointX
+        ' The pick is in the rack's parent's coordinates, as its position: its distance along the
+        ' rack is the projection of (pick - rack position) on the rack's local x.
+        dX = (dPickPointX - PinionX) * objPos0.AxisVector(1).X + (dPickPointY - PinionY) * objPos0.AxisVector(1).Y
         dY = dHeight
 
         objPos = New ICAOCommon.ICTransform
         objPos.InheritTransform(objPos0)
-        ' The offset is the picked X along local x and the converted height along local y.
+        ' The offset is that distance along local x and the converted height along local y.
         objPos.ShiftLocal(dX, dY, 0)
 
         objPos.GetPosition(dPosX, dPosY, dPosZ)
