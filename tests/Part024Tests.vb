@@ -219,8 +219,11 @@ Public Class Part024Tests
                                       d.ComboUOM.SelectedIndex = 1
                                       d.TabType.SelectedIndex = 1
                                       d.ComboSTDDim.SelectedIndex = d.ComboSTDDim.FindStringExact("0.5")
+                                      ' Another TPI picked (20 for 13): Actual D follows it, 0.5 - 0.05, as it follows the pitch in mm.
+                                      d.ComboPitch.SelectedIndex = 1
+                                      Assert.Equal("0.45", d.lblDReal.Text)
                                   End Sub)
-        Assert.Equal("Hole.5x13", cHole.Name)
+        Assert.Equal("Hole.5x20", cHole.Name)
         Assert.Equal(-127.0, ProfilePoint(cHole, 4)(1), 9)
     End Sub
 

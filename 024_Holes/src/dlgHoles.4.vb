@@ -284,6 +284,7 @@ Partial Public Class dlgHoles
 				txtPitch.Text = Math.Round((1 / Val(ComboPitch.SelectedItem)), 4).ToString
 			Catch ex As Exception
 			End Try
+			UpdateLabelRealDiameter()
 		End If
 
 		If ToggleCallout.Checked = True Then
