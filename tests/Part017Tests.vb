@@ -248,6 +248,8 @@ Public Class Part017Tests
         Assert.Equal("TD51105", Bearings(cDoc).Single().BOMPartNumber)
         cCurves = Bearings(cDoc).Single().Children(0).Children(0).Component(3).Profile.Component(3).Curves
         Assert.InRange(cCurves(2).Args(1) - cCurves(4).Args(2) * (cCurves(3).Args(0) - cCurves(4).Args(0)), 0.0, cCurves(2).Args(1))
+        ' The washer's fillets fit its walls: r no larger than the wall's height.
+        Assert.InRange(cCurves(7).Args(1), 0.0, cCurves(2).Args(1))
     End Sub
 
     ''' <summary>A bearing built as a part is one of the suite's bearings: selecting it while another is edited moves the editor to it.</summary>

@@ -326,8 +326,8 @@ Namespace Global.ICAOStandard
                     Return {d, dD, dB, Math.Round(d + dSection * 0.48, 3), Math.Round(dD - dSection * 0.4, 3), r, r}
                 Case BearingTypes.BearingThrust
                     If m_iBearing = 2 Then
-                        ' At most 0.49 of the height B: CreateTDA puts two balls and three equal gaps in B.
-                        Return {d, dD, dB, Math.Round(dB * 0.25, 3), Math.Round(dD - dSection * 1.4, 3), r, r / 2, Math.Round(Math.Min(dSection * 0.65, dB * 0.49), 3), 12}
+                        ' At most 0.49 of the height B: CreateTDA puts two balls and three equal gaps in B. The washers' r at most 0.04 B: it rounds their walls, 0.047 B high.
+                        Return {d, dD, dB, Math.Round(dB * 0.25, 3), Math.Round(dD - dSection * 1.4, 3), Math.Round(Math.Min(r, dB * 0.04), 3), r / 2, Math.Round(Math.Min(dSection * 0.65, dB * 0.49), 3), 12}
                     End If
                     Return {d, dD, dB, dD, Math.Round(d + 1, 3), r, Math.Round(dSection * 0.75, 3), 12}
                 Case Else
