@@ -1696,7 +1696,7 @@ Public Class Spur
     ''' Computes where to place this gear on a rack. The height is given in millimetres and applied
     ''' along the rack's local Y, at the picked point's place along the rack.
     ''' </summary>
-    Public Sub setGearPositionRespectRack(ByVal objPartGear As Object, ByVal dHeight As Double, ByVal dPickPointX As Double, ByVal dPickPointY As Double, ByRef dPosX As Double, ByRef dPosY As Double, ByRef dPosZ As Double)
+    Public Sub setGearPositionRespectRack(ByVal objPartGear As Object, ByVal dHeight As Double, ByVal dPickPointX As Double, ByVal dPickPointY As Double, ByVal dPickPointZ As Double, ByRef dPosX As Double, ByRef dPosY As Double, ByRef dPosZ As Double)
 
         Dim cICUtils As New ICAOCommon.UnitUtils
 
@@ -1734,7 +1734,7 @@ Public Class Spur
 
         ' The pick is in the rack's parent's coordinates, as its position: its distance along the
         ' rack is the projection of (pick - rack position) on the rack's local x.
-        dX = (dPickPointX - PinionX) * objPos0.AxisVector(1).X + (dPickPointY - PinionY) * objPos0.AxisVector(1).Y
+        dX = (dPickPointX - PinionX) * objPos0.AxisVector(1).X + (dPickPointY - PinionY) * objPos0.AxisVector(1).Y + (dPickPointZ - PinionZ) * objPos0.AxisVector(1).Z
         dY = dHeight
 
         objPos = New ICAOCommon.ICTransform

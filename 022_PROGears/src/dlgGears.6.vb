@@ -202,7 +202,7 @@ Partial Public Class dlgGears
                         ' The offset from the rack is its primitive height plus half the pitch
                         ' diameter. For example, height 20 and pitch diameter 40 give 20 + 20 =
                         ' 40.
-                        m_cSpur.setGearPositionRespectRack(m_cPlacement.PartOverDrop.instanceshape, nModule + (m_cSpur.DiamPrimitivo / 2), m_cPlacement.VecPosition.X, m_cPlacement.VecPosition.Y, x, y, z)
+                        m_cSpur.setGearPositionRespectRack(m_cPlacement.PartOverDrop.instanceshape, nModule + (m_cSpur.DiamPrimitivo / 2), m_cPlacement.VecPosition.X, m_cPlacement.VecPosition.Y, m_cPlacement.VecPosition.Z, x, y, z)
                         m_cSpur.CreateInPart(m_objShapePart)
                         Utils.SetShapePosition(m_objShapePart, x, y, z)
                         m_objShapePart.Page.update()
