@@ -215,14 +215,18 @@ Public Class Part024Tests
         dlg.Close()
         ' Inch picked on the Plain tab, then Thread and 0.5: the thread starts as deep as the hole (5 in), as in mm.
         cDoc = OpenScene()
+        Dim strPitch As String = ""
         cHole = AppliedHole(cDoc, Sub(d)
                                       d.ComboUOM.SelectedIndex = 1
+                                      ' The plain 0.125 the switch picks has no TPI: Thread Pitch keeps a value its check passes.
+                                      strPitch = d.txtPitch.Text
                                       d.TabType.SelectedIndex = 1
                                       d.ComboSTDDim.SelectedIndex = d.ComboSTDDim.FindStringExact("0.5")
                                       ' Another TPI picked (20 for 13): Actual D follows it, 0.5 - 0.05, as it follows the pitch in mm.
                                       d.ComboPitch.SelectedIndex = 1
                                       Assert.Equal("0.45", d.lblDReal.Text)
                                   End Sub)
+        Assert.True(Val(strPitch) > 0, strPitch)
         Assert.Equal("Hole.5x20", cHole.Name)
         Assert.Equal(-127.0, ProfilePoint(cHole, 4)(1), 9)
     End Sub

@@ -169,7 +169,7 @@ Partial Public Class dlgHoles
                 Try
                     ' Index 1 units hold the pitch as threads per inch, so the pitch is its
                     ' reciprocal. For example, 20 gives 0.05.
-                    txtPitch.Text = Math.Round(1 / (Val(ComboPitch.SelectedItem)), 4)
+                    If ComboPitch.SelectedItem IsNot Nothing Then txtPitch.Text = Math.Round(1 / (Val(ComboPitch.SelectedItem)), 4)
                 Catch exErr As Exception
 
                 End Try

@@ -413,7 +413,7 @@ Partial Public Class dlgHoles
 				' qui faccio il ciclo per riconvertire il valore del pitch dal valore effettivo a quello di visualizzazione.
 				' viene valutato il valore inserito rapportato all'unità di misura espresso in popp (che attualmente può essere solo inch o mm
 				Try
-					txtPitch.Text = Math.Round((1 / Val(ComboPitch.SelectedItem)), 4).ToString
+					If ComboPitch.SelectedItem IsNot Nothing Then txtPitch.Text = Math.Round((1 / Val(ComboPitch.SelectedItem)), 4).ToString
 				Catch ex As Exception
 				End Try
 
