@@ -293,14 +293,16 @@ Public Class Part022Tests
             ' The preview's pitch circle (20 mm) on the rack's pitch line (14 mm up): its axis 24 mm up the rack,
             ' 10 mm along it, where it was picked.
             Dim cGear As HostShape = Named(cDoc, "SG-M1-Z20")
-            Assert.Equal(0.024, {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(4 + i)), 6)
-            Assert.Equal(0.01, {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(i)), 6)
+            ' The preview's axis from the rack's origin along the rack's local x (axis 0) or y (axis 1).
+            Dim fAlongRack = Function(iAxis As Integer) {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(4 * iAxis + i))
+            Assert.Equal(0.024, fAlongRack(1), 6)
+            Assert.Equal(0.01, fAlongRack(0), 6)
             Dialog().btnCancel.PerformClick()
             ' The rack on a side face (normal +X), its local x straight down; in inches on a face tilted 30 deg about Y.
             cRack.PositionMatrix = If(strUnits = "mm", {0, 0, -1, 0, 0, 1, 0, 0, 1, 0, 0, 0, 0.1, 0.02, 0.05, 1}, {Math.Sqrt(0.75), 0, 0.5, 0, 0, 1, 0, 0, -0.5, 0, Math.Sqrt(0.75), 0, 0.1, 0.02, 0.05, 1})
             Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc, "RK-M1", point:={0.01, 0.005, 0.015}))
             cGear = Named(cDoc, "SG-M1-Z20")
-            Assert.Equal(0.01, {0, 1, 2}.Sum(Function(i) (cGear.GlobalMatrix(12 + i) - cRack.GlobalMatrix(12 + i)) * cRack.GlobalMatrix(i)), 6)
+            Assert.Equal(0.01, fAlongRack(0), 6)
             Dialog().btnCancel.PerformClick()
         Next
     End Sub

@@ -1734,7 +1734,9 @@ Public Class Spur
 
         ' The pick is in the rack's parent's coordinates, as its position: its distance along the
         ' rack is the projection of (pick - rack position) on the rack's local x.
-        dX = (dPickPointX - PinionX) * objPos0.AxisVector(1).X + (dPickPointY - PinionY) * objPos0.AxisVector(1).Y + (dPickPointZ - PinionZ) * objPos0.AxisVector(1).Z
+        Dim vPick As New ICAOCommon.ICVector4d
+        vPick.SetPositionFromPoints(PinionX, dPickPointX, PinionY, dPickPointY, PinionZ, dPickPointZ)
+        dX = vPick.Dot(objPos0.AxisVector(1))
         dY = dHeight
 
         objPos = New ICAOCommon.ICTransform
