@@ -305,6 +305,17 @@ Public Class Part022Tests
             Assert.Equal(0.01, fAlongRack(0), 6)
             Dialog().btnCancel.PerformClick()
         Next
+        ' A plate spur on an M1.5 rack shows and is named with the rack's module.
+        Dim cDoc15 As HostDoc = OpenScene()
+        Dim dlgRack As PROGears.dlgGears = DropOnPlate(cDoc15)
+        dlgRack.TabTypes.SelectedTab = dlgRack.TabTypes.Tabs(1)
+        dlgRack.ComboRackM.SelectedItem = "1.5"
+        dlgRack.btnOk.PerformClick()
+        Call New PROGears.Placement().CreateGears(HostHook.Drop(cDoc15, "RK-M1.5", point:={0.01, 0.005, 0.015}))
+        Dialog().ComboSpurType.SelectedIndex = 1
+        Assert.Equal("1.5", Dialog().ComboSpurM.SelectedItem)
+        Dialog().btnOk.PerformClick()
+        Assert.Single(cDoc15.AllElements().Where(Function(s) s.Name = "SGP-M1.5-Z20"))
     End Sub
 
     <Fact>
