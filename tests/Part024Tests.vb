@@ -229,6 +229,22 @@ Public Class Part024Tests
         Assert.True(Val(strPitch) > 0, strPitch)
         Assert.Equal("Hole.5x20", cHole.Name)
         Assert.Equal(-127.0, ProfilePoint(cHole, 4)(1), 9)
+        ' Plain 0.125, Thread (no TPI: Pitch Infinity) and Plain again: Ok closes without a message.
+        dlg = DropHole(OpenScene())
+        dlg.ComboUOM.SelectedIndex = 1
+        dlg.TabType.SelectedIndex = 1
+        Assert.Equal("Infinity", dlg.txtPitch.Text)
+        dlg.TabType.SelectedIndex = 0
+        Dim iShown As Integer = 0
+        Using tm As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler tm.Tick, Sub()
+                                    For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                        f.Close() : iShown += 1
+                                    Next
+                                End Sub
+            dlg.btnOk.PerformClick()
+        End Using
+        Assert.Equal(0, iShown)
     End Sub
 
     <Fact>

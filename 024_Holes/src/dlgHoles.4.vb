@@ -736,6 +736,7 @@ Partial Public Class dlgHoles
 	''' </summary>
 	Private Sub txtPitch_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtPitch.Validating
 		Dim dblValTemp As Double
+		If TabType.SelectedIndex = 0 Then Exit Sub
 
 		' effettuo la verifica solo se non è vuoto
 
