@@ -60,22 +60,6 @@ Public Class Part017Tests
         Return New Cuscinetti.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
     End Function
 
-    ''' <summary>Runs the action with a timer closing any message box it shows (their texts are returned).</summary>
-    Private Shared Function ClosingMessages(ByVal act As Action) As List(Of String)
-        Dim lst As New List(Of String)
-        Using tick As New Timer With {.Interval = 50}
-            AddHandler tick.Tick, Sub()
-                                      For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
-                                          lst.Add(String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)) & f.Text)
-                                          f.Close()
-                                      Next
-                                  End Sub
-            tick.Start()
-            act()
-        End Using
-        Return lst
-    End Function
-
     Private Shared Function Bearings(ByVal cDoc As HostDoc) As List(Of HostShape)
         Return cDoc.FindByName("Assembly1").Children.Where(Function(s) s.Name <> "Plate" AndAlso s.Name <> "Shaft").ToList()
     End Function
@@ -93,7 +77,7 @@ Public Class Part017Tests
     Public Sub ABallBearingDroppedOnTheShaftRimIsSizedFromTheTableAndBuiltWithItsBOMData()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlg = DropOnShaft(cDoc)))
+        Assert.Empty(Messages(Sub() dlg = DropOnShaft(cDoc)))
         Assert.Equal("20", dlg.ComboDiamInt.SelectedItem)
         Assert.Equal("6204", dlg.txtCode.Text)
 
@@ -118,7 +102,7 @@ Public Class Part017Tests
     Public Sub ClosingTheDropDialogWithoutApplyRemovesThePreview()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
+        Messages(Sub() dlg = DropOnShaft(cDoc))
         Assert.Single(Bearings(cDoc))
         dlg.btnCancel.PerformClick()
         Assert.Empty(Bearings(cDoc))
@@ -128,12 +112,12 @@ Public Class Part017Tests
     Public Sub ADoubleClickedBallBearingTakesAnotherSizeOnApply()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
+        Messages(Sub() dlg = DropOnShaft(cDoc))
         dlg.btnOk.PerformClick()
         Dim cBearing As HostShape = Bearings(cDoc).Single()
 
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True)))
+        Assert.Empty(Messages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True)))
         Assert.Equal("6204", dlgEdit.txtCode.Text)
         dlgEdit.ComboDiamInt.SelectedItem = "25"
         dlgEdit.TogglePNPrefix.Checked = True ' a size changed with BOM data still rebuilds the bearing (issue 78)
@@ -155,7 +139,7 @@ Public Class Part017Tests
         SaveSetting("IronPROXT-Bearings", "Bearings", "Detailed3", "1")
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlg = DropOnShaft(cDoc)))
+        Assert.Empty(Messages(Sub() dlg = DropOnShaft(cDoc)))
         dlg.btnOk.PerformClick()
 
         Dim cBearing As HostShape = Bearings(cDoc).Single()
@@ -171,7 +155,7 @@ Public Class Part017Tests
         SaveSetting("IronPROXT-Bearings", "Bearings", "Family", "1")
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlg = DropOnShaft(cDoc)))
+        Assert.Empty(Messages(Sub() dlg = DropOnShaft(cDoc)))
         dlg.btnOk.PerformClick()
 
         Dim cBearing As HostShape = Bearings(cDoc).Single()
@@ -183,7 +167,7 @@ Public Class Part017Tests
     ''' <summary>Opens the thrust bearing's editor (licensed), picks another bore and applies.</summary>
     Private Shared Sub ApplyThrustBore(ByVal cBearing As HostShape, ByVal strBore As String)
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
+        Assert.Empty(Messages(Sub() dlgEdit = New Cuscinetti.IPThrustBearing().OpenEditor(cBearing, True)))
         dlgEdit.ComboDiamInt.SelectedItem = strBore
         dlgEdit.btnApply.PerformClick()
         dlgEdit.Close()
@@ -192,7 +176,7 @@ Public Class Part017Tests
     Private Shared Function DropAndOk(ByVal cDoc As HostDoc, ByVal strFamily As String) As HostShape
         SaveSetting("IronPROXT-Bearings", "Bearings", "Family", strFamily)
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        ClosingMessages(Sub() dlg = DropOnShaft(cDoc))
+        Messages(Sub() dlg = DropOnShaft(cDoc))
         dlg.btnOk.PerformClick()
         Return Bearings(cDoc).Last()
     End Function
@@ -204,7 +188,7 @@ Public Class Part017Tests
         Assert.Equal("RBNU204", cBearing.BOMPartNumber)
 
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        Assert.Empty(ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPRollerBearing().OpenEditor(cBearing, True)))
+        Assert.Empty(Messages(Sub() dlgEdit = New Cuscinetti.IPRollerBearing().OpenEditor(cBearing, True)))
         dlgEdit.ComboDiamInt.SelectedItem = "25"
         dlgEdit.ComboShapeType.SelectedIndex = 1
         dlgEdit.btnOk.PerformClick()
@@ -258,13 +242,13 @@ Public Class Part017Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim cFirst As HostShape = DropAndOk(cDoc, "0")
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cFirst, True))
+        Messages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cFirst, True))
         dlgEdit.ComboDiamInt.SelectedItem = "25"
         dlgEdit.btnOk.PerformClick()
         Dim cSecond As HostShape = DropAndOk(cDoc, "0")
         Assert.Equal("part", cSecond.Kind)
 
-        ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cFirst, True))
+        Messages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cFirst, True))
         Assert.Equal("6205", dlgEdit.txtCode.Text)
         cDoc.SelectItem(cSecond)
         Dim miActivated = GetType(Cuscinetti.dlgBearings).GetMethod("dlgBearings_Activated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -279,7 +263,7 @@ Public Class Part017Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim cBearing As HostShape = DropAndOk(cDoc, "0")
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
-        ClosingMessages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True))
+        Messages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True))
         dlgEdit.TogglePNPrefix.Checked = True
         dlgEdit.txtBOMPrefix.Text = "X-"
         dlgEdit.btnOk.PerformClick()
@@ -298,7 +282,7 @@ Public Class Part017Tests
         SaveSetting("IronPROXT-Bearings", "Bearings", "IDDiamInt", "1")
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Cuscinetti.dlgBearings = Nothing
-        ClosingMessages(Sub() dlg = New Cuscinetti.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.02, 0.01, 0.01}), True))
+        Messages(Sub() dlg = New Cuscinetti.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Plate", face:="Top", point:={0.02, 0.01, 0.01}), True))
         Assert.False(dlg.ToggleAuto.Visible)
         dlg.btnOk.PerformClick()
 

@@ -235,16 +235,7 @@ Public Class Part024Tests
         dlg.TabType.SelectedIndex = 1
         Assert.Equal("Infinity", dlg.txtPitch.Text)
         dlg.TabType.SelectedIndex = 0
-        Dim iShown As Integer = 0
-        Using tm As New Timer With {.Interval = 50, .Enabled = True}
-            AddHandler tm.Tick, Sub()
-                                    For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                        f.Close() : iShown += 1
-                                    Next
-                                End Sub
-            dlg.btnOk.PerformClick()
-        End Using
-        Assert.Equal(0, iShown)
+        Assert.Empty(Messages(Sub() dlg.btnOk.PerformClick()))
     End Sub
 
     <Fact>
