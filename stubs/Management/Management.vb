@@ -23,6 +23,8 @@ Public Class ObjectQuery
 End Class
 
 Public Class ManagementBaseObject
+    Implements IDisposable
+
     Private ReadOnly m_props As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
 
     Default Public ReadOnly Property Item(ByVal propertyName As String) As Object
@@ -34,6 +36,9 @@ Public Class ManagementBaseObject
 
     Friend Sub SetValue(ByVal propertyName As String, ByVal value As Object)
         m_props(propertyName) = value
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
     End Sub
 End Class
 
@@ -50,7 +55,7 @@ Public Class ManagementException
 End Class
 
 Public Class ManagementObjectCollection
-    Implements IEnumerable
+    Implements IEnumerable, IDisposable
 
     Private ReadOnly m_items As List(Of ManagementObject)
 
@@ -71,6 +76,9 @@ Public Class ManagementObjectCollection
     Private Function GetEnumeratorOfObjects() As IEnumerator Implements IEnumerable.GetEnumerator
         Return GetEnumerator()
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
 
     Public Class ManagementObjectEnumerator
         Implements IEnumerator
@@ -106,6 +114,8 @@ Public Class ManagementObjectCollection
 End Class
 
 Public Class ManagementObjectSearcher
+    Implements IDisposable
+
     Private ReadOnly m_query As ObjectQuery
 
     Public Sub New(ByVal scope As ManagementScope, ByVal query As ObjectQuery)
@@ -125,6 +135,9 @@ Public Class ManagementObjectSearcher
         End If
         Return New ManagementObjectCollection(items)
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
 
     <StructLayout(LayoutKind.Sequential)>
     Private Structure CupsDest
