@@ -72,14 +72,14 @@ Public Class dlgPrintMgr
 #Region "Funzioni di inizializzazione x stampante"
     Public Declare Function PrinterProperties Lib "winspool.drv" (ByVal hwnd As Integer, ByVal hPrinter As Integer) As Integer
     'Dichiarazioni di funzioni di WinSparool.drv
-    Private Declare Function OpenPrinter Lib "winspool.drv" Alias "OpenPrinterA" (ByVal pPrinterName As String, ByRef phPrinter As Long, ByRef pDefault As PRINTER_DEFAULTS) As Long
-    Private Declare Function ClosePrinter Lib "winspool.drv" (ByVal hPrinter As Long) As Long
+    Private Declare Function OpenPrinter Lib "winspool.drv" Alias "OpenPrinterA" (ByVal pPrinterName As String, ByRef phPrinter As Integer, ByRef pDefault As PRINTER_DEFAULTS) As Integer
+    Private Declare Function ClosePrinter Lib "winspool.drv" (ByVal hPrinter As Integer) As Integer
     ' collegati al tipo(PRINTER_DEFAULTS)
 
     Private Structure PRINTER_DEFAULTS
         Dim pDatatype As String
-        Dim pDevMode As Long
-        Dim pDesiredAccess As Long
+        Dim pDevMode As Integer
+        Dim pDesiredAccess As Integer
     End Structure
 #End Region
 
@@ -451,7 +451,7 @@ Public Class dlgPrintMgr
     ''' </summary>
     Private Function ShowPrinterProperties(ByVal DeviceName As String, ByVal ParentHWnd As Long) As Long
         Dim RetVal As Long
-        Dim hPrinter As Long
+        Dim hPrinter As Integer
         Dim Defaults As PRINTER_DEFAULTS
 
         'Proprietà stampante
@@ -893,8 +893,8 @@ clean_exit:
                     System.Windows.Forms.Application.DoEvents()
 
                     ' GetBatchReport returns Nothing when IPROBatchReport.dat is absent. ReadLine
-                    ' then throws, the empty Catch takes the exception, and this session's
-                    ' progress update is skipped.
+                    ' then throws, and the Catch writes the error to txtLog and updates the
+                    ' progress for this session.
                     Dim objBR As StreamReader = GetBatchReport()
                     Dim s As String
                     Do
@@ -911,6 +911,8 @@ clean_exit:
                     Me.Update()
 
                 Catch ex As Exception
+                    txtLog.AppendText(ex.Message & vbCrLf)
+                    tsProgressBar.Value = iConta
                 End Try
             End While
 

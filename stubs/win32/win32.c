@@ -26,7 +26,7 @@ void SHChangeNotify(int eventId, int flags, intptr_t item1, intptr_t item2) { }
 /* winspool: the printers are CUPS's (libcups, loaded when first needed). A printer opens when CUPS
    has a destination of that name; its properties "dialog" closes at once with OK. */
 #include <dlfcn.h>
-int64_t OpenPrinterA(const char *name, int64_t *handle, void *defaults) {
+int OpenPrinterA(const char *name, int *handle, void *defaults) {
     void *cups = name ? dlopen("libcups.so.2", RTLD_LAZY) : 0;
     void *(*getDest)(void *, const char *, const char *) = cups ? dlsym(cups, "cupsGetNamedDest") : 0;
     void (*freeDests)(int, void *) = cups ? dlsym(cups, "cupsFreeDests") : 0;
@@ -35,7 +35,7 @@ int64_t OpenPrinterA(const char *name, int64_t *handle, void *defaults) {
     if (handle) *handle = dest ? 1 : 0;
     return dest != 0;
 }
-int64_t ClosePrinter(int64_t handle) { return 1; }
+int ClosePrinter(int handle) { return 1; }
 int PrinterProperties(int hWnd, int hPrinter) { return 1; }
 
 /* mpr: no drive is mapped to a network share (ERROR_NOT_CONNECTED). */
