@@ -145,10 +145,9 @@ Module CalcDistance
 
                         pSS.Normalize()
 
-                        ' Directions whose components sum to zero are skipped; this covers the
-                        ' zero vector, when the hit coincides with the part position, but also
-                        ' any direction such as (1, -1, 0).
-                        If Not (pSS.X + pSS.Y + pSS.Z = 0) Then
+                        ' Only the zero vector, when the hit coincides with the part position,
+                        ' is skipped.
+                        If Not (pSS.X = 0 And pSS.Y = 0 And pSS.Z = 0) Then
                             Dim crossvettor As Double = pSS.AngleBetween(pPosition)
                             Debug.Print("Angle  " & crossvettor)
 
@@ -383,6 +382,13 @@ Module CalcDistance
     Private Sub getGlobalHitPoint(ByVal objPage As Object, ByVal cZrayResult As ICApiIronCAD.IZRayTestResult, ByRef dGx As Double, ByRef dGy As Double, ByRef dGz As Double)
 
         Dim pShape As Object = XformIZElementToTShape(objPage, cZrayResult.HitElement)
+
+        If pShape Is Nothing Then
+            dGx = Double.NaN
+            dGy = Double.NaN
+            dGz = Double.NaN
+            Exit Sub
+        End If
 
         Dim pICShape As Object = pShape.instanceshape
 
