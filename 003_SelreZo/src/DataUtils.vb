@@ -53,6 +53,10 @@ Partial Module DataUtils
 
         If cUltraLV.Items.Count > 0 Then
             Try
+                For Each itmOld As UltraListViewItem In cUltraLV.Items
+                    Dim imgOld As System.Drawing.Image = TryCast(itmOld.Appearance.Image, System.Drawing.Image)
+                    If Not imgOld Is Nothing Then imgOld.Dispose()
+                Next
                 cUltraLV.Items.Clear()
             Catch ex As Exception
 
@@ -273,6 +277,7 @@ Partial Module DataUtils
                 Loop Until strLine Is Nothing
 
                 reader.Close()
+                populateGridComboWithCustomNames = True
 
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "SelreZo - File Reading", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
@@ -337,7 +342,7 @@ Partial Module DataUtils
 
                         If Not strLine.StartsWith("#") Then
                             StrSplit = strLine.Split(strSep, StringSplitOptions.None)
-                            If StrSplit.Length > 1 Then
+                            If StrSplit.Length > 2 Then
                                 If StrSplit(0).Trim = strMaterial Then
                                     GetMaterialFiniture = StrSplit(2).Trim
                                     Exit Do
@@ -380,20 +385,22 @@ Partial Module DataUtils
                     If Not strLine Is Nothing Then
                         strLine = strLine.Replace(vbTab, "")
                         If Not strLine.StartsWith("#") Then
-                            ' Empty fields are dropped here, so "IPE;<DEFAULT>;;Beam" becomes
-                            ' three fields and the part number shifts into the description's
-                            ' place. There is no Exit Do on a match, so the last matching row in
-                            ' the folder's block sets both values.
-                            StrSplit = strLine.Split(strSep, StringSplitOptions.RemoveEmptyEntries)
+                            ' Empty fields are kept here, so "IPE;<DEFAULT>;;Beam" keeps the
+                            ' part number and description in their own columns. There is no Exit
+                            ' Do on a match, so the last matching row in the folder's block with
+                            ' at least four fields sets both values.
+                            StrSplit = strLine.Split(strSep, StringSplitOptions.None)
                             If StrSplit.Length >= 2 Then
                                 ' Folder and component names are matched case-insensitively.
                                 ' "<DEFAULT>" matches any component in the folder.
                                 If StrSplit(0).Trim.ToUpper = strFolderName.ToUpper Then
                                     bResult = True
                                     If StrSplit(1).Trim.ToUpper = strCompName.ToUpper Or StrSplit(1).Trim.ToUpper = "<DEFAULT>" Then
-                                        strDescr = StrSplit(3).Trim
-                                        strPN = StrSplit(2).Trim
-                                        GetPartNumberAndDescription = True
+                                        If StrSplit.Length > 3 Then
+                                            strDescr = StrSplit(3).Trim
+                                            strPN = StrSplit(2).Trim
+                                            GetPartNumberAndDescription = True
+                                        End If
                                     End If
                                 Else
                                     ' Rows for one folder must be contiguous. After the first
@@ -437,7 +444,7 @@ Partial Module DataUtils
                     If Not strLine Is Nothing Then
                         strLine = strLine.Replace(vbTab, "")
                         If Not strLine.StartsWith("#") Then
-                            ' Unlike the part-number lookup, empty fields are kept here, so column
+                            ' As in the part-number lookup, empty fields are kept here, so column
                             ' 5 stays positional even when earlier columns are blank. The first
                             ' matching row with more than five fields wins.
                             StrSplit = strLine.Split(strSep, StringSplitOptions.None)
