@@ -213,6 +213,9 @@ Public Class Placement
 
         m_bDropRight = pDragDropHook.RightButtonDown
         m_objTPartOverDrop = Nothing
+        m_bAttachedToStart = False
+        m_bAttachedToEnd = False
+        m_iIdxOverDropAttachPoint = -1
 
         m_objPage = pDragDropHook.Page
         m_objShapeParent = pDragDropHook.Page.shape
@@ -511,7 +514,7 @@ Public Class Placement
                 m_iIdxOverDropAttachPoint = -1
                 m_iIdxLandingAttachPoint = -1
                 ' A tie goes to the end. When the nearer end lies beyond the snap radius, neither
-                ' flag is written here, so earlier values stay.
+                ' flag is written here, so both stay False from the start of the drop.
                 If dStartPtToPoint < dEndPtToPoint Then
                     If dStartPtToPoint <= dSi Then
                         m_bAttachedToStart = True
@@ -750,8 +753,8 @@ Public Class Placement
                 Utils.SetShapePosition(m_IronCADPart, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
                 Utils.SetShapeRotation(m_IronCADPart, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
             End If
+            m_IronCADPart.page.update()
         End If
-        m_IronCADPart.page.update()
     End Sub
 
     ''' <summary>
