@@ -73,14 +73,13 @@ Partial Public Class dlgCustomSteels
 		Me.Top = Val(GetSetting("IronPROXT-CustomSteels", "Dialog", "Top", Me.Top))
 		Me.Left = Val(GetSetting("IronPROXT-CustomSteels", "Dialog", "Left", Me.Left))
 
-		' These checks use the primary screen only. Example: a saved Left of 3000 on a 1920-wide
-		' screen becomes 960.
-		If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-		If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-		If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-		' A Top above the screen is moved to the screen top plus the dialog height, not to the top
-		' edge.
-		If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+		' These checks use the area of all screens together. Example: a saved Left beyond the right
+		' edge of every screen becomes half the primary screen width.
+		If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+		If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+		If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+		' A Top above every screen is moved to the top edge.
+		If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
 		Me.UltraListViewSteels.Width = Val(GetSetting("IronPROXT-CustomSteels", "Dialog", "ListView_W", Me.UltraListViewSteels.Width))
 		Me.UltraListViewSteels.Height = Val(GetSetting("IronPROXT-CustomSteels", "Dialog", "ListView_H", Me.UltraListViewSteels.Height))
@@ -151,7 +150,7 @@ Partial Public Class dlgCustomSteels
 
 							' When the part lands on the end point, the start and end tapers swap.
 							' Orientation 3 and 1 mirror into each other and any other value is
-							' copied as is. The old start orientation goes to the end unchanged.
+							' copied as is. The old start orientation goes to the end mirrored the same way.
 							m_cCompToEdit.StartTaperAngle = m_cCompToEdit.EndTaperAngle
 							If m_cCompToEdit.EndTaperOrientation = 3 Then
 								m_cCompToEdit.StartTaperOrientation = 1
@@ -161,7 +160,7 @@ Partial Public Class dlgCustomSteels
 								m_cCompToEdit.StartTaperOrientation = m_cCompToEdit.EndTaperOrientation
 							End If
 							m_cCompToEdit.EndTaperAngle = dStartTaperAngle
-							m_cCompToEdit.EndTaperOrientation = nStartTaperOrientation
+							m_cCompToEdit.EndTaperOrientation = If(nStartTaperOrientation = 3, 1, If(nStartTaperOrientation = 1, 3, nStartTaperOrientation))
 						Else
 							m_cCompToEdit.StartTaperAngle = 0
 							m_cCompToEdit.EndTaperAngle = 0
@@ -459,8 +458,9 @@ Code:
 				' The last unsuppressed entry becomes the selection. If every entry is suppressed,
 				' index 0 is used.
 				If cPicFilter.suppressed = False Then nIndex = cnt
-				' The first character is cut from every name, whether or not it is an underscore.
-				ComboIShapeActive.Items.Add(cPicFilter.name.ToString.Substring(1))
+				' The leading underscore is cut from a name that has one.
+				Dim strName As String = cPicFilter.name.ToString
+				ComboIShapeActive.Items.Add(If(strName.StartsWith("_"), strName.Substring(1), strName))
 			Next
 
 			ComboIShapeActive.SelectedIndex = nIndex
