@@ -20,7 +20,7 @@ Partial Public Class dlgCustomSteels
         If m_cCompToEdit.ProfilGroup <> ComboGroup.SelectedItem Then Return 1
         If m_cCompToEdit.ProfilModelName <> dropBtnSteels.Text Then Return 1
         'verifica se ci sono stati reshape:
-        If m_cCompToEdit.Length <> Val(txtLength.Text) Then Return 2
+        If m_cCompToEdit.Length <> Val(txtLength.Text.Replace(",", ".")) Then Return 2
         Dim iNumOfDec = m_cCompToEdit.NumOfDecimalInLen
         ' A stored -1 means no rounding. It maps to the last item of ComboRound, so every other
         ' index equals a decimal count.
@@ -106,6 +106,7 @@ Partial Public Class dlgCustomSteels
         'leggo i parametri dall'interfaccia
         If m_cCompToEdit IsNot Nothing Then
 
+            Dim bInitalTaperChanged As Boolean = IsInitalTaperChanged()
             m_cCompToEdit.CreateConnectors = ToggleCreateJTAttach.Checked
 
             ' Same mapping in reverse: the last ComboRound item is saved as -1, and any other
@@ -211,7 +212,7 @@ Partial Public Class dlgCustomSteels
                 End If
                 ' Connector placement is redone only when the start taper or the connector option
                 ' changed, and only when a drop target is known.
-                If IsInitalTaperChanged() Then
+                If bInitalTaperChanged Then
                     If m_cPlacement IsNot Nothing Then
                         If m_cPlacement.TShapeOverDrop IsNot Nothing Then
                             If setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement) Then
@@ -437,11 +438,17 @@ Partial Public Class dlgCustomSteels
         If Not m_objShapePart Is Nothing Then
 
             Dim dLenght = m_cCompToEdit.getSizeboxLenghtOfComponent()
+            Dim iNumOfDec = Me.ComboRound.SelectedIndex
+            If Me.ComboRound.SelectedIndex = Me.ComboRound.Items.Count - 1 Then iNumOfDec = -1
             If dLenght > 0 Then
-                txtLength.Text = Math.Round(dLenght, Me.ComboRound.SelectedIndex).ToString.Replace(",", ".")
+                If iNumOfDec >= 0 Then
+                    txtLength.Text = Math.Round(dLenght, iNumOfDec).ToString.Replace(",", ".")
+                Else
+                    txtLength.Text = dLenght.ToString.Replace(",", ".")
+                End If
 
             End If
-            m_cCompToEdit.NumOfDecimalInLen = Me.ComboRound.SelectedIndex
+            m_cCompToEdit.NumOfDecimalInLen = iNumOfDec
             m_cCompToEdit.StoreNumOfDecimals()
         End If
 
