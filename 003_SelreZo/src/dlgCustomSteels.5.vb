@@ -271,7 +271,7 @@ Partial Public Class dlgCustomSteels
                 populateComboMaterial(m_cCompToEdit.FileMaterial)
             End If
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
