@@ -555,7 +555,7 @@ Public Class GARSAVIKPlaceShapeAlongWire
                 End If
             Next
 
-            If m_cIZWireElement Is Nothing Then
+            If m_cIZWireElement Is Nothing Or m_cIZElmToPlace Is Nothing Then
                 MessageBox.Show(My.Resources.SN_NOVALIDSELECTION_ALONGWIRE(), "LorraRia", _
                         MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
@@ -580,6 +580,7 @@ Public Class GARSAVIKPlaceShapeAlongWire
             Dim ohwndwrapper As New Win32HWNDWrapper(CType(iHwnd, IntPtr))
             dlgPlaceAlongWire.PlaceShapeTool = Me
             dlgPlaceAlongWire.Show(ohwndwrapper)
+            bRet = True
 
         End If
 
