@@ -142,10 +142,12 @@ Partial Public Class ShapeUtils
         objNewAssembly.Update()
         If bCopy = False Then
             ' Walk backwards so that, if deleting a shape shrinks the selection collection, the
-            ' indices still to be visited stay valid. Every selected shape is removed here,
-            ' including ones the join loop skipped.
+            ' indices still to be visited stay valid. Only the assemblies that were joined are
+            ' removed here; shapes the join loop skipped are kept.
             For iCount = objShapesSelected.Count To 1 Step -1
-                objSceneUtils.DeleteShape(objShapesSelected.Item(iCount))
+                If objShapesSelected.Item(iCount).Type = EyeShapeTypes.eyeShapeTypesAssembly Then
+                    objSceneUtils.DeleteShape(objShapesSelected.Item(iCount))
+                End If
             Next
         End If
 
