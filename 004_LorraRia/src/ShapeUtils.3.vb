@@ -291,7 +291,9 @@ Partial Public Class ShapeUtils
         objPartA.Update()
         If bCopy = False Then
             For iI = 1 To objShapesSelected.Count
-                objSceneUtils.DeleteShape(objShapesSelected.Item(iI))
+                If isThisIShapeValid(objShapesSelected.Item(iI)) = True Then
+                    objSceneUtils.DeleteShape(objShapesSelected.Item(iI))
+                End If
             Next 'iI
             ' When a move leaves the source part with no features, the empty part is deleted as
             ' well. A copy never deletes anything.
