@@ -96,6 +96,7 @@ Partial Public Class ShapeUtils
             MessageBox.Show(sMessage, "LorraRia")
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "LorraRia")
         End Try
 
     End Sub
@@ -171,11 +172,12 @@ Partial Public Class ShapeUtils
 
         If cIronCADApp Is Nothing Then Exit Sub
 
+        Dim cProgresDlg As dlgUpdateParts = Nothing
         Try
             Dim cWindow As Win32HWNDWrapper
             Dim iWinNum As Integer
             Dim bRightbutton As Boolean
-            Dim cProgresDlg As New dlgUpdateParts
+            cProgresDlg = New dlgUpdateParts
 
             'get the application pointer
             bRightbutton = pDragDropHook.RightButtonDown()
@@ -249,6 +251,18 @@ Partial Public Class ShapeUtils
             m_cDefaultPartTitles = Nothing
 
         Catch ex As Exception
+            If cProgresDlg IsNot Nothing AndAlso cProgresDlg.IsDisposed = False Then
+                cProgresDlg.Close()
+                cProgresDlg.Dispose()
+            End If
+            cProgresDlg = Nothing
+            If m_cDefaultTitles IsNot Nothing Then m_cDefaultTitles.Clear()
+            If m_cDefaultAssemblyTitles IsNot Nothing Then m_cDefaultAssemblyTitles.Clear()
+            If m_cDefaultPartTitles IsNot Nothing Then m_cDefaultPartTitles.Clear()
+            m_cDefaultTitles = Nothing
+            m_cDefaultAssemblyTitles = Nothing
+            m_cDefaultPartTitles = Nothing
+            MessageBox.Show(ex.Message, "LorraRia")
         End Try
 
     End Sub
@@ -289,6 +303,7 @@ Partial Public Class ShapeUtils
         ' exit at the last remaining index stops the loop before it reads past the end.
         For i As Integer = 0 To cList.Count - 1
 
+            If i > cList.Count - 1 Then Exit For
             Dim cIZElem As ICApiIronCAD.IZElement = DirectCast(cList.Item(i), IZElement)
 
             Try
