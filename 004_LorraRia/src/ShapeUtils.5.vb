@@ -379,7 +379,7 @@ Partial Public Class ShapeUtils
 
 
                     Catch ex As Exception
-
+                        MessageBox.Show(ex.ToString)
                     End Try
 
                     restoreDisplayStatus(cICDoc, ctrlIdArr)
@@ -438,7 +438,7 @@ Partial Public Class ShapeUtils
 
 
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.ToString)
                 End Try
 
                 restoreDisplayStatus(cICDoc, ctrlIdArr)
