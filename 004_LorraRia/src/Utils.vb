@@ -418,7 +418,7 @@ Partial Module Utils
         Dim compShape As Object
         compShape = ctShape.InstanceShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.ePositionAndAnchorComponent).Item(1)
 
-        bMirror = compShape.Variable(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentMirroredAboutPlane)
+        bMirror = compShape.Variable(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.ePositionAndAnchorComponentMirroredAboutPlane).Value
 
         Return (bMirror)
     End Function
