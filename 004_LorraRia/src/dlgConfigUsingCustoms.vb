@@ -61,11 +61,12 @@ Public Class dlgConfigUsingCustoms
     End Sub
     Private Sub tsRemoveCondition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsRemoveCondition.Click
         ' At least one row always remains. The former second row may become row 0, so its
-        ' connector text is cleared and locked, but its Tag keeps its value and DoSearch still
+        ' connector text is cleared and locked, and its Tag is reset to AND because DoSearch
         ' reads it.
         If GridSearch.Rows.Count > 1 Then
             GridSearch.Rows.Remove(GridSearch.CurrentRow)
             GridSearch.Rows(0).Cells(0).Value = ""
+            GridSearch.Rows(0).Cells(0).Tag = "0"
             GridSearch.Rows(0).Cells(0).ReadOnly = True
         End If
     End Sub
@@ -456,8 +457,8 @@ Public Class dlgConfigUsingCustoms
         Dim strFileName As String
         strFileName = getPrefsFolder() & "\SearchCustomConditions.dat"
         If My.Computer.FileSystem.FileExists(strFileName) Then
+            Dim reader As System.IO.StreamReader = Nothing
             Try
-                Dim reader As System.IO.StreamReader
                 reader = New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
                 Dim strInputLine As String
                 Dim Separators() As Char = ";"
@@ -474,6 +475,7 @@ Public Class dlgConfigUsingCustoms
                 Loop Until strInputLine Is Nothing
                 reader.Close()
             Catch ex As Exception
+                If Not reader Is Nothing Then reader.Close()
                 Windows.Forms.MessageBox.Show(ex.ToString, "LorraRia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
@@ -517,7 +519,7 @@ Public Class dlgConfigUsingCustoms
             Return True
         Catch ex As Exception
             SaveSearchSettings = False
-            writer.Close()
+            If Not writer Is Nothing Then writer.Close()
             Windows.Forms.MessageBox.Show(ex.ToString, "LorraRia - WritingSetting", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
@@ -539,8 +541,8 @@ Public Class dlgConfigUsingCustoms
         ' The lines to keep are written to a .new file, which then replaces the .dat file, and the
         ' old .dat is kept as .bak.
         Dim writer As New System.IO.StreamWriter(strFileNameOut, False, System.Text.Encoding.Default)
+        Dim reader As System.IO.StreamReader = Nothing
         Try
-            Dim reader As System.IO.StreamReader
             reader = New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
             Dim strInputLine As String
             Dim Separators() As Char = {";"}
@@ -562,6 +564,8 @@ Public Class dlgConfigUsingCustoms
             My.Computer.FileSystem.RenameFile(strFileNameOut, "SearchCustomConditions.dat")
             Return True
         Catch ex As Exception
+            If Not reader Is Nothing Then reader.Close()
+            writer.Close()
             Windows.Forms.MessageBox.Show(ex.ToString, "LorraRia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             DeleteSearchSettings = False
         End Try
