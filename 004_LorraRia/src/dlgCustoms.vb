@@ -31,7 +31,7 @@ Public Class dlgCustoms
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         With GridData
             .Columns.Clear()
@@ -79,7 +79,7 @@ Public Class dlgCustoms
         If m_bDataChanged Then
             rtn = MsgBox(My.Resources.SN_WOULDYOUSAVECHANGES, vbQuestion + vbOKCancel + vbAbortRetryIgnore)
             If rtn = vbYes Then
-                Me.saveGrid(m_strCustoms)
+                If m_strCustoms <> "" Then Me.saveGrid(m_strCustoms)
             ElseIf rtn = vbCancel Then
                 ' The dialog stays open and the edits are kept.
                 e.Cancel = True
@@ -122,6 +122,7 @@ Public Class dlgCustoms
         ' The first row is never removed.
         If (GridData.CurrentRow.Index >= 1) Then
             GridData.Rows.RemoveAt(GridData.CurrentRow.Index)
+            m_bDataChanged = True
         End If
     End Sub
 
@@ -317,6 +318,7 @@ Public Class dlgCustoms
             objWriter.Close()
 
         Catch x
+            MessageBox.Show(x.Message, "LorraRia - File Writing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
