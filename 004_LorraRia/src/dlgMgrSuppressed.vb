@@ -53,7 +53,7 @@ Public Class dlgMgrSuppressed
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         ' Order matters: the icon for a live element sits one index below its suppressed icon
