@@ -98,15 +98,15 @@ Public Class dlgParametricalPosition
 
         If (Me.txtParPosX.Text.Trim <> "") Then
 
-            ' An invalid expression disables Apply and OK. A valid one enables both again,
-            ' whatever another field was last found to be.
+            ' An invalid expression disables Apply and OK. A valid one enables both again only
+            ' when no other parameter field shows an error.
             If (verifyShapeExpressionPosition(m_objShape, Me.txtParPosX.Text) = False) Then
                 Me.ErrorProvider.SetError(Me.txtParPosX, "Expression not Valid !")
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -122,8 +122,8 @@ Public Class dlgParametricalPosition
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -139,8 +139,8 @@ Public Class dlgParametricalPosition
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -160,8 +160,8 @@ Public Class dlgParametricalPosition
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -177,8 +177,8 @@ Public Class dlgParametricalPosition
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -194,8 +194,8 @@ Public Class dlgParametricalPosition
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -211,8 +211,8 @@ Public Class dlgParametricalPosition
                 Me.btnApply.Enabled = False
                 Me.btnOk.Enabled = False
             Else
-                Me.btnApply.Enabled = True
-                Me.btnOk.Enabled = True
+                Me.btnApply.Enabled = NoParameterErrors()
+                Me.btnOk.Enabled = NoParameterErrors()
             End If
         End If
     End Sub
@@ -263,6 +263,13 @@ Public Class dlgParametricalPosition
 
 #Region " Private Methods "
 
+    Private Function NoParameterErrors() As Boolean
+        For Each ctl As Control In New Control() {Me.txtParPosX, Me.txtParPosY, Me.txtParPosZ, Me.txtParRotX, Me.txtParRotY, Me.txtParRotZ, Me.txtParRotAngle}
+            If (Me.ErrorProvider.GetError(ctl) <> "") Then Return False
+        Next
+        Return True
+    End Function
+
 #Region " Sets "
 
     Private Sub SetPosition()
@@ -271,7 +278,7 @@ Public Class dlgParametricalPosition
         ' rotation write to one object.
         Dim objCompPosAnc As Object = m_objShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)
 
-        If (Me.txtParPosX.Text <> "") Then
+        If (Me.txtParPosX.Text.Trim <> "") Then
 
             ' The lock is dropped before writing. The lock each axis ends with is set from its
             ' checkbox only after all three axes are written.
@@ -292,7 +299,7 @@ Public Class dlgParametricalPosition
 
         End If
 
-        If (Me.txtParPosY.Text <> "") Then
+        If (Me.txtParPosY.Text.Trim <> "") Then
 
             objCompPosAnc.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Lock = False
             objCompPosAnc.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Expression = ""
@@ -305,7 +312,7 @@ Public Class dlgParametricalPosition
 
         End If
 
-        If (Me.txtParPosZ.Text <> "") Then
+        If (Me.txtParPosZ.Text.Trim <> "") Then
             objCompPosAnc.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Lock = False
             objCompPosAnc.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Expression = ""
             objCompPosAnc.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Expression = Me.txtParPosZ.Text
@@ -337,7 +344,7 @@ Public Class dlgParametricalPosition
 
         Dim objCompPosAnc As Object = m_objShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)
 
-        If (Me.txtParRotX.Text <> "") Then
+        If (Me.txtParRotX.Text.Trim <> "") Then
 
             objCompPosAnc.Variable(CType(4, EyePositionAndAnchorComponentVariables)).Lock = False
             objCompPosAnc.Variable(CType(4, EyePositionAndAnchorComponentVariables)).Expression = ""
@@ -350,7 +357,7 @@ Public Class dlgParametricalPosition
 
         End If
 
-        If (Me.txtParRotY.Text <> "") Then
+        If (Me.txtParRotY.Text.Trim <> "") Then
 
             objCompPosAnc.Variable(CType(5, EyePositionAndAnchorComponentVariables)).Lock = False
             objCompPosAnc.Variable(CType(5, EyePositionAndAnchorComponentVariables)).Expression = ""
@@ -363,7 +370,7 @@ Public Class dlgParametricalPosition
 
         End If
 
-        If (Me.txtParRotZ.Text <> "") Then
+        If (Me.txtParRotZ.Text.Trim <> "") Then
 
             objCompPosAnc.Variable(CType(6, EyePositionAndAnchorComponentVariables)).Lock = False
             objCompPosAnc.Variable(CType(6, EyePositionAndAnchorComponentVariables)).Expression = ""
@@ -376,7 +383,7 @@ Public Class dlgParametricalPosition
 
         End If
 
-        If (Me.txtParRotAngle.Text <> "") Then
+        If (Me.txtParRotAngle.Text.Trim <> "") Then
 
             objCompPosAnc.Variable(CType(7, EyePositionAndAnchorComponentVariables)).Lock = False
             objCompPosAnc.Variable(CType(7, EyePositionAndAnchorComponentVariables)).Expression = ""
