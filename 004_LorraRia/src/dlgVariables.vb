@@ -25,12 +25,12 @@ Public Class dlgVariables
         Me.Height = Val(GetSetting("IronPROXT-IPROSetVariables", "Dialog", "Height", Me.Height))
 
         ' An off-screen saved position is pulled back onto the primary screen. A Left or Top past
-        ' the screen edge moves to half the screen size. A Top above the screen is placed one
-        ' window height below its top edge.
+        ' the screen edge moves to half the screen size. A Top above the screen is placed at
+        ' its top edge.
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         Call InitGrid()
 
