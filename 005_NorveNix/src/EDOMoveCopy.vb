@@ -106,7 +106,7 @@ Public Class EDOMoveCopy
                     pvbHandled = True
                 End If
             Catch ex As Exception
-
+                MsgBox("The holes of the part could not be rebuilt after the move: " & ex.Message, MsgBoxStyle.Exclamation, "EDOMoveCopy")
             End Try
         Else
             pvbHandled = True
