@@ -103,7 +103,11 @@ Public Class EDOUpdateByExcel
                                         ' Starting a file path opens it in the program associated
                                         ' with its extension. Each file that fails shows its own
                                         ' message, and the loop goes on to the next one.
-                                        Process.Start(strFileName)
+                                        If IsSpreadsheetFile(strFileName) Then
+                                            Process.Start(strFileName)
+                                        Else
+                                            MessageBox.Show("Not a spreadsheet file:" + vbCrLf + strFileName, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        End If
                                     Catch ex As Exception
                                         MessageBox.Show("Error starting MSExcel:" + vbCrLf + ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End Try
@@ -197,6 +201,10 @@ Public Class EDOUpdateByExcel
             End If
         Next
         Return ExcelFiles
+    End Function
+    Private Shared Function IsSpreadsheetFile(ByVal strFileName As String) As Boolean
+        Dim ext As String = Path.GetExtension(strFileName).ToLowerInvariant()
+        Return ext = ".xls" OrElse ext = ".xlsx" OrElse ext = ".xlsm" OrElse ext = ".xlsb" OrElse ext = ".csv"
     End Function
     Public Sub OnPostUISizeboxEdit(ByVal piElement As ICApiIronCAD.IZElement, ByRef pvbOverride As Boolean) Implements ICApiIronCAD.IZEDOInteractionCallback.OnPostUISizeboxEdit
     End Sub
