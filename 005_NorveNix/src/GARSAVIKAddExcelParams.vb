@@ -179,7 +179,7 @@ Exit_Sub:
         strName = strName.Trim()
 
         ' Mustn't start with a number
-        If Val(strName) > 0 Then
+        If Val(strName) > 0 OrElse strName.StartsWith("0", StringComparison.Ordinal) Then
             Return False
         End If
 
