@@ -439,7 +439,7 @@ Public Class IPROUpdateMelneToElement
             Dim strFilePath As String = strFolderData & strFileData
             ' A missing file returns False with an empty grid, and the unit stays mm.
             If My.Computer.FileSystem.FileExists(strFilePath) Then
-                Dim oRead As IO.StreamReader
+                Dim oRead As IO.StreamReader = Nothing
                 Try
                     Dim strRow As String
                     ' Encoding.Default is the system ANSI code page, so the data files must be
@@ -506,9 +506,12 @@ Public Class IPROUpdateMelneToElement
 
                     Loop Until strRow Is Nothing
 
-                    oRead.Close()
                 Catch ex As Exception
                     bRet = False
+                Finally
+                    If Not oRead Is Nothing Then
+                        oRead.Close()
+                    End If
                 End Try
             End If
 
