@@ -723,10 +723,10 @@ Module ParamUtils
                             ' Nested assemblies recurse with bTraverseTreeShape passed
                             ' through, and their counts are added to this level's total.
                             numParams += GetParamsInAssembly(pAssemblyTreeShape, cArrayParam, bTraverseTreeShape)
+                        Else
+                            'Call to the part function
+                            numParams += GetParamsInPart(pAssemblyTreeShape, cArrayParam, bTraverseTreeShape)
                         End If
-
-                        'Call to the part function
-                        numParams += GetParamsInPart(pAssemblyTreeShape, cArrayParam, bTraverseTreeShape)
                     End If
 
                 Next
