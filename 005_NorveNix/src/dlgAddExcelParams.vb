@@ -64,7 +64,7 @@ Public Class dlgAddExcelParams
         ' screen becomes 540.
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
 
         'cursor
@@ -127,7 +127,7 @@ Public Class dlgAddExcelParams
         Try
 
             'carica file excel
-            Dim file = New FileStream(m_strExcelFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using file = New FileStream(m_strExcelFileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             Dim book = Workbook.Load(file)
 
             'cursore
@@ -141,6 +141,7 @@ Public Class dlgAddExcelParams
 
             'chiudo stream file
             file.Close()
+            End Using
 
             'ok
             LoadExcelFile = True
@@ -246,6 +247,7 @@ Public Class dlgAddExcelParams
                 If strValueKey <> "" Then
                     'add parameter to element
                     Dim bResult As Boolean = m_cIPROAddExcelParams.CreateParameterOnElement(m_strExcelFileName, strWorksheetName, strValueKey.Trim, strValueValue, strValueUnitType)
+                    If Not bResult Then Exit Function
 
                 End If
 
@@ -256,6 +258,7 @@ Public Class dlgAddExcelParams
 
         Catch ex As Exception
             'error
+            MessageBox.Show(ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
