@@ -305,7 +305,7 @@ Public Class dlgExport2D
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         'scorrimento dei campi 
@@ -673,8 +673,8 @@ Public Class dlgExport2D
             ToggleExportOnlyJoined.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportOnlyJoined", 0)
             ComboFixed.SelectedIndex = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinMode", 0))
             UpDownFixed.Value = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", 1))
-            ToggleExportBasedOnVScale.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "BasedOnVScale", 0)
-            txtScale.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "Scale", 1))
+            ToggleExportBasedOnVScale.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", 0)
+            txtScale.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", 1))
         Catch ex As Exception
         End Try
         ' This is reset outside the Try, so the handlers save again even if loading failed
@@ -740,14 +740,14 @@ Public Class dlgExport2D
             If Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType0", 1)) <> 0 Then
                 cExpTmp.CurveType = 1 'fast
             End If
-            If Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", 1)) <> 0 Then
+            If Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", 0)) <> 0 Then
                 cExpTmp.CurveType = 2 'precise
             End If
-            If Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", 1)) <> 0 Then
+            If Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", 0)) <> 0 Then
                 cExpTmp.CurveType = -1  'as sheet
             End If
-            cExpTmp.ScaleBasedOnViewScale = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "BasedOnVScale", 0)
-            cExpTmp.Scale = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "Scale", 1))
+            cExpTmp.ScaleBasedOnViewScale = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", 0)
+            cExpTmp.Scale = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", 1))
         Catch ex As Exception
         End Try
 
@@ -875,6 +875,7 @@ Public Class dlgExport2D
 
             Catch ex As Exception
                 MessageBox.Show("Error: Opening " & strICDFile & vbCrLf & ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If cIDoc IsNot Nothing Then GoTo ReleaseDoc
                 Exit Sub
             End Try
 
@@ -895,7 +896,7 @@ Public Class dlgExport2D
             'processo tutte le shape richieste
             For k As Integer = 0 To m_cGrid.Rows.Count - 1
                 If m_bStopRequest Then
-                    Exit Sub
+                    GoTo ReleaseDoc
                 End If
                 ' Applies grid row k to the part. The BOM part number read after the update names
                 ' every file written for this row.
@@ -911,7 +912,7 @@ Public Class dlgExport2D
                 ' The Cancel button only sets a flag. That flag is read here and after each sheet,
                 ' once DoEvents has let the click run.
                 If m_bProcessInterrupted Then
-                    Exit Sub
+                    GoTo ReleaseDoc
                 End If
                 If (tsProgressBar.Value < tsProgressBar.Maximum) Then
                     tsProgressBar.Value += 1
@@ -935,7 +936,7 @@ Public Class dlgExport2D
                     cIZTDSheets.Get(i - 1, cIZTDSheet)
                     Application.DoEvents()
                     If m_bProcessInterrupted Then
-                        Exit Sub
+                        GoTo ReleaseDoc
                     End If
 
                     strSheetIndexName = ""
@@ -1087,6 +1088,10 @@ Public Class dlgExport2D
                         If expStng.JoinSheets Then
                             Dim dirInfo As DirectoryInfo = New DirectoryInfo(expStng.TEMPFolder)
                             Dim files As FileInfo() = dirInfo.GetFiles("*.*")
+                            Dim strOutDir As String = expStng.FolderName
+                            If expStng.ExportInTheSameFolder OrElse strOutDir = "" Then
+                                strOutDir = Path.GetDirectoryName(strICDFile)
+                            End If
                             ' Joining needs at least two files. The temporary folder is deleted
                             ' either way, so the next row starts with an empty folder.
                             If files.Length > 1 Then
@@ -1094,11 +1099,13 @@ Public Class dlgExport2D
                                 Try
                                     Dim resultFile As String = joinSheetFiles(expStng.FileExtension, expStng.TEMPFolder, strBName, expStng.JoinMode, expStng.JoinRowCol)
                                     If resultFile <> "" Then
-                                        File.Copy(resultFile & "." & expStng.FileExtension, strSource & "\" & strBName & "(" & expStng.TypeName & ")." & expStng.FileExtension, True)
+                                        File.Copy(resultFile & "." & expStng.FileExtension, strOutDir & "\" & strBName & "(" & expStng.TypeName & ")." & expStng.FileExtension, True)
                                     End If
                                 Catch ex As Exception
                                     MessageBox.Show(ex.Message)
                                 End Try
+                            ElseIf files.Length = 1 AndAlso expStng.ExportOnlyJoinedFile Then
+                                File.Move(files(0).FullName, strOutDir & "\" & files(0).Name)
                             End If
                             dirInfo.Delete(True)
                         End If
@@ -1106,7 +1113,11 @@ Public Class dlgExport2D
                 Next
             Next
 
+ReleaseDoc:
             'rilascio
+            If Directory.Exists(Path.GetTempPath & "IPROExport2D") Then
+                Directory.Delete(Path.GetTempPath & "IPROExport2D", True)
+            End If
             cIZBaseApp = cIResp
 
             ' The application is switched to silent mode and the modified flag is cleared before
@@ -1312,6 +1323,7 @@ Public Class dlgExport2D
             Catch ex As Exception
                 Dim strError As String
                 strError = "Error elaborating DXF format of :" & strFilenameTEMP & vbCrLf & ex.Message
+                MessageBox.Show(strError, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 strNewFileName = ""
             End Try
 
@@ -1420,6 +1432,7 @@ Public Class dlgExport2D
             Catch ex As Exception
                 Dim strError As String
                 strError = "Error elaborating DWG format of :" & strFilenameTEMP & vbCrLf & ex.Message
+                MessageBox.Show(strError, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 strNewFileName = ""
             End Try
 
