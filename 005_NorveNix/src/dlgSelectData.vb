@@ -299,6 +299,7 @@ Public Class dlgSelectData
             tempWidth = g.MeasureString(item, cboFont).Width + 15
             If tempWidth > maxW Then maxW = tempWidth
         Next
+        g.Dispose()
         ComboCode.DropDownWidth = maxW
     End Sub
 
@@ -609,10 +610,10 @@ Public Class dlgSelectData
                 Dim cAssy As interop.ICApiIronCAD.IZAssembly
                 cAssy = m_cIZElement
                 cAssy.IncludedInBOM = ToggleBOM.Checked
-                ' In modes 0 and 1 the element's part number is read back into txtPN rather than
-                ' written; in modes 2 and 3 txtPN is written. For the description, modes 0 and 3
+                ' In modes 0 and 2 the element's part number is read back into txtPN rather than
+                ' written; in modes 1 and 3 txtPN is written. For the description, modes 0 and 3
                 ' read back and modes 1 and 2 write.
-                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 1 Then
+                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 2 Then
                     txtPN.Text = cAssy.BOMPartNumber
                 Else
                     cAssy.BOMPartNumber = txtPN.Text
@@ -627,7 +628,7 @@ Public Class dlgSelectData
                 Dim cPart As interop.ICApiIronCAD.IZPart
                 cPart = m_cIZElement
                 cPart.IncludedInBOM = ToggleBOM.Checked
-                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 1 Then
+                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 2 Then
                     txtPN.Text = cPart.BOMPartNumber
                 Else
                     cPart.BOMPartNumber = txtPN.Text
@@ -687,8 +688,8 @@ Public Class dlgSelectData
     End Sub
 
     ''' <summary>
-    ''' Pushes BOM and custom values to the children of cIZParent and recurses into child assemblies
-    ''' inside the loop. Parameters are used only in ComboPNMode 0.
+    ''' Pushes BOM and custom values to the children of cIZParent and recurses into every child
+    ''' assembly. Parameters are used only in ComboPNMode 0.
     ''' </summary>
     Private Sub EvaluatePROActiveAssembly(ByVal cIZParent As interop.ICApiIronCAD.IZElement)
         Dim cIZChild As interop.ICApiIronCAD.IZElement
@@ -696,6 +697,9 @@ Public Class dlgSelectData
         cIZChild = cIZParent.GetFirstChild()
         If ComboPNMode.SelectedIndex = 0 Then bUseParameters = True
         UpdateBOMAndCustomsUsingParameters(m_objShape.page, cIZChild, bUseParameters, ComboPartName.SelectedIndex)
+        If Not cIZChild Is Nothing AndAlso cIZChild.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then
+            EvaluatePROActiveAssembly(cIZChild)
+        End If
         While Not cIZChild Is Nothing
             cIZChild = cIZParent.GetNextChild()
             If Not cIZChild Is Nothing Then
@@ -1045,7 +1049,7 @@ Public Class dlgSelectData
                                 ' Example: "<10;50>" with a value of 60 shows 10.
                                 GridParams.Rows(iIndP).Cells(1).Value = strValueParam
                                 If Not bUseParamvalue Then
-                                    If Val(strValueParam) < Val(strStrs(0).Replace(",", ".")) Or Val(strValueParam) > Val(strStrs(1).Replace(",", ".")) Then
+                                    If Val(strValueParam) < Val(strStrs(0).Replace(",", ".")) Or Val(strValueParam) > Val(strStrs(strStrs.Length - 1).Replace(",", ".")) Then
                                         GridParams.Rows(iIndP).Cells(1).Value = strStrs(0).Replace(",", ".")
                                     End If
                                 End If
@@ -1187,7 +1191,7 @@ Public Class dlgSelectData
                     cPartProperty.SetMaterialName(strMaterial, False)
                     On Error GoTo 0
                 End If
-                cPartProperty.MassDensity = dblDensity * 1000
+                cPartProperty.MassDensity = dblDensity
             End If
 
             If cIZelem.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then
