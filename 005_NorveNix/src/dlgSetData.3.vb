@@ -113,7 +113,7 @@ Partial Public Class dlgSetData
         If My.Computer.FileSystem.FileExists(strPathFile) Then
             Try
                 'Check if there is dat of materials for that technology
-                Dim cSR As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                Using cSR As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
                 Do
                     strLine = cSR.ReadLine
                     If Not strLine Is Nothing Then
@@ -147,6 +147,7 @@ Partial Public Class dlgSetData
                 Loop Until strLine Is Nothing
                 'Closing file of materials
                 cSR.Close()
+                End Using
             Catch ex As Exception
                 ' On a read error, the materials added before the failing line stay under the
                 ' node.
@@ -170,7 +171,6 @@ Partial Public Class dlgSetData
                 Dim cUltraTreeNodeTemp As UltraTreeNode
                 cUltraTreeNodeTemp = cUltraTreeNode
                 Do
-                    cUltraTreeNodeTemp = cUltraTreeNodeTemp.NextVisibleNode
                     If Not cUltraTreeNodeTemp Is Nothing Then
                         Dim cUltraTreeNodeResult As UltraTreeNode
                         cUltraTreeNodeResult = SearchMaterialeInNodes(cUltraTreeNodeTemp, strMaterialName)
@@ -184,6 +184,7 @@ Partial Public Class dlgSetData
                             Exit Do
                         End If
                     End If
+                    cUltraTreeNodeTemp = cUltraTreeNodeTemp.NextVisibleNode
                 Loop Until cUltraTreeNodeTemp Is Nothing
             End If
         Catch ex As Exception
@@ -441,7 +442,7 @@ Partial Public Class dlgSetData
 
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -487,7 +488,7 @@ Partial Public Class dlgSetData
                 End Try
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -565,8 +566,8 @@ Partial Public Class dlgSetData
 
         If strCSVFile <> "" Then
 
+            Dim cSW As System.IO.StreamWriter = Nothing
             Try
-                Dim cSW As System.IO.StreamWriter = Nothing
                 'set encoding to default the standard ANSI code page.
                 cSW = New StreamWriter(strCSVFile, False, System.Text.Encoding.Default)
 
@@ -610,6 +611,10 @@ Partial Public Class dlgSetData
                 ' Any write error returns False without a message. Unlike the other exports, the
                 ' CSV file is not opened afterwards.
                 ExportToCSV = False
+                Try
+                    If cSW IsNot Nothing Then cSW.Close()
+                Catch
+                End Try
             End Try
 
         End If
