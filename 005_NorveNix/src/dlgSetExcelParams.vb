@@ -49,8 +49,8 @@ Public Class dlgSetExcelParams
         End If
 
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            ' The top edge is pushed to Y plus the form height, not just to Y.
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            ' The top edge is pushed to Y.
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         txtSearchFolders.Text = GetExcelSearchFolders()
