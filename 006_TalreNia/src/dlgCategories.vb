@@ -25,7 +25,7 @@ Public Class dlgCategories
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         With GridData
             .Columns.Clear()
@@ -68,7 +68,7 @@ Public Class dlgCategories
             ' The position is saved even when the user cancels. Yes saves and closes, No closes
             ' without saving, and Cancel keeps the dialog open.
             Select Case MsgBox(My.Resources.SN_WOULDYOUSAVECHANGES, CType(MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, MsgBoxStyle))
-                Case CType(MsgBoxResult.Yes, MsgBoxResult) : saveGrid()
+                Case CType(MsgBoxResult.Yes, MsgBoxResult) : saveGrid() : e.Cancel = m_bDataChanged
                 Case CType(MsgBoxResult.Cancel, MsgBoxResult) : e.Cancel = True
                 Case Else 'Do nothing.
             End Select
@@ -78,8 +78,8 @@ Public Class dlgCategories
 
     Private Sub tsBtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsBtnSave.Click
 
+        ' saveGrid clears the changed flag only when the file was written.
         saveGrid()
-        m_bDataChanged = False
 
     End Sub
 
@@ -290,9 +290,10 @@ Public Class dlgCategories
             Next
             objWrite.Flush()
             objWrite.Close()
+            m_bDataChanged = False
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.ToString, "GARSAVIKActiveManager - File Writing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
