@@ -93,6 +93,7 @@ Public Class dlgReserveNumbers
 
         ' Requires a project and a series to be selected. The quantity is at most 10000, the
         ' designer's Maximum.
+        If numProgetto Is Nothing OrElse numTitolo Is Nothing Then Exit Sub
         ReserveFileNumbering(numProgetto.Name, numTitolo.Name, numProgetto.Number, Me.NumQuantity.Value)
 
         Me.DialogResult = DialogResult.OK
