@@ -95,8 +95,8 @@ Public Class dlgSetPartNumber
         End If
 
         Dim myException As Exception
-        ' Errors from the setup or the repopulation are discarded. The combos may then stay empty
-        ' or keep the old lists.
+        ' Errors from the setup or the repopulation are shown to the user. The combos may then stay
+        ' empty or keep the old lists.
         Try
             'call method of configuration
             SetNumberingInformations()
@@ -123,6 +123,7 @@ Public Class dlgSetPartNumber
             End If
 
         Catch myException
+            MsgBox(myException.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -284,6 +285,7 @@ Public Class dlgSetPartNumber
             End If
 
         End If
+        dlg.Dispose()
 
     End Sub
 
@@ -324,6 +326,7 @@ Public Class dlgSetPartNumber
             End If
 
         End If
+        dlg.Dispose()
 
     End Sub
 
