@@ -2,7 +2,7 @@ Module DataUtils
 	Public Function populateGridComboWithCustomNames(ByVal cCombo As ComboBox) As Boolean
 		Dim strLine As String
 		Dim fields() As String
-		Dim fileReader As System.IO.StreamReader
+		Dim fileReader As System.IO.StreamReader = Nothing
 		Dim strFileName As String
 		Dim bError As Boolean
 			
@@ -34,13 +34,17 @@ Module DataUtils
 			Catch ex As Exception
 				' Items read before a failure stay in the list.
 				MessageBox.Show(ex.ToString, "IPROExport  - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+				bError = True
+			Finally
+				If fileReader IsNot Nothing Then fileReader.Close()
 			End Try
 		End If
+		Return Not bError
 	End Function
 	
 	Public Sub populateComboItems(ByVal strTitle As String, ByVal cCombo As ComboBox)
 		Dim strLine As String
-		Dim fileReader As System.IO.StreamReader
+		Dim fileReader As System.IO.StreamReader = Nothing
 		Dim strFileName As String
 			
 		' The file name comes from strTitle, so each title needs its own .dat in the Customs
@@ -65,6 +69,8 @@ Module DataUtils
 				fileReader.Close()
 				' Catch handler required if any statements above might generate an error
 			Catch ex As Exception
+			Finally
+				If fileReader IsNot Nothing Then fileReader.Close()
 			End Try
 		End If
 	End Sub
