@@ -98,10 +98,12 @@ Public Class IPROExport
             Dim dlgExplorer As New dlgExplorer
             dlgExplorer.IronCADApp = m_cIZBaseApp
             dlgExplorer.ShowDialog(oFormWrapper)
+            dlgExplorer.Dispose()
         Else
             Dim dlgExplorer As New dlgExplorer
             dlgExplorer.OpenForSelection = True
             dlgExplorer.ShowDialog()
+            dlgExplorer.Dispose()
         End If
 
     End Sub
@@ -181,6 +183,7 @@ Public Class IPROExport
                         Dim dlg As New dlgExport3D
                         dlg.ICBaseApp = m_cIZBaseApp
                         dlg.ShowDialog()
+                        dlg.Dispose()
                     End If
                 End If
             End If
@@ -207,6 +210,7 @@ Public Class IPROExport
                 Dim dlg As New dlgExport3D
                 dlg.ICBaseApp = m_cIZBaseApp
                 dlg.ShowDialog()
+                dlg.Dispose()
 
             End If
 
@@ -215,6 +219,7 @@ Public Class IPROExport
             Dim dlg As New dlgExport3D
             dlg.ICBaseApp = m_cIZBaseApp
             dlg.ShowDialog()
+            dlg.Dispose()
 
 
         End If
