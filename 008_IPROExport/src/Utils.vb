@@ -32,10 +32,14 @@ Module Utils
 
         If (Not regApplDir Is Nothing) Then
             regSubApplDir = regApplDir.OpenSubKey("Prirevo")  'HKEY_CURRENT_USER\Software
+            regApplDir.Close()
             If (Not regSubApplDir Is Nothing) Then
+                Dim regPrirevoDir As RegistryKey = regSubApplDir
                 regSubApplDir = regSubApplDir.OpenSubKey("IronPROXT") 'HKEY_CURRENT_USER\Software\Prirevo
+                regPrirevoDir.Close()
                 If (Not regSubApplDir Is Nothing) Then
                     strAppFolder = regSubApplDir.GetValue("ApplDir")
+                    regSubApplDir.Close()
                 End If
             End If
         End If
