@@ -22,11 +22,12 @@ Partial Class dlgExplorer
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgExplorer))
         Dim Override1 As Infragistics.Win.UltraWinTree.Override = New Infragistics.Win.UltraWinTree.Override()
         Me.SplitContainer = New System.Windows.Forms.SplitContainer()
         Me.TreeFolders = New Infragistics.Win.UltraWinTree.UltraTree()
-        Me.ImageListTree = New System.Windows.Forms.ImageList()
+        Me.ImageListTree = New System.Windows.Forms.ImageList(Me.components)
         Me.ToolStripFolders = New System.Windows.Forms.ToolStrip()
         Me.tBtnAddToFavourites = New System.Windows.Forms.ToolStripButton()
         Me.tBtnRemoveFavourite = New System.Windows.Forms.ToolStripButton()
@@ -42,7 +43,7 @@ Partial Class dlgExplorer
         Me.ToolStripButton1 = New System.Windows.Forms.ToolStripSeparator()
         Me.PicPreview = New System.Windows.Forms.PictureBox()
         Me.lvwFiles = New Infragistics.Win.UltraWinListView.UltraListView()
-        Me.ImageListListView = New System.Windows.Forms.ImageList()
+        Me.ImageListListView = New System.Windows.Forms.ImageList(Me.components)
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
         Me.BtnAddFilesToList = New System.Windows.Forms.ToolStripButton()
         Me.BtnRemove = New System.Windows.Forms.ToolStripButton()
