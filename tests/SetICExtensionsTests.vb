@@ -14,7 +14,7 @@ Public Class SetICExtensionsTests
         For Each ext In {".ics", ".icd", ".icc"}
             Dim className As String = Registry.ClassesRoot.OpenSubKey(ext).GetValue("")
             Dim command = Registry.ClassesRoot.OpenSubKey(className & "\Shell\Open\Command").GetValue("")
-            Assert.Equal("/opt/viewer ""%1""", command)
+            Assert.Equal("""/opt/viewer"" ""%1""", command)
         Next
     End Sub
 

@@ -63,7 +63,7 @@ Module IPROSetICExt
 
                 Dim strClassName As String = SetRegisterExtension(lstExt)
 
-                If (Not SetAssociationToApplication(strClassName, strApplication)) Then
+                If (strClassName = "" OrElse Not SetAssociationToApplication(strClassName, strApplication)) Then
 
                     MessageBox.Show("Failed association to " & strApplication, "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
@@ -100,21 +100,23 @@ Module IPROSetICExt
                 Dim cmd As RegistryKey = Registry.ClassesRoot.CreateSubKey(strClassName & "\Shell\Open\Command", RegistryKeyPermissionCheck.ReadWriteSubTree)
                 ' %1 becomes the opened file's path, quoted so paths with spaces stay one
                 ' argument.
-                cmd.SetValue("", strProgram & " ""%1""")
+                cmd.SetValue("", """" & strProgram & """ ""%1""")
+                cmd.Close()
                 bReturnValue = True
             Else
                 Dim SubKey As RegistryKey = mykey.OpenSubKey("Shell\Open\Command", True)
                 If Not SubKey Is Nothing Then
-                    SubKey.SetValue("", strProgram & " ""%1""")
+                    SubKey.SetValue("", """" & strProgram & """ ""%1""")
                     SubKey.Close()
                     bReturnValue = True
                 Else
                     SubKey = mykey.CreateSubKey("Shell\Open\Command", RegistryKeyPermissionCheck.ReadWriteSubTree)
-                    SubKey.SetValue("", strProgram & " ""%1""")
+                    SubKey.SetValue("", """" & strProgram & """ ""%1""")
                     SubKey.Close()
                     bReturnValue = True
                 End If
             End If
+            mykey.Close()
 
             ' SHCNE_ASSOCCHANGED tells the shell that associations changed, so Explorer refreshes
             ' icons and open verbs.
