@@ -178,7 +178,7 @@ Public Class Placement
             ' and returns before the ring dialog.
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
             m_cVecPosition.Y = pDragDropHook.HitElement.PointY
-            m_cVecPosition.Z = pDragDropHook.HitElement.PickPointZ
+            m_cVecPosition.Z = pDragDropHook.HitElement.PointZ
             If (pDragDropHook.HitElement.GeometryType = eyeGeometryTypes_Circle) Or (pDragDropHook.HitElement.GeometryType = eyeGeometryTypes_Arc) Or (pDragDropHook.HitElement.GeometryType = eyeGeometryTypes_CircularEdge) Then
                 setPositionOnEdge(pDragDropHook, dummy)
             Else
@@ -335,13 +335,13 @@ Public Class Placement
         directionOfPartInModel.SetPosition(dirX, dirY, dirZ)
         directionOfPartInModel.Normalize()
 
-        ' Only face hits and arc or circular-edge geometry get past here. Anything else returns
-        ' with no field changed by this method.
+        ' Only face hits and circle, arc or circular-edge geometry get past here. Anything else
+        ' returns with no field changed by this method.
         If hook.HitElementType = eyeHitElementTypes_Face Then
             dirX = HitElement.DirectionX
             dirY = HitElement.DirectionY
             dirZ = HitElement.DirectionZ
-        ElseIf (hook.HitElement.GeometryType = eyeGeometryTypes_Arc) Or (hook.HitElement.GeometryType = eyeGeometryTypes_CircularEdge) Then
+        ElseIf (hook.HitElement.GeometryType = eyeGeometryTypes_Circle) Or (hook.HitElement.GeometryType = eyeGeometryTypes_Arc) Or (hook.HitElement.GeometryType = eyeGeometryTypes_CircularEdge) Then
             dirX = HitElement.NormalX
             dirY = HitElement.NormalY
             dirZ = HitElement.NormalZ
