@@ -185,7 +185,7 @@ Partial Class dlgIxtavan
         resources.ApplyResources(Me.dropBtnSeegerHole, "dropBtnSeegerHole")
         Appearance2.BackColor = System.Drawing.Color.Transparent
         Appearance2.BackColor2 = System.Drawing.Color.Transparent
-        Appearance2.Image = "s1.ico"
+        Appearance2.Image = My.Resources.seeger02
         resources.ApplyResources(Appearance2, "Appearance2")
         Me.dropBtnSeegerHole.Appearance = Appearance2
         Me.dropBtnSeegerHole.ButtonStyle = CType(9, Infragistics.Win.UIElementButtonStyle)
