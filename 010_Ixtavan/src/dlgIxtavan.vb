@@ -124,7 +124,7 @@ Public Class dlgIxtavan
         Me.Left = My.Computer.Screen.Bounds.X
       End If
       If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-        Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        Me.Top = My.Computer.Screen.Bounds.Y
       End If
 
       ' caption the components as shaft/hole
@@ -825,7 +825,7 @@ Public Class dlgIxtavan
       ' With an edge diameter, the host decides the tab. Under SolidEdge the shaft tab is forced,
       ' otherwise the hole tab. A remembered type of the other kind is kept only in its button
       ' Tag, and the default type 1 or 2 becomes active.
-      If m_cPlacement.EdgeDiameter > 0 Then
+      If Not m_cPlacement Is Nothing AndAlso m_cPlacement.EdgeDiameter > 0 Then
         If m_bIsOnSolidEdge Then
           If lngSeg = 1 Or lngSeg = 3 Or lngSeg = 5 Then
             TabTypes.SelectedTab = TabTypes.Tabs(0)
