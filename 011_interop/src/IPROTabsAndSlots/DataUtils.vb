@@ -14,7 +14,15 @@ Module DataUtils
         'CLEAR ULTRALISTVIEW
         If cUltraLV.Items.Count > 0 Then
             Try
+                Dim cOldImages As New System.Collections.Generic.List(Of System.Drawing.Image)
+                For Each cOldItem As Infragistics.Win.UltraWinListView.UltraListViewItem In cUltraLV.Items
+                    Dim cOldImage As System.Drawing.Image = TryCast(cOldItem.Appearance.Image, System.Drawing.Image)
+                    If cOldImage IsNot Nothing Then cOldImages.Add(cOldImage)
+                Next
                 cUltraLV.Items.Clear()
+                For Each cOldImage As System.Drawing.Image In cOldImages
+                    cOldImage.Dispose()
+                Next
             Catch ex As Exception
                 'do nothing
             End Try
@@ -35,11 +43,11 @@ Module DataUtils
                     Dim cFiles() As System.IO.FileInfo = cDirInfo.GetFiles("*.ics")
 
                     For i = 0 To cFiles.Length - 1
-                        Dim sTabName As String = cFiles(i).Name.Replace(".ics", "")
+                        Dim sTabName As String = System.IO.Path.GetFileNameWithoutExtension(cFiles(i).Name)
                         Dim sPreviewFile As String = cFiles(i).FullName
                         ' The preview is looked for beside the part with the same base name, e.g.
                         ' Tab1.ics and Tab1.jpg.
-                        sPreviewFile = sPreviewFile.Replace(".ics", ".jpg")
+                        sPreviewFile = System.IO.Path.ChangeExtension(sPreviewFile, ".jpg")
 
                         Dim cUltraListViewItem As Infragistics.Win.UltraWinListView.UltraListViewItem = New Infragistics.Win.UltraWinListView.UltraListViewItem
                         cUltraListViewItem.Value = sTabName
