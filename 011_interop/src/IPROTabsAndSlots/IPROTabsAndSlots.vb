@@ -467,8 +467,12 @@ Public Class IPROTabsAndSlots
                             ' Show with an owner is modeless: this method returns at once and the
                             ' dialog keeps calling back into this instance.
                             dlgTabsNSlots.Show(cWnd)
+                        Else
+                            UnSuppressFeatures()
+                            MessageBox.Show(My.Resources.Resources.SN_NOVALIDEDGE, "IPROTabsAndSlots", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         End If
                     Else
+                        UnSuppressFeatures()
                         MessageBox.Show(My.Resources.Resources.SN_BADSELECTION, "IPROTabsAndSlots", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
                 Catch ex As Exception
