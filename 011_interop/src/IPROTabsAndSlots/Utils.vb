@@ -82,7 +82,7 @@ Module Utils
 			sPath = cRegKey.GetValue("PrefsDir") 'THIS MIGHT HAVE %APPDATA%
 
 			'CHECK IF HAS %APPDATA%
-			If sPath.Contains("%APPDATA%") Then
+			If sPath IsNot Nothing AndAlso sPath.Contains("%APPDATA%") Then
 				' Only the literal upper-case %APPDATA% token is expanded, to the roaming
 				' application data folder. Other variables stay as written.
 				Dim sSpecialPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
