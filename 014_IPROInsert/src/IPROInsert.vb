@@ -424,6 +424,7 @@ Public Class IPROInsert
         End If
         '
         'Verify if is linked external file
+        m_bIsLinked = False
         Try
             ' A non-empty linked file name replaces m_strFileName. Any error here is ignored and
             ' the library path stays as it was.
@@ -547,12 +548,13 @@ Public Class IPROInsert
             'Get index of attach selected in Master part
             GetAttachmentInfo(objPart, iMasterElementId, m_iIdxOverDropAttachPoint, _
                               m_iIdxSlaveAttachPoint)
+            m_cIZElementOverDrop = Nothing
             'Get IZElement of Master Part
             If iMasterElementId > 0 Then
                 Try
                     Dim zIZScene As IZSceneDoc = CType(m_cIZBase.ActiveDoc, IZSceneDoc)
                     Dim zIZSceneUtil As IZSceneDocUtility = CType(zIZScene, IZSceneDocUtility)
-                    ' On failure, m_cIZElementOverDrop keeps its previous value.
+                    ' On failure, m_cIZElementOverDrop stays Nothing.
                     m_cIZElementOverDrop = zIZSceneUtil.GetElementById(iMasterElementId)
                     System.Diagnostics.Debug.Print(m_cIZElementOverDrop.Name)
                 Catch ex As Exception
@@ -567,6 +569,7 @@ Public Class IPROInsert
 
             '
             'Verify if is linsked external file
+            m_bIsLinked = False
             Try
                 If m_cIZElement.Type = eZElementType.Z_ELEMENT_ASSEMBLY Then
                     Dim zIZAssembly As IZAssembly = m_cIZElement
@@ -641,6 +644,7 @@ Public Class IPROInsert
         InsertElement = Nothing
         If File.Exists(strFileName) Then
             Dim cIZBseSetup As IZBaseAppSetups = m_cIZBase
+            Dim bPrevSilentMode As Boolean = cIZBseSetup.SilentMode
             cIZBseSetup.SilentMode = True
 
             Try
@@ -736,6 +740,8 @@ Public Class IPROInsert
                 ' The page is refreshed once, after insertion and snapping.
                 m_objPage.update()
             Catch ex As Exception
+            Finally
+                cIZBseSetup.SilentMode = bPrevSilentMode
             End Try
         End If
     End Function
@@ -782,9 +788,9 @@ Public Class IPROInsert
                     '
                     Dim dPosX, dPosY, dPosZ As Double
                     Dim dRotX, dRotY, dRotZ As Double
-                    ' Position and rotation must be read before the old element is removed below.
-                    ' Once it is removed, a failing InsertElement leaves neither element and
-                    ' returns Nothing.
+                    ' Position and rotation are read from the old element. It is removed only
+                    ' after InsertElement returns the new one; a failing InsertElement leaves the
+                    ' old element and returns Nothing.
                     GetShapePosition(objTshape.instanceshape, dPosX, dPosY, dPosZ)
                     Call GetShapeRotation(objTshape.instanceshape, dRotX, dRotY, dRotZ, _
                                           m_dRotAngle)
@@ -792,9 +798,12 @@ Public Class IPROInsert
                     m_cVecPosition.SetPosition(dPosX, dPosY, dPosZ)
                     m_cVecRotation.SetPosition(dRotX, dRotY, dRotZ)
                     'Element is replaced by deleting old element
-                    m_cIZElement.Remove()
+                    Dim cIZOldElement As IZElement = m_cIZElement
                     'Insert new element with position, orientation and parent from old element
                     ReplaceElement = InsertElement(strFileName, bLinked)
+                    If ReplaceElement IsNot Nothing Then
+                        cIZOldElement.Remove()
+                    End If
                 End If
             Catch ex As Exception
             End Try
