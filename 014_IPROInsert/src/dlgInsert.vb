@@ -186,6 +186,7 @@ Public Class dlgInsert
     Private Sub ToggleLinkStatus_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToggleLinkStatus.CheckedChanged
         ' Forces the next Apply or OK to replace the element, so a changed link state takes effect
         ' even when the file is unchanged.
+        If m_bOnInit Then Exit Sub
         m_strPrevSelectedFile = ""
         SaveSetting("IronPROXT-IPROInsert", "Dialog", "Linked", Val(ToggleLinkStatus.Checked))
     End Sub
