@@ -177,7 +177,7 @@ Partial Public Class PShape
                 If dblP > 0 Then
                     m_dblP = dblP
                 End If
-                updateBossThreadShape()
+                SetBossByParameters = updateBossThreadShape()
             End If
         End If
     End Function
