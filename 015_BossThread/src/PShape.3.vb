@@ -152,15 +152,14 @@ Partial Public Class PShape
 
                 Utils.GetShapePosition(m_objRunOutIShape, currPosX, currPosY, currPosZ)
                 Dim oIVec4Pos As ICVector4d = New ICVector4d()
-                ' The boss position is the run-out position plus the run-out length on Z, then
-                ' turned with the same axis and angle as the shapes.
-                oIVec4Pos.SetPosition(currPosX, currPosY, currPosZ + m_dLenRunOut)
-                'rotate the BossThread...
-                oIVec4Pos.RotateAboutArbitraryAxis(oIVec34, arbitraryAxisAngle)
+                ' The boss is placed at the run-out position, turned with the same axis and
+                ' angle as the shapes, then shifted along its Z by the run-out length, as on create.
+                oIVec4Pos.SetPosition(currPosX, currPosY, currPosZ)
 
                 'Set position and rotation on the cylinder
                 SetShapePosition(m_objIShape, oIVec4Pos.X, oIVec4Pos.Y, oIVec4Pos.Z)
                 SetShapeRotation(m_objIShape, arbitraryAxisRotX, arbitraryAxisRotY, arbitraryAxisRotZ, arbitraryAxisAngle)
+                m_objIShape.shift(0, 0, ConvertToCentimeters(m_dLenRunOut), False)
 
 
                 'update
