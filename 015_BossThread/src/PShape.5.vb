@@ -167,10 +167,9 @@ Partial Public Class PShape
             Case 3
                 objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableTaperAngle1).Value = dblRealLb / 2
                 objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableTaperAngle2).Value = dblRealLb / 2
-                ' Style 3 takes its radii from the diameter minus the edge rather than from the
-                ' pitch.
-                objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableRadiusTaper1).Value = (dblRealD - dblRealL) / 4
-                objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableRadiusTaper2).Value = (dblRealD - dblRealL) / 2
+                ' Style 3 takes its radii from the pitch minus the edge, as style 2 does.
+                objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableRadiusTaper1).Value = (dblRealLb - dblRealL) / 4
+                objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableRadiusTaper2).Value = (dblRealLb - dblRealL) / 2
         End Select
         ' This always returns True, and any exception reaches the caller.
         Return True
