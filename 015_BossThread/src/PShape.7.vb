@@ -141,7 +141,7 @@ Partial Public Class PShape
         objIShapeComponent = objIShape.Components(EyeShapeComponentTypes.eShpCompSizebox).Item(1)
 
         ' The variable counts as parametric when its expression is not empty.
-        If objIShapeComponent.Variable(EyeSizeboxComponentVariables.eSboxCompVarLength).Expression <> "" Then
+        If objIShapeComponent.Variable(EyeSizeboxComponentVariables.eSboxCompVarWidth).Expression <> "" Then
             bRet = True
         Else
             bRet = False
