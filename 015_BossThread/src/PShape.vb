@@ -411,8 +411,9 @@ Partial Public Class PShape
                     End If
                 Else
                     ' A callout that already holds " x" is kept, and a space plus the mode is
-                    ' appended. With mode 0 only a trailing space is added.
-                    m_strCallout = m_strCallout & " " & strSMode
+                    ' appended unless it already ends that way. With mode 0 only a trailing
+                    ' space is added.
+                    If Not m_strCallout.EndsWith(" " & strSMode) Then m_strCallout = m_strCallout & " " & strSMode
                 End If
 
             End If
