@@ -13,6 +13,7 @@ Module Utils
             Dim rk As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If (Not (rk Is Nothing)) Then
                 lang = rk.GetValue("Language")
+                rk.Close()
             End If
 
             If ((lang <> "")) Then
@@ -34,6 +35,7 @@ Module Utils
             Dim rk As RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If (Not (rk Is Nothing)) Then
                 Dim strNameVersion As String = rk.GetValue("NameVersion")
+                rk.Close()
                 If (strNameVersion.EndsWith("ICM")) Then
                     bIsMechanical = True
                 End If
@@ -181,6 +183,7 @@ Module Utils
         Dim rk As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (Not (rk Is Nothing)) Then
             strFolder = rk.GetValue("NormeDir")
+            rk.Close()
         End If
 
         If (strFolder = "") Then
@@ -201,13 +204,18 @@ Module Utils
         strFolder = Nothing
 
         If (Not (rk Is Nothing)) Then
+            Dim rkSoftware As RegistryKey = rk
             rk = rk.OpenSubKey("Prirevo")
+            rkSoftware.Close()
 
             If (Not (rk Is Nothing)) Then
+                Dim rkPrirevo As RegistryKey = rk
                 rk = rk.OpenSubKey("IronPROXT")
+                rkPrirevo.Close()
 
                 If (Not (rk Is Nothing)) Then
                     strFolder = rk.GetValue("ApplDir")
+                    rk.Close()
                 End If
             End If
 
@@ -230,6 +238,7 @@ Module Utils
         Dim rk As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (Not (rk Is Nothing)) Then
             strFolder = rk.GetValue("PrefsDir")
+            rk.Close()
 
             If (strFolder IsNot Nothing AndAlso strFolder.Contains("%APPDATA%")) Then
                 Dim strRoamingAppFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
