@@ -65,7 +65,7 @@ Public Class dlgBossThread1
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         ' Without a licence the dialog only shows its data: nothing can be built.
@@ -89,8 +89,8 @@ Public Class dlgBossThread1
         Dim dValue As Double
         ' Rounds to the shape's Precision decimals, for example 12.3456 with Precision 2 gives
         ' 12.35.
-        dValue = Math.Round(m_cBossThread.DiameterSelEdge, m_cBossThread.Precision).ToString().Replace(",", ".")
-        txtDiameter.Text = dValue
+        dValue = Math.Round(m_cBossThread.DiameterSelEdge, m_cBossThread.Precision)
+        txtDiameter.Text = dValue.ToString().Replace(",", ".")
         populatePitchCombo(ComboPitch, m_cBossThread.DiameterSelEdge, False, m_cBossThread.EnglishUnit)
 
         ' When editing, the fields come from the shape. When creating, they come from the values
