@@ -272,7 +272,7 @@ Module BearingsRoller
         'Call the Outside Ring spin Shape
         tSpinShapeIR = AddSpinShape(Parent)
         'Set the Name for the Component
-        tSpinShapeIR.cPart.Shape.Name = "InsideRing"
+        tSpinShapeIR.cPart.Shape.Name = "OutsideRing"
         'Get the Ring Profile
         objPath = tSpinShapeIR.objPath
         'Set Start Point
@@ -937,7 +937,7 @@ Module BearingsRoller
         ' Point2 is the low end of the outer ring's sloped face, dblOutsideRingHeight below the
         ' top. The outer ring profile draws this point with the same expression, so the two must
         ' change together.
-        Point2.X = Point1.X + (Math.Atan(dblContactAngle)) * dblOutsideRingHeight
+        Point2.X = Point1.X + (Math.Tan(dblContactAngle)) * dblOutsideRingHeight
         Point2.Y = dblHeight - dblOutsideRingHeight
         Debug.Assert(Point2.X < dblOutsideDiameter / 2)
 
@@ -999,7 +999,7 @@ Module BearingsRoller
         objPath.SetStartPoint(dblSID / 2, dblHeight)
         objPath.AddLineTo(dblOutsideDiameter / 2, dblHeight)
         objPath.AddLineTo(dblOutsideDiameter / 2, dblHeight - dblOutsideRingHeight)
-        objPath.AddLineTo(dblSID / 2 + (Math.Atan(dblContactAngle)) * dblOutsideRingHeight, dblHeight - dblOutsideRingHeight)
+        objPath.AddLineTo(dblSID / 2 + (Math.Tan(dblContactAngle)) * dblOutsideRingHeight, dblHeight - dblOutsideRingHeight)
         objPath.AddLineTo(dblSID / 2, dblHeight)
         objPath.AddFilletAt(2, dblRadius3)
 
@@ -1013,7 +1013,7 @@ Module BearingsRoller
         ' rebuilt from Point1 with the same offset the outer ring profile uses. dblPartial, its
         ' distance to Point4, is the roller base width. Point1 is then reset to (dblSID/2,
         ' dblHeight), and its distance to the new Point2 gives the top width.
-        Point1.X = Point1.X + (Math.Atan(dblContactAngle)) * dblOutsideRingHeight
+        Point1.X = Point1.X + (Math.Tan(dblContactAngle)) * dblOutsideRingHeight
         Point1.Y = dblHeight - dblOutsideRingHeight
         dblPartial = GetPointDistance(Point1, Point4)
         Point1.X = dblSID / 2
