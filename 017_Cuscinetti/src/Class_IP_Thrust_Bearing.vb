@@ -540,6 +540,7 @@
                 objShape = CreateAssembly(objParent)
                 Utils.SetShapePosition(objShape, x, y, z)
                 Utils.SetShapeRotation(objShape, xa, ya, za, axisa)
+                CreateComponents = True
                 Exit Function
             End If
         Else
@@ -561,13 +562,14 @@
                 objShape = CreatePart(objParent)
                 Utils.SetShapePosition(objShape, x, y, z)
                 Utils.SetShapeRotation(objShape, xa, ya, za, axisa)
+                CreateComponents = True
                 Exit Function
             End If
         End If
         If m_iShapeType = 0 Then
-            CreateInPart(objShape)
+            CreateComponents = CreateInPart(objShape)
         Else
-            CreateInAssembly(objShape)
+            CreateComponents = CreateInAssembly(objShape)
         End If
     End Function
 
@@ -618,6 +620,7 @@
                     m_strPartNumber = m_strPartNumber.Replace("<M>", m_strMatCode)
                     m_strPartNumber = m_strPartNumber.Replace("<N>", m_strNorma)
                     m_strPartNumber = m_strPartNumber.Replace("<ND>", m_strNormDescr)
+                    m_strPartNumber = m_strPartNumber.Replace("<X>", m_strPNData)
                     ' The material file is read only when supplier placeholders are present.
                     If m_strPartNumber.Contains("<Mc>") Or m_strPartNumber.Contains("<Md>") Then
                         DataUtils.GetMaterialInfo(strDataFilePath & strLibraryFolder & m_strFileMaterial, m_strMatCode, tmpSupplier, tmpSupplierCode)
@@ -637,6 +640,7 @@
                     m_strDescription = m_strDescription.Replace("<M>", m_strMatCode)
                     m_strDescription = m_strDescription.Replace("<N>", m_strNorma)
                     m_strDescription = m_strDescription.Replace("<ND>", m_strNormDescr)
+                    m_strDescription = m_strDescription.Replace("<X>", m_strPNData)
                     If m_strDescription.Contains("<Mc>") Or m_strDescription.Contains("<Md>") Then
                         ' Supplier values already read for the part number are reused. The
                         ' material file is read again only if both are empty.
