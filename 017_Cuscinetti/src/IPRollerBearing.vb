@@ -1401,7 +1401,7 @@ Public Class IPRollerBearing
             dblDimensions(5) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.Cartouche_polar_width, bDataFound)
             dblDimensions(6) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.Cartouche_outside_dim, bDataFound)
             dblDimensions(7) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.cartouche_width_in_line_with_mounting, bDataFound)
-            If Not bDataFound Then dblDimensions(6) = 0
+            If Not bDataFound Then dblDimensions(7) = 0
             ' A missing lug width becomes 0.
             dblDimensions(8) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.D_lug_width, bDataFound)
             If Not bDataFound Then dblDimensions(8) = 0
