@@ -61,11 +61,16 @@ Module Utils
         Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         folder = Nothing
         If Not (rKey Is Nothing) Then
-            rKey = rKey.OpenSubKey("Prirevo")
+            Dim rSub As Microsoft.Win32.RegistryKey = rKey.OpenSubKey("Prirevo")
+            rKey.Close()
+            rKey = rSub
             If Not (rKey Is Nothing) Then
-                rKey = rKey.OpenSubKey("IronPROXT")
+                rSub = rKey.OpenSubKey("IronPROXT")
+                rKey.Close()
+                rKey = rSub
                 If Not (rKey Is Nothing) Then
                     folder = rKey.GetValue("ApplDir")
+                    rKey.Close()
                 End If
             End If
         End If
@@ -641,14 +646,10 @@ Module Utils
         iUp = UBound(dblFromArray)
         lb = LBound(ValuesNotToConvert)
         ub = UBound(ValuesNotToConvert)
-        ' ReDim drops whatever dblToArray held and sizes it from 0 to the source upper bound plus
-        ' one, one slot longer than the source.
-        ReDim dblToArray(iUp + 1)
-        ' The loop always starts at 1 and ends one short of the source upper bound, so index 0,
-        ' the last source index and the extra slot stay 0. With a source UBound of 5 the result
-        ' has indexes 0 to 6, and only 1 to 4 are written.
-        iLow = 1
-        For i = iLow To iUp - 1
+        ' ReDim drops whatever dblToArray held and sizes it from 0 to the source upper bound.
+        ReDim dblToArray(iUp)
+        ' Every source index is written, converted unless listed in ValuesNotToConvert.
+        For i = iLow To iUp
             bConvert = True
             For j = lb To ub
                 If i = ValuesNotToConvert(j) Then bConvert = False
