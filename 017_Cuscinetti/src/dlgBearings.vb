@@ -93,7 +93,7 @@ Public Class dlgBearings
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = System.Math.Round(My.Computer.Screen.Bounds.Width / 2)
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = System.Math.Round(My.Computer.Screen.Bounds.Height / 2)
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
         '
         m_iIDFamily = 0
         ' Defaults are the ball family and its first type until settings or the edited shape say
@@ -386,7 +386,9 @@ Public Class dlgBearings
         Try
             Dim sPathData As String = Utils.GetLibraryDataFolder(m_iIDNorma)
             If Not (sPathData.EndsWith("\")) Then sPathData = sPathData & "\"
-            Dim sPathComp As String = Utils.GetLibraryCompFolder(m_iIDNorma)
+            Dim sPathComp As String = Utils.GetLibraryCompFolder(0)
+            If (sPathComp.StartsWith("\")) Then sPathComp = sPathComp.Substring(1)
+            If Not (sPathComp.EndsWith("\")) Then sPathComp = sPathComp & "\"
             Dim sDatFile As String = sPathData & sPathComp & cNormativeData.FileDim
             Dim sIniFile As String = Utils.GetLibraryINIFile(0)
             StatusLabel.ToolTipText = sPathData & sIniFile
@@ -864,6 +866,7 @@ Public Class dlgBearings
         '*********** GRID  CUSTOM DATA *********************
         Dim tCusData() As tCustomData = m_cCompToEdit.CustomData()
         If Not (tCusData Is Nothing) Then
+            If (GridCustom.Rows.Count > tCusData.Length) Then Return 2
             For iRowIndexGrid As Integer = 0 To GridCustom.Rows.Count - 1
                 If (GridCustom.Rows(iRowIndexGrid).Cells(0).Value <> tCusData(iRowIndexGrid).strTitle) Or
                     (GridCustom.Rows(iRowIndexGrid).Cells(1).Value <> tCusData(iRowIndexGrid).strValue) Then
