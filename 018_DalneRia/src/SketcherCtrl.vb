@@ -59,7 +59,7 @@ Public Class SketcherCtrl
         DoubleBuffered = True
         Dim cConfig As New GraphicsConfig(BackColor)
         cConfig.FixedForegroundColor = Color.Red
-        m_cGDIGraphics3D = New GDIGraphics3D(GraphicsConfig.BlackBackgroundCorrectForBackColor)
+        m_cGDIGraphics3D = New GDIGraphics3D(cConfig)
         m_cModel = New DxfModel
         ' The default extent is used until a fit or image load replaces it.
         m_cModelBounds = New Bounds3D(0, 0, 0, 1000, 1000, 0)
@@ -337,9 +337,12 @@ Public Class SketcherCtrl
     End Sub
 
     ''' <summary>
-    ''' Resizing leaves the view transform as it is. It is recomputed on the next zoom, pan or fit.
+    ''' Resizing recomputes the view transform for the new client size.
     ''' </summary>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
+        CalculateTo2DTransform()
+        Invalidate()
     End Sub
 
     Protected Overrides Sub OnMouseDoubleClick(ByVal e As MouseEventArgs)
@@ -618,6 +621,7 @@ Public Class SketcherCtrl
     End Sub
 
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
+        MyBase.OnKeyDown(e)
         If e.KeyCode = Keys.Delete Then
             ' The loop runs backwards so that RemoveAt does not shift items not yet visited. Items
             ' come out of the ArrayList as Object, so IsSelected is resolved late-bound.
@@ -692,6 +696,7 @@ Public Class SketcherCtrl
                 ' This scales m_cImageRef, which is the image just added. Each image is scaled on
                 ' its own before the next one is loaded.
                 ScaleReferenceImage(cSetCamera.ScaleTop)
+                bOK = True
 
             Catch ex As Exception
             End Try
@@ -799,6 +804,7 @@ Public Class SketcherCtrl
                 Invalidate()
                 ScaleReferenceImage(dScale)
                 m_strImageReferenceFile = strFile
+                bOK = True
 
             Catch ex As Exception
             End Try
