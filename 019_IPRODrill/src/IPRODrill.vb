@@ -265,6 +265,7 @@ Public Class IPRODrill
             If m_objPage.SelectedItems(32).Count > 0 Then
                 m_dlgDrillStatus.Show(ZSceneWin)
                 For i = 1 To m_objPage.SelectedItems(32).count
+                    If m_bInterruptRequest Then Exit For
                     Dim objTItem = m_objPage.SelectedItems(32).item(i)
                     If objTItem.instanceshape.type = 1 Then
                         objTItem = m_objPage.SelectedItems(32).item(i)
@@ -354,12 +355,14 @@ Public Class IPRODrill
                 System.Windows.Forms.Application.DoEvents()
                 ' On cancel, drills are suppressed again so they do not stay active in the scene.
                 If m_bInterruptRequest Then
+                    UnsuppressInvalidElements(m_objPage.shape.ChildShapes)
                     suppressAllHWDrills(cCollDrill)
                     Exit Sub
                 End If
                 For j As Integer = 1 To cCollDrill.Count
                     System.Windows.Forms.Application.DoEvents()
                     If m_bInterruptRequest Then
+                        UnsuppressInvalidElements(m_objPage.shape.ChildShapes)
                         suppressAllHWDrills(cCollDrill)
                         Exit Sub
                     End If
