@@ -31,7 +31,7 @@ Partial Public Class dlgExport3D
             Me.Left = My.Computer.Screen.Bounds.X 'Left corner of the screen
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         Dim iproLicense As New IPROLic
