@@ -45,6 +45,8 @@ Partial Public Class Bolt
 
         Dim bOnlyClearHole As Boolean
 
+        Dim lLastPartID As Long
+
         ' The ray radius is half of m_dblD. If the ray test fails, nothing below runs and the
         ' function returns False.
         If HoleUtils.RayTestForHoles(objBoltShape, cColl, cIZElem, m_dblD / 2) Then
@@ -241,6 +243,17 @@ Partial Public Class Bolt
                             Else
                                 HoleUtils.addSimpleHoleToPart(cIZRayResult, objBoltShape, cIZElem, objHoleDia, dThreadPitch, 0, objHoleDepth, True, objHoleDepth, bIsInch, True, bIsRightScrew, True)
                             End If
+
+                            Dim iCount As Integer
+
+                            'remove the all ray result inside the same object; expected the last
+                            For iCount = cColl.Count To 1 Step -1
+                                Dim RayRes As ICADApi.IZRayTestResult
+                                RayRes = cColl.Item(iCount)
+                                If RayRes.HitElement.Id = cIZRayResult.HitElement.Id Then
+                                    cColl.Remove(iCount)
+                                End If
+                            Next
                         Case 2 ' Counter Bore
 
                             ' Hex heads without a collar and square heads get a counterbore.
@@ -387,6 +400,7 @@ Partial Public Class Bolt
 
                     'assegno il secondo puntatore guid
                     iHolesToCut(1) = cIZRayResult.HitElement.Id
+                    lLastPartID = cIZRayResult.HitElement.Id
                     If iHoleLastType > 0 Then
                         Select Case iHoleLastType
                             Case 1 'SimpleHole
@@ -464,6 +478,10 @@ Partial Public Class Bolt
                     bOnlyClearHole = False
 
                     If Not (HoleUtils.VerifyHoleDirection(cIZRayResult, cBoltPartAxis, objBoltShape.application.activePage)) Then
+                        Continue For
+                    End If
+
+                    If cIZRayResult.HitElement.Id = lLastPartID Then
                         Continue For
                     End If
 
