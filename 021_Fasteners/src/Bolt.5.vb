@@ -78,9 +78,8 @@ Partial Public Class Bolt
                     Dim v As Object = Nothing
                     cIZCust.GetAt(i, n, v)
                     m_tDCustoms(i).strTitle = n
-                    ' A property whose value is Nothing throws here, which ends the loop through
-                    ' the catch and leaves later entries empty.
-                    m_tDCustoms(i).strValue = v.ToString
+                    ' A property whose value is Nothing is stored as an empty string.
+                    m_tDCustoms(i).strValue = If(v Is Nothing, "", v.ToString)
                 Next
             Catch ex As Exception
 
