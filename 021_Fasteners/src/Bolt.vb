@@ -844,7 +844,7 @@ Partial Public Class Bolt
                             ' cut to four digits. For example, 0.25 gives "2500000", then
                             ' "2500", then code "0.2500". Inch codes always switch to norm ID
                             ' 2 and the BTAnsi_2.dat data file.
-                            Dim sActualLegth As String = CStr((dblIPROCode - Int(dblIPROCode)) * 10000000)
+                            Dim sActualLegth As String = Math.Round((dblIPROCode - Int(dblIPROCode)) * 10000000).ToString("0000000")
                             If sActualLegth.Length < 4 Then sActualLegth = sActualLegth.PadRight(4, "0"c)
                             strIPROCode = CStr(Int(dblIPROCode)) & "." & sActualLegth.Substring(0, 4)
 
