@@ -343,6 +343,7 @@ Public Class EDOMoveCopy
                                             ' child is handled with the family of the selected
                                             ' fastener, not its own.
                                             For i = UBound(aarrChildren) To 0 Step -1
+                                                Try
                                                 oChildElem = aarrChildren(i)
                                                 If Not oChildElem Is Nothing Then
                                                     objShapeScrew = XformIZElementToTShape(app.activepage, oChildElem)
@@ -376,6 +377,9 @@ Public Class EDOMoveCopy
                                                 If oElemParent.GetChildrenCount = 1 Then
                                                     oElemParent.Remove()
                                                 End If
+                                                Catch ex As Exception
+
+                                                End Try
                                             Next
                                         End If
                                     Catch ex As Exception
