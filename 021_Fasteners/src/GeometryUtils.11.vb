@@ -53,7 +53,7 @@ Partial Module GeometryUtils
             iPath.AddLineTo(dblD / 2, dblB - (dblD - dblD1) / 2 * Math.Sin(45 * Math.PI / 180) / Math.Cos(45 * Math.PI / 180))
             iPath.AddLineTo(dblD1 / 2, dblB)
             iPath.AddLineTo(dblDf / 2 + dblPitch / 2, dblB)
-            iPath.AddLineTo(dblDf / 2, dblB - dblPitch / 2 * Math.Sin(45 * Math.PI / 180) / Math.Cos(40 * Math.PI / 180))
+            iPath.AddLineTo(dblDf / 2, dblB - dblPitch / 2 * Math.Sin(45 * Math.PI / 180) / Math.Cos(45 * Math.PI / 180))
             ' The bottom bore chamfer rises pitch/2. For example, a pitch of 1.5 gives 0.75.
             iPath.AddLineTo(dblDf / 2, dblPitch / 2 * Math.Sin(45 * Math.PI / 180) / Math.Cos(45 * Math.PI / 180))
             iPath.AddLineTo(dblDf / 2 + dblPitch / 2, 0)
