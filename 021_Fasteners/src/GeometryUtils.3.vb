@@ -113,15 +113,15 @@ Partial Module GeometryUtils
 
         ' Crea il path
         pathQ = tProf.Components(EyeShapeComponentTypes.triPath).Add()
-        pathQ.SetStartPoint(-dblE / 2, dblb / 2)
-        pathQ.AddLineTo(-dblb / 2, dblE / 2)
+        pathQ.SetStartPoint(-dblE / 2, dblb)
+        pathQ.AddLineTo(-dblb, dblE / 2)
         pathQ.AddLineTo(dblb, dblE / 2)
-        pathQ.AddLineTo(dblE / 2, dblb / 2)
+        pathQ.AddLineTo(dblE / 2, dblb)
         pathQ.AddLineTo(dblE / 2, -dblb)
-        pathQ.AddLineTo(dblb / 2, -dblE / 2)
+        pathQ.AddLineTo(dblb, -dblE / 2)
         pathQ.AddLineTo(-dblb, -dblE / 2)
-        pathQ.AddLineTo(-dblE / 2, -dblb / 2)
-        pathQ.AddLineTo(-dblE / 2, dblb / 2)
+        pathQ.AddLineTo(-dblE / 2, -dblb)
+        pathQ.AddLineTo(-dblE / 2, dblb)
 
         tSweep = tShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         tSweep.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
