@@ -95,7 +95,7 @@ Partial Friend Module GeometryUtils
         ' division does not throw here.
         dblAHt = dblPrc * Cos(PI / 180 * dblAngle / 2) / Sin(PI / 180 * dblAngle / 2)
 
-        If dblAHt > dblALt Then dblAHt = dblALt - (dblAHt - dblALt)
+        If dblAHt > dblALt Then dblAHt = dblALt
         Dim history As Object, profile As Object, profiles As Object, shape As Object
         history = parent.Components(IronCADCOMInterop.EyeShapeComponentTypes.triHistory).Item(1)
         shape = history.Shapes(IronCADCOMInterop.EyeShapeTypes.triTurnShape).Add
