@@ -176,7 +176,6 @@ Partial Friend Module GeometryUtils
             objPath = objProfile.Components(IronCADCOMInterop.EyeShapeComponentTypes.triPath).Add
             objPath.SetStartPoint(dblD1 / 2, 0)
             objPath.AddArcTo(dblD2 / 2, dblS - dblF, -feBulge)
-            objPath.AddLineTo(dblD2 / 2, dblS - dblF)
             objPath.AddLineTo(dblD2 / 2, dblS)
             objPath.AddLineTo(dblD1 / 2, dblS)
             objPath.AddLineTo(dblD1 / 2, 0)
