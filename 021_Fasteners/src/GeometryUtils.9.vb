@@ -29,15 +29,15 @@ Partial Module GeometryUtils
         SetShapePosition(threadProfile, 0, 0, 0)
 
         Dim threadPathComp = threadProfile.Components(IronCADCOMInterop.EyeShapeComponentTypes.triPath).Add
-        threadPathComp.SetStartPoint(-dblE / 2, dblC / 2)
-        threadPathComp.AddLineTo(-dblC / 2, dblE / 2)
+        threadPathComp.SetStartPoint(-dblE / 2, dblC)
+        threadPathComp.AddLineTo(-dblC, dblE / 2)
         threadPathComp.AddLineTo(dblC, dblE / 2)
-        threadPathComp.AddLineTo(dblE / 2, dblC / 2)
+        threadPathComp.AddLineTo(dblE / 2, dblC)
         threadPathComp.AddLineTo(dblE / 2, -dblC)
-        threadPathComp.AddLineTo(dblC / 2, -dblE / 2)
+        threadPathComp.AddLineTo(dblC, -dblE / 2)
         threadPathComp.AddLineTo(-dblC, -dblE / 2)
-        threadPathComp.AddLineTo(-dblE / 2, -dblC / 2)
-        threadPathComp.AddLineTo(-dblE / 2, dblC / 2)
+        threadPathComp.AddLineTo(-dblE / 2, -dblC)
+        threadPathComp.AddLineTo(-dblE / 2, dblC)
 
         ' A second closed path inside the outline makes the bore a hole in the same profile.
         threadPathComp = threadProfile.Components(IronCADCOMInterop.EyeShapeComponentTypes.triPath).Add
@@ -53,7 +53,7 @@ Partial Module GeometryUtils
         Dim dblPosZ As Double = PageUnitsToCent(parent.page, dblH / 2)
         ' Clear any earlier finish before putting the thread finish on this extrusion.
         ResetSurfaceFinish(parent)
-        SetSurfaceFinishThread(threadExtr, dblPosX, dblPosY, dblPosZ, dblH, dblPasso)
+        SetSurfaceFinishThread(threadExtr, dblPosX, dblPosY, dblPosZ, dblForo, dblPasso)
 
         threadExtr.Update()
         threadExtr.ResetSizeBox()
