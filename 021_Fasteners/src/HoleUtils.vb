@@ -1740,11 +1740,15 @@ f_end:
 
         'shift laterale del foro , sposto nella direzione perpendicolare all' anchor del fastener
         Dim cICVecFastLat As New ICAOCommon.ICVector4d
-        ' The sideways direction is the normal rotated 90 degrees about Y. Moving the start by
+        ' The sideways direction is the normal rotated 90 degrees about Y, or a perpendicular in
+        ' the XY plane when that rotation leaves it along the axis. Moving the start by
         ' half the diameter puts the ray on the bolt's outer surface. For example, a diameter of
         ' 10 moves it 5 page units sideways.
         cICVecFastLat.SetPosition(cICVecFastNorm.X, cICVecFastNorm.Y, cICVecFastNorm.Z)
         cICVecFastLat.Rotate(ICAOCommon.ICRotateAbout.icRotAboutY, 90.0)
+        If cICVecFastLat.GetColinearStatus(cICVecFastNorm) <> ICAOCommon.ICVector4d.ICColinearStatus.cvcNotColinear Then
+            cICVecFastLat.SetPosition(cICVecFastNorm.Y, -cICVecFastNorm.X, 0.0#)
+        End If
 
 
         cICLinkPosition = New ICAOCommon.ICVector4d
@@ -1789,9 +1793,9 @@ f_end:
 
                 Dim dLastDist As Double = 0
 
-                ' The loop starts at index 1, so the first contact returned by the ray test is
-                ' never examined.
-                For lng = 1 To lngNum - 1
+                ' IZArray indices are 0-based, so every contact returned by the ray test is
+                ' examined.
+                For lng = 0 To lngNum - 1
 
                     cIZContacts.Get(lng, cIZRayResult)
 
