@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class ParameterDataFile
     Private m_strFileName As String
-    Private m_cParams() As DataParameter
+    Private m_cParams() As DataParameter = New DataParameter() {}
     Private m_strErrMessage As String
     Private m_strMessage As String
 
@@ -89,7 +89,7 @@ Public Class ParameterDataFile
         If My.Computer.FileSystem.FileExists(strPathFile) Then
             m_strFileName = strPathFile
             Try
-                Dim reader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                Using reader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
                 Dim sRiga As String
                 Dim cSep As Char() = New Char(0) {"|"c}
                 Dim adbl() As String
@@ -124,7 +124,7 @@ Public Class ParameterDataFile
                                     ' ignored.
                                     If adbl(0).TrimStart().StartsWith(strCodeToSearch) Then
                                         If (dblLenToSearch < 0) Then
-                                            For j As Integer = 0 To (adbl.Length - 1)
+                                            For j As Integer = 0 To (Math.Min(adbl.Length, m_cParams.Length) - 1)
                                                 m_cParams(j).Text = adbl(j).Trim()
                                             Next
                                             bRetVal = True
@@ -133,7 +133,7 @@ Public Class ParameterDataFile
                                             ' The third column holds the nominal length, and Val
                                             ' reads its leading number.
                                             If dblLenToSearch = Val(adbl(2)) Then
-                                                For j As Integer = 0 To (adbl.Length - 1)
+                                                For j As Integer = 0 To (Math.Min(adbl.Length, m_cParams.Length) - 1)
                                                     m_cParams(j).Text = adbl(j).Trim()
                                                 Next
                                                 bRetVal = True
@@ -145,7 +145,7 @@ Public Class ParameterDataFile
                                                 If Math.Abs(Val(adbl(2)) - dblLenToSearch) < dblLenOld Then
                                                     'set the closer value
                                                     dblLenOld = Math.Abs(Val(adbl(2)) - dblLenToSearch)
-                                                    For j As Integer = 0 To (adbl.Length - 1)
+                                                    For j As Integer = 0 To (Math.Min(adbl.Length, m_cParams.Length) - 1)
                                                         m_cParams(j).Text = adbl(j).Trim()
                                                     Next
                                                     bRetVal = True
@@ -158,7 +158,7 @@ Public Class ParameterDataFile
                         End If
                     End If
                 Loop While Not sRiga Is Nothing
-                reader.Close()
+                End Using
             Catch ex As Exception
                 ' The error is kept in ErrorMessage, and the return value still reflects any row
                 ' stored before the failure.
