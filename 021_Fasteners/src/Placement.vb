@@ -529,11 +529,11 @@ Public Class Placement
                 setPositionOnFace(pDragDropHook, cMatrix4d)
             End If
         Else
-            ' Unlike the other drop methods, the raw hit point is stored without converting it to
-            ' the parent.
-            m_cVecPosition.X = pDragDropHook.HitPointX(1)
-            m_cVecPosition.Y = pDragDropHook.HitPointY(1)
-            m_cVecPosition.Z = pDragDropHook.HitPointZ(1)
+            ' As in the other drop methods, the hit point is converted into the parent's
+            ' coordinates.
+            Dim cIntPt As New ICAOCommon.ICVector4d
+            cIntPt.SetPosition(pDragDropHook.HitPointX(1), pDragDropHook.HitPointY(1), pDragDropHook.HitPointZ(1))
+            m_cVecPosition = convertPointToParent(m_objShapeParent, cIntPt)
             m_cVecRotation.SetPosition(0.0#, 0.0#, 0.0#)
             m_dRotAngle = 0.0#
             m_dEdgeDiameter = 0.0#
@@ -985,7 +985,7 @@ Public Class Placement
                     ' nearer one comes later. Hit points come back in meters; they are scaled to
                     ' millimetres and put through the part matrix so they can be compared with the
                     ' start point.
-                    For iHit As Integer = 1 To lCount - 1
+                    For iHit As Integer = 0 To lCount - 1
                         cRayResults.Get(iHit, cRayResult)
                         cPartMatrix.GetAxisAndAngle(dXAxis, dYAxis, dZAxis, dAngle)
                         Dim cVectTmp As ICAOCommon.ICVector4d
