@@ -104,6 +104,7 @@ Partial Public Class Screw
 
             SetShapeBehavior(m_objShapePart, CLASS_ID)
             m_objShapePart.Page.updatedisplay()
+            Return True
 
         End If
     End Function
