@@ -362,6 +362,13 @@ Partial Public Class Screw
 
                             End If
                             iLoop = iIdx - 1
+                            For i = colHolesPart.Count To 1 Step -1
+                                cIZRayResultValidato = colHolesPart.Item(i)
+                                If cIZRayResultValidato.HitElement.Id = cIZRayResult.HitElement.Id Then
+                                    colHolesPart.Remove(i)
+                                    If i <= iLoop Then iLoop = iLoop - 1
+                                End If
+                            Next
                             Exit For
                         End If
                     End If
