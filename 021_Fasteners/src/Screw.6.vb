@@ -76,6 +76,7 @@ Partial Public Class Screw
 
             ' Receives the full field array, including the "#" fields already copied above.
             CreateComponent(oValue, False)
+            Return True
         End If
     End Function
 #End Region
