@@ -142,7 +142,7 @@ Imports IronCADCOMInterop
             IZElementPart = m_cIZElement
         End Get
         Set(ByVal Value As Object)
-            m_cIZElement = Nothing
+            m_cIZElement = Value
         End Set
     End Property
     Public Property CompUniqueID() As Long
@@ -297,7 +297,7 @@ Imports IronCADCOMInterop
         Dim lngVariable As Long
         Dim objValue, objTemp As Object
         Dim strNewMeasure As String
-        Dim lngCodeMeasure As Integer
+        Dim lngCodeMeasure As Double
 
         m_objShapePart = objShape
         If m_objShapePart.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
@@ -316,8 +316,8 @@ Imports IronCADCOMInterop
                     If objValue = "IPROCode" Then
                         objValue = objTemp.ParameterValue(lngVariable)
                         lngCodeMeasure = objValue
-                        ' The parameter value is converted to Integer, so a fractional code is
-                        ' rounded: 10.6 gives 11. The resulting text is compared against the code
+                        ' The parameter value is kept as a Double, so a fractional code such as
+                        ' 10.6 stays 10.6. The resulting text is compared against the code
                         ' this instance last held, not against the shape's stored code.
                         strNewMeasure = lngCodeMeasure.ToString.Replace(",", ".")
                     End If
@@ -1068,9 +1068,9 @@ Imports IronCADCOMInterop
                     Dim strclipboard As Object
                     strclipboard = Nothing
                     cZCustomPropMgr.GetAt(i, strTitle, strclipboard)
-                    ' A property whose value comes back as Nothing ends the loop through the catch
-                    ' below. Entries already read are kept, and the function still returns True.
-                    strValue = strclipboard.ToString()
+                    ' A property whose value comes back as Nothing is read as an empty text, and
+                    ' the loop goes on with the next property.
+                    strValue = Convert.ToString(strclipboard)
                     m_tDCustoms(i).strTitle = strTitle
                     m_tDCustoms(i).strValue = strValue
                 Next
@@ -1147,10 +1147,12 @@ Imports IronCADCOMInterop
                 m_strPNPrefix = val.Variable(EyeVariableComponentVariables.triName, 47).Value
                 m_iPartNameMode = val.Variable(EyeVariableComponentVariables.triNumber, 48).Value
 
-                ' The flag is only ever set here, never cleared. An instance that was already
-                ' flagged stays flagged when it reads a shape whose slot is empty.
+                ' The flag follows the shape read: it is set when the slot holds the marker and
+                ' cleared otherwise.
                 If val.Variable(EyeVariableComponentVariables.triName, 10).Value = "WhasherUnderHead" Then
                     m_bIsUnderHeadWasher = True
+                Else
+                    m_bIsUnderHeadWasher = False
                 End If
                 m_iUnit = val.Variable(EyeVariableComponentVariables.triNumber, 50).Value
                 ' Shapes saved with no unit (slot 50 holds 0) are read as millimetres.
