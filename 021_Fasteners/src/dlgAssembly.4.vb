@@ -137,7 +137,7 @@ Partial Public Class dlgAssembly
                 ' A placement on an existing hole edge forces the start hole to NOHOLE. The
                 ' HoleType value is used directly as the ImageListHoles index. searchMisuraAuto
                 ' then picks a size for that edge.
-                If m_cPlacement.EdgeDiameter > 0 Then
+                If Not (m_cPlacement Is Nothing) AndAlso m_cPlacement.EdgeDiameter > 0 Then
                     m_iHoleStart = HoleType.NOHOLE
                     dropBtnHole1.Appearance.Image = ImageListHoles.Images(m_iHoleStart)
                     dropBtnHole1.Tag = m_iHoleStart
@@ -543,7 +543,7 @@ Partial Public Class dlgAssembly
     End Sub
     Private Sub ComboNormativeWasher1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboNormativeWasher1.SelectedIndexChanged
         populateComboMaterial(1)
-        Dim oInfo As NormativeData = CType(ComboNormativeScrew.SelectedItem, NormativeData)
+        Dim oInfo As NormativeData = CType(ComboNormativeWasher1.SelectedItem, NormativeData)
         StatusLabel.Text = oInfo.Description
 
         ' A washer 1 standard without the current size switches washer 1 off.
@@ -558,7 +558,7 @@ Partial Public Class dlgAssembly
 
     Private Sub ComboNormativeWasher1A_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboNormativeWasher1A.SelectedIndexChanged
         populateComboMaterial(4)
-        Dim oInfo As NormativeData = CType(ComboNormativeScrew.SelectedItem, NormativeData)
+        Dim oInfo As NormativeData = CType(ComboNormativeWasher1A.SelectedItem, NormativeData)
         StatusLabel.Text = oInfo.Description
 
         ' A washer 1A standard without the current size switches washer 1A off.
