@@ -176,7 +176,7 @@ Partial Public Class dlgAssembly
         ' made.
         btnApply_Click(btnApply, New EventArgs)
         ' Exit Try skips only the hole placement; the dialog still closes. Any exception while
-        ' placing is swallowed, and links already positioned stay where they are.
+        ' placing is shown to the user, and links already positioned stay where they are.
         Try
             If Not TogglePlaceOnAllHoles.Checked Then Exit Try
             If m_cPlacement Is Nothing Then Exit Try
@@ -222,6 +222,7 @@ Partial Public Class dlgAssembly
                 cSceneElement.SetPositionTransform(cTransform)
             Next
         Catch ex As Exception
+            MessageBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
         Me.Close()
