@@ -29,7 +29,7 @@ Partial Public Class dlgFasteners
       Me.dropBtnWasher.Tag = GetSetting("IronPROXT-Fasteners", "Fasteners", "Component4", "1")
       Me.dropBtnWasher.Appearance.Image = Me.getWasherImage(Val(Me.dropBtnWasher.Tag) - 1)
       Me.dropBtnNuts.Tag = GetSetting("IronPROXT-Fasteners", "Fasteners", "Component5", "1")
-      Me.dropBtnNuts.Appearance.Image = Me.getNutImage(Val(Me.dropBtnNuts.Tag))
+      Me.dropBtnNuts.Appearance.Image = Me.getNutImage(Val(Me.dropBtnNuts.Tag) - 1)
 
       ' This is assigned without Val, so a non-numeric stored value throws here and aborts the
       ' rest of the restore.
