@@ -744,7 +744,7 @@ Public Class BeltPulley
     End Function
     ''' <summary>
     ''' Stores the belt data in the first variables component. GetData reads the same slots back, so
-    ''' numbers and kinds must stay matched: definition 4, 7, 8, 9, 10 and double 4, 5, 6, 34, 50.
+    ''' numbers and kinds must stay matched: definition 3, 4, 7, 8, 9, 10 and double 4, 5, 6, 34, 50.
     ''' Definition slot 1 holds the tag that isPulley compares.
     ''' </summary>
     Private Sub SetData(ByVal objShape)
@@ -789,6 +789,7 @@ Public Class BeltPulley
 
         If objShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentVariables).Count > 0 Then
             objSCmp = objShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentVariables).Item(1)
+            m_strType = objSCmp.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableComponentVariableDefinition, 3).Value
             m_strPasso = objSCmp.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableComponentVariableDefinition, 4).Value
             m_iLargCinghia = objSCmp.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableComponentVariableDouble, 4).Value
             m_dblThickness = objSCmp.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableComponentVariableDouble, 5).Value
@@ -1344,10 +1345,12 @@ Public Class BeltPulley
                 StartAngle = _StartAngle * 180 / Math.PI
                 EndAngle = _EndAngle * 180 / Math.PI
                 ' Only EndAngle is moved into 0–360; StartAngle keeps the Atn2 range. Example:
-                ' start 170° and end −170° become 170° and 190°, a span of 20°.
+                ' start 170° and end −170° become 170° and 190°, a span of 20°. A span above 360°
+                ' loses a whole turn: start −170° and end −10° give 160°, not 520°.
                 If EndAngle < 0 Then
                     EndAngle = 360 - Math.Abs(EndAngle)
                 End If
+                If EndAngle - StartAngle > 360 Then EndAngle = EndAngle - 360
                 ' Arc length is 2πr·span/360 with r in the pulley unit. Example: r = 50 and a 90°
                 ' span add ≈ 78.54.
                 m_dblBeltLength = m_dblBeltLength + 2 * m_cCircles(ii - 1).Radius * Math.PI * (EndAngle - StartAngle) / 360
@@ -1499,6 +1502,7 @@ Public Class BeltPulley
             If EndAngle < 0 Then
                 EndAngle = 360 - Math.Abs(EndAngle)
             End If
+            If EndAngle - StartAngle > 360 Then EndAngle = EndAngle - 360
             m_dblBeltLength = m_dblBeltLength + 2 * m_cCircles(LastIndex - 1).Radius * Math.PI * (EndAngle - StartAngle) / 360
 
 
@@ -1545,6 +1549,7 @@ Public Class BeltPulley
             If EndAngle < 0 Then
                 EndAngle = 360 - Math.Abs(EndAngle)
             End If
+            If EndAngle - StartAngle > 360 Then EndAngle = EndAngle - 360
             m_dblBeltLength = m_dblBeltLength + 2 * m_cCircles(0).Radius * Math.PI * (EndAngle - StartAngle) / 360
         End If
 
