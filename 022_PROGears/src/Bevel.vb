@@ -699,6 +699,11 @@ Dim i As Integer
 For i = 1 To objZCustomPropMgr.Count
 objZCustomPropMgr.RemoveAt(1)
 Next i
+For i = 0 To UBound(m_tDCustoms)
+If Not String.IsNullOrEmpty(m_tDCustoms(i).strTitle) Then
+objZCustomPropMgr.AddCustomProp(m_tDCustoms(i).strTitle, m_tDCustoms(i).strValue, True)
+End If
+Next i
 
 ' The gear parameters are written after the custom properties are cleared and before
 ' the material and density are set.
