@@ -38,7 +38,7 @@ Friend Module DataUtils
                         ' The "#" test runs after trimming, so indented comment lines are skipped
                         ' too.
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             ' StringSplitOptions.None keeps empty fields, so columns keep their
                             ' positions. For example, "a||b" gives three fields with an empty
                             ' middle one.
@@ -192,6 +192,7 @@ Friend Module DataUtils
                         Dim cDir As DirectoryInfo = cDirs(i)
                         Dim strDirName As String = cDir.Name
                         cCombo.Items.Add(strDirName)
+                        populateComboPulleyFamily = True
                     Next
                 Catch ex As Exception
                     populateComboPulleyFamily = False
@@ -763,6 +764,7 @@ Friend Module DataUtils
                     End If
                 Loop Until sLine Is Nothing
                 cReader.Close()
+                populateGridComboWithCustomNames = True
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROGears - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
