@@ -135,6 +135,7 @@ Public Class Placement
                 End If
             End If
             Dim ArrayMTX(15) As Double
+            ArrayMTX(0) = 1 : ArrayMTX(5) = 1 : ArrayMTX(10) = 1 : ArrayMTX(15) = 1
             Dim matrix As New ICMatrix4d
             Try
                 ' When GetFastenerParent succeeds, it overrides the parent chosen above and fills
@@ -249,6 +250,7 @@ Public Class Placement
             End If
         End If
         Dim ArrayMTX(15) As Double
+        ArrayMTX(0) = 1 : ArrayMTX(5) = 1 : ArrayMTX(10) = 1 : ArrayMTX(15) = 1
         Dim matrix As New ICMatrix4d
         Try
             m_objShapeParent = pDragDropHook.GetFastenerParent(ArrayMTX)
@@ -383,8 +385,8 @@ Public Class Placement
                     ' keeps the first clear angle found and is not turned further.
                     While dRot <= dRotateDeg
                         If pDragDropHook.Page.CheckInterference(objInstShapeFrom, objInstShapePDown) = True Then
-                            ' dRot is in degrees, and Rotate is given radians.
-                            objPDown.Rotate(CType(3, EyePositionAndAnchorComponentVariables), dRot * Math.PI / 180)
+                            ' The step is in degrees, and Rotate is given radians.
+                            objPDown.Rotate(CType(3, EyePositionAndAnchorComponentVariables), 0.1 * Math.PI / 180)
                             objPDown.update()
                         Else
                             Exit While
