@@ -944,7 +944,7 @@
             .SetStartPoint(0, 0)
             .AddLineTo(dblBoreDia / 2, 0)
             .AddLineTo(dblBoreDia / 2, ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter))
-            .AddLineTo(0, 0.01)
+            .AddLineTo(0, ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter))
             .AddLineTo(0, 0)
         End With
         objSketchDisk = objBridge.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeLineSegmentComponent).Add()
