@@ -65,11 +65,16 @@ Partial Friend Module Utils
         oRegistry = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         GetAppFolder = Nothing
         If Not oRegistry Is Nothing Then
+            Dim oParentKey As Microsoft.Win32.RegistryKey = oRegistry
             oRegistry = oRegistry.OpenSubKey("Prirevo")
+            oParentKey.Close()
             If Not oRegistry Is Nothing Then
+                oParentKey = oRegistry
                 oRegistry = oRegistry.OpenSubKey("IronPROXT")
+                oParentKey.Close()
                 If Not oRegistry Is Nothing Then
                     strAppPath = CStr(oRegistry.GetValue("ApplDir"))
+                    oRegistry.Close()
                 End If
             End If
         End If
@@ -237,7 +242,7 @@ Partial Friend Module Utils
 
         Dim cUnit As New UnitUtils
 
-        InchesToPageUnits = cUnit.ConvertUnits(objPage, dblValue, ICUnit.icMMUnit, ICUnit.icSceneUnit)
+        InchesToPageUnits = cUnit.ConvertUnits(objPage, dblValue * 25.4, ICUnit.icMMUnit, ICUnit.icSceneUnit)
 
     End Function
 
