@@ -203,6 +203,7 @@ Partial Public Class dlgGears
 
             ' This path requires m_cPlacement and its PartOverDrop to be set, because the teeth
             ' count and module are read from that shape.
+            If m_cPlacement Is Nothing OrElse m_cPlacement.PartOverDrop Is Nothing Then Exit Sub
             numDentiRuotaCond = m_cSpur.GetTeethNumbers(m_cPlacement.PartOverDrop.instanceshape)
             Dim moduloRuotaCond As Double = m_cSpur.GetModule(m_cPlacement.PartOverDrop.instanceshape)
             Dim passoRuotaCond As Double = moduloRuotaCond * numDentiRuotaCond
@@ -529,12 +530,11 @@ Partial Public Class dlgGears
         fullFilePath = fullFilePath & "Norme\Gears\Bevels\" & dati.File
 
         ' When the index changes, selecting index 0 after the refill runs the rate, module and
-        ' teeth handlers in turn, and all of them run before DINFormat is assigned below. The
+        ' teeth handlers in turn, and all of them run after DINFormat is assigned here. The
         ' refill must yield at least one ratio, or setting index 0 throws.
+        m_cBevel.DINFormat = dati.DinFormat
         PopulateComboBevelRate(ComboBevelRate, fullFilePath)
         ComboBevelRate.SelectedIndex = 0
-
-        m_cBevel.DINFormat = dati.DinFormat
 
         If Not m_bDontUpdate Then
             m_cBevel.CodeConf = dati.CodeConf
