@@ -99,6 +99,7 @@ Partial Public Class dlgGears
                 ' update.
                 If Not customData Is Nothing Then
                     For ind As Integer = 0 To Me.GridCustom.Rows.Count - 1
+                        If ind >= customData.Length Then Return 2
                         If Me.GridCustom.Rows(ind).Cells(0).Value <> customData(ind).strTitle Or _
                             Me.GridCustom.Rows(ind).Cells(1).Value <> customData(ind).strValue Then
                             Return 2
@@ -166,6 +167,7 @@ Partial Public Class dlgGears
                 Dim customData() As tCustomData = m_cRack.CustomData
                 If Not customData Is Nothing Then
                     For ind As Integer = 0 To Me.GridCustom.Rows.Count - 1
+                        If ind >= customData.Length Then Return 2
                         If Me.GridCustom.Rows(ind).Cells(0).Value <> customData(ind).strTitle Or _
                             Me.GridCustom.Rows(ind).Cells(1).Value <> customData(ind).strValue Then
                             Return 2
@@ -245,6 +247,7 @@ Partial Public Class dlgGears
                 Dim customData() As tCustomData = m_cBevel.CustomData
                 If Not customData Is Nothing Then
                     For ind As Integer = 0 To Me.GridCustom.Rows.Count - 1
+                        If ind >= customData.Length Then Return 2
                         If Me.GridCustom.Rows(ind).Cells(0).Value <> customData(ind).strTitle Or _
                             Me.GridCustom.Rows(ind).Cells(1).Value <> customData(ind).strValue Then
                             Return 2
@@ -334,6 +337,7 @@ Partial Public Class dlgGears
                 Dim customData() As tCustomData = m_cSprocket.CustomData
                 If Not customData Is Nothing Then
                     For ind As Integer = 0 To Me.GridCustom.Rows.Count - 1
+                        If ind >= customData.Length Then Return 2
                         If Me.GridCustom.Rows(ind).Cells(0).Value <> customData(ind).strTitle Or _
                             Me.GridCustom.Rows(ind).Cells(1).Value <> customData(ind).strValue Then
                             Return 2
@@ -412,6 +416,7 @@ Partial Public Class dlgGears
                 Dim customData() As tCustomData = m_cPulley.CustomData
                 If Not customData Is Nothing Then
                     For ind As Integer = 0 To Me.GridCustom.Rows.Count - 1
+                        If ind >= customData.Length Then Return 2
                         If Me.GridCustom.Rows(ind).Cells(0).Value <> customData(ind).strTitle Or _
                             Me.GridCustom.Rows(ind).Cells(1).Value <> customData(ind).strValue Then
                             Return 2
