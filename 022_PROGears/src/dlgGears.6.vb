@@ -149,6 +149,7 @@ Partial Public Class dlgGears
                     'ok l'elemento agganciato è una ruota provo ad agganciarmi
                     nTeethNumber = m_cSpur.GetTeethNumbers(m_cPlacement.PartOverDrop.instanceshape)
                     nModule = m_cSpur.GetModule(m_cPlacement.PartOverDrop.instanceshape)
+                    m_cSpur.Modulo = nModule
                     nDiameter = m_cSpur.GetPrimitiveDiameter(m_cPlacement.PartOverDrop.instanceshape)
                     nCenterDistance = m_cSpur.CalcInterasse(nTeethNumber)
 
@@ -176,7 +177,7 @@ Partial Public Class dlgGears
                         For nAngle = 0 To nMaxAngle Step 0.1
                             If m_objShapePart.Page.CheckInterference(ShapeInterf, m_cPlacement.PartOverDrop) Then
                                 ' Rotate takes radians, so the degree value is converted.
-                                m_objShapePart.Rotate(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.eyeAndAnchor, nAngle * (Math.PI / 180))
+                                m_objShapePart.Rotate(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.eyeAndAnchor, 0.1 * (Math.PI / 180))
                             Else
                                 Exit For
                             End If
@@ -217,7 +218,7 @@ Partial Public Class dlgGears
 
                             For nRackAngle = 0 To nRackMaxAngle Step 0.1
                                 If m_objShapePart.Page.CheckInterference(RackShapeInterf, m_cPlacement.PartOverDrop) Then
-                                    m_objShapePart.Rotate(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.eyeAndAnchor, nRackAngle * (Math.PI / 180))
+                                    m_objShapePart.Rotate(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.eyeAndAnchor, 0.1 * (Math.PI / 180))
                                 Else
                                     Exit For
                                 End If
