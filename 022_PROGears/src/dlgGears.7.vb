@@ -234,7 +234,7 @@ Partial Public Class dlgGears
 
                 While (i <= m_maxangle)
                     If (m_objShapePart.Page.CheckInterference(shapeFirstChild, shapeSecondChild)) Then
-                        m_objShapePart1.Rotate(CType(3, IronCADCOMInterop.EyePositionAndAnchorComponentVariables), i * (Math.PI / 180.0))
+                        m_objShapePart1.Rotate(CType(3, IronCADCOMInterop.EyePositionAndAnchorComponentVariables), 0.5 * (Math.PI / 180.0))
                     Else
                         Exit While
                     End If
