@@ -62,7 +62,7 @@ Public Class dlgPulleyBelt
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         m_bOnInit = True
@@ -288,7 +288,12 @@ Public Class dlgPulleyBelt
             arDatas = m_cBelt.CustomData
             If Not (arDatas Is Nothing) Then
                 For nRow = 0 To GridCustom.Rows.Count - 1
-                    If (GridCustom.Rows(nRow).Cells(0).Value <> arDatas(nRow).strTitle) _
+                    If nRow > UBound(arDatas) Then
+                        If (Convert.ToString(GridCustom.Rows(nRow).Cells(0).Value) <> "") _
+                            Or (Convert.ToString(GridCustom.Rows(nRow).Cells(1).Value) <> "") Then
+                            Return 2
+                        End If
+                    ElseIf (GridCustom.Rows(nRow).Cells(0).Value <> arDatas(nRow).strTitle) _
                         Or (GridCustom.Rows(nRow).Cells(1).Value <> arDatas(nRow).strValue) Then
                         Return 2
                     End If
