@@ -155,7 +155,7 @@ Partial Public Class Grooves
             objShape.AddLineTo(dblDiam / 2 - m_t, 0)
             objShape.AddLineTo(dblDiam / 2 - m_t, m_c * iDirection)
             objShape.AddLineTo(dblDiam / 2, m_b * iDirection)
-            objShape.AddLineTo(dblDiam / 2 + dblSpace, m_c * iDirection)
+            objShape.AddLineTo(dblDiam / 2 + dblSpace, m_b * iDirection)
             objShape.AddLineTo(dblDiam / 2 + dblSpace, 0)
             ' Fillet positions count the points drawn above, so adding or removing a segment moves
             ' the radius m_r to other corners.
