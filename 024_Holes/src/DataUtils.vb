@@ -510,6 +510,7 @@ Module DataUtils
                             ' the load with the items read so far.
                             setInfo = New SettingInfo(items(1), CInt(Val(items(0))))
                             cCombo.Items.Add(setInfo)
+                            bRes = True
                         End If
                     End If
                 Loop While strLine IsNot Nothing
@@ -634,8 +635,9 @@ Module DataUtils
         End If
 
         If My.Computer.FileSystem.FileExists(strFileName) = True Then
+            Dim objReader As System.IO.StreamReader = Nothing
             Try
-                Dim objReader As New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
+                objReader = New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
                 Dim strLine As String
                 Dim chSepar() As Char = vbTab.ToCharArray()
                 Do
@@ -687,6 +689,7 @@ Module DataUtils
                                 cDlg.ToggleApplyTaper.Checked = (Not Val(items(24)) = 0)
                                 cDlg.ComboTaperAngle.Text = items(25)
                                 cDlg.ToggleSetC.Checked = (Not Val(items(26)) = 0)
+                                bRes = True
                                 Exit Do
                             End If
                         End If
@@ -695,6 +698,9 @@ Module DataUtils
                 objReader.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "AlvaVia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not objReader Is Nothing Then
+                    objReader.Close()
+                End If
             End Try
         End If
         Return bRes
@@ -754,6 +760,9 @@ Module DataUtils
             Return True
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "AlvaVia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If Not objWriter Is Nothing Then
+                objWriter.Close()
+            End If
             Return False
         End Try
 
