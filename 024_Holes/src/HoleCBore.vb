@@ -557,12 +557,12 @@ Public Class HoleCBore
             If (m_dblTaperAngle <> 0) Then iReturnValue = Me.m_lDwgTransferFlags Or &H8
 
 
-            ' The result depends only on the stored flags. Flags 3 (thread with callout) give 7,
-            ' and flags 1 give 1.
+            ' Apart from the taper bit, the result depends only on the stored flags. Flags 3
+            ' (thread with callout) give 7, and flags 1 give 1.
             If ((m_lDwgTransferFlags And 2) <> 0) Then
-                iReturnValue = Me.m_lDwgTransferFlags Or 4
+                iReturnValue = iReturnValue Or Me.m_lDwgTransferFlags Or 4
             Else
-                iReturnValue = Me.m_lDwgTransferFlags
+                iReturnValue = iReturnValue Or Me.m_lDwgTransferFlags
             End If
             '--RETURN THE FLAGS
             Return iReturnValue
@@ -659,16 +659,18 @@ Public Class HoleCBore
 
             '--UPDATE
             Dim bDoTimer As Boolean = False
-            m_objIShapeHole = Shape
-            If GetHoleData(Shape) Then
-                If m_bIsThread Then
-                    bDoTimer = True
+            Try
+                m_objIShapeHole = Shape
+                If GetHoleData(Shape) Then
+                    If m_bIsThread Then
+                        bDoTimer = True
 
+                    End If
                 End If
-            End If
-
-            '--UNLOCK
-            DecrementUpdateLocks()
+            Finally
+                '--UNLOCK
+                DecrementUpdateLocks()
+            End Try
             If bDoTimer = True Then
                 Dim myTimer As System.Timers.Timer = New System.Timers.Timer(100)
                 AddHandler myTimer.Elapsed, AddressOf OnTimedEvent
