@@ -470,12 +470,12 @@ Public Class HoleCDrill
             dHoleDepth = oUtils.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
             dCounterboreDepth = oUtils.ConvertUnits(Nothing, m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
             dCounterboreDiameter = oUtils.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
-            dCountersinkDiameter = oUtils.ConvertUnits(Nothing, m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
+            dCountersinkDiameter = oUtils.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
         Else
             dHoleDepth = oUtils.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
             dCounterboreDepth = oUtils.ConvertUnits(Nothing, m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
             dCounterboreDiameter = oUtils.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
-            dCountersinkDiameter = oUtils.ConvertUnits(Nothing, m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
+            dCountersinkDiameter = oUtils.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
         End If
        
 
@@ -506,10 +506,10 @@ Public Class HoleCDrill
             Dim m_dblL1 As Double
 
             m_dblD1 = (m_dblD - m_dblP) / 2
-            ' By precedence only D1 is divided by the tangent before being taken from the counter
-            ' radius. D 10, P 1.5, counter diameter 12 and counter angle 90 give D1 = 4.25 and L1
+            ' The difference between the counter radius and D1 is divided by the tangent. D 10,
+            ' P 1.5, counter diameter 12 and counter angle 90 give D1 = 4.25 and L1
             ' = 6 - 4.25 = 1.75, rounded to three decimals.
-            m_dblL1 = Math.Round(m_dblDInc / 2 - m_dblD1 / Math.Tan((m_dblAInc * Math.PI / 180) / 2), 3)
+            m_dblL1 = Math.Round((m_dblDInc / 2 - m_dblD1) / Math.Tan((m_dblAInc * Math.PI / 180) / 2), 3)
 
             Dim oUtils As New ICAOCommon.UnitUtils()
             If Not m_bIsImperial Then
@@ -578,7 +578,7 @@ Public Class HoleCDrill
         ' sets to True to indicate this feature represents a projected thread
         ' cone and to False to indicate a projected thread cylinder.
 
-        If m_bIsThrough Or m_dblAngPunta = 0 Then
+        If m_dblTaperAngle = 0 Then
             TaperProjection = False
         Else
             TaperProjection = True
@@ -678,21 +678,23 @@ Public Class HoleCDrill
 
         Get
 
+            Dim lFlags As Long = m_lDwgTransferFlags
             If Not m_dblTaperAngle = 0 Then
                 ' If the hole is tapered, the ProjectionFlags property returns
                 ' a flag to indicate that you are projecting a taper.
-                IC2DProjectedThreads_ProjectionFlags = m_lDwgTransferFlags Or 8
+                lFlags = m_lDwgTransferFlags Or 8
             End If
 
             ' Threaded holes load 1 or 3 into m_lDwgTransferFlags from slot 6. 3 has bit 2 set, so
-            ' a callout hole reports 3 Or 4 = 7 and a threaded hole without callout reports 1.
+            ' an untapered callout hole reports 3 Or 4 = 7 and an untapered threaded hole without
+            ' callout reports 1.
             If (m_lDwgTransferFlags And 2) <> 0 Then
                 ' If autodimensioning is set, ProjectionFlags returns
                 ' a flag to indicate autodimensioning is required
                 ' when the projection is created.
-                IC2DProjectedThreads_ProjectionFlags = m_lDwgTransferFlags Or 4
+                IC2DProjectedThreads_ProjectionFlags = lFlags Or 4
             Else
-                IC2DProjectedThreads_ProjectionFlags = m_lDwgTransferFlags
+                IC2DProjectedThreads_ProjectionFlags = lFlags
 
             End If
 
@@ -876,7 +878,7 @@ Public Class HoleCDrill
                     If Not m_dblTaperAngle = 0.0 Then
                         Dim dblDT As Double
 
-                        dblDT = (m_dblDInc / 2) - (dblD) / Math.Tan((m_dblAInc * Math.PI / 180) / 2)
+                        dblDT = ((m_dblDInc / 2) - (dblD)) / Math.Tan((m_dblAInc * Math.PI / 180) / 2)
                         ' Radial growth of the taper over the full hole length: length 20 at 1
                         ' degree gives about 0.349.
                         Dim Scost As Double = m_dblL * Math.Tan(m_dblTaperAngle * Math.PI / 180)
@@ -1180,6 +1182,7 @@ Public Class HoleCDrill
                 End If
 
                 UpdateShape(objShape)
+                Return True
             End If
         End If
 
