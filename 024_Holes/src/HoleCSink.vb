@@ -635,14 +635,14 @@ Public Class HoleCSink
             ' Enable tap or pilot drill projection if the inforamtion comes from the HoleInfo Call.
             Dim lFlags As Integer
             If (Me.m_dblTaperAngle <> 0.0) Then
-                lFlags = Me.m_lDwgTransferFlags Or 8
+                lFlags = 8
             End If
             ' Transfer flags are the value read from double slot 6, which is 1 or 3 for threads.
             ' When bit 2 is set, bit 4 is added, so 3 becomes 7 and 1 stays 1.
             If (Me.m_lDwgTransferFlags And 2) <> 0 Then
-                lFlags = Me.m_lDwgTransferFlags Or 4
+                lFlags = lFlags Or Me.m_lDwgTransferFlags Or 4
             Else
-                lFlags = Me.m_lDwgTransferFlags
+                lFlags = lFlags Or Me.m_lDwgTransferFlags
             End If
 
 
@@ -740,6 +740,7 @@ Public Class HoleCSink
             Utils.IncrementUpdateLocks()
             Dim boolOK As Boolean
             boolOK = False
+            Try
 
 
             'IN CASO SIANO DATI VALIDI PER INSERIRE UN FILETTO SU UN FORO, 
@@ -753,7 +754,9 @@ Public Class HoleCSink
             End If
 
 
-            Utils.DecrementUpdateLocks()
+            Finally
+                Utils.DecrementUpdateLocks()
+            End Try
             If (boolOK) Then
 
                 ' The thread image is applied once, 100 ms later, instead of inside this event.
@@ -774,13 +777,13 @@ Public Class HoleCSink
      ByVal e As System.Timers.ElapsedEventArgs)
         'QUESTO PER ACCUMULARE GLI EVENTI SUCCESSIVI ALL'UPDATE DI UN SOLO UPDATE SHAPE
 
-        If Me.m_objIShapeHole Is Nothing = False Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(Me.m_objIShapeHole, Nothing)
+        If objShapeHole Is Nothing = False Then
             ' A fresh instance does the update, working from the data stored on the shape.
-            ' Clearing the shape afterwards means any timers still pending find nothing and exit,
-            ' so several events end in one update.
+            ' Taking and clearing the shape in one step means any timers still pending find nothing
+            ' and exit, so several events end in one update.
             Dim objHole As New HoleCSink
-            objHole.UpdateThread(Me.m_objIShapeHole)
-            Me.m_objIShapeHole = Nothing
+            objHole.UpdateThread(objShapeHole)
         End If
     End Sub
 
@@ -1144,6 +1147,7 @@ Public Class HoleCSink
 
                 'AGGIORNO LO STATO DELL'HOLE (FINITO-PASSANTE) E RELATIVAMENTE AI VARI PARAMETRI
                 Me.UpdateShape(objShape)
+                SetHoleByParameters = True
             End If
         End If
     End Function
