@@ -454,13 +454,14 @@ Public Class HoleNPT
     ' Imposta le bandiere per la proiezione della geometria
     Public Overrides ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer
         Get
-            If m_dblTaperAngle <> 0 Then IC2DProjectedThreads_ProjectionFlags = CType(m_lDwgTransferFlags Or eDwgTransferFlags.TransferTaperInformation, Integer)
+            Dim lFlags As Long = m_lDwgTransferFlags
+            If m_dblTaperAngle <> 0 Then lFlags = lFlags Or eDwgTransferFlags.TransferTaperInformation
             ' When the thread-label bit is set, the project-threads bit is added too.
-            ' Otherwise the flags are returned exactly as read from slot 6.
-            If (m_lDwgTransferFlags And eDwgTransferFlags.TransferThreadLabels) Then
-                IC2DProjectedThreads_ProjectionFlags = CType(m_lDwgTransferFlags Or eDwgTransferFlags.TransferProjectThreads, Integer)
+            ' Otherwise the flags are returned as read from slot 6, plus the taper bit when tapered.
+            If (lFlags And eDwgTransferFlags.TransferThreadLabels) Then
+                IC2DProjectedThreads_ProjectionFlags = CType(lFlags Or eDwgTransferFlags.TransferProjectThreads, Integer)
             Else
-                IC2DProjectedThreads_ProjectionFlags = m_lDwgTransferFlags
+                IC2DProjectedThreads_ProjectionFlags = CType(lFlags, Integer)
             End If
         End Get
     End Property
@@ -666,6 +667,7 @@ Public Class HoleNPT
 
         Dim dOffset As Double
         Dim bThreadFound As Boolean
+        Dim bLocked As Boolean = False
 
         Try
 
@@ -677,6 +679,7 @@ Public Class HoleNPT
 
             'Increment update lock to prevent cyclic looping.
             IncrementUpdateLocks()
+            bLocked = True
 
             bThreadFound = False
 
@@ -753,7 +756,6 @@ Public Class HoleNPT
 
                 End If
 
-                Call DecrementUpdateLocks()
             End If
 
 
@@ -761,6 +763,8 @@ Public Class HoleNPT
 
         Catch
 
+        Finally
+            If bLocked Then Call DecrementUpdateLocks()
         End Try
 
     End Sub
@@ -796,7 +800,7 @@ Public Class HoleNPT
 
                 If Not Me.m_dblTaperAngle = 0 Then
                     Dim dTmpDepth As Double
-                    dTmpDepth = m_dblL * Math.Tan(m_dblTaperAngle * (Math.PI / 180))
+                    dTmpDepth = depth * Math.Tan(m_dblTaperAngle * (Math.PI / 180))
                     Call SetThreadImageNEW(Shape, ((width - minDiameter) / 2) + dTmpDepth, 0.01, minDiameter)
                 Else
                     Call SetThreadImageNEW(Shape, ((width - minDiameter) / 2), 0.01, minDiameter)
