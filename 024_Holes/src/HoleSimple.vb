@@ -508,11 +508,11 @@ Public Class HoleSimple
             End If
 
             ' Bit 2 in the stored transfer flags adds bit 4 to the result, so a stored 3 gives 7.
-            ' Otherwise the stored flags are returned, so 1 stays 1.
+            ' Otherwise the stored flags are returned with any taper bit, so 1 stays 1 without taper.
             If (m_lDwgTransferFlags And 2) Then
-                lFlags = m_lDwgTransferFlags Or 4
+                lFlags = lFlags Or m_lDwgTransferFlags Or 4
             Else
-                lFlags = m_lDwgTransferFlags
+                lFlags = lFlags Or m_lDwgTransferFlags
             End If
             Return lFlags
         End Get
@@ -600,6 +600,7 @@ Public Class HoleSimple
             Utils.IncrementUpdateLocks()
 
             Dim bUpdate As Boolean = False
+            Try
             m_objIShapeHole = shape
             If GetHoleData(shape) Then
                 ' Deferred work is needed only for threads, or for plain holes with colouring on
@@ -607,7 +608,9 @@ Public Class HoleSimple
                 If (m_bIsThread Or (m_bApplyColor And m_strHoleColorInfo <> "")) Then bUpdate = True
             End If
 
-            Utils.DecrementUpdateLocks()
+            Finally
+                Utils.DecrementUpdateLocks()
+            End Try
 
             If bUpdate Then
                 ' One-shot timer: OnTimedEvent runs once, about 100 ms later and outside this
