@@ -147,7 +147,7 @@ Module MultiHoles
 
         ' This caps the number of hits, not parts. The pairing below expects an entry and an exit
         ' hit for each part, so a part needs two hits.
-        cZrayTest.MaxHitNumber = iNumOfPart
+        cZrayTest.MaxHitNumber = iNumOfPart * 2
         cZRayResultArray = cZRayUtils.RayTest(cZrayTest)
         If Not (cZRayResultArray Is Nothing) Then
             'Set up the test and get the results
