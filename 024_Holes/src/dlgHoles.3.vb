@@ -580,8 +580,8 @@ Partial Public Class dlgHoles
             lblDrillParts.Visible = False
 
             ' Drilling several parts is offered when the blind depth exceeds the part by more than
-            ' ConvertValToUOM(0.5), or equals it with a pointed bottom. Otherwise Enabled is left
-            ' as it was.
+            ' ConvertValToUOM(0.5), or equals it with a pointed bottom. Otherwise the toggle is
+            ' cleared and disabled.
             If Val(ComboLength.Text.Replace(",", ".")) - m_dblLungPartUOM > ConvertValToUOM(0.5) Then
                 ToggleDrillParts.Enabled = True
 
@@ -589,7 +589,8 @@ Partial Public Class dlgHoles
                 ToggleDrillParts.Enabled = True
 
             Else
-
+                ToggleDrillParts.Checked = False
+                ToggleDrillParts.Enabled = False
             End If
             If TabType.SelectedIndex = 1 Then
                 lblThreadDepth.Enabled = True
@@ -814,7 +815,7 @@ Partial Public Class dlgHoles
 
 
             ' An empty or zero diameter falls back to the second list entry.
-            If Val(ComboSTDDim.Text) <= 0 Then
+            If Val(ComboSTDDim.Text.Replace(",", ".")) <= 0 Then
                 ComboSTDDim.SelectedIndex = 1
             End If
 
