@@ -58,10 +58,9 @@ Partial Public Class dlgHoles
             SaveSetting("IronPROXT-Holes", "Holes", "Lenght", ComboLength.Text)
         End If
         SaveSetting("IronPROXT-Holes", "Holes", "Through", CInt(ToggleThrough.Checked))
-        ' SelectedItem, not Text, is read here. With no selection the ToString call raises and the
-        ' handler ends the save, so the keys below are not written.
-        If ComboBottomAngle.SelectedItem.ToString <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "AngleEnd", ComboBottomAngle.SelectedItem)
+        ' Text is read here, so a typed angle is stored as well as a picked one.
+        If ComboBottomAngle.Text <> "" Then
+            SaveSetting("IronPROXT-Holes", "Holes", "AngleEnd", ComboBottomAngle.Text)
         End If
 
         SaveSetting("IronPROXT-Holes", "Holes", "FlatAngle", CInt(ToggleBottomFlat.Checked))
@@ -180,7 +179,7 @@ ErrorHandler:
 
         ToggleCallout.Checked = CBool(GetSetting("IronPROXT-Holes", "Holes", "Callout", CStr(0)))
 
-        txtCallout.Text = GetSetting("IronPROXT-Holes", "Holes", "CalloutString", "").Replace(",", ".")
+        txtCallout.Text = GetSetting("IronPROXT-Holes", "Holes", "CalloutString", "")
 
         ToggleCalloutH.Checked = CBool(GetSetting("IronPROXT-Holes", "Holes", "LenInCallout", CStr(0)))
         ToggleCalloutTD.Checked = CBool(GetSetting("IronPROXT-Holes", "Holes", "LenBDInCallout", CStr(0)))
@@ -273,9 +272,9 @@ ErrorHandler:
             OptHoleSimple.Checked = True
             ToggleThrough.Checked = objHole.isThrough
 
-            ' FormatNumber follows the current culture, so this text can hold a comma decimal or
-            ' grouping, unlike the dot-only text written elsewhere.
-            ComboLength.Text = FormatNumber(objHole.Depth, m_iPrecision)
+            ' Grouping is turned off and a comma decimal becomes a dot, matching the dot-only text
+            ' written elsewhere.
+            ComboLength.Text = FormatNumber(objHole.Depth, m_iPrecision, , , TriState.False).Replace(",", ".")
 
 
             If objHole.isThread Then
@@ -318,8 +317,8 @@ ErrorHandler:
                             toggleCalloutP.Enabled = False
                         End If
                     Else
-                        Dim stepfillet As String = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
-                        Dim stepfillet2 As String = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
+                        Dim stepfillet As String = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
+                        Dim stepfillet2 As String = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
                         ' For gas threads both pitch indexes leave the pitch-in-callout toggle
                         ' checked and enabled.
                         If objHole.ThreadPitch <= Val(stepfillet.Replace(",", ".")) Then
