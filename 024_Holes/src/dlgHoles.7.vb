@@ -67,8 +67,8 @@ Partial Public Class dlgHoles
 							Me.ComboPitch.SelectedIndex = 1
 						End If
 					Else
-						Dim sPASSO1 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.SelectedText.ToString(), 0)
-						Dim sPASSO2 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.SelectedText.ToString(), 0)
+						Dim sPASSO1 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.Text, 0)
+						Dim sPASSO2 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.Text, 0)
 						If (shpData.ThreadPitch <= Val(sPASSO1.Replace(",", "."))) Then
 							Me.ComboPitch.SelectedIndex = 0
 						Else
@@ -254,7 +254,7 @@ Partial Public Class dlgHoles
 			End If
 			
 			Me.ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision)
-			txtThreadDepth.Text = FormatNumber(shpData.Depth, m_iPrecision)
+			If Not shpData.isThread Then txtThreadDepth.Text = FormatNumber(shpData.Depth, m_iPrecision)
 			ToggleThrough.Checked = shpData.isThrough
 			Me.ComboCounterDiameter.Text = shpData.CounterDiameter.ToString.Replace(",", ".")
 			Me.ComboCounterAngle.Text = shpData.CounterAngle.ToString.Replace(",", ".")
