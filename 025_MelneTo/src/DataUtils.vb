@@ -60,7 +60,7 @@ Module DataUtils
         'Leggi elenco materiali possibili
         If My.Computer.FileSystem.FileExists(strFileData) Then
             Try
-                Dim blFile As New StreamReader(strFileData, System.Text.Encoding.Default)
+                Using blFile As New StreamReader(strFileData, System.Text.Encoding.Default)
                 Dim sLineFromFile As String
                 Dim aSplit() As String
                 Dim Separator() As Char = {"|"}
@@ -89,7 +89,7 @@ Module DataUtils
                         End If
                     End If
                 Loop Until sLineFromFile Is Nothing
-                blFile.Close()
+                End Using
             Catch Ex As Exception
                 populateComboMaterial = False
             End Try
@@ -121,7 +121,7 @@ Module DataUtils
         strFDN = strFileName & strFileData
         If My.Computer.FileSystem.FileExists(strFDN) Then
             Try
-                Dim blFile As New StreamReader(strFDN, System.Text.Encoding.Default)
+                Using blFile As New StreamReader(strFDN, System.Text.Encoding.Default)
                 Dim sLineFromFile As String
                 Dim aSplit() As String
                 Dim Separator() As Char = {"|"}
@@ -202,7 +202,7 @@ Module DataUtils
                         End If
                     End If
                 Loop Until sLineFromFile Is Nothing
-                blFile.Close()
+                End Using
             Catch Ex As Exception
                 populateGridData = False
             End Try
