@@ -68,7 +68,7 @@ Public Class dlgModify
         End If
 
         If Top < My.Computer.Screen.Bounds.Y Then
-            Top = My.Computer.Screen.Bounds.Y + Height
+            Top = My.Computer.Screen.Bounds.Y
         End If
 
 
@@ -535,7 +535,7 @@ Public Class dlgModify
                 Dim separators() As Char = New Char() {";"c}
                 Dim strArray() As String
                 For j As Integer = 0 To GridData.Columns.Count - 1
-                    If GridData.Rows(iPos).Cells(j).Value.ToString.StartsWith("[") Then
+                    If GridData.Rows(iPos).Cells(j).Value IsNot Nothing AndAlso GridData.Rows(iPos).Cells(j).Value.ToString.StartsWith("[") Then
                         Dim s As String
                         s = GridData.Rows(iPos).Cells(j).Value
                         s = s.Replace("[", "")
