@@ -32,6 +32,8 @@ Public Class dlgSelectComponent
 
     Private m_cLibActions As MelneToActions
 
+    Private m_fontBold As System.Drawing.Font
+
     Private Const WM_KEYDOWN As Integer = 256
     Private Const WM_KEYUP As Integer = 257
 
@@ -97,7 +99,7 @@ Public Class dlgSelectComponent
         End If
 
         If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         'Blocco l'aggiornamento della dialog su tutti gli eventi che vengono eseguiti durante il caricamento
@@ -414,6 +416,16 @@ Public Class dlgSelectComponent
 
             End Try
 
+        End If
+
+    End Sub
+
+    Private Sub dlgSelectComponent_Disposed(ByVal sender As Object,
+                                            ByVal e As System.EventArgs) Handles MyBase.Disposed
+
+        If m_fontBold IsNot Nothing Then
+            m_fontBold.Dispose()
+            m_fontBold = Nothing
         End If
 
     End Sub
@@ -1155,10 +1167,6 @@ Public Class dlgSelectComponent
         m_cLibActions.ApplyParameterUsingGrid(GridParams, Nothing)
 
 
-        'Aggiorno i dati memorizzati dalla griglia dei dati generici custom
-        '---------------------------------------------------------------
-        PopulateGridCustom()
-
         Dim Library As LibraryData = ComboType.SelectedItem
         Dim Material As MaterialData = CType(ComboMaterial.SelectedItem, MaterialData)
 
@@ -1244,6 +1252,10 @@ Public Class dlgSelectComponent
         ' The shape is updated before its page so the 3D view redraws with the new parameters.
         m_cLibActions.Shape.page.update()
 
+        'Aggiorno i dati memorizzati dalla griglia dei dati generici custom
+        '---------------------------------------------------------------
+        PopulateGridCustom()
+
 
     End Sub
 
@@ -1292,7 +1304,9 @@ Public Class dlgSelectComponent
     Private Sub updatePicturePreview(ByVal strFileData As String)
 
         ' Reset
+        Dim oldImage As System.Drawing.Image = PicPreview.Image
         PicPreview.Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         'Il path relativo alla cartella dati
         Dim strLibrary As String = GetLibraryFolder()
@@ -1787,7 +1801,10 @@ Public Class dlgSelectComponent
 
                             ' Editable cells are shown in bold to set them apart from the
                             ' read-only ones.
-                            gridView.Rows(indexROWGrid).Cells(1).Style.Font = New System.Drawing.Font(gridView.Font, System.Drawing.FontStyle.Bold)
+                            If m_fontBold Is Nothing Then
+                                m_fontBold = New System.Drawing.Font(gridView.Font, System.Drawing.FontStyle.Bold)
+                            End If
+                            gridView.Rows(indexROWGrid).Cells(1).Style.Font = m_fontBold
 
                             ' Incremento il numero delle righe del grid box
                             indexROWGrid += 1
@@ -2327,11 +2344,11 @@ Public Class dlgSelectComponent
                 Catch ex As Exception
 
                 End Try
-                If SelectedElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_UNKNOWN Then
-                    ' Null 
+                If SelectedElement Is Nothing Then
                     SelectedElement = m_cLibActions.HitIZElement
                 End If
-                If SelectedElement Is Nothing Then
+                If SelectedElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_UNKNOWN Then
+                    ' Null 
                     SelectedElement = m_cLibActions.HitIZElement
                 End If
             End If
