@@ -1067,6 +1067,7 @@ Public Class dlgORings
 		If Not arCustom Is Nothing Then
 			Dim i, nRow As Integer
 			nRow = GridCustom.Rows.Count - 1
+			If nRow >= arCustom.Length Then Return 2
 			For i = 0 To nRow
 				If (GridCustom.Rows.Item(i).Cells(0).Value <> arCustom(i).strTitle) Or
 					(GridCustom.Rows.Item(i).Cells(1).Value <> arCustom(i).strValue) Then
@@ -1230,10 +1231,14 @@ Public Class dlgORings
 			If (m_iIDComponent = 6) Then
 				dropBtnOringShaft.Appearance.Image = 2
 			End If
+			dropBtnOringShaft.Tag = m_iIDComponent
+			dropBtnOringHole.Tag = 3
 			TabTypes.Tabs(0).Selected = True
 		Else
 			dropBtnOringShaft.Appearance.Image = 0
 			dropBtnOringHole.Appearance.Image = m_iIDComponent
+			dropBtnOringHole.Tag = m_iIDComponent
+			dropBtnOringShaft.Tag = 1
 			TabTypes.Tabs(1).Selected = True
 		End If
 		m_iIDComponent = m_cCompToEdit.IDTypeComponent
