@@ -129,6 +129,7 @@ Public Class ExportImage
     ''' <remarks></remarks>
     '''
     Public Function ExportImageOfSelection(ByVal iH As Integer, ByVal iW As Integer) As String
+        Dim cIZHiddenDoc As IZSceneDoc = Nothing
         Try
             'creazione cartella temporanea
             Dim strTmpFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
@@ -154,6 +155,7 @@ Public Class ExportImage
                 If iSelectionCount > 0 Then
 
                     ' Esport image with only selction Part
+                    cIZHiddenDoc = cIZSceneDoc
                     cIZSceneDoc.SelectionMgr.UnhideAllElements()
                     ' Selection is reset to all top-level elements. The loop then deselects only
                     ' what must stay visible.
@@ -212,18 +214,20 @@ Public Class ExportImage
 
                     ' The camera must be saved before this call, because it replaces Position and
                     ' Up.
-                    CameraAlongAngleVect(cIZSceneDoc, 1, 1, 1)
-                    'export immagine
-                    cIZSceneDoc.ExportImage2(strTmpPath, eZImageFormat.Z_IMAGE_JPG, 1200, 1000, True, Nothing)
+                    Try
+                        CameraAlongAngleVect(cIZSceneDoc, 1, 1, 1)
+                        'export immagine
+                        cIZSceneDoc.ExportImage2(strTmpPath, eZImageFormat.Z_IMAGE_JPG, 1200, 1000, True, Nothing)
 
-                    'resize Immagine
-                    ResizeImage(strTmpPath, iW, iH)
-
-                    'ripristino parametri della camera
-                    cIZSceneDoc.CameraMgr.ActiveCamera.Position = savedPosition
-                    cIZSceneDoc.CameraMgr.ActiveCamera.CenterOfInterest = savedCenter
-                    cIZSceneDoc.CameraMgr.ActiveCamera.FieldOfView = savedFieldOfView
-                    cIZSceneDoc.CameraMgr.ActiveCamera.Up = savedUp
+                        'resize Immagine
+                        ResizeImage(strTmpPath, iW, iH)
+                    Finally
+                        'ripristino parametri della camera
+                        cIZSceneDoc.CameraMgr.ActiveCamera.Position = savedPosition
+                        cIZSceneDoc.CameraMgr.ActiveCamera.CenterOfInterest = savedCenter
+                        cIZSceneDoc.CameraMgr.ActiveCamera.FieldOfView = savedFieldOfView
+                        cIZSceneDoc.CameraMgr.ActiveCamera.Up = savedUp
+                    End Try
 
                     'valore di ritorno
                     cIZSceneDoc.SelectionMgr.UnhideAllElements()
@@ -233,9 +237,16 @@ Public Class ExportImage
                 End If
             End If
         Catch ex As Exception
+            If Not cIZHiddenDoc Is Nothing Then
+                Try
+                    cIZHiddenDoc.SelectionMgr.UnhideAllElements()
+                    cIZHiddenDoc.SelectionMgr.RemoveAllFromSelection()
+                Catch ex2 As Exception
+                End Try
+            End If
             Return ""
         End Try
-        ExportImageOfSelection = True
+        ExportImageOfSelection = ""
     End Function
 
     Public Function ExportImageOfElement(ByVal cIZElement As IZElement, ByVal iH As Integer, ByVal iW As Integer) As String
@@ -256,22 +267,24 @@ Public Class ExportImage
                 Dim savedFieldOfView = cIZSceneDoc.CameraMgr.ActiveCamera.FieldOfView
                 Dim savedUp = cIZSceneDoc.CameraMgr.ActiveCamera.Up
 
-                CameraAlongAngleVect(cIZSceneDoc, 1, 1, 1)
-                ' Hiding is passed to ExportImage2 instead of changing element visibility, so
-                ' nothing has to be unhidden afterwards.
-                Dim iIDToHide() As Integer = GetIDOfElementsToHide(cIZSceneDoc, cIZElement)
-                'export immagine
-                cIZSceneDoc.ExportImage2(strTmpPath, eZImageFormat.Z_IMAGE_JPG, 1200, 1000, True, iIDToHide)
+                Try
+                    CameraAlongAngleVect(cIZSceneDoc, 1, 1, 1)
+                    ' Hiding is passed to ExportImage2 instead of changing element visibility, so
+                    ' nothing has to be unhidden afterwards.
+                    Dim iIDToHide() As Integer = GetIDOfElementsToHide(cIZSceneDoc, cIZElement)
+                    'export immagine
+                    cIZSceneDoc.ExportImage2(strTmpPath, eZImageFormat.Z_IMAGE_JPG, 1200, 1000, True, iIDToHide)
 
 
-                'resize Immagine
-                ResizeImage(strTmpPath, iW, iH)
-
-                'ripristino parametri della camera
-                cIZSceneDoc.CameraMgr.ActiveCamera.Position = savedPosition
-                cIZSceneDoc.CameraMgr.ActiveCamera.CenterOfInterest = savedCenter
-                cIZSceneDoc.CameraMgr.ActiveCamera.FieldOfView = savedFieldOfView
-                cIZSceneDoc.CameraMgr.ActiveCamera.Up = savedUp
+                    'resize Immagine
+                    ResizeImage(strTmpPath, iW, iH)
+                Finally
+                    'ripristino parametri della camera
+                    cIZSceneDoc.CameraMgr.ActiveCamera.Position = savedPosition
+                    cIZSceneDoc.CameraMgr.ActiveCamera.CenterOfInterest = savedCenter
+                    cIZSceneDoc.CameraMgr.ActiveCamera.FieldOfView = savedFieldOfView
+                    cIZSceneDoc.CameraMgr.ActiveCamera.Up = savedUp
+                End Try
 
                 'valore di ritorno
                 ExportImageOfElement = strTmpPath
@@ -344,7 +357,9 @@ Public Class ExportImage
                     Try
                         ' Image.FromFile holds the file open while the image lives. The cached
                         ' file cannot be rewritten or deleted while it is shown.
+                        Dim oldImage As Image = cPictureBox.Image
                         cPictureBox.Image = Image.FromFile(strTmpPath)
+                        If Not oldImage Is Nothing Then oldImage.Dispose()
                     Catch ex As Exception
 
                     End Try
