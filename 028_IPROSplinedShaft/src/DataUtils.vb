@@ -70,7 +70,7 @@ Module DataUtils
                         line = line.Trim()
                         ' Lines starting with "<" are tag lines such as <UNIT> and are not sizes.
                         If Not line.StartsWith("#") And Not line.StartsWith("<") Then
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             Dim vals As String() = line.Split(delimiter)
                             Dim str As String = ""
                             Try
@@ -129,7 +129,7 @@ Module DataUtils
                         ' comes before that row; a later tag is never read.
                         If Not line.StartsWith("#") Then
                             If Not line.StartsWith("<UNIT>") Then
-                                line.Replace(vbTab, "")
+                                line = line.Replace(vbTab, "")
                                 Dim vals As String() = line.Split(delimiter)
                                 Dim strtitle As String = ""
                                 Try
