@@ -813,6 +813,10 @@ Public Class IPROSplinedShaft
 			m_tDCustoms(4).strTitle = My.Resources.CUSTOM_MATERIAL
 			m_tDCustoms(4).strValue = m_strMaterial
 			If m_dblDExt > 0 Then
+				If m_tDCustoms(5).strTitle <> "" AndAlso m_tDCustoms(5).strTitle <> My.Resources.CUSTOM_DIAM_EXT Then
+					ReDim Preserve m_tDCustoms(m_tDCustoms.Length)
+					m_tDCustoms(m_tDCustoms.Length - 1) = m_tDCustoms(5)
+				End If
 				m_tDCustoms(5).strTitle = My.Resources.CUSTOM_DIAM_EXT
 				m_tDCustoms(5).strValue = m_dblDExt
 			End If
