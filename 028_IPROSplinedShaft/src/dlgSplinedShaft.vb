@@ -60,9 +60,8 @@ Public Class dlgSplinedShaft
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            ' A Top above the screen is placed one form height below the top edge, not at the edge
-            ' itself.
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            ' A Top above the screen is placed at the top edge itself.
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         m_bOnInit = True
@@ -587,7 +586,7 @@ Public Class dlgSplinedShaft
         Try
             ' The outer diameter must exceed the largest spline diameter. A zero, an empty entry
             ' or a smaller value becomes 1.5 times it, so 28 becomes 42.
-            If Val(txtExtDiam.Text) = 0 Or Val(txtExtDiam.Text) <= m_dblDiamMax Then
+            If Val(txtExtDiam.Text.Replace(",", ".")) = 0 Or Val(txtExtDiam.Text.Replace(",", ".")) <= m_dblDiamMax Then
                 txtExtDiam.Text = m_dblDiamMax * 1.5
             End If
         Catch ex As Exception
