@@ -185,8 +185,6 @@ Partial Public Class Screw
                             End If
                         Next
                     ElseIf iHoleStartType = 4 Then 'filetto
-                        ' Unlike the other start types, this branch leaves the part's hits in the
-                        ' collection, so the last and intermediate passes can reach it again.
                         dblPassoFilettoT = vDim3
                         bIsBoltHole = False
                         ' A tolerance index of 0 marks the hole as a bolt hole.
@@ -200,6 +198,13 @@ Partial Public Class Screw
                         Else
                             HoleUtils.addSimpleHoleToPart(cIZRayResult, objBoltShape, cIZBoltElem, vDim1, dblPassoFilettoT, 0, vLength, True, vLength, bMetricShape, True, bIsBoltHole, True)
                         End If
+                        lHolesPart = colHolesPart.Count
+                        For iIdx = lHolesPart To 1 Step -1
+                            cIZRayResultValidato = colHolesPart.Item(iIdx)
+                            If cIZRayResultValidato.HitElement.Id = cIZRayResult.HitElement.Id Then
+                                colHolesPart.Remove(iIdx)
+                            End If
+                        Next
                     ElseIf iHoleStartType = 2 Then 'contro lavorato
                         ' Only these head types get a counterbore. Every other type takes the
                         ' countersink branch.
