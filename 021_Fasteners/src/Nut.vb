@@ -1782,7 +1782,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                     varValue = Nothing
                     propMgr.GetAt(i, strName, varValue)
                     m_tDCustoms(i).strTitle = strName
-                    m_tDCustoms(i).strValue = varValue.ToString
+                    m_tDCustoms(i).strValue = If(varValue Is Nothing, "", varValue.ToString)
                 Next
 
             Catch ex As Exception
