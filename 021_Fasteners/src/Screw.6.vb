@@ -128,9 +128,8 @@ Partial Public Class Screw
                     CustomPropMgr.GetAt(i, st, objValue)
 
                     m_tDCustoms(i).strTitle = st
-                    ' A property whose value is Nothing throws here. The inner Catch then ends the
-                    ' loop, and the entries read so far are kept.
-                    m_tDCustoms(i).strValue = objValue.ToString()
+                    ' A property whose value is Nothing is stored as an empty string.
+                    m_tDCustoms(i).strValue = If(objValue Is Nothing, "", objValue.ToString())
                 Next
             Catch ex As Exception
 
