@@ -1734,7 +1734,7 @@ Public Class ScrewNoHead
                     retValue = Nothing
                     iCustomData.GetAt(i, strK, retValue)
                     Me.m_tDCustoms(i).strTitle = strK
-                    Me.m_tDCustoms(i).strValue = retValue.ToString
+                    Me.m_tDCustoms(i).strValue = If(retValue Is Nothing, "", retValue.ToString)
                 Next i
 
 
