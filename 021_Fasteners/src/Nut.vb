@@ -152,7 +152,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
             IZElementPart = m_cIZElement
         End Get
         Set(ByVal Value As Object)
-            m_cIZElement = Nothing
+            m_cIZElement = Value
         End Set
     End Property
 
@@ -385,7 +385,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
         Dim iParamIndex         As Integer
         Dim iParamCount         As Integer
         Dim lngParamVariableID  As Long
-        Dim iCodice             As Integer
+        Dim iCodice             As Double
 
         m_objShapePart = objShape
 
@@ -405,10 +405,10 @@ ProgId("Fasteners.Nut")> Public Class Nut
                     Select Case objComp.ParameterName(lngParamVariableID)
                         Case "IPROCode"
                             iCodice = objComp.ParameterValue(lngParamVariableID)
-                            ' The code key is built as "M" followed by the integer value, e.g. 10
-                            ' gives "M10". A value of 0 or a missing parameter leaves iCodice at
-                            ' 0, and nothing is rebuilt.
-                            strDesCode = "M" & iCodice
+                            ' The code key is built as "M" followed by the value, e.g. 10 gives
+                            ' "M10" and 2.5 "M2.5". A value of 0 or a missing parameter leaves
+                            ' iCodice at 0, and nothing is rebuilt.
+                            strDesCode = "M" & iCodice.ToString.Replace(",", ".")
                     End Select
                 Next
 
