@@ -486,16 +486,16 @@ Partial Public Class Screw
             Dim cParams As Object = m_objShapePart.Components(IronCADCOMInterop.EyeShapeComponentTypes.triParameters).Item(1)
             If cParams.NumberOfParameters > 0 Then
                 Dim sIPROCode As String = ""
-                Dim iIPROCodeDiameter As Integer = 0
+                Dim iIPROCodeDiameter As Double = 0
                 Dim dblIPROLen As Double = 0
                 For iInt As Integer = 1 To cParams.NumberOfParameters
                     Dim lParID As Long = cParams.GetParameterAt(iInt)
                     Dim sParName As String = cParams.ParameterName(lParID)
                     If sParName = "IPROCode" Then
                         iIPROCodeDiameter = cParams.ParameterValue(lParID)
-                        ' A diameter of 8 gives the code "M8", which is compared with the stored
-                        ' code.
-                        sIPROCode = "M" & iIPROCodeDiameter
+                        ' A diameter of 8 gives the code "M8" (2.5 gives "M2.5"), which is
+                        ' compared with the stored code.
+                        sIPROCode = "M" & iIPROCodeDiameter.ToString.Replace(",", ".")
                     End If
                     sParName = cParams.ParameterName(lParID)
                     If sParName = "IPROLen" Then
