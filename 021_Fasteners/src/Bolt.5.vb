@@ -51,6 +51,7 @@ Partial Public Class Bolt
 
             m_strPNData = arrData(arrData.Length - 1).Trim 'save data line to search for custom description or graphics during a possible edit action
             CreateComponent(arrData, False)
+            Return True
         End If
     End Function
 
