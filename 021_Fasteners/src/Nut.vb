@@ -1693,8 +1693,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
     ''' <summary>
     ''' Reads the data line for the current code to set density, texture, PN data and custom data,
     ''' and recomputes dimensions without rebuilding geometry. Density is only replaced when the
-    ''' material file gives a value above 0. The function never sets its result, so it always
-    ''' returns False.
+    ''' material file gives a value above 0. It returns True once the data line is found.
     ''' </summary>
     Private Function LoadData() As Boolean
         Dim strPath As String
@@ -1738,6 +1737,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
             Call SetCustomDataFileData(m_objShapePart, m_strCustomDataComp)
 
             CreateComponent(strValues, False)
+            Return True
         End If
     End Function
 
