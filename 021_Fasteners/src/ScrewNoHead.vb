@@ -675,6 +675,7 @@ Public Class ScrewNoHead
             Utils.SetShapeBehavior(Me.m_objShapePart, CLASS_ID)
 
             Call Me.m_objShapePart.Page.Update()
+            Return True
 
         End If
     End Function
@@ -1699,6 +1700,7 @@ Public Class ScrewNoHead
 
             ' create screw
             Me.CreateComponent(strValues, False)
+            Return True
         End If
 
         LoadData = False
