@@ -527,6 +527,7 @@ Imports IronCADCOMInterop
             Utils.SetShapeBehavior(m_objShapePart, CLASS_ID)
 
             m_objShapePart.page.update()
+            Return True
 
         End If
 
@@ -1034,6 +1035,7 @@ Imports IronCADCOMInterop
             Utils.SetCustomDataFileData(m_objShapePart, m_strCustomDataComp)
             ' Refreshes fields such as Thickness without touching the geometry.
             CreateComponent(strValues, False)
+            Return True
         End If
 
     End Function
