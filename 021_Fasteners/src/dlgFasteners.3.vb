@@ -439,9 +439,7 @@ Partial Public Class dlgFasteners
                 m_iIDComponent = cComp.IDTypeComponent
                 m_iIDNorma = cComp.IDNormativa
 
-                ' Nut type IDs select their image unchanged, while the other families subtract 1
-                ' from the ID first.
-                dropBtnNuts.Appearance.Image = getNutImage(m_iIDComponent)
+                dropBtnNuts.Appearance.Image = getNutImage(m_iIDComponent - 1)
                 dropBtnNuts.Tag = m_iIDComponent
                 populateComboNormative()
                 '--- Normative
