@@ -57,9 +57,9 @@ Partial Friend Module GeometryUtils
 
         'Filettatura 
         Utils.ResetSurfaceFinish(parent)
-        ' dblH and dblPasso are passed as given, without the PageUnitsToCent conversion
+        ' dblForo and dblPasso are passed as given, without the PageUnitsToCent conversion
         ' applied to the first three arguments.
-        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblH, dblPasso)
+        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblForo, dblPasso)
 
         ' Update runs only after both paths and the finish are in place, and ResetSizeBox runs
         ' after Update.
@@ -124,7 +124,7 @@ Partial Friend Module GeometryUtils
 
         'Filettatura 
         Utils.ResetSurfaceFinish(parent)
-        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblH, dblPasso)
+        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblForo, dblPasso)
 
         tiExtrudeBase.Update()
         tiExtrudeBase.ResetSizeBox()
@@ -137,8 +137,7 @@ Partial Friend Module GeometryUtils
     End Sub
 
     ''' <summary>
-    ''' The square nut is never reshaped. dblSpess serves as both the extrusion thickness and
-    ''' the thread length.
+    ''' The square nut is never reshaped.
     ''' </summary>
     Public Sub CreaDadoQuadroSottile(ByVal parent As Object, ByVal dblLato As Double, ByVal dblForo As Double, ByVal dblSpess As Double, ByVal dblPasso As Double)
         Dim tiHistory As Object = parent.Components(IronCAD.EyeShapeComponentTypes.triHistory).Item(1)
@@ -181,7 +180,7 @@ Partial Friend Module GeometryUtils
 
         'Filettatura 
         Utils.ResetSurfaceFinish(parent)
-        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblSpess, dblPasso)
+        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblForo, dblPasso)
 
         tiExtrudeBase.Update()
         tiExtrudeBase.ResetSizeBox()
