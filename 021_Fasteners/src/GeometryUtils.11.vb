@@ -84,7 +84,7 @@ Partial Module GeometryUtils
         dLabel1 = PageUnitsToCent(parent.page, dblB / 2)
 
         Call ResetSurfaceFinish(parent)
-        Call SetSurfaceFinishThread(corpo, reference1, reference2, dLabel1, dblB, dblPitch * 1.75)
+        Call SetSurfaceFinishThread(corpo, reference1, reference2, dLabel1, dblDf, dblPitch * 1.75)
 
         corpo.Update()
         corpo.ResetSizeBox()
