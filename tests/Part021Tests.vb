@@ -452,6 +452,39 @@ Public Class Part021Tests
     End Sub
 
 
+    ' Three 8 mm plates stacked: Lower, Middle, Upper (its top face at 24 mm).
+    Private Const ThreePlatesScene As String = "<scene name=""Plates"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
+        "<element id=""2"" kind=""part"" name=""Lower""><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.008"" /></component></element>" &
+        "<element id=""3"" kind=""part"" name=""Middle""><component type=""position""><var id=""z"" value=""0.008"" /></component><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.008"" /></component></element>" &
+        "<element id=""4"" kind=""part"" name=""Upper""><component type=""position""><var id=""z"" value=""0.016"" /></component><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.008"" /></component>" &
+        "<face id=""11"" name=""Top"" geometry=""plane"" point=""0,0,0.008"" normal=""0,0,1"" /></element>" &
+        "</element></scene>"
+
+    <Theory>
+    <InlineData(0, "ISO 4014", "40")>
+    <InlineData(1, "ISO 4762", "30")>
+    Public Sub AThreadedFirstHoleLeavesItsPartToTheThreadAndTheMiddleAndLastHolesDrillTheOthers(ByVal iTab As Integer, ByVal strNorm As String, ByVal strLength As String)
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p021-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, ThreePlatesScene)
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Dim dlg As Fasteners.dlgFasteners = New Fasteners.Placement().PlaceAndShowDialog(HostHook.Drop(cDoc, "Upper", face:="Top"), True)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, "M8")
+        Pick(dlg.ComboLength, strLength)
+        dlg.OptFirstHole3.Checked = True
+        dlg.OptInterHole1.Checked = True
+        dlg.OptLastHole1.Checked = True
+        dlg.btnOk.PerformClick()
+
+        ' The upper plate only tapped, the middle one drilled through, the lower one given the last hole.
+        For Each kv In {({"Upper", "Hole M8x1.25"}), ({"Middle", "Hole  8"}), ({"Lower", "Hole  8"})}
+            Assert.Equal({kv(1)}, cDoc.FindByName(kv(0)).Children.Where(Function(c) c.Name.StartsWith("Hole")).Select(Function(c) c.Name))
+        Next
+    End Sub
+
+
     <Fact>
     Public Sub WithoutALicenceTheDropsDialogShowsItButBuildsNothing()
         Dim cDoc As HostDoc = OpenScene()
