@@ -157,6 +157,13 @@ Public Class Part021Tests
     End Sub
 
 
+    '''<summary>The tab's type button shows the picture of its type, type 1 (the default and each table's): the tab's first option.</summary>
+    Private Shared Sub AssertTypePicture(ByVal dlg As Fasteners.dlgFasteners, ByVal iTab As Integer)
+        Dim btn() As Infragistics.Win.Misc.UltraDropDownButton = {dlg.dropBtnScrew1, dlg.dropBtnScrew2, dlg.dropBtnScrewND, dlg.dropBtnWasher, dlg.dropBtnNuts}
+        Dim opt() As RadioButton = {dlg.OptBolt0, dlg.OptScrew0, dlg.OptScrewND0, dlg.OptWasher0, dlg.OptNut0}
+        Assert.Same(opt(iTab).Image, btn(iTab).Appearance.Image)
+    End Sub
+
     <Theory>
     <InlineData(1, "ISO 4762", "M6", "20", "M8", "ISO 4762-M8x20-8.8")>
     <InlineData(2, "ISO 4026", "M8", "10", "M10", "ISO 4026-M10x10-8.8")>
@@ -166,6 +173,7 @@ Public Class Part021Tests
                                                          ByVal strLength As String, ByVal strNewSize As String, ByVal strPN As String)
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        AssertTypePicture(dlg, iTab)
         dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
         Pick(dlg.ComboNormative, strNorm)
         Pick(dlg.ComboMeasure, strSize)
@@ -181,6 +189,7 @@ Public Class Part021Tests
         End Select
         Dim dlgEdit As Fasteners.dlgFasteners = Editor()
         Assert.Equal(iTab, dlgEdit.TabTypes.SelectedTab.Index)
+        AssertTypePicture(dlgEdit, iTab)
         Assert.Equal(strNorm, dlgEdit.ComboNormative.Text)
         Assert.Equal(strSize, dlgEdit.ComboMeasure.Text)
         Pick(dlgEdit.ComboMeasure, strNewSize)
