@@ -135,8 +135,8 @@ Partial Public Class ShapeUtils
 
                     Dim CIZConfigMgr As ICApp.IZConfigurationMgr = doc.ConfigurationMgr
 
-                    ' Errors here are swallowed so that the original display state is always
-                    ' restored below.
+                    ' Errors here are shown, and the original display state is still restored
+                    ' below.
                     Try
                         Dim Config1 As ICApp.IZConfiguration = Nothing
                         Try
@@ -155,6 +155,7 @@ Partial Public Class ShapeUtils
                             Config1 = CIZConfigMgr.CreateConfiguration(sConfigName, True, False)
                         End If
                     Catch ex As Exception
+                        MessageBox.Show(ex.ToString)
                     End Try
 
                     restoreDisplayStatus(doc, pvar_Array)
@@ -200,6 +201,7 @@ Partial Public Class ShapeUtils
                         Config1 = CIZConfigMgr.CreateConfiguration(sConfigName, True, False)
                     End If
                 Catch ex As Exception
+                    MessageBox.Show(ex.ToString)
                 End Try
 
                 restoreDisplayStatus(doc, pvar_Array)
@@ -544,6 +546,7 @@ Partial Public Class ShapeUtils
                 cIZConfig = CIZConfigMgr.CreateConfiguration(strConfName, True, False, True)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.ToString)
         End Try
 
         'restore suspended shapes initial state
