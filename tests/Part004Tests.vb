@@ -239,6 +239,13 @@ Public Class Part004Tests
         Assert.Null(Shape(cDoc, "Sub"))
         Dim cNew As HostShape = Shape(cDoc, "Assembly1").Children.Single(Function(c) c.Kind = "assembly")
         Assert.Equal({"Nut", "Pin", "Plate"}, cNew.Children.Select(Function(c) c.Name).OrderBy(Function(n) n).ToArray())
+
+        ' A selected part beside the assembly is not joined, so it stays where it was.
+        cDoc = OpenScene()
+        SelectNames(cDoc, "Sub", "Shaft")
+        Call New LorraRia.ShapeUtils().JoinSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Null(Shape(cDoc, "Sub"))
+        Assert.Equal("Assembly1", Shape(cDoc, "Shaft").Parent.Name)
     End Sub
 
     <Fact>
