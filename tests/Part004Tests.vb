@@ -257,6 +257,13 @@ Public Class Part004Tests
         Dim cNew As HostShape = Shape(cDoc, "Assembly1").Children.Last()
         Assert.Equal("part", cNew.Kind)
         Assert.Equal({"Boss"}, cNew.Children.Select(Function(c) c.Name).ToArray())
+
+        ' A selected feature of a type the split does not take stays in its part.
+        cDoc = OpenScene(SCENE.Replace("kind=""shape"" name=""Boss""", "kind=""shape"" type=""4"" name=""Boss"""))
+        SelectNames(cDoc, "Boss", "Block")
+        Call New LorraRia.ShapeUtils().SplitSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Equal({"Block"}, Shape(cDoc, "Plate").Children.Select(Function(c) c.Name).ToArray())
+        Assert.Equal({"Boss"}, Shape(cDoc, "Assembly1").Children.Last().Children.Select(Function(c) c.Name).ToArray())
     End Sub
 
     ''' <summary>The modeless dialog of that type the job left open.</summary>
