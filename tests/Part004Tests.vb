@@ -375,6 +375,22 @@ Public Class Part004Tests
         Dim cConfig As HostConfig = cDoc.Configurations.Single(Function(c) c.Name = "Acme parts")
         Assert.Equal({3, 8}, cConfig.SuppressedIds.OrderBy(Function(i) i).ToArray())
         Assert.False(cDoc.AllElements().Any(Function(e) e.Suppressed))
+
+        ' An OR condition that becomes the first row, when the row above it is removed, searches
+        ' as that condition alone.
+        Call New LorraRia.ShapeUtils().StartConfigUsingCustoms(HostHook.Drop(cDoc))
+        dlg = OpenForm(Of LorraRia.dlgConfigUsingCustoms)()
+        dlg.tsAddCondition.PerformClick()
+        dlg.GridSearch.CurrentCell = dlg.GridSearch.Rows(1).Cells(0)
+        dlg.ComboCondition.SelectedIndex = 1
+        dlg.GridSearch.Rows(1).Cells(1).Value = "supp"
+        dlg.GridSearch.Rows(1).Cells(2).Value = "ACME"
+        dlg.GridSearch.CurrentCell = dlg.GridSearch.Rows(0).Cells(2)
+        dlg.tsRemoveCondition.PerformClick()
+        dlg.txtConfigName.Text = "Acme again"
+        dlg.btnOk.PerformClick()
+        cConfig = cDoc.Configurations.Single(Function(c) c.Name = "Acme again")
+        Assert.Equal({3, 8}, cConfig.SuppressedIds.OrderBy(Function(i) i).ToArray())
     End Sub
 
     <Fact>
