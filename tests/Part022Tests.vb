@@ -371,6 +371,15 @@ Public Class Part022Tests
         ' Straight spans along the 60, 80, 100 mm triangle of the centres and a whole turn
         ' round a pulley (37.06 mm and 0.2 mm clearance): 240 + pi x 37.46 = 357.68 mm.
         Assert.Equal("HTD-357.68-5M-15", RightDropBelt(cDoc, cFirst, cSecond, cThird).Name)
+
+        ' Centres (50, 20), (110, 20), (170, 50) mm: the belt turns 26.57 deg round the middle
+        ' pulley, between tangent points at -90 and -63.43 deg: 60 + 67.08 + 123.69 + pi x 37.46 = 368.46 mm.
+        cDoc = OpenScene()
+        cFirst = DropPulley(cDoc, 0.05)
+        cSecond = DropPulley(cDoc, 0.11)
+        cThird = DropPulley(cDoc, 0.17)
+        cThird.PositionMatrix = cThird.PositionMatrix.Select(Function(d, i) If(i = 13, 0.05, d)).ToArray()
+        Assert.Equal("HTD-368.46-5M-15", RightDropBelt(cDoc, cFirst, cSecond, cThird).Name)
     End Sub
 
     <Fact>
