@@ -477,9 +477,15 @@ Public Class Part022Tests
         Assert.Equal(0, dAxis1(0) * dAxis2(0) + dAxis1(1) * dAxis2(1) + dAxis1(2) * dAxis2(2), 6)
 
         ' A double-click opens the bevel tab on the crown.
+        cPair(0).CustomProps.Add(New HostProp With {.Name = "Supplier", .Value = "ACME"})
         Call New PROGears.Bevel().EditBevel(cPair(0))
         dlg = Dialog()
         Assert.Equal(2, dlg.TabTypes.SelectedTab.Index)
         Assert.Equal("2", dlg.ComboBevelM.SelectedItem)
+        ' Another module applied rebuilds the crown, which keeps its own custom property.
+        dlg.ComboBevelM.SelectedItem = "3"
+        dlg.btnApply.PerformClick()
+        Assert.Equal("BG-M3-Z20", cPair(0).Name)
+        Assert.Equal("ACME", Prop(cPair(0), "Supplier"))
     End Sub
 End Class
