@@ -202,6 +202,10 @@ Public Class Part023Tests
             Assert.Equal(0, CInt(Data(cGroove, 1, 5)))
             Assert.Equal(5.2, CDbl(Data(cGroove, 1, 13)))
             Assert.Equal({0.00385, 0.011}, ProfileRadii(cGroove))
+            ' Out from the thread's rim the cut keeps the width b 5.2: its outer edge runs from 0 up
+            ' to 5.2 (not to c 3.7).
+            Dim dOuter = cGroove.Comps.Where(Function(c) c.HasProfile).SelectMany(Function(c) c.Profile.Comps).SelectMany(Function(c) c.Curves).Where(Function(c) c.Kind <> "fillet" AndAlso Math.Round(c.Args(0), 6) = 0.011)
+            Assert.Equal({0.0, 0.0, 0.0052}, dOuter.Select(Function(c) Math.Round(Math.Abs(c.Args(1)), 6)).OrderBy(Function(d) d))
         Finally
             dlg.Close()
         End Try
