@@ -10,6 +10,7 @@ Partial Module Utils
         oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not oKey Is Nothing Then
             strMaterialPath = CStr(oKey.GetValue("MaterialDir"))
+            oKey.Close()
         End If
         If strMaterialPath = "" Then
             ' The suffix is appended directly, so NormeDir or ApplDir must end with a backslash.

@@ -26,6 +26,7 @@ Partial Friend Module Utils
             oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If oKey IsNot Nothing Then
                 strLang = CType(oKey.GetValue("Language"), String)
+                oKey.Close()
             End If
             If strLang <> "" Then
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(strLang)
@@ -43,6 +44,7 @@ Partial Friend Module Utils
         oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not oKey Is Nothing Then
             sFolder = CStr(oKey.GetValue("PrefsDir"))
+            oKey.Close()
             ' The %APPDATA% token is expanded here because registry values are read unexpanded.
             If sFolder IsNot Nothing AndAlso sFolder.Contains("%APPDATA%") Then
                 Dim appData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
@@ -94,6 +96,7 @@ Partial Friend Module Utils
         oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not oKey Is Nothing Then
             strNormePath = CStr(oKey.GetValue("NormeDir"))
+            oKey.Close()
         End If
 
         ' Without NormeDir the application folder is used as the root for standards.
