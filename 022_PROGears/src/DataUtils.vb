@@ -81,7 +81,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             If strValues.Length = 5 Then
                                 cCombo.Items.Add(New NormativeDataRack(strValues(1), strValues(0), strValues(2), strValues(3), Val(strValues(4))))
@@ -116,7 +116,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             ' Bevel rows need six fields, the last being a whole number.
                             If strValues.Length = 6 Then
@@ -151,7 +151,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             If strValues.Length = 11 Then
                                 ' The comparison is numeric, so a field of "2.0" matches
@@ -222,7 +222,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             ' Pulley type rows use the same five-field layout as the spur and rack
                             ' lists.
@@ -253,7 +253,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             ' Ratio rows have three fields; column 1 comes before column 0 in the
                             ' constructor and column 2 is numeric.
@@ -305,7 +305,7 @@ Friend Module DataUtils
                                 iUnit = ICAOCommon.UnitUtils.ICUnit.Feet
                             End If
                         ElseIf Not sLine.StartsWith("#") And Not sLine.StartsWith("<") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Dim strValueToAdd As String = ""
                             Try
@@ -350,7 +350,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Exact Double equality, so the caller's module must parse to the
@@ -391,7 +391,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dblM Then
@@ -432,7 +432,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Keys are compared as Doubles after Val, so "2", "2.0" and "2.00"
@@ -474,7 +474,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dM And Val(strValues(1)) = dB And Val(strValues(2)) = dH Then
@@ -511,7 +511,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dblM And Val(strValues(1)) = dblZ Then
@@ -557,7 +557,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Sprocket rows are keyed by tooth count alone.
@@ -609,7 +609,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dblZ Then
@@ -664,7 +664,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Column 0 is parsed as a Double, so "3.0" also matches flange 3.
@@ -866,7 +866,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' A row matches on Val(cPulley.Passo) in column 0 and
