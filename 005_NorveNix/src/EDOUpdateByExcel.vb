@@ -202,7 +202,7 @@ Public Class EDOUpdateByExcel
         Next
         Return ExcelFiles
     End Function
-    Private Shared Function IsSpreadsheetFile(ByVal strFileName As String) As Boolean
+    Friend Shared Function IsSpreadsheetFile(ByVal strFileName As String) As Boolean
         Dim ext As String = Path.GetExtension(strFileName).ToLowerInvariant()
         Return ext = ".xls" OrElse ext = ".xlsx" OrElse ext = ".xlsm" OrElse ext = ".xlsb" OrElse ext = ".csv"
     End Function

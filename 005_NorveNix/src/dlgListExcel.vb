@@ -40,7 +40,11 @@ Public Class dlgListExcel
         Dim strFile As String = m_aFiles(ListFiles.SelectedIndex)
         If File.Exists(strFile) Then
             Try
-                Process.Start(strFile)
+                If EDOUpdateByExcel.IsSpreadsheetFile(strFile) Then
+                    Process.Start(strFile)
+                Else
+                    MessageBox.Show("Not a spreadsheet file:" + vbCrLf + strFile, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
             Catch ex As Exception
                 MessageBox.Show("Error starting MSExcel:" + vbCrLf + ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
