@@ -558,8 +558,9 @@ Partial Friend Module Utils
                     If Not isShapeLinked(pShapeInTreeComp, aShapesInTreeComp) Then
                         If pShapeInTreeComp.Type = EyeShapeTypes.eShapeType_Assembly Then
                             iResult = iResult + GetParamsInAssembly(pShapeInTreeComp, cArrayParam, bTraverseTreeShape)
+                        Else
+                            iResult = iResult + GetParamsInPart(pShapeInTreeComp, cArrayParam, bTraverseTreeShape)
                         End If
-                        iResult = iResult + GetParamsInPart(pShapeInTreeComp, cArrayParam, bTraverseTreeShape)
                     End If
                 Next i
             End If
