@@ -44,9 +44,7 @@ Partial Public Class dlgSetData
             If cIZelem.Type = eZElementType.Z_ELEMENT_PART Or cIZelem.Type = eZElementType.Z_ELEMENT_SHEETMETAL_PART Or cIZelem.Type = eZElementType.Z_ELEMENT_FACET_PART Then
                 Dim cIZpart As IZPart = cIZelem
                 Dim cIZPartProperty As IZPartProperty = cIZelem
-                ' This is the inverse of the division in UpdateMaterialInfo, e.g. 7.85 becomes
-                ' 7850.
-                cIZPartProperty.MassDensity = dblDensity * 1000 'set mass density in kg/m3 (value imput in kg/dm3)
+                cIZPartProperty.MassDensity = dblDensity 'mass density in kg/m3, as the caller gives it
                 ' SetMaterialName is called only when Val of the version string is 10 or more. Val
                 ' reads just the leading number, so "9.5" gives 9 and the part keeps only its
                 ' density.
