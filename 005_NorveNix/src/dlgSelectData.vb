@@ -1271,7 +1271,7 @@ Public Class dlgSelectData
     End Sub
 
     ''' <summary>
-    ''' Walks the visible nodes after the first one and searches each subtree for a node whose text
+    ''' Walks the visible nodes from the first one and searches each subtree for a node whose text
     ''' equals the name exactly. The first hit is selected and scrolled into view. An empty tree
     ''' throws on Nodes(0), and the function returns False.
     ''' </summary>
@@ -1283,7 +1283,6 @@ Public Class dlgSelectData
             If Not cNodeFather Is Nothing Then
                 Dim cNodeChild As UltraTreeNode = cNodeFather
                 Do
-                    cNodeChild = cNodeChild.NextVisibleNode
                     If Not cNodeChild Is Nothing Then
                         Dim cNode As UltraTreeNode = SearchMaterialeInNodes(cNodeChild, strMaterialName)
                         If Not cNode Is Nothing Then
@@ -1296,6 +1295,7 @@ Public Class dlgSelectData
                             Exit Do
                         End If
                     End If
+                    cNodeChild = cNodeChild.NextVisibleNode
                 Loop Until cNodeChild Is Nothing
             End If
         Catch ex As Exception
