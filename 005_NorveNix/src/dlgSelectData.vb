@@ -1246,7 +1246,7 @@ Public Class dlgSelectData
             Try
                 ' Open a file to read from it.
                 Dim strLine As String
-                Dim objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                Using objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
                 Dim separators() As Char = {"|"c}
                 Do
                     strLine = objReader.ReadLine
@@ -1264,6 +1264,7 @@ Public Class dlgSelectData
                     End If
                 Loop Until strLine Is Nothing
                 objReader.Close()
+                End Using
             Catch colEx As Exception
                 MessageBox.Show(colEx.ToString, "NorveNix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
