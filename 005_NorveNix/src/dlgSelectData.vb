@@ -86,7 +86,7 @@ Public Class dlgSelectData
 
         ' The saved position is clamped to the primary screen. Past the right edge the form moves
         ' to half the screen width, and past the bottom to half the height. Left of the origin it
-        ' snaps to the screen's X; above it, to the screen top plus the form height.
+        ' snaps to the screen's X; above it, to the screen top.
         Me.Top = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "Left", Me.Left))
 
@@ -94,7 +94,7 @@ Public Class dlgSelectData
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0!
 
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         m_bParameterChanged = False
 
