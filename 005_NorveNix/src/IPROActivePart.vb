@@ -1597,12 +1597,13 @@ NothingFound:
                             Try
                                 ' FileShare.ReadWrite lets the workbook be read while another
                                 ' program holds it open for writing.
-                                Dim iofr As New System.IO.FileStream(strPath & "\" & strFile _
+                                Using iofr As New System.IO.FileStream(strPath & "\" & strFile _
                                                                      , System.IO.FileMode.Open _
                                                                      , System.IO.FileAccess.Read _
                                                                      , System.IO.FileShare.ReadWrite)
                                 cWB = Infragistics.Documents.Excel.Workbook.Load(iofr, Nothing)
                                 iofr.Close()
+                                End Using
                             Catch ex As Exception
                                 strMessage = strMessage & "Updating of element : " & cIZElement.Name & "  - Error opening : " & strTmpPath & "\" & strFile & " - " & ex.Message & vbCrLf
                                 ' A workbook that cannot be opened ends the whole element. Later
