@@ -357,7 +357,7 @@ Partial Public Class dlgSetData
                     Next
                 Next
 
-                ' A failed save returns False without any message and skips opening the file.
+                ' A failed save shows its error, returns False and skips opening the file.
                 Try
                     'Save File
                     book.Save(strXSLFile)
@@ -365,7 +365,8 @@ Partial Public Class dlgSetData
                     tsLabelStatus.Text = My.Resources.SN_DATAEXPORTED
 
                     ExportToExcel = True
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ExportToExcel = False
                     Exit Function
                 End Try
@@ -530,7 +531,7 @@ Partial Public Class dlgSetData
                 End Try
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -606,8 +607,9 @@ Partial Public Class dlgSetData
                 tsLabelStatus.Text = My.Resources.SN_DATAEXPORTED
                 ExportToCSV = True
             Catch ex As Exception
-                ' Any write error returns False without a message. Unlike the other exports, the
-                ' CSV file is not opened afterwards.
+                ' Any write error shows its message and returns False. Unlike the other exports,
+                ' the CSV file is not opened afterwards.
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ExportToCSV = False
                 Try
                     If cSW IsNot Nothing Then cSW.Close()
