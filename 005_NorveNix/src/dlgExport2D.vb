@@ -1121,12 +1121,14 @@ ReleaseDoc:
             cIZBaseApp = cIResp
 
             ' The application is switched to silent mode and the modified flag is cleared before
-            ' the drawing that was changed row by row is closed.
+            ' the drawing that was changed row by row is closed, then put back.
+            Dim bPrevSilentMode As Boolean = cIZBaseApp.SilentMode
             cIZBaseApp.SilentMode = True
 
             cIDoc.SetModifiedFlag(False)
 
             cIDoc.Close2(True)
+            cIZBaseApp.SilentMode = bPrevSilentMode
         End If
     End Sub
 
