@@ -295,6 +295,7 @@ Public Class IPROInsert
         End If
 
         'Reset Master and Slave Attachment point
+        m_cIZElementOverDrop = Nothing
         m_iIdxOverDropAttachPoint = -1
         ' The position must already be set here, because VerifyAttachments picks the target
         ' connector closest to m_cVecPosition.
@@ -406,6 +407,7 @@ Public Class IPROInsert
         '
         m_cIZElement = XformShapeToIZElement(objShape)
         'Reset Master and Slave Attachment point
+        m_cIZElementOverDrop = Nothing
         m_iIdxOverDropAttachPoint = -1
         m_iIdxSlaveAttachPoint = -1
         ' Stored master ID and indices are cleared first, so a drop without a target part leaves
