@@ -56,8 +56,7 @@ Public Class EDOMoveCopy
     End Sub
 
     ''' <summary>
-    ''' Gives the new copy its own holes. Any exception is swallowed so that a failure never
-    ''' interrupts the copy, and pvbHandled then stays False.
+    ''' Gives the new copy its own holes. A failure is reported and pvbHandled then stays False.
     ''' </summary>
     Public Sub OnPostTriballCopy(ByVal piNewElement As ICApiIronCAD.IZElement, ByRef pvbHandled As Boolean) Implements ICApiIronCAD.IZEDOTriballCallback.OnPostTriballCopy
         Try
@@ -76,7 +75,7 @@ Public Class EDOMoveCopy
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox("The holes of the copy could not be made: " & ex.Message, MsgBoxStyle.Exclamation, "EDOMoveCopy")
         End Try
     End Sub
 
