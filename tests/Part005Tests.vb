@@ -132,6 +132,16 @@ Public Class Part005Tests
         Assert.Equal(10.0, ParamOf(cBolt, "Diameter"))
         ' In edit mode the part stays when the dialog closes.
         Assert.NotNull(cDoc.FindByName(cBolt.Name))
+
+        ' Part-number mode 1: the part number typed in the dialog is the one written.
+        ActivePartOf(cDoc).EditActivePart(cBolt)
+        dlg = OpenForm(Of NorveNix.dlgSelectData)()
+        dlg.ComboCode.SelectedIndex = 2
+        dlg.ComboPNMode.SelectedIndex = 1
+        dlg.txtPN.Text = "B-30-S"
+        dlg.btnOK.PerformClick()
+        Assert.Equal("B-30-S", cBolt.BOMPartNumber)
+        Assert.Equal(30.0, ParamOf(cBolt, "Length"))
     End Sub
 
     <Fact>
