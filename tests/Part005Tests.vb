@@ -216,6 +216,41 @@ Public Class Part005Tests
         Assert.Equal("Black", CustomOf(cBolt, "Finish"))
     End Sub
 
+    ''' <summary>A material picked in the open drop-down of a dialog's material box: file node, then material.</summary>
+    Private Shared Sub PickMaterial(ByVal txtMaterial As Infragistics.Win.UltraWinEditors.UltraTextEditor, ByVal cTree As Infragistics.Win.UltraWinTree.UltraTree, ByVal strFile As String, ByVal strName As String)
+        CType(txtMaterial.ButtonsRight(0), Infragistics.Win.UltraWinEditors.DropDownEditorButton).DropDown()
+        Dim cFile = cTree.Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Single(Function(n) n.Text = strFile)
+        cFile.Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Single(Function(n) n.Text = strName).Selected = True
+    End Sub
+
+    <Fact>
+    Public Sub AMaterialPickedForAnAssemblyGivesItsPartsTheMaterialsDensity()
+        ' The material files give kg/dm3 (CustomProfiles: S235JR and S355JR, 7.85); the parts take kg/m3.
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        ActivePartOf(cDoc).EditActivePart(cDoc.FindByName("Assembly1"))
+        Dim dlg As NorveNix.dlgSelectData = OpenForm(Of NorveNix.dlgSelectData)()
+        Try
+            PickMaterial(dlg.txtMaterial, dlg.TreeMaterial, "CustomProfiles", "S235JR")
+        Finally
+            dlg.Close()
+        End Try
+        Assert.Equal("S235JR", cBolt.MaterialName)
+        Assert.Equal(7850.0, cBolt.Density, 6)
+
+        ' The table editor's pick likewise.
+        Dim dlgSet As New NorveNix.dlgSetData
+        dlgSet.Shape = cDoc.FindByName("Assembly1")
+        dlgSet.Show()
+        Try
+            PickMaterial(dlgSet.txtMaterial, dlgSet.TreeMaterial, "CustomProfiles", "S355JR")
+        Finally
+            dlgSet.Dispose()
+        End Try
+        Assert.Equal("S355JR", cBolt.MaterialName)
+        Assert.Equal(7850.0, cBolt.Density, 6)
+    End Sub
+
     <Fact>
     Public Sub ACodeColumnOfAParameterMarksTheRowOfThePartsValueInTheTablesUnit()
         ' Length (30 mm) is the table's first column, the one ComboCode lists; a diameter of 5 mm fits no row.
