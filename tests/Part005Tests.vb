@@ -616,20 +616,31 @@ Public Class Part005Tests
         Dim dlg As New NorveNix.dlgSetData
         dlg.Shape = cDoc.FindByName("Bolt")
         dlg.Show()
+        Dim ExportAndList = Function(ByVal strOut As String) As String()
+                                Dialogs.WhenShown(Of NorveNix.dlgExport2D)(Sub(d)
+                                                                               d.txtICDFile.Text = strIcd
+                                                                               d.btnExport.Enabled = True
+                                                                               d.btnExport.PerformClick()
+                                                                               If d.Visible Then d.Close()
+                                                                           End Sub)
+                                CType(GetType(NorveNix.dlgSetData).GetProperty("tsBtnExport2D", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ToolStripButton).PerformClick()
+                                Return Directory.GetFiles(strOut).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".icd")).OrderBy(Function(f) f).ToArray()
+                            End Function
         Try
-            Dialogs.WhenShown(Of NorveNix.dlgExport2D)(Sub(d)
-                                                           d.txtICDFile.Text = strIcd
-                                                           d.btnExport.Enabled = True
-                                                           d.btnExport.PerformClick()
-                                                           If d.Visible Then d.Close()
-                                                       End Sub)
-            CType(GetType(NorveNix.dlgSetData).GetProperty("tsBtnExport2D", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ToolStripButton).PerformClick()
-            Dim files = Directory.GetFiles(strFolder).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".icd")).OrderBy(Function(f) f).ToArray()
             ' One drawing a row, named after the row's part number.
-            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, files)
+            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, ExportAndList(strFolder))
+
+            ' Sheets joined, only the joined file kept: a drawing of one sheet has nothing to join, and its file stays.
+            Dim strJoined As String = Directory.CreateDirectory(Path.Combine(strFolder, "Joined")).FullName
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "OutputDir", strJoined)
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ToggleJoin", "1")
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ExportOnlyJoined", "1")
+            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, ExportAndList(strJoined))
         Finally
             dlg.Dispose()
             SaveSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "0")
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ToggleJoin", "0")
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ExportOnlyJoined", "0")
             Directory.Delete(strFolder, True)
         End Try
     End Sub
