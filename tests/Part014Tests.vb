@@ -102,6 +102,8 @@ Public Class Part014Tests
                         Assert.Equal("Valve", objShape.Name)
                         Assert.Equal(strFile, NameVariable(objShape))
                         Assert.Equal(0.01, CType(objShape, HostShape).PositionMatrix(14), 6)
+                        ' The insert gives the host its prompts back.
+                        Assert.False(cApp.Main.SilentMode)
                     End Sub)
     End Sub
 
