@@ -496,8 +496,9 @@ Module DataUtils
         End If
 
         If My.Computer.FileSystem.FileExists(strFileName) = True Then
+            Dim objReader As System.IO.StreamReader = Nothing
             Try
-                Dim objReader As New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
+                objReader = New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
                 Dim strLine As String
                 Dim chSepar() As Char = vbTab.ToCharArray()
                 Do
@@ -517,6 +518,9 @@ Module DataUtils
                 objReader.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "AlvaVia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not objReader Is Nothing Then
+                    objReader.Close()
+                End If
             End Try
         End If
         Return bRes
