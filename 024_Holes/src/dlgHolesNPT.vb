@@ -585,7 +585,7 @@ ErrorHandler:
         strSettingsFile = strPrefsFolder + "NPTHoleSettings.dat"
 
         If My.Computer.FileSystem.FileExists(strSettingsFile) = True Then
-            Dim FileReader As System.IO.StreamReader
+            Dim FileReader As System.IO.StreamReader = Nothing
             Dim aSeparator As Char() = {vbTab}
 
             Try
@@ -611,6 +611,7 @@ ErrorHandler:
                                 ToggleCallout.Checked = Not (Val(strEntries(6)) = 0)
                                 txtCallout.Text = strEntries(7)
                                 ComboTaperAngle.Text = strEntries(8)
+                                getHoleSettings = True
                                 Exit Do
                             End If
                         End If
@@ -621,6 +622,7 @@ ErrorHandler:
 
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not FileReader Is Nothing Then FileReader.Close()
             End Try
         End If
 
@@ -683,6 +685,7 @@ ErrorHandler:
             Return True
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If Not fileWriter Is Nothing Then fileWriter.Close()
             Return False
         End Try
     End Function
@@ -701,7 +704,7 @@ ErrorHandler:
         strSettingsFile = strPrefsFolder + "NPTHoleSettings.dat"
 
         If My.Computer.FileSystem.FileExists(strSettingsFile) = True Then
-            Dim FileReader As System.IO.StreamReader
+            Dim FileReader As System.IO.StreamReader = Nothing
             Dim aSeparator As Char() = {vbTab}
 
             Try
@@ -717,12 +720,14 @@ ErrorHandler:
                             ' before it remain.
                             cSettingInfo = New SettingInfo(strEntries(1), Val(strEntries(0)))
                             cCombo.Items.Add(cSettingInfo)
+                            populateComboSettings = True
                         End If
                     End If
                 Loop While Not strLine Is Nothing
                 FileReader.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not FileReader Is Nothing Then FileReader.Close()
             End Try
         End If
     End Function
