@@ -442,8 +442,8 @@ Public Class HoleSimple
         Return True
     End Function
     Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
-        ' Through holes and holes with a flat bottom project no taper.
-        If m_bIsThrough Or m_dblAngPunta = 0 Then
+        ' Only a hole with a taper angle projects a taper.
+        If m_dblTaperAngle = 0 Then
             TaperProjection = False
         Else
             TaperProjection = True
@@ -882,8 +882,8 @@ Public Class HoleSimple
     End Function
 
     ''' <summary>
-    ''' Works only when the shape has both a parameters component and stored hole data. No return
-    ''' value is ever set, so callers get False in every case.
+    ''' Works only when the shape has both a parameters component and stored hole data, and then
+    ''' returns True.
     ''' </summary>
     Public Function SetHoleByParameters(ByVal objShape As Object) As Boolean
         Dim dDiam, dLength, dAngle, dTaper, dThreadDepth, dPitch As Double
@@ -926,6 +926,7 @@ Public Class HoleSimple
                 End If
 
                 UpdateShape(objShape)
+                Return True
             End If
 
         End If
