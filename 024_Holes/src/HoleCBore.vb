@@ -497,8 +497,8 @@ Public Class HoleCBore
     End Function
 
     Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
-        ' A taper projection is reported only for blind holes with a nonzero point angle.
-        If (m_bIsThrough Or m_dblAngPunta = 0) Then
+        ' A taper projection is reported only for holes with a nonzero taper angle.
+        If (m_dblTaperAngle = 0) Then
             TaperProjection = False
         Else
             TaperProjection = True
@@ -1018,6 +1018,7 @@ Public Class HoleCBore
                 If dValue > 0 Then m_dblP = dValue
 
                 Me.UpdateShape(objShape)
+                Return True
             End If
         End If
 
