@@ -465,13 +465,13 @@ Public Class HoleCSink
         Dim dOffsetDistance As Double
         'Return the length of the projected threads.
         If (Me.m_dblD > 0.0 And Me.m_dblDInc > 0.0 And Me.m_dblP > 0.0 And Me.m_dblAInc > 0.0) Then
-            ' Offset is DInc/2 − ((D − P)/2)/tan(AInc/2), the same formula UpdateThread uses. For
-            ' example, D=10, P=1.5, DInc=20 and AInc=90 give 10 − 4.25/1 = 5.75, so the length is
+            ' Offset is (DInc/2 − (D − P)/2)/tan(AInc/2), the same formula UpdateThread uses. For
+            ' example, D=10, P=1.5, DInc=20 and AInc=90 give (10 − 4.25)/1 = 5.75, so the length is
             ' the thread depth − 5.75. If any of the four inputs is 0 or negative, Length and
             ' OffsetDistance are left untouched and True is still returned.
             dTmpInnerDiam = (Me.m_dblD - Me.m_dblP) / 2.0
 
-            dOffsetDistance = Math.Round(Me.m_dblDInc / 2 - dTmpInnerDiam / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2)), 3)
+            dOffsetDistance = Math.Round((Me.m_dblDInc / 2 - dTmpInnerDiam) / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2)), 3)
 
             Dim sUtil As New UnitUtils()
 
@@ -551,8 +551,8 @@ Public Class HoleCSink
     End Function
     Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
 
-        ' There is no taper projection for through holes or for a flat, 0° bottom.
-        If (Me.m_bIsThrough Or Me.m_dblAngPunta = 0.0) Then
+        ' There is no taper projection for a hole without a taper angle.
+        If (Me.m_dblTaperAngle = 0.0) Then
             'Return false indicating no taper projection for this shape.
             TaperProjection = False
         Else
@@ -803,12 +803,12 @@ Public Class HoleCSink
                     dblLFilettoDaSet = dblLFilettoDaSet / 2
 
                     '"d2"
-                    dblDistanzaInnestoDaSet = Me.m_dblDInc / 2 - dblLFilettoDaSet / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2))
+                    dblDistanzaInnestoDaSet = (Me.m_dblDInc / 2 - dblLFilettoDaSet) / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2))
 
 
-                    ' d2 matches the projected-thread offset: with DInc=20 and AInc=90 it is 10 −
-                    ' 4.25 = 5.75. For a tapered hole the radius grows by depth × tan(taper), e.g.
-                    ' L=20 at 2° adds about 0.70, and the start moves 0.01 past d2.
+                    ' d2 matches the projected-thread offset: with DInc=20 and AInc=90 it is
+                    ' (10 − 4.25)/1 = 5.75. For a tapered hole the radius grows by depth × tan(taper),
+                    ' e.g. L=20 at 2° adds about 0.70, and the start moves 0.01 past d2.
                     If Me.m_dblTaperAngle <> 0 Then
                         Dim dblAltezzaCon As Double
                         '20090903 - COMPLETAMENTO GESTIONE TAPERED HOLE
