@@ -473,9 +473,9 @@ Partial Public Class dlgHoles
 				End If
 
 
-				' Counter radius minus radius / tan(angle/2). For example, counter diameter 20,
-				' dimension 10 and angle 90 give 10 - 5/1 = 5. A length below 5 then becomes 10.
-				dblTemp1 = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - dblContrRadius / Math.Tan(System.Math.PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
+				' (Counter radius minus radius) / tan(angle/2). For example, counter diameter 20,
+				' dimension 10 and angle 90 give (10 - 5)/1 = 5. A length below 5 then becomes 10.
+				dblTemp1 = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - dblContrRadius) / Math.Tan(System.Math.PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
 
 				If (dblTemp1 > dblTemp2) Then
 					ComboLength.Text = dblTemp1 * 2
@@ -500,7 +500,7 @@ Partial Public Class dlgHoles
 					dblContrRadius = (dblDiamCounter - Val(txtPitch.Text.Replace(",", "."))) / 2
 				End If
 
-				dblTemp1 = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - dblContrRadius / Math.Tan(System.Math.PI / 180 * Val(ComboCounterAngle.Text) / 2)
+				dblTemp1 = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - dblContrRadius) / Math.Tan(System.Math.PI / 180 * Val(ComboCounterAngle.Text) / 2)
 
 				If (dblTemp1 > dblTemp2) Then
 					ComboLength.Text = dblTemp1 * 2
@@ -546,11 +546,11 @@ Partial Public Class dlgHoles
 			ElseIf (OptHoleCSink.Checked = True) Then
 				dblIncassoDiam = Val(ComboSTDDim.Text.Replace(",", ".")) / 2
 				' 0.017453292519943295 is PI/180, converting degrees to radians.
-				dblDiamIncasso = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2) - (dblIncassoDiam / System.Math.Tan(0.017453292519943295 * Val(ComboCounterAngle.Text.Replace(",", ".") / 2)))
+				dblDiamIncasso = ((Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2) - dblIncassoDiam) / System.Math.Tan(0.017453292519943295 * Val(ComboCounterAngle.Text.Replace(",", ".") / 2))
 				If (dblDiamIncasso >= Val(ComboLength.Text.Replace(",", "."))) Then ComboLength.Text = dblDiamIncasso * 2
 			ElseIf (OptHoleCDrill.Checked = True) Then
 				dblIncassoDiam = Val(ComboSTDDim.Text.Replace(",", ".")) / 2
-				dblDiamIncasso = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2) - (dblIncassoDiam / System.Math.Tan(0.017453292519943295 * Val(ComboCounterAngle.Text.Replace(",", ".") / 2)))
+				dblDiamIncasso = ((Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2) - dblIncassoDiam) / System.Math.Tan(0.017453292519943295 * Val(ComboCounterAngle.Text.Replace(",", ".") / 2))
 				dblDiamIncasso = dblDiamIncasso + Val(ComboCounterDepth.Text.Replace(",", "."))
 				' solo se la profondita' del contro foro è uguale o maggiore della lunghezza del foro
 				If Val(ComboCounterDepth.Text.Replace(",", ".")) >= Val(ComboLength.Text.Replace(",", ".")) Then
