@@ -79,9 +79,9 @@ Partial Public Class dlgHoles
                     End If
                     ' The counter angle is in degrees: it is halved and converted to radians
                     ' before the tangent. With D1 = 20, angle 90 and zLoHole = 5, tan(45°) = 1, so
-                    ' zHColl = 10 - 5 = 5. An angle of 0 makes the tangent 0 and the division
+                    ' zHColl = (10 - 5)/1 = 5. An angle of 0 makes the tangent 0 and the division
                     ' infinite.
-                    zHColl = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2.0 - zLoHole / Math.Tan(Math.PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2.0)
+                    zHColl = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2.0 - zLoHole) / Math.Tan(Math.PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2.0)
                     ' For a countersink, total length is hole length plus the cone height.
                     HoleLength = Val(ComboLength.Text.Replace(",", ".")) + zHColl
 
@@ -96,7 +96,7 @@ Partial Public Class dlgHoles
                     Else : zLoHole = (HoleDiameter - Val(txtPitch.Text.Replace(",", "."))) / 2.0
                     End If
 
-                    zHColl = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2.0 - zLoHole / Math.Tan(Math.PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2.0)
+                    zHColl = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2.0 - zLoHole) / Math.Tan(Math.PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2.0)
                     ' For a counterdrill, total length is hole length plus cone height plus
                     ' counter depth.
                     HoleLength = Val(ComboLength.Text.Replace(",", ".")) + zHColl + Val(ComboCounterDepth.Text.Replace(",", "."))
