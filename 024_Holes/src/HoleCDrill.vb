@@ -796,6 +796,7 @@ Public Class HoleCDrill
             End If
             IncrementUpdateLocks()
             Dim bNeedToUpdate As Boolean = False
+            Try
 
             ' Kept for OnTimedEvent, which reads it when the timer fires.
             m_objIShapeHole = shape
@@ -811,7 +812,9 @@ Public Class HoleCDrill
             End If
 
 
-            DecrementUpdateLocks()
+            Finally
+                DecrementUpdateLocks()
+            End Try
 
             If bNeedToUpdate Then
 
@@ -844,10 +847,10 @@ Public Class HoleCDrill
     ''' without a new PostUpdate do nothing.
     ''' </summary>
     Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        If Not m_objIShapeHole Is Nothing Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(m_objIShapeHole, Nothing)
+        If Not objShapeHole Is Nothing Then
             Dim CDH As New HoleCDrill
-            CDH.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
+            CDH.UpdateThread(objShapeHole)
             
 
         End If
