@@ -630,13 +630,13 @@ Public Class HoleSimple
     End Sub
 
     Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        If (Not (m_objIShapeHole Is Nothing)) Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(m_objIShapeHole, Nothing)
+        If (Not (objShapeHole Is Nothing)) Then
             ' A fresh instance does the work, so the reload inside UpdateThread does not overwrite
-            ' this instance's fields. Only the shape stored last is processed, and clearing it
-            ' makes a later tick without a new PostUpdate do nothing.
+            ' this instance's fields. Only the shape stored last is processed, and taking it and
+            ' clearing it in one step makes a later tick without a new PostUpdate do nothing.
             Dim oRoute As New HoleSimple
-            oRoute.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
+            oRoute.UpdateThread(objShapeHole)
         End If
     End Sub
 
