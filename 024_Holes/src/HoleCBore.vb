@@ -692,10 +692,10 @@ Public Class HoleCBore
     ''' </summary>
     Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
         Dim Hhole As HoleCBore
-        If m_objIShapeHole IsNot Nothing Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(m_objIShapeHole, Nothing)
+        If objShapeHole IsNot Nothing Then
             Hhole = New HoleCBore
-            Hhole.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
+            Hhole.UpdateThread(objShapeHole)
         End If
     End Sub
 
