@@ -293,7 +293,7 @@ ErrorHandler:
                     End If
                     ComboSTDDim.Text = objHole.Code
                 End If
-                txtThreadDepth.Text = FormatNumber(objHole.ThreadDepth, m_iPrecision)
+                txtThreadDepth.Text = FormatNumber(objHole.ThreadDepth, m_iPrecision, , , TriState.False).Replace(",", ".")
 
                 If objHole.IsImperial = False Then
 
