@@ -37,7 +37,7 @@ Partial Public Class dlgHoles
 					ComboSTDDim.Text = shpData.Code
 				End If
 	
-				txtThreadDepth.Text = FormatNumber(shpData.ThreadDepth, m_iPrecision)
+				txtThreadDepth.Text = FormatNumber(shpData.ThreadDepth, m_iPrecision, , , TriState.False).Replace(",", ".")
 				
 				' ToString follows the current culture, so a decimal comma is turned into a point.
 				' Val reads only a point: "0,75" becomes "0.75", whereas Val("0,75") gives 0.
@@ -136,7 +136,7 @@ Partial Public Class dlgHoles
 			' The taper toggle is only switched on when there is an angle; it is not cleared for a
 			' zero angle.
 			If shpData.TaperAngle <> 0 Then ToggleApplyTaper.Checked = True
-			ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision)
+			ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision, , , TriState.False).Replace(",", ".")
 			' A bottom angle of 0 means a flat bottom, and the angle field is disabled.
 			If shpData.BottomAngle = 0 Then
 				ToggleBottomFlat.Checked = True
@@ -179,7 +179,7 @@ Partial Public Class dlgHoles
 					ComboSTDDim.Text = shpData.Code
 				End If
 				
-				txtThreadDepth.Text = FormatNumber(shpData.ThreadDepth, m_iPrecision)
+				txtThreadDepth.Text = FormatNumber(shpData.ThreadDepth, m_iPrecision, , , TriState.False).Replace(",", ".")
 				txtCallout.Text = shpData.Callout
 				If shpData.Callout <> "" Then
 					ToggleCallout.Checked = True
@@ -253,8 +253,8 @@ Partial Public Class dlgHoles
 				End If
 			End If
 			
-			Me.ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision)
-			If Not shpData.isThread Then txtThreadDepth.Text = FormatNumber(shpData.Depth, m_iPrecision)
+			Me.ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision, , , TriState.False).Replace(",", ".")
+			If Not shpData.isThread Then txtThreadDepth.Text = FormatNumber(shpData.Depth, m_iPrecision, , , TriState.False).Replace(",", ".")
 			ToggleThrough.Checked = shpData.isThrough
 			Me.ComboCounterDiameter.Text = shpData.CounterDiameter.ToString.Replace(",", ".")
 			Me.ComboCounterAngle.Text = shpData.CounterAngle.ToString.Replace(",", ".")
@@ -313,7 +313,7 @@ Partial Public Class dlgHoles
 					ComboSTDDim.Text = shpData.Code
 				End If
 
-				txtThreadDepth.Text = FormatNumber(shpData.ThreadDepth, m_iPrecision)
+				txtThreadDepth.Text = FormatNumber(shpData.ThreadDepth, m_iPrecision, , , TriState.False).Replace(",", ".")
 
 				txtCallout.Text = shpData.Callout
 				If shpData.Callout <> "" Then
@@ -389,7 +389,7 @@ Partial Public Class dlgHoles
 				End If
 			End If
 			
-			Me.ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision)
+			Me.ComboLength.Text = FormatNumber(shpData.Depth, m_iPrecision, , , TriState.False).Replace(",", ".")
 			ToggleThrough.Checked = shpData.isThrough
 			Me.ComboCounterDiameter.Text = shpData.CounterDiameter.ToString.Replace(",", ".")
 			Me.ComboCounterDepth.Text = shpData.CounterDepth.ToString.Replace(",", ".")
