@@ -200,8 +200,8 @@ Partial Public Class dlgHoles
 							Me.ComboPitch.SelectedIndex = 1
 						End If
 					Else
-						Dim sPASSO1 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.SelectedText.ToString(), 0)
-						Dim sPASSO2 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.SelectedText.ToString(), 0)
+						Dim sPASSO1 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.Text, 0)
+						Dim sPASSO2 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.Text, 0)
 						If (shpData.ThreadPitch <= Val(sPASSO1.Replace(",", "."))) Then
 							Me.ComboPitch.SelectedIndex = 0
 						Else
@@ -335,8 +335,8 @@ Partial Public Class dlgHoles
 							Me.ComboPitch.SelectedIndex = 1
 						End If
 					Else
-						Dim sPASSO1 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.SelectedText.ToString(), 0)
-						Dim sPASSO2 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.SelectedText.ToString(), 0)
+						Dim sPASSO1 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.Text, 0)
+						Dim sPASSO2 As String = DataUtils.getPassoFilettoGasValue(Me.comboGasDim.Text, 0)
 						If (shpData.ThreadPitch <= Val(sPASSO1.Replace(",", "."))) Then
 							Me.ComboPitch.SelectedIndex = 0
 						Else
