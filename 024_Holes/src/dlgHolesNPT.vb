@@ -79,11 +79,11 @@ Public Class dlgHolesNPT
         Me.Left = Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Left", CStr(Me.Left)))
 
         ' My.Computer.Screen is the primary screen only. Too far right or down moves to its
-        ' middle; left of or above it moves to its edge, Top to its top plus the dialog height.
+        ' middle; left of or above it moves to its edge.
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         Dim ObjShape As Object = XFormShapeToTreeShape(m_objShapeHole.application.activePage.shape.ChildShapes, m_objShapeHole)
 
