@@ -102,7 +102,7 @@ Public Class dlgORings
 				Me.Left = My.Computer.Screen.Bounds.X
 			End If
 			If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-				Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+				Me.Top = My.Computer.Screen.Bounds.Y
 			End If
 			TabTypes.Tabs.Item(0).Text = My.Resources.SN_SHAFT
 			TabTypes.Tabs.Item(1).Text = My.Resources.SN_HOLE
