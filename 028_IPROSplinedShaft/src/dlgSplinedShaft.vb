@@ -574,7 +574,7 @@ Public Class dlgSplinedShaft
     Private Sub txtLength_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtLength.Validated
         Try
             ' Val returns 0 for empty or non-numeric text, so such input falls back to 100.
-            If Val(txtLength.Text) = 0 Then
+            If Val(txtLength.Text.Replace(",", ".")) = 0 Then
                 txtLength.Text = "100"
             End If
         Catch ex As Exception
