@@ -437,9 +437,9 @@ Public Class dlgSplinedShaft
                 Else
                     Dim tCustom As IPROSplinedShaft.tCustomData() = m_cSplinedShaft.CustomData
                     If Not tCustom Is Nothing Then
-                        ' Each row i is compared with tCustom(i), which relies on the array
-                        ' written by updateComponent having at least as many entries as the grid
-                        ' has rows.
+                        ' Each row i is compared with tCustom(i); a grid with more rows than the
+                        ' array (grown by updateComponent) counts as changed.
+                        If GridCustom.Rows.Count > tCustom.Length Then Return 2
                         For i As Integer = 0 To GridCustom.Rows.Count - 1
                             If GridCustom.Rows(i).Cells(0).Value <> tCustom(i).strTitle Or _
                                 GridCustom.Rows(i).Cells(1).Value <> tCustom(i).strValue Then
