@@ -266,6 +266,14 @@ Public Class Part024Tests
         Call New Holes.HoleSimple().PostUpdate(cHole)
         Wait(Function() cHole.Finish.TextureFile <> "")
         Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
+
+        ' The NPT class's update of a shape without NPT hole data (the plate's block) gives back
+        ' the update lock it takes: the next hole's update still runs.
+        Call New Holes.HoleNPT().PostUpdate(cDoc.FindById(4))
+        cHole.Finish.RemoveTexture()
+        Call New Holes.HoleSimple().PostUpdate(cHole)
+        Wait(Function() cHole.Finish.TextureFile <> "")
+        Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
     End Sub
 
     <Fact>
