@@ -300,6 +300,24 @@ Public Class Part024Tests
         Assert.Equal("M10", cThread.IC2DProjectedThreads_Callout)
         ' A plain shape holds no hole data: nothing to project.
         Assert.False(cThread.IC2DProjectedThreads_Initialize(cDoc.FindById(4)))
+
+        ' A threaded counterdrill, counter 12 wide at 120 degrees (the dialog derives its counter
+        ' depth, 1.01): the cone down to the tapping radius 4.25 is (6 - 4.25) / tan 60 = 1.01 deep,
+        ' so the thread starts 1.01 + 1.01 = 2.02 down its 15.
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.OptHoleCDrill.Checked = True
+                                      d.TabType.SelectedIndex = 1
+                                      d.ComboSTDDim.Text = "10"
+                                      d.ComboLength.Text = "20"
+                                      d.txtThreadDepth.Text = "15"
+                                      d.ComboCounterAngle.Text = "120"
+                                      d.ComboCounterDiameter.Text = "12"
+                                  End Sub)
+        Dim cDrill As New Holes.HoleCDrill
+        Assert.True(cDrill.IC2DProjectedThreads_GetProjectedThreadInformation(cHole, dIn, dOut, dTaper, dLen, dOffset, x, y, z, bHole, bTaper))
+        Assert.Equal(1.01, CDbl(Data(cHole, 1, 17)))
+        Assert.Equal(2.02, 15 * dOffset / (dLen + dOffset), 3)
     End Sub
 
     <Fact>
