@@ -357,6 +357,27 @@ Public Class Part024Tests
         End Try
         Assert.Same(cHole, cDoc.FindById(5))
         Assert.Equal(25.0, CDbl(Data(cHole, 1, 11)))
+
+        ' A threaded countersink keeps its thread depth (15 in a 20 deep hole) through the edit.
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.OptHoleCSink.Checked = True
+                                      d.TabType.SelectedIndex = 1
+                                      d.ComboSTDDim.Text = "10"
+                                      d.ComboLength.Text = "20"
+                                      d.txtThreadDepth.Text = "15"
+                                      d.ComboCounterDiameter.Text = "20"
+                                  End Sub)
+        Assert.Equal(15.0, CDbl(Data(cHole, 1, 11)))
+        Call New Holes.HoleCSink().DblClick(cHole, 0, 0)
+        dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
+        Try
+            Assert.Equal(15.0, Val(dlg.txtThreadDepth.Text))
+            dlg.btnOk.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Assert.Equal(15.0, CDbl(Data(cHole, 1, 11)))
     End Sub
 
     ''' <summary>The NPT drop right behind its licence check; its dialog.</summary>
