@@ -573,6 +573,18 @@ Public Class Part024Tests
                           End Sub)
         cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
         Assert.Equal(7.506, CDbl(Data(cBaseHole, 1, 11)), 6)
+
+        ' Two parts picked, the plate and the base: the ray takes an entry and an exit on each,
+        ' so the base gets its through hole as with all parts.
+        cDoc = OpenScene(Under)
+        AppliedHole(cDoc, Sub(d)
+                              d.ComboSTDDim.Text = "6"
+                              d.ToggleThrough.Checked = True
+                              d.ToggleDrillParts.Checked = True
+                              d.ComboDrillParts.SelectedIndex = 2
+                          End Sub)
+        cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal(10.0, CDbl(Data(cBaseHole, 1, 11)), 6)
     End Sub
 
     <Fact>
