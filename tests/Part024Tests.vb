@@ -574,6 +574,22 @@ Public Class Part024Tests
         cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
         Assert.Equal(7.506, CDbl(Data(cBaseHole, 1, 11)), 6)
 
+        ' At 120 degrees the cone is (5.5 - 2.994) / tan 60 = 1.447 deep: 25 + 1.447 - 20 in the base.
+        cDoc = OpenScene(Under)
+        AppliedHole(cDoc, Sub(d)
+                              d.OptHoleCSink.Checked = True
+                              d.ComboSTDDim.Text = "6"
+                              d.ToggleToll.Checked = True
+                              d.ComboToll.SelectedIndex = 0
+                              d.ComboLength.Text = "25"
+                              d.ComboCounterDiameter.Text = "11"
+                              d.ComboCounterAngle.Text = "120"
+                              d.ToggleDrillParts.Checked = True
+                              d.ComboDrillParts.SelectedIndex = 0
+                          End Sub)
+        cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal(6.447, CDbl(Data(cBaseHole, 1, 11)), 3)
+
         ' Two parts picked, the plate and the base: the ray takes an entry and an exit on each,
         ' so the base gets its through hole as with all parts.
         cDoc = OpenScene(Under)
