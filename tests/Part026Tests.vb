@@ -90,6 +90,21 @@ Public Class Part026Tests
         Assert.Equal("OR20x3.55-N70", cRing.BOMPartNumber)
         ' The size changed with the prefix in one Ok: the body is rebuilt too (a 3.55 mm section).
         Assert.Equal(0.00355, cRing.Children.Single(Function(c) c.Name = "Body").Size(2), 7)
+
+        ' A second O-ring, of type 2, picked in the scene while the first one's edit is open: the
+        ' dialog turns to it when the mouse comes back, and Apply keeps its type.
+        SaveSetting("IronPROXT-ORings", "ORings", "ComponentAct", "2")
+        Call New Orings.Placement().CreateSeeger(HostHook.Drop(cDoc, "Shaft", edge:="TopRim"), True)
+        Application.OpenForms.OfType(Of Orings.dlgORings)().Single().btnOk.PerformClick()
+        Dim cSecond As HostShape = cDoc.FindByName("Assembly1").Children.Single(Function(s) Orings.Utils.isAnIronPROOring(s) AndAlso s IsNot cRing)
+        Assert.Equal(2, New Orings.Seeger(cSecond).IDTypeComponent)
+        Call New Orings.Seeger().EditSeeger(cRing, True)
+        dlg = Application.OpenForms.OfType(Of Orings.dlgORings)().Single()
+        cDoc.SelectItem(cSecond)
+        GetType(Form).GetMethod("OnMouseEnter", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(dlg, {EventArgs.Empty})
+        dlg.btnApply.PerformClick()
+        dlg.Close()
+        Assert.Equal(2, New Orings.Seeger(cSecond).IDTypeComponent)
     End Sub
 
     <Fact>
