@@ -546,11 +546,11 @@ Partial Module DataUtils
                     If Not strLine Is Nothing Then
                         strLine = strLine.Replace(vbTab, "")
                         If Not strLine.StartsWith("#") Then
-                            ' Empty fields are dropped, so the family file is the fifth non-empty
-                            ' field. The scan does not stop on a match, so the last matching row
-                            ' in the folder's block wins, unless that row has too few fields to
-                            ' replace an earlier value.
-                            StrSplit = strLine.Split(strSep, StringSplitOptions.RemoveEmptyEntries)
+                            ' Empty fields are kept, so the family file is the fifth field even
+                            ' when a template is blank. The scan does not stop on a match, so the
+                            ' last matching row in the folder's block wins, unless that row has too
+                            ' few fields to replace an earlier value.
+                            StrSplit = strLine.Split(strSep, StringSplitOptions.None)
                             If StrSplit.Length >= 3 Then
                                 If StrSplit(0).Trim.ToUpper = strFolderName.ToUpper Then
                                     bResult = True
