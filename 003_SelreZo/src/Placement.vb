@@ -681,7 +681,7 @@ Public Class Placement
                 If m_bAttachedToEnd Then
                     ' At the end with connector 1, start and end tapers swap. The new start
                     ' orientation maps 1 to 3 and 3 to 1 and keeps any other value. The new end
-                    ' orientation takes the old start orientation unchanged.
+                    ' orientation takes the old start orientation mirrored the same way.
                     If m_iIdxOverDropAttachPoint = 1 Then
                         Dim dStartTaperAngle As Double = cCompToEdit.StartTaperAngle
                         Dim iStartTaperOrient As Integer = cCompToEdit.StartTaperOrientation
@@ -697,7 +697,7 @@ Public Class Placement
                             cCompToEdit.StartTaperOrientation = cCompToEdit.EndTaperOrientation
                         End If
                         cCompToEdit.EndTaperAngle = dStartTaperAngle
-                        cCompToEdit.EndTaperOrientation = iStartTaperOrient
+                        cCompToEdit.EndTaperOrientation = If(iStartTaperOrient = 3, 1, If(iStartTaperOrient = 1, 3, iStartTaperOrient))
                     Else
                         cCompToEdit.StartTaperAngle = 0
                         cCompToEdit.EndTaperAngle = 0
