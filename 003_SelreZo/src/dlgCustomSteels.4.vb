@@ -31,10 +31,10 @@ Partial Public Class dlgCustomSteels
         End If
 
         If ToggleStartSection.Checked Then
-            If m_cCompToEdit.StartTaperAngle <> Val(txtAngleStart.Text) Then Return 3
+            If m_cCompToEdit.StartTaperAngle <> Val(txtAngleStart.Text.Replace(",", ".")) Then Return 3
         End If
         If ToggleEndSection.Checked Then
-            If m_cCompToEdit.EndTaperAngle <> Val(txtAngleEnd.Text) Then Return 3
+            If m_cCompToEdit.EndTaperAngle <> Val(txtAngleEnd.Text.Replace(",", ".")) Then Return 3
         End If
         'VERIFICO IL TOGGLE
         If m_cCompToEdit.StartTaperAngle > 0 And Not ToggleStartSection.Checked Or m_cCompToEdit.StartTaperAngle = 0 And ToggleStartSection.Checked Then
