@@ -856,6 +856,7 @@ Public Class SketcherCtrl
                 Dim dScale As Double = dWidth / dxfImage1.Size.X
                 ScaleReferenceImage(dScale)
                 m_strImageReferenceFile = strFile
+                bOK = True
             Catch ex As Exception
             End Try
 
