@@ -32,19 +32,19 @@ Public Class dlgViewCameras
         Me.Left = Val(GetSetting("DalneRia", "Dialog", "Left", Me.Left))
         Me.Width = Val(GetSetting("DalneRia", "Dialog", "Width", Me.Width))
         Me.Height = Val(GetSetting("DalneRia", "Dialog", "Height", Me.Height))
-        ' Keeps a position saved on a different screen layout from placing the dialog off the
-        ' primary screen.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        ' Keeps a position saved on a different screen layout from placing the dialog off every
+        ' screen.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
