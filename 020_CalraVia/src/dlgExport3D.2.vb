@@ -16,22 +16,23 @@ Partial Public Class dlgExport3D
         Me.Top = Val(GetSetting("IronPROXT-IPROExport", "DialogExport", "Top", CStr(Me.Top)))
         Me.Left = Val(GetSetting("IronPROXT-IPROExport", "DialogExport", "Left", CStr(Me.Left)))
 
-        ' Only the bounds of the primary screen are checked. A saved left edge beyond the screen
-        ' width is moved to the middle, e.g. a width of 1920 gives Left = 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        ' The area of all screens together is checked. A saved left edge beyond the right edge of
+        ' every screen is moved to the middle of the primary one, e.g. a width of 1920 gives
+        ' Left = 960.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
 
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
 
-        ' A position left of the screen origin is pulled back to its X.
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X 'Left corner of the screen
+        ' A position left of every screen is pulled back to their left edge.
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X 'Left corner of the screens
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         Dim iproLicense As New IPROLic
