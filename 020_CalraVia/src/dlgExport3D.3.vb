@@ -359,7 +359,7 @@ Partial Public Class dlgExport3D
             swBatchFile.Close()
             ' Let's load the Add-In Needed to elaborate drawings
             batchMgr.EnableAddin(strAddinName)
-            ' A failure to start the application or to read the report is swallowed here; the
+            ' A failure to start the application or to read the report is written to txtLog; the
             ' cleanup after this block still runs.
             Try
                 extProcess.Start()
@@ -378,6 +378,7 @@ Partial Public Class dlgExport3D
                 Me.Refresh()
                 Me.Update()
             Catch ex As Exception
+                txtLog.AppendText(ex.Message & vbCrLf)
             End Try
             ' This is paired with SetOkToStopIPROAddin(1) above. The batch command file is deleted
             ' only after the report has been read.
