@@ -237,6 +237,27 @@ Public Class Part001Tests
             dlg.btnPrint.PerformClick()
             Assert.Contains("Error during elaboration of :" & strDwg, dlg.txtLog.Text)
         End Using
+
+        ' An IronCAD session that cannot start (its IronCAD.exe does not run) is reported too.
+        Dim strIcd = MakeFile("lost.icd", "<drawing name=""lost""><sheet label=""S1"" /></drawing>")
+        File.WriteAllLines(PrintList, {strIcd})
+        Directory.CreateDirectory(Path.Combine(m_strTemp, "Bin"))
+        MakeFile("Bin/IronCAD.exe")
+        ' (the key under the spelling the dialog reads it by)
+        Using k = Registry.CurrentUser.CreateSubKey("Software\\IronCAD\\IRONCAD 19.0\\Directories")
+            Dim objInstall As Object = k.GetValue("Install")
+            k.SetValue("Install", m_strTemp & "/")
+            Try
+                Using dlg = NewDialog()
+                    dlg.btnPrint.Enabled = True
+                    dlg.btnPrint.PerformClick()
+                    ' The start's error (Mono: "Access denied") is the only line.
+                    Assert.NotEqual("", dlg.txtLog.Text.Trim())
+                End Using
+            Finally
+                If objInstall Is Nothing Then k.DeleteValue("Install", False) Else k.SetValue("Install", objInstall)
+            End Try
+        End Using
     End Sub
 
     <Fact>
