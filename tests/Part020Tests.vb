@@ -108,6 +108,23 @@ Public Class Part020Tests
         Using k = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\IronCAD\IRONCAD 19.0\Applications\IronPROXT_BAM")
             Assert.Equal(0, CInt(k.GetValue("LoadOnStartup")))
         End Using
+
+        ' An IronCAD.exe that does not run leaves its error in the log (the key under the spelling
+        ' the dialog reads it by).
+        Directory.CreateDirectory(Path.Combine(m_strDir, "Bin"))
+        File.WriteAllText(Path.Combine(m_strDir, "Bin", "IronCAD.exe"), "")
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\IronCAD\\IRONCAD 19.0\\Directories")
+            Dim objInstall As Object = k.GetValue("Install")
+            k.SetValue("Install", m_strDir & "/")
+            Try
+                dlg.txtLog.Clear()
+                dlg.btnExport.Enabled = True
+                dlg.btnExport.PerformClick()
+                Assert.NotEqual("", dlg.txtLog.Text.Trim())
+            Finally
+                If objInstall Is Nothing Then k.DeleteValue("Install", False) Else k.SetValue("Install", objInstall)
+            End Try
+        End Using
     End Sub
 
     ''' <summary>The command file holds the 9 format blocks in tab order, as 013 reads them.</summary>
