@@ -165,6 +165,14 @@ Public Class Part003Tests
         Assert.Equal("Tube RHS60x40x4 L=1200 S235JR cut 45/0", cSteel.BOMDescription)
         Assert.Equal(1.2, Section(cSteel, "_RHS60x40x4").Size(2), 6)
         Assert.Equal("45", Prop(cSteel, "Start cut angle"))
+
+        ' A length typed with a decimal comma: 1200 becomes twelve hundred and a half.
+        Call New SelreZo.SelreZo().EditCustomSteel(cSteel)
+        dlg = OpenDialog()
+        dlg.txtLength.Text = "1200,5"
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal(1.2005, Section(cSteel, "_RHS60x40x4").Size(2), 6)
     End Sub
 
     <Fact>
