@@ -286,6 +286,22 @@ Public Class Part003Tests
         Assert.Equal("none", strPN)
         Assert.Equal("S355JR", SelreZo.DataUtils.GetDefaultMaterial("Tubes", "RHS60x40x4"))
         Assert.Equal(7.9, SelreZo.DataUtils.GetMaterialDensity(RepoRoot & "/DataFiles/Materials/CustomProfiles.dat", "AISI 304"), 6)
+
+        ' A group whose part number template is left blank keeps its description and family file
+        ' in their own columns.
+        Dim strLib As String = Path.Combine(Path.GetTempPath(), "p003-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(strLib, "Profiles"))
+        File.WriteAllText(Path.Combine(strLib, "Profiles", "GARSAVIKLib_BOM.ini"), "IPE;<DEFAULT>;;<N> <C>;IPE.dat;S235JR;CustomProfiles.dat" & vbCrLf)
+        File.WriteAllText(Path.Combine(strLib, "Profiles", "IPE.dat"), "Standard=EN 10365" & vbCrLf)
+        CodeKey().SetValue("MelneToDir", strLib & "/")
+        Dim tCustoms As ICAOCommon.tCustomData() = {}
+
+        Assert.True(SelreZo.DataUtils.GetPartNumberAndDescription("IPE", "IPE100", strPN, strDescr))
+        Assert.Equal("", strPN)
+        Assert.Equal("<N> <C>", strDescr)
+        Assert.True(SelreZo.DataUtils.GetCustomDefined("IPE", "IPE100", tCustoms, 0))
+        Assert.Equal("EN 10365", tCustoms.Single(Function(t) t.strTitle = "Standard").strValue)
+        Directory.Delete(strLib, True)
     End Sub
 
     <Fact>
