@@ -8,10 +8,10 @@ Imports Xunit
 ''' </summary>
 Public Class Part019Tests
 
-    Private Shared Function OpenScene(ByVal strPlateName As String, Optional ByVal strMoreParts As String = "") As HostDoc
+    Private Shared Function OpenScene(ByVal strPlateName As String, Optional ByVal strMoreParts As String = "", Optional ByVal strPlateFeatures As String = "") As HostDoc
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p019-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, "<scene name=""Drill"" units=""mm""><element id=""1"" kind=""assembly"" name=""Assembly1"">" &
-            "<element id=""2"" kind=""part"" name=""" & strPlateName & """><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component></element>" & strMoreParts &
+            "<element id=""2"" kind=""part"" name=""" & strPlateName & """><component type=""sizebox""><var id=""length"" value=""0.2"" /><var id=""width"" value=""0.1"" /><var id=""height"" value=""0.01"" /></component>" & strPlateFeatures & "</element>" & strMoreParts &
             "<element id=""3"" kind=""part"" name=""Drills"">" &
             DrillXml(4, "DRILL_1", 0.05) & DrillXml(5, "DRILL+2", -0.05) &
             "</element></element></scene>")
@@ -53,6 +53,30 @@ Public Class Part019Tests
 
         cDrill.RemoveDrillHolesOfSelection(HostHook.Drop(cDoc))
         Assert.Empty(HolesIn(cDoc, "Plate"))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingWhileTheHolesAreAppliedLeavesThePartsOwnFeaturesAsTheyWere()
+        Dim cDoc As HostDoc = OpenScene("Plate", strPlateFeatures:="<element id=""7"" kind=""shape"" type=""10"" name=""Pocket"" />")
+        Dim objHook As Object = HostHook.Drop(cDoc)
+        Dim cDrill As IPRODrill.IPRODrill = DrillOf(objHook)
+
+        ' Cancel is clicked as the status turns to applying the holes, the drills being collected.
+        Using cPoster As New Control
+            cPoster.CreateControl()
+            cPoster.BeginInvoke(Sub()
+                                    Dim dlg = Application.OpenForms.OfType(Of IPRODrill.dlgDrillStatus).Single()
+                                    AddHandler dlg.tsLblStatus.TextChanged, Sub()
+                                                                               If dlg.tsLblStatus.Text = IPRODrill.My.Resources.SN_APPLYHOLES Then dlg.btnCancel.PerformClick()
+                                                                           End Sub
+                                End Sub)
+            cDrill.StartDrillElaboration(objHook)
+        End Using
+
+        Assert.Empty(HolesIn(cDoc, "Plate"))
+        Dim cPocket As HostShape = cDoc.FindByName("Plate").Children.Single(Function(c) c.Name.StartsWith("Pocket"))
+        Assert.Equal("Pocket", cPocket.Name)
+        Assert.False(cPocket.Suppressed)
     End Sub
 
     <Fact>
