@@ -80,6 +80,16 @@ Public Class Part018Tests
 
             dlg.ComboCameraHeight.Text = "120"
             Assert.Equal(0.12, Math.Round(cDoc.Camera.Position(2), 6))
+
+            ' A wider window fits the sketch to its new size: the middle of the sketch still shows
+            ' the same point of the pictures.
+            Dim ctl = dlg.SketcherCtrl
+            Dim cMiddle = ctl.ConvertVideoPoint2Model(New Point(ctl.ClientSize.Width \ 2, ctl.ClientSize.Height \ 2))
+            dlg.Width += 200
+            Application.DoEvents()
+            Dim cNewMiddle = ctl.ConvertVideoPoint2Model(New Point(ctl.ClientSize.Width \ 2, ctl.ClientSize.Height \ 2))
+            Assert.Equal(cMiddle.X, cNewMiddle.X, 0)
+            Assert.Equal(cMiddle.Y, cNewMiddle.Y, 0)
         Finally
             dlg.Close()
         End Try
