@@ -420,7 +420,7 @@ Public Class dlgBossThread1
             ' The defaults are millimetres in page units: the run-out diameter is 4 mm below the
             ' diameter, for example 12 gives 8 in a scene in mm. Any exception ends the whole
             ' block, and the remaining fields keep their current values.
-            ComboRunOutDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamRunOut", Val(CDbl(txtDiameter.Text) - MillimetersToPageUnits(m_cBossThread.Page, 4)))
+            ComboRunOutDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamRunOut", Val(Val(txtDiameter.Text) - MillimetersToPageUnits(m_cBossThread.Page, 4)))
             ComboRunOutLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenRunOut", MillimetersToPageUnits(m_cBossThread.Page, 2))
             ComboCylDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamCyl", txtDiameter.Text)
             ComboCylLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenCyl", MillimetersToPageUnits(m_cBossThread.Page, 50))
