@@ -14,6 +14,7 @@ Partial Module Utils
         If Not (rKey Is Nothing) Then
             ' prendo la cartella dati della libraria corrente
             iniFolder = rKey.GetValue("Norme Dir#" & iIDNorma)
+            rKey.Close()
             ' The registry value is appended as is, with no separator added. If the value is
             ' absent, the result is just the norme folder.
             folder = strNormeFolder & iniFolder
@@ -33,6 +34,7 @@ Partial Module Utils
         If Not (rKey Is Nothing) Then
             ' prendo la cartella dati della libraria corrente
             iniFolder = rKey.GetValue("Data#" & iIDFamily)
+            rKey.Close()
             ' The value is returned as read. When the part's key exists but the value does not,
             ' the result is Nothing. The default applies only when the key itself is absent.
             folder = iniFolder
@@ -52,6 +54,7 @@ Partial Module Utils
         If Not (rKey Is Nothing) Then
             ' prendo il file Ini della libraria corrente
             iniFile = rKey.GetValue("File INI#" & iIDFamily)
+            rKey.Close()
             ' Same rule as GetLibraryCompFolder: the default file name is used only when the
             ' part's key is absent.
             folder = iniFile

@@ -37,6 +37,7 @@ Module Utils
         Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not (rKey Is Nothing) Then
             folder = rKey.GetValue("PrefsDir")
+            rKey.Close()
 
             ' caso new formato : %APPDATA%\Prirevo\IronPROXT\Prefs\
             If Not folder Is Nothing AndAlso folder.Contains("%APPDATA%") = True Then
@@ -89,6 +90,7 @@ Module Utils
         Dim rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not (rKey Is Nothing) Then
             folder = rKey.GetValue("NormeDir")
+            rKey.Close()
         End If
         ' An empty or absent value falls back to the install folder from GetAppFolder.
         If (folder = "") Then
