@@ -745,6 +745,7 @@ Public Class IPBallBearing
 
                 ' CreateAssembly has already filled the new shape through CreateInAssembly, so
                 ' there is nothing left to do here.
+                CreateComponents = True
                 Exit Function
             End If
             'Se invece l'oggetto è cambiato come componente
@@ -788,6 +789,7 @@ Public Class IPBallBearing
                 Utils.SetShapeRotation(objShape, dblDirX, dblDirY, dblDirZ, dblDirW)
 
                 ' CreatePart has already filled the new shape through CreateInPart.
+                CreateComponents = True
                 Exit Function
             End If
         End If
@@ -795,10 +797,10 @@ Public Class IPBallBearing
         ' The shape already has the right kind, so only its contents are rebuilt.
         If (m_iShapeType = 0) Then
             'Creo la parte interna del cuscinetto
-            CreateInPart(objShape)
+            CreateComponents = CreateInPart(objShape)
         Else
             'Creo la parte interna del cuscinetto
-            CreateInAssembly(objShape)
+            CreateComponents = CreateInAssembly(objShape)
         End If
     End Function
 
@@ -880,6 +882,7 @@ Public Class IPBallBearing
                     m_strPartNumber = m_strPartNumber.Replace("<M>", m_strMatCode)
                     m_strPartNumber = m_strPartNumber.Replace("<N>", m_strNorma)
                     m_strPartNumber = m_strPartNumber.Replace("<ND>", m_strNormDescr)
+                    m_strPartNumber = m_strPartNumber.Replace("<X>", m_strPNData)
 
 
                     ' The material file is read only when the template asks for <Mc> or <Md>. The
@@ -921,6 +924,7 @@ Public Class IPBallBearing
                     m_strDescription = m_strDescription.Replace("<M>", m_strMatCode)
                     m_strDescription = m_strDescription.Replace("<N>", m_strNorma)
                     m_strDescription = m_strDescription.Replace("<ND>", m_strNormDescr)
+                    m_strDescription = m_strDescription.Replace("<X>", m_strPNData)
 
                     If (m_strDescription.Contains("<Mc>") Or m_strDescription.Contains("<Md>")) Then
 
