@@ -646,8 +646,8 @@ Public Class IPRollerBearing
         ' and the row is selected by m_strCodice with values in m_iUnit. If the code is not found,
         ' nothing is deleted and the function returns False.
         If DataUtils.GetComponentData(strFileData & strFileLib & m_strDataFile, m_strCodice, m_iUnit, strData) Then
-            ' The last field of the row is what replaces <X> in the name formula and custom
-            ' values.
+            ' The last field of the row is what replaces <X> in the part number, description,
+            ' name formula and custom values.
             m_strPNData = strData(strData.Length - 1).Trim
             Dim iCount As Integer = 0
             ' Legge i custom data file
@@ -845,6 +845,7 @@ Public Class IPRollerBearing
                 Utils.SetShapePosition(objShape, dblX, dblY, dblZ)
                 Utils.SetShapeRotation(objShape, dblXRot, dblYRot, dblZRot, dblangle)
 
+                CreateComponents = True
                 Exit Function
             End If
         Else
@@ -877,6 +878,7 @@ Public Class IPRollerBearing
                 ' Imposta posizione e rotazione nuova shape
                 Utils.SetShapePosition(objShape, dblX, dblY, dblZ)
                 Utils.SetShapeRotation(objShape, dblXRot, dblYRot, dblZRot, dblangle)
+                CreateComponents = True
                 Exit Function
             End If
         End If
@@ -886,9 +888,9 @@ Public Class IPRollerBearing
         If m_iShapeType = 0 Then
             ' The shape is of the same kind, so it is rebuilt in place and its existing children
             ' are deleted first.
-            CreateInPart(objShape)
+            CreateComponents = CreateInPart(objShape)
         Else
-            CreateInAssembly(objShape)
+            CreateComponents = CreateInAssembly(objShape)
         End If
 
 
@@ -963,13 +965,12 @@ Public Class IPRollerBearing
 
                 If m_iAutoPartNumber = 0 Or m_iAutoPartNumber = 2 Then
 
-                    ' <X> is not replaced in the part number; only the name formula and the custom
-                    ' values use it.
                     m_strPartNumber = strPartNameStr
                     m_strPartNumber = m_strPartNumber.Replace("<C>", m_strCodice)
                     m_strPartNumber = m_strPartNumber.Replace("<M>", m_strMatCode)
                     m_strPartNumber = m_strPartNumber.Replace("<N>", m_strNorma)
                     m_strPartNumber = m_strPartNumber.Replace("<ND>", m_strNormDescr)
+                    m_strPartNumber = m_strPartNumber.Replace("<X>", m_strPNData)
                     ' The material file is read only when the template asks for <Mc> or <Md>.
                     ' strFileLib is still empty here, so the file is taken directly from the
                     ' norm's data folder.
@@ -998,6 +999,7 @@ Public Class IPRollerBearing
                     m_strDescription = m_strDescription.Replace("<M>", m_strMatCode)
                     m_strDescription = m_strDescription.Replace("<N>", m_strNorma)
                     m_strDescription = m_strDescription.Replace("<ND>", m_strNormDescr)
+                    m_strDescription = m_strDescription.Replace("<X>", m_strPNData)
                     If m_strDescription.Contains("<Mc>") Or m_strDescription.Contains("<Md>") Then
                         ' Reuses the material values already fetched for the part number and reads
                         ' the file only if both are still empty.
