@@ -206,6 +206,23 @@ Public Class Part015Tests
         Finally
             dlg.Close()
         End Try
+
+        ' Under a decimal comma the 0.787 in rim is proposed as in the point culture (not read as
+        ' 787 with a group point), and so is its run-out; the boss takes the rim's radius (m).
+        Dim cCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        cDoc = OpenScene()
+        cDoc.Units = "in"
+        dlg = OpenDialog(cDoc)
+        Try
+            Assert.Equal("0.787", dlg.txtDiameter.Text)
+            Assert.Equal(0.62952, Val(dlg.ComboRunOutDiam.Text.Replace(",", ".")), 5)
+            dlg.btnApply.PerformClick()
+            Assert.Equal(0.787 / 2 * 0.0254, Assert.Single(Bosses(cDoc)).Size(0), 9)
+        Finally
+            dlg.Close()
+            Threading.Thread.CurrentThread.CurrentCulture = cCulture
+        End Try
     End Sub
 
     <Fact>
