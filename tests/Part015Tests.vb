@@ -250,6 +250,9 @@ Public Class Part015Tests
         Assert.False(bHole)
         Assert.Equal(1.0, vz)
         Assert.Equal("M10 x 1.5", cThreads.IC2DProjectedThreads_Callout.Trim())
+        ' Read again and again (each drawing view reads it), the callout takes its mode's ending
+        ' once and then stays as it is.
+        Assert.Equal(cThreads.IC2DProjectedThreads_Callout, cThreads.IC2DProjectedThreads_Callout)
 
         ' A shape that is no boss thread gives no thread.
         Assert.False(New BossThread.PShape().IC2DProjectedThreads_Initialize(cDoc.FindByName("Shaft")))
