@@ -318,6 +318,27 @@ Public Class Part015Tests
         cShape.Component(34).FindVariable(1, 12).Value = 0.0
         Call New BossThread.PShape().SetBossByParameters(cShape)
         Assert.Equal(0.1, cShape.Size(2), 9)
+
+        ' A boss built with a run-out shape of its own on a rim facing X is rebuilt where it was
+        ' built (not turned about the origin with its run-out).
+        cDoc = OpenScene()
+        Dim cBoss As New BossThread.PShape
+        cBoss.DropAfterLicence(HostHook.Drop(cDoc, "Shaft", edge:="TopRim", normal:={1.0, 0, 0}), True)
+        Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single().Close()
+        cBoss.Diameter = 10
+        cBoss.ThreadPitch = 1.5
+        cBoss.Length = 20
+        cBoss.CreateRunOut = True
+        cBoss.RunOutDiameter = 8
+        cBoss.RunOutLength = 5
+        cBoss.CreateShape()
+        objShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("BossThread"))
+        Dim dBuilt() As Double = CType(objShape, HostShape).PositionMatrix.Skip(12).Take(3).ToArray()
+        objShape.Components(17).Add()
+        objShape.CreateNewParameter(0, "Lg", 5)
+        objShape.CreateNewParameter(0, "Dg", 8)
+        Call New BossThread.PShape().SetBossByParameters(objShape)
+        Assert.Equal(dBuilt, CType(objShape, HostShape).PositionMatrix.Skip(12).Take(3).ToArray())
     End Sub
 
 End Class
