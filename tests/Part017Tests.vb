@@ -164,6 +164,27 @@ Public Class Part017Tests
         Assert.Equal("Polyamide", Prop(cBearing, "Cage"))
     End Sub
 
+    ''' <summary>The N and the tapered roller bearings (types 2 and 5) have an inner and an outer ring of their own.</summary>
+    <Fact>
+    Public Sub TheNAndTheTaperedRollerBearingsHaveTheirOwnOuterRing()
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Component2", "2")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "2")
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBearing As HostShape = DropAndOk(cDoc, "1")
+        Assert.Equal("RNNU204", cBearing.BOMPartNumber)
+        Assert.Equal({"InsideRing", "OutsideRing"}, Names(cBearing))
+
+        ' The tapered bearing's cup: its face slopes at the table's 14 degree contact angle over
+        ' the cup's width (11.2 mm) from its small bore (38.9 mm), in metres.
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Component2", "5")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "5")
+        cDoc = OpenScene()
+        cBearing = DropAndOk(cDoc, "1")
+        Assert.Equal("RTNU204", cBearing.BOMPartNumber)
+        Dim cCup = cBearing.Children(1).Children(0).Component(3).Profile.Component(3).Curves
+        Assert.Equal(0.01945 + Math.Tan(14 * Math.PI / 180) * 0.0112, cCup(3).Args(0), 9)
+    End Sub
+
     ''' <summary>Opens the thrust bearing's editor (licensed), picks another bore and applies.</summary>
     Private Shared Sub ApplyThrustBore(ByVal cBearing As HostShape, ByVal strBore As String)
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
