@@ -184,6 +184,7 @@ Public Class Placement
             Else
                 Dim badDlg As New dlgBadSelection
                 badDlg.ShowDialog()
+                badDlg.Dispose()
                 Exit Sub
             End If
         Else
