@@ -2253,6 +2253,7 @@ Public Class dlgSelectComponent
         ' Modal, so this dialog waits until the settings dialog closes.
         Dim dlg As New dlgSettings()
         dlg.ShowDialog()
+        dlg.Dispose()
 
     End Sub
 
