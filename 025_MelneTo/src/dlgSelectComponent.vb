@@ -1385,7 +1385,7 @@ Public Class dlgSelectComponent
                     'Controllo se la keys sia composta
                     'Se la key è compmosta allora comtrollo che sia una chiave
                     'visibile
-                    If (GridData.Rows(idx).Cells(iCell).Value.ToString.StartsWith("[") = True) Then
+                    If (GridData.Rows(idx).Cells(iCell).Value IsNot Nothing AndAlso GridData.Rows(idx).Cells(iCell).Value.ToString.StartsWith("[") = True) Then
 
                         ' A bracketed cell holds a subkey list separated by semicolons. For
                         ' example, "[1; 1.5; 2]" gives the items "1", "1.5" and "2".
