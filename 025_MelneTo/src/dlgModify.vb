@@ -23,6 +23,8 @@ Public Class dlgModify
     ''' </summary>
     Private m_strPreviousKey As String
 
+    Private m_fontBold As Font
+
     Const CLASS_PROACTIVEPART_ID As String = "{FA748AB7-1C1B-4F4A-B29B-7779DD4C786A}"
 
     Public Sub New()
@@ -122,6 +124,14 @@ Public Class dlgModify
 
         End If
 
+
+    End Sub
+    Private Sub dlgModify_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+
+        If m_fontBold IsNot Nothing Then
+            m_fontBold.Dispose()
+            m_fontBold = Nothing
+        End If
 
     End Sub
     Private Sub btnApply_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnApply.Click
@@ -723,7 +733,8 @@ Public Class dlgModify
                                     End If
                                     MoveColumnLockToCells(.Rows(j).Cells(1))
                                     .Rows(j).Cells(1).ReadOnly = False
-                                    .Rows(j).Cells(1).Style.Font = New Font(.Font, FontStyle.Bold)
+                                    If m_fontBold Is Nothing Then m_fontBold = New Font(.Font, FontStyle.Bold)
+                                    .Rows(j).Cells(1).Style.Font = m_fontBold
                                     j = j + 1
                                 End If
                             End If
