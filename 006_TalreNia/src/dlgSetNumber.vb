@@ -94,6 +94,7 @@ Public Class dlgSetNumber
         Dim numProgetto As ComboNumbering = Me.ComboProject.SelectedItem
         Dim numTitolo As ComboNumbering = Me.ComboSerial.SelectedItem
 
+        If numProgetto Is Nothing OrElse numTitolo Is Nothing Then Exit Sub
         ' For a value of 12 the note reads "ReducedValue to12".
         SetFileNumbering(numProgetto.Name, numTitolo.Name, Me.NumQuantity.Value, "ReducedValue to" & Me.NumQuantity.Value)
 
