@@ -340,7 +340,7 @@ Module DataUtils
     Public Function GetMaterialInfo(ByVal strFileData As String, ByVal iIdx As Integer, ByRef strMatName As String, ByRef dblDensity As Double, ByRef strTexture As String) As Boolean
         If My.Computer.FileSystem.FileExists(strFileData) Then
             Try
-                Dim blFile As New StreamReader(strFileData, System.Text.Encoding.Default)
+                Using blFile As New StreamReader(strFileData, System.Text.Encoding.Default)
                 Dim sLineFromFile As String
                 Dim aSplit() As String
                 Dim Separator() As Char = {"|"}
@@ -365,7 +365,7 @@ Module DataUtils
                         End If
                     End If
                 Loop Until sLineFromFile Is Nothing
-                blFile.Close()
+                End Using
             Catch Ex As Exception
                 GetMaterialInfo = False
             End Try
