@@ -110,6 +110,10 @@ Public Class Part011Tests
         Assert.NotEqual("", strTabID)
         Assert.Equal(New Double() {-0.1, -0.01, 0.08}, TabStarts(cDoc))
         Assert.Equal(New Integer() {2, 2, 2}, PartIDs(cDoc, "Wall"))
+        ' A drop on a round edge of the part is refused and leaves its tabs as they were.
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", edge:="Corner")
+        Assert.Equal({"Drop the tab on a straight edge of a part."}, Dialogs.Messages(Sub() TabsOf(objHook).CreateTabsAndSlots(objHook)))
+        Assert.DoesNotContain(cDoc.FindByName("Assembly1/Plate").Children, Function(c) c.Name.StartsWith("||") OrElse c.Suppressed)
     End Sub
 
     ''' <summary>The slots are cut for the part and for its linked copy, each under its own id.</summary>
