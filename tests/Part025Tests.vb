@@ -119,6 +119,7 @@ Public Class Part025Tests
         Dim cDoc As HostDoc = OpenScene(PipeXml(2, "Pipe"))
         Dim cPipe As HostShape = cDoc.FindByName("Pipe")
         DropPipe(cDoc, cPipe)
+        cPipe.CustomProps.Add(New HostProp With {.Name = "Finish", .Value = "Raw"})
 
         Call New MelneTo.MelneToActions().DblClickAfterLicence(cPipe, cDoc.App)
         Dim dlg As MelneTo.dlgSelectComponent = OpenForm(Of MelneTo.dlgSelectComponent)()
@@ -127,6 +128,8 @@ Public Class Part025Tests
         ' A custom property typed into the dialog's custom grid.
         dlg.GridCustom.Rows(24).Cells(0).Value = "Supplier"
         dlg.GridCustom.Rows(24).Cells(1).Value = "ACME"
+        ' And the value of a property the pipe has, edited there.
+        dlg.GridCustom.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "Finish").Cells(1).Value = "Galvanised"
         dlg.btnOK.PerformClick()
 
         Assert.Equal(33.7, Param(cPipe, "D"), 6)
@@ -134,6 +137,7 @@ Public Class Part025Tests
         Assert.Equal("TUBE-33.7x3.2", cPipe.BOMPartNumber)
         Assert.Equal("TUBE-33.7x3.2", cPipe.Name)
         Assert.Equal("ACME", Prop(cPipe, "Supplier"))
+        Assert.Equal("Galvanised", Prop(cPipe, "Finish"))
         Assert.Contains(cPipe, cDoc.AllElements())
     End Sub
 
