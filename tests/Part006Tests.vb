@@ -213,6 +213,10 @@ Public Class Part006Tests
                                                                            c.GridData.CurrentCell = c.GridData.Rows(4).Cells(0)
                                                                            c.tsMoveUp.PerformClick()
                                                                            c.tsBtnSave.PerformClick()
+                                                                           ' a save into a prefs folder that is gone says so
+                                                                           NumberingKey().SetValue("PrefsDir", Path.Combine(m_dir, "gone"))
+                                                                           Assert.Single(Messages(Sub() c.tsBtnSave.PerformClick()))
+                                                                           NumberingKey().SetValue("PrefsDir", m_dir)
                                                                            c.Close()
                                                                        End Sub)
                                            d.btnSetCategory.PerformClick()
