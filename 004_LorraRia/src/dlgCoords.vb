@@ -24,12 +24,12 @@ Public Class dlgCoords
         Me.Width = CInt(Val(GetSetting("IronPROXT-PROGetCoordinates", "Dialog", "Width", Me.Width)))
         Me.Height = CInt(Val(GetSetting("IronPROXT-PROGetCoordinates", "Dialog", "Height", Me.Height)))
 
-        ' This keeps the form on the primary screen. With a 1920-pixel-wide screen, a saved Left
-        ' of 2500 becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' This keeps the form on the screens. A saved Left beyond the right edge of every screen
+        ' becomes half the primary screen width.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         initDataGrid()
 
