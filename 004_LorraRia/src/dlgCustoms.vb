@@ -26,12 +26,12 @@ Public Class dlgCustoms
         Me.Width = Val(GetSetting("IronPROXT-PROActiveManager", "DialogCustom", "Width", CStr(Me.Width)))
         Me.Height = Val(GetSetting("IronPROXT-PROActiveManager", "DialogCustom", "Height", CStr(Me.Height)))
 
-        ' A position saved for a larger or different screen is pulled back onto the primary
-        ' screen.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' A position saved for a larger or different screen layout, off every screen, is pulled
+        ' back onto the screens.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         With GridData
             .Columns.Clear()
