@@ -41,19 +41,19 @@ Public Class dlgMgrSuppressed
         Me.Width = Val(GetSetting("IronPROXT-MgrSuppressed", "Dialog", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-MgrSuppressed", "Dialog", "Height", Me.Height))
 
-        ' Screen bounds are those of the primary screen, so a position saved on a monitor beyond
-        ' its right or bottom edge is moved back onto it.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        ' The bounds are those of all screens together, so a position saved on a secondary monitor
+        ' stays there; only one off every screen is moved back.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         ' Order matters: the icon for a live element sits one index below its suppressed icon
