@@ -27,12 +27,12 @@ Public Class dlgParams
         Me.Width = Val(GetSetting("IronPROXT-IPROSetParameters", "Dialog", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-IPROSetParameters", "Dialog", "Height", Me.Height))
 
-        ' These bounds are the primary screen's, so a window saved beyond its right or bottom edge
-        ' is moved back onto it.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' These bounds are those of all screens together, so only a window saved beyond their right
+        ' or bottom edge is moved back onto the primary screen.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         InitGrid()
     End Sub
