@@ -35,19 +35,19 @@ Public Class dlgTransparencyList
         Me.Height = Val(GetSetting("IronPROXT-TransparencyList", "Dialog", "Height", CStr(Me.Height)))
 
         ' Assicura che la finestra non sia al di fuori dello schermo
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        ' Screen bounds are those of the primary screen only. For example, with a 1920 wide
-        ' screen, a saved Left of 2500 becomes 960.
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        ' The bounds are those of all screens together, so a position on a secondary monitor is
+        ' kept.
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         ' The default "1" turns camera restore on until the user changes it.
