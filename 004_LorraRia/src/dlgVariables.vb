@@ -24,13 +24,13 @@ Public Class dlgVariables
         Me.Width = Val(GetSetting("IronPROXT-IPROSetVariables", "Dialog", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-IPROSetVariables", "Dialog", "Height", Me.Height))
 
-        ' An off-screen saved position is pulled back onto the primary screen. A Left or Top past
-        ' the screen edge moves to half the screen size. A Top above the screen is placed at
-        ' its top edge.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' A saved position off every screen is pulled back. A Left or Top past the edge of all
+        ' screens moves to half the primary screen size. A Top above every screen is placed at
+        ' their top edge.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         Call InitGrid()
 
