@@ -27,12 +27,12 @@ Public Class dlgVisibilityList
         Me.Width = Val(GetSetting("IronPROXT-VisibilityList", "Dialog", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-VisibilityList", "Dialog", "Height", Me.Height))
 
-        ' Only the primary screen's bounds are checked. On a 1920-pixel-wide screen, a saved Left
-        ' of 2500 becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2.0
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' The bounds of all screens together are checked. A saved Left beyond the right edge of
+        ' every screen becomes half the primary screen width.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2.0
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         ' A missing key defaults to 1, so the camera option starts checked. Any nonzero stored
         ' value counts as checked.
