@@ -292,20 +292,20 @@ Public Class dlgExport2D
     Private Sub dlgExport2D_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Top = CInt(Val(GetSetting("IronPROXT-IPROExport2D", "DialogExport", "Top", Me.Top)))
         Me.Left = CInt(Val(GetSetting("IronPROXT-IPROExport2D", "DialogExport", "Left", Me.Left)))
-        ' Only the primary screen's bounds are checked, so a position beyond them is pulled back
-        ' onto that screen.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        ' The bounds of all screens together are checked, so only a position beyond them is pulled
+        ' back onto the screens.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         End If
 
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         'scorrimento dei campi 
