@@ -84,17 +84,17 @@ Public Class dlgSelectData
         Me.MaximumSize = New System.Drawing.Size(PicPreview.Width + 20, Me.Height)
         Me.MinimumSize = New System.Drawing.Size(PicPreview.Width + 20, Me.Height)
 
-        ' The saved position is clamped to the primary screen. Past the right edge the form moves
-        ' to half the screen width, and past the bottom to half the height. Left of the origin it
-        ' snaps to the screen's X; above it, to the screen top.
+        ' The saved position is clamped to the area of all screens. Past their right edge the form
+        ' moves to half the primary screen width, and past their bottom to half its height. Left of
+        ' them it snaps to their left edge; above them, to their top.
         Me.Top = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "Left", Me.Left))
 
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2.0!
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0!
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2.0!
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0!
 
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         m_bParameterChanged = False
 
