@@ -49,11 +49,11 @@ Partial Public Class dlgSetData
         Me.Left = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSet", "Left", Me.Left))
         Me.Width = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSet", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSet", "Height", Me.Height))
-        ' Position is checked against the primary screen's bounds only.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' Position is checked against the bounds of all screens together.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         TabData.Tabs(0).Text = My.Resources.Resources.TAB_DATAPROACTIVE
         TabData.Tabs(1).Text = My.Resources.Resources.TAB_EXCELDRIVEDFIELDS
