@@ -36,21 +36,21 @@ Public Class dlgSetExcelParams
 
         ' Saved values may fall off the current screen; a form past the right or bottom edge is
         ' moved to the middle.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
 
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
 
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
 
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
             ' The top edge is pushed to Y.
-            Me.Top = My.Computer.Screen.Bounds.Y
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         txtSearchFolders.Text = GetExcelSearchFolders()
