@@ -20,12 +20,12 @@ Public Class dlgCategories
         Me.Width = CInt(Val(GetSetting("IronPROXT-PROActiveManager", "DialogCustom", "Width", CStr(Me.Width))))
         Me.Height = CInt(Val(GetSetting("IronPROXT-PROActiveManager", "DialogCustom", "Height", CStr(Me.Height))))
 
-        ' Only the primary screen is checked, so a window saved on a monitor to the right gets
-        ' moved. For example, on a 1920-wide screen a saved Left of 2500 becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' The area of all screens is checked, so a window saved on a monitor to the right stays.
+        ' A saved Left beyond the right edge of every screen becomes half the primary screen width.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         With GridData
             .Columns.Clear()
