@@ -28,19 +28,19 @@ Public Class dlgFileNumbering
         Me.Width = Val(GetSetting("IronPROXT-TalreNia", "DialogNumbering", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-TalreNia", "DialogNumbering", "Height", Me.Height))
 
-        ' Only the primary screen's bounds are checked. For example, with a 1920 pixel wide screen
-        ' and a stored Left of 2500, Left becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        ' The bounds of all screens together are checked. A stored Left beyond the right edge of
+        ' every screen becomes half the primary screen width.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         initGridProject()
