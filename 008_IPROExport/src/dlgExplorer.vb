@@ -70,20 +70,20 @@ Public Class dlgExplorer
         Me.Left = Val(GetSetting("IronPROXT-IPROExport", "Dialog", "Left", Me.Left))
         Me.Width = Val(GetSetting("IronPROXT-IPROExport", "Dialog", "Width", Me.Width))
         Me.Height = Val(GetSetting("IronPROXT-IPROExport", "Dialog", "Height", Me.Height))
-        ' The position is clamped to the primary screen. For example, on a 1920-pixel-wide screen
-        ' a saved Left of 2500 becomes 960. A window saved on a monitor to the right of the
-        ' primary screen is also moved back.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        ' The position is clamped to the area of all screens. A saved Left beyond the right edge
+        ' of every screen becomes half the primary screen width. A window saved on a monitor to
+        ' the right of the primary screen stays there.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         'populate listview 
