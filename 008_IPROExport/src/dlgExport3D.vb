@@ -46,16 +46,16 @@ Public Class dlgExport3D
         Dim strFilePath As String
         Dim i As Integer
 
-        ' A stored position past the right or bottom edge of the primary screen is moved to half
-        ' that screen's width or height. A position above or left of the screen is pulled back
-        ' inside it.
+        ' A stored position past the right or bottom edge of every screen is moved to half the
+        ' primary screen's width or height. A position above or left of every screen is pulled
+        ' back inside them.
         Me.Top = Val(GetSetting("IronPROXT-IPROExport", "DialogExport", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-IPROExport", "DialogExport", "Left", Me.Left))
         '  Check if 0 then will be in OutSideWindows
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
 
         ' Populate the combo datafield and datavalue
