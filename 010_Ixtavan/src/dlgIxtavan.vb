@@ -112,19 +112,19 @@ Public Class dlgIxtavan
       Me.Top = CInt(Val(GetSetting("IronPROXT-Ixtavan", "Dialog", "Top", CStr(Me.Top))))
       Me.Left = CInt(Val(GetSetting("IronPROXT-Ixtavan", "Dialog", "Left", CStr(Me.Left))))
       'adjust the position if needed
-      If (Me.Left > My.Computer.Screen.Bounds.Width) Then
+      If (Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right) Then
         ' A position saved on a wider screen is pulled back. For example, Left 2500 on a 1920-wide
         ' screen becomes 960.
         Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
       End If
-      If (Me.Top > My.Computer.Screen.Bounds.Height) Then
+      If (Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom) Then
         Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
       End If
-      If (Me.Left < My.Computer.Screen.Bounds.X) Then
-        Me.Left = My.Computer.Screen.Bounds.X
+      If (Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X) Then
+        Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
       End If
-      If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-        Me.Top = My.Computer.Screen.Bounds.Y
+      If (Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y) Then
+        Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
       End If
 
       ' caption the components as shaft/hole
