@@ -102,12 +102,12 @@ Public Class dlgInsert
         Me.Top = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Left", Me.Left))
         Me.Width = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Width", Me.Width))
-        ' Only the primary screen is checked. A position past its right or bottom edge moves to
-        ' half its size, and one before its left or top edge moves back onto it.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' The area of all screens is checked. A position past its right or bottom edge moves to
+        ' half the primary screen size, and one before its left or top edge moves back onto it.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         ToggleLinkStatus.Checked = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Linked", 0))
 
