@@ -54,18 +54,18 @@ Public Class dlgBossThread1
         Me.Left = Val(GetSetting("IronPROXT-BossThread1", "Dialog", "Left", Me.Left))
 
         ' A position beyond the screen size is moved to the middle of the screen.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         End If
 
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         ' Without a licence the dialog only shows its data: nothing can be built.
