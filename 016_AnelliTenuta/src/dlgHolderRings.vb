@@ -78,16 +78,16 @@ Public Class dlgHolderRings
 
         ' A position saved off-screen is pulled back; on a 1920 pixel wide screen, a saved Left of
         ' 2500 becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
             Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
         End If
         Try
