@@ -90,10 +90,10 @@ Public Class dlgBearings
         Me.Left = Val(GetSetting("IronPROXT-Bearings", "Dialog", "Left", Me.Left))
         ' A saved position beyond the screen, for example Left 2500 on a 1920-wide screen, is
         ' moved to the middle, giving 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = System.Math.Round(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = System.Math.Round(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = System.Math.Round(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = System.Math.Round(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         '
         m_iIDFamily = 0
         ' Defaults are the ball family and its first type until settings or the edited shape say
