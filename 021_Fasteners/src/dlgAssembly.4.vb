@@ -31,13 +31,12 @@ Partial Public Class dlgAssembly
             Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         End If
 
-        ' A position left of or above the primary screen's origin is moved to that origin. This
-        ' also applies to a monitor placed to its left, which has negative X.
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        ' A position left of or above every screen is moved to their left or top edge.
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
         ' The place-on-all-holes option appears only when the placement has an edge diameter.
         If Not (m_cPlacement Is Nothing) Then
