@@ -75,13 +75,13 @@ Partial Public Class dlgGears
         'restore dialog position
         Me.Top = Val(GetSetting("IronPROXT-Gears", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-Gears", "Dialog", "Left", Me.Left))
-        ' A saved position beyond the primary screen's width or height, as after a change of
-        ' monitor, is replaced by the screen's midpoint. For example, a saved Left of 3000 on a
-        ' 1920-pixel-wide screen becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' A saved position beyond the right or bottom edge of every screen, as after a change of
+        ' monitor, is replaced by the primary screen's midpoint. For example, a saved Left of 3000
+        ' on a single 1920-pixel-wide screen becomes 960.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         ' This stays True for the rest of Load and is cleared at its end, marking control changes
         ' made during initialization.
