@@ -78,12 +78,12 @@ Public Class dlgHolesNPT
         Me.Top = Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Top", CStr(Me.Top)))
         Me.Left = Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Left", CStr(Me.Left)))
 
-        ' My.Computer.Screen is the primary screen only. Too far right or down moves to its
-        ' middle; left of or above it moves to its edge.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
+        ' The checks use the area of all screens. Too far right or down moves to the primary
+        ' screen's middle; left of or above them moves to their edge.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         Dim ObjShape As Object = XFormShapeToTreeShape(m_objShapeHole.application.activePage.shape.ChildShapes, m_objShapeHole)
 
