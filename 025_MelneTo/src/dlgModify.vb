@@ -53,24 +53,24 @@ Public Class dlgModify
 
 
         ' The saved position is read back as text, with the current position as the default. The
-        ' checks below pull an off-screen position back inside the primary screen bounds.
+        ' checks below pull a position off every screen back inside their bounds.
         Top = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Top", Top))
         Left = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Left", Left))
 
-        If Left > My.Computer.Screen.Bounds.Width Then
+        If Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Left = My.Computer.Screen.Bounds.Width / 2
         End If
 
-        If Top > My.Computer.Screen.Bounds.Height Then
+        If Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Top = My.Computer.Screen.Bounds.Height / 2
         End If
 
-        If Left < My.Computer.Screen.Bounds.X Then
-            Left = My.Computer.Screen.Bounds.X
+        If Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
 
-        If Top < My.Computer.Screen.Bounds.Y Then
-            Top = My.Computer.Screen.Bounds.Y
+        If Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
 
