@@ -73,9 +73,9 @@ Public Class dlgSelectComponent
     Private Sub dlgSelectComponent_Load(ByVal sender As System.Object,
                                         ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' The window position and height are restored first and then clamped to the primary
-        ' screen, which is what My.Computer.Screen reports. A position on a second monitor to the
-        ' right of it therefore counts as off-screen.
+        ' The window position and height are restored first and then clamped to the area of all
+        ' screens together, so a position on a second monitor to the right of the primary one
+        ' stays there.
         Me.Top = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Top", CStr(Me.Top)))
         Me.Left = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Left", CStr(Me.Left)))
         Me.Height = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Height", CStr(Me.Height)))
@@ -84,22 +84,22 @@ Public Class dlgSelectComponent
         ' the first time.
         ToggleTriBall.Checked = Not (Val(GetSetting("IronPROXT-MelneTo", "Dialog", "TriBall", "1")) = 0)
 
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             ' A Left past the right edge is moved to half the screen width, for example 960 on a
             ' 1920-pixel screen.
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
 
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
 
-        If (Me.Left < My.Computer.Screen.Bounds.X) Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If (Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X) Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
 
-        If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-            Me.Top = My.Computer.Screen.Bounds.Y
+        If (Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y) Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         'Blocco l'aggiornamento della dialog su tutti gli eventi che vengono eseguiti durante il caricamento
