@@ -92,17 +92,17 @@ Public Class dlgORings
 			'recupera posizione precedente del dialogo
 			Me.Top = Val(GetSetting("IronPROXT-ORings", "Dialog", "Top", Me.Top))
 			Me.Left = Val(GetSetting("IronPROXT-ORings", "Dialog", "Left", Me.Left))
-			If (Me.Left > My.Computer.Screen.Bounds.Width) Then
+			If (Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right) Then
 				Me.Left = My.Computer.Screen.Bounds.Width / 2
 			End If
-			If (Me.Top > My.Computer.Screen.Bounds.Height) Then
+			If (Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom) Then
 				Me.Top = My.Computer.Screen.Bounds.Height / 2
 			End If
-			If (Me.Left < My.Computer.Screen.Bounds.X) Then
-				Me.Left = My.Computer.Screen.Bounds.X
+			If (Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X) Then
+				Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
 			End If
-			If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-				Me.Top = My.Computer.Screen.Bounds.Y
+			If (Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y) Then
+				Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 			End If
 			TabTypes.Tabs.Item(0).Text = My.Resources.SN_SHAFT
 			TabTypes.Tabs.Item(1).Text = My.Resources.SN_HOLE
