@@ -46,22 +46,22 @@ Public Class dlgSplinedShaft
         DataUtils.populateGridComboWithCustomNames(ComboCustomTitles)
         ' The default of 1 means Tri-Ball is on the first time the dialog opens.
         ToggleTriBall.Checked = CBool(Val(GetSetting("IronPROXT-SplinedShaft", "Dialog", "TriBall", 1)))
-        ' The stored position is pulled back onto the primary screen. With a width of 1920, a
+        ' A stored position off every screen is pulled back. With a single screen 1920 wide, a
         ' saved Left of 2500 becomes 960.
         Me.Top = Val(GetSetting("IronPROXT-SplinedShaft", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-SplinedShaft", "Dialog", "Left", Me.Left))
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
             ' A Top above the screen is placed at the top edge itself.
-            Me.Top = My.Computer.Screen.Bounds.Y
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         m_bOnInit = True
