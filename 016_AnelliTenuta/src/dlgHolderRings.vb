@@ -88,7 +88,7 @@ Public Class dlgHolderRings
             Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
         If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
         Try
             DataUtils.populateGridComboWithCustomNames(ComboCustomTitles)
@@ -686,8 +686,10 @@ Public Class dlgHolderRings
 
         Dim oCustom() As tCustomData = m_cCompToEdit.CustomData
 
-        ' A component without custom data skips the grid comparison.
+        ' A component without custom data skips the grid comparison; a grid with more rows than
+        ' the array (grown by updateDialog) counts as changed.
         If Not oCustom Is Nothing Then
+            If GridCustom.Rows.Count > oCustom.Length Then Return 2
             For i As Integer = 0 To GridCustom.Rows.Count - 1
                 If GridCustom.Rows(i).Cells(0).Value <> oCustom(i).strTitle Or _
                    GridCustom.Rows(i).Cells(1).Value <> oCustom(i).strValue Then Return 2
