@@ -794,7 +794,7 @@ Public Class AnTenuta
                 Dim oValue As Object = Nothing
                 cCustomProps.GetAt(i, strTitle, oValue)
                 m_tDCustoms(i).strTitle = strTitle
-                m_tDCustoms(i).strValue = oValue.ToString
+                m_tDCustoms(i).strValue = If(oValue Is Nothing, "", oValue.ToString)
             Next
             Return True
         Catch ex As Exception
