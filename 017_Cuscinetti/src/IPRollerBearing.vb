@@ -1525,7 +1525,7 @@ Public Class IPRollerBearing
                 cICustomPropMgr.GetAt(iC, strTitle, strValue)
 
                 m_tDCustoms(iC).strTitle = strTitle
-                m_tDCustoms(iC).strValue = strValue.ToString
+                m_tDCustoms(iC).strValue = If(strValue Is Nothing, "", strValue.ToString)
 
             Next iC
 
