@@ -1429,8 +1429,8 @@ Public Class IPBallBearing
     Private Function GetBOMInformation() As Boolean
         'Riprendo informazioni principali dal BOM
         Try
-            ' Returns True only when every read succeeds. Any exception, including a property with
-            ' no value reaching ToString, makes it return False.
+            ' Returns True only when every read succeeds; any exception makes it return False. A
+            ' property with no value is stored as an empty string.
             Dim cIZElement As IZElement
             cIZElement = Utils.XformShapeToIZElement(m_objShapeMain)
             m_cIZElement = cIZElement
@@ -1465,7 +1465,7 @@ Public Class IPBallBearing
                 cIZCustomPropMgr.GetAt(i, strName, objValue)
 
                 m_tDCustoms(i).strTitle = strName
-                m_tDCustoms(i).strValue = objValue.ToString
+                m_tDCustoms(i).strValue = If(objValue Is Nothing, "", objValue.ToString)
             Next
 
             'Ho concluso senza errori la lettura del BOM
