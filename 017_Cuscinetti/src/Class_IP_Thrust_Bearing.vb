@@ -975,9 +975,8 @@
                 Dim ValueCust As Object = Nothing
                 iZCustom.GetAt(ind, strTitle, ValueCust)
                 m_tDCustoms(ind).strTitle = strTitle
-                ' A property with no value makes ToString throw, and the whole read then returns
-                ' False.
-                m_tDCustoms(ind).strValue = ValueCust.ToString
+                ' A property whose value is Nothing is stored as an empty string.
+                m_tDCustoms(ind).strValue = If(ValueCust Is Nothing, "", ValueCust.ToString)
             Next
             GetBOMInformation = True
         Catch ex As Exception
