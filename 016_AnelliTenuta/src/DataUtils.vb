@@ -537,8 +537,9 @@ Module DataUtils
         ' item.
         Dim strDataTitleFilename As String = strPath & "Customs\Titles.dat"
         If My.Computer.FileSystem.FileExists(strDataTitleFilename) Then
+            Dim srFile As StreamReader = Nothing
             Try
-                Dim srFile As StreamReader = New StreamReader(strDataTitleFilename, System.Text.Encoding.Default)
+                srFile = New StreamReader(strDataTitleFilename, System.Text.Encoding.Default)
                 Dim strRead As String
                 Dim strToken As Char() = New Char() {vbTab}
                 Do
@@ -551,8 +552,11 @@ Module DataUtils
                     End If
                 Loop Until strRead Is Nothing
                 srFile.Close()
+                populateGridComboWithCustomNames = True
             Catch e As Exception
                 MessageBox.Show(e.ToString, "IPROHolderRings - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If srFile IsNot Nothing Then srFile.Close()
             End Try
         End If
     End Function
