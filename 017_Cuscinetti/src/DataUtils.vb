@@ -352,8 +352,9 @@ Module DataUtils
         Dim strPathFile As String = Utils.GetPrefsFolder() & "\Customs\Titles.dat"
 
         If My.Computer.FileSystem.FileExists(strPathFile) Then
+            Dim sr As StreamReader = Nothing
             Try
-                Dim sr As New StreamReader(strPathFile, Encoding.Default)
+                sr = New StreamReader(strPathFile, Encoding.Default)
                 Dim str_Separator As Char() = New Char() {ControlChars.Tab} 'cell separator
                 Dim strCells As String()
 
@@ -370,8 +371,11 @@ Module DataUtils
                 Loop While (line IsNot Nothing)
 
                 sr.Close()
+                populateGridComboWithCustomNames = True
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROBearing - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If sr IsNot Nothing Then sr.Close()
             End Try
         End If
     End Function
