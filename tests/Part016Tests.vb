@@ -89,6 +89,7 @@ Public Class Part016Tests
         Dim cDoc As HostDoc = OpenScene()
         DropOnShaft(cDoc).btnOk.PerformClick()
         Dim cRing As HostShape = Rings(cDoc).Single()
+        cRing.CustomProps.Insert(0, New HostProp With {.Name = "Note"}) ' a property without a value still opens the editor
 
         Call New AnelliTenuta.AnTenuta().DblClick(cRing, 0, 0)
         Dim dlg As AnelliTenuta.dlgHolderRings = OpenDialog()
