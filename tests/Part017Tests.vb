@@ -115,6 +115,7 @@ Public Class Part017Tests
         Messages(Sub() dlg = DropOnShaft(cDoc))
         dlg.btnOk.PerformClick()
         Dim cBearing As HostShape = Bearings(cDoc).Single()
+        cBearing.CustomProps.Insert(0, New HostProp With {.Name = "Note"}) ' a property without a value still opens the editor
 
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
         Assert.Empty(Messages(Sub() dlgEdit = New Cuscinetti.IPBallBearing().OpenEditor(cBearing, True)))
@@ -207,6 +208,7 @@ Public Class Part017Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim cBearing As HostShape = DropAndOk(cDoc, "1")
         Assert.Equal("RBNU204", cBearing.BOMPartNumber)
+        cBearing.CustomProps.Insert(0, New HostProp With {.Name = "Note"}) ' a property without a value still opens the editor
 
         Dim dlgEdit As Cuscinetti.dlgBearings = Nothing
         Assert.Empty(Messages(Sub() dlgEdit = New Cuscinetti.IPRollerBearing().OpenEditor(cBearing, True)))
@@ -225,6 +227,7 @@ Public Class Part017Tests
         Dim cDoc As HostDoc = OpenScene()
         Dim cBearing As HostShape = DropAndOk(cDoc, "2")
         Assert.Equal("TB51104", cBearing.BOMPartNumber)
+        cBearing.CustomProps.Insert(0, New HostProp With {.Name = "Note"}) ' a property without a value still opens the editor
 
         ApplyThrustBore(cBearing, "25")
 
