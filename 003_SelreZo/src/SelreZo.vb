@@ -691,6 +691,7 @@ Public Class SelreZo
 
          Dim cIZBaseSetup As IZBaseAppSetups
          cIZBaseSetup = cIZBaseApp
+         Dim bPrevSilentMode As Boolean = cIZBaseSetup.SilentMode
          cIZBaseSetup.SilentMode = True
 
          Dim cIZDoc As IZDoc = Nothing
@@ -722,6 +723,7 @@ Public Class SelreZo
                cIZElementRoot.RemoveEx(False)
                EZ.RemoveEx(False)
                cIZDoc.Close2(True)
+               cIZBaseSetup.SilentMode = bPrevSilentMode
                Exit Function
             End If
 
@@ -865,6 +867,7 @@ Public Class SelreZo
             Me.UpdatePart(m_objShapePart)
 
          End If
+         cIZBaseSetup.SilentMode = bPrevSilentMode
       End If
 
       UTILS.SetShapeBehavior(m_objShapePart, CLASS_ID)
