@@ -1469,7 +1469,7 @@ Public Class SelreZo
             cIZCustomPropMgr.GetAt(K, strTitle, Value)
 
             m_tDCustoms(K).strTitle = strTitle
-            m_tDCustoms(K).strValue = Value.ToString
+            m_tDCustoms(K).strValue = If(Value Is Nothing, "", Value.ToString)
 
 
          Next
