@@ -726,7 +726,7 @@ Public Class BeltPulley
                     Dim strValue As Object = Nothing
                     cIZCustProp.GetAt(i, strTitle, strValue)
                     m_tDCustoms(i).strTitle = strTitle
-                    m_tDCustoms(i).strValue = strValue.ToString
+                    m_tDCustoms(i).strValue = If(strValue Is Nothing, "", strValue.ToString)
                 Next
             Catch ex As Exception
             End Try
