@@ -767,7 +767,7 @@ Public Class Rack
                     Dim vv As Object = Nothing
                     objCustomProps.GetAt(i, key, vv)
                     m_tDCustoms(i).strTitle = key
-                    m_tDCustoms(i).strValue = vv.ToString()
+                    m_tDCustoms(i).strValue = If(vv Is Nothing, "", vv.ToString())
                 Next
             Catch ex As Exception
             End Try
