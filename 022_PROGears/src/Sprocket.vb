@@ -710,7 +710,7 @@
                     ' entries read before it are kept.
                     objCustomProperties.GetAt(i, strName, vObj)
                     m_tDCustoms(i).strTitle = strName
-                    m_tDCustoms(i).strValue = vObj.ToString
+                    m_tDCustoms(i).strValue = If(vObj Is Nothing, "", vObj.ToString)
                 Next
             Catch
             End Try
