@@ -1364,7 +1364,7 @@ Public Class Spur
                     cTmpIZCustomPropMgr.GetAt(iCounter, szTitle, vValue)
 
                     m_tDCustoms(iCounter).strTitle = szTitle
-                    m_tDCustoms(iCounter).strValue = vValue.ToString
+                    m_tDCustoms(iCounter).strValue = If(vValue Is Nothing, "", vValue.ToString)
                 Next
             Catch
             End Try
