@@ -771,7 +771,7 @@ Try
                     Dim m_varValue As Object = Nothing
                     objZCustomPropMgr.GetAt(i, m_strTitle, m_varValue)
                     m_tDCustoms(i).strTitle = m_strTitle
-                    m_tDCustoms(i).strValue = m_varValue.ToString
+                    m_tDCustoms(i).strValue = If(m_varValue Is Nothing, "", m_varValue.ToString)
                 Next i
             Catch ex As Exception
             End Try
