@@ -1120,7 +1120,7 @@ Public Class MelneToActions
                 Dim objValue As Object = Nothing
                 cICustoms.GetAt(i, strTitle, objValue)
                 m_tDCustoms(i).strTitle = strTitle
-                m_tDCustoms(i).strValue = objValue.ToString
+                m_tDCustoms(i).strValue = If(objValue Is Nothing, "", objValue.ToString)
             Next
 
         Catch ex As Exception
