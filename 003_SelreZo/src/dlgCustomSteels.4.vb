@@ -77,7 +77,9 @@ Partial Public Class dlgCustomSteels
         structCustomData = m_cCompToEdit.CustomData
         If Not structCustomData Is Nothing Then
             ' Rows are compared by position against the stored array. A title or value that
-            ' differs at any index counts as an in-place update.
+            ' differs at any index, or a grid with more rows than the array, counts as an
+            ' in-place update.
+            If Me.GridCustom.Rows.Count > structCustomData.Length Then Return 2
             For index As Integer = 0 To Me.GridCustom.Rows.Count - 1
                 If Me.GridCustom.Rows(index).Cells(0).Value <> structCustomData(index).strTitle Or Me.GridCustom.Rows(index).Cells(1).Value <> structCustomData(index).strValue Then Return 2
             Next
