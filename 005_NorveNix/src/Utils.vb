@@ -61,7 +61,7 @@ Partial Friend Module Utils
             ' %APPDATA% is expanded to the roaming application data folder. An empty or missing
             ' value falls back to the fixed default. This function has no Try, so registry errors
             ' reach the caller.
-            If ret.Contains("%APPDATA%") Then
+            If ret IsNot Nothing AndAlso ret.Contains("%APPDATA%") Then
                 Dim appDataFolder = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
                 ret = ret.Replace("%APPDATA%", appDataFolder)
             End If
