@@ -250,9 +250,10 @@ Partial Module DataUtils
         Dim strPathFile As String = GetPrefsFolder() & "\Customs\Titles.dat"
 
         If My.Computer.FileSystem.FileExists(strPathFile) = True Then
+            Dim reader As StreamReader = Nothing
             Try
 
-                Dim reader As New StreamReader(strPathFile, Encoding.Default)
+                reader = New StreamReader(strPathFile, Encoding.Default)
                 Dim strLine As String
                 ' Titles.dat is tab-separated, and only the first column is used as the custom
                 ' property name.
@@ -276,11 +277,12 @@ Partial Module DataUtils
 
                 Loop Until strLine Is Nothing
 
-                reader.Close()
                 populateGridComboWithCustomNames = True
 
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "SelreZo - File Reading", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+            Finally
+                If reader IsNot Nothing Then reader.Close()
             End Try
         End If
 
