@@ -522,8 +522,9 @@ Partial Module DataUtils
 
         If My.Computer.FileSystem.FileExists(strFile) Then
 
+            Dim sr As StreamReader = Nothing
             Try
-                Dim sr As New StreamReader(strFile, System.Text.Encoding.Default)
+                sr = New StreamReader(strFile, System.Text.Encoding.Default)
 
                 Dim line As String
                 Dim del As Char() = New Char() {CType(vbTab, Char)}
@@ -543,10 +544,12 @@ Partial Module DataUtils
 
                 End While
 
-                sr.Close()
+                populateGridComboWithCustomNames = True
 
             Catch Excp As Exception
                 MessageBox.Show(Excp.ToString, "IPROFasteners - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If sr IsNot Nothing Then sr.Close()
             End Try
 
         End If
