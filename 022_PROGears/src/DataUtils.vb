@@ -749,8 +749,9 @@ Friend Module DataUtils
         Dim sData_Titles As String = GetPrefsFolder() & "\Customs\Titles.dat"
 
         If My.Computer.FileSystem.FileExists(sData_Titles) Then
+            Dim cReader As StreamReader = Nothing
             Try
-                Dim cReader As New StreamReader(sData_Titles, System.Text.Encoding.Default)
+                cReader = New StreamReader(sData_Titles, System.Text.Encoding.Default)
                 Dim sLine As String
                 Dim cSeparatorList(0) As Char
                 cSeparatorList(0) = vbTab
@@ -763,10 +764,11 @@ Friend Module DataUtils
                         End If
                     End If
                 Loop Until sLine Is Nothing
-                cReader.Close()
                 populateGridComboWithCustomNames = True
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROGears - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If cReader IsNot Nothing Then cReader.Close()
             End Try
         End If
     End Function
