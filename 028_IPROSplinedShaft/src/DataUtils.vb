@@ -262,8 +262,9 @@ Module DataUtils
 
         Dim strPathTitleFile As String = GetPrefsFolder() & "\Customs\Titles.dat"
         If My.Computer.FileSystem.FileExists(strPathTitleFile) Then
+            Dim objReader As StreamReader = Nothing
             Try
-                Dim objReader As New StreamReader(strPathTitleFile, System.Text.Encoding.Default)
+                objReader = New StreamReader(strPathTitleFile, System.Text.Encoding.Default)
                 Dim line As String
                 ' The titles file uses tabs as delimiters, unlike the "|" used by the data files.
                 Dim delimiter As Char() = {vbTab}
@@ -276,9 +277,10 @@ Module DataUtils
                         End If
                     End If
                 Loop Until line Is Nothing
-                objReader.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.ToString(), "IPROSprings - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If objReader IsNot Nothing Then objReader.Close()
             End Try
         End If
     End Sub
