@@ -111,6 +111,8 @@ Public Class Part003Tests
         Assert.Equal("HEA100", Prop(cSteel, "Measure"))
         Assert.Equal(2, cSteel.AttributeSets.Single(Function(a) a.Name = "IPROSteelC_Attachments").Items.Count)
         Assert.Equal("{C0CD8BB4-66E9-4B4E-ACEF-80F70EBCE132}", cSteel.Behaviour)
+        ' The build gives the host its prompts back.
+        Assert.False(cDoc.App.Main.SilentMode)
     End Sub
 
     <Fact>
