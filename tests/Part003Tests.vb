@@ -126,6 +126,16 @@ Public Class Part003Tests
         Assert.Equal(2, cDoc.FindByName("Assembly1").Children.Count)
         dlg.txtLength.Text = "800"
         dlg.ComboMaterial.SelectedItem = "S355JR"
+        ' The custom list filled to its last row and applied: the grid grows past the stored list,
+        ' and OK still updates the steel.
+        dlg.btnApply.PerformClick()
+        For i As Integer = 0 To 24
+            If CStr(dlg.GridCustom.Rows(i).Cells(0).Value) = "" Then
+                dlg.GridCustom.Rows(i).Cells(0).Value = "Note" & i
+                dlg.GridCustom.Rows(i).Cells(1).Value = "n" & i
+            End If
+        Next
+        dlg.btnApply.PerformClick()
         dlg.btnOk.PerformClick()
 
         Assert.Empty(Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels))
@@ -135,6 +145,7 @@ Public Class Part003Tests
         Assert.Equal(0.8, Section(cSteel, "_RHS60x40x4").Size(2), 6)
         Assert.Equal("S355JR", cSteel.MaterialName)
         Assert.Equal("800", GetSetting("IronPROXT-CustomSteels", "Steels", "Length", ""))
+        Assert.Equal("n24", Prop(cSteel, "Note24"))
     End Sub
 
     <Fact>
