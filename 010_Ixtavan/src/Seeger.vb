@@ -1097,9 +1097,7 @@ Public Class Seeger
                 Dim objValue As Object = Nothing
                 cIZCustPropMgr.GetAt(i, strTitle, objValue)
                 m_tDCustoms(i).strTitle = strTitle
-                ' A property with no value throws here. The Catch then returns False and DblClick
-                ' does not open the dialog.
-                m_tDCustoms(i).strValue = objValue.ToString
+                m_tDCustoms(i).strValue = If(objValue Is Nothing, "", objValue.ToString)
             Next
             Return True
         Catch ex As Exception
