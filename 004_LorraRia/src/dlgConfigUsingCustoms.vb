@@ -404,8 +404,8 @@ Public Class dlgConfigUsingCustoms
         Dim strFileName As String
         strFileName = getPrefsFolder() & "\Customs\Titles.dat"
         If My.Computer.FileSystem.FileExists(strFileName) Then
+            Dim reader As System.IO.StreamReader = Nothing
             Try
-                Dim reader As System.IO.StreamReader
                 reader = New System.IO.StreamReader(strFileName, System.Text.Encoding.Default)
                 Dim strInputLine As String
                 Dim Separators() As Char = {vbTab}
@@ -425,6 +425,8 @@ Public Class dlgConfigUsingCustoms
                 Return True
             Catch ex As Exception
                 Windows.Forms.MessageBox.Show(ex.ToString, "LorraRia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If reader IsNot Nothing Then reader.Close()
             End Try
         End If
     End Function
