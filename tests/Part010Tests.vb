@@ -98,6 +98,7 @@ Public Class Part010Tests
         Dim cDoc As HostDoc = OpenScene()
         DropOnShaft(cDoc).btnOk.PerformClick()
         Dim cRing As HostShape = Rings(cDoc).Single()
+        cRing.CustomProps.Insert(0, New HostProp With {.Name = "Note"}) ' a property without a value still opens the editor
 
         Call New Ixtavan.Seeger().EditSeeger(cRing, True)
         Dim dlg As Ixtavan.dlgIxtavan = OpenDialog()
