@@ -111,6 +111,8 @@ Public Class Part003Tests
         Assert.Equal("HEA100", Prop(cSteel, "Measure"))
         Assert.Equal(2, cSteel.AttributeSets.Single(Function(a) a.Name = "IPROSteelC_Attachments").Items.Count)
         Assert.Equal("{C0CD8BB4-66E9-4B4E-ACEF-80F70EBCE132}", cSteel.Behaviour)
+        ' The build gives the host its prompts back.
+        Assert.False(cDoc.App.Main.SilentMode)
     End Sub
 
     <Fact>
@@ -124,6 +126,16 @@ Public Class Part003Tests
         Assert.Equal(2, cDoc.FindByName("Assembly1").Children.Count)
         dlg.txtLength.Text = "800"
         dlg.ComboMaterial.SelectedItem = "S355JR"
+        ' The custom list filled to its last row and applied: the grid grows past the stored list,
+        ' and OK still updates the steel.
+        dlg.btnApply.PerformClick()
+        For i As Integer = 0 To 24
+            If CStr(dlg.GridCustom.Rows(i).Cells(0).Value) = "" Then
+                dlg.GridCustom.Rows(i).Cells(0).Value = "Note" & i
+                dlg.GridCustom.Rows(i).Cells(1).Value = "n" & i
+            End If
+        Next
+        dlg.btnApply.PerformClick()
         dlg.btnOk.PerformClick()
 
         Assert.Empty(Application.OpenForms.OfType(Of SelreZo.dlgCustomSteels))
@@ -133,6 +145,7 @@ Public Class Part003Tests
         Assert.Equal(0.8, Section(cSteel, "_RHS60x40x4").Size(2), 6)
         Assert.Equal("S355JR", cSteel.MaterialName)
         Assert.Equal("800", GetSetting("IronPROXT-CustomSteels", "Steels", "Length", ""))
+        Assert.Equal("n24", Prop(cSteel, "Note24"))
     End Sub
 
     <Fact>
@@ -165,6 +178,14 @@ Public Class Part003Tests
         Assert.Equal("Tube RHS60x40x4 L=1200 S235JR cut 45/0", cSteel.BOMDescription)
         Assert.Equal(1.2, Section(cSteel, "_RHS60x40x4").Size(2), 6)
         Assert.Equal("45", Prop(cSteel, "Start cut angle"))
+
+        ' A length typed with a decimal comma: 1200 becomes twelve hundred and a half.
+        Call New SelreZo.SelreZo().EditCustomSteel(cSteel)
+        dlg = OpenDialog()
+        dlg.txtLength.Text = "1200,5"
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal(1.2005, Section(cSteel, "_RHS60x40x4").Size(2), 6)
     End Sub
 
     <Fact>
@@ -278,6 +299,22 @@ Public Class Part003Tests
         Assert.Equal("none", strPN)
         Assert.Equal("S355JR", SelreZo.DataUtils.GetDefaultMaterial("Tubes", "RHS60x40x4"))
         Assert.Equal(7.9, SelreZo.DataUtils.GetMaterialDensity(RepoRoot & "/DataFiles/Materials/CustomProfiles.dat", "AISI 304"), 6)
+
+        ' A group whose part number template is left blank keeps its description and family file
+        ' in their own columns.
+        Dim strLib As String = Path.Combine(Path.GetTempPath(), "p003-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(strLib, "Profiles"))
+        File.WriteAllText(Path.Combine(strLib, "Profiles", "GARSAVIKLib_BOM.ini"), "IPE;<DEFAULT>;;<N> <C>;IPE.dat;S235JR;CustomProfiles.dat" & vbCrLf)
+        File.WriteAllText(Path.Combine(strLib, "Profiles", "IPE.dat"), "Standard=EN 10365" & vbCrLf)
+        CodeKey().SetValue("MelneToDir", strLib & "/")
+        Dim tCustoms As ICAOCommon.tCustomData() = {}
+
+        Assert.True(SelreZo.DataUtils.GetPartNumberAndDescription("IPE", "IPE100", strPN, strDescr))
+        Assert.Equal("", strPN)
+        Assert.Equal("<N> <C>", strDescr)
+        Assert.True(SelreZo.DataUtils.GetCustomDefined("IPE", "IPE100", tCustoms, 0))
+        Assert.Equal("EN 10365", tCustoms.Single(Function(t) t.strTitle = "Standard").strValue)
+        Directory.Delete(strLib, True)
     End Sub
 
     <Fact>

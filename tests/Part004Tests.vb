@@ -239,6 +239,13 @@ Public Class Part004Tests
         Assert.Null(Shape(cDoc, "Sub"))
         Dim cNew As HostShape = Shape(cDoc, "Assembly1").Children.Single(Function(c) c.Kind = "assembly")
         Assert.Equal({"Nut", "Pin", "Plate"}, cNew.Children.Select(Function(c) c.Name).OrderBy(Function(n) n).ToArray())
+
+        ' A selected part beside the assembly is not joined, so it stays where it was.
+        cDoc = OpenScene()
+        SelectNames(cDoc, "Sub", "Shaft")
+        Call New LorraRia.ShapeUtils().JoinSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Null(Shape(cDoc, "Sub"))
+        Assert.Equal("Assembly1", Shape(cDoc, "Shaft").Parent.Name)
     End Sub
 
     <Fact>
@@ -250,6 +257,13 @@ Public Class Part004Tests
         Dim cNew As HostShape = Shape(cDoc, "Assembly1").Children.Last()
         Assert.Equal("part", cNew.Kind)
         Assert.Equal({"Boss"}, cNew.Children.Select(Function(c) c.Name).ToArray())
+
+        ' A selected feature of a type the split does not take stays in its part.
+        cDoc = OpenScene(SCENE.Replace("kind=""shape"" name=""Boss""", "kind=""shape"" type=""4"" name=""Boss"""))
+        SelectNames(cDoc, "Boss", "Block")
+        Call New LorraRia.ShapeUtils().SplitSelectedShapes(HostHook.Drop(cDoc))
+        Assert.Equal({"Block"}, Shape(cDoc, "Plate").Children.Select(Function(c) c.Name).ToArray())
+        Assert.Equal({"Boss"}, Shape(cDoc, "Assembly1").Children.Last().Children.Select(Function(c) c.Name).ToArray())
     End Sub
 
     ''' <summary>The modeless dialog of that type the job left open.</summary>
@@ -361,6 +375,22 @@ Public Class Part004Tests
         Dim cConfig As HostConfig = cDoc.Configurations.Single(Function(c) c.Name = "Acme parts")
         Assert.Equal({3, 8}, cConfig.SuppressedIds.OrderBy(Function(i) i).ToArray())
         Assert.False(cDoc.AllElements().Any(Function(e) e.Suppressed))
+
+        ' An OR condition that becomes the first row, when the row above it is removed, searches
+        ' as that condition alone.
+        Call New LorraRia.ShapeUtils().StartConfigUsingCustoms(HostHook.Drop(cDoc))
+        dlg = OpenForm(Of LorraRia.dlgConfigUsingCustoms)()
+        dlg.tsAddCondition.PerformClick()
+        dlg.GridSearch.CurrentCell = dlg.GridSearch.Rows(1).Cells(0)
+        dlg.ComboCondition.SelectedIndex = 1
+        dlg.GridSearch.Rows(1).Cells(1).Value = "supp"
+        dlg.GridSearch.Rows(1).Cells(2).Value = "ACME"
+        dlg.GridSearch.CurrentCell = dlg.GridSearch.Rows(0).Cells(2)
+        dlg.tsRemoveCondition.PerformClick()
+        dlg.txtConfigName.Text = "Acme again"
+        dlg.btnOk.PerformClick()
+        cConfig = cDoc.Configurations.Single(Function(c) c.Name = "Acme again")
+        Assert.Equal({3, 8}, cConfig.SuppressedIds.OrderBy(Function(i) i).ToArray())
     End Sub
 
     <Fact>

@@ -132,6 +132,16 @@ Public Class Part005Tests
         Assert.Equal(10.0, ParamOf(cBolt, "Diameter"))
         ' In edit mode the part stays when the dialog closes.
         Assert.NotNull(cDoc.FindByName(cBolt.Name))
+
+        ' Part-number mode 1: the part number typed in the dialog is the one written.
+        ActivePartOf(cDoc).EditActivePart(cBolt)
+        dlg = OpenForm(Of NorveNix.dlgSelectData)()
+        dlg.ComboCode.SelectedIndex = 2
+        dlg.ComboPNMode.SelectedIndex = 1
+        dlg.txtPN.Text = "B-30-S"
+        dlg.btnOK.PerformClick()
+        Assert.Equal("B-30-S", cBolt.BOMPartNumber)
+        Assert.Equal(30.0, ParamOf(cBolt, "Length"))
     End Sub
 
     <Fact>
@@ -204,6 +214,41 @@ Public Class Part005Tests
         OpenForm(Of NorveNix.dlgSelectData)().Close()
         Assert.Equal("B-30", cBolt.BOMPartNumber)
         Assert.Equal("Black", CustomOf(cBolt, "Finish"))
+    End Sub
+
+    ''' <summary>A material picked in the open drop-down of a dialog's material box: file node, then material.</summary>
+    Private Shared Sub PickMaterial(ByVal txtMaterial As Infragistics.Win.UltraWinEditors.UltraTextEditor, ByVal cTree As Infragistics.Win.UltraWinTree.UltraTree, ByVal strFile As String, ByVal strName As String)
+        CType(txtMaterial.ButtonsRight(0), Infragistics.Win.UltraWinEditors.DropDownEditorButton).DropDown()
+        Dim cFile = cTree.Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Single(Function(n) n.Text = strFile)
+        cFile.Nodes.Cast(Of Infragistics.Win.UltraWinTree.UltraTreeNode)().Single(Function(n) n.Text = strName).Selected = True
+    End Sub
+
+    <Fact>
+    Public Sub AMaterialPickedForAnAssemblyGivesItsPartsTheMaterialsDensity()
+        ' The material files give kg/dm3 (CustomProfiles: S235JR and S355JR, 7.85); the parts take kg/m3.
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        ActivePartOf(cDoc).EditActivePart(cDoc.FindByName("Assembly1"))
+        Dim dlg As NorveNix.dlgSelectData = OpenForm(Of NorveNix.dlgSelectData)()
+        Try
+            PickMaterial(dlg.txtMaterial, dlg.TreeMaterial, "CustomProfiles", "S235JR")
+        Finally
+            dlg.Close()
+        End Try
+        Assert.Equal("S235JR", cBolt.MaterialName)
+        Assert.Equal(7850.0, cBolt.Density, 6)
+
+        ' The table editor's pick likewise.
+        Dim dlgSet As New NorveNix.dlgSetData
+        dlgSet.Shape = cDoc.FindByName("Assembly1")
+        dlgSet.Show()
+        Try
+            PickMaterial(dlgSet.txtMaterial, dlgSet.TreeMaterial, "CustomProfiles", "S355JR")
+        Finally
+            dlgSet.Dispose()
+        End Try
+        Assert.Equal("S355JR", cBolt.MaterialName)
+        Assert.Equal(7850.0, cBolt.Density, 6)
     End Sub
 
     <Fact>
@@ -571,20 +616,31 @@ Public Class Part005Tests
         Dim dlg As New NorveNix.dlgSetData
         dlg.Shape = cDoc.FindByName("Bolt")
         dlg.Show()
+        Dim ExportAndList = Function(ByVal strOut As String) As String()
+                                Dialogs.WhenShown(Of NorveNix.dlgExport2D)(Sub(d)
+                                                                               d.txtICDFile.Text = strIcd
+                                                                               d.btnExport.Enabled = True
+                                                                               d.btnExport.PerformClick()
+                                                                               If d.Visible Then d.Close()
+                                                                           End Sub)
+                                CType(GetType(NorveNix.dlgSetData).GetProperty("tsBtnExport2D", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ToolStripButton).PerformClick()
+                                Return Directory.GetFiles(strOut).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".icd")).OrderBy(Function(f) f).ToArray()
+                            End Function
         Try
-            Dialogs.WhenShown(Of NorveNix.dlgExport2D)(Sub(d)
-                                                           d.txtICDFile.Text = strIcd
-                                                           d.btnExport.Enabled = True
-                                                           d.btnExport.PerformClick()
-                                                           If d.Visible Then d.Close()
-                                                       End Sub)
-            CType(GetType(NorveNix.dlgSetData).GetProperty("tsBtnExport2D", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ToolStripButton).PerformClick()
-            Dim files = Directory.GetFiles(strFolder).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".icd")).OrderBy(Function(f) f).ToArray()
             ' One drawing a row, named after the row's part number.
-            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, files)
+            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, ExportAndList(strFolder))
+
+            ' Sheets joined, only the joined file kept: a drawing of one sheet has nothing to join, and its file stays.
+            Dim strJoined As String = Directory.CreateDirectory(Path.Combine(strFolder, "Joined")).FullName
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "OutputDir", strJoined)
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ToggleJoin", "1")
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ExportOnlyJoined", "1")
+            Assert.Equal({"B-20(R2000).DXF", "B-30(R2000).DXF", "B-40(R2000).DXF"}, ExportAndList(strJoined))
         Finally
             dlg.Dispose()
             SaveSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "0")
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ToggleJoin", "0")
+            SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ExportOnlyJoined", "0")
             Directory.Delete(strFolder, True)
         End Try
     End Sub

@@ -206,6 +206,23 @@ Public Class Part015Tests
         Finally
             dlg.Close()
         End Try
+
+        ' Under a decimal comma the 0.787 in rim is proposed as in the point culture (not read as
+        ' 787 with a group point), and so is its run-out; the boss takes the rim's radius (m).
+        Dim cCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        cDoc = OpenScene()
+        cDoc.Units = "in"
+        dlg = OpenDialog(cDoc)
+        Try
+            Assert.Equal("0.787", dlg.txtDiameter.Text)
+            Assert.Equal(0.62952, Val(dlg.ComboRunOutDiam.Text.Replace(",", ".")), 5)
+            dlg.btnApply.PerformClick()
+            Assert.Equal(0.787 / 2 * 0.0254, Assert.Single(Bosses(cDoc)).Size(0), 9)
+        Finally
+            dlg.Close()
+            Threading.Thread.CurrentThread.CurrentCulture = cCulture
+        End Try
     End Sub
 
     <Fact>
@@ -233,6 +250,9 @@ Public Class Part015Tests
         Assert.False(bHole)
         Assert.Equal(1.0, vz)
         Assert.Equal("M10 x 1.5", cThreads.IC2DProjectedThreads_Callout.Trim())
+        ' Read again and again (each drawing view reads it), the callout takes its mode's ending
+        ' once and then stays as it is.
+        Assert.Equal(cThreads.IC2DProjectedThreads_Callout, cThreads.IC2DProjectedThreads_Callout)
 
         ' A shape that is no boss thread gives no thread.
         Assert.False(New BossThread.PShape().IC2DProjectedThreads_Initialize(cDoc.FindByName("Shaft")))
@@ -298,6 +318,27 @@ Public Class Part015Tests
         cShape.Component(34).FindVariable(1, 12).Value = 0.0
         Call New BossThread.PShape().SetBossByParameters(cShape)
         Assert.Equal(0.1, cShape.Size(2), 9)
+
+        ' A boss built with a run-out shape of its own on a rim facing X is rebuilt where it was
+        ' built (not turned about the origin with its run-out).
+        cDoc = OpenScene()
+        Dim cBoss As New BossThread.PShape
+        cBoss.DropAfterLicence(HostHook.Drop(cDoc, "Shaft", edge:="TopRim", normal:={1.0, 0, 0}), True)
+        Application.OpenForms.OfType(Of BossThread.dlgBossThread1)().Single().Close()
+        cBoss.Diameter = 10
+        cBoss.ThreadPitch = 1.5
+        cBoss.Length = 20
+        cBoss.CreateRunOut = True
+        cBoss.RunOutDiameter = 8
+        cBoss.RunOutLength = 5
+        cBoss.CreateShape()
+        objShape = cDoc.AllElements().Single(Function(s) s.Name.StartsWith("BossThread"))
+        Dim dBuilt() As Double = CType(objShape, HostShape).PositionMatrix.Skip(12).Take(3).ToArray()
+        objShape.Components(17).Add()
+        objShape.CreateNewParameter(0, "Lg", 5)
+        objShape.CreateNewParameter(0, "Dg", 8)
+        Call New BossThread.PShape().SetBossByParameters(objShape)
+        Assert.Equal(dBuilt, CType(objShape, HostShape).PositionMatrix.Skip(12).Take(3).ToArray())
     End Sub
 
 End Class

@@ -266,6 +266,14 @@ Public Class Part024Tests
         Call New Holes.HoleSimple().PostUpdate(cHole)
         Wait(Function() cHole.Finish.TextureFile <> "")
         Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
+
+        ' The NPT class's update of a shape without NPT hole data (the plate's block) gives back
+        ' the update lock it takes: the next hole's update still runs.
+        Call New Holes.HoleNPT().PostUpdate(cDoc.FindById(4))
+        cHole.Finish.RemoveTexture()
+        Call New Holes.HoleSimple().PostUpdate(cHole)
+        Wait(Function() cHole.Finish.TextureFile <> "")
+        Assert.EndsWith("3iaoftt.jpg", cHole.Finish.TextureFile)
     End Sub
 
     <Fact>
@@ -292,6 +300,24 @@ Public Class Part024Tests
         Assert.Equal("M10", cThread.IC2DProjectedThreads_Callout)
         ' A plain shape holds no hole data: nothing to project.
         Assert.False(cThread.IC2DProjectedThreads_Initialize(cDoc.FindById(4)))
+
+        ' A threaded counterdrill, counter 12 wide at 120 degrees (the dialog derives its counter
+        ' depth, 1.01): the cone down to the tapping radius 4.25 is (6 - 4.25) / tan 60 = 1.01 deep,
+        ' so the thread starts 1.01 + 1.01 = 2.02 down its 15.
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.OptHoleCDrill.Checked = True
+                                      d.TabType.SelectedIndex = 1
+                                      d.ComboSTDDim.Text = "10"
+                                      d.ComboLength.Text = "20"
+                                      d.txtThreadDepth.Text = "15"
+                                      d.ComboCounterAngle.Text = "120"
+                                      d.ComboCounterDiameter.Text = "12"
+                                  End Sub)
+        Dim cDrill As New Holes.HoleCDrill
+        Assert.True(cDrill.IC2DProjectedThreads_GetProjectedThreadInformation(cHole, dIn, dOut, dTaper, dLen, dOffset, x, y, z, bHole, bTaper))
+        Assert.Equal(1.01, CDbl(Data(cHole, 1, 17)))
+        Assert.Equal(2.02, 15 * dOffset / (dLen + dOffset), 3)
     End Sub
 
     <Fact>
@@ -331,6 +357,27 @@ Public Class Part024Tests
         End Try
         Assert.Same(cHole, cDoc.FindById(5))
         Assert.Equal(25.0, CDbl(Data(cHole, 1, 11)))
+
+        ' A threaded countersink keeps its thread depth (15 in a 20 deep hole) through the edit.
+        cDoc = OpenScene()
+        cHole = AppliedHole(cDoc, Sub(d)
+                                      d.OptHoleCSink.Checked = True
+                                      d.TabType.SelectedIndex = 1
+                                      d.ComboSTDDim.Text = "10"
+                                      d.ComboLength.Text = "20"
+                                      d.txtThreadDepth.Text = "15"
+                                      d.ComboCounterDiameter.Text = "20"
+                                  End Sub)
+        Assert.Equal(15.0, CDbl(Data(cHole, 1, 11)))
+        Call New Holes.HoleCSink().DblClick(cHole, 0, 0)
+        dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Single()
+        Try
+            Assert.Equal(15.0, Val(dlg.txtThreadDepth.Text))
+            dlg.btnOk.PerformClick()
+        Finally
+            dlg.Close()
+        End Try
+        Assert.Equal(15.0, CDbl(Data(cHole, 1, 11)))
     End Sub
 
     ''' <summary>The NPT drop right behind its licence check; its dialog.</summary>
@@ -526,6 +573,34 @@ Public Class Part024Tests
                           End Sub)
         cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
         Assert.Equal(7.506, CDbl(Data(cBaseHole, 1, 11)), 6)
+
+        ' At 120 degrees the cone is (5.5 - 2.994) / tan 60 = 1.447 deep: 25 + 1.447 - 20 in the base.
+        cDoc = OpenScene(Under)
+        AppliedHole(cDoc, Sub(d)
+                              d.OptHoleCSink.Checked = True
+                              d.ComboSTDDim.Text = "6"
+                              d.ToggleToll.Checked = True
+                              d.ComboToll.SelectedIndex = 0
+                              d.ComboLength.Text = "25"
+                              d.ComboCounterDiameter.Text = "11"
+                              d.ComboCounterAngle.Text = "120"
+                              d.ToggleDrillParts.Checked = True
+                              d.ComboDrillParts.SelectedIndex = 0
+                          End Sub)
+        cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal(6.447, CDbl(Data(cBaseHole, 1, 11)), 3)
+
+        ' Two parts picked, the plate and the base: the ray takes an entry and an exit on each,
+        ' so the base gets its through hole as with all parts.
+        cDoc = OpenScene(Under)
+        AppliedHole(cDoc, Sub(d)
+                              d.ComboSTDDim.Text = "6"
+                              d.ToggleThrough.Checked = True
+                              d.ToggleDrillParts.Checked = True
+                              d.ComboDrillParts.SelectedIndex = 2
+                          End Sub)
+        cBaseHole = Assert.Single(cDoc.FindByName("Base").Children.Where(Function(c) c.ShapeType = 10))
+        Assert.Equal(10.0, CDbl(Data(cBaseHole, 1, 11)), 6)
     End Sub
 
     <Fact>

@@ -213,6 +213,9 @@ Public Class Placement
 
         m_bDropRight = pDragDropHook.RightButtonDown
         m_objTPartOverDrop = Nothing
+        m_bAttachedToStart = False
+        m_bAttachedToEnd = False
+        m_iIdxOverDropAttachPoint = -1
 
         m_objPage = pDragDropHook.Page
         m_objShapeParent = pDragDropHook.Page.shape
@@ -511,7 +514,7 @@ Public Class Placement
                 m_iIdxOverDropAttachPoint = -1
                 m_iIdxLandingAttachPoint = -1
                 ' A tie goes to the end. When the nearer end lies beyond the snap radius, neither
-                ' flag is written here, so earlier values stay.
+                ' flag is written here, so both stay False from the start of the drop.
                 If dStartPtToPoint < dEndPtToPoint Then
                     If dStartPtToPoint <= dSi Then
                         m_bAttachedToStart = True
@@ -678,7 +681,7 @@ Public Class Placement
                 If m_bAttachedToEnd Then
                     ' At the end with connector 1, start and end tapers swap. The new start
                     ' orientation maps 1 to 3 and 3 to 1 and keeps any other value. The new end
-                    ' orientation takes the old start orientation unchanged.
+                    ' orientation takes the old start orientation mirrored the same way.
                     If m_iIdxOverDropAttachPoint = 1 Then
                         Dim dStartTaperAngle As Double = cCompToEdit.StartTaperAngle
                         Dim iStartTaperOrient As Integer = cCompToEdit.StartTaperOrientation
@@ -694,7 +697,7 @@ Public Class Placement
                             cCompToEdit.StartTaperOrientation = cCompToEdit.EndTaperOrientation
                         End If
                         cCompToEdit.EndTaperAngle = dStartTaperAngle
-                        cCompToEdit.EndTaperOrientation = iStartTaperOrient
+                        cCompToEdit.EndTaperOrientation = If(iStartTaperOrient = 3, 1, If(iStartTaperOrient = 1, 3, iStartTaperOrient))
                     Else
                         cCompToEdit.StartTaperAngle = 0
                         cCompToEdit.EndTaperAngle = 0
@@ -750,8 +753,8 @@ Public Class Placement
                 Utils.SetShapePosition(m_IronCADPart, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
                 Utils.SetShapeRotation(m_IronCADPart, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
             End If
+            m_IronCADPart.page.update()
         End If
-        m_IronCADPart.page.update()
     End Sub
 
     ''' <summary>

@@ -20,7 +20,7 @@ Partial Public Class dlgCustomSteels
         If m_cCompToEdit.ProfilGroup <> ComboGroup.SelectedItem Then Return 1
         If m_cCompToEdit.ProfilModelName <> dropBtnSteels.Text Then Return 1
         'verifica se ci sono stati reshape:
-        If m_cCompToEdit.Length <> Val(txtLength.Text) Then Return 2
+        If m_cCompToEdit.Length <> Val(txtLength.Text.Replace(",", ".")) Then Return 2
         Dim iNumOfDec = m_cCompToEdit.NumOfDecimalInLen
         ' A stored -1 means no rounding. It maps to the last item of ComboRound, so every other
         ' index equals a decimal count.
@@ -31,10 +31,10 @@ Partial Public Class dlgCustomSteels
         End If
 
         If ToggleStartSection.Checked Then
-            If m_cCompToEdit.StartTaperAngle <> Val(txtAngleStart.Text) Then Return 3
+            If m_cCompToEdit.StartTaperAngle <> Val(txtAngleStart.Text.Replace(",", ".")) Then Return 3
         End If
         If ToggleEndSection.Checked Then
-            If m_cCompToEdit.EndTaperAngle <> Val(txtAngleEnd.Text) Then Return 3
+            If m_cCompToEdit.EndTaperAngle <> Val(txtAngleEnd.Text.Replace(",", ".")) Then Return 3
         End If
         'VERIFICO IL TOGGLE
         If m_cCompToEdit.StartTaperAngle > 0 And Not ToggleStartSection.Checked Or m_cCompToEdit.StartTaperAngle = 0 And ToggleStartSection.Checked Then
@@ -77,7 +77,9 @@ Partial Public Class dlgCustomSteels
         structCustomData = m_cCompToEdit.CustomData
         If Not structCustomData Is Nothing Then
             ' Rows are compared by position against the stored array. A title or value that
-            ' differs at any index counts as an in-place update.
+            ' differs at any index, or a grid with more rows than the array, counts as an
+            ' in-place update.
+            If Me.GridCustom.Rows.Count > structCustomData.Length Then Return 2
             For index As Integer = 0 To Me.GridCustom.Rows.Count - 1
                 If Me.GridCustom.Rows(index).Cells(0).Value <> structCustomData(index).strTitle Or Me.GridCustom.Rows(index).Cells(1).Value <> structCustomData(index).strValue Then Return 2
             Next
@@ -106,6 +108,7 @@ Partial Public Class dlgCustomSteels
         'leggo i parametri dall'interfaccia
         If m_cCompToEdit IsNot Nothing Then
 
+            Dim bInitalTaperChanged As Boolean = IsInitalTaperChanged()
             m_cCompToEdit.CreateConnectors = ToggleCreateJTAttach.Checked
 
             ' Same mapping in reverse: the last ComboRound item is saved as -1, and any other
@@ -211,7 +214,7 @@ Partial Public Class dlgCustomSteels
                 End If
                 ' Connector placement is redone only when the start taper or the connector option
                 ' changed, and only when a drop target is known.
-                If IsInitalTaperChanged() Then
+                If bInitalTaperChanged Then
                     If m_cPlacement IsNot Nothing Then
                         If m_cPlacement.TShapeOverDrop IsNot Nothing Then
                             If setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement) Then
@@ -437,11 +440,17 @@ Partial Public Class dlgCustomSteels
         If Not m_objShapePart Is Nothing Then
 
             Dim dLenght = m_cCompToEdit.getSizeboxLenghtOfComponent()
+            Dim iNumOfDec = Me.ComboRound.SelectedIndex
+            If Me.ComboRound.SelectedIndex = Me.ComboRound.Items.Count - 1 Then iNumOfDec = -1
             If dLenght > 0 Then
-                txtLength.Text = Math.Round(dLenght, Me.ComboRound.SelectedIndex).ToString.Replace(",", ".")
+                If iNumOfDec >= 0 Then
+                    txtLength.Text = Math.Round(dLenght, iNumOfDec).ToString.Replace(",", ".")
+                Else
+                    txtLength.Text = dLenght.ToString.Replace(",", ".")
+                End If
 
             End If
-            m_cCompToEdit.NumOfDecimalInLen = Me.ComboRound.SelectedIndex
+            m_cCompToEdit.NumOfDecimalInLen = iNumOfDec
             m_cCompToEdit.StoreNumOfDecimals()
         End If
 

@@ -26,12 +26,12 @@ Public Class dlgCustoms
         Me.Width = Val(GetSetting("IronPROXT-PROActiveManager", "DialogCustom", "Width", CStr(Me.Width)))
         Me.Height = Val(GetSetting("IronPROXT-PROActiveManager", "DialogCustom", "Height", CStr(Me.Height)))
 
-        ' A position saved for a larger or different screen is pulled back onto the primary
-        ' screen.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        ' A position saved for a larger or different screen layout, off every screen, is pulled
+        ' back onto the screens.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         With GridData
             .Columns.Clear()
@@ -79,7 +79,7 @@ Public Class dlgCustoms
         If m_bDataChanged Then
             rtn = MsgBox(My.Resources.SN_WOULDYOUSAVECHANGES, vbQuestion + vbOKCancel + vbAbortRetryIgnore)
             If rtn = vbYes Then
-                Me.saveGrid(m_strCustoms)
+                If m_strCustoms <> "" Then Me.saveGrid(m_strCustoms)
             ElseIf rtn = vbCancel Then
                 ' The dialog stays open and the edits are kept.
                 e.Cancel = True
@@ -122,6 +122,7 @@ Public Class dlgCustoms
         ' The first row is never removed.
         If (GridData.CurrentRow.Index >= 1) Then
             GridData.Rows.RemoveAt(GridData.CurrentRow.Index)
+            m_bDataChanged = True
         End If
     End Sub
 
@@ -317,6 +318,7 @@ Public Class dlgCustoms
             objWriter.Close()
 
         Catch x
+            MessageBox.Show(x.Message, "LorraRia - File Writing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -84,17 +84,17 @@ Public Class dlgSelectData
         Me.MaximumSize = New System.Drawing.Size(PicPreview.Width + 20, Me.Height)
         Me.MinimumSize = New System.Drawing.Size(PicPreview.Width + 20, Me.Height)
 
-        ' The saved position is clamped to the primary screen. Past the right edge the form moves
-        ' to half the screen width, and past the bottom to half the height. Left of the origin it
-        ' snaps to the screen's X; above it, to the screen top plus the form height.
+        ' The saved position is clamped to the area of all screens. Past their right edge the form
+        ' moves to half the primary screen width, and past their bottom to half its height. Left of
+        ' them it snaps to their left edge; above them, to their top.
         Me.Top = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "Left", Me.Left))
 
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2.0!
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0!
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2.0!
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2.0!
 
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         m_bParameterChanged = False
 
@@ -299,6 +299,7 @@ Public Class dlgSelectData
             tempWidth = g.MeasureString(item, cboFont).Width + 15
             If tempWidth > maxW Then maxW = tempWidth
         Next
+        g.Dispose()
         ComboCode.DropDownWidth = maxW
     End Sub
 
@@ -609,10 +610,10 @@ Public Class dlgSelectData
                 Dim cAssy As interop.ICApiIronCAD.IZAssembly
                 cAssy = m_cIZElement
                 cAssy.IncludedInBOM = ToggleBOM.Checked
-                ' In modes 0 and 1 the element's part number is read back into txtPN rather than
-                ' written; in modes 2 and 3 txtPN is written. For the description, modes 0 and 3
+                ' In modes 0 and 2 the element's part number is read back into txtPN rather than
+                ' written; in modes 1 and 3 txtPN is written. For the description, modes 0 and 3
                 ' read back and modes 1 and 2 write.
-                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 1 Then
+                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 2 Then
                     txtPN.Text = cAssy.BOMPartNumber
                 Else
                     cAssy.BOMPartNumber = txtPN.Text
@@ -627,7 +628,7 @@ Public Class dlgSelectData
                 Dim cPart As interop.ICApiIronCAD.IZPart
                 cPart = m_cIZElement
                 cPart.IncludedInBOM = ToggleBOM.Checked
-                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 1 Then
+                If ComboPNMode.SelectedIndex = 0 Or ComboPNMode.SelectedIndex = 2 Then
                     txtPN.Text = cPart.BOMPartNumber
                 Else
                     cPart.BOMPartNumber = txtPN.Text
@@ -687,8 +688,8 @@ Public Class dlgSelectData
     End Sub
 
     ''' <summary>
-    ''' Pushes BOM and custom values to the children of cIZParent and recurses into child assemblies
-    ''' inside the loop. Parameters are used only in ComboPNMode 0.
+    ''' Pushes BOM and custom values to the children of cIZParent and recurses into every child
+    ''' assembly. Parameters are used only in ComboPNMode 0.
     ''' </summary>
     Private Sub EvaluatePROActiveAssembly(ByVal cIZParent As interop.ICApiIronCAD.IZElement)
         Dim cIZChild As interop.ICApiIronCAD.IZElement
@@ -696,6 +697,9 @@ Public Class dlgSelectData
         cIZChild = cIZParent.GetFirstChild()
         If ComboPNMode.SelectedIndex = 0 Then bUseParameters = True
         UpdateBOMAndCustomsUsingParameters(m_objShape.page, cIZChild, bUseParameters, ComboPartName.SelectedIndex)
+        If Not cIZChild Is Nothing AndAlso cIZChild.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then
+            EvaluatePROActiveAssembly(cIZChild)
+        End If
         While Not cIZChild Is Nothing
             cIZChild = cIZParent.GetNextChild()
             If Not cIZChild Is Nothing Then
@@ -1045,7 +1049,7 @@ Public Class dlgSelectData
                                 ' Example: "<10;50>" with a value of 60 shows 10.
                                 GridParams.Rows(iIndP).Cells(1).Value = strValueParam
                                 If Not bUseParamvalue Then
-                                    If Val(strValueParam) < Val(strStrs(0).Replace(",", ".")) Or Val(strValueParam) > Val(strStrs(1).Replace(",", ".")) Then
+                                    If Val(strValueParam) < Val(strStrs(0).Replace(",", ".")) Or Val(strValueParam) > Val(strStrs(strStrs.Length - 1).Replace(",", ".")) Then
                                         GridParams.Rows(iIndP).Cells(1).Value = strStrs(0).Replace(",", ".")
                                     End If
                                 End If
@@ -1187,7 +1191,7 @@ Public Class dlgSelectData
                     cPartProperty.SetMaterialName(strMaterial, False)
                     On Error GoTo 0
                 End If
-                cPartProperty.MassDensity = dblDensity * 1000
+                cPartProperty.MassDensity = dblDensity
             End If
 
             If cIZelem.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then
@@ -1242,7 +1246,7 @@ Public Class dlgSelectData
             Try
                 ' Open a file to read from it.
                 Dim strLine As String
-                Dim objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                Using objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
                 Dim separators() As Char = {"|"c}
                 Do
                     strLine = objReader.ReadLine
@@ -1260,6 +1264,7 @@ Public Class dlgSelectData
                     End If
                 Loop Until strLine Is Nothing
                 objReader.Close()
+                End Using
             Catch colEx As Exception
                 MessageBox.Show(colEx.ToString, "NorveNix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -1267,7 +1272,7 @@ Public Class dlgSelectData
     End Sub
 
     ''' <summary>
-    ''' Walks the visible nodes after the first one and searches each subtree for a node whose text
+    ''' Walks the visible nodes from the first one and searches each subtree for a node whose text
     ''' equals the name exactly. The first hit is selected and scrolled into view. An empty tree
     ''' throws on Nodes(0), and the function returns False.
     ''' </summary>
@@ -1279,7 +1284,6 @@ Public Class dlgSelectData
             If Not cNodeFather Is Nothing Then
                 Dim cNodeChild As UltraTreeNode = cNodeFather
                 Do
-                    cNodeChild = cNodeChild.NextVisibleNode
                     If Not cNodeChild Is Nothing Then
                         Dim cNode As UltraTreeNode = SearchMaterialeInNodes(cNodeChild, strMaterialName)
                         If Not cNode Is Nothing Then
@@ -1292,6 +1296,7 @@ Public Class dlgSelectData
                             Exit Do
                         End If
                     End If
+                    cNodeChild = cNodeChild.NextVisibleNode
                 Loop Until cNodeChild Is Nothing
             End If
         Catch ex As Exception
@@ -1653,7 +1658,11 @@ Public Class dlgSelectData
             Dim aryExcelFiles() As String = IPROActivePart.GetDefinedExcelFiles(m_cIZElement)
             For iIndex As Integer = 0 To aryExcelFiles.Length - 1
                 Try
-                    System.Diagnostics.Process.Start(aryExcelFiles(iIndex))
+                    If EDOUpdateByExcel.IsSpreadsheetFile(aryExcelFiles(iIndex)) Then
+                        System.Diagnostics.Process.Start(aryExcelFiles(iIndex))
+                    Else
+                        MessageBox.Show("Not a spreadsheet file:" & vbCrLf & aryExcelFiles(iIndex), "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
                 Catch ex As Exception
                     MessageBox.Show("Error starting MSExcel:" & vbCrLf & ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try

@@ -44,9 +44,7 @@ Partial Public Class dlgSetData
             If cIZelem.Type = eZElementType.Z_ELEMENT_PART Or cIZelem.Type = eZElementType.Z_ELEMENT_SHEETMETAL_PART Or cIZelem.Type = eZElementType.Z_ELEMENT_FACET_PART Then
                 Dim cIZpart As IZPart = cIZelem
                 Dim cIZPartProperty As IZPartProperty = cIZelem
-                ' This is the inverse of the division in UpdateMaterialInfo, e.g. 7.85 becomes
-                ' 7850.
-                cIZPartProperty.MassDensity = dblDensity * 1000 'set mass density in kg/m3 (value imput in kg/dm3)
+                cIZPartProperty.MassDensity = dblDensity 'mass density in kg/m3, as the caller gives it
                 ' SetMaterialName is called only when Val of the version string is 10 or more. Val
                 ' reads just the leading number, so "9.5" gives 9 and the part keeps only its
                 ' density.
@@ -113,7 +111,7 @@ Partial Public Class dlgSetData
         If My.Computer.FileSystem.FileExists(strPathFile) Then
             Try
                 'Check if there is dat of materials for that technology
-                Dim cSR As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                Using cSR As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
                 Do
                     strLine = cSR.ReadLine
                     If Not strLine Is Nothing Then
@@ -147,6 +145,7 @@ Partial Public Class dlgSetData
                 Loop Until strLine Is Nothing
                 'Closing file of materials
                 cSR.Close()
+                End Using
             Catch ex As Exception
                 ' On a read error, the materials added before the failing line stay under the
                 ' node.
@@ -170,7 +169,6 @@ Partial Public Class dlgSetData
                 Dim cUltraTreeNodeTemp As UltraTreeNode
                 cUltraTreeNodeTemp = cUltraTreeNode
                 Do
-                    cUltraTreeNodeTemp = cUltraTreeNodeTemp.NextVisibleNode
                     If Not cUltraTreeNodeTemp Is Nothing Then
                         Dim cUltraTreeNodeResult As UltraTreeNode
                         cUltraTreeNodeResult = SearchMaterialeInNodes(cUltraTreeNodeTemp, strMaterialName)
@@ -184,6 +182,7 @@ Partial Public Class dlgSetData
                             Exit Do
                         End If
                     End If
+                    cUltraTreeNodeTemp = cUltraTreeNodeTemp.NextVisibleNode
                 Loop Until cUltraTreeNodeTemp Is Nothing
             End If
         Catch ex As Exception
@@ -358,7 +357,7 @@ Partial Public Class dlgSetData
                     Next
                 Next
 
-                ' A failed save returns False without any message and skips opening the file.
+                ' A failed save shows its error, returns False and skips opening the file.
                 Try
                     'Save File
                     book.Save(strXSLFile)
@@ -366,7 +365,8 @@ Partial Public Class dlgSetData
                     tsLabelStatus.Text = My.Resources.SN_DATAEXPORTED
 
                     ExportToExcel = True
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ExportToExcel = False
                     Exit Function
                 End Try
@@ -441,7 +441,7 @@ Partial Public Class dlgSetData
 
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -487,7 +487,7 @@ Partial Public Class dlgSetData
                 End Try
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -531,7 +531,7 @@ Partial Public Class dlgSetData
                 End Try
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -565,8 +565,8 @@ Partial Public Class dlgSetData
 
         If strCSVFile <> "" Then
 
+            Dim cSW As System.IO.StreamWriter = Nothing
             Try
-                Dim cSW As System.IO.StreamWriter = Nothing
                 'set encoding to default the standard ANSI code page.
                 cSW = New StreamWriter(strCSVFile, False, System.Text.Encoding.Default)
 
@@ -607,9 +607,14 @@ Partial Public Class dlgSetData
                 tsLabelStatus.Text = My.Resources.SN_DATAEXPORTED
                 ExportToCSV = True
             Catch ex As Exception
-                ' Any write error returns False without a message. Unlike the other exports, the
-                ' CSV file is not opened afterwards.
+                ' Any write error shows its message and returns False. Unlike the other exports,
+                ' the CSV file is not opened afterwards.
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ExportToCSV = False
+                Try
+                    If cSW IsNot Nothing Then cSW.Close()
+                Catch
+                End Try
             End Try
 
         End If

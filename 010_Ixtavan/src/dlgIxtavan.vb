@@ -112,19 +112,19 @@ Public Class dlgIxtavan
       Me.Top = CInt(Val(GetSetting("IronPROXT-Ixtavan", "Dialog", "Top", CStr(Me.Top))))
       Me.Left = CInt(Val(GetSetting("IronPROXT-Ixtavan", "Dialog", "Left", CStr(Me.Left))))
       'adjust the position if needed
-      If (Me.Left > My.Computer.Screen.Bounds.Width) Then
+      If (Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right) Then
         ' A position saved on a wider screen is pulled back. For example, Left 2500 on a 1920-wide
         ' screen becomes 960.
         Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
       End If
-      If (Me.Top > My.Computer.Screen.Bounds.Height) Then
+      If (Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom) Then
         Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
       End If
-      If (Me.Left < My.Computer.Screen.Bounds.X) Then
-        Me.Left = My.Computer.Screen.Bounds.X
+      If (Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X) Then
+        Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
       End If
-      If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-        Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+      If (Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y) Then
+        Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
       End If
 
       ' caption the components as shaft/hole
@@ -825,7 +825,7 @@ Public Class dlgIxtavan
       ' With an edge diameter, the host decides the tab. Under SolidEdge the shaft tab is forced,
       ' otherwise the hole tab. A remembered type of the other kind is kept only in its button
       ' Tag, and the default type 1 or 2 becomes active.
-      If m_cPlacement.EdgeDiameter > 0 Then
+      If Not m_cPlacement Is Nothing AndAlso m_cPlacement.EdgeDiameter > 0 Then
         If m_bIsOnSolidEdge Then
           If lngSeg = 1 Or lngSeg = 3 Or lngSeg = 5 Then
             TabTypes.SelectedTab = TabTypes.Tabs(0)

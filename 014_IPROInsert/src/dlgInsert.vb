@@ -102,13 +102,12 @@ Public Class dlgInsert
         Me.Top = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Left", Me.Left))
         Me.Width = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Width", Me.Width))
-        ' Only the primary screen is checked. A position past its right or bottom edge moves to
-        ' half its size, and one before its left or top edge moves back onto it.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        ' The top is set one dialog height below the screen's top edge, not at the edge.
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        ' The area of all screens is checked. A position past its right or bottom edge moves to
+        ' half the primary screen size, and one before its left or top edge moves back onto it.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         ToggleLinkStatus.Checked = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "Linked", 0))
 
@@ -186,6 +185,7 @@ Public Class dlgInsert
     Private Sub ToggleLinkStatus_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToggleLinkStatus.CheckedChanged
         ' Forces the next Apply or OK to replace the element, so a changed link state takes effect
         ' even when the file is unchanged.
+        If m_bOnInit Then Exit Sub
         m_strPrevSelectedFile = ""
         SaveSetting("IronPROXT-IPROInsert", "Dialog", "Linked", Val(ToggleLinkStatus.Checked))
     End Sub

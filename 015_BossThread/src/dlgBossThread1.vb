@@ -54,18 +54,18 @@ Public Class dlgBossThread1
         Me.Left = Val(GetSetting("IronPROXT-BossThread1", "Dialog", "Left", Me.Left))
 
         ' A position beyond the screen size is moved to the middle of the screen.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
         End If
 
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         ' Without a licence the dialog only shows its data: nothing can be built.
@@ -89,8 +89,8 @@ Public Class dlgBossThread1
         Dim dValue As Double
         ' Rounds to the shape's Precision decimals, for example 12.3456 with Precision 2 gives
         ' 12.35.
-        dValue = Math.Round(m_cBossThread.DiameterSelEdge, m_cBossThread.Precision).ToString().Replace(",", ".")
-        txtDiameter.Text = dValue
+        dValue = Math.Round(m_cBossThread.DiameterSelEdge, m_cBossThread.Precision)
+        txtDiameter.Text = dValue.ToString().Replace(",", ".")
         populatePitchCombo(ComboPitch, m_cBossThread.DiameterSelEdge, False, m_cBossThread.EnglishUnit)
 
         ' When editing, the fields come from the shape. When creating, they come from the values
@@ -420,7 +420,7 @@ Public Class dlgBossThread1
             ' The defaults are millimetres in page units: the run-out diameter is 4 mm below the
             ' diameter, for example 12 gives 8 in a scene in mm. Any exception ends the whole
             ' block, and the remaining fields keep their current values.
-            ComboRunOutDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamRunOut", Val(CDbl(txtDiameter.Text) - MillimetersToPageUnits(m_cBossThread.Page, 4)))
+            ComboRunOutDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamRunOut", Val(Val(txtDiameter.Text) - MillimetersToPageUnits(m_cBossThread.Page, 4)))
             ComboRunOutLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenRunOut", MillimetersToPageUnits(m_cBossThread.Page, 2))
             ComboCylDiam.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "DiamCyl", txtDiameter.Text)
             ComboCylLength.Text = GetSetting("IronPROXT-BossThread1", "BossThread", "LenCyl", MillimetersToPageUnits(m_cBossThread.Page, 50))

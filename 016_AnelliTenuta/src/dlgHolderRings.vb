@@ -78,17 +78,17 @@ Public Class dlgHolderRings
 
         ' A position saved off-screen is pulled back; on a 1920 pixel wide screen, a saved Left of
         ' 2500 becomes 960.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
         Try
             DataUtils.populateGridComboWithCustomNames(ComboCustomTitles)
@@ -686,8 +686,10 @@ Public Class dlgHolderRings
 
         Dim oCustom() As tCustomData = m_cCompToEdit.CustomData
 
-        ' A component without custom data skips the grid comparison.
+        ' A component without custom data skips the grid comparison; a grid with more rows than
+        ' the array (grown by updateDialog) counts as changed.
         If Not oCustom Is Nothing Then
+            If GridCustom.Rows.Count > oCustom.Length Then Return 2
             For i As Integer = 0 To GridCustom.Rows.Count - 1
                 If GridCustom.Rows(i).Cells(0).Value <> oCustom(i).strTitle Or _
                    GridCustom.Rows(i).Cells(1).Value <> oCustom(i).strValue Then Return 2

@@ -152,7 +152,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
             IZElementPart = m_cIZElement
         End Get
         Set(ByVal Value As Object)
-            m_cIZElement = Nothing
+            m_cIZElement = Value
         End Set
     End Property
 
@@ -385,7 +385,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
         Dim iParamIndex         As Integer
         Dim iParamCount         As Integer
         Dim lngParamVariableID  As Long
-        Dim iCodice             As Integer
+        Dim iCodice             As Double
 
         m_objShapePart = objShape
 
@@ -405,10 +405,10 @@ ProgId("Fasteners.Nut")> Public Class Nut
                     Select Case objComp.ParameterName(lngParamVariableID)
                         Case "IPROCode"
                             iCodice = objComp.ParameterValue(lngParamVariableID)
-                            ' The code key is built as "M" followed by the integer value, e.g. 10
-                            ' gives "M10". A value of 0 or a missing parameter leaves iCodice at
-                            ' 0, and nothing is rebuilt.
-                            strDesCode = "M" & iCodice
+                            ' The code key is built as "M" followed by the value, e.g. 10 gives
+                            ' "M10" and 2.5 "M2.5". A value of 0 or a missing parameter leaves
+                            ' iCodice at 0, and nothing is rebuilt.
+                            strDesCode = "M" & iCodice.ToString.Replace(",", ".")
                     End Select
                 Next
 
@@ -1693,8 +1693,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
     ''' <summary>
     ''' Reads the data line for the current code to set density, texture, PN data and custom data,
     ''' and recomputes dimensions without rebuilding geometry. Density is only replaced when the
-    ''' material file gives a value above 0. The function never sets its result, so it always
-    ''' returns False.
+    ''' material file gives a value above 0. It returns True once the data line is found.
     ''' </summary>
     Private Function LoadData() As Boolean
         Dim strPath As String
@@ -1738,6 +1737,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
             Call SetCustomDataFileData(m_objShapePart, m_strCustomDataComp)
 
             CreateComponent(strValues, False)
+            Return True
         End If
     End Function
 
@@ -1782,7 +1782,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                     varValue = Nothing
                     propMgr.GetAt(i, strName, varValue)
                     m_tDCustoms(i).strTitle = strName
-                    m_tDCustoms(i).strValue = varValue.ToString
+                    m_tDCustoms(i).strValue = If(varValue Is Nothing, "", varValue.ToString)
                 Next
 
             Catch ex As Exception

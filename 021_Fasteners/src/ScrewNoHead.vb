@@ -675,6 +675,7 @@ Public Class ScrewNoHead
             Utils.SetShapeBehavior(Me.m_objShapePart, CLASS_ID)
 
             Call Me.m_objShapePart.Page.Update()
+            Return True
 
         End If
     End Function
@@ -1699,6 +1700,7 @@ Public Class ScrewNoHead
 
             ' create screw
             Me.CreateComponent(strValues, False)
+            Return True
         End If
 
         LoadData = False
@@ -1734,7 +1736,7 @@ Public Class ScrewNoHead
                     retValue = Nothing
                     iCustomData.GetAt(i, strK, retValue)
                     Me.m_tDCustoms(i).strTitle = strK
-                    Me.m_tDCustoms(i).strValue = retValue.ToString
+                    Me.m_tDCustoms(i).strValue = If(retValue Is Nothing, "", retValue.ToString)
                 Next i
 
 

@@ -38,7 +38,7 @@ Friend Module DataUtils
                         ' The "#" test runs after trimming, so indented comment lines are skipped
                         ' too.
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             ' StringSplitOptions.None keeps empty fields, so columns keep their
                             ' positions. For example, "a||b" gives three fields with an empty
                             ' middle one.
@@ -81,7 +81,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             If strValues.Length = 5 Then
                                 cCombo.Items.Add(New NormativeDataRack(strValues(1), strValues(0), strValues(2), strValues(3), Val(strValues(4))))
@@ -116,7 +116,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             ' Bevel rows need six fields, the last being a whole number.
                             If strValues.Length = 6 Then
@@ -151,7 +151,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             If strValues.Length = 11 Then
                                 ' The comparison is numeric, so a field of "2.0" matches
@@ -192,6 +192,7 @@ Friend Module DataUtils
                         Dim cDir As DirectoryInfo = cDirs(i)
                         Dim strDirName As String = cDir.Name
                         cCombo.Items.Add(strDirName)
+                        populateComboPulleyFamily = True
                     Next
                 Catch ex As Exception
                     populateComboPulleyFamily = False
@@ -221,7 +222,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             ' Pulley type rows use the same five-field layout as the spur and rack
                             ' lists.
@@ -252,7 +253,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             ' Ratio rows have three fields; column 1 comes before column 0 in the
                             ' constructor and column 2 is numeric.
@@ -304,7 +305,7 @@ Friend Module DataUtils
                                 iUnit = ICAOCommon.UnitUtils.ICUnit.Feet
                             End If
                         ElseIf Not sLine.StartsWith("#") And Not sLine.StartsWith("<") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Dim strValueToAdd As String = ""
                             Try
@@ -349,7 +350,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Exact Double equality, so the caller's module must parse to the
@@ -390,7 +391,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dblM Then
@@ -431,7 +432,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Keys are compared as Doubles after Val, so "2", "2.0" and "2.00"
@@ -473,7 +474,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dM And Val(strValues(1)) = dB And Val(strValues(2)) = dH Then
@@ -510,7 +511,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dblM And Val(strValues(1)) = dblZ Then
@@ -556,7 +557,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Sprocket rows are keyed by tooth count alone.
@@ -608,7 +609,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 If Val(strValues(0)) = dblZ Then
@@ -663,7 +664,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' Column 0 is parsed as a Double, so "3.0" also matches flange 3.
@@ -748,8 +749,9 @@ Friend Module DataUtils
         Dim sData_Titles As String = GetPrefsFolder() & "\Customs\Titles.dat"
 
         If My.Computer.FileSystem.FileExists(sData_Titles) Then
+            Dim cReader As StreamReader = Nothing
             Try
-                Dim cReader As New StreamReader(sData_Titles, System.Text.Encoding.Default)
+                cReader = New StreamReader(sData_Titles, System.Text.Encoding.Default)
                 Dim sLine As String
                 Dim cSeparatorList(0) As Char
                 cSeparatorList(0) = vbTab
@@ -762,9 +764,11 @@ Friend Module DataUtils
                         End If
                     End If
                 Loop Until sLine Is Nothing
-                cReader.Close()
+                populateGridComboWithCustomNames = True
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROGears - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If cReader IsNot Nothing Then cReader.Close()
             End Try
         End If
     End Function
@@ -864,7 +868,7 @@ Friend Module DataUtils
                     If sLine IsNot Nothing Then
                         sLine = sLine.Trim
                         If Not sLine.StartsWith("#") Then
-                            sLine.Replace(vbTab, "")
+                            sLine = sLine.Replace(vbTab, "")
                             Dim strValues() As String = sLine.Split(cSeparatorList, StringSplitOptions.None)
                             Try
                                 ' A row matches on Val(cPulley.Passo) in column 0 and

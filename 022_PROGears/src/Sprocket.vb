@@ -710,7 +710,7 @@
                     ' entries read before it are kept.
                     objCustomProperties.GetAt(i, strName, vObj)
                     m_tDCustoms(i).strTitle = strName
-                    m_tDCustoms(i).strValue = vObj.ToString
+                    m_tDCustoms(i).strValue = If(vObj Is Nothing, "", vObj.ToString)
                 Next
             Catch
             End Try
@@ -944,7 +944,7 @@
             .SetStartPoint(0, 0)
             .AddLineTo(dblBoreDia / 2, 0)
             .AddLineTo(dblBoreDia / 2, ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter))
-            .AddLineTo(0, 0.01)
+            .AddLineTo(0, ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeter))
             .AddLineTo(0, 0)
         End With
         objSketchDisk = objBridge.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeLineSegmentComponent).Add()

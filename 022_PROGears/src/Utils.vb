@@ -26,6 +26,7 @@ Partial Friend Module Utils
             oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If oKey IsNot Nothing Then
                 strLang = CType(oKey.GetValue("Language"), String)
+                oKey.Close()
             End If
             If strLang <> "" Then
                 System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(strLang)
@@ -43,6 +44,7 @@ Partial Friend Module Utils
         oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not oKey Is Nothing Then
             sFolder = CStr(oKey.GetValue("PrefsDir"))
+            oKey.Close()
             ' The %APPDATA% token is expanded here because registry values are read unexpanded.
             If sFolder IsNot Nothing AndAlso sFolder.Contains("%APPDATA%") Then
                 Dim appData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
@@ -65,11 +67,16 @@ Partial Friend Module Utils
         oRegistry = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         GetAppFolder = Nothing
         If Not oRegistry Is Nothing Then
+            Dim oParentKey As Microsoft.Win32.RegistryKey = oRegistry
             oRegistry = oRegistry.OpenSubKey("Prirevo")
+            oParentKey.Close()
             If Not oRegistry Is Nothing Then
+                oParentKey = oRegistry
                 oRegistry = oRegistry.OpenSubKey("IronPROXT")
+                oParentKey.Close()
                 If Not oRegistry Is Nothing Then
                     strAppPath = CStr(oRegistry.GetValue("ApplDir"))
+                    oRegistry.Close()
                 End If
             End If
         End If
@@ -89,6 +96,7 @@ Partial Friend Module Utils
         oKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not oKey Is Nothing Then
             strNormePath = CStr(oKey.GetValue("NormeDir"))
+            oKey.Close()
         End If
 
         ' Without NormeDir the application folder is used as the root for standards.
@@ -237,7 +245,7 @@ Partial Friend Module Utils
 
         Dim cUnit As New UnitUtils
 
-        InchesToPageUnits = cUnit.ConvertUnits(objPage, dblValue, ICUnit.icMMUnit, ICUnit.icSceneUnit)
+        InchesToPageUnits = cUnit.ConvertUnits(objPage, dblValue * 25.4, ICUnit.icMMUnit, ICUnit.icSceneUnit)
 
     End Function
 

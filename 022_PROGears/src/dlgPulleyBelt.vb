@@ -52,17 +52,17 @@ Public Class dlgPulleyBelt
         Me.Left = Val(GetSetting("IronPROXT-Gears", "Dialog", "Left", CStr(Me.Left)))
 
         ' controllo che il form non esca dallo schermo
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         m_bOnInit = True
@@ -288,7 +288,12 @@ Public Class dlgPulleyBelt
             arDatas = m_cBelt.CustomData
             If Not (arDatas Is Nothing) Then
                 For nRow = 0 To GridCustom.Rows.Count - 1
-                    If (GridCustom.Rows(nRow).Cells(0).Value <> arDatas(nRow).strTitle) _
+                    If nRow > UBound(arDatas) Then
+                        If (Convert.ToString(GridCustom.Rows(nRow).Cells(0).Value) <> "") _
+                            Or (Convert.ToString(GridCustom.Rows(nRow).Cells(1).Value) <> "") Then
+                            Return 2
+                        End If
+                    ElseIf (GridCustom.Rows(nRow).Cells(0).Value <> arDatas(nRow).strTitle) _
                         Or (GridCustom.Rows(nRow).Cells(1).Value <> arDatas(nRow).strValue) Then
                         Return 2
                     End If

@@ -497,8 +497,8 @@ Public Class HoleCBore
     End Function
 
     Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
-        ' A taper projection is reported only for blind holes with a nonzero point angle.
-        If (m_bIsThrough Or m_dblAngPunta = 0) Then
+        ' A taper projection is reported only for holes with a nonzero taper angle.
+        If (m_dblTaperAngle = 0) Then
             TaperProjection = False
         Else
             TaperProjection = True
@@ -557,12 +557,12 @@ Public Class HoleCBore
             If (m_dblTaperAngle <> 0) Then iReturnValue = Me.m_lDwgTransferFlags Or &H8
 
 
-            ' The result depends only on the stored flags. Flags 3 (thread with callout) give 7,
-            ' and flags 1 give 1.
+            ' Apart from the taper bit, the result depends only on the stored flags. Flags 3
+            ' (thread with callout) give 7, and flags 1 give 1.
             If ((m_lDwgTransferFlags And 2) <> 0) Then
-                iReturnValue = Me.m_lDwgTransferFlags Or 4
+                iReturnValue = iReturnValue Or Me.m_lDwgTransferFlags Or 4
             Else
-                iReturnValue = Me.m_lDwgTransferFlags
+                iReturnValue = iReturnValue Or Me.m_lDwgTransferFlags
             End If
             '--RETURN THE FLAGS
             Return iReturnValue
@@ -659,16 +659,18 @@ Public Class HoleCBore
 
             '--UPDATE
             Dim bDoTimer As Boolean = False
-            m_objIShapeHole = Shape
-            If GetHoleData(Shape) Then
-                If m_bIsThread Then
-                    bDoTimer = True
+            Try
+                m_objIShapeHole = Shape
+                If GetHoleData(Shape) Then
+                    If m_bIsThread Then
+                        bDoTimer = True
 
+                    End If
                 End If
-            End If
-
-            '--UNLOCK
-            DecrementUpdateLocks()
+            Finally
+                '--UNLOCK
+                DecrementUpdateLocks()
+            End Try
             If bDoTimer = True Then
                 Dim myTimer As System.Timers.Timer = New System.Timers.Timer(100)
                 AddHandler myTimer.Elapsed, AddressOf OnTimedEvent
@@ -690,10 +692,10 @@ Public Class HoleCBore
     ''' </summary>
     Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
         Dim Hhole As HoleCBore
-        If m_objIShapeHole IsNot Nothing Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(m_objIShapeHole, Nothing)
+        If objShapeHole IsNot Nothing Then
             Hhole = New HoleCBore
-            Hhole.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
+            Hhole.UpdateThread(objShapeHole)
         End If
     End Sub
 
@@ -1016,6 +1018,7 @@ Public Class HoleCBore
                 If dValue > 0 Then m_dblP = dValue
 
                 Me.UpdateShape(objShape)
+                Return True
             End If
         End If
 

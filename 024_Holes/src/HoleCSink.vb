@@ -465,13 +465,13 @@ Public Class HoleCSink
         Dim dOffsetDistance As Double
         'Return the length of the projected threads.
         If (Me.m_dblD > 0.0 And Me.m_dblDInc > 0.0 And Me.m_dblP > 0.0 And Me.m_dblAInc > 0.0) Then
-            ' Offset is DInc/2 − ((D − P)/2)/tan(AInc/2), the same formula UpdateThread uses. For
-            ' example, D=10, P=1.5, DInc=20 and AInc=90 give 10 − 4.25/1 = 5.75, so the length is
+            ' Offset is (DInc/2 − (D − P)/2)/tan(AInc/2), the same formula UpdateThread uses. For
+            ' example, D=10, P=1.5, DInc=20 and AInc=90 give (10 − 4.25)/1 = 5.75, so the length is
             ' the thread depth − 5.75. If any of the four inputs is 0 or negative, Length and
             ' OffsetDistance are left untouched and True is still returned.
             dTmpInnerDiam = (Me.m_dblD - Me.m_dblP) / 2.0
 
-            dOffsetDistance = Math.Round(Me.m_dblDInc / 2 - dTmpInnerDiam / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2)), 3)
+            dOffsetDistance = Math.Round((Me.m_dblDInc / 2 - dTmpInnerDiam) / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2)), 3)
 
             Dim sUtil As New UnitUtils()
 
@@ -551,8 +551,8 @@ Public Class HoleCSink
     End Function
     Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
 
-        ' There is no taper projection for through holes or for a flat, 0° bottom.
-        If (Me.m_bIsThrough Or Me.m_dblAngPunta = 0.0) Then
+        ' There is no taper projection for a hole without a taper angle.
+        If (Me.m_dblTaperAngle = 0.0) Then
             'Return false indicating no taper projection for this shape.
             TaperProjection = False
         Else
@@ -635,14 +635,14 @@ Public Class HoleCSink
             ' Enable tap or pilot drill projection if the inforamtion comes from the HoleInfo Call.
             Dim lFlags As Integer
             If (Me.m_dblTaperAngle <> 0.0) Then
-                lFlags = Me.m_lDwgTransferFlags Or 8
+                lFlags = 8
             End If
             ' Transfer flags are the value read from double slot 6, which is 1 or 3 for threads.
             ' When bit 2 is set, bit 4 is added, so 3 becomes 7 and 1 stays 1.
             If (Me.m_lDwgTransferFlags And 2) <> 0 Then
-                lFlags = Me.m_lDwgTransferFlags Or 4
+                lFlags = lFlags Or Me.m_lDwgTransferFlags Or 4
             Else
-                lFlags = Me.m_lDwgTransferFlags
+                lFlags = lFlags Or Me.m_lDwgTransferFlags
             End If
 
 
@@ -740,6 +740,7 @@ Public Class HoleCSink
             Utils.IncrementUpdateLocks()
             Dim boolOK As Boolean
             boolOK = False
+            Try
 
 
             'IN CASO SIANO DATI VALIDI PER INSERIRE UN FILETTO SU UN FORO, 
@@ -753,7 +754,9 @@ Public Class HoleCSink
             End If
 
 
-            Utils.DecrementUpdateLocks()
+            Finally
+                Utils.DecrementUpdateLocks()
+            End Try
             If (boolOK) Then
 
                 ' The thread image is applied once, 100 ms later, instead of inside this event.
@@ -774,13 +777,13 @@ Public Class HoleCSink
      ByVal e As System.Timers.ElapsedEventArgs)
         'QUESTO PER ACCUMULARE GLI EVENTI SUCCESSIVI ALL'UPDATE DI UN SOLO UPDATE SHAPE
 
-        If Me.m_objIShapeHole Is Nothing = False Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(Me.m_objIShapeHole, Nothing)
+        If objShapeHole Is Nothing = False Then
             ' A fresh instance does the update, working from the data stored on the shape.
-            ' Clearing the shape afterwards means any timers still pending find nothing and exit,
-            ' so several events end in one update.
+            ' Taking and clearing the shape in one step means any timers still pending find nothing
+            ' and exit, so several events end in one update.
             Dim objHole As New HoleCSink
-            objHole.UpdateThread(Me.m_objIShapeHole)
-            Me.m_objIShapeHole = Nothing
+            objHole.UpdateThread(objShapeHole)
         End If
     End Sub
 
@@ -800,12 +803,12 @@ Public Class HoleCSink
                     dblLFilettoDaSet = dblLFilettoDaSet / 2
 
                     '"d2"
-                    dblDistanzaInnestoDaSet = Me.m_dblDInc / 2 - dblLFilettoDaSet / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2))
+                    dblDistanzaInnestoDaSet = (Me.m_dblDInc / 2 - dblLFilettoDaSet) / (Math.Tan(Math.PI / 180 * Me.m_dblAInc / 2))
 
 
-                    ' d2 matches the projected-thread offset: with DInc=20 and AInc=90 it is 10 −
-                    ' 4.25 = 5.75. For a tapered hole the radius grows by depth × tan(taper), e.g.
-                    ' L=20 at 2° adds about 0.70, and the start moves 0.01 past d2.
+                    ' d2 matches the projected-thread offset: with DInc=20 and AInc=90 it is
+                    ' (10 − 4.25)/1 = 5.75. For a tapered hole the radius grows by depth × tan(taper),
+                    ' e.g. L=20 at 2° adds about 0.70, and the start moves 0.01 past d2.
                     If Me.m_dblTaperAngle <> 0 Then
                         Dim dblAltezzaCon As Double
                         '20090903 - COMPLETAMENTO GESTIONE TAPERED HOLE
@@ -1144,6 +1147,7 @@ Public Class HoleCSink
 
                 'AGGIORNO LO STATO DELL'HOLE (FINITO-PASSANTE) E RELATIVAMENTE AI VARI PARAMETRI
                 Me.UpdateShape(objShape)
+                SetHoleByParameters = True
             End If
         End If
     End Function

@@ -442,8 +442,8 @@ Public Class HoleSimple
         Return True
     End Function
     Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
-        ' Through holes and holes with a flat bottom project no taper.
-        If m_bIsThrough Or m_dblAngPunta = 0 Then
+        ' Only a hole with a taper angle projects a taper.
+        If m_dblTaperAngle = 0 Then
             TaperProjection = False
         Else
             TaperProjection = True
@@ -508,11 +508,11 @@ Public Class HoleSimple
             End If
 
             ' Bit 2 in the stored transfer flags adds bit 4 to the result, so a stored 3 gives 7.
-            ' Otherwise the stored flags are returned, so 1 stays 1.
+            ' Otherwise the stored flags are returned with any taper bit, so 1 stays 1 without taper.
             If (m_lDwgTransferFlags And 2) Then
-                lFlags = m_lDwgTransferFlags Or 4
+                lFlags = lFlags Or m_lDwgTransferFlags Or 4
             Else
-                lFlags = m_lDwgTransferFlags
+                lFlags = lFlags Or m_lDwgTransferFlags
             End If
             Return lFlags
         End Get
@@ -600,6 +600,7 @@ Public Class HoleSimple
             Utils.IncrementUpdateLocks()
 
             Dim bUpdate As Boolean = False
+            Try
             m_objIShapeHole = shape
             If GetHoleData(shape) Then
                 ' Deferred work is needed only for threads, or for plain holes with colouring on
@@ -607,7 +608,9 @@ Public Class HoleSimple
                 If (m_bIsThread Or (m_bApplyColor And m_strHoleColorInfo <> "")) Then bUpdate = True
             End If
 
-            Utils.DecrementUpdateLocks()
+            Finally
+                Utils.DecrementUpdateLocks()
+            End Try
 
             If bUpdate Then
                 ' One-shot timer: OnTimedEvent runs once, about 100 ms later and outside this
@@ -627,13 +630,13 @@ Public Class HoleSimple
     End Sub
 
     Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        If (Not (m_objIShapeHole Is Nothing)) Then
+        Dim objShapeHole As Object = System.Threading.Interlocked.Exchange(m_objIShapeHole, Nothing)
+        If (Not (objShapeHole Is Nothing)) Then
             ' A fresh instance does the work, so the reload inside UpdateThread does not overwrite
-            ' this instance's fields. Only the shape stored last is processed, and clearing it
-            ' makes a later tick without a new PostUpdate do nothing.
+            ' this instance's fields. Only the shape stored last is processed, and taking it and
+            ' clearing it in one step makes a later tick without a new PostUpdate do nothing.
             Dim oRoute As New HoleSimple
-            oRoute.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
+            oRoute.UpdateThread(objShapeHole)
         End If
     End Sub
 
@@ -879,8 +882,8 @@ Public Class HoleSimple
     End Function
 
     ''' <summary>
-    ''' Works only when the shape has both a parameters component and stored hole data. No return
-    ''' value is ever set, so callers get False in every case.
+    ''' Works only when the shape has both a parameters component and stored hole data, and then
+    ''' returns True.
     ''' </summary>
     Public Function SetHoleByParameters(ByVal objShape As Object) As Boolean
         Dim dDiam, dLength, dAngle, dTaper, dThreadDepth, dPitch As Double
@@ -923,6 +926,7 @@ Public Class HoleSimple
                 End If
 
                 UpdateShape(objShape)
+                Return True
             End If
 
         End If

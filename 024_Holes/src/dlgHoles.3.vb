@@ -23,12 +23,12 @@ Partial Public Class dlgHoles
         Me.Left = Val(GetSetting("IronPROXT-Holes", "Dialog", "Left", Me.Left))
 
 
-        ' A saved position can fall outside the current screen, so it is pulled back inside the
-        ' primary screen bounds.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        ' A saved position can fall outside the current screens, so it is pulled back inside the
+        ' bounds of all screens together.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = My.Computer.Screen.Bounds.Width / 2
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = My.Computer.Screen.Bounds.Height / 2
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
 
         ' Any failure in this block is swallowed, and m_dblLungPart keeps whatever value it had
@@ -580,8 +580,8 @@ Partial Public Class dlgHoles
             lblDrillParts.Visible = False
 
             ' Drilling several parts is offered when the blind depth exceeds the part by more than
-            ' ConvertValToUOM(0.5), or equals it with a pointed bottom. Otherwise Enabled is left
-            ' as it was.
+            ' ConvertValToUOM(0.5), or equals it with a pointed bottom. Otherwise the toggle is
+            ' cleared and disabled.
             If Val(ComboLength.Text.Replace(",", ".")) - m_dblLungPartUOM > ConvertValToUOM(0.5) Then
                 ToggleDrillParts.Enabled = True
 
@@ -589,7 +589,8 @@ Partial Public Class dlgHoles
                 ToggleDrillParts.Enabled = True
 
             Else
-
+                ToggleDrillParts.Checked = False
+                ToggleDrillParts.Enabled = False
             End If
             If TabType.SelectedIndex = 1 Then
                 lblThreadDepth.Enabled = True
@@ -814,7 +815,7 @@ Partial Public Class dlgHoles
 
 
             ' An empty or zero diameter falls back to the second list entry.
-            If Val(ComboSTDDim.Text) <= 0 Then
+            If Val(ComboSTDDim.Text.Replace(",", ".")) <= 0 Then
                 ComboSTDDim.SelectedIndex = 1
             End If
 

@@ -78,12 +78,12 @@ Public Class dlgHolesNPT
         Me.Top = Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Top", CStr(Me.Top)))
         Me.Left = Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Left", CStr(Me.Left)))
 
-        ' My.Computer.Screen is the primary screen only. Too far right or down moves to its
-        ' middle; left of or above it moves to its edge, Top to its top plus the dialog height.
-        If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
-        If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
-        If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        ' The checks use the area of all screens. Too far right or down moves to the primary
+        ' screen's middle; left of or above them moves to their edge.
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then Me.Left = CInt(My.Computer.Screen.Bounds.Width / 2)
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then Me.Top = CInt(My.Computer.Screen.Bounds.Height / 2)
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
 
         Dim ObjShape As Object = XFormShapeToTreeShape(m_objShapeHole.application.activePage.shape.ChildShapes, m_objShapeHole)
 
@@ -585,7 +585,7 @@ ErrorHandler:
         strSettingsFile = strPrefsFolder + "NPTHoleSettings.dat"
 
         If My.Computer.FileSystem.FileExists(strSettingsFile) = True Then
-            Dim FileReader As System.IO.StreamReader
+            Dim FileReader As System.IO.StreamReader = Nothing
             Dim aSeparator As Char() = {vbTab}
 
             Try
@@ -611,6 +611,7 @@ ErrorHandler:
                                 ToggleCallout.Checked = Not (Val(strEntries(6)) = 0)
                                 txtCallout.Text = strEntries(7)
                                 ComboTaperAngle.Text = strEntries(8)
+                                getHoleSettings = True
                                 Exit Do
                             End If
                         End If
@@ -621,6 +622,7 @@ ErrorHandler:
 
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not FileReader Is Nothing Then FileReader.Close()
             End Try
         End If
 
@@ -683,6 +685,7 @@ ErrorHandler:
             Return True
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If Not fileWriter Is Nothing Then fileWriter.Close()
             Return False
         End Try
     End Function
@@ -701,7 +704,7 @@ ErrorHandler:
         strSettingsFile = strPrefsFolder + "NPTHoleSettings.dat"
 
         If My.Computer.FileSystem.FileExists(strSettingsFile) = True Then
-            Dim FileReader As System.IO.StreamReader
+            Dim FileReader As System.IO.StreamReader = Nothing
             Dim aSeparator As Char() = {vbTab}
 
             Try
@@ -717,12 +720,14 @@ ErrorHandler:
                             ' before it remain.
                             cSettingInfo = New SettingInfo(strEntries(1), Val(strEntries(0)))
                             cCombo.Items.Add(cSettingInfo)
+                            populateComboSettings = True
                         End If
                     End If
                 Loop While Not strLine Is Nothing
                 FileReader.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.ToString, "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not FileReader Is Nothing Then FileReader.Close()
             End Try
         End If
     End Function

@@ -23,6 +23,8 @@ Public Class dlgModify
     ''' </summary>
     Private m_strPreviousKey As String
 
+    Private m_fontBold As Font
+
     Const CLASS_PROACTIVEPART_ID As String = "{FA748AB7-1C1B-4F4A-B29B-7779DD4C786A}"
 
     Public Sub New()
@@ -51,24 +53,24 @@ Public Class dlgModify
 
 
         ' The saved position is read back as text, with the current position as the default. The
-        ' checks below pull an off-screen position back inside the primary screen bounds.
+        ' checks below pull a position off every screen back inside their bounds.
         Top = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Top", Top))
         Left = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Left", Left))
 
-        If Left > My.Computer.Screen.Bounds.Width Then
+        If Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Left = My.Computer.Screen.Bounds.Width / 2
         End If
 
-        If Top > My.Computer.Screen.Bounds.Height Then
+        If Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Top = My.Computer.Screen.Bounds.Height / 2
         End If
 
-        If Left < My.Computer.Screen.Bounds.X Then
-            Left = My.Computer.Screen.Bounds.X
+        If Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
 
-        If Top < My.Computer.Screen.Bounds.Y Then
-            Top = My.Computer.Screen.Bounds.Y + Height
+        If Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
 
@@ -122,6 +124,14 @@ Public Class dlgModify
 
         End If
 
+
+    End Sub
+    Private Sub dlgModify_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+
+        If m_fontBold IsNot Nothing Then
+            m_fontBold.Dispose()
+            m_fontBold = Nothing
+        End If
 
     End Sub
     Private Sub btnApply_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnApply.Click
@@ -535,7 +545,7 @@ Public Class dlgModify
                 Dim separators() As Char = New Char() {";"c}
                 Dim strArray() As String
                 For j As Integer = 0 To GridData.Columns.Count - 1
-                    If GridData.Rows(iPos).Cells(j).Value.ToString.StartsWith("[") Then
+                    If GridData.Rows(iPos).Cells(j).Value IsNot Nothing AndAlso GridData.Rows(iPos).Cells(j).Value.ToString.StartsWith("[") Then
                         Dim s As String
                         s = GridData.Rows(iPos).Cells(j).Value
                         s = s.Replace("[", "")
@@ -723,7 +733,8 @@ Public Class dlgModify
                                     End If
                                     MoveColumnLockToCells(.Rows(j).Cells(1))
                                     .Rows(j).Cells(1).ReadOnly = False
-                                    .Rows(j).Cells(1).Style.Font = New Font(.Font, FontStyle.Bold)
+                                    If m_fontBold Is Nothing Then m_fontBold = New Font(.Font, FontStyle.Bold)
+                                    .Rows(j).Cells(1).Style.Font = m_fontBold
                                     j = j + 1
                                 End If
                             End If

@@ -32,6 +32,8 @@ Public Class dlgSelectComponent
 
     Private m_cLibActions As MelneToActions
 
+    Private m_fontBold As System.Drawing.Font
+
     Private Const WM_KEYDOWN As Integer = 256
     Private Const WM_KEYUP As Integer = 257
 
@@ -71,9 +73,9 @@ Public Class dlgSelectComponent
     Private Sub dlgSelectComponent_Load(ByVal sender As System.Object,
                                         ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' The window position and height are restored first and then clamped to the primary
-        ' screen, which is what My.Computer.Screen reports. A position on a second monitor to the
-        ' right of it therefore counts as off-screen.
+        ' The window position and height are restored first and then clamped to the area of all
+        ' screens together, so a position on a second monitor to the right of the primary one
+        ' stays there.
         Me.Top = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Top", CStr(Me.Top)))
         Me.Left = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Left", CStr(Me.Left)))
         Me.Height = Val(GetSetting("IronPROXT-MelneTo", "Dialog", "Height", CStr(Me.Height)))
@@ -82,22 +84,22 @@ Public Class dlgSelectComponent
         ' the first time.
         ToggleTriBall.Checked = Not (Val(GetSetting("IronPROXT-MelneTo", "Dialog", "TriBall", "1")) = 0)
 
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             ' A Left past the right edge is moved to half the screen width, for example 960 on a
             ' 1920-pixel screen.
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
 
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
 
-        If (Me.Left < My.Computer.Screen.Bounds.X) Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If (Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X) Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
 
-        If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If (Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y) Then
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         'Blocco l'aggiornamento della dialog su tutti gli eventi che vengono eseguiti durante il caricamento
@@ -414,6 +416,16 @@ Public Class dlgSelectComponent
 
             End Try
 
+        End If
+
+    End Sub
+
+    Private Sub dlgSelectComponent_Disposed(ByVal sender As Object,
+                                            ByVal e As System.EventArgs) Handles MyBase.Disposed
+
+        If m_fontBold IsNot Nothing Then
+            m_fontBold.Dispose()
+            m_fontBold = Nothing
         End If
 
     End Sub
@@ -1155,10 +1167,6 @@ Public Class dlgSelectComponent
         m_cLibActions.ApplyParameterUsingGrid(GridParams, Nothing)
 
 
-        'Aggiorno i dati memorizzati dalla griglia dei dati generici custom
-        '---------------------------------------------------------------
-        PopulateGridCustom()
-
         Dim Library As LibraryData = ComboType.SelectedItem
         Dim Material As MaterialData = CType(ComboMaterial.SelectedItem, MaterialData)
 
@@ -1244,6 +1252,10 @@ Public Class dlgSelectComponent
         ' The shape is updated before its page so the 3D view redraws with the new parameters.
         m_cLibActions.Shape.page.update()
 
+        'Aggiorno i dati memorizzati dalla griglia dei dati generici custom
+        '---------------------------------------------------------------
+        PopulateGridCustom()
+
 
     End Sub
 
@@ -1292,7 +1304,9 @@ Public Class dlgSelectComponent
     Private Sub updatePicturePreview(ByVal strFileData As String)
 
         ' Reset
+        Dim oldImage As System.Drawing.Image = PicPreview.Image
         PicPreview.Image = Nothing
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         'Il path relativo alla cartella dati
         Dim strLibrary As String = GetLibraryFolder()
@@ -1371,7 +1385,7 @@ Public Class dlgSelectComponent
                     'Controllo se la keys sia composta
                     'Se la key è compmosta allora comtrollo che sia una chiave
                     'visibile
-                    If (GridData.Rows(idx).Cells(iCell).Value.ToString.StartsWith("[") = True) Then
+                    If (GridData.Rows(idx).Cells(iCell).Value IsNot Nothing AndAlso GridData.Rows(idx).Cells(iCell).Value.ToString.StartsWith("[") = True) Then
 
                         ' A bracketed cell holds a subkey list separated by semicolons. For
                         ' example, "[1; 1.5; 2]" gives the items "1", "1.5" and "2".
@@ -1787,7 +1801,10 @@ Public Class dlgSelectComponent
 
                             ' Editable cells are shown in bold to set them apart from the
                             ' read-only ones.
-                            gridView.Rows(indexROWGrid).Cells(1).Style.Font = New System.Drawing.Font(gridView.Font, System.Drawing.FontStyle.Bold)
+                            If m_fontBold Is Nothing Then
+                                m_fontBold = New System.Drawing.Font(gridView.Font, System.Drawing.FontStyle.Bold)
+                            End If
+                            gridView.Rows(indexROWGrid).Cells(1).Style.Font = m_fontBold
 
                             ' Incremento il numero delle righe del grid box
                             indexROWGrid += 1
@@ -2236,6 +2253,7 @@ Public Class dlgSelectComponent
         ' Modal, so this dialog waits until the settings dialog closes.
         Dim dlg As New dlgSettings()
         dlg.ShowDialog()
+        dlg.Dispose()
 
     End Sub
 
@@ -2327,11 +2345,11 @@ Public Class dlgSelectComponent
                 Catch ex As Exception
 
                 End Try
-                If SelectedElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_UNKNOWN Then
-                    ' Null 
+                If SelectedElement Is Nothing Then
                     SelectedElement = m_cLibActions.HitIZElement
                 End If
-                If SelectedElement Is Nothing Then
+                If SelectedElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_UNKNOWN Then
+                    ' Null 
                     SelectedElement = m_cLibActions.HitIZElement
                 End If
             End If

@@ -70,7 +70,7 @@ Module DataUtils
                         line = line.Trim()
                         ' Lines starting with "<" are tag lines such as <UNIT> and are not sizes.
                         If Not line.StartsWith("#") And Not line.StartsWith("<") Then
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             Dim vals As String() = line.Split(delimiter)
                             Dim str As String = ""
                             Try
@@ -129,7 +129,7 @@ Module DataUtils
                         ' comes before that row; a later tag is never read.
                         If Not line.StartsWith("#") Then
                             If Not line.StartsWith("<UNIT>") Then
-                                line.Replace(vbTab, "")
+                                line = line.Replace(vbTab, "")
                                 Dim vals As String() = line.Split(delimiter)
                                 Dim strtitle As String = ""
                                 Try
@@ -262,8 +262,9 @@ Module DataUtils
 
         Dim strPathTitleFile As String = GetPrefsFolder() & "\Customs\Titles.dat"
         If My.Computer.FileSystem.FileExists(strPathTitleFile) Then
+            Dim objReader As StreamReader = Nothing
             Try
-                Dim objReader As New StreamReader(strPathTitleFile, System.Text.Encoding.Default)
+                objReader = New StreamReader(strPathTitleFile, System.Text.Encoding.Default)
                 Dim line As String
                 ' The titles file uses tabs as delimiters, unlike the "|" used by the data files.
                 Dim delimiter As Char() = {vbTab}
@@ -276,9 +277,10 @@ Module DataUtils
                         End If
                     End If
                 Loop Until line Is Nothing
-                objReader.Close()
             Catch ex As Exception
                 MessageBox.Show(ex.ToString(), "IPROSprings - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If objReader IsNot Nothing Then objReader.Close()
             End Try
         End If
     End Sub

@@ -46,23 +46,22 @@ Public Class dlgSplinedShaft
         DataUtils.populateGridComboWithCustomNames(ComboCustomTitles)
         ' The default of 1 means Tri-Ball is on the first time the dialog opens.
         ToggleTriBall.Checked = CBool(Val(GetSetting("IronPROXT-SplinedShaft", "Dialog", "TriBall", 1)))
-        ' The stored position is pulled back onto the primary screen. With a width of 1920, a
+        ' A stored position off every screen is pulled back. With a single screen 1920 wide, a
         ' saved Left of 2500 becomes 960.
         Me.Top = Val(GetSetting("IronPROXT-SplinedShaft", "Dialog", "Top", Me.Top))
         Me.Left = Val(GetSetting("IronPROXT-SplinedShaft", "Dialog", "Left", Me.Left))
-        If Me.Left > My.Computer.Screen.Bounds.Width Then
+        If Me.Left > System.Windows.Forms.SystemInformation.VirtualScreen.Right Then
             Me.Left = My.Computer.Screen.Bounds.Width / 2
         End If
-        If Me.Top > My.Computer.Screen.Bounds.Height Then
+        If Me.Top > System.Windows.Forms.SystemInformation.VirtualScreen.Bottom Then
             Me.Top = My.Computer.Screen.Bounds.Height / 2
         End If
-        If Me.Left < My.Computer.Screen.Bounds.X Then
-            Me.Left = My.Computer.Screen.Bounds.X
+        If Me.Left < System.Windows.Forms.SystemInformation.VirtualScreen.X Then
+            Me.Left = System.Windows.Forms.SystemInformation.VirtualScreen.X
         End If
-        If Me.Top < My.Computer.Screen.Bounds.Y Then
-            ' A Top above the screen is placed one form height below the top edge, not at the edge
-            ' itself.
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < System.Windows.Forms.SystemInformation.VirtualScreen.Y Then
+            ' A Top above the screen is placed at the top edge itself.
+            Me.Top = System.Windows.Forms.SystemInformation.VirtualScreen.Y
         End If
 
         m_bOnInit = True
@@ -438,9 +437,9 @@ Public Class dlgSplinedShaft
                 Else
                     Dim tCustom As IPROSplinedShaft.tCustomData() = m_cSplinedShaft.CustomData
                     If Not tCustom Is Nothing Then
-                        ' Each row i is compared with tCustom(i), which relies on the array
-                        ' written by updateComponent having at least as many entries as the grid
-                        ' has rows.
+                        ' Each row i is compared with tCustom(i); a grid with more rows than the
+                        ' array (grown by updateComponent) counts as changed.
+                        If GridCustom.Rows.Count > tCustom.Length Then Return 2
                         For i As Integer = 0 To GridCustom.Rows.Count - 1
                             If GridCustom.Rows(i).Cells(0).Value <> tCustom(i).strTitle Or _
                                 GridCustom.Rows(i).Cells(1).Value <> tCustom(i).strValue Then
@@ -575,7 +574,7 @@ Public Class dlgSplinedShaft
     Private Sub txtLength_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtLength.Validated
         Try
             ' Val returns 0 for empty or non-numeric text, so such input falls back to 100.
-            If Val(txtLength.Text) = 0 Then
+            If Val(txtLength.Text.Replace(",", ".")) = 0 Then
                 txtLength.Text = "100"
             End If
         Catch ex As Exception
@@ -587,7 +586,7 @@ Public Class dlgSplinedShaft
         Try
             ' The outer diameter must exceed the largest spline diameter. A zero, an empty entry
             ' or a smaller value becomes 1.5 times it, so 28 becomes 42.
-            If Val(txtExtDiam.Text) = 0 Or Val(txtExtDiam.Text) <= m_dblDiamMax Then
+            If Val(txtExtDiam.Text.Replace(",", ".")) = 0 Or Val(txtExtDiam.Text.Replace(",", ".")) <= m_dblDiamMax Then
                 txtExtDiam.Text = m_dblDiamMax * 1.5
             End If
         Catch ex As Exception
