@@ -1,4 +1,0 @@
-Partial Public Class dlgAssembly
-    Inherits System.Windows.Forms.Form
-
-End Class
