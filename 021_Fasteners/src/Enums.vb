@@ -17,7 +17,7 @@ End Class
 
 Partial Public Class Screw
     Public Enum ScrewTypes
-        ' The dialogs' type ids (option Tags 1..17): the recessed heads Screw.3 counterbores are 1, 3,
+        ' The dialogs' type ids (option Tags 1..17): the recessed heads Screw.Anchor.vb counterbores are 1, 3,
         ' 4, 7, 10 and 13, the ones dlgAssembly gives washers are those and 17; 16 has no assembly.
         VT_CILINDRICA_ESAGONOINCASSATO = 1
         VT_SVASATA_ESAGONOINCASSATO = 2
@@ -40,7 +40,7 @@ Partial Public Class Screw
 End Class
 
 Partial Public Class dlgFasteners
-    ' The hole kinds as dlgAssembly numbers them (dlgAssembly.6.vb).
+    ' The hole kinds as dlgAssembly numbers them (dlgAssembly.CustomGrids.vb).
     Public Enum HoleType
         NOHOLE = 0
         SIMPLE = 1

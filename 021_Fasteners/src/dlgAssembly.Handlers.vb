@@ -1,7 +1,7 @@
 Partial Public Class dlgAssembly
 
     ' Handlers the designer's controls raise and the first pieces left without a method; the
-    ' custom grids of the screw and of washers 1 and 1A work as those of dlgAssembly.6.vb.
+    ' custom grids of the screw and of washers 1 and 1A work as those of dlgAssembly.CustomGrids.vb.
 
 #Region "Custom grids of the screw and washers 1 and 1A"
     ' The title and value combos laid over each grid.

@@ -3,8 +3,8 @@ Imports IronCADCOMInterop
 
 Partial Public Class dlgAssembly
 
-    ' The assembly dialog's helpers, written from their callers (dlgAssembly.4/.5/.6). The parts
-    ' are numbered as at dlgAssembly.4.vb:164: 0 screw, 1 washer 1, 2 washer 2, 3 nut, 4 washer 1A,
+    ' The assembly dialog's helpers, written from their callers (dlgAssembly.FormAndTypeEvents/.ControlChanges/.CustomGrids). The parts
+    ' are numbered as at dlgAssembly.FormAndTypeEvents.vb:164: 0 screw, 1 washer 1, 2 washer 2, 3 nut, 4 washer 1A,
     ' 5 washer 2A. Washers 1 and 1A sit under the head, 2 and 2A under the nut.
 
     Private Const SETTINGS_APP As String = "IronPROXT-FastenersComp"

@@ -3,7 +3,7 @@ Partial Class dlgAssembly
 
     ' The labels of the fields that have none in InitializeComponent (dlgAssembly.Designer.vb), made
     ' as the designer makes its controls, their text and place in dlgAssembly.resx. The form's Sub New
-    ' (dlgAssembly.3.vb) stays as it is: the labels are made when the form loads, before its Load
+    ' (dlgAssembly.Constructor.vb) stays as it is: the labels are made when the form loads, before its Load
     ' handlers run, once.
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         If Me.lblNorma Is Nothing Then InitializeLabels()

@@ -1,7 +1,7 @@
 Partial Class dlgFasteners
     Inherits System.Windows.Forms.Form
 
-    ' The labels of the fields that have none in InitializeComponent (dlgFasteners.2.vb), made as the
+    ' The labels of the fields that have none in InitializeComponent (dlgFasteners.Designer.vb), made as the
     ' designer makes its controls, their text and place in dlgFasteners.resx.
     Public Sub New()
         ' This call is required by the designer.
