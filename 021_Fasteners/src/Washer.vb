@@ -896,14 +896,14 @@ Imports IronCADCOMInterop
                 m_dblDInt = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), m_iUnit)
                 'Spessore
                 m_dblSpess = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit)
-                Dim dblAngle0 As Double
-                Dim dblAngle1 As Double
-                ' Both angles here go through the same unit conversion as the lengths.
-                dblAngle0 = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), m_iUnit)
-                dblAngle1 = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), m_iUnit)
+                Dim dblCut As Double
+                Dim dblRound As Double
+                ' The cut's width and the corners' radius, lengths converted as the others.
+                dblCut = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(7)), m_iUnit)
+                dblRound = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), m_iUnit)
 
                 'Crea Rosetta.
-                If bUpdateGeometry Then GeometryUtils.creaRosettaElastica(m_objShapePart, m_dblDExt, m_dblDInt, m_dblSpess, dblAngle0, dblAngle1)
+                If bUpdateGeometry Then GeometryUtils.creaRosettaElastica(m_objShapePart, m_dblDExt, m_dblDInt, m_dblSpess, dblCut, dblRound)
 
 
             Case WasherTypes.ROSETTA_BISELLATA
