@@ -93,10 +93,10 @@ Partial Module GeometryUtils
         Dim profile As Object
 
         '---------------------------------------------
-        Dim huq As Double
-        ' Ring width, so dblDiamInt / 2 + huq is the outer radius, e.g. (20 - 10) / 2 = 5, giving
+        Dim dblRingWidth As Double
+        ' Ring width, so dblDiamInt / 2 + dblRingWidth is the outer radius, e.g. (20 - 10) / 2 = 5, giving
         ' 10.
-        huq = (dblDiamExt - dblDiamInt) / 2
+        dblRingWidth = (dblDiamExt - dblDiamInt) / 2
 
         'crea la parte principale della rosetta
         history = parent.Components(IronCADCOMInterop.EyeShapeComponentTypes.triHistory).Item(1)
@@ -114,11 +114,11 @@ Partial Module GeometryUtils
         ' Half-section with x as radius and y as height, which the turn shape revolves into a
         ' ring.
         pathBody.SetStartPoint(dblDiamInt / 2, 0)
-        pathBody.AddLineTo(dblDiamInt / 2 + huq, 0)
-        ' The chamfer takes dblSmusso off both the height and the radius. Above dblSpess or huq,
+        pathBody.AddLineTo(dblDiamInt / 2 + dblRingWidth, 0)
+        ' The chamfer takes dblSmusso off both the height and the radius. Above dblSpess or dblRingWidth,
         ' these edges cross.
-        pathBody.AddLineTo(dblDiamInt / 2 + huq, dblSpess - dblSmusso)
-        pathBody.AddLineTo(dblDiamInt / 2 + huq - dblSmusso, dblSpess)
+        pathBody.AddLineTo(dblDiamInt / 2 + dblRingWidth, dblSpess - dblSmusso)
+        pathBody.AddLineTo(dblDiamInt / 2 + dblRingWidth - dblSmusso, dblSpess)
         pathBody.AddLineTo(dblDiamInt / 2, dblSpess)
         pathBody.AddLineTo(dblDiamInt / 2, 0)
 
