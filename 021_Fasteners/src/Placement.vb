@@ -1343,21 +1343,21 @@ Public Class Placement
 
                     End If
                 End If
-                Dim dImho As Double = 0
+                Dim dCylRadius As Double = 0
 
                 If bIsPlanha = True Then
                     Dim zMathUtilty As IZMathUtility
                     zMathUtilty = vartmp.Application
-                    Dim zaz2(3) As Double
+                    Dim dZero(3) As Double
                     Dim zMathPoint As ZMathPoint
-                    zMathPoint = zMathUtilty.CreateMathPoint(zaz2)
+                    zMathPoint = zMathUtilty.CreateMathPoint(dZero)
                     Dim zMathVector As ZMathVector
-                    zMathVector = zMathUtilty.CreateMathVector(zaz2)
+                    zMathVector = zMathUtilty.CreateMathVector(dZero)
                     Dim zOut As Boolean
                     ' The cylinder radius comes from the kernel in meters and is scaled to
                     ' millimetres. It is added to the final offset along the start direction.
-                    faceOnEdgeSelected.GetCylinderData(ppvntFaceIDs(iBFBaseId), zOut, zMathPoint, zMathVector, dImho)
-                    dImho = dImho * 1000#
+                    faceOnEdgeSelected.GetCylinderData(ppvntFaceIDs(iBFBaseId), zOut, zMathPoint, zMathVector, dCylRadius)
+                    dCylRadius = dCylRadius * 1000#
 
                     Dim zNormal1 As New ICAOCommon.ICVector4d
                     zNormal1.SetPosition(pntIZMathVectorNormal1.X, pntIZMathVectorNormal1.Y, pntIZMathVectorNormal1.Z)
@@ -1367,8 +1367,8 @@ Public Class Placement
                     mtxPart.GetVectorAxisAndAngle(zNormal2, zAngle)
                     zNormal1.RotateAboutArbitraryAxis(zNormal2, zAngle)
                     Dim zNormal1Vector As ZMathVector
-                    zNormal1Vector = zMathUtilty.CreateMathVector(zaz2)
-                    pntIZMathVectorNormal2 = zMathUtilty.CreateMathVector(zaz2)
+                    zNormal1Vector = zMathUtilty.CreateMathVector(dZero)
+                    pntIZMathVectorNormal2 = zMathUtilty.CreateMathVector(dZero)
                     zNormal1Vector.X = zNormal1.X
                     zNormal1Vector.Y = zNormal1.Y
                     zNormal1Vector.Z = zNormal1.Z
@@ -1496,7 +1496,7 @@ Public Class Placement
                 ' no opposite face was found, and the position stays on the edge.
                 dTmpMovePoint = GetDistanceFromOppositeFace(pDragDropHook.application, pntIZMathPoint, pntIZMathVectorNormal2, mtxPart)
                 If dTmpMovePoint > 0 Then
-                    m_cVecPosition.MoveAlongVector(hitPointStartFace, ((dTmpMovePoint / 2) + dImho))
+                    m_cVecPosition.MoveAlongVector(hitPointStartFace, ((dTmpMovePoint / 2) + dCylRadius))
                 End If
             End If
         End If
