@@ -71,15 +71,15 @@ Partial Module GeometryUtils
             ' prendo il corpo
             Dim body As IZBody = IDb.GetBody(True)
             'piglio la lista delle face ids
-            Dim PiPo1 As Object = body.GetFaceIds()
+            Dim faceIds As Object = body.GetFaceIds()
             'dichiaro un oggetto body face
-            For ii As Integer = 0 To PiPo1.length - 1
+            For ii As Integer = 0 To faceIds.length - 1
                 ' The same body object is queried through its face interface.
                 Dim bFace As IZBodyFace = body
                 ' Every face of the parent's body is recoloured, not just the ring's faces.
-                Dim bbb As IZSurfaceFinish = bFace.GetSurfaceFinish(PiPo1(ii), True)
+                Dim finish As IZSurfaceFinish = bFace.GetSurfaceFinish(faceIds(ii), True)
                 'cambio del colore
-                bbb.Color = RGB(30, 30, 255)
+                finish.Color = RGB(30, 30, 255)
             Next
 
             ' Commits the colour changes to the part.
