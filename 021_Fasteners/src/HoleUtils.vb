@@ -2584,15 +2584,15 @@ f_end:
 
         Loop Until cIZElmToDrill Is Nothing
 
-        Dim xxx As Integer
+        Dim iLevel As Integer
 
         'ciclo
-        For xxx = UBound(cIZPArray) To 0 Step -1
+        For iLevel = UBound(cIZPArray) To 0 Step -1
 
             Dim cIZS As ICApiIronCAD.IZSceneElement
             Dim cIZM As ICApiIronCAD.IZMathMatrix
 
-            cIZS = cIZPArray(xxx)
+            cIZS = cIZPArray(iLevel)
             cIZM = cIZS.GetTransformToParent
             ' Inverting the to-parent transform removes that level's placement. After the last
             ' pass the matrix is relative to the hit element, which is what SetPositionTransform
@@ -2601,7 +2601,7 @@ f_end:
 
             Mm.MultiplyBy(cIZM)
 
-        Next xxx
+        Next iLevel
 
         GetHoleMatrix = Mm
 
