@@ -135,12 +135,12 @@ Partial Module GeometryUtils
         ' Each copy is taken from the most recent recess, not the first, and turned by one more
         ' step. For example, 6 recesses give 60 degrees and five copies. With 1 the loop never
         ' runs, so only one recess is cut.
-        Dim SitoCP = 360 / intNumCave
+        Dim dblStepAngle = 360 / intNumCave
         Dim i As Integer
         For i = 1 To intNumCave - 1
 
             threadExtr = threadExtr.Copy(True)
-            threadExtr.Rotate(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.triZ, (PI / 180) * SitoCP)
+            threadExtr.Rotate(IronCADCOMInterop.EyePositionAndAnchorComponentVariables.triZ, (PI / 180) * dblStepAngle)
 
         Next
     End Sub
