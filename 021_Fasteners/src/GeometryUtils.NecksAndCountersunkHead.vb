@@ -52,7 +52,7 @@ Partial Friend Module GeometryUtils
     End Sub
     Public Sub CreaQuadroSottotesta(ByVal parent As Object, ByVal dblLato As Double, ByVal dblALt As Double)
         ' The corner rounding is one eighth of the side, so a side of 8 gives a radius of 1.
-        Dim dblRachero As Double = dblLato / 8
+        Dim dblFilletRadius As Double = dblLato / 8
         'quadro sottotesta
         Dim history As Object, profile As Object, profiles As Object, shape As Object
         history = parent.Components(IronCADCOMInterop.EyeShapeComponentTypes.triHistory).Item(1)
@@ -72,10 +72,10 @@ Partial Friend Module GeometryUtils
         path.AddLineTo(dblLato / 2, -dblLato / 2)
         path.AddLineTo(-dblLato / 2, -dblLato / 2)
 
-        path.AddFilletAt(1, dblRachero)
-        path.AddFilletAt(3, dblRachero)
-        path.AddFilletAt(5, dblRachero)
-        path.AddFilletAt(7, dblRachero)
+        path.AddFilletAt(1, dblFilletRadius)
+        path.AddFilletAt(3, dblFilletRadius)
+        path.AddFilletAt(5, dblFilletRadius)
+        path.AddFilletAt(7, dblFilletRadius)
 
         Dim triSweep As Object = shape.Components(IronCADCOMInterop.EyeShapeComponentTypes.triSweep).Item(1)
         triSweep.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCADCOMInterop.EyeActivatedEditHandles.triNoEditHandles
