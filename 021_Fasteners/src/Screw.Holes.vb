@@ -411,19 +411,19 @@ Partial Public Class Screw
 
                                     Case 4  'filetto
                                         Dim dblPasso As Double
-                                        Dim bPersioneFilettoAssie As Boolean
+                                        Dim bIsInterBoltHole As Boolean
                                         dblPasso = vDim3
-                                        bPersioneFilettoAssie = False
+                                        bIsInterBoltHole = False
                                         ' As in the start pass, a tolerance index of 0 marks a
                                         ' bolt hole.
-                                        If iTollIdx2 = 0 Then bPersioneFilettoAssie = True
+                                        If iTollIdx2 = 0 Then bIsInterBoltHole = True
                                         If Not bMetricShape Then dblPasso = DataUtils.getPassoFilettoValue(vDim1, iTollIdx2)
 
                                         If Not bHoleLenAsScrew Then
-                                            HoleUtils.addThroughSimpleHoleThreadToPart(cIZRayResult, objBoltShape, cIZBoltElem, vDim1, dblPasso, bMetricShape, bPersioneFilettoAssie, False)
+                                            HoleUtils.addThroughSimpleHoleThreadToPart(cIZRayResult, objBoltShape, cIZBoltElem, vDim1, dblPasso, bMetricShape, bIsInterBoltHole, False)
                                         Else
                                             dblDistanceAssie = System.Math.Round(dblThreadLen - dblDistBtwHoles, 2)
-                                            HoleUtils.addSimpleHoleToPart(cIZRayResult, objBoltShape, cIZBoltElem, vDim1, dblPasso, 0, dblDistanceAssie, True, dblDistanceAssie, bMetricShape, True, bPersioneFilettoAssie, False)
+                                            HoleUtils.addSimpleHoleToPart(cIZRayResult, objBoltShape, cIZBoltElem, vDim1, dblPasso, 0, dblDistanceAssie, True, dblDistanceAssie, bMetricShape, True, bIsInterBoltHole, False)
                                         End If
 
                                 End Select
