@@ -1193,12 +1193,12 @@ ProgId("Fasteners.Nut")> Public Class Nut
 
                 ' Se trovo il carattere @ nella stringa letta dal file allora devo costruire il custom path
                 If strPN.Contains("@") Then
-                    Dim astrShovelCustomData()  As String
+                    Dim astrPNParts()  As String
 
-                    astrShovelCustomData = strPN.Split({"@"c}, StringSplitOptions.RemoveEmptyEntries)
-                    strPN = astrShovelCustomData(0).Trim()
+                    astrPNParts = strPN.Split({"@"c}, StringSplitOptions.RemoveEmptyEntries)
+                    strPN = astrPNParts(0).Trim()
                     bIsCustom = True
-                    strPartNumber = astrShovelCustomData(1).Trim()
+                    strPartNumber = astrPNParts(1).Trim()
                     strPartNumber = strPartNumber.Replace("<C>", m_strCodice)
                     strPartNumber = strPartNumber.Replace("<M>", m_strMatCode)
                     strPartNumber = strPartNumber.Replace("<N>", m_strNorma)
