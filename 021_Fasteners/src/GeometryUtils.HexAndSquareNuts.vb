@@ -48,18 +48,18 @@ Partial Friend Module GeometryUtils
         Dim tiExtrude As Object = tiExtrudeBase.Components(IronCAD.EyeShapeComponentTypes.triSweep).Item(1)
         tiExtrude.Variable(IronCAD.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCAD.EyeActivatedEditHandles.triNoEditHandles
 
-        '' Diametro testa
-        Dim dblDiaTestaF As Double = Utils.PageUnitsToCent(parent.page, dblForo / 4)
-        ' Both diameter arguments get the same value. For dblForo = 10 and dblH = 8, the first
+        '' Thread texture point
+        Dim dblFinishX As Double = Utils.PageUnitsToCent(parent.page, dblForo / 4)
+        ' X and Y get the same value. For dblForo = 10 and dblH = 8, the first
         ' three thread arguments are PageUnitsToCent of 2.5, 2.5 and 4.
-        Dim dblDiaTestaF1 As Double = dblDiaTestaF
-        Dim dblPassoTestF As Double = Utils.PageUnitsToCent(parent.page, dblH / 2)
+        Dim dblFinishY As Double = dblFinishX
+        Dim dblFinishZ As Double = Utils.PageUnitsToCent(parent.page, dblH / 2)
 
         'Filettatura 
         Utils.ResetSurfaceFinish(parent)
         ' dblForo and dblPasso are passed as given, without the PageUnitsToCent conversion
         ' applied to the first three arguments.
-        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblForo, dblPasso)
+        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblFinishX, dblFinishY, dblFinishZ, dblForo, dblPasso)
 
         ' Update runs only after both paths and the finish are in place, and ResetSizeBox runs
         ' after Update.
@@ -117,14 +117,14 @@ Partial Friend Module GeometryUtils
         Dim tiExtrude As Object = tiExtrudeBase.Components(IronCAD.EyeShapeComponentTypes.triSweep).Item(1)
         tiExtrude.Variable(IronCAD.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCAD.EyeActivatedEditHandles.triNoEditHandles
 
-        '' Diametro testa
-        Dim dblDiaTestaF As Double = Utils.PageUnitsToCent(parent.page, dblForo / 4)
-        Dim dblDiaTestaF1 As Double = dblDiaTestaF
-        Dim dblPassoTestF As Double = Utils.PageUnitsToCent(parent.page, dblH / 2)
+        '' Thread texture point
+        Dim dblFinishX As Double = Utils.PageUnitsToCent(parent.page, dblForo / 4)
+        Dim dblFinishY As Double = dblFinishX
+        Dim dblFinishZ As Double = Utils.PageUnitsToCent(parent.page, dblH / 2)
 
         'Filettatura 
         Utils.ResetSurfaceFinish(parent)
-        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblForo, dblPasso)
+        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblFinishX, dblFinishY, dblFinishZ, dblForo, dblPasso)
 
         tiExtrudeBase.Update()
         tiExtrudeBase.ResetSizeBox()
@@ -173,14 +173,14 @@ Partial Friend Module GeometryUtils
         Dim tiExtrude As Object = tiExtrudeBase.Components(IronCAD.EyeShapeComponentTypes.triSweep).Item(1)
         tiExtrude.Variable(IronCAD.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCAD.EyeActivatedEditHandles.triNoEditHandles
 
-        '' Diametro testa
-        Dim dblDiaTestaF As Double = Utils.PageUnitsToCent(parent.page, dblForo / 4)
-        Dim dblDiaTestaF1 As Double = dblDiaTestaF
-        Dim dblPassoTestF As Double = Utils.PageUnitsToCent(parent.page, dblSpess / 2)
+        '' Thread texture point
+        Dim dblFinishX As Double = Utils.PageUnitsToCent(parent.page, dblForo / 4)
+        Dim dblFinishY As Double = dblFinishX
+        Dim dblFinishZ As Double = Utils.PageUnitsToCent(parent.page, dblSpess / 2)
 
         'Filettatura 
         Utils.ResetSurfaceFinish(parent)
-        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblDiaTestaF, dblDiaTestaF1, dblPassoTestF, dblForo, dblPasso)
+        Utils.SetSurfaceFinishThread(tiExtrudeBase, dblFinishX, dblFinishY, dblFinishZ, dblForo, dblPasso)
 
         tiExtrudeBase.Update()
         tiExtrudeBase.ResetSizeBox()

@@ -71,20 +71,19 @@ Partial Module GeometryUtils
             iPath.AddLineTo(dblD / 2, 0)
         End If
 
-        '-----Variabili backgauge----------
-        Dim reference1, reference2 As Double
+        '-----Thread texture point----------
+        Dim dblFinishX, dblFinishY As Double
 
-        ' Both backgauge references are a quarter of the reduced dblDf, converted with
+        ' X and Y are a quarter of the reduced dblDf, converted with
         ' PageUnitsToCent.
-        reference1 = PageUnitsToCent(parent.page, dblDf / 4)
-        reference2 = reference1
-        '----Variabili Label
-        Dim dLabel1 As Double
+        dblFinishX = PageUnitsToCent(parent.page, dblDf / 4)
+        dblFinishY = dblFinishX
+        Dim dblFinishZ As Double
 
-        dLabel1 = PageUnitsToCent(parent.page, dblB / 2)
+        dblFinishZ = PageUnitsToCent(parent.page, dblB / 2)
 
         Call ResetSurfaceFinish(parent)
-        Call SetSurfaceFinishThread(corpo, reference1, reference2, dLabel1, dblDf, dblPitch * 1.75)
+        Call SetSurfaceFinishThread(corpo, dblFinishX, dblFinishY, dblFinishZ, dblDf, dblPitch * 1.75)
 
         corpo.Update()
         corpo.ResetSizeBox()
