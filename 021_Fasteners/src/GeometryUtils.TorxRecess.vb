@@ -193,17 +193,17 @@ Partial Friend Module GeometryUtils
     ''' the top and the axis.
     ''' </summary>
     Public Sub CreaCalottaTorx(parent As Object, dblDTesta As Double, dblHCalotta As Double, dblHIncasso As Double, dblDiamIncavo As Double)
-        Dim objCleavage, objPaths, objPath, objCleavage3, objProfile As Object
+        Dim objProfile, objPaths, objPath, objHead, objSweep As Object
         Dim obj As Object
 
         obj = parent.Components(IronCADCOMInterop.EyeShapeComponentTypes.triHistory).Item(1)
-        objCleavage3 = obj.Shapes(IronCADCOMInterop.EyeShapeTypes.triTurnShape).Add
-        Call Utils.InitializeSizebox(objCleavage3, dblDTesta, dblDTesta, dblHCalotta)
-        Call Utils.SetShapeAnchorPosition(objCleavage3, dblDTesta / 2, dblDTesta / 2, 0)
-        Call Utils.SetShapePosition(objCleavage3, 0, 0, 0)
-        objCleavage3.Name = "Head"
-        objCleavage = objCleavage3.Components(IronCADCOMInterop.EyeShapeComponentTypes.triProfile).Item(1)
-        objPaths = objCleavage.Profile
+        objHead = obj.Shapes(IronCADCOMInterop.EyeShapeTypes.triTurnShape).Add
+        Call Utils.InitializeSizebox(objHead, dblDTesta, dblDTesta, dblHCalotta)
+        Call Utils.SetShapeAnchorPosition(objHead, dblDTesta / 2, dblDTesta / 2, 0)
+        Call Utils.SetShapePosition(objHead, 0, 0, 0)
+        objHead.Name = "Head"
+        objProfile = objHead.Components(IronCADCOMInterop.EyeShapeComponentTypes.triProfile).Item(1)
+        objPaths = objProfile.Profile
         Call Utils.SetShapePosition(objPaths, dblDTesta / 2, dblDTesta / 2, 0)
         objPath = objPaths.Components(IronCADCOMInterop.EyeShapeComponentTypes.triPath).Add
         objPath.SetStartPoint(0, 0)
@@ -213,10 +213,10 @@ Partial Friend Module GeometryUtils
         objPath.AddArcTo(dblDiamIncavo / 2, dblHCalotta, -0.05)
         objPath.AddLineTo(0, dblHCalotta)
         objPath.AddLineTo(0, 0)
-        objProfile = objCleavage3.Components(IronCADCOMInterop.EyeShapeComponentTypes.triSweep).Item(1)
-        objProfile.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCADCOMInterop.EyeActivatedEditHandles.triNoEditHandles
-        objCleavage3.Update()
-        objCleavage3.ResetSizeBox()
+        objSweep = objHead.Components(IronCADCOMInterop.EyeShapeComponentTypes.triSweep).Item(1)
+        objSweep.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCADCOMInterop.EyeActivatedEditHandles.triNoEditHandles
+        objHead.Update()
+        objHead.ResetSizeBox()
     End Sub
 
 End Module
