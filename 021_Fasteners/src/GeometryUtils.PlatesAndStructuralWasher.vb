@@ -123,7 +123,7 @@ Partial Friend Module GeometryUtils
         Dim objSweep As Object
         Dim objProfile As Object
         Dim objPath As Object
-        Dim dPenduleDistance As Double
+        Dim dChamferDrop As Double
 
         objHistory = parent.Components(IronCADCOMInterop.EyeShapeComponentTypes.triHistory).Item(1)
 
@@ -140,7 +140,7 @@ Partial Friend Module GeometryUtils
 
         ' Drop of the inner chamfer for a horizontal width C. Example: C=2 with a 90° angle gives
         ' 2 × tan(45°) = 2, and with 120° gives about 1.155.
-        dPenduleDistance = dblC * Math.Tan((90 - dAngChamfer / 2) * Math.PI / 180)
+        dChamferDrop = dblC * Math.Tan((90 - dAngChamfer / 2) * Math.PI / 180)
 
         ' dRound = 0 selects the chamfered profile. Any other value gives the arc top.
         If dRound = 0 Then
@@ -151,7 +151,7 @@ Partial Friend Module GeometryUtils
             ' Outer edge chamfered F × F.
             objPath.AddLineTo(dblD2 / 2 - dblF, dblS)
             objPath.AddLineTo(dblD1 / 2 + dblC, dblS)
-            objPath.AddLineTo(dblD1 / 2, dblS - dPenduleDistance)
+            objPath.AddLineTo(dblD1 / 2, dblS - dChamferDrop)
             objPath.AddLineTo(dblD1 / 2, 0)
         Else
             Dim ac As Double
