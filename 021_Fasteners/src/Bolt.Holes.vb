@@ -176,12 +176,12 @@ Partial Public Class Bolt
 
                 HoleUtils.GetRayGlobalPosition(objBoltShape.application.activePage, cIZRayResult, dQX, dQY, dQZ)
 
-                distance = CDbl(Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2)))
+                distance = Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2))
 
                 ' A start hole is cut only when the nearest hit lies within a fifth of the
                 ' screw length from the screw point. For example, a 40 mm screw accepts hits
                 ' up to 8 mm away.
-                If distance < CDbl(dblLengthScrew / 5) Then
+                If distance < dblLengthScrew / 5 Then
 
                     bHasFound = True
 
@@ -366,7 +366,7 @@ Partial Public Class Bolt
 
                     ' From here on, dQX, dQY and dQZ hold the hit position, not the rotation
                     ' axis.
-                    distance = CDbl(Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2)))
+                    distance = Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2))
 
                     Debug.Print(cIZRayResult.HitElement.Name)
 
@@ -384,7 +384,7 @@ Partial Public Class Bolt
                             If cIZRayResult2.HitElement.Id = cIZRayResult.HitElement.Id Then
                                 HoleUtils.GetRayResultGlobalPosition(objBoltShape.application.activepage, cIZRayResult2, dQX, dQY, dQZ)
 
-                                distance = CDbl(Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2)))
+                                distance = Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2))
 
                                 If distance <= dblLengthScrew Then
                                     cIZRayResult = cColl.Item(iOrdPos - 1)
@@ -495,7 +495,7 @@ Partial Public Class Bolt
                         'check if in the point of holes, there is a Screw
                         HoleUtils.GetRayResultGlobalPosition(objBoltShape.application.activepage, cIZRayResult, dQX, dQY, dQZ)
 
-                        distance = CDbl(Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2)))
+                        distance = Math.Sqrt(Math.Pow(dScrewX - dQX, 2) + Math.Pow(dScrewY - dQY, 2) + Math.Pow(dScrewZ - dQZ, 2))
 
                         Debug.Print(cIZRayResult.HitElement.Name)
 
