@@ -1303,7 +1303,7 @@ Public Class Placement
             Next
 
             If iFirstBodyFaceId >= 0 Then
-                Dim bIsPlanha As Boolean = False
+                Dim bOnCurvedFace As Boolean = False
                 Dim hitPointFP As New ICAOCommon.ICVector4d
                 faceOnEdgeSelected.GetFaceMidInfo(ppvntFaceIDs(iFirstBodyFaceId), pntIZMathPoint, pntIZMathVectorNormal1)
                 Dim iBFBaseId As Integer
@@ -1324,7 +1324,7 @@ Public Class Placement
                     Else
                         iFatherFaceID = ppvntFaceIDs(1)
                         iBFBaseId = 1
-                        bIsPlanha = True
+                        bOnCurvedFace = True
 
                     End If
                 Else
@@ -1339,13 +1339,13 @@ Public Class Placement
                     Else
                         iFatherFaceID = ppvntFaceIDs(0)
                         iBFBaseId = 0
-                        bIsPlanha = True
+                        bOnCurvedFace = True
 
                     End If
                 End If
                 Dim dCylRadius As Double = 0
 
-                If bIsPlanha = True Then
+                If bOnCurvedFace = True Then
                     Dim zMathUtilty As IZMathUtility
                     zMathUtilty = vartmp.Application
                     Dim dZero(3) As Double
