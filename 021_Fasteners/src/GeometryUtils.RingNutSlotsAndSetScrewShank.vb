@@ -142,8 +142,8 @@ Partial Module GeometryUtils
         Dim tgKer, tgKerExt, tgIP, diamint, esagono, passello As Object
 
         ' The top end narrows to diamSup minus one pitch.
-        Dim halfESA As Double = diamSup - passoFiletto
-        Dim halfPSA As Double = (diamSup - halfESA) / 2
+        Dim diamTopEnd As Double = diamSup - passoFiletto
+        Dim halfPSA As Double = (diamSup - diamTopEnd) / 2
         ' Taper height is the radial step times tan(half angle); diamSup 10, pitch 1.5 and a 90°
         ' angle give a step of 0.75 and a height of 0.75.
         Dim heightSup As Double = Math.Abs(halfPSA * Math.Sin(Math.PI / 180 * angSmSup / 2) / Math.Cos(Math.PI / 180 * angSmSup / 2))
@@ -160,7 +160,7 @@ Partial Module GeometryUtils
         tgIP.AddLineTo(diamSup / 2, lung - heightSup)
         ' This point sits at 0.9995 of the radius, just inside the full outer radius.
         tgIP.AddLineTo(diamSup / 2 * 0.9995, lung - heightSup)
-        tgIP.AddLineTo(halfESA / 2, lung)
+        tgIP.AddLineTo(diamTopEnd / 2, lung)
         tgIP.AddLineTo(0, lung)
         tgIP.AddLineTo(0, 0)
 
