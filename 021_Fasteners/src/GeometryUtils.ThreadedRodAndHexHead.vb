@@ -54,10 +54,10 @@ Partial Module GeometryUtils
         Call ProfilePath.AddLineTo(0, 0)
 
         Dim xPage = PageUnitsToCent(objSpin.page, diam / 2)
-        Dim dblX = xPage
+        Dim yPage = xPage
         Dim lungPage = PageUnitsToCent(objSpin.page, lung / 2)
         Call ResetSurfaceFinish(objSpin)
-        Call SetSurfaceFinishThread(objSpin, xPage, dblX, lungPage, diam, passoFiletto)
+        Call SetSurfaceFinishThread(objSpin, xPage, yPage, lungPage, diam, passoFiletto)
 
         Dim sweep = objSpin.Components(triSweep).Item(1)
         sweep.Variable(triActivatedEditHandles).Value = triNoEditHandles
