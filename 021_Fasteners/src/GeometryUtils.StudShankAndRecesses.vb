@@ -11,8 +11,8 @@ Partial Module GeometryUtils
     Public Function CreaGamboPrigioniere(ByVal parent As Object, ByVal dblDiam As Double, ByVal dblLung As Double, ByVal dblLGambo As Double, ByVal dblLRadice As Double, ByVal dblHCalotta As Double, ByVal dblPasso As Double) As Object
 
         Dim Turning As Object, Turngamb As Object, Tripro1 As Object, profile As Object, Therrad As Object
-        Dim Trisize As Object, dblRpoint As Double, dblDistFiletto As Double
-        Dim dblRatio As Double, dblProf As Double, dblLung2 As Double, dblR As Double
+        Dim Trisize As Object, dblFinishZ As Double, dblFinishX As Double
+        Dim dblRatio As Double, dblFinishY As Double, dblLung2 As Double, dblR As Double
 
         ' The total length adds the root length. dblR is the part of dblLung outside dblLGambo.
         dblLung2 = dblLung + dblLRadice
@@ -50,17 +50,17 @@ Partial Module GeometryUtils
         End With
 
         'Dist filett, profo su linea, punto inizio filetto
-        dblDistFiletto = 0
-        dblProf = 0
-        dblRpoint = Utils.PageUnitsToCent(parent.page, -dblLRadice / 2)
+        dblFinishX = 0
+        dblFinishY = 0
+        dblFinishZ = Utils.PageUnitsToCent(parent.page, -dblLRadice / 2)
         Utils.ResetSurfaceFinish(parent)
-        Utils.SetSurfaceFinishThread(Turngamb, dblDistFiletto, dblProf, dblRpoint, dblDiam, dblPasso)
+        Utils.SetSurfaceFinishThread(Turngamb, dblFinishX, dblFinishY, dblFinishZ, dblDiam, dblPasso)
 
-        dblDistFiletto = 0
-        dblProf = 0
-        dblRpoint = Utils.PageUnitsToCent(parent.page, -dblLung2 + dblLGambo / 2)
+        dblFinishX = 0
+        dblFinishY = 0
+        dblFinishZ = Utils.PageUnitsToCent(parent.page, -dblLung2 + dblLGambo / 2)
         Utils.ResetSurfaceFinish(parent)
-        Utils.SetSurfaceFinishThread(Turngamb, dblDistFiletto, dblProf, dblRpoint, dblDiam, dblPasso)
+        Utils.SetSurfaceFinishThread(Turngamb, dblFinishX, dblFinishY, dblFinishZ, dblDiam, dblPasso)
 
         Therrad = Turngamb.Components(EyeShapeComponentTypes.triSweep).Item(1)
         Therrad.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
