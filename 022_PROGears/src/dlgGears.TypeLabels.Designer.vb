@@ -3,7 +3,7 @@ Partial Class dlgGears
 
     ' The labels of the fields that have none in InitializeComponent (dlgGears.designer.vb), made as
     ' the designer makes its controls, their text and place in dlgGears.resx: PN mode beside the
-    ' part-number mode list, Type beside each tab's type list. The form's Sub New (dlgGears.2.vb) is
+    ' part-number mode list, Type beside each tab's type list. The form's Sub New (dlgGears.LoadAndButtons.vb) is
     ' the first designer's, so they are made when the form first loads, before its Load handler, once.
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         If Me.lblPNMode Is Nothing Then InitializeLabels()
