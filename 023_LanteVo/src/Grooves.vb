@@ -437,15 +437,15 @@ Partial Public Class Grooves
     Friend Sub OnDropLicensed(ByVal pDragDropHook As Object)
 
         Dim objApp As Object
-        Dim Zocument As ICApiIronCAD.IZSceneDoc
-        Dim Zproperty As ICApiIronCAD.IZSceneDocProperty
+        Dim objSceneDoc As ICApiIronCAD.IZSceneDoc
+        Dim objDocProperty As ICApiIronCAD.IZSceneDocProperty
 
-        Zocument = m_cIZApp.ActiveDoc
-        Zproperty = Zocument
+        objSceneDoc = m_cIZApp.ActiveDoc
+        objDocProperty = objSceneDoc
 
         ' The scene must be in millimetres; the method stops here, before m_objPage or any edge
         ' data is read.
-        If Zproperty.LengthUnit <> ICApiIronCAD.enuZLengthUnits.zMilliMetre Then
+        If objDocProperty.LengthUnit <> ICApiIronCAD.enuZLengthUnits.zMilliMetre Then
 
             MessageBox.Show(My.Resources.MSG_SCENENOTINMM, "LanteVo", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
