@@ -519,9 +519,9 @@ Partial Public Class Grooves
         ' non-circular edge. A failed licence or unit check has already exited above.
         If Not bFound Then
 
-            Dim bError As New dlgBadSelection
+            Dim dlgBadSel As New dlgBadSelection
 
-            bError.ShowDialog()
+            dlgBadSel.ShowDialog()
 
         End If
 
