@@ -27,13 +27,13 @@ Partial Public Class Grooves
         Dim dblVAlue As Double, dblLPoint As Double, dblTDelta As Double, dblT1Delta As Double, collbuf As Collar_Data
         Dim arrCollar As Collar_Data()
 
-        Dim s35Mult As Double
+        Dim dblPlugout As Double
 
-        s35Mult = m_b * 3
-        s35Mult = 6
+        dblPlugout = m_b * 3
+        dblPlugout = 6
         ' Size box reaches 6 past the radius and is m_b deep; for dblDiam = 20 the first two
         ' values are 16.
-        InitializeSizebox(objHole, (dblDiam / 2) + s35Mult, (dblDiam / 2) + s35Mult, m_b)
+        InitializeSizebox(objHole, (dblDiam / 2) + dblPlugout, (dblDiam / 2) + dblPlugout, m_b)
 
         ' Doubles are joined with the current culture's formatting, e.g. m_r = 0.6, m_t = 0.2
         ' gives "<standard> <label>0.6x0.2".
@@ -60,14 +60,14 @@ Partial Public Class Grooves
         ' An outer profile spans from the groove out to the radius plus 6; an inner one spans from
         ' the axis at x = 0 out to the groove.
         If Not m_bInner Then
-            objTrack.SetStartPoint((dblDiam / 2) + s35Mult, 0)
+            objTrack.SetStartPoint((dblDiam / 2) + dblPlugout, 0)
             objTrack.AddLineTo((dblDiam / 2) + m_c, 0)
             objTrack.AddLineTo((dblDiam / 2) + m_c - dblT1Delta, -(m_t1 * iDirection))
             objTrack.AddLineTo((dblDiam / 2) - m_t, -(m_t1 * iDirection))
             objTrack.AddLineTo((dblDiam / 2) - m_t, (m_t1 + m_b - dblTDelta) * iDirection)
             objTrack.AddLineTo((dblDiam / 2), (m_t1 + m_b) * iDirection)
-            objTrack.AddLineTo((dblDiam / 2) + s35Mult, (m_b + m_t1) * iDirection)
-            objTrack.AddLineTo((dblDiam / 2) + s35Mult, 0)
+            objTrack.AddLineTo((dblDiam / 2) + dblPlugout, (m_b + m_t1) * iDirection)
+            objTrack.AddLineTo((dblDiam / 2) + dblPlugout, 0)
             ' Fillet indices count the points added above, so inserting or reordering points moves
             ' the fillets.
             objTrack.AddFilletAt(4, m_r)
@@ -125,11 +125,11 @@ Partial Public Class Grooves
         Dim dblLPoint As Double, dblTDelta As Double, dblT1Delta As Double, collbuf As Collar_Data
         Dim arrCollar As Collar_Data()
 
-        Dim s35Mult As Double
+        Dim dblPlugout As Double
 
-        s35Mult = m_b * 3
-        s35Mult = 6
-        InitializeSizebox(objHole, (dblDiam / 2) + s35Mult, (dblDiam / 2) + s35Mult, m_b)
+        dblPlugout = m_b * 3
+        dblPlugout = 6
+        InitializeSizebox(objHole, (dblDiam / 2) + dblPlugout, (dblDiam / 2) + dblPlugout, m_b)
 
         m_strCallout = m_strStandard & " " & m_strGrooveLabel & m_r & "x" & m_t
         objHole.Name = "Groove " & m_strCallout
@@ -149,7 +149,7 @@ Partial Public Class Grooves
         objTrack = objProfile.Components(eyeShapeLineString).Add
 
         If Not m_bInner Then
-            objTrack.SetStartPoint((dblDiam / 2) + s35Mult, 0)
+            objTrack.SetStartPoint((dblDiam / 2) + dblPlugout, 0)
             objTrack.AddLineTo((dblDiam / 2) + m_c - m_t, 0)
             objTrack.AddLineTo((dblDiam / 2) + m_c - m_t - dblT1Delta, -(m_t1 * iDirection))
             ' The arc value is scaled by iDirection along with the y values, so a flipped profile
@@ -158,8 +158,8 @@ Partial Public Class Grooves
             objTrack.AddArcTo((dblDiam / 2) - m_t, (m_b - dblTDelta) * iDirection, dblLPoint * iDirection)
             objTrack.AddLineTo((dblDiam / 2), m_b * iDirection)
             objTrack.AddLineTo((dblDiam / 2), (m_b * 3) * iDirection)
-            objTrack.AddLineTo((dblDiam / 2) + s35Mult, (m_b * 3) * iDirection)
-            objTrack.AddLineTo((dblDiam / 2) + s35Mult, 0)
+            objTrack.AddLineTo((dblDiam / 2) + dblPlugout, (m_b * 3) * iDirection)
+            objTrack.AddLineTo((dblDiam / 2) + dblPlugout, 0)
         Else
             objTrack.SetStartPoint(0, 0)
             objTrack.AddLineTo((dblDiam / 2) - (m_c - m_t), 0)
