@@ -141,8 +141,7 @@ Partial Public Class dlgGears
                         TabTypes.Tabs(0).Selected = True
                         Me.ComboSpurM.Visible = False
                         txtSpurM.Visible = True
-                        Dim lNbrDent As Integer = m_cSpur.GetIDType(m_cPlacement.PartOverDrop.instanceshape)
-                        Me.ComboSpurType.SelectedIndex = lNbrDent
+                        Me.ComboSpurType.SelectedIndex = m_cSpur.GetIDType(m_cPlacement.PartOverDrop.instanceshape)
 
                     Else
                         getSettings()
