@@ -270,10 +270,8 @@ Partial Public Class dlgGears
         Dim objPage As Object
 
         If m_objShapePart Is Nothing Then Exit Sub
-        Dim m_objApp As Object
-        m_objApp = m_objShapePart.application
 
-        objPage = m_objApp.activepage
+        objPage = m_objShapePart.application.activepage
 
         ' In edit mode, selecting a different gear moves the dialog to that gear. Selecting
         ' anything else puts the selection back on the edited part, and the dialog closes if that
