@@ -810,22 +810,22 @@ Public Class Spur
             Dim dblTmozzo As Double = Utils.ConvertToSceneUnit(m_objShapePart.page, m_dblLen, m_iUnit)
             'finishing caratteristico
             Dim dblStartX As Double
-            Dim dbkStartY As Double
+            Dim dblStartY As Double
             Dim dblStopZ As Double
             dblStartX = Utils.PageUnitsToCent(objSpur.Page, ((dblDext / 2) * System.Math.Cos(0)))
-            dbkStartY = Utils.PageUnitsToCent(objSpur.Page, ((dblDext / 2) * System.Math.Sin(0)))
+            dblStartY = Utils.PageUnitsToCent(objSpur.Page, ((dblDext / 2) * System.Math.Sin(0)))
             dblStopZ = Utils.PageUnitsToCent(objSpur.Page, (dblTmozzo / 2))
-            Utils.SetSurfaceFinishTeeth(objSpur, dblStartX, dbkStartY, dblStopZ, dblDext, 1)
+            Utils.SetSurfaceFinishTeeth(objSpur, dblStartX, dblStartY, dblStopZ, dblDext, 1)
             '
             dblStartX = Utils.PageUnitsToCent(objSpur.Page, ((dblDext / 2) - 1))
-            dbkStartY = Utils.PageUnitsToCent(objSpur.Page, ((dblDext / 2) - 1))
+            dblStartY = Utils.PageUnitsToCent(objSpur.Page, ((dblDext / 2) - 1))
             dblStopZ = 0
-            Utils.SetSurfaceFinishTeeth(objSpur, dblStartX, dbkStartY, dblStopZ, dblDint, 2)
+            Utils.SetSurfaceFinishTeeth(objSpur, dblStartX, dblStartY, dblStopZ, dblDint, 2)
             '
             dblStartX = Utils.PageUnitsToCent(objSpur.Page, (dblDext / 2))
-            dbkStartY = Utils.PageUnitsToCent(objSpur.Page, (dblDext / 2))
+            dblStartY = Utils.PageUnitsToCent(objSpur.Page, (dblDext / 2))
             dblStopZ = Utils.PageUnitsToCent(objSpur.Page, dblTmozzo)
-            Utils.SetSurfaceFinishTeeth(objSpur, dblStartX, dbkStartY, dblStopZ, dblDint, 2)
+            Utils.SetSurfaceFinishTeeth(objSpur, dblStartX, dblStartY, dblStopZ, dblDint, 2)
         Else
             'non fast mode
 
@@ -887,7 +887,7 @@ Public Class Spur
         Dim dblTmozzo As Double
         Dim bExistShape As Boolean
         Dim dblStartX As Double
-        Dim dbkStartY As Double
+        Dim dblStartY As Double
         Dim dblStopZ As Double
         Dim dblAngStep As Double
         Dim dblAngStep0 As Double
@@ -956,8 +956,8 @@ Public Class Spur
             ' The profile starts on the root circle at angle 0 and must close back at this same
             ' point.
             dblStartX = dblDint / 2
-            dbkStartY = 0
-            objFeature.SetStartPoint(dblStartX, dbkStartY)
+            dblStartY = 0
+            objFeature.SetStartPoint(dblStartX, dblStartY)
             ' One tooth spans 360/Z degrees, converted to radians: Z=20 gives 18 degrees, about
             ' 0.314.
             dblAngStep = ((360 / m_intZ) * (Math.PI / 180))
@@ -987,7 +987,7 @@ Public Class Spur
                 objFeature.AddLineTo(dblX, dblY)
             Next
             ' Closes the profile at the start point.
-            objFeature.AddLineTo(dblStartX, dbkStartY)
+            objFeature.AddLineTo(dblStartX, dblStartY)
         Else
             objFeature.SetStartPoint(0, 0)
             ' Fast mode uses the tip circle only, so no teeth are modelled.
