@@ -640,10 +640,10 @@ Public Class Pulley
         Try
             Dim objIZPartProp As ICApiIronCAD.IZPartProperty
             objIZPartProp = CType(m_cIZElement, ICApiIronCAD.IZPartProperty)
-            Dim iDensity As Double
+            Dim dblSaveDensity As Double
             ' The current density is read first so it can be written back unchanged when no
             ' density was set.
-            iDensity = objIZPartProp.MassDensity
+            dblSaveDensity = objIZPartProp.MassDensity
             Try
                 ' The material name is set only on API version 10 or later. Any error here is
                 ' ignored and the density step still runs.
@@ -658,7 +658,7 @@ Public Class Pulley
                 ' Specific density is in kg/dm3, mass density in kg/m3
                 objIZPartProp.MassDensity = m_dblDensity * 1000
             Else
-                objIZPartProp.MassDensity = iDensity
+                objIZPartProp.MassDensity = dblSaveDensity
             End If
 
         Catch ex As Exception
