@@ -220,7 +220,7 @@ Public Class BeltPulley
     ''' </summary>
     Public Sub StartBeltPlacementCMD(ByVal objSelection As Object, ByVal bRightButtonDown As Boolean)
         Dim w32Parent As Win32HWNDWrapper
-        Dim f2 As dlgSelectPulleys
+        Dim dlgSelect As dlgSelectPulleys
         Dim iHwnd As Integer
         Try
             If bRightButtonDown = True Then
@@ -246,12 +246,12 @@ Public Class BeltPulley
             End If
         Catch ex As Exception
         End Try
-        f2 = New dlgSelectPulleys
+        dlgSelect = New dlgSelectPulleys
         ' The dialog is shown modeless, owned by the host window.
         iHwnd = m_objPage.application.hwnd
         w32Parent = New Win32HWNDWrapper(iHwnd)
-        f2.Belt = Me
-        f2.Show(w32Parent)
+        dlgSelect.Belt = Me
+        dlgSelect.Show(w32Parent)
     End Sub
     ''' <summary>
     ''' The toolbar's belt command: the licence check of the belt drop (Placement.OnDragDropCreateBelt),
@@ -334,13 +334,13 @@ Public Class BeltPulley
             m_cVecRot.SetPosition(x, y, z)
 
             Dim w32Parent As Win32HWNDWrapper
-            Dim f2 As dlgPulleyBelt
-            f2 = New dlgPulleyBelt
+            Dim dlgBelt As dlgPulleyBelt
+            dlgBelt = New dlgPulleyBelt
             Dim iHwnd As Integer
             iHwnd = m_objPage.application.hwnd
             w32Parent = New Win32HWNDWrapper(iHwnd)
-            f2.Belt = Me
-            f2.Show(w32Parent)
+            dlgBelt.Belt = Me
+            dlgBelt.Show(w32Parent)
 
         Catch ex As Exception
         End Try
