@@ -1372,12 +1372,12 @@ Public Class BeltPulley
 
             'parte relativa al primo arco tangente + linea + raggio interno (+ thickness) se c'è -------------------------------------------------
 
-            Utils.MovePointAtDistanceAndAngle(m_cCircles(ii - 1).CenterX, m_cCircles(ii - 1).CenterY, CDbl(m_cCircles(ii - 1).Radius) + CDbl(m_dblThickness), ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
+            Utils.MovePointAtDistanceAndAngle(m_cCircles(ii - 1).CenterX, m_cCircles(ii - 1).CenterY, m_cCircles(ii - 1).Radius + m_dblThickness, ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
             ' Outer straight: same Theta, with radius plus m_dblThickness on both circles, so it
             ' runs parallel to the inner one.
             P1(0) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_X, m_iUnit)
             P1(1) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_Y, m_iUnit)
-            Utils.MovePointAtDistanceAndAngle(m_cCircles(ii).CenterX, m_cCircles(ii).CenterY, CDbl(m_cCircles(ii).Radius) + CDbl(m_dblThickness), ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
+            Utils.MovePointAtDistanceAndAngle(m_cCircles(ii).CenterX, m_cCircles(ii).CenterY, m_cCircles(ii).Radius + m_dblThickness, ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
             P2(0) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_X, m_iUnit)
             P2(1) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_Y, m_iUnit)
             cIZProfile.CreateLine(P1, P2)
@@ -1521,10 +1521,10 @@ Public Class BeltPulley
             'parte relativa al primo arco tangente + linea + raggio interno (+ thickness) se c'è -------------------------------------------------
 
 
-            Utils.MovePointAtDistanceAndAngle(m_cCircles(LastIndex - 1).CenterX, m_cCircles(LastIndex - 1).CenterY, CDbl(m_cCircles(LastIndex - 1).Radius) + CDbl(m_dblThickness), ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
+            Utils.MovePointAtDistanceAndAngle(m_cCircles(LastIndex - 1).CenterX, m_cCircles(LastIndex - 1).CenterY, m_cCircles(LastIndex - 1).Radius + m_dblThickness, ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
             P1(0) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_X, m_iUnit)
             P1(1) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_Y, m_iUnit)
-            Utils.MovePointAtDistanceAndAngle(m_cCircles(0).CenterX, m_cCircles(0).CenterY, CDbl(m_cCircles(0).Radius) + CDbl(m_dblThickness), ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
+            Utils.MovePointAtDistanceAndAngle(m_cCircles(0).CenterX, m_cCircles(0).CenterY, m_cCircles(0).Radius + m_dblThickness, ThetaDegree, Pt_Center_Start_X, Pt_Center_Start_Y)
             P2(0) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_X, m_iUnit)
             P2(1) = Utils.ConvertToSystemUnits(m_objPage, Pt_Center_Start_Y, m_iUnit)
             cIZProfile.CreateLine(P1, P2)
