@@ -32,7 +32,7 @@ Partial Public Class dlgGears
             SaveSetting("IronPROXT-Gears", "Gears", "AddPrefix", CStr(CInt(TogglePNPrefix.Checked)))
             SaveSetting("IronPROXT-Gears", "Gears", "AddToBOM", CStr(CInt(ToggleBOM.Checked)))
             SaveSetting("IronPROXT-Gears", "Gears", "PNMode", CStr(ComboPNMode.SelectedIndex))
-            SaveSetting("IronPROXT-Gears", "Gears", "PNPrefix", CStr(txtBOMPrefix.Text))
+            SaveSetting("IronPROXT-Gears", "Gears", "PNPrefix", txtBOMPrefix.Text)
             For Each cCombo As ComboBox In New ComboBox() {ComboSpurType, ComboRackType, ComboBevelType, ComboNumCorone, ComboSprocketModel, ComboPulleyFamily}
                 If cCombo.SelectedIndex >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", cCombo.Name, CStr(cCombo.SelectedIndex))
             Next

@@ -478,7 +478,7 @@ Public Class dlgPulleyBelt
             SaveSetting("IronPROXT-Gears", "Gears", "AddPrefix", CStr(CInt(TogglePNPrefix.Checked)))
             SaveSetting("IronPROXT-Gears", "Gears", "AddToBOM", CStr(CInt(ToggleBOM.Checked)))
             SaveSetting("IronPROXT-Gears", "Gears", "PNMode", CStr(ComboPNMode.SelectedIndex))
-            SaveSetting("IronPROXT-Gears", "Gears", "PNPrefix", CStr(txtBOMPrefix.Text))
+            SaveSetting("IronPROXT-Gears", "Gears", "PNPrefix", txtBOMPrefix.Text)
             SaveSetting("IronPROXT-Gears", "Gears", "PartNameUsingDescr", CStr(CInt(TogglePartNameUsingDescr.Checked)))
 
         Catch ex As Exception
