@@ -530,14 +530,14 @@ Public Class dlgORings
 				strCFD = strCF & strCFD & norma.FileDim
 				If (DataUtils.FindDiametersUsingCode(strCFD, strCode, diamS, diamT)) Then
 
-					Dim bFound As Integer
+					Dim iIndex As Integer
 
-					bFound = ComboDiamShaft.FindStringExact(diamS)
-					If (Not bFound < 0) Then
-						ComboDiamShaft.SelectedIndex = bFound
-						bFound = ComboDiamTorus.FindStringExact(diamT)
-						If (Not bFound < 0) Then
-							ComboDiamTorus.SelectedIndex = bFound
+					iIndex = ComboDiamShaft.FindStringExact(diamS)
+					If (Not iIndex < 0) Then
+						ComboDiamShaft.SelectedIndex = iIndex
+						iIndex = ComboDiamTorus.FindStringExact(diamT)
+						If (Not iIndex < 0) Then
+							ComboDiamTorus.SelectedIndex = iIndex
 						End If
 					End If
 				End If
@@ -723,10 +723,10 @@ Public Class dlgORings
     End If
 		If (DataUtils.populateComboShaftDiameter(szCFD, ComboDiamShaft)) Then
 			If (szOldDiam <> "") Then
-				Dim bFound As Integer
-				bFound = ComboDiamShaft.FindString(szOldDiam)
-				If (Not bFound < 0) Then
-					ComboDiamShaft.SelectedIndex = bFound
+				Dim iIndex As Integer
+				iIndex = ComboDiamShaft.FindString(szOldDiam)
+				If (Not iIndex < 0) Then
+					ComboDiamShaft.SelectedIndex = iIndex
 				Else
 					ComboDiamShaft.SelectedIndex = 0
 				End If
@@ -770,10 +770,10 @@ Public Class dlgORings
 		If (DataUtils.populateComboMaterial(szCFD, ComboMaterial)) Then
 			' A match at index 0 and no match both end on index 0.
 			If (szOldMaterial <> "") Then
-				Dim bFound As Integer
-				bFound = ComboMaterial.FindString(szOldMaterial)
-				If (bFound > 0) Then
-					ComboMaterial.SelectedIndex = bFound
+				Dim iIndex As Integer
+				iIndex = ComboMaterial.FindString(szOldMaterial)
+				If (iIndex > 0) Then
+					ComboMaterial.SelectedIndex = iIndex
 				Else
 					ComboMaterial.SelectedIndex = 0
 				End If
@@ -806,10 +806,10 @@ Public Class dlgORings
     End If
 		If (DataUtils.populateComboTorusDiameter(szCFD, CStr(ComboDiamShaft.SelectedItem), ComboDiamTorus)) Then
 			If (szOldDiam <> "") Then
-				Dim bFound As Integer
-				bFound = ComboDiamTorus.FindString(szOldDiam)
-				If (Not bFound < 0) Then
-					ComboDiamTorus.SelectedIndex = bFound
+				Dim iIndex As Integer
+				iIndex = ComboDiamTorus.FindString(szOldDiam)
+				If (Not iIndex < 0) Then
+					ComboDiamTorus.SelectedIndex = iIndex
 				Else
 					ComboDiamTorus.SelectedIndex = 0
 				End If
@@ -887,10 +887,10 @@ Public Class dlgORings
 		strVal = DataUtils.FindShaftDiameter(szCFD, dbVal, bMode)
 		' An empty result means no shaft diameter fits the edge.
 		If (Not strVal = "") Then
-			Dim bFound As Integer
-			bFound = ComboDiamShaft.FindStringExact(strVal)
-			If (Not bFound < 0) Then
-				ComboDiamShaft.SelectedIndex = bFound
+			Dim iIndex As Integer
+			iIndex = ComboDiamShaft.FindStringExact(strVal)
+			If (Not iIndex < 0) Then
+				ComboDiamShaft.SelectedIndex = iIndex
 				getMisuraAuto = True
 			End If
 		End If
@@ -1245,28 +1245,28 @@ Public Class dlgORings
 
 		populateComboNormative()
 
-		Dim bFound As Integer
-		bFound = ComboNormative.FindStringExact(m_cCompToEdit.Normative)
-		If (Not bFound < 0) Then
-			ComboNormative.SelectedIndex = bFound
+		Dim iIndex As Integer
+		iIndex = ComboNormative.FindStringExact(m_cCompToEdit.Normative)
+		If (Not iIndex < 0) Then
+			ComboNormative.SelectedIndex = iIndex
 		End If
 
 		SyncComboCode(m_cCompToEdit.Code)
 
 		' ToString follows the current culture and can produce a comma decimal, for example 12,5.
 		' The combo entries use a dot, so it is turned into 12.5 before searching.
-		bFound = ComboDiamShaft.FindString(m_cCompToEdit.ShaftDiameter.ToString.Replace(",", "."))
-		If (Not bFound < 0) Then
-			ComboDiamShaft.SelectedIndex = bFound
+		iIndex = ComboDiamShaft.FindString(m_cCompToEdit.ShaftDiameter.ToString.Replace(",", "."))
+		If (Not iIndex < 0) Then
+			ComboDiamShaft.SelectedIndex = iIndex
 		End If
-		bFound = ComboDiamTorus.FindString(m_cCompToEdit.TorusDiameter.ToString.Replace(",", "."))
-		If (Not bFound < 0) Then
-			ComboDiamTorus.SelectedIndex = bFound
+		iIndex = ComboDiamTorus.FindString(m_cCompToEdit.TorusDiameter.ToString.Replace(",", "."))
+		If (Not iIndex < 0) Then
+			ComboDiamTorus.SelectedIndex = iIndex
 		End If
 
-		bFound = ComboMaterial.FindStringExact(m_cCompToEdit.Material)
-		If (Not bFound < 0) Then
-			ComboMaterial.SelectedIndex = bFound
+		iIndex = ComboMaterial.FindStringExact(m_cCompToEdit.Material)
+		If (Not iIndex < 0) Then
+			ComboMaterial.SelectedIndex = iIndex
 		End If
 
 		TogglePNPrefix.Checked = m_cCompToEdit.AddPrefixTOPartNumber
@@ -1317,11 +1317,11 @@ Public Class dlgORings
 	''' method.
 	''' </summary>
 	Private Sub SyncComboCode(ByVal strCode As String)
-		Dim bFound As Integer
+		Dim iIndex As Integer
 		m_bDontUpdateDialog = True
-		bFound = ComboCode.FindStringExact(strCode)
-		If (Not bFound < 0) Then
-			ComboCode.SelectedIndex = bFound
+		iIndex = ComboCode.FindStringExact(strCode)
+		If (Not iIndex < 0) Then
+			ComboCode.SelectedIndex = iIndex
 		End If
 		m_bDontUpdateDialog = False
 	End Sub
