@@ -421,9 +421,9 @@ Public Class dlgORings
 		populateComboShaftDiameter()
 		'aggiorna la configurazione
 		populateComboMaterial()
-		Dim szComp As NormativeData
-		szComp = ComboNormative.SelectedItem
-		StatusLabel.Text = szComp.Description
+		Dim oNormativeData As NormativeData
+		oNormativeData = ComboNormative.SelectedItem
+		StatusLabel.Text = oNormativeData.Description
 
 		If (ToggleAuto.Visible And ToggleAuto.Checked) Then
 			searchMisuraAuto()
@@ -437,7 +437,7 @@ Public Class dlgORings
 				szCS = szCS & "\"
 			End If
 			szCF = GetLibraryCompFolder(m_iIDFamily)
-			szCFD = szCS & szCF & szComp.FileDim
+			szCFD = szCS & szCF & oNormativeData.FileDim
 			' StatusLabelDatFile_Click opens the path stored here.
 			StatusLabelDatFile.ToolTipText = szCFD
 		Catch ex As Exception
@@ -714,9 +714,9 @@ Public Class dlgORings
 			szCS = szCS.Substring(1)
 		End If
 
-		Dim szComp As NormativeData
-		szComp = ComboNormative.SelectedItem
-		szCFD = szCF & szCS & szComp.FileDim
+		Dim oNormativeData As NormativeData
+		oNormativeData = ComboNormative.SelectedItem
+		szCFD = szCF & szCS & oNormativeData.FileDim
 
     If (ComboDiamShaft.SelectedItem IsNot Nothing) Then
       szOldDiam = ComboDiamShaft.SelectedItem.ToString
@@ -749,9 +749,9 @@ Public Class dlgORings
       szCS = szCS.Substring(1)
     End If
 
-    Dim szComp As NormativeData
-    szComp = ComboNormative.SelectedItem
-    szCFD = szCF & szCS & szComp.FileDim
+    Dim oNormativeData As NormativeData
+    oNormativeData = ComboNormative.SelectedItem
+    szCFD = szCF & szCS & oNormativeData.FileDim
 
     If (DataUtils.populateComboCode(szCFD, ComboCode)) Then
 		End If
@@ -763,9 +763,9 @@ Public Class dlgORings
 		If (Not szCFM.EndsWith("\")) Then
 			szCFM = szCFM & "\"
 		End If
-		Dim szComp As NormativeData
-		szComp = ComboNormative.SelectedItem
-		szCFD = szCFM & szComp.FileMat
+		Dim oNormativeData As NormativeData
+		oNormativeData = ComboNormative.SelectedItem
+		szCFD = szCFM & oNormativeData.FileMat
 
 		If (DataUtils.populateComboMaterial(szCFD, ComboMaterial)) Then
 			' A match at index 0 and no match both end on index 0.
@@ -797,9 +797,9 @@ Public Class dlgORings
 			szCS = szCS.Substring(1)
 		End If
 
-		Dim szComp As NormativeData
-		szComp = ComboNormative.SelectedItem
-		szCFD = szCF & szCS & szComp.FileDim
+		Dim oNormativeData As NormativeData
+		oNormativeData = ComboNormative.SelectedItem
+		szCFD = szCF & szCS & oNormativeData.FileDim
 
     If (ComboDiamTorus.SelectedItem IsNot Nothing) Then
       szOldDiam = ComboDiamTorus.SelectedItem.ToString
@@ -833,9 +833,9 @@ Public Class dlgORings
 			szCS = szCS.Substring(1)
 		End If
 		'aggiorna i dati sul Misura mediante una Query su un file 
-		Dim szComp As NormativeData
-		szComp = CType(ComboNormative.SelectedItem, NormativeData)
-		szCFD = szCF & szCS & szComp.FileDim
+		Dim oNormativeData As NormativeData
+		oNormativeData = CType(ComboNormative.SelectedItem, NormativeData)
+		szCFD = szCF & szCS & oNormativeData.FileDim
 		Return DataUtils.FindCodeUsingDiameters(szCFD, CStr(ComboDiamShaft.SelectedItem), CStr(ComboDiamTorus.SelectedItem), ComboDiamTorus.SelectedIndex)
 	End Function
 
@@ -872,9 +872,9 @@ Public Class dlgORings
 		End If
 
 		'aggiorna i dati sul Misura mediante una Query su un file 
-		Dim szComp As NormativeData
-		szComp = CType(ComboNormative.SelectedItem, NormativeData)
-		szCFD = szCF & szCS & szComp.FileDim
+		Dim oNormativeData As NormativeData
+		oNormativeData = CType(ComboNormative.SelectedItem, NormativeData)
+		szCFD = szCF & szCS & oNormativeData.FileDim
 		Dim unitORM As ICAOCommon.UnitUtils.ICUnit
 		unitORM = DataUtils.GetUnitOfMeasure(szCFD)
 
@@ -1009,10 +1009,10 @@ Public Class dlgORings
 				End If
 			End If
 		End If
-		Dim szComp As NormativeData
+		Dim oNormativeData As NormativeData
 		Dim szFile As String
-		szComp = ComboNormative.SelectedItem
-		szFile = szComp.FileDim
+		oNormativeData = ComboNormative.SelectedItem
+		szFile = oNormativeData.FileDim
 		If m_cCompToEdit Is Nothing Then
 			Return 1
 		End If
@@ -1030,10 +1030,10 @@ Public Class dlgORings
 		If m_cCompToEdit.Code <> ComboCode.SelectedItem Then
       Return 1
     End If
-		If m_cCompToEdit.Normative <> szComp.Name Then
+		If m_cCompToEdit.Normative <> oNormativeData.Name Then
 			Return 1
 		End If
-		If m_cCompToEdit.FileMaterial <> szComp.FileMat Then
+		If m_cCompToEdit.FileMaterial <> oNormativeData.FileMat Then
 			Return 2
 		End If
 		'viene creato, aggiornato, eliminato il fune del prefisso
@@ -1103,10 +1103,10 @@ Public Class dlgORings
 			End If
 			Exit Sub
 		End If
-		Dim szComp As NormativeData
+		Dim oNormativeData As NormativeData
 		Dim szFile As String
-		szComp = ComboNormative.SelectedItem
-		szFile = szComp.FileDim
+		oNormativeData = ComboNormative.SelectedItem
+		szFile = oNormativeData.FileDim
 		If (m_cCompToEdit Is Nothing) Then
 			m_cCompToEdit = New Oring
 		End If
@@ -1114,7 +1114,7 @@ Public Class dlgORings
 			m_cCompToEdit.IDNormativa = m_iIDNorma
 			m_cCompToEdit.IDTypeComponent = m_iIDComponent
 			m_cCompToEdit.FileData = szFile
-			m_cCompToEdit.FileMaterial = szComp.FileMat
+			m_cCompToEdit.FileMaterial = oNormativeData.FileMat
 			m_cCompToEdit.Material = CStr(ComboMaterial.SelectedItem)
 			'La densità viene ancora letta per compatibilità con la versione precedente
 			Dim strMaterial As String
@@ -1122,7 +1122,7 @@ Public Class dlgORings
 			If (Not strMaterial.EndsWith("\")) Then
 				strMaterial = strMaterial & "\"
 			End If
-			Dim szMaterial As String = strMaterial & szComp.FileMat
+			Dim szMaterial As String = strMaterial & oNormativeData.FileMat
 			' Density is read per material from the material file.
 			m_cCompToEdit.Density = DataUtils.GetMaterialDensity(szMaterial, CStr(ComboMaterial.SelectedItem))
 			m_cCompToEdit.AddPrefixTOPartNumber = TogglePNPrefix.Checked
@@ -1130,8 +1130,8 @@ Public Class dlgORings
 			m_cCompToEdit.Code = CStr(ComboCode.SelectedItem)
 			m_cCompToEdit.PartNumberAuto = ComboPNMode.SelectedIndex
 			m_cCompToEdit.PartNameMode = ComboPartName.SelectedIndex
-			m_cCompToEdit.Normative = szComp.Name
-			m_cCompToEdit.NormativeDescription = szComp.Description
+			m_cCompToEdit.Normative = oNormativeData.Name
+			m_cCompToEdit.NormativeDescription = oNormativeData.Description
 			m_cCompToEdit.PartNumber = txtPN.Text
 			m_cCompToEdit.Description = txtDescr.Text
 			m_cCompToEdit.PrefixPartNumber = txtBOMPrefix.Text
