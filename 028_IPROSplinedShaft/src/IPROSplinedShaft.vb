@@ -693,15 +693,15 @@ Public Class IPROSplinedShaft
 		Call SetShapePosition(objCompShape1, 0, 0, 0)
 		CreateProfile(extrude_feat.CrossSection)
 		' Sweep
-		Dim sweepcomp_copy As Object
-		sweepcomp_copy = objCompShape1.Components(IronCADCOMInterop.EyeShapeComponentTypes.triSweep).Item(1)
+		Dim objSweepComp As Object
+		objSweepComp = objCompShape1.Components(IronCADCOMInterop.EyeShapeComponentTypes.triSweep).Item(1)
 		' Rimozione handle di edit
-		sweepcomp_copy.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCADCOMInterop.EyeActivatedEditHandles.triNoEditHandles
+		objSweepComp.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triActivatedEditHandles).Value = IronCADCOMInterop.EyeActivatedEditHandles.triNoEditHandles
 		' Distanza
 		Dim dist1 As Double
 		dist1 = ConvertToSceneUnit(m_objPage, m_dblLength, m_iUnit)
 		' The extrude distance is the length converted to scene units.
-		sweepcomp_copy.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triExtrudeDistUp).Value = dist1
+		objSweepComp.Variable(IronCADCOMInterop.EyeSolidComponentVariables.triExtrudeDistUp).Value = dist1
 		' Size Box
 		Dim sizeboxcomp As Object
 		sizeboxcomp = objCompShape1.Components(IronCADCOMInterop.EyeShapeComponentTypes.triSizeBox).Item(1)
