@@ -687,8 +687,8 @@ Public Class IPROSplinedShaft
 		''
 		Call SetShapeAnchorPosition(objCompShape1, 0, 0, 0)
 		Call SetShapePosition(objCompShape1, 0, 0, 0)
-		Dim izWork1 As ICApiIronCAD.IZElement = XformShapeToIZElement(objCompShape1)
-		Dim extrude_feat As ICApiIronCAD.IZExtrudeFeature = izWork1
+		Dim cIZExtrude As ICApiIronCAD.IZElement = XformShapeToIZElement(objCompShape1)
+		Dim extrude_feat As ICApiIronCAD.IZExtrudeFeature = cIZExtrude
 		'
 		Call SetShapePosition(objCompShape1, 0, 0, 0)
 		CreateProfile(extrude_feat.CrossSection)
@@ -712,7 +712,7 @@ Public Class IPROSplinedShaft
 		' The size box is reset after the update so that it fits the new profile.
 		objCompShape1.ResetSizeBox()
 		'
-		CreateComponent = izWork1.GetStateStatus(ICApiIronCAD.eZElementState.Z_VALID)
+		CreateComponent = cIZExtrude.GetStateStatus(ICApiIronCAD.eZElementState.Z_VALID)
 	End Function
 	'
 	Public Function setBOMInformations() As Boolean
