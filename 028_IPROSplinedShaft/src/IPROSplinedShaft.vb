@@ -716,7 +716,7 @@ Public Class IPROSplinedShaft
 	End Function
 	'
 	Public Function setBOMInformations() As Boolean
-		Dim codeTemp As String = ""
+		Dim strPartName As String = ""
 		''
 		' Part Number
 		''
@@ -727,7 +727,7 @@ Public Class IPROSplinedShaft
 				m_strCode = evaluateSchemaExpression(m_strPNSchema)
 				' The name copy is taken before the prefix is added, so the shape name never
 				' carries the prefix.
-				codeTemp = m_strCode
+				strPartName = m_strCode
 				If m_bUsePNPrefix Then
 					m_strCode = m_strPNPrefix & m_strCode
 				End If
@@ -740,19 +740,19 @@ Public Class IPROSplinedShaft
 		' PartName Mode
 		''
 		If m_iPartNameMode = 1 Then
-			codeTemp = m_strDescr
+			strPartName = m_strDescr
 		End If
 		''
-		If codeTemp <> "" Then
+		If strPartName <> "" Then
 			If m_iPartNameMode <> 2 Then
-				m_objShapePart.name = codeTemp
+				m_objShapePart.name = strPartName
 				' Links (ICAD 2012)
 				Dim objLinks As Object
 				objLinks = m_objShapePart.Links
 				'
 				If objLinks IsNot Nothing Then
 					For il01 As Integer = 1 To objLinks.Count
-						objLinks.Item(il01).Name = codeTemp
+						objLinks.Item(il01).Name = strPartName
 					Next
 				End If
 			End If
