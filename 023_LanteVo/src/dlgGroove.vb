@@ -112,12 +112,12 @@ Public Class dlgGroove
     ''' </summary>
     Private Sub dlgGrooves_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If m_cGroove Is Nothing Then Exit Sub
-        Dim ThisApp As Object
-        ThisApp = m_cGroove.Page
+        Dim objPage As Object
+        objPage = m_cGroove.Page
         Dim lHWND As Integer
         Try
             'rimette il focus alla finestra principale
-            lHWND = ThisApp.application.HWND
+            lHWND = objPage.application.HWND
             apiSetFocus(lHWND)
         Catch ex As Exception
         End Try
