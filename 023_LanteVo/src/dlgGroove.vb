@@ -314,9 +314,8 @@ Public Class dlgGroove
                 PicPreview.Image = My.Resources.CounterPart
             End If
         Else
-            ' The brackets are needed because CType is a keyword.
-            Dim [cType] As FormType = ComboType.SelectedItem
-            Select Case [cType].f
+            Dim oTypeData As FormType = ComboType.SelectedItem
+            Select Case oTypeData.f
                 Case 1
                     txtC.Visible = False
                     lblC.Visible = False
