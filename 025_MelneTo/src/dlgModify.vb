@@ -448,7 +448,6 @@ Public Class dlgModify
     ''' Text. Editable combos refresh in Validating instead, once focus leaves.
     ''' </summary>
     Private Sub ComboSubKeys_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSubKey1.SelectedIndexChanged, ComboSubKey2.SelectedIndexChanged, ComboSubKey3.SelectedIndexChanged
-        'NOTE: bug fix mantly #97
         Try
             Dim cCombo As System.Windows.Forms.ComboBox
             cCombo = CType(sender, System.Windows.Forms.ComboBox)
@@ -464,7 +463,6 @@ Public Class dlgModify
     ''' leaves.
     ''' </summary>
     Private Sub ComboSubKeys_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ComboSubKey1.Validating, ComboSubKey2.Validating, ComboSubKey3.Validating
-        'NOTE: bug fix mantly #97
         Try
             Dim cCombo As System.Windows.Forms.ComboBox
             cCombo = CType(sender, System.Windows.Forms.ComboBox)
