@@ -974,14 +974,14 @@ Public Class HoleCDrill
     End Function
 
     Public Sub UpdateShape(ByVal objIShape As Object)
-        Dim bNewVersion As Boolean = False
+        Dim bIsOldVersion As Boolean = False
         ' A stored version below 6 makes CreateHoleNewVersion rebuild the geometry before the
         ' dimensions are set.
         If getHoleVersion(objIShape) < 6 Then
-            bNewVersion = True
+            bIsOldVersion = True
         End If
 
-        If bNewVersion Then
+        If bIsOldVersion Then
             CreateHoleNewVersion(objIShape, m_dblD, m_dblL)
         End If
 
