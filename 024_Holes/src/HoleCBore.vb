@@ -790,12 +790,12 @@ Public Class HoleCBore
     '-- Called by CreateInPart, or from client environment whenever something forces you to update this shape.
     Public Sub UpdateShape(ByVal objIShape As Object)
 
-        Dim bSubCold As Boolean = False
+        Dim bIsOldVersion As Boolean = False
         '--FOR WHEN THERE ARE KNOWN BUGS IN OUR CODE WITH OLD VERSIONS
         If getHoleVersion(objIShape) < 6 Then
-            bSubCold = True
+            bIsOldVersion = True
         End If
-        If bSubCold Then
+        If bIsOldVersion Then
             '--SUB COLD NECESSARY EXIT
             CreateHoleNewVersion(objIShape, m_dblD, m_dblL)
 
@@ -899,7 +899,7 @@ Public Class HoleCBore
 
         '-- Update the shape.
         objIShape.Page.Update()
-        If bSubCold Then
+        If bIsOldVersion Then
             ResetThreadImageNEW(objIShape)
             Dim objHoleLinks51 As Object = objHoleLinks1
 
