@@ -1189,16 +1189,16 @@ Public Class HoleCBore
         End If
 
         '--02/01/2012
-        Dim TangenzaPuntaFalse As Double = 0
+        Dim dblTipHeight As Double = 0
 
 
         ' Tip height is radius / tan(half point angle). A 4.25 mm radius at 118 degrees gives 4.25
         ' / tan 59 = 2.55 mm. An angle of 0 leaves a flat bottom at -l.
-        If m_dblAngPunta > 0 Then TangenzaPuntaFalse = diamTemp / Math.Tan((Math.PI / 180) * m_dblAngPunta / 2)
+        If m_dblAngPunta > 0 Then dblTipHeight = diamTemp / Math.Tan((Math.PI / 180) * m_dblAngPunta / 2)
 
         objVariable.Variable(1, 6).Value = 0
 
-        objVariable.Variable(2, 6).Value = -(l + TangenzaPuntaFalse)
+        objVariable.Variable(2, 6).Value = -(l + dblTipHeight)
 
     End Sub
 
