@@ -158,14 +158,14 @@ Module MultiHoles
 
             Dim cNewPoint As New ICAOCommon.ICVector4d
             Dim cTestPoint As New ICAOCommon.ICVector4d
-            Dim cZPrevRayResult As interop.ICApiIronCAD.IZRayTestResult = Nothing
+            Dim cZExitRayResult As interop.ICApiIronCAD.IZRayTestResult = Nothing
             Dim bAlreadyFound As Boolean
             Dim lElementId As Long
             ' The upper bound is lCount, so the array has lCount+1 slots. This covers every
             ' collection index j used below, which runs from 1 to at most lCount.
             Dim pdParentPartDone(CInt(lCount)) As Long
-            Dim thickness As Double
-            Dim thickness1 As Double
+            Dim dEntryDistance As Double
+            Dim dExitDistance As Double
 
             Dim shapeTS As Object
             Dim partShape As Object
@@ -279,31 +279,31 @@ Module MultiHoles
 
                                 ' This is the distance from the tool origin to where the ray
                                 ' enters this part.
-                                thickness = CDbl(GetPointDistance(cNewPoint, cTestPoint))
+                                dEntryDistance = CDbl(GetPointDistance(cNewPoint, cTestPoint))
 
 
                                 ' A part whose entry lies beyond the requested depth gets no hole.
-                                If thickness < dDepth Then
+                                If dEntryDistance < dDepth Then
 
                                     ' The exit hit is the next item. If j is the last item, there
                                     ' is no exit and no hole is drilled.
                                     If j < hitCollection.Count Then
 
-                                        cZPrevRayResult = CType(hitCollection.Item(j + 1), interop.ICApiIronCAD.IZRayTestResult)
-                                        getGlobalHitPoint(objApp, cZPrevRayResult, dGhitPointX, dGhitPointY, dGhitPointZ)
+                                        cZExitRayResult = CType(hitCollection.Item(j + 1), interop.ICApiIronCAD.IZRayTestResult)
+                                        getGlobalHitPoint(objApp, cZExitRayResult, dGhitPointX, dGhitPointY, dGhitPointZ)
 
                                         cTestPoint.X = dGhitPointX
                                         cTestPoint.Y = dGhitPointY
                                         cTestPoint.Z = dGhitPointZ
 
-                                        thickness1 = GetPointDistance(cNewPoint, cTestPoint)
+                                        dExitDistance = GetPointDistance(cNewPoint, cTestPoint)
 
                                         ' The depth ends inside this part, so the hole gets the
                                         ' remaining length and the bottom angle. Example: depth
                                         ' 30, entry 10, exit 50 gives a 20-long hole.
-                                        If thickness1 > dDepth Then
+                                        If dExitDistance > dDepth Then
                                             addBlindHoleToPart(partShape, objHole, cZrayResult.HitPoint, cZrayResult.NormalDirection, _
-                                                                     dDiam, dDepth - thickness, strGas, bIsThread, _
+                                                                     dDiam, dDepth - dEntryDistance, strGas, bIsThread, _
                                                                      dPitchToll, iTollID, iAngleBottom, _
                                                                      strCallout, iUOM, iThreadPerInch, _
                                                                      bApplyColor, strColorInfo)
@@ -317,7 +317,7 @@ Module MultiHoles
                                             ' and the loop goes on to the next part. Example:
                                             ' entry 5, exit 15 gives 10.
                                             addBlindHoleToPart(partShape, objHole, cZrayResult.HitPoint, cZrayResult.NormalDirection, _
-                                                                   dDiam, thickness1 - thickness, strGas, bIsThread, _
+                                                                   dDiam, dExitDistance - dEntryDistance, strGas, bIsThread, _
                                                                    dPitchToll, iTollID, 0, _
                                                                    strCallout, iUOM, iThreadPerInch, _
                                                                    bApplyColor, strColorInfo)
