@@ -1234,7 +1234,7 @@ Public Class HoleCBore
         holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 0).Value = 2009
 
         '-- This sub assumes there is a component here. Since this really should be a part we control, we will set the part Type here.
-        holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 1).Value = CStr("HoleCounterbore")
+        holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 1).Value = "HoleCounterbore"
         holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 2).Value = ""
 
         '-- Now set the actual parameters. These are used to tag the component and associate it with our IZElement.
@@ -1253,9 +1253,9 @@ Public Class HoleCBore
         'SAVE CALLOUT INFORMATION TO MODEL.
         If m_bIsThread Then
             If m_bCallout Then
-                holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = CInt(3)
+                holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = 3
             Else
-                holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = CInt(1)
+                holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = 1
             End If
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 6).Value = m_strCallout
             ' Slots 11 and 12 change meaning with the thread flag: thread length and pitch here,
@@ -1265,18 +1265,18 @@ Public Class HoleCBore
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 12).Value = m_dblP 'CHANGED FROM 11 TO 12 IN V8.1 SP1
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 9).Value = m_dblL 'CHANGED FROM 8 TO 9 IN V8.1 SP1
         Else
-            holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = CInt(0)
+            holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = 0
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 6).Value = ""
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 11).Value = m_dblL
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 12).Value = m_dblHToll
         End If
 
         If m_bIsThrough Then
-            holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 7).Value = CInt(1)
+            holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 7).Value = 1
             ' Str adds a leading space for non-negative numbers, for example 3 becomes " 3".
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 7).Value = Str(m_MaxHitNumberInRayTest)
         Else
-            holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 7).Value = CInt(0)
+            holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 7).Value = 0
             holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompString, 7).Value = ""
         End If
         holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 8).Value = m_dblAngPunta
@@ -1338,7 +1338,7 @@ Public Class HoleCBore
                     m_lDwgTransferFlags = holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value
 
                     'LOAD CALLOUT INFORMATION
-                    If (holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = CInt(3)) Then
+                    If (holeParameters.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eyeVariableCompInt, 6).Value = 3) Then
                         m_bCallout = True
                     Else
                         m_bCallout = False
