@@ -279,7 +279,7 @@ Module MultiHoles
 
                                 ' This is the distance from the tool origin to where the ray
                                 ' enters this part.
-                                dEntryDistance = CDbl(GetPointDistance(cNewPoint, cTestPoint))
+                                dEntryDistance = GetPointDistance(cNewPoint, cTestPoint)
 
 
                                 ' A part whose entry lies beyond the requested depth gets no hole.
@@ -733,7 +733,7 @@ Module MultiHoles
 
 
         ' Euclidean distance. Example: (0,0,0) to (3,4,0) gives 5.
-        distance = CDbl(Sqrt(Pow(VectorX, 2) + Pow(VectorY, 2) + Pow(VectorZ, 2)))
+        distance = Sqrt(Pow(VectorX, 2) + Pow(VectorY, 2) + Pow(VectorZ, 2))
 
 
         GetPointDistance = distance
