@@ -112,14 +112,14 @@ Partial Public Class dlgHoles
 					' below throw. An optional fifth field is shown as the colour name when it is
 					' not empty.
 					Dim AM_split() As String = Split(shpData.HoleColor, ";")
-					Dim AM_R As Integer = Val(AM_split(0))
-					Dim AM_G As Integer = Val(AM_split(1))
-					Dim AM_B As Integer = Val(AM_split(2))
-					Dim AM_A As Integer = Val(AM_split(3))
+					Dim AM_A As Integer = Val(AM_split(0))
+					Dim AM_R As Integer = Val(AM_split(1))
+					Dim AM_G As Integer = Val(AM_split(2))
+					Dim AM_B As Integer = Val(AM_split(3))
 					' Color.FromArgb takes alpha first, so the four fields are passed in stored
 					' order as alpha, red, green and blue. Each must be 0 to 255, or the call
 					' throws.
-					Dim col As color = Color.FromArgb(AM_R, AM_G, AM_B, AM_A)
+					Dim col As color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
 					ComboHoleColor.Color = col
 					If AM_split.Length > 4 Then
 						If Not (AM_split(4) = "") Then
@@ -239,11 +239,11 @@ Partial Public Class dlgHoles
 				Me.ToggleApplyColor.Checked = shpData.ApplyHoleColor
 				If shpData.HoleColor <> "" Then
 					Dim AM_split() As String = Split(shpData.HoleColor, ";")
-					Dim AM_R As Integer = Val(AM_split(0))
-					Dim AM_G As Integer = Val(AM_split(1))
-					Dim AM_B As Integer = Val(AM_split(2))
-					Dim AM_A As Integer = Val(AM_split(3))
-					Dim col As color = Color.FromArgb(AM_R, AM_G, AM_B, AM_A)
+					Dim AM_A As Integer = Val(AM_split(0))
+					Dim AM_R As Integer = Val(AM_split(1))
+					Dim AM_G As Integer = Val(AM_split(2))
+					Dim AM_B As Integer = Val(AM_split(3))
+					Dim col As color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
 					ComboHoleColor.Color = col
 					If AM_split.Length > 4 Then
 						If Not (AM_split(4) = "") Then
@@ -375,11 +375,11 @@ Partial Public Class dlgHoles
 				Me.ToggleApplyColor.Checked = shpData.ApplyHoleColor
 				If shpData.HoleColor <> "" Then
 					Dim AM_split() As String = Split(shpData.HoleColor, ";")
-					Dim AM_R As Integer = Val(AM_split(0))
-					Dim AM_G As Integer = Val(AM_split(1))
-					Dim AM_B As Integer = Val(AM_split(2))
-					Dim AM_A As Integer = Val(AM_split(3))
-					Dim col As color = Color.FromArgb(AM_R, AM_G, AM_B, AM_A)
+					Dim AM_A As Integer = Val(AM_split(0))
+					Dim AM_R As Integer = Val(AM_split(1))
+					Dim AM_G As Integer = Val(AM_split(2))
+					Dim AM_B As Integer = Val(AM_split(3))
+					Dim col As color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
 					ComboHoleColor.Color = col
 					If AM_split.Length > 4 Then
 						If Not (AM_split(4) = "") Then
