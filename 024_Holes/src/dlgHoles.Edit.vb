@@ -119,8 +119,7 @@ Partial Public Class dlgHoles
 					' Color.FromArgb takes alpha first, so the four fields are passed in stored
 					' order as alpha, red, green and blue. Each must be 0 to 255, or the call
 					' throws.
-					Dim col As color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
-					ComboHoleColor.Color = col
+					ComboHoleColor.Color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
 					If AM_split.Length > 4 Then
 						If Not (AM_split(4) = "") Then
 							ComboHoleColor.Text = AM_split(4)
@@ -243,8 +242,7 @@ Partial Public Class dlgHoles
 					Dim AM_R As Integer = Val(AM_split(1))
 					Dim AM_G As Integer = Val(AM_split(2))
 					Dim AM_B As Integer = Val(AM_split(3))
-					Dim col As color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
-					ComboHoleColor.Color = col
+					ComboHoleColor.Color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
 					If AM_split.Length > 4 Then
 						If Not (AM_split(4) = "") Then
 							ComboHoleColor.Text = AM_split(4)
@@ -379,8 +377,7 @@ Partial Public Class dlgHoles
 					Dim AM_R As Integer = Val(AM_split(1))
 					Dim AM_G As Integer = Val(AM_split(2))
 					Dim AM_B As Integer = Val(AM_split(3))
-					Dim col As color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
-					ComboHoleColor.Color = col
+					ComboHoleColor.Color = Color.FromArgb(AM_A, AM_R, AM_G, AM_B)
 					If AM_split.Length > 4 Then
 						If Not (AM_split(4) = "") Then
 							ComboHoleColor.Text = AM_split(4)

@@ -221,8 +221,7 @@ ErrorHandler:
             Dim R As Integer = Val(sTemp(1))
             Dim G As Integer = Val(sTemp(2))
             Dim B As Integer = Val(sTemp(3))
-            Dim col As Color = Color.FromArgb(A, R, G, B)
-            ComboHoleColor.Color = col
+            ComboHoleColor.Color = Color.FromArgb(A, R, G, B)
             If sTemp.Length > 4 Then
                 If sTemp(4) <> "" Then
                     ComboHoleColor.Text = sTemp(4)
@@ -399,8 +398,7 @@ ErrorHandler:
                     Dim R As Integer = Val(sTemp(1))
                     Dim G As Integer = Val(sTemp(2))
                     Dim B As Integer = Val(sTemp(3))
-                    Dim col As Color = Color.FromArgb(A, R, G, B)
-                    ComboHoleColor.Color = col
+                    ComboHoleColor.Color = Color.FromArgb(A, R, G, B)
                     If sTemp.Length > 4 Then
                         If sTemp(4) <> "" Then
                             ComboHoleColor.Text = sTemp(4)
