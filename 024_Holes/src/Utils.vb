@@ -969,8 +969,7 @@ Partial Module Utils
             GetPrefsFolder = rk.GetValue("PrefsDir")
             ' Only the %APPDATA% token is expanded; other environment variables stay literal.
             If GetPrefsFolder IsNot Nothing AndAlso GetPrefsFolder.Contains("%APPDATA%") Then
-                Dim szappdata As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-                GetPrefsFolder = GetPrefsFolder.Replace("%APPDATA%", szappdata)
+                GetPrefsFolder = GetPrefsFolder.Replace("%APPDATA%", Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData))
             End If
         End If
         If GetPrefsFolder = "" Then
