@@ -2323,17 +2323,17 @@ Public Class dlgSelectComponent
             arrLoad.Clear()
             'attachment
             Dim objConMgr As interop.ICApiIronCAD.IZConnectorMgr
-            Dim rigSource As String
+            Dim strConnectorName As String
 
             objConMgr = DirectCast(m_cLibActions.Element, interop.ICApiIronCAD.IZConnectorMgr)
             ' The new connector reuses the name of the element's first connector.
-            rigSource = objConMgr.GetConnectorNameByIndex(0)
+            strConnectorName = objConMgr.GetConnectorNameByIndex(0)
 
-            Dim moralSE As interop.ICApiIronCAD.IZSceneElement = DirectCast(m_cLibActions.Element, interop.ICApiIronCAD.IZSceneElement)
-            Dim transform As interop.ICApiIronCAD.ZMathMatrix = moralSE.GetPositionTransform
-            Dim moralPosX, moralPosY, moralPosZ As Double
+            Dim cSceneElem As interop.ICApiIronCAD.IZSceneElement = DirectCast(m_cLibActions.Element, interop.ICApiIronCAD.IZSceneElement)
+            Dim transform As interop.ICApiIronCAD.ZMathMatrix = cSceneElem.GetPositionTransform
+            Dim dPosX, dPosY, dPosZ As Double
 
-            transform.GetTranslation(moralPosX, moralPosY, moralPosZ)
+            transform.GetTranslation(dPosX, dPosY, dPosZ)
 
             Dim SelectedElement As interop.ICApiIronCAD.IZElement
 
@@ -2357,21 +2357,21 @@ Public Class dlgSelectComponent
             Dim parentElement As interop.ICApiIronCAD.IZElement = DirectCast(SelectedElement, interop.ICApiIronCAD.IZElement)
             ' CoordinateSystem
 
-            moralSE = DirectCast(parentElement, interop.ICApiIronCAD.IZSceneElement)
-            Dim hitPosition As interop.ICApiIronCAD.ZMathMatrix = moralSE.GetTransformToParent()
+            cSceneElem = DirectCast(parentElement, interop.ICApiIronCAD.IZSceneElement)
+            Dim hitPosition As interop.ICApiIronCAD.ZMathMatrix = cSceneElem.GetTransformToParent()
 
-            transform.GetTranslation(moralPosX, moralPosY, moralPosZ)
+            transform.GetTranslation(dPosX, dPosY, dPosZ)
 
             ' The element's position is multiplied by the inverse of the target's transform to its
             ' parent before the connector is created with it.
             hitPosition.Invert()
             transform.multiplyBy(hitPosition)
 
-            transform.GetTranslation(moralPosX, moralPosY, moralPosZ)
+            transform.GetTranslation(dPosX, dPosY, dPosZ)
 
             Dim objConMgr2 As interop.ICApiIronCAD.IZConnectorMgr
             objConMgr2 = CType(parentElement, interop.ICApiIronCAD.IZConnectorMgr)
-            objConMgr2.CreateConnector(interop.ICApiIronCAD.eZConnectorType.Z_CONNECTOR_AXES, rigSource, transform)
+            objConMgr2.CreateConnector(interop.ICApiIronCAD.eZConnectorType.Z_CONNECTOR_AXES, strConnectorName, transform)
 
             ' Hidden after one run, so the transfer happens at most once per dialog.
             btnSetParamsAndAttachment.Visible = False
