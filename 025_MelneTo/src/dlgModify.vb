@@ -851,23 +851,23 @@ Public Class dlgModify
             Dim j As Integer = 0
             Dim iParams As Integer
             For i = 0 To al.Count - 1
-                Dim OObjGrCalcul As Object
-                Dim ifg As Integer
+                Dim objParamSet As Object
+                Dim iRow As Integer
 
-                OObjGrCalcul = al(i)
+                objParamSet = al(i)
 
-                iParams = OObjGrCalcul.NumberOfParameters
+                iParams = objParamSet.NumberOfParameters
                 For j = 1 To iParams
-                    lParamID = OObjGrCalcul.GetParameterAt(j)
-                    strParamName = OObjGrCalcul.ParameterName(lParamID)
-                    For ifg = 0 To GridParams.Rows.Count - 1
-                        If strParamName = GridParams.Rows(ifg).Cells(iCont).Value Then
-                            dValue = Math.Round(OObjGrCalcul.Parametervalue(lParamID), lPrecision)
-                            If OObjGrCalcul.ParameterType(lParamID) = EyeParameterTypes.eyePrmTypeDistance Then
-                                Dim cUTile As New UnitUtils()
-                                dValue = cUTile.ConvertUnits(objShape.page, dValue, ICUnit.icPage, iUnit)
+                    lParamID = objParamSet.GetParameterAt(j)
+                    strParamName = objParamSet.ParameterName(lParamID)
+                    For iRow = 0 To GridParams.Rows.Count - 1
+                        If strParamName = GridParams.Rows(iRow).Cells(iCont).Value Then
+                            dValue = Math.Round(objParamSet.Parametervalue(lParamID), lPrecision)
+                            If objParamSet.ParameterType(lParamID) = EyeParameterTypes.eyePrmTypeDistance Then
+                                Dim cUnitUtils As New UnitUtils()
+                                dValue = cUnitUtils.ConvertUnits(objShape.page, dValue, ICUnit.icPage, iUnit)
                             End If
-                            GridParams.Rows(ifg).Cells(iCont + 1).Value = dValue
+                            GridParams.Rows(iRow).Cells(iCont + 1).Value = dValue
                             i1 = i1 + 1
                             bRes = True
                             Exit For
@@ -904,20 +904,20 @@ Public Class dlgModify
             Dim iParams As Integer
 
             For i = 0 To al.Count - 1
-                Dim OObjGrCalcul As Object
-                Dim ifg As Integer
+                Dim objParamSet As Object
+                Dim iRow As Integer
 
-                OObjGrCalcul = al(i)
+                objParamSet = al(i)
 
-                iParams = OObjGrCalcul.NumberOfParameters
+                iParams = objParamSet.NumberOfParameters
                 For j = 1 To iParams
-                    lParamID = OObjGrCalcul.GetParameterAt(j)
-                    strParamName = OObjGrCalcul.ParameterName(lParamID)
+                    lParamID = objParamSet.GetParameterAt(j)
+                    strParamName = objParamSet.ParameterName(lParamID)
                     If strParamName.ToUpper = "D" Then
-                        For ifg = 0 To GridParams.Rows.Count - 1
-                            If strParamName = GridParams.Rows(ifg).Cells(iCont).Value Then
+                        For iRow = 0 To GridParams.Rows.Count - 1
+                            If strParamName = GridParams.Rows(iRow).Cells(iCont).Value Then
                                 ' The grid value is written through Val with no unit conversion.
-                                OObjGrCalcul.Parametervalue(lParamID) = Val(GridParams.Rows(ifg).Cells(iCont + 1).Value)
+                                objParamSet.Parametervalue(lParamID) = Val(GridParams.Rows(iRow).Cells(iCont + 1).Value)
                                 bRes = True
                                 Exit For
                             End If
