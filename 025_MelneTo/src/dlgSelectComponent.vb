@@ -1204,15 +1204,15 @@ Public Class dlgSelectComponent
         If Me.ComboPNMode.SelectedIndex = 1 Then
             'Per mantenere in con coerenza la figura dello shape è necessario memorizzare i due valori PASSIVE 
             'dell'oggetto e non di quello custom
-            m_cLibActions.PartNumber = CStr(txtPN.Text)
-            m_cLibActions.Description = CStr(txtDescr.Text)
+            m_cLibActions.PartNumber = txtPN.Text
+            m_cLibActions.Description = txtDescr.Text
         ElseIf Me.ComboPNMode.SelectedIndex = 2 Then
 
-            m_cLibActions.Description = CStr(txtDescr.Text)
+            m_cLibActions.Description = txtDescr.Text
 
         ElseIf Me.ComboPNMode.SelectedIndex = 3 Then
 
-            m_cLibActions.PartNumber = CStr(txtPN.Text)
+            m_cLibActions.PartNumber = txtPN.Text
 
         End If
 
@@ -1414,7 +1414,7 @@ Public Class dlgSelectComponent
                                 Next
 
                                 'Se è un campo editabile
-                                If (GridData.Columns(iCell).Tag = CStr("@")) Then
+                                If (GridData.Columns(iCell).Tag = "@") Then
 
                                     ComboSubKey1.DropDownStyle = ComboBoxStyle.DropDown
 
@@ -1438,7 +1438,7 @@ Public Class dlgSelectComponent
                                 Next
 
                                 'Se è un campo editabile
-                                If (GridData.Columns(iCell).Tag = CStr("@")) Then
+                                If (GridData.Columns(iCell).Tag = "@") Then
 
                                     ComboSubKey2.DropDownStyle = ComboBoxStyle.DropDown
 
@@ -1462,7 +1462,7 @@ Public Class dlgSelectComponent
                                 Next
 
                                 'Se è un campo editabile
-                                If (GridData.Columns(iCell).Tag = CStr("@")) Then
+                                If (GridData.Columns(iCell).Tag = "@") Then
 
                                     ComboSubKey3.DropDownStyle = ComboBoxStyle.DropDown
 
@@ -1650,7 +1650,7 @@ Public Class dlgSelectComponent
             For iCell As Integer = 0 To GridData.Columns.Count - 1 Step 1
 
                 ' Se siamo nella colonna di descrizione?
-                If (GridData.Columns(iCell).Tag = CStr("")) Then
+                If (GridData.Columns(iCell).Tag = "") Then
 
                     ' Sono ancora in aggiunta di componenti nella griglia? se si aggiungo una riga
                     ' se no aggiungo una riga
@@ -1677,17 +1677,17 @@ Public Class dlgSelectComponent
                                 'Caso 1 = Subkey1
                                 Case 1
 
-                                    gridView.Rows(indexROWGrid).Cells(1).Value = CStr(ComboSubKey1.Text)
+                                    gridView.Rows(indexROWGrid).Cells(1).Value = ComboSubKey1.Text
 
                                     'Caso 2 = Subkey2
                                 Case 2
 
-                                    gridView.Rows(indexROWGrid).Cells(1).Value = CStr(ComboSubKey2.Text)
+                                    gridView.Rows(indexROWGrid).Cells(1).Value = ComboSubKey2.Text
 
                                     'Caso 3 = Subkey3
                                 Case 3
 
-                                    gridView.Rows(indexROWGrid).Cells(1).Value = CStr(ComboSubKey3.Text)
+                                    gridView.Rows(indexROWGrid).Cells(1).Value = ComboSubKey3.Text
 
                             End Select
 
@@ -1699,7 +1699,7 @@ Public Class dlgSelectComponent
                             gridView.Rows(indexROWGrid).Cells(1).Style.BackColor = Color.FromArgb(255, 255, 255)
 
                             'Legge il valore del colore e memorizza il valore nella cella                
-                            If GridData.Columns(iCell).Name = CStr("RGB") Then
+                            If GridData.Columns(iCell).Name = "RGB" Then
 
                                 Dim cList() = cItemString.Trim.Split(New Char() {","c})
 
@@ -1756,17 +1756,17 @@ Public Class dlgSelectComponent
                                 'Caso 1 = Subkey1
                                 Case 1
 
-                                    gridView.Rows(indexROWGrid).Cells(1).Value = CStr(ComboSubKey1.Text)
+                                    gridView.Rows(indexROWGrid).Cells(1).Value = ComboSubKey1.Text
 
                                     'Caso 2 = Subkey2
                                 Case 2
 
-                                    gridView.Rows(indexROWGrid).Cells(1).Value = CStr(ComboSubKey2.Text)
+                                    gridView.Rows(indexROWGrid).Cells(1).Value = ComboSubKey2.Text
 
                                     'Caso 3 = Subkey3
                                 Case 3
 
-                                    gridView.Rows(indexROWGrid).Cells(1).Value = CStr(ComboSubKey3.Text)
+                                    gridView.Rows(indexROWGrid).Cells(1).Value = ComboSubKey3.Text
 
                             End Select
 
@@ -2354,7 +2354,7 @@ Public Class dlgSelectComponent
                 End If
             End If
 
-            Dim parentElement As interop.ICApiIronCAD.IZElement = DirectCast(SelectedElement, interop.ICApiIronCAD.IZElement)
+            Dim parentElement As interop.ICApiIronCAD.IZElement = SelectedElement
             ' CoordinateSystem
 
             cSceneElem = DirectCast(parentElement, interop.ICApiIronCAD.IZSceneElement)
