@@ -451,8 +451,7 @@ Module DataUtils
                             Dim iPos As Integer = sLineFromFile.IndexOf("=")
                             ' Lines without "=" are passed over, and the search goes on.
                             If iPos > 0 Then
-                                Dim strElencoKey As String = sLineFromFile.Substring(iPos + 1).Trim
-                                aSplit = strElencoKey.Split(Separator, StringSplitOptions.None)
+                                aSplit = sLineFromFile.Substring(iPos + 1).Trim.Split(Separator, StringSplitOptions.None)
                                 If aSplit.Length > 0 Then
 
                                     strKeyName = aSplit(0).Trim

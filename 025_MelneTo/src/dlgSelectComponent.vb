@@ -1140,8 +1140,7 @@ Public Class dlgSelectComponent
         m_bOnEdit = True
 
         ' Restituisce il path completo del file dat relativo al componente selezionato attualmente presente nella scena
-        Dim strFileDat As String = GetDataFile(m_cLibActions.Shape)
-        saveSettings(strFileDat)
+        saveSettings(GetDataFile(m_cLibActions.Shape))
 
 
     End Sub
@@ -1153,8 +1152,7 @@ Public Class dlgSelectComponent
         m_bOnEdit = True
 
         ' Restituisce il path completo del file dat relativo al componente selezionato attualmente presente nella scena
-        Dim strFileDat As String = GetDataFile(m_cLibActions.Shape)
-        saveSettings(strFileDat)
+        saveSettings(GetDataFile(m_cLibActions.Shape))
 
         Me.Close()
 
