@@ -200,7 +200,7 @@ Public Class IPRORevisionMgr
                 Dim strName As String = oAttSetObj.Item("Name").AttributeValue
                 Dim strSDescr As String = oAttSetObj.Item("SDescr").AttributeValue
                 Dim strLDescr As String = oAttSetObj.Item("LDescr").AttributeValue
-                Dim strValidity As Date = oAttSetObj.Item("Validity").AttributeValue
+                Dim dValidity As Date = oAttSetObj.Item("Validity").AttributeValue
                 Dim strUser As String = oAttSetObj.Item("User").AttributeValue
                 Dim byteImage As Byte()
                 ' A record may lack a picture. In that case byteImage stays Nothing.
@@ -211,16 +211,16 @@ Public Class IPRORevisionMgr
                 Dim frmRev As New dlgNewRevision
                 ' In index mode the number is taken from the key, so "Revision_00012" shows 12.
                 If GetCountIndexMode() = 0 Then frmRev.txtRevision.Text = strName Else frmRev.txtRevision.Text = (Val(strKeyIdx.Replace("Revision_", "")))
-                frmRev.DateValidity.Value = strValidity
+                frmRev.DateValidity.Value = dValidity
                 frmRev.txtDescr.Text = strSDescr
                 frmRev.txtNote.Text = strLDescr
                 frmRev.txtUser.Text = strUser
                 If frmRev.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    strValidity = frmRev.DateValidity.Value
+                    dValidity = frmRev.DateValidity.Value
                     strSDescr = frmRev.txtDescr.Text
                     strLDescr = frmRev.txtNote.Text
                     strUser = frmRev.txtUser.Text
-                    UpdateRevision(strKeyIdx, strName, strSDescr, strLDescr, strUser, strValidity, byteImage)
+                    UpdateRevision(strKeyIdx, strName, strSDescr, strLDescr, strUser, dValidity, byteImage)
                     bRet = True
                     Exit Try
                 End If
@@ -560,7 +560,7 @@ Public Class IPRORevisionMgr
                     Dim strName As String = oAttSetObj.Item("Name").AttributeValue
                     Dim strSDescr As String = oAttSetObj.Item("SDescr").AttributeValue
                     Dim strLDescr As String = oAttSetObj.Item("LDescr").AttributeValue
-                    Dim strValidity As Date = oAttSetObj.Item("Validity").AttributeValue
+                    Dim dValidity As Date = oAttSetObj.Item("Validity").AttributeValue
                     Dim strUser As String = oAttSetObj.Item("User").AttributeValue
                     Dim byteImage As Byte()
                     Try
@@ -568,7 +568,7 @@ Public Class IPRORevisionMgr
                     Catch ex As Exception
                     End Try
                     Try
-                        Dim o As New Revision(strAttName, strName, strSDescr, strLDescr, strUser, strValidity, byteImage)
+                        Dim o As New Revision(strAttName, strName, strSDescr, strLDescr, strUser, dValidity, byteImage)
                         Return o
                     Catch ex As Exception
 
