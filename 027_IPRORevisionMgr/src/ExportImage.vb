@@ -381,8 +381,8 @@ Public Class ExportImage
     Private Sub ManageSelectionElements(ByVal cIZElem As IZElement, ByVal cIZsceneDoc As IZSceneDoc)
         Try
             SetParentSelectionStatus(cIZElem, cIZsceneDoc)
-            Dim cIZSapre As IZSceneElement = cIZElem
-            Dim iColl As Object = cIZSapre.GetInternallyLinkedElements
+            Dim cIZSceneElem As IZSceneElement = cIZElem
+            Dim iColl As Object = cIZSceneElem.GetInternallyLinkedElements
 
             Dim count As Integer
             Dim newElem As IZElement
