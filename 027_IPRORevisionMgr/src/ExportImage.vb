@@ -407,24 +407,24 @@ Public Class ExportImage
     End Sub
     Private Sub SetParentSelectionStatus(ByVal cIZElem As IZElement, ByVal cIZsceneDoc As IZSceneDoc)
         Try
-            Dim iParetnelem As IZElement = cIZElem.GetParent
-            If Not iParetnelem Is Nothing Then
-                If iParetnelem.Type <> eZElementType.Z_ELEMENT_ASSEMBLY Then
+            Dim iParentElem As IZElement = cIZElem.GetParent
+            If Not iParentElem Is Nothing Then
+                If iParentElem.Type <> eZElementType.Z_ELEMENT_ASSEMBLY Then
                     Return
                 End If
-                cIZsceneDoc.SelectionMgr.RemoveElementFromSelection(iParetnelem)
+                cIZsceneDoc.SelectionMgr.RemoveElementFromSelection(iParentElem)
                 Dim iChild As IZElement
-                iChild = iParetnelem.GetFirstChild
+                iChild = iParentElem.GetFirstChild
                 While iChild IsNot Nothing
                     If iChild.Id <> cIZElem.Id Then
                         cIZsceneDoc.SelectionMgr.AddElementToSelection(iChild, True)
                     End If
-                    iChild = iParetnelem.GetNextChild
+                    iChild = iParentElem.GetNextChild
                 End While
                 ' The recursion starts only after the While loop has finished with this parent's
                 ' child cursor. Selected siblings are therefore added at every assembly level up
                 ' to the first parent that is not an assembly.
-                SetParentSelectionStatus(iParetnelem, cIZsceneDoc)
+                SetParentSelectionStatus(iParentElem, cIZsceneDoc)
             End If
         Catch ex As Exception
 
@@ -433,15 +433,15 @@ Public Class ExportImage
     End Sub
     Private Sub FixParentSelectionStatus(ByVal cIZElem As IZElement, ByVal cIZsceneDoc As IZSceneDoc)
         Try
-            Dim iParetnelem As IZElement = cIZElem.GetParent
-            If Not iParetnelem Is Nothing Then
-                If iParetnelem.Type <> eZElementType.Z_ELEMENT_ASSEMBLY Then
+            Dim iParentElem As IZElement = cIZElem.GetParent
+            If Not iParentElem Is Nothing Then
+                If iParentElem.Type <> eZElementType.Z_ELEMENT_ASSEMBLY Then
                     Return
                 End If
                 ' Only the assembly ancestors are deselected here. Siblings stay selected so that
                 ' they are hidden.
-                cIZsceneDoc.SelectionMgr.RemoveElementFromSelection(iParetnelem)
-                FixParentSelectionStatus(iParetnelem, cIZsceneDoc)
+                cIZsceneDoc.SelectionMgr.RemoveElementFromSelection(iParentElem)
+                FixParentSelectionStatus(iParentElem, cIZsceneDoc)
             End If
         Catch ex As Exception
 
