@@ -140,7 +140,7 @@ Public Class ExportImage
                 Dim cIZSceneDoc As IZSceneDoc = m_cIZBase.ActiveDoc
 
                 Dim iSelectionCount As Integer = 0
-                Dim iApp1Element As IZElement = Nothing
+                Dim iSelectedElem As IZElement = Nothing
 
                 ' Get Selected Elements and Counts
                 Dim iCountLevel As Integer
@@ -163,11 +163,11 @@ Public Class ExportImage
                     cIZSceneDoc.SelectionMgr.SelectAllTopLevelElements()
 
                     For iCountLevel = 0 To iSelectionCount - 1
-                        cIZArray.Get(iCountLevel, iApp1Element)
+                        cIZArray.Get(iCountLevel, iSelectedElem)
 
-                        cIZSceneDoc.SelectionMgr.RemoveElementFromSelection(iApp1Element)
+                        cIZSceneDoc.SelectionMgr.RemoveElementFromSelection(iSelectedElem)
 
-                        ManageSelectionElements(iApp1Element, cIZSceneDoc)
+                        ManageSelectionElements(iSelectedElem, cIZSceneDoc)
 
                     Next iCountLevel
 
@@ -181,19 +181,19 @@ Public Class ExportImage
                     ' sibling, which would then have been hidden above. This pass clears IsHidden
                     ' on every originally selected element.
                     For iCountLevel = 0 To iSelectionCount - 1
-                        cIZArray.Get(iCountLevel, iApp1Element)
+                        cIZArray.Get(iCountLevel, iSelectedElem)
 
-                        cIZSceneDoc.SelectionMgr.AddElementToSelection(iApp1Element, True)
+                        cIZSceneDoc.SelectionMgr.AddElementToSelection(iSelectedElem, True)
                         Try
                             ' Only assemblies and parts expose IsHidden here. For any other type
                             ' the cast throws and the element is skipped.
-                            If iApp1Element.Type = eZElementType.Z_ELEMENT_ASSEMBLY Then
+                            If iSelectedElem.Type = eZElementType.Z_ELEMENT_ASSEMBLY Then
                                 Dim cIZAssembly As IZAssembly
-                                cIZAssembly = iApp1Element
+                                cIZAssembly = iSelectedElem
                                 cIZAssembly.IsHidden = False
                             Else
                                 Dim cIZPart As IZPart
-                                cIZPart = iApp1Element
+                                cIZPart = iSelectedElem
                                 cIZPart.IsHidden = False
                             End If
                         Catch ex As Exception
