@@ -87,8 +87,7 @@ Public Class ExportImage
 
         Try
             'creazione cartella temporanea
-            Dim strTmpFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim strTmpPath As String = strTmpFolder & "\" & System.IO.Path.GetRandomFileName & ".jpg"
+            Dim strTmpPath As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\" & System.IO.Path.GetRandomFileName & ".jpg"
             If My.Computer.FileSystem.FileExists(strTmpPath) Then My.Computer.FileSystem.DeleteFile(strTmpPath)
 
             If m_cIZBase.ActiveDoc.Type = eZDocType.Z_SCENE Then
@@ -132,8 +131,7 @@ Public Class ExportImage
         Dim cIZHiddenDoc As IZSceneDoc = Nothing
         Try
             'creazione cartella temporanea
-            Dim strTmpFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim strTmpPath As String = strTmpFolder & "\" & System.IO.Path.GetRandomFileName & ".jpg"
+            Dim strTmpPath As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\" & System.IO.Path.GetRandomFileName & ".jpg"
             If My.Computer.FileSystem.FileExists(strTmpPath) Then My.Computer.FileSystem.DeleteFile(strTmpPath)
 
             If m_cIZBase.ActiveDoc.Type = eZDocType.Z_SCENE Then
@@ -254,8 +252,7 @@ Public Class ExportImage
 
         Try
             'creazione cartella temporanea
-            Dim strTmpFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
-            Dim strTmpPath As String = strTmpFolder & "\" & System.IO.Path.GetRandomFileName & ".jpg"
+            Dim strTmpPath As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\" & System.IO.Path.GetRandomFileName & ".jpg"
             If My.Computer.FileSystem.FileExists(strTmpPath) Then My.Computer.FileSystem.DeleteFile(strTmpPath)
 
             If m_cIZBase.ActiveDoc.Type = eZDocType.Z_SCENE Then
