@@ -282,8 +282,7 @@ Public Class IPRORevisionMgr
                 oNewAttSet.Add("Validity", dDate, False)
                 ' The preview image is stored as bytes and read back the same way by GetRevisions
                 ' and GetRevision.
-                Dim byteImage As Byte() = Utils.ConvertImageToByteArray(cImage)
-                oNewAttSet.Add("Picture", byteImage, False)
+                oNewAttSet.Add("Picture", Utils.ConvertImageToByteArray(cImage), False)
 
             Catch ex As Exception
             End Try
@@ -694,8 +693,7 @@ Public Class IPRORevisionMgr
     ''' is kept in the per-user settings through GetSetting.
     ''' </summary>
     Public Function GetCountIndexMode() As Integer
-        Dim nRet As Integer = Val(GetSetting("IronPROXT-RevisionMgr", "Setting", "RevisionCountMode", 0))
-        Return nRet
+        Return Val(GetSetting("IronPROXT-RevisionMgr", "Setting", "RevisionCountMode", 0))
     End Function
 
     Public Sub SetCountIndexMode(ByVal iMode As Integer)
@@ -703,8 +701,7 @@ Public Class IPRORevisionMgr
     End Sub
 
     Public Function GetExportImage() As Boolean
-        Dim iRet As Integer = CBool(Val(GetSetting("IronPROXT-RevisionMgr", "Setting", "ExportImage", 0)))
-        Return iRet
+        Return CBool(Val(GetSetting("IronPROXT-RevisionMgr", "Setting", "ExportImage", 0)))
     End Function
 
     Public Sub SetExportImage(ByVal iMode As Boolean)
@@ -712,8 +709,7 @@ Public Class IPRORevisionMgr
     End Sub
 
     Public Function GetTabOrder() As Boolean
-        Dim iRet As Integer = CBool(Val(GetSetting("IronPROXT-RevisionMgr", "Setting", "TabOrder", 0)))
-        Return iRet
+        Return CBool(Val(GetSetting("IronPROXT-RevisionMgr", "Setting", "TabOrder", 0)))
     End Function
 
     Public Sub SetTabOrder(ByVal iMode As Boolean)
