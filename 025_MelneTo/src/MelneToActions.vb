@@ -1818,7 +1818,7 @@ Public Class MelneToActions
         Dim dMtx(3, 3) As Double
 
         Dim cUnitConverter As New ICAOCommon.UnitUtils
-        Dim m_cmtxICAD As New ICAOCommon.ICMatrix4d
+        Dim cmtxICAD As New ICAOCommon.ICMatrix4d
 
         cUnitConverter.Page = objPage
 
@@ -1842,8 +1842,8 @@ Public Class MelneToActions
         dMtx(3, 2) = cUnitConverter.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.UnitMeasure, UnitUtils.ICUnit.DefaultUnit)
         dMtx(3, 3) = mtx(15)
 
-        m_cmtxICAD.SetMatrix(dMtx)
-        Return m_cmtxICAD
+        cmtxICAD.SetMatrix(dMtx)
+        Return cmtxICAD
     End Function
 
     Private Function GetDropPositionInScene(ByVal hook As Object, _
