@@ -502,25 +502,25 @@ Public Class HoleCDrill
         ' passed in and True is still returned.
         If (m_dblD > 0 And m_dblP < m_dblD) Then
 
-            Dim m_dblD1 As Double
-            Dim m_dblL1 As Double
+            Dim dblD1 As Double
+            Dim dblL1 As Double
 
-            m_dblD1 = (m_dblD - m_dblP) / 2
+            dblD1 = (m_dblD - m_dblP) / 2
             ' The difference between the counter radius and D1 is divided by the tangent. D 10,
             ' P 1.5, counter diameter 12 and counter angle 90 give D1 = 4.25 and L1
             ' = 6 - 4.25 = 1.75, rounded to three decimals.
-            m_dblL1 = Math.Round((m_dblDInc / 2 - m_dblD1) / Math.Tan((m_dblAInc * Math.PI / 180) / 2), 3)
+            dblL1 = Math.Round((m_dblDInc / 2 - dblD1) / Math.Tan((m_dblAInc * Math.PI / 180) / 2), 3)
 
             Dim oUtils As New ICAOCommon.UnitUtils()
             If Not m_bIsImperial Then
                 ' The thread starts after the cone and the counter depth. Thread depth 20, L1 1.75
                 ' and counter depth 2 give length 16.25 and offset 3.75.
-                Length = oUtils.ConvertUnits(Nothing, m_dblLF - m_dblL1 - m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
-                OffsetDistance = oUtils.ConvertUnits(Nothing, m_dblL1 + m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
+                Length = oUtils.ConvertUnits(Nothing, m_dblLF - dblL1 - m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
+                OffsetDistance = oUtils.ConvertUnits(Nothing, dblL1 + m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_INCH, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
 
             Else
-                Length = oUtils.ConvertUnits(Nothing, m_dblLF - m_dblL1 - m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
-                OffsetDistance = oUtils.ConvertUnits(Nothing, m_dblL1 + m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
+                Length = oUtils.ConvertUnits(Nothing, m_dblLF - dblL1 - m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
+                OffsetDistance = oUtils.ConvertUnits(Nothing, dblL1 + m_dblLInc, ICAOCommon.UnitUtils.ICUnit.eICData_THOU, ICAOCommon.UnitUtils.ICUnit.eICUnit_MILLIMETERS)
 
             End If
 
