@@ -499,7 +499,6 @@ Public Class Placement
                     dSi = dLe
                 End If
 
-                'CR_583 Begin
                 Dim X As Double
                 Dim Y As Double
                 Dim Z As Double
@@ -509,7 +508,6 @@ Public Class Placement
                 dStartPtToPoint = Utils.CalcPointDistance(X, Y, Z, lX, lY, lZ)
                 ' The far end is taken as the sizebox position moved by its height along Z.
                 dEndPtToPoint = Utils.CalcPointDistance(X, Y, Z + dHeight, lX, lY, lZ)
-                'CR_583 End
 
                 m_iIdxOverDropAttachPoint = -1
                 m_iIdxLandingAttachPoint = -1
@@ -560,7 +558,6 @@ Public Class Placement
                 End If
             End If
         Else
-            'CR_583 Begin
             'compute atPoint position on face (HitElement must be a face but also the VertexPosition must be on it)
             Dim objHitElement As Object
             Dim mNX As Double
@@ -619,7 +616,6 @@ Public Class Placement
             m_cVecPosition.SetPosition(dddx, dddy, dddz)
             m_cVecRotation.SetPosition(dddrx, dddry, dddrz)
             m_dRotAngle = dddrangle
-            'CR_583 End
 
         End If
 
@@ -641,7 +637,6 @@ Public Class Placement
                     Dim y As Double
                     Dim z As Double
                     mConnTransform.GetTranslation(x, y, z)
-                    'CR_501
                     Dim cUnits As New ICAOCommon.UnitUtils
                     cUnits.Page = m_objPage
                     x = cUnits.ConvertUnits(Nothing, x, ICAOCommon.UnitUtils.ICUnit.eyeMillimeters, ICAOCommon.UnitUtils.ICUnit.eyeMeters)
