@@ -167,9 +167,9 @@ Public Class Placement
         Catch ex As Exception
         End Try
         Dim iProcID As Integer = iZBaseApp.GetProcessID
-        Dim IC_Properties As New IPROGetICOpenDialogs.GetICOpenWindows
+        Dim cOpenWindows As New IPROGetICOpenDialogs.GetICOpenWindows
         ' Nothing is created while any dialog of the host process is still open.
-        If Not (IC_Properties.AreAllDialogsClosed(iProcID)) Then
+        If Not (cOpenWindows.AreAllDialogsClosed(iProcID)) Then
             Exit Sub
         End If
 
@@ -271,16 +271,16 @@ Public Class Placement
         ' from saved defaults without a dialog.
         Dim iDropBehaviour As Object = Val(GetSetting("IronPROXT-CustomSteels", "Dialog", "DropBehavior", "0"))
         If iDropBehaviour = 0 Or (iDropBehaviour = 1 And m_objTPartOverDrop Is Nothing) Then
-            Dim mfgProps As New dlgCustomSteels
+            Dim dlgSteels As New dlgCustomSteels
             objIC = pDragDropHook.application
             Dim hwnd As Integer = objIC.hwnd
             ' The dialog is shown modeless and owned by the host main window. This method returns
             ' at once, and the dialog reads this Placement later.
             Dim win As New Win32HWNDWrapper(CType(hwnd, IntPtr))
-            mfgProps.ICPage = pDragDropHook.Page
-            mfgProps.OnEdit = False
-            mfgProps.Placement = Me
-            mfgProps.Show(win)
+            dlgSteels.ICPage = pDragDropHook.Page
+            dlgSteels.OnEdit = False
+            dlgSteels.Placement = Me
+            dlgSteels.Show(win)
         Else
             CreateComponentUsingDefaultSettings()
         End If
