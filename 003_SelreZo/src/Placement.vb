@@ -327,7 +327,7 @@ Public Class Placement
     ''' then composes that with the parent matrix to get the world position and axis-angle rotation.
     ''' </summary>
     Private Sub setPositionOnFace(ByVal hook As Object, ByVal mtxIC As ICAOCommon.ICMatrix4d)
-        Dim m_cMatrixTemp As ICAOCommon.ICMatrix4d
+        Dim cMatrixTemp As ICAOCommon.ICMatrix4d
         Dim vectroyNormal As ICAOCommon.ICVector4d
         Dim vectorRefNormal As ICAOCommon.ICVector4d
         Dim vecPosition As New ICAOCommon.ICVector4d
@@ -373,15 +373,15 @@ Public Class Placement
         cPlaneVecPosition = New ICAOCommon.ICVector4d
         cPlaneVecPosition.SetPosition(0, 0, 0)
 
-        m_cMatrixTemp = New ICAOCommon.ICMatrix4d
-        m_cMatrixTemp.SetRotationFromPtAndVecToPtAndVec(cPlaneVecPosition, vectorRefNormal, vecPosition, vectroyNormal)
-        m_cMatrixTemp.MultiplySelfByMatrix(mtxIC)
-        m_cMatrixTemp.GetTranslation(dx, dy, dz)
-        m_cMatrixTemp.GetAxisAndAngle(drx, dry, drz, drangle)
+        cMatrixTemp = New ICAOCommon.ICMatrix4d
+        cMatrixTemp.SetRotationFromPtAndVecToPtAndVec(cPlaneVecPosition, vectorRefNormal, vecPosition, vectroyNormal)
+        cMatrixTemp.MultiplySelfByMatrix(mtxIC)
+        cMatrixTemp.GetTranslation(dx, dy, dz)
+        cMatrixTemp.GetAxisAndAngle(drx, dry, drz, drangle)
 
         ' When composing leaves the parent matrix unchanged, the position comes instead from
         ' passing the pick point through the parent matrix.
-        If mtxIC.IsMatrixEqual(m_cMatrixTemp) Then
+        If mtxIC.IsMatrixEqual(cMatrixTemp) Then
             vecPositionInWCS = mtxIC.MultiplyByPoint(vecPosition)
             vecPositionInWCS.GetPosition(dx, dy, dz)
         End If
@@ -575,7 +575,7 @@ Public Class Placement
             Dim dddrz As Double
             Dim dddrangle As Double
             Dim cMatrixTemp As ICAOCommon.ICMatrix4d
-            Dim m_cVecPositionTemp As ICAOCommon.ICVector4d
+            Dim cVecPositionTemp As ICAOCommon.ICVector4d
 
             objHitElement = hook.HitElement
             mNX = hook.HitElement.PickPointX
@@ -607,10 +607,10 @@ Public Class Placement
             cMatrixTemp.GetTranslation(dddx, dddy, dddz)
             cMatrixTemp.GetAxisAndAngle(dddrx, dddry, dddrz, dddrangle)
 
-            m_cVecPositionTemp = New ICAOCommon.ICVector4d
+            cVecPositionTemp = New ICAOCommon.ICVector4d
             If m_cMtrxParent.IsMatrixEqual(cMatrixTemp) Then
-                m_cVecPositionTemp = m_cMtrxParent.MultiplyByPoint(cVecPoint)
-                m_cVecPositionTemp.GetPosition(dddx, dddy, dddz)
+                cVecPositionTemp = m_cMtrxParent.MultiplyByPoint(cVecPoint)
+                cVecPositionTemp.GetPosition(dddx, dddy, dddz)
             End If
 
             m_cVecPosition.SetPosition(dddx, dddy, dddz)
@@ -721,9 +721,9 @@ Public Class Placement
     ''' rotation.
     ''' </summary>
     Private Sub updateComponent(ByVal cCompToEdit As SelreZo)
-        Dim m_IronCADPart As Object
-        m_IronCADPart = cCompToEdit.Create(m_objShapeParent)
-        If Not m_IronCADPart Is Nothing Then
+        Dim objIronCADPart As Object
+        objIronCADPart = cCompToEdit.Create(m_objShapeParent)
+        If Not objIronCADPart Is Nothing Then
             If Not cCompToEdit.ActiveIShapeName Is Nothing Then
                 If cCompToEdit.ActiveIShapeName <> "" Then
                     For i As Integer = 0 To cCompToEdit.ISHapeList.Count - 1
@@ -738,17 +738,17 @@ Public Class Placement
                 End If
             End If
             If Not m_objTPartOverDrop Is Nothing Then
-                If SetConnector.setConnectorPosition(m_objTPartOverDrop.instanceshape, m_IronCADPart, Me) Then
+                If SetConnector.setConnectorPosition(m_objTPartOverDrop.instanceshape, objIronCADPart, Me) Then
                     ' do nothing
                 Else
-                    Utils.SetShapePosition(m_IronCADPart, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
-                    Utils.SetShapeRotation(m_IronCADPart, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
+                    Utils.SetShapePosition(objIronCADPart, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
+                    Utils.SetShapeRotation(objIronCADPart, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
                 End If
             Else
-                Utils.SetShapePosition(m_IronCADPart, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
-                Utils.SetShapeRotation(m_IronCADPart, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
+                Utils.SetShapePosition(objIronCADPart, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
+                Utils.SetShapeRotation(objIronCADPart, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
             End If
-            m_IronCADPart.page.update()
+            objIronCADPart.page.update()
         End If
     End Sub
 
