@@ -21,7 +21,7 @@ Module CalcDistance
         Dim pIZSceneDocUtility As ICApiIronCAD.IZSceneDocUtility
         Dim pIZArray As ICApiIronCAD.IZArray
         Dim pIZMathUtility As ICApiIronCAD.IZMathUtility = Nothing
-        Dim pPosition As New ICAOCommon.ICVector4d
+        Dim pNormal As New ICAOCommon.ICVector4d
         Dim pDirection As New ICAOCommon.ICVector4d
         Dim lCount As Long
         Dim lindex As Long
@@ -77,12 +77,12 @@ Module CalcDistance
         pValues(1) = dy
         pValues(2) = dz
         pMathVector = pIZMathUtility.CreateMathVector(pValues)
-        ' pPosition keeps the normal so each hit direction can be compared with it in the
+        ' pNormal keeps the normal so each hit direction can be compared with it in the
         ' loop.
-        pPosition.SetPosition(dx, dy, dz)
-        pMathVector.X = pPosition.X
-        pMathVector.Y = pPosition.Y
-        pMathVector.Z = pPosition.Z
+        pNormal.SetPosition(dx, dy, dz)
+        pMathVector.X = pNormal.X
+        pMathVector.Y = pNormal.Y
+        pMathVector.Z = pNormal.Z
 
         Dim sizeboxInstanceFromShape = objPart.components(IronCADCOMInterop.EyeShapeComponentTypes.eyeShapeComponentSizebox).Item(1).Shapes.item(1)
         Dim sizebox = sizeboxInstanceFromShape.Components(IronCADCOMInterop.EyeShapeComponentTypes.eyeSizeboxComponent).Item(1)
@@ -148,13 +148,13 @@ Module CalcDistance
                         ' Only the zero vector, when the hit coincides with the part position,
                         ' is skipped.
                         If Not (pSS.X = 0 And pSS.Y = 0 And pSS.Z = 0) Then
-                            Dim crossvettor As Double = pSS.AngleBetween(pPosition)
-                            Debug.Print("Angle  " & crossvettor)
+                            Dim dAngle As Double = pSS.AngleBetween(pNormal)
+                            Debug.Print("Angle  " & dAngle)
 
                             ' Only hits lying within 45 of the part normal, as returned by
                             ' AngleBetween, count, and a direction exactly opposite the normal
                             ' is always excluded.
-                            If (crossvettor < 45.0) And (pSS.GetColinearStatus(pPosition) <> ICAOCommon.ICVector4d.ICColinearStatus.COLINEAR_ANTIPARALLEL) Then
+                            If (dAngle < 45.0) And (pSS.GetColinearStatus(pNormal) <> ICAOCommon.ICVector4d.ICColinearStatus.COLINEAR_ANTIPARALLEL) Then
 
                                 Dim pUnitutils As New ICAOCommon.UnitUtils
                                 ' The ray point was set in system units for the ray test, so it
@@ -411,8 +411,8 @@ Module CalcDistance
                                         ICAOCommon.UnitUtils.ICUnit.eyeMillimeter,
                                         ICAOCommon.UnitUtils.ICUnit.eyeInch)
 
-        Dim html = New ICAOCommon.ICTransform
-        html.SetPosition(x, y, z)
+        Dim cTransform = New ICAOCommon.ICTransform
+        cTransform.SetPosition(x, y, z)
 
         Dim pBaseMatrix As ICAOCommon.ICMatrix4d
 
