@@ -1101,10 +1101,10 @@ Public Class SelreZo
       cIZPar.IncludedInBOM = m_bAddToBOM
 
       ' SI PASSA A LICENZA IRONPRO 4 ECCO IL PROPRIO SISTEMA DI PROPRIETA
-      Dim strTcodeM As String
-      Dim strTLen As String
-      Dim strTGM As String
-      Dim strTCT As String
+      Dim strStartAngleTitle As String
+      Dim strEndAngleTitle As String
+      Dim strStartOrientTitle As String
+      Dim strEndOrientTitle As String
       ' The array must exist before AddCustom, which scans it.
       If m_tDCustoms Is Nothing Then
          ReDim m_tDCustoms(25)
@@ -1160,10 +1160,10 @@ Public Class SelreZo
          Next
       End If
 
-      strTcodeM = UTILS.GetStartCutAngleName()
-      strTLen = UTILS.GetEndCutAngleName()
-      strTGM = UTILS.GetStartOrientationCutAngleName()
-      strTCT = UTILS.GetEndOrientationCutAngleName()
+      strStartAngleTitle = UTILS.GetStartCutAngleName()
+      strEndAngleTitle = UTILS.GetEndCutAngleName()
+      strStartOrientTitle = UTILS.GetStartOrientationCutAngleName()
+      strEndOrientTitle = UTILS.GetEndOrientationCutAngleName()
 
       ' A zero angle forces orientation 0, so a straight end always reports 0 degrees.
       If m_dStartTaperAngle = 0 Then
@@ -1174,31 +1174,31 @@ Public Class SelreZo
       End If
 
 
-      cIZCustomPropMgr.AddCustomProp(strTcodeM, m_dStartTaperAngle.ToString().Replace(",", "."), True)
-      cIZCustomPropMgr.AddCustomProp(strTLen, m_dEndTaperAngle.ToString().Replace(",", "."), True)
+      cIZCustomPropMgr.AddCustomProp(strStartAngleTitle, m_dStartTaperAngle.ToString().Replace(",", "."), True)
+      cIZCustomPropMgr.AddCustomProp(strEndAngleTitle, m_dEndTaperAngle.ToString().Replace(",", "."), True)
 
       ' Index to degrees: 0->0, 1->90, 2->180, 3->270. Any other index writes no orientation
       ' property.
       Select Case m_iStartTaperOrientation
          Case 0
-            cIZCustomPropMgr.AddCustomProp(strTGM, 0, True)
+            cIZCustomPropMgr.AddCustomProp(strStartOrientTitle, 0, True)
          Case 1
-            cIZCustomPropMgr.AddCustomProp(strTGM, 90, True)
+            cIZCustomPropMgr.AddCustomProp(strStartOrientTitle, 90, True)
          Case 2
-            cIZCustomPropMgr.AddCustomProp(strTGM, 180, True)
+            cIZCustomPropMgr.AddCustomProp(strStartOrientTitle, 180, True)
          Case 3
-            cIZCustomPropMgr.AddCustomProp(strTGM, 270, True)
+            cIZCustomPropMgr.AddCustomProp(strStartOrientTitle, 270, True)
       End Select
 
       Select Case m_iEndTaperOrientation
          Case 0
-            cIZCustomPropMgr.AddCustomProp(strTCT, 0, True)
+            cIZCustomPropMgr.AddCustomProp(strEndOrientTitle, 0, True)
          Case 1
-            cIZCustomPropMgr.AddCustomProp(strTCT, 90, True)
+            cIZCustomPropMgr.AddCustomProp(strEndOrientTitle, 90, True)
          Case 2
-            cIZCustomPropMgr.AddCustomProp(strTCT, 180, True)
+            cIZCustomPropMgr.AddCustomProp(strEndOrientTitle, 180, True)
          Case 3
-            cIZCustomPropMgr.AddCustomProp(strTCT, 270, True)
+            cIZCustomPropMgr.AddCustomProp(strEndOrientTitle, 270, True)
       End Select
 
       Dim strCutType As String = setCutType()
@@ -1217,11 +1217,11 @@ Public Class SelreZo
                   m_tDCustoms(K).strTitle <> My.Resources.CUSTOM_MEASURE And _
                   m_tDCustoms(K).strTitle <> My.Resources.CUSTOM_NORME And _
                   m_tDCustoms(K).strTitle <> My.Resources.CUSTOM_LENGTH And _
-                  m_tDCustoms(K).strTitle <> strTcodeM And _
-                  m_tDCustoms(K).strTitle <> strTLen And _
+                  m_tDCustoms(K).strTitle <> strStartAngleTitle And _
+                  m_tDCustoms(K).strTitle <> strEndAngleTitle And _
                   m_tDCustoms(K).strTitle <> My.Resources.CUSTOM_CUTTYPE And _
-                  m_tDCustoms(K).strTitle <> strTGM And _
-                  m_tDCustoms(K).strTitle <> strTCT Then
+                  m_tDCustoms(K).strTitle <> strStartOrientTitle And _
+                  m_tDCustoms(K).strTitle <> strEndOrientTitle Then
 
                   If m_tDCustoms(K).strTitle <> "" And m_tDCustoms(K).strValue <> "" Then
                      cIZCustomPropMgr.AddCustomProp(m_tDCustoms(K).strTitle, m_tDCustoms(K).strValue, True)
