@@ -2332,15 +2332,15 @@ Public Class SelreZo
 
                cIZMatrixTemp = cIZMathUtility.CreateMathMatrix(DblTemplArray)
 
-               Dim iIndexTopConn As Integer = UTILS.GetConnectorIndexByName(m_cIZElement, "IPROSteels_N (B" & iAttVal & ")")
-               If iIndexTopConn >= 0 Then cIZConnMgr.SetConnectorTransformByIndex(iIndexTopConn, cIZMatrixTemp)
+               Dim iIndexBottomConn As Integer = UTILS.GetConnectorIndexByName(m_cIZElement, "IPROSteels_N (B" & iAttVal & ")")
+               If iIndexBottomConn >= 0 Then cIZConnMgr.SetConnectorTransformByIndex(iIndexBottomConn, cIZMatrixTemp)
 
                DblTemplArray(14) = Convert.ToDouble(iZPos2)
 
                cIZMatrixTemp = cIZMathUtility.CreateMathMatrix(DblTemplArray)
 
-               Dim iIndexBottomConn As Integer = UTILS.GetConnectorIndexByName(m_cIZElement, "IPROSteels_N (T" & iAttVal & ")")
-               If iIndexBottomConn >= 0 Then cIZConnMgr.SetConnectorTransformByIndex(iIndexBottomConn, cIZMatrixTemp)
+               Dim iIndexTopConn As Integer = UTILS.GetConnectorIndexByName(m_cIZElement, "IPROSteels_N (T" & iAttVal & ")")
+               If iIndexTopConn >= 0 Then cIZConnMgr.SetConnectorTransformByIndex(iIndexTopConn, cIZMatrixTemp)
             Catch ex As Exception
             End Try
          Next
