@@ -82,11 +82,11 @@ Partial Module DataUtils
                     Dim fleInfo() As FileInfo = dirInfo.GetFiles("*.ics")
 
                     For i As Integer = 0 To fleInfo.Length - 1
-                        Dim strValueJSON As String = fleInfo(i).Name.Replace(".ics", "")
+                        Dim strElementName As String = fleInfo(i).Name.Replace(".ics", "")
                         ' The preview must share the .ics file's base name and folder.
                         Dim strPathPrev As String = fleInfo(i).FullName.Replace(".ics", ".jpg")
                         Dim itmToSave As New Infragistics.Win.UltraWinListView.UltraListViewItem()
-                        itmToSave.Value = strValueJSON
+                        itmToSave.Value = strElementName
                         If IO.File.Exists(strPathPrev) Then
                             ' Image.FromFile keeps the .jpg file open for as long as the image is
                             ' alive.
