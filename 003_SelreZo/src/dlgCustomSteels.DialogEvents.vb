@@ -64,7 +64,7 @@ Partial Public Class dlgCustomSteels
 	''' </summary>
 	Private Sub dlgSteels_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-		Dim cPicFilter As Object
+		Dim objIShape As Object
 
 		Call DataUtils.populateGridComboWithCustomNames(Me.ComboCustomTitles)
 
@@ -230,8 +230,8 @@ Code:
 			' The saved shape name is matched ignoring case. With no match, the selection from
 			' populateComboShapes stays.
 			For cnt As Integer = 0 To m_cCompToEdit.ISHapeList.Count - 1
-				cPicFilter = m_cCompToEdit.ISHapeList(cnt)
-				If cPicFilter.name.ToString.ToLower = strCodeIShape.ToLower Then
+				objIShape = m_cCompToEdit.ISHapeList(cnt)
+				If objIShape.name.ToString.ToLower = strCodeIShape.ToLower Then
 					ComboIShapeActive.SelectedIndex = cnt
 					Exit For
 				End If
@@ -437,10 +437,10 @@ Code:
 		ComboIShapeActive.Items.Clear()
 
 		For cnt = 0 To m_cCompToEdit.ISHapeList.Count - 1
-			Dim cPicFilter As Object = m_cCompToEdit.ISHapeList(cnt)
+			Dim objIShape As Object = m_cCompToEdit.ISHapeList(cnt)
 			' The shape list counts as switchable only if at least one name starts with an
 			' underscore.
-			If cPicFilter.name.ToString.StartsWith("_") = True Then
+			If objIShape.name.ToString.StartsWith("_") = True Then
 				bIShapeActive = True
 				Exit For
 			End If
@@ -454,12 +454,12 @@ Code:
 			Dim nIndex As Integer = 0
 
 			For cnt = 0 To m_cCompToEdit.ISHapeList.Count - 1
-				Dim cPicFilter As Object = m_cCompToEdit.ISHapeList(cnt)
+				Dim objIShape As Object = m_cCompToEdit.ISHapeList(cnt)
 				' The last unsuppressed entry becomes the selection. If every entry is suppressed,
 				' index 0 is used.
-				If cPicFilter.suppressed = False Then nIndex = cnt
+				If objIShape.suppressed = False Then nIndex = cnt
 				' The leading underscore is cut from a name that has one.
-				Dim strName As String = cPicFilter.name.ToString
+				Dim strName As String = objIShape.name.ToString
 				ComboIShapeActive.Items.Add(If(strName.StartsWith("_"), strName.Substring(1), strName))
 			Next
 
