@@ -507,7 +507,7 @@ Partial Public Class dlgCustomSteels
         Me.dropBtnSteels.CloseUp()
     End Sub
 
-    Private Sub PopUpContainerNuts_AfterDropDownResize(sender As Object, e As EventArgs) Handles PopupContainerSteels.AfterDropDownResize
+    Private Sub PopupContainerSteels_AfterDropDownResize(sender As Object, e As EventArgs) Handles PopupContainerSteels.AfterDropDownResize
         ' The stored size defaults to 0 when absent. Each dimension is written back only when it
         ' differs from the current list size.
         Dim W = CInt(Val(GetSetting("IronPROXT-CustomSteels", "Dialog", "ListView_W", 0)))
