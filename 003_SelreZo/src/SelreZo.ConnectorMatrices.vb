@@ -101,8 +101,7 @@ Partial Public Class SelreZo
          Next
 
          Dim cIZMathU As IZMathUtility = m_cIZElement.Application
-         Dim cIZMathM As ZMathMatrix = cIZMathU.CreateMathMatrix(dblD)
-         getBottomLatMatrix = cIZMathM
+         getBottomLatMatrix = cIZMathU.CreateMathMatrix(dblD)
 
       Else
          'NON DOVREBBE MAI ENTRARE IN QUESTO IF
@@ -203,8 +202,7 @@ Partial Public Class SelreZo
          Next
 
          Dim cIZMathU As IZMathUtility = m_cIZElement.Application
-         Dim cIZMathM As ZMathMatrix = cIZMathU.CreateMathMatrix(dblD)
-         getTopLatMatrix = cIZMathM
+         getTopLatMatrix = cIZMathU.CreateMathMatrix(dblD)
 
       Else
          'NON DOVREBBE MAI ENTRARE IN QUESTO IF
@@ -339,8 +337,7 @@ Partial Public Class SelreZo
          Next
 
          Dim cIZMathU As IZMathUtility = m_cIZElement.Application
-         Dim cIZMathM As ZMathMatrix = cIZMathU.CreateMathMatrix(dblD)
-         getStartPointMatrix = cIZMathM
+         getStartPointMatrix = cIZMathU.CreateMathMatrix(dblD)
       Else
          'NON DOVREBBE MAI ENTRARE IN QUESTO IF
       End If
@@ -483,8 +480,7 @@ Partial Public Class SelreZo
          Next
 
          Dim cIZMathU As IZMathUtility = m_cIZElement.Application
-         Dim cIZMathM As ZMathMatrix = cIZMathU.CreateMathMatrix(dblD)
-         getEndPointMatrix = cIZMathM
+         getEndPointMatrix = cIZMathU.CreateMathMatrix(dblD)
       Else
          'NON DOVREBBE MAI ENTRARE IN QUESTO IF
       End If
