@@ -82,7 +82,7 @@ Partial Public Class ShapeUtils
         Dim objNewAssembly, objSolidComponent
         Dim objSourceAssembly, objDestinationAssembly
         Dim iCount As Integer, iSubCounter As Integer, iSolidState As Integer, iSolidState2 As Integer
-        Dim objSugar As New ICAOCommon.ICPosition
+        Dim objPosition As New ICAOCommon.ICPosition
 
         ' The new assembly is added to the history of the first selected shape's parent, so all
         ' joined parts end up at that level.
@@ -94,11 +94,11 @@ Partial Public Class ShapeUtils
 
         ' The new assembly takes the first selected shape's position and drop-to-floor setting;
         ' the other selections only supply parts.
-        objSugar.GetPositionFromShape(objShapesSelected.Item(1))
+        objPosition.GetPositionFromShape(objShapesSelected.Item(1))
 
-        objSugar.Shape = objNewAssembly
+        objPosition.Shape = objNewAssembly
 
-        objSugar.SetShapePosition()
+        objPosition.SetShapePosition()
 
         copyMoveBehavior(objShapesSelected.Item(1), objNewAssembly)
 
@@ -114,22 +114,22 @@ Partial Public Class ShapeUtils
                         ' Each part keeps its own solid state rather than its source assembly's.
                         iSolidState2 = getShapeSolidState(objSourceAssembly.Shapes.Item(iSubCounter))
                         setShapeSolidState(objDestinationAssembly, iSolidState2)
-                        ' objSugar still holds the values from the earlier position work, so it is
+                        ' objPosition still holds the values from the earlier position work, so it is
                         ' cleared before it receives this part's values.
-                        objSugar.Zero()
+                        objPosition.Zero()
                         ' The frame is written only when setShapePosition returns True; otherwise
                         ' the inserted part keeps the position InsertShape gave it.
-                        If setShapePosition(objShapesSelected.Item(iCount), objNewAssembly, objSourceAssembly.Shapes.Item(iSubCounter), objSugar) Then
+                        If setShapePosition(objShapesSelected.Item(iCount), objNewAssembly, objSourceAssembly.Shapes.Item(iSubCounter), objPosition) Then
 
                             With objDestinationAssembly.Components(EyeShapeComponentTypes.eyeShapeComponentTypesFrame).Item(1)
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariablePosX).Value = objSugar.PosX
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariablePosY).Value = objSugar.PosY
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariablePosZ).Value = objSugar.PosZ
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotX).Value = objSugar.RotX
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotY).Value = objSugar.RotY
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotZ).Value = objSugar.RotZ
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotAngle).Value = objSugar.RotAngle
-                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableMirror).Value = objSugar.Mirror
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariablePosX).Value = objPosition.PosX
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariablePosY).Value = objPosition.PosY
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariablePosZ).Value = objPosition.PosZ
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotX).Value = objPosition.RotX
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotY).Value = objPosition.RotY
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotZ).Value = objPosition.RotZ
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotAngle).Value = objPosition.RotAngle
+                                .Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableMirror).Value = objPosition.Mirror
                             End With
 
                         End If
@@ -152,7 +152,7 @@ Partial Public Class ShapeUtils
         End If
 
         objSceneUtils = Nothing
-        objSugar = Nothing
+        objPosition = Nothing
 
     End Sub
 
