@@ -98,8 +98,8 @@ Partial Public Class ShapeUtils
             Dim doc As ICApp.IZSceneDoc = app.ActiveDoc
             If areThereUnfoldeedParts(doc) Then Exit Sub
 
-            Dim pvar_Array() As Integer = {}
-            Dim pvar_ReadArray() As Integer = {}
+            Dim iSuppressedList() As Integer = {}
+            Dim iSelectedList() As Integer = {}
 
             Dim sArray As ICApp.IZArray = Nothing
             sArray = doc.SelectionMgr.GetSelectedElementsZArray()
@@ -119,18 +119,18 @@ Partial Public Class ShapeUtils
 
                     For i As Integer = 0 To nSelCount - 1
                         sArray.Get(i, pElement)
-                        ReDim Preserve pvar_ReadArray(pvar_ReadArray.Length)
-                        pvar_ReadArray(pvar_ReadArray.Length - 1) = pElement.Id
+                        ReDim Preserve iSelectedList(iSelectedList.Length)
+                        iSelectedList(iSelectedList.Length - 1) = pElement.Id
                     Next
 
                     ' Records what is suppressed now, so restoreDisplayStatus can put the scene
                     ' back after the configuration has been created.
-                    markShapesVisibility(doc, pvar_Array)
+                    markShapesVisibility(doc, iSuppressedList)
 
                     ' Order matters: suppress everything, then unsuppress the selection and its
                     ' ancestors, so the configuration created below sees only the selected parts.
                     SuppressElements(doc)
-                    UnSuppressElements(doc, pvar_ReadArray)
+                    UnSuppressElements(doc, iSelectedList)
                     doc.Redraw()
 
                     Dim CIZConfigMgr As ICApp.IZConfigurationMgr = doc.ConfigurationMgr
@@ -158,7 +158,7 @@ Partial Public Class ShapeUtils
                         MessageBox.Show(ex.ToString)
                     End Try
 
-                    restoreDisplayStatus(doc, pvar_Array)
+                    restoreDisplayStatus(doc, iSuppressedList)
                     doc.Redraw()
 
                 End If
@@ -173,14 +173,14 @@ Partial Public Class ShapeUtils
                 Dim idOid As Int64 = oTSPart.tsid
                 Dim sConfigName As String = oTSPart.instanceshape.name
 
-                ReDim Preserve pvar_ReadArray(pvar_ReadArray.Length)
-                pvar_ReadArray(pvar_ReadArray.Length - 1) = idOid
+                ReDim Preserve iSelectedList(iSelectedList.Length)
+                iSelectedList(iSelectedList.Length - 1) = idOid
 
                 'config name is assigned with ts name of hit element
-                markShapesVisibility(doc, pvar_Array)
+                markShapesVisibility(doc, iSuppressedList)
 
                 SuppressElements(doc)
-                UnSuppressElements(doc, pvar_ReadArray)
+                UnSuppressElements(doc, iSelectedList)
                 doc.Redraw()
 
                 Dim CIZConfigMgr As ICApp.IZConfigurationMgr = doc.ConfigurationMgr
@@ -204,7 +204,7 @@ Partial Public Class ShapeUtils
                     MessageBox.Show(ex.ToString)
                 End Try
 
-                restoreDisplayStatus(doc, pvar_Array)
+                restoreDisplayStatus(doc, iSuppressedList)
                 doc.Redraw()
 
             End If
