@@ -480,10 +480,10 @@ Partial Public Class ShapeUtils
         End Try
 
         Dim iPID As Int32 = app.GetProcessID()
-        Dim aFunc As New IPROGetICOpenDialogs.GetICOpenWindows
+        Dim cOpenWindows As New IPROGetICOpenDialogs.GetICOpenWindows
 
         ' Nothing is opened while another dialog of this IronCAD process is still open.
-        If aFunc.AreAllDialogsClosed(iPID) = False Then
+        If cOpenWindows.AreAllDialogsClosed(iPID) = False Then
             Exit Sub
         End If
 
@@ -722,9 +722,9 @@ Partial Public Class ShapeUtils
         End Try
 
         Dim iPID As Int32 = app.GetProcessID()
-        Dim aFunc As New IPROGetICOpenDialogs.GetICOpenWindows
+        Dim cOpenWindows As New IPROGetICOpenDialogs.GetICOpenWindows
 
-        If aFunc.AreAllDialogsClosed(iPID) = False Then
+        If cOpenWindows.AreAllDialogsClosed(iPID) = False Then
             Exit Sub
         End If
 
