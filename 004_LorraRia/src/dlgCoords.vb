@@ -391,14 +391,14 @@ Public Class dlgCoords
     End Sub
     Private Function SelectFileDXFToSave(Optional ByVal strSuggestedFile As String = "") As String
 
-        Dim fsdExcel As New Windows.Forms.SaveFileDialog
-        fsdExcel.FileName = strSuggestedFile
-        fsdExcel.RestoreDirectory = True
-        fsdExcel.Title = "IPROGetCoordinates - Select DXF file to save"
-        fsdExcel.Filter = "DXF files (*.dxf)|*.dxf"
+        Dim fsdDXF As New Windows.Forms.SaveFileDialog
+        fsdDXF.FileName = strSuggestedFile
+        fsdDXF.RestoreDirectory = True
+        fsdDXF.Title = "IPROGetCoordinates - Select DXF file to save"
+        fsdDXF.Filter = "DXF files (*.dxf)|*.dxf"
 
-        If fsdExcel.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Return fsdExcel.FileName
+        If fsdDXF.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Return fsdDXF.FileName
         End If
 
         ' Returning "" on cancel is the signal callers test before writing.
