@@ -307,9 +307,9 @@ Partial Public Class ShapeUtils
         End If
         ' The licence is checked here, and SetTransparency receives the application object
         ' resolved above.
-        Dim cIROHideL As SetTransparency
-        cIROHideL = New SetTransparency(m_cIC)
-        cIROHideL.OnDragDropSetTransparencyState(pDragDropHook)
+        Dim cSetTransparency As SetTransparency
+        cSetTransparency = New SetTransparency(m_cIC)
+        cSetTransparency.OnDragDropSetTransparencyState(pDragDropHook)
     End Sub
 #End Region
 
