@@ -72,7 +72,7 @@ Partial Public Class ShapeUtils
 
         End Try
 
-        Dim nProcID As Integer = CInt(pIronCAD.GetProcessID)  'gets current IronCAD Process Conversation ID  
+        Dim nProcID As Integer = pIronCAD.GetProcessID  'gets current IronCAD Process Conversation ID  
 
         Dim ICDlgs As New IPROGetICOpenDialogs.GetICOpenWindows
 
@@ -197,7 +197,7 @@ Partial Public Class ShapeUtils
 
         End Try
 
-        Dim nProcID As Integer = CInt(pIronCAD.GetProcessID)  'gets current IronCAD Process Conversation ID  
+        Dim nProcID As Integer = pIronCAD.GetProcessID  'gets current IronCAD Process Conversation ID  
 
         Dim ICDlgs As New IPROGetICOpenDialogs.GetICOpenWindows
 
