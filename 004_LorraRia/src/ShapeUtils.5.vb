@@ -207,9 +207,8 @@ Partial Public Class ShapeUtils
                     If cShapes.Item(i).InstanceShape.Type = CType(3, EyeShapeTypes) Then
                         With cShapes.Item(i).InstanceShape
                             If .Components(CType(34, EyeShapeComponentTypes)).Count > 0 Then
-                                Dim tstCompShape = .Components(CType(34, EyeShapeComponentTypes)).item(1)
                                 Dim cCShapeComp As Object
-                                cCShapeComp = tstCompShape
+                                cCShapeComp = .Components(CType(34, EyeShapeComponentTypes)).item(1)
 
                                 Dim cFaminame As String
                                 cFaminame = cCShapeComp.Variable(CType(2, EyeVariableComponentVariables), 1).Value
