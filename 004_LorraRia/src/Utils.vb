@@ -545,20 +545,20 @@ Partial Module Utils
         ' Looks the element up by the tree shape's tsid in the active document. The application
         ' comes from ZIronCADApp, or from ZInovateApp when reading the first throws. Any failure
         ' returns Nothing.
-        Dim objSyst As Object = Nothing
+        Dim objApp As Object = Nothing
 
         XFormTShapeToIZElement = Nothing
         Try
             Try
-                objSyst = objTShape.instanceshape.Application.ZIronCADApp
+                objApp = objTShape.instanceshape.Application.ZIronCADApp
             Catch ex As Exception
-                If objSyst Is Nothing Then
-                    objSyst = objTShape.instanceshape.Application.ZInovateApp
+                If objApp Is Nothing Then
+                    objApp = objTShape.instanceshape.Application.ZInovateApp
                 End If
             End Try
 
-            If objSyst Is Nothing Then Exit Function
-            Dim zceApp As interop.ICApiIronCAD.IZBaseApp = objSyst
+            If objApp Is Nothing Then Exit Function
+            Dim zceApp As interop.ICApiIronCAD.IZBaseApp = objApp
             Dim zceSceneDoc As interop.ICApiIronCAD.IZSceneDoc = zceApp.ActiveDoc
             Dim zcdsUtil As interop.ICApiIronCAD.IZSceneDocUtility = zceSceneDoc
             Dim objTSElemtID As Long = objTShape.tsid
@@ -706,51 +706,51 @@ Partial Module Utils
     Public Function findTShapeInScene(ByVal pChildShapes As Object, ByVal lID As Long) As Object
         ' Depth-first search of pChildShapes for a tree shape whose TSID is lID. It descends only
         ' into assemblies and parts and returns the first match, or Nothing.
-        Dim objCurFrnmShaped As Object = Nothing
+        Dim objFoundShape As Object = Nothing
         If Not pChildShapes Is Nothing Then
             For idx As Long = 1 To pChildShapes.Count
                 If pChildShapes.Item(idx).TSID = lID Then
-                    objCurFrnmShaped = pChildShapes.Item(idx)
+                    objFoundShape = pChildShapes.Item(idx)
                     Exit For
                 Else
-                    If objCurFrnmShaped Is Nothing = False Then
+                    If objFoundShape Is Nothing = False Then
                         Exit For
                     End If
                 End If
                 If pChildShapes.Item(idx).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.eAssemblyShape Or pChildShapes.Item(idx).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.ePartShape Then
-                    objCurFrnmShaped = findTShapeInScene(pChildShapes.Item(idx).ChildShapes, lID)
-                    If objCurFrnmShaped Is Nothing = False Then
+                    objFoundShape = findTShapeInScene(pChildShapes.Item(idx).ChildShapes, lID)
+                    If objFoundShape Is Nothing = False Then
                         Exit For
                     End If
                 End If
             Next
         End If
-        findTShapeInScene = objCurFrnmShaped
+        findTShapeInScene = objFoundShape
     End Function
 
     Public Function XFormShapeToTreeShape(ByVal pChildShapes As Object, ByVal pShape As Object) As Object
         ' Same walk as findTShapeInScene, but it matches with Is, which compares object
         ' references, not contents.
-        Dim objCurFrnmShaped As Object = Nothing
+        Dim objFoundShape As Object = Nothing
         If Not pChildShapes Is Nothing Then
             For idx As Long = 1 To pChildShapes.Count
                 If pChildShapes.Item(idx).InstanceShape Is pShape Then
-                    objCurFrnmShaped = pChildShapes.Item(idx)
+                    objFoundShape = pChildShapes.Item(idx)
                     Exit For
                 Else
-                    If objCurFrnmShaped Is Nothing = False Then
+                    If objFoundShape Is Nothing = False Then
                         Exit For
                     End If
                 End If
                 If pChildShapes.Item(idx).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.eAssemblyShape Or pChildShapes.Item(idx).InstanceShape.Type = IronCADCOMInterop.EyeShapeTypes.ePartShape Then
-                    objCurFrnmShaped = XFormShapeToTreeShape(pChildShapes.Item(idx).ChildShapes, pShape)
-                    If objCurFrnmShaped Is Nothing = False Then
+                    objFoundShape = XFormShapeToTreeShape(pChildShapes.Item(idx).ChildShapes, pShape)
+                    If objFoundShape Is Nothing = False Then
                         Exit For
                     End If
                 End If
             Next
         End If
-        XFormShapeToTreeShape = objCurFrnmShaped
+        XFormShapeToTreeShape = objFoundShape
     End Function
 
 
