@@ -144,8 +144,7 @@ public class GetICOpenWindows
         // EnumWindows calls back synchronously on this thread, so dictWindows is complete when it
         // returns.
         EnumWindows(enumWindowsInternal, 0);
-        IDictionary<IntPtr, string> result = dictWindows;
-        return result;
+        return dictWindows;
     }
 
     private bool enumWindowsInternal(IntPtr hWnd, int lParam)
@@ -208,7 +207,6 @@ public class GetICOpenWindows
         catch (Exception projectError)
         {
             ProjectData.SetProjectError(projectError);
-            Exception ex = projectError;
             // A registry error is treated as allowing multiple windows, so the tool is never
             // blocked by an unreadable setting.
             result = true;
@@ -234,7 +232,6 @@ public class GetICOpenWindows
         catch (Exception projectError)
         {
             ProjectData.SetProjectError(projectError);
-            Exception ex = projectError;
             ProjectData.ClearProjectError();
         }
     }

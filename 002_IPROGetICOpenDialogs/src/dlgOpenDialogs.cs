@@ -298,7 +298,6 @@ public class dlgOpenDialogs : Form
         catch (Exception projectError)
         {
             ProjectData.SetProjectError(projectError);
-            Exception ex = projectError;
             ProjectData.ClearProjectError();
         }
     }
