@@ -169,7 +169,7 @@ public class GetICOpenWindows
                 }
 
                 GetWindowThreadProcessId(hWnd, out lpdwProcessId);
-                if (!((long)lpdwProcessId == currentProcessID))
+                if (!(lpdwProcessId == currentProcessID))
                 {
                     return true;
                 }
@@ -226,7 +226,7 @@ public class GetICOpenWindows
             if (registryKey != null)
             {
                 // True converts to -1 through Val, so Abs stores 1; false stores 0.
-                registryKey.SetValue("EnableMultiDialogs", Math.Abs(Conversion.Val((object)bValue)));
+                registryKey.SetValue("EnableMultiDialogs", Math.Abs(Conversion.Val(bValue)));
             }
         }
         catch (Exception projectError)
