@@ -650,18 +650,18 @@ Public Class dlgPrintMgr
                 GoTo clean_exit
             End If
 
-            Dim obmC As Object = Nothing
+            Dim objModelBook As Object = Nothing
             Dim strICDFile As String = m_strFiles(X)
 
             Dim strData As String
             If strICDFile <> "" Then
                 Try
-                    obmC = m_objICApp.ModelBooks.Add(strICDFile, False)
-                    objICApp = obmC.application.ZIronCADApp
+                    objModelBook = m_objICApp.ModelBooks.Add(strICDFile, False)
+                    objICApp = objModelBook.application.ZIronCADApp
                 Catch ex As Exception
                 End Try
 
-                If obmC Is Nothing Then
+                If objModelBook Is Nothing Then
                     strData = strICDFile & ";" & " " & ";Error Opening"
                     worker.ReportProgress(iConta, strData)
                     iConta += 1
@@ -675,10 +675,10 @@ Public Class dlgPrintMgr
 
                 'ottiene elenco fogli del modello attivo
                 Dim objSheet As Object
-                For nS As Integer = 1 To obmC.Sheets.Count
-                    objSheet = obmC.Sheets(nS)
+                For nS As Integer = 1 To objModelBook.Sheets.Count
+                    objSheet = objModelBook.Sheets(nS)
                     If Not objSheet Is Nothing Then
-                        Dim strNSheet As String = obmC.Sheets(nS).Name
+                        Dim strNSheet As String = objModelBook.Sheets(nS).Name
 
                         If Not objICApp Is Nothing Then
                             'imposto il flag usa linee 0w
@@ -706,7 +706,7 @@ Public Class dlgPrintMgr
                                     myPDFOutFile = Replace(strICDFile, ".icd", "")
                                     myPDFOutFile = myPDFOutFile & "_"
                                     'concateno il numero del foglio..
-                                    myPDFOutFile = myPDFOutFile & obmC.Sheets(nS).Name & ".pdf"
+                                    myPDFOutFile = myPDFOutFile & objModelBook.Sheets(nS).Name & ".pdf"
                                     .setvalue("output", myPDFOutFile)
                                     .setvalue("showsettings", "never")
                                     .setvalue("ShowPDF", "no")
@@ -751,7 +751,7 @@ Public Class dlgPrintMgr
                                 objExportPDF.CurveRepresentation = 1
                                 objExportPDF.DPI = 80
 
-                                objExportPDF.Export((strPath & "\" & strIcdName & "_" & obmC.Sheets(nS).Name & ".pdf"), 19)
+                                objExportPDF.Export((strPath & "\" & strIcdName & "_" & objModelBook.Sheets(nS).Name & ".pdf"), 19)
                                 'Exported
                                 strData = strICDFile & ";" & strNSheet & ";Exported"
                                 worker.ReportProgress(iConta, strData)
@@ -868,9 +868,9 @@ clean_exit:
                 ' + 1 files. With 13 files the sessions get 6, 6 and 1, and iConta goes 6, 12, 13.
                 For nF As Integer = 0 To NUMFILES_FOR_EACH_SESSION
                     If iConta + nF < m_strFiles.Length Then
-                        Dim strFiles As String = m_strFiles(iConta + nF)
+                        Dim strFile As String = m_strFiles(iConta + nF)
                         iFilProc += 1
-                        objBatchW.WriteLine(strFiles)
+                        objBatchW.WriteLine(strFile)
                     End If
                 Next
                 'gestione file
