@@ -480,8 +480,7 @@ Public Class dlgPrintMgr
     Private Sub initListToPrint(ByVal cLview As ListView)
         cLview.Columns.Clear()
         cLview.Columns.Add(My.Resources.SN_PATH)
-        Dim lWCol1 As Long = cLview.Width - 10
-        cLview.Columns(0).Width = lWCol1
+        cLview.Columns(0).Width = cLview.Width - 10
 
     End Sub
 
