@@ -77,7 +77,7 @@ Public Class IPROPrintDWG
     '</name>
 
     Private Function CalculateTo2DTransform(ByVal cPageSettings As PageSettings) As Matrix4D
-        Dim DXFUnitToMMFactor As Double = 3.779527559
+        Dim MMToPixelFactor As Double = 3.779527559
         Dim dZeroDist As Double = 0       ' minimum distance from margin
         Dim To2DTransform As Matrix4D = Matrix4D.Identity
         If Not m_cGDIGraphics3D Is Nothing Then
@@ -91,8 +91,8 @@ Public Class IPROPrintDWG
                 Dim rPrintableArea As RectangleF = cPageSettings.PrintableArea
                 ' Mono reports no printable area: the whole paper is taken instead.
                 If rPrintableArea.IsEmpty Then rPrintableArea = New RectangleF(0, 0, cPageSettings.PaperSize.Width, cPageSettings.PaperSize.Height)
-                dWidth = rPrintableArea.Width * 0.01F * 25.4F * DXFUnitToMMFactor
-                dHeight = rPrintableArea.Height * 0.01F * 25.4F * DXFUnitToMMFactor
+                dWidth = rPrintableArea.Width * 0.01F * 25.4F * MMToPixelFactor
+                dHeight = rPrintableArea.Height * 0.01F * 25.4F * MMToPixelFactor
                 ' PrintableArea does not follow the Landscape flag, so width and height are
                 ' swapped here to match the rotated page.
                 If cPageSettings.Landscape Then
