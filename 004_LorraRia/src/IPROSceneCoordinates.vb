@@ -487,7 +487,7 @@ Public Class IPROSceneCoordinates
         Dim dZVector As ICVector4d
         Dim dZ As Double
         Dim cICmtx As IZMathMatrix
-        Dim cICShape As ICMatrix4d
+        Dim cICMatrix As ICMatrix4d
         Dim dX As Double
         Dim dY As Double
         Dim dZAxis As ICVector4d
@@ -519,14 +519,14 @@ Public Class IPROSceneCoordinates
         ptObj = New ICVector4d
         ptObj.SetPosition(0, 0, 0)
 
-        cICShape = New ICMatrix4d
-        cICShape.SetRotationFromPtAndVecToPtAndVec(ptObj, dZAxis, dZPos, dZVector)
-        cICShape.MultiplySelfByMatrix(mtxIC)
+        cICMatrix = New ICMatrix4d
+        cICMatrix.SetRotationFromPtAndVecToPtAndVec(ptObj, dZAxis, dZPos, dZVector)
+        cICMatrix.MultiplySelfByMatrix(mtxIC)
 
-        cICShape.GetTranslation(dVectorX, dVectorY, dVectorZ)
-        cICShape.GetAxisAndAngle(dAxisX, dAxisY, dAxisZ, dirZRad)
+        cICMatrix.GetTranslation(dVectorX, dVectorY, dVectorZ)
+        cICMatrix.GetAxisAndAngle(dAxisX, dAxisY, dAxisZ, dirZRad)
 
-        If mtxIC.IsMatrixEqual(cICShape) Then
+        If mtxIC.IsMatrixEqual(cICMatrix) Then
             ptIC = mtxIC.MultiplyByPoint(dZPos)
             ptIC.GetPosition(dVectorX, dVectorY, dVectorZ)
         End If
@@ -549,7 +549,7 @@ Public Class IPROSceneCoordinates
         Dim dZVector As ICVector4d
         Dim dZ As Double
         Dim cICmtx As IZMathMatrix
-        Dim cICShape As ICMatrix4d
+        Dim cICMatrix As ICMatrix4d
         Dim dX As Double
         Dim dY As Double
         Dim dZAxis As ICVector4d
@@ -584,19 +584,19 @@ Public Class IPROSceneCoordinates
         ptObj = New ICVector4d
         ptObj.SetPosition(0, 0, 0)
 
-        cICShape = New ICMatrix4d
+        cICMatrix = New ICMatrix4d
         ' This builds the rotation that carries the +Z axis at the origin onto the hit normal at
         ' the point, and then applies the parent matrix.
-        cICShape.SetRotationFromPtAndVecToPtAndVec(ptObj, dZAxis, dZPos, dZVector)
-        cICShape.MultiplySelfByMatrix(mtxIC)
+        cICMatrix.SetRotationFromPtAndVecToPtAndVec(ptObj, dZAxis, dZPos, dZVector)
+        cICMatrix.MultiplySelfByMatrix(mtxIC)
 
         Dim dirZRad As Double
-        cICShape.GetTranslation(dVectorX, dVectorY, dVectorZ)
-        cICShape.GetAxisAndAngle(dAxisX, dAxisY, dAxisZ, dirZRad)
+        cICMatrix.GetTranslation(dVectorX, dVectorY, dVectorZ)
+        cICMatrix.GetAxisAndAngle(dAxisX, dAxisY, dAxisZ, dirZRad)
 
         ' When the combined matrix equals mtxIC, the position is taken by transforming the point
         ' with mtxIC instead of from the translation.
-        If mtxIC.IsMatrixEqual(cICShape) Then
+        If mtxIC.IsMatrixEqual(cICMatrix) Then
             ptIC = mtxIC.MultiplyByPoint(dZPos)
             ptIC.GetPosition(dVectorX, dVectorY, dVectorZ)
         End If
