@@ -481,7 +481,7 @@ Imports IPROMain
     ''' Param: 	pElem:= Element for which need to mange seclection
     ''' cIZSceneDoc:= caller to SceneDoc interface to check document is ready to save or not?
     ''' 
-    ''' HISTORY OF CHANGES:   2018/06/16 Created, [IPROEXPORTJPEG-86][IPROEXPORTJPEG-38]
+    ''' HISTORY OF CHANGES:   2018/06/16 Created
     ''' 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub ManageSelectionElements(ByVal cIZElem As interop.ICApiIronCAD.IZElement, ByVal cIZsceneDoc As ICApiIronCAD.IZSceneDoc)
@@ -524,8 +524,8 @@ Imports IPROMain
     ''' Param: 	cIZElem:= Linked Element
     ''' cIZsceneDoc:= caller to check document is ready to save or not?
     ''' 
-    ''' HISTORY OF CHANGES:   2018/06/16 Created, [IPROEXPORTJPEG-86][IPROEXPORTJPEG-38]
-    ''' HISTORY OF CHANGES:	2018/09/17 Modified [IPROEXPORTJPEG-130][IPROEXPORTJPEG-126]
+    ''' HISTORY OF CHANGES:   2018/06/16 Created
+    ''' HISTORY OF CHANGES:	2018/09/17 Modified
     ''' 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub SetParentSelectionStatus(ByVal cIZElem As interop.ICApiIronCAD.IZElement, ByVal cIZsceneDoc As ICApiIronCAD.IZSceneDoc)
@@ -573,7 +573,7 @@ Imports IPROMain
     ''' Param: 	cIZElem:= Linked Element
     ''' cIZsceneDoc:= caller to check document is ready to save or not?
     ''' 
-    ''' HISTORY OF CHANGES:   2018/06/16 Created, [IPROEXPORTJPEG-86][IPROEXPORTJPEG-38]
+    ''' HISTORY OF CHANGES:   2018/06/16 Created
     ''' 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub FixParentSelectionStatus(ByVal cIZElem As interop.ICApiIronCAD.IZElement, ByVal cIZsceneDoc As ICApiIronCAD.IZSceneDoc)
