@@ -131,7 +131,7 @@ Public Class dlgSetPartNumber
     ''' <summary>
     ''' This handler runs on project changes. Like a serial change, it enables reset and reserve.
     ''' </summary>
-    Private Sub ComboCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboProject.SelectedIndexChanged
+    Private Sub ComboProject_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboProject.SelectedIndexChanged
 
         Dim selectedComboNumbering As ComboNumbering = Me.ComboProject.SelectedItem
         Dim selectedComboSerial As ComboNumbering = Me.ComboSerial.SelectedItem
@@ -156,7 +156,7 @@ Public Class dlgSetPartNumber
 
     End Sub
 
-    Private Sub ComboType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSerial.SelectedIndexChanged
+    Private Sub ComboSerial_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSerial.SelectedIndexChanged
 
         Dim selectedComboNumbering As ComboNumbering = Me.ComboProject.SelectedItem
         Dim selectedComboSerial As ComboNumbering = Me.ComboSerial.SelectedItem
