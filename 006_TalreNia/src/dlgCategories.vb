@@ -11,7 +11,7 @@ Public Class dlgCategories
         InitializeComponent()
     End Sub
 
-    Private Sub dlgCustoms_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub dlgCategories_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Val turns a missing or non-numeric stored value into 0, and the defaults are the
         ' designer's own size and position.
@@ -57,7 +57,7 @@ Public Class dlgCategories
 
     End Sub
 
-    Private Sub dlgCustoms_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub dlgCategories_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         SaveSetting("IronPROXT-PROActiveManager", "DialogCustom", "Top", CStr(Me.Top))
         SaveSetting("IronPROXT-PROActiveManager", "DialogCustom", "Left", CStr(Me.Left))
