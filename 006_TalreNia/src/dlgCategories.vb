@@ -222,11 +222,11 @@ Public Class dlgCategories
 
         ' Both load and save use Encoding.Default, the system ANSI code page, so the file
         ' round-trips only under the same code page.
-        Dim sCurDir As String = GetPrefsFolder() + "\Categories.dat"
-        If My.Computer.FileSystem.FileExists(sCurDir) Then
+        Dim sCategoriesFile As String = GetPrefsFolder() + "\Categories.dat"
+        If My.Computer.FileSystem.FileExists(sCategoriesFile) Then
             Try
                 Dim objReader As System.IO.StreamReader
-                objReader = New System.IO.StreamReader(sCurDir, System.Text.Encoding.Default)
+                objReader = New System.IO.StreamReader(sCategoriesFile, System.Text.Encoding.Default)
 
                 Dim aryStrings() As String
                 Dim sInputLine As String
@@ -266,7 +266,7 @@ Public Class dlgCategories
 
     Public Sub saveGrid()
 
-        Dim sCurDir As String = GetPrefsFolder() + "\Categories.dat"
+        Dim sCategoriesFile As String = GetPrefsFolder() + "\Categories.dat"
         GridData.EndEdit() 'end editing before saving
 
         'Save our File prefs
@@ -274,12 +274,12 @@ Public Class dlgCategories
 
             '1. Delete the Categories.dat file and recreate it.
             Dim objWrite As System.IO.StreamWriter
-            objWrite = System.IO.File.CreateText(sCurDir)
+            objWrite = System.IO.File.CreateText(sCategoriesFile)
             objWrite.Flush()
             objWrite.Close()
 
             '2. Write all data back to file..
-            objWrite = New System.IO.StreamWriter(sCurDir, False, System.Text.Encoding.Default)
+            objWrite = New System.IO.StreamWriter(sCategoriesFile, False, System.Text.Encoding.Default)
             Dim iNumRows As Integer = CInt(GridData.Rows.Count - 1)
             For i As Integer = 0 To iNumRows   'write each row, except those that are blank
                 ' A cell that was never edited holds Nothing, which VB compares equal to "". Such
