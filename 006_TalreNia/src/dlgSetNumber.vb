@@ -59,19 +59,19 @@ Public Class dlgSetNumber
             ' The allowed range runs from the series start up to the current count, so the counter
             ' can only be set back. For example, start 1 and count 57 give the range 1 to 57, with
             ' 57 preselected. A count of zero or less falls back to the start.
-            Dim fine As Integer = DataUtils.GetSerialNumberStart(numTitolo.Name)
-            Dim inizio As Integer = DataUtils.GetSerialNumberCount(numProgetto.Name, numTitolo.Name)
-            If inizio <= 0 Then
-                inizio = fine
+            Dim lStart As Integer = DataUtils.GetSerialNumberStart(numTitolo.Name)
+            Dim lCount As Integer = DataUtils.GetSerialNumberCount(numProgetto.Name, numTitolo.Name)
+            If lCount <= 0 Then
+                lCount = lStart
             End If
 
             Dim strSerial As String = GetSerialNumberString(numProgetto.Name, numTitolo.Name)
             Me.ComboSerial.Tag = Val(strSerial)
 
-            Me.NumQuantity.Maximum = inizio
-            Me.NumQuantity.Minimum = fine
+            Me.NumQuantity.Maximum = lCount
+            Me.NumQuantity.Minimum = lStart
             ' The ValueChanged handler does not re-enter UpdateNumber; it only shows the next number.
-            Me.NumQuantity.Value = inizio
+            Me.NumQuantity.Value = lCount
             ' The next free number once the counter is set to the chosen value.
             Me.txtNumberNext.Text = numProgetto.Number & TalreNia.FormatSerial(numTitolo.Name, Me.NumQuantity.Value + 1)
         End If
