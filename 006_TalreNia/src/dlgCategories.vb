@@ -68,8 +68,8 @@ Public Class dlgCategories
             ' The position is saved even when the user cancels. Yes saves and closes, No closes
             ' without saving, and Cancel keeps the dialog open.
             Select Case MsgBox(My.Resources.SN_WOULDYOUSAVECHANGES, CType(MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, MsgBoxStyle))
-                Case CType(MsgBoxResult.Yes, MsgBoxResult) : saveGrid() : e.Cancel = m_bDataChanged
-                Case CType(MsgBoxResult.Cancel, MsgBoxResult) : e.Cancel = True
+                Case MsgBoxResult.Yes : saveGrid() : e.Cancel = m_bDataChanged
+                Case MsgBoxResult.Cancel : e.Cancel = True
                 Case Else 'Do nothing.
             End Select
         End If
@@ -280,7 +280,7 @@ Public Class dlgCategories
 
             '2. Write all data back to file..
             objWrite = New System.IO.StreamWriter(sCategoriesFile, False, System.Text.Encoding.Default)
-            Dim iNumRows As Integer = CInt(GridData.Rows.Count - 1)
+            Dim iNumRows As Integer = GridData.Rows.Count - 1
             For i As Integer = 0 To iNumRows   'write each row, except those that are blank
                 ' A cell that was never edited holds Nothing, which VB compares equal to "". Such
                 ' rows are skipped, and the remaining rows keep their order.
