@@ -128,7 +128,7 @@ Public Class IPROExport
         ' keeps any value from an earlier call.
         Try
             m_cIZBaseApp = oApp.ZIronCADApp
-        Catch oxmlex As System.Exception
+        Catch ex As System.Exception
             Try
                 m_cIZBaseApp = oApp.ZInovateApp
             Catch oEx As System.Exception
