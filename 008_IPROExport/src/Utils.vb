@@ -108,7 +108,7 @@ Module Utils
                 If (Not regSubApplDir Is Nothing) Then
                     ' The per-version key name is "IronCAD " plus the version, e.g. version 21
                     ' opens "IronCAD 21".
-                    Dim regVersApplDir As RegistryKey = regSubApplDir.OpenSubKey("IronCAD " & CStr(currentVersion))
+                    Dim regVersApplDir As RegistryKey = regSubApplDir.OpenSubKey("IronCAD " & currentVersion)
                     If (Not regVersApplDir Is Nothing) Then
                         regSubApplDir = regVersApplDir.OpenSubKey("Directories")
                         If (Not regSubApplDir Is Nothing) Then
@@ -143,7 +143,7 @@ Module Utils
             If (Not regApplDir Is Nothing) Then
                 regSubApplDir = regApplDir.OpenSubKey("IronCAD")                                     'HKEY_CURRENT_USER\Software
                 If (Not regSubApplDir Is Nothing) Then
-                    Dim regVersApplDir As RegistryKey = regSubApplDir.OpenSubKey("IronCAD " & CStr(strVersion))
+                    Dim regVersApplDir As RegistryKey = regSubApplDir.OpenSubKey("IronCAD " & strVersion)
                     If (Not regVersApplDir Is Nothing) Then
                         regSubApplDir = regVersApplDir.OpenSubKey("General")
                         If (Not regSubApplDir Is Nothing) Then
