@@ -165,7 +165,7 @@ Public Class dlgExport3D
     ''' <summary>
     ''' Saved on every close, including the close after an export.
     ''' </summary>
-    Private Sub dlgExport2D_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub dlgExport3D_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         SaveSetting("IronPROXT-IPROExport", "DialogExport", "Top", Me.Top)
         SaveSetting("IronPROXT-IPROExport", "DialogExport", "Left", Me.Left)
     End Sub
