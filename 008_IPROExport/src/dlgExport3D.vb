@@ -637,7 +637,7 @@ Public Class dlgExport3D
     ''' format has been attempted, even if that export threw.
     ''' </summary>
     Private Function ExportElement(ByVal cIZElm As CIAOCAD.IZElement) As Boolean
-        Dim strFile2Save2 As String
+        Dim strDirSaveTo As String
         Dim iType As Integer
         Dim imp As CIAOCAD.eZModelType
         Dim extension As String = ""
@@ -809,9 +809,9 @@ Public Class dlgExport3D
                 If strDirTarget = "" Then
                     Dim objFileInfo As System.IO.FileInfo
                     objFileInfo = New System.IO.FileInfo(strFullfile)
-                    strFile2Save2 = objFileInfo.DirectoryName
+                    strDirSaveTo = objFileInfo.DirectoryName
                 Else
-                    strFile2Save2 = strDirTarget
+                    strDirSaveTo = strDirTarget
                 End If
 
                 iNbElement = 0
@@ -819,7 +819,7 @@ Public Class dlgExport3D
                 ' An existing file is never overwritten: if "Part.stp" exists the name becomes
                 ' "Part_1", then "Part_2", and so on. The check includes the extension, while
                 ' Export below receives the path without it.
-                Do While IO.File.Exists(strFile2Save2 & "\" & strBasename & extFile & extension)
+                Do While IO.File.Exists(strDirSaveTo & "\" & strBasename & extFile & extension)
                     iNbElement = iNbElement + 1
                     extFile = "_" & iNbElement
                 Loop
@@ -837,8 +837,8 @@ Public Class dlgExport3D
 
                 'Export formats
                 Try
-                    If cIZAssembly Is Nothing = False Then cIZAssembly.Export(strFile2Save2 & "\" & strBasename & extFile, imp)
-                    If cIZPart Is Nothing = False Then cIZPart.Export(strFile2Save2 & "\" & strBasename & extFile, imp)
+                    If cIZAssembly Is Nothing = False Then cIZAssembly.Export(strDirSaveTo & "\" & strBasename & extFile, imp)
+                    If cIZPart Is Nothing = False Then cIZPart.Export(strDirSaveTo & "\" & strBasename & extFile, imp)
                 Catch ex As Exception
                 End Try
 
