@@ -764,16 +764,16 @@ Public Class dlgExplorer
                 cFavDirName As String = "", _
                 cFavDirPath As String = ""
             Dim aFavDir() As String, _
-                iThick As Integer
+                iSepIndex As Integer
             aFavDir = cFavDir.Split("|"c)
             For inItem As Integer = 0 To UBound(aFavDir)
                 cDataRow = aFavDir(inItem)
                 If Not (cDataRow = "") Then
                     aFavDir(inItem).IndexOf("<")
-                    iThick = aFavDir(inItem).IndexOf("<")
-                    If iThick > 0 Then
-                        cFavDirName = aFavDir(inItem).Substring(0, iThick)
-                        cFavDirPath = aFavDir(inItem).Substring(iThick + 1)
+                    iSepIndex = aFavDir(inItem).IndexOf("<")
+                    If iSepIndex > 0 Then
+                        cFavDirName = aFavDir(inItem).Substring(0, iSepIndex)
+                        cFavDirPath = aFavDir(inItem).Substring(iSepIndex + 1)
                         Try
                             Dim oDriveInfo As System.IO.DriveInfo = _
                                   New System.IO.DriveInfo(cFavDirPath.Substring(0, 2))
