@@ -824,7 +824,7 @@ Public Class dlgExplorer
                 nImage = 0
             ElseIf nDrive.DriveType = IO.DriveType.Network Then
                 nImage = 1
-                Dim ofp As String = Space(100)
+                Dim cRemoteName As String = Space(100)
                 Dim cPcName As String
                 Dim cPortName As String
                 Dim bConnected As Boolean
@@ -833,11 +833,11 @@ Public Class dlgExplorer
                        cMaxLen As Integer = 100
 
                 ' Fill the buffer variable
-                WNetGetConnection(sDrive, ofp, cMaxLen)
+                WNetGetConnection(sDrive, cRemoteName, cMaxLen)
 
                 ' WNetGetConnection fills the buffer with the remote name, e.g. "\\srv01\cad". The
                 ' text between the leading "\\" and the next "\" is the server name, here "srv01".
-                cPcName = ofp.Trim.Substring(2, ofp.Trim.IndexOf("\", 2) - 2)
+                cPcName = cRemoteName.Trim.Substring(2, cRemoteName.Trim.IndexOf("\", 2) - 2)
                 cPortName = ""
                 ' For example, drive "Z:\" on srv01 gets the label "\\srv01 (Z:)".
                 cLabel = "\\" & cPcName & " (" & nDrive.Name.Substring(0, nDrive.Name.Length - 1) & ")"
