@@ -206,10 +206,7 @@ Public Class dlgExport3D
     End Sub
 
     Private Sub TabFormat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabFormat.SelectedIndexChanged
-        Dim index As Integer
-
-        index = TabFormat.SelectedIndex
-        ListFormat.SelectedIndex = index
+        ListFormat.SelectedIndex = TabFormat.SelectedIndex
     End Sub
 
     Private Sub ComboACISVersion_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboACISVersion.ValueChanged
