@@ -449,9 +449,7 @@ Public Class dlgExport2D
     ''' current value raises no further change event.
     ''' </summary>
     Private Sub TabFormat_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabFormat.SelectedIndexChanged
-        Dim iValueTemp As Integer
-        iValueTemp = TabFormat.SelectedIndex
-        ListFormat.SelectedIndex = iValueTemp
+        ListFormat.SelectedIndex = TabFormat.SelectedIndex
     End Sub
 
     ''' <summary>
