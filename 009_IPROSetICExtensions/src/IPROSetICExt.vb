@@ -134,7 +134,7 @@ Module IPROSetICExt
 
     Private Function SetRegisterExtension(ByVal strExt As String) As String
 
-        Dim strIPROPinClass As String = ""
+        Dim strClassName As String = ""
 
         Try
 
@@ -153,15 +153,15 @@ Module IPROSetICExt
             If ((strOldValue = "") OrElse ((strOldValue.ToLower() <> "ironcad.drawing") And (strOldValue.ToLower() <> "ironcad.scene") And (strOldValue.ToLower() <> "caxadraft.document"))) Then
                 ' Only the three listed class names are kept; any other existing class is replaced
                 ' by this one.
-                strIPROPinClass = "IronCAD_File"
+                strClassName = "IronCAD_File"
                 mykey = My.Computer.Registry.ClassesRoot.CreateSubKey(strExt, RegistryKeyPermissionCheck.ReadWriteSubTree)
-                mykey.SetValue("", strIPROPinClass)
+                mykey.SetValue("", strClassName)
                 mykey.Close()
             Else
-                strIPROPinClass = strOldValue
+                strClassName = strOldValue
             End If
 
-            Return (strIPROPinClass)
+            Return (strClassName)
 
         Catch exp As Exception
             MessageBox.Show("Error in SetRegisterExtension for : " & strExt & vbCrLf & exp.Message, "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Error)
