@@ -614,7 +614,7 @@ Public Class IPROActivePart
         Dim MathUtil As IZMathUtility = Nothing
         Dim NewMathPoint As ZMathPoint
         Dim NewMathVector As ZMathVector
-        Dim ICNewMathPoint As New ICAOCommon.ICVector4d
+        Dim ICShapeNormal As New ICAOCommon.ICVector4d
         Dim ICShapeOrientation As New ICAOCommon.ICVector4d
 
         Dim arrResultElms() As IZElement = Nothing
@@ -681,14 +681,14 @@ Public Class IPROActivePart
         aMatrix(2) = dNormZ
         NewMathVector = MathUtil.CreateMathVector(aMatrix)
 
-        ICNewMathPoint.SetPosition(dNormX, dNormY, dNormZ)
+        ICShapeNormal.SetPosition(dNormX, dNormY, dNormZ)
         GetShapeRotation(objActPart, dangle1, dangle2, dangle3, dalpha)
 
-        ' The ray runs opposite the shape normal. ICNewMathPoint keeps the unreversed normal for
+        ' The ray runs opposite the shape normal. ICShapeNormal keeps the unreversed normal for
         ' the direction check in the loop.
-        NewMathVector.X = ICNewMathPoint.X * -1
-        NewMathVector.Y = ICNewMathPoint.Y * -1
-        NewMathVector.Z = ICNewMathPoint.Z * -1
+        NewMathVector.X = ICShapeNormal.X * -1
+        NewMathVector.Y = ICShapeNormal.Y * -1
+        NewMathVector.Z = ICShapeNormal.Z * -1
 
         ' This cast is very important! getting CreateRayContext form the Scene
         ' without this cast this would not secceed.
@@ -751,7 +751,7 @@ Public Class IPROActivePart
                     dDist = Math.Sqrt((dx - dHitX) ^ 2 + (dy - dHitY) ^ 2 + (dz - dHitZ) ^ 2)
                     If dDist > 0 Then
                         'Check if directions are aligned
-                        If dDist <> dMinDist And ICNewMathPoint.GetColinearStatus(cIZDir) = ICAOCommon.ICVector4d.ICColinearStatus.ColinearSameDirection Then
+                        If dDist <> dMinDist And ICShapeNormal.GetColinearStatus(cIZDir) = ICAOCommon.ICVector4d.ICColinearStatus.ColinearSameDirection Then
                             Dim cIZvectVert As New ICAOCommon.ICVector4d
 
                             cIZvectVert.SetPositionFromPoints(dx, dHitX, dy, dHitY, dz, dHitZ)
