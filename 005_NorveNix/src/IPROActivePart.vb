@@ -618,8 +618,8 @@ Public Class IPROActivePart
         Dim ICShapeOrientation As New ICAOCommon.ICVector4d
 
         Dim arrResultElms() As IZElement = Nothing
-        Dim dSelectedDiam As Double
-        dSelectedDiam = 0.2
+        Dim dRayRadius As Double
+        dRayRadius = 0.2
         Dim lHitNum As Long
 
 
@@ -720,8 +720,8 @@ Public Class IPROActivePart
 
         ' The parameter is a diameter. Halving it and dividing by 1000 gives the ray radius, so 50
         ' gives 0.025.
-        dSelectedDiam = dDiameter / 2000
-        RayTestContext.RayRadius = dSelectedDiam
+        dRayRadius = dDiameter / 2000
+        RayTestContext.RayRadius = dRayRadius
 
         'Request types of the raycasting test
         RayTestContext.RayTestRequestTypes = 22
