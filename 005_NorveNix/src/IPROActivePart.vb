@@ -312,25 +312,25 @@ Public Class IPROActivePart
 
         'Get params whose notes are "Key"
         For index = 0 To arrParams.Count - 1
-            Dim objWBIZP As Object
-            objWBIZP = arrParams(index)
+            Dim objIntlShapeSet As Object
+            objIntlShapeSet = arrParams(index)
             ' Parameter positions run from 1 to NumberOfParameters. GetParameterAt maps each
             ' position to the id used by the other calls.
-            For i As Integer = 1 To objWBIZP.NumberOfParameters
+            For i As Integer = 1 To objIntlShapeSet.NumberOfParameters
                 Dim idParamPositionLng As Long
                 Dim strParamName As String
-                idParamPositionLng = objWBIZP.GetParameterAt(i)
+                idParamPositionLng = objIntlShapeSet.GetParameterAt(i)
 
-                strParamName = objWBIZP.ParameterName(idParamPositionLng)
+                strParamName = objIntlShapeSet.ParameterName(idParamPositionLng)
 
-                bIsKey = objWBIZP.ParameterNotes(idParamPositionLng).ToString.ToLower = "key"
+                bIsKey = objIntlShapeSet.ParameterNotes(idParamPositionLng).ToString.ToLower = "key"
                 If bIsKey Then
                     ' Both arrays grow by one per key, keeping each name and its value at the same
                     ' index.
                     Array.Resize(strName, iNumVariables + 1)
                     Array.Resize(dblVal, iNumVariables + 1)
                     strName(iNumVariables) = strParamName
-                    dblVal(iNumVariables) = Math.Round(New IPROUnits(m_cIZElement).ConvertUnits(Nothing, objWBIZP.ParameterValue(idParamPositionLng), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1), m_iPrecision)
+                    dblVal(iNumVariables) = Math.Round(New IPROUnits(m_cIZElement).ConvertUnits(Nothing, objIntlShapeSet.ParameterValue(idParamPositionLng), IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1), m_iPrecision)
                     iNumVariables += 1
                 End If
             Next i
