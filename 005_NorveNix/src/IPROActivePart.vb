@@ -259,15 +259,15 @@ Public Class IPROActivePart
         End If
 
         Dim tmpStr As String
-        Dim iType As Double
+        Dim dDropBehavior As Double
 
         ' DropBehavior 0 always opens the selection dialog, 1 opens it only when the drop hit no
         ' other part, and any other value never opens it. A missing setting reads as 0.
         tmpStr = GetSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "0")
-        iType = Val(tmpStr)
+        dDropBehavior = Val(tmpStr)
 
 
-        If (iType = 0) Or (iType = 1 And m_objHitShape Is Nothing) Then
+        If (dDropBehavior = 0) Or (dDropBehavior = 1 And m_objHitShape Is Nothing) Then
             'Open DialogSelectData for partnumber
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
