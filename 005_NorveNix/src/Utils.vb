@@ -234,8 +234,8 @@ Partial Friend Module Utils
 
         Dim lTempId = cIZElem.Id
 
-        Dim itemTeigha As Object = findTShapeInScene(objPage.shape.ChildShapes, lTempId)
-        XformIZElementToTShape = itemTeigha
+        Dim objTShape As Object = findTShapeInScene(objPage.shape.ChildShapes, lTempId)
+        XformIZElementToTShape = objTShape
 
     End Function
 
@@ -248,25 +248,25 @@ Partial Friend Module Utils
 
         Dim i As Long
         Dim lCount As Long
-        Dim itemTeigha As Object
+        Dim objTShape As Object
 
         findTShapeInScene = Nothing
 
         If Not (pChildShapes Is Nothing) Then
             lCount = pChildShapes.Count
             For i = 1 To lCount
-                itemTeigha = pChildShapes.Item(i)
-                If itemTeigha.TSID = lID Then
-                    itemTeigha = pChildShapes.Item(i)
-                    findTShapeInScene = itemTeigha
+                objTShape = pChildShapes.Item(i)
+                If objTShape.TSID = lID Then
+                    objTShape = pChildShapes.Item(i)
+                    findTShapeInScene = objTShape
                     Exit For
                 Else
                     If (findTShapeInScene Is Nothing) Then
-                        itemTeigha = pChildShapes.Item(i)
-                        If (itemTeigha.InstanceShape.Type = EyeShapeTypes.eShapeType_Assembly Or
-                        itemTeigha.InstanceShape.Type = EyeShapeTypes.eShapeType_Part) Then
-                            itemTeigha = pChildShapes.Item(i)
-                            findTShapeInScene = findTShapeInScene(itemTeigha.ChildShapes, lID)
+                        objTShape = pChildShapes.Item(i)
+                        If (objTShape.InstanceShape.Type = EyeShapeTypes.eShapeType_Assembly Or
+                        objTShape.InstanceShape.Type = EyeShapeTypes.eShapeType_Part) Then
+                            objTShape = pChildShapes.Item(i)
+                            findTShapeInScene = findTShapeInScene(objTShape.ChildShapes, lID)
                         End If
                     End If
                 End If
