@@ -794,7 +794,7 @@ Partial Friend Module Utils
         Dim strParamName As String
         Dim bFoundOnGrid As Boolean
         Dim lnInd As Long
-        Dim lNameInd As String
+        Dim strExpr As String
         Dim strPName As String
 
         GetParamsInShape(objShape, cParams, False)
@@ -809,9 +809,9 @@ Partial Friend Module Utils
                 lnInd = pComp.GetParameterAt(i)
                 ' Only parameters with an empty expression are offered as grid columns; parameters
                 ' driven by an expression are skipped.
-                lNameInd = pComp.ParameterExpression(lnInd).ToString
+                strExpr = pComp.ParameterExpression(lnInd).ToString
 
-                If lNameInd = "" Then
+                If strExpr = "" Then
                     strPName = pComp.ParameterName(lnInd)
 
                     ' Verify that the param is in the IC grid of contents
@@ -886,7 +886,7 @@ Partial Friend Module Utils
         Dim strParamName As String
         Dim bFoundOnGrid As Boolean
         Dim lnInd As Long
-        Dim lNameInd As String
+        Dim strExpr As String
         Dim strPName As String
 
         GetParamsInShape(objShape, cParams, False)
@@ -903,9 +903,9 @@ Partial Friend Module Utils
                     For i = 1 To lNumPars
                         ' pComp.GetParameterAt(i) --> get 3 params, first the pos of the last parameter, second the position of the parameter in the array of parameters, third pos of the parameter to update
                         lnInd = pComp.GetParameterAt(i)
-                        lNameInd = pComp.ParameterExpression(lnInd).ToString
+                        strExpr = pComp.ParameterExpression(lnInd).ToString
 
-                        If lNameInd = "" Then
+                        If strExpr = "" Then
                             If strRowName = pComp.ParameterName(lnInd) Then
                                 param_existing = True
                                 Exit For
@@ -930,9 +930,9 @@ Partial Friend Module Utils
             For i = 1 To lNumPars
                 ' pComp.GetParameterAt(i) --> get 3 params, first the pos of the last parameter, second the position of the parameter in the array of parameters, third pos of the parameter to update
                 lnInd = pComp.GetParameterAt(i)
-                lNameInd = pComp.ParameterExpression(lnInd).ToString
+                strExpr = pComp.ParameterExpression(lnInd).ToString
 
-                If lNameInd = "" Then
+                If strExpr = "" Then
                     strPName = pComp.ParameterName(lnInd)
 
                     ' Verify that the param is in the grid of contents
@@ -997,9 +997,9 @@ Partial Friend Module Utils
             For i = 1 To lNumPars
                 ' pComp.GetParameterAt(i) --> get 3 params, first the pos of the last parameter, second the position of the parameter in the array of parameters, third pos of the parameter to update
                 lnInd = pComp.GetParameterAt(i)
-                Dim lNameInd As String = pComp.ParameterExpression(lnInd).ToString
+                Dim strExpr As String = pComp.ParameterExpression(lnInd).ToString
 
-                If lNameInd = "" Then
+                If strExpr = "" Then
                     Dim strPName As String = pComp.ParameterName(lnInd)
                     If strName = strPName Then
                         bExist = True
