@@ -1750,12 +1750,12 @@ Partial Friend Module Utils
                         ' Modify the value
 
                         Dim cIPROUnits = New IPROUnits(cIZElm)
-                        Dim dblValueMM As Double
+                        Dim dblValuePageUnits As Double
                         ' The table value is in the stored unit and is converted to page units
                         ' before writing.
-                        dblValueMM = cIPROUnits.ConvertUnits(Nothing, dblVal, iUOM, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                        dblValuePageUnits = cIPROUnits.ConvertUnits(Nothing, dblVal, iUOM, IPROUnits.ICUnit.UNIT_PAGEUNITS)
                         If pComp.ParameterExpression(lnInd) = "" Then
-                            pComp.ParameterValue(lnInd) = dblValueMM
+                            pComp.ParameterValue(lnInd) = dblValuePageUnits
                         End If
                     End If
                 Next
