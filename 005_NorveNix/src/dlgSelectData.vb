@@ -660,17 +660,17 @@ Public Class dlgSelectData
             Dim cIZCustomMgr As interop.ICApiIronCAD.IZCustomPropMgr
             cIZCustomMgr = m_cIZElement.CustomPropMgr(0)
             For iRow As Integer = 0 To GridCustom.RowCount - 1
-                Dim strPN As String = GridCustom.Rows(iRow).Cells(0).Value
-                Dim strDesc As String = GridCustom.Rows(iRow).Cells(1).Value
+                Dim strKey As String = GridCustom.Rows(iRow).Cells(0).Value
+                Dim strValue As String = GridCustom.Rows(iRow).Cells(1).Value
                 ' An empty value is stored as a single space; initGridCustom turns " " back into
                 ' an empty cell.
-                If strDesc = "" Then
-                    strDesc = " "
+                If strValue = "" Then
+                    strValue = " "
                 End If
                 ' Rows with no name, such as the spare blank rows, are skipped.
-                If strPN <> "" Then
+                If strKey <> "" Then
                     Try
-                        cIZCustomMgr.AddCustomProp(strPN, strDesc, True)
+                        cIZCustomMgr.AddCustomProp(strKey, strValue, True)
                     Catch ex As Exception
 
                     End Try
