@@ -1430,7 +1430,7 @@ Public Class dlgSelectData
                     Dim iUOM As Integer = GetUOM(m_cIZElement) + 1
                     Dim cIPROUnits As New IPROUnits(m_cIZElement)
                     ' Compared in the table's unit, the one initGridParams shows.
-                    Dim dblPgUnitsParameterValue As Double = cIPROUnits.ConvertUnits(Nothing, dblValue, IPROUnits.ICUnit.UNIT_PAGEUNITS, iUOM)
+                    Dim dblTableUnitParameterValue As Double = cIPROUnits.ConvertUnits(Nothing, dblValue, IPROUnits.ICUnit.UNIT_PAGEUNITS, iUOM)
                     Dim strValue As Object = dsMgr.Rows(iIndR).GetCellValue(iIndex)
                     If Not strValue Is Nothing Then
                         If Not IsDBNull(strValue) Then
@@ -1448,7 +1448,7 @@ Public Class dlgSelectData
                                 ' The bounds are the first and last entries, so "<10;20;50>"
                                 ' accepts 10 to 50.
                                 Dim dblMaz As Double = Val(strStrs(strStrs.Length - 1).Replace(",", "."))
-                                If dblPgUnitsParameterValue >= dblMin And dblPgUnitsParameterValue <= dblMaz Then
+                                If dblTableUnitParameterValue >= dblMin And dblTableUnitParameterValue <= dblMaz Then
                                     iValidParams = iValidParams + 1
                                 Else
                                     ' The first mismatch ends the column scan and leaves
@@ -1463,7 +1463,7 @@ Public Class dlgSelectData
                                 Dim strStrs() As String = strBuf.Split(separators)
                                 Dim bValid = False
                                 For iInd As Integer = 0 To strStrs.Length - 1
-                                    If Val(strStrs(iInd).Replace(",", ".")) = Math.Round(dblPgUnitsParameterValue, nPrecision) Then
+                                    If Val(strStrs(iInd).Replace(",", ".")) = Math.Round(dblTableUnitParameterValue, nPrecision) Then
                                         bValid = True
                                         Exit For
                                     End If
@@ -1474,7 +1474,7 @@ Public Class dlgSelectData
                                     Exit For
                                 End If
                             Else
-                                If Math.Round(dblPgUnitsParameterValue, nPrecision) = Math.Round(Val(strValue.ToString.Replace(",", ".")), nPrecision) Then
+                                If Math.Round(dblTableUnitParameterValue, nPrecision) = Math.Round(Val(strValue.ToString.Replace(",", ".")), nPrecision) Then
                                     iValidParams = iValidParams + 1
                                 Else
                                     Exit For
