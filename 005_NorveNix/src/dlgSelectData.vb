@@ -1732,8 +1732,8 @@ Public Class dlgSelectData
             Dim dblValue As Double = 0
             If strParam <> "" Then
                 Try
-                    Dim strUnits As String = ""
-                    ParamUtils.GetParamInShape(m_objShape, strParam, dblValue, strUnits)
+                    Dim strExpr As String = ""
+                    ParamUtils.GetParamInShape(m_objShape, strParam, dblValue, strExpr)
                     GridParams.Rows(iIndR).Cells(1).Value = Math.Round(New IPROUnits(m_cIZElement).ConvertUnits(Nothing, dblValue, IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(m_cIZElement) + 1), nPrecision).ToString.Replace(",", ".")
                 Catch ex As Exception
 
