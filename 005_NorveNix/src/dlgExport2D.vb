@@ -831,7 +831,7 @@ Public Class dlgExport2D
     Private Sub StartExportProcess(ByVal cArrExportOpt As ArrayList)
         Dim cIResp As IZBaseApp
         Dim cIDoc As IZDoc
-        Dim cIDoc3D As IZDrawingDoc
+        Dim cIDrawingDoc As IZDrawingDoc
         Dim cIDS As UltraDataSource
         Dim cIZBaseApp As IZBaseAppSetups
         Dim cIZTDSheets As IZArray
@@ -866,10 +866,10 @@ Public Class dlgExport2D
 
             cIResp = m_cIZElement.Application
             cIDoc = Nothing
-            cIDoc3D = Nothing
+            cIDrawingDoc = Nothing
             Try
                 cIDoc = cIResp.OpenFile(strICDFile, True)
-                cIDoc3D = CType(cIDoc, IZDrawingDoc)
+                cIDrawingDoc = CType(cIDoc, IZDrawingDoc)
 
             Catch ex As Exception
                 MessageBox.Show("Error: Opening " & strICDFile & vbCrLf & ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -883,7 +883,7 @@ Public Class dlgExport2D
                 Directory.Delete(Path.GetTempPath & "IPROExport2D", True)
             End If
 
-            If cIDoc3D Is Nothing Then
+            If cIDrawingDoc Is Nothing Then
                 MessageBox.Show("Error: Impossible to open " & strICDFile, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
@@ -917,16 +917,16 @@ Public Class dlgExport2D
                 End If
                 ' Regenerates the drawing views for the new configuration; without this the sheets
                 ' would show the previous row.
-                cIDoc3D.UpdateAll()
+                cIDrawingDoc.UpdateAll()
                 Application.DoEvents()
 
                 'posso avere più di un foglio del disegno
-                cIZTDSheets = cIDoc3D.GetTDSheetsZArray()
+                cIZTDSheets = cIDrawingDoc.GetTDSheetsZArray()
 
                 cIZTDSheet = Nothing
                 strSource = ""
                 strBName = ""
-                iSheetsCount = cIDoc3D.GetTDSheetsCount
+                iSheetsCount = cIDrawingDoc.GetTDSheetsCount
 
                 ' Sheets are counted from 1 here so that i can be compared with the user's sheet
                 ' numbers, while the array is indexed from 0.
@@ -941,7 +941,7 @@ Public Class dlgExport2D
                     ' The sheet label goes into the file name only when the drawing has more than
                     ' one sheet. For a part "P100" and sheet "A" in DWG R14, the base is "P100_A_"
                     ' and the full name is "P100_A_(R14).DWG".
-                    If cIDoc3D.GetTDSheetsCount > 1 Then
+                    If cIDrawingDoc.GetTDSheetsCount > 1 Then
                         strSheetIndexName = "_" & cIZTDSheet.Label & "_"
                     Else
                         strSheetIndexName = ""
