@@ -829,7 +829,7 @@ Public Class dlgExport2D
 #Region " EXPORT FUNCTIONS "
 
     Private Sub StartExportProcess(ByVal cArrExportOpt As ArrayList)
-        Dim cIResp As IZBaseApp
+        Dim cIApp As IZBaseApp
         Dim cIDoc As IZDoc
         Dim cIDrawingDoc As IZDrawingDoc
         Dim cIDS As UltraDataSource
@@ -864,11 +864,11 @@ Public Class dlgExport2D
 
         If strICDFile <> "" Then
 
-            cIResp = m_cIZElement.Application
+            cIApp = m_cIZElement.Application
             cIDoc = Nothing
             cIDrawingDoc = Nothing
             Try
-                cIDoc = cIResp.OpenFile(strICDFile, True)
+                cIDoc = cIApp.OpenFile(strICDFile, True)
                 cIDrawingDoc = CType(cIDoc, IZDrawingDoc)
 
             Catch ex As Exception
@@ -1116,7 +1116,7 @@ ReleaseDoc:
             If Directory.Exists(Path.GetTempPath & "IPROExport2D") Then
                 Directory.Delete(Path.GetTempPath & "IPROExport2D", True)
             End If
-            cIZBaseApp = cIResp
+            cIZBaseApp = cIApp
 
             ' The application is switched to silent mode and the modified flag is cleared before
             ' the drawing that was changed row by row is closed, then put back.
