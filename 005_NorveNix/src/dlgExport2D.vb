@@ -38,7 +38,7 @@ Public Class dlgExport2D
         Private m_strFolderName As String
         Private m_strTempFolder As String
         Private m_iDPI As Integer
-        Private m_bJoinMode As Integer
+        Private m_iJoinMode As Integer
         Private m_iJoinRowCol As Integer
         Private m_bExportOnlyJoinedFile As Boolean
         Private m_bScaleBasedOnScale As Boolean
@@ -68,10 +68,10 @@ Public Class dlgExport2D
         ''' </summary>
         Public Property JoinMode() As Integer
             Get
-                Return m_bJoinMode
+                Return m_iJoinMode
             End Get
             Set(ByVal Value As Integer)
-                m_bJoinMode = Value
+                m_iJoinMode = Value
             End Set
         End Property
 
