@@ -96,12 +96,12 @@ Public Class EDOMoveCopy
                 If Not cIRONApplication Is Nothing Then
                     Dim oTSHape As Object
                     oTSHape = XformIZElementToTShape(cIRONApplication.activepage, piElement)
-                    Dim pie As New IPROActivePart
+                    Dim objIPROActivePart As New IPROActivePart
                     ' Old holes are deleted before new ones are made, so holes at the previous
                     ' position are not left beside those at the new one. The two calls must keep
                     ' this order.
-                    pie.DeleteHolesCreatedByTShape(oTSHape)
-                    pie.CreateHWDrills(oTSHape, piElement)
+                    objIPROActivePart.DeleteHolesCreatedByTShape(oTSHape)
+                    objIPROActivePart.CreateHWDrills(oTSHape, piElement)
                     pvbHandled = True
                 End If
             Catch ex As Exception
