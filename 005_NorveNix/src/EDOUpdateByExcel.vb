@@ -121,9 +121,9 @@ Public Class EDOUpdateByExcel
                     Else
                         Try
                             Try
-                                Dim Exio As IZExtensibility
-                                Exio = piElement
-                                Exio.RemoveExtensionObject("IPROActivePart.EDOUpdateByExcel", True)
+                                Dim cIZExtensibility As IZExtensibility
+                                cIZExtensibility = piElement
+                                cIZExtensibility.RemoveExtensionObject("IPROActivePart.EDOUpdateByExcel", True)
                             Catch ex As Exception
                             End Try
                         Catch ex As Exception
