@@ -796,10 +796,8 @@ Imports IPROMain
 	   New Single() {0, 0, fBlueValue, 0, 0}, New Single() {0, 0, 0, 1, 0}, _
 	   New Single() {fB, fB, fB, 0, 1}})
 
-		Dim imgOriginal1 As System.Drawing.Image
-		imgOriginal1 = m_cOrgImage
 		Dim rect As Rectangle
-		rect = Rectangle.Round(imgOriginal1.GetBounds(GraphicsUnit.Pixel))
+		rect = Rectangle.Round(m_cOrgImage.GetBounds(GraphicsUnit.Pixel))
 
 		Dim iWidth As Integer
 		iWidth = m_cOrgImage.Width
@@ -851,10 +849,8 @@ Imports IPROMain
 	   New Single() {0, 0, 0, 1, 0}, _
 	   New Single() {fB, fB, fB, 0, 1}})
 
-		Dim imgOriginal1 As System.Drawing.Image
-		imgOriginal1 = m_cOrgImage
 		Dim rect As Rectangle
-		rect = Rectangle.Round(imgOriginal1.GetBounds(GraphicsUnit.Pixel))
+		rect = Rectangle.Round(m_cOrgImage.GetBounds(GraphicsUnit.Pixel))
 
 		Dim iWidth As Integer
 		iWidth = m_cOrgImage.Width
@@ -902,10 +898,8 @@ Imports IPROMain
 	   New Single() {0, 0, 0, 1, 0}, _
 	   New Single() {fB, fB, fB, 0, 1}})
 
-		Dim imgOriginal1 As System.Drawing.Image
-		imgOriginal1 = m_cOrgImage
 		Dim rect As Rectangle
-		rect = Rectangle.Round(imgOriginal1.GetBounds(GraphicsUnit.Pixel))
+		rect = Rectangle.Round(m_cOrgImage.GetBounds(GraphicsUnit.Pixel))
 
 		Dim iWidth As Integer
 		iWidth = m_cOrgImage.Width
@@ -935,10 +929,8 @@ Imports IPROMain
 
 	Public Sub setGamma(ByVal iGamma As Integer)
 
-		Dim imgOriginal1 As System.Drawing.Image
-		imgOriginal1 = m_cOrgImage
 		Dim rect As Rectangle
-		rect = Rectangle.Round(imgOriginal1.GetBounds(GraphicsUnit.Pixel))
+		rect = Rectangle.Round(m_cOrgImage.GetBounds(GraphicsUnit.Pixel))
 
 		Dim iWidth As Integer
 		iWidth = m_cOrgImage.Width
