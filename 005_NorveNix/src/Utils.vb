@@ -234,8 +234,7 @@ Partial Friend Module Utils
 
         Dim lTempId = cIZElem.Id
 
-        Dim objTShape As Object = findTShapeInScene(objPage.shape.ChildShapes, lTempId)
-        XformIZElementToTShape = objTShape
+        XformIZElementToTShape = findTShapeInScene(objPage.shape.ChildShapes, lTempId)
 
     End Function
 
