@@ -258,13 +258,11 @@ Public Class IPROActivePart
 
         End If
 
-        Dim tmpStr As String
         Dim dDropBehavior As Double
 
         ' DropBehavior 0 always opens the selection dialog, 1 opens it only when the drop hit no
         ' other part, and any other value never opens it. A missing setting reads as 0.
-        tmpStr = GetSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "0")
-        dDropBehavior = Val(tmpStr)
+        dDropBehavior = Val(GetSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "0"))
 
 
         If (dDropBehavior = 0) Or (dDropBehavior = 1 And m_objHitShape Is Nothing) Then
