@@ -482,7 +482,7 @@ Module GeometryUtils
         End If
 
         'Create a shaft
-        Dim ang As Double
+        Dim dRingWidth As Double
         Dim dFil As Double
         Dim x3 As Double
         Dim y3 As Double
@@ -520,7 +520,7 @@ Module GeometryUtils
 
         ' Radial width of the ring, half the diameter difference; it sets the offsets and fillet
         ' radii below. Example: dblDExt 30 and dblDInt 20 give 5.
-        ang = (dblDExt - dblDInt) / 2
+        dRingWidth = (dblDExt - dblDInt) / 2
         x3 = (dblDInt / 2) * 0.8
         ' (dFil, y3) is the point on the inner circle at 43 degrees from the X axis, because dFil
         ' = sqrt(r^2 - (r sin 43)^2) = r cos 43. Example: dblDInt 20 gives y3 = 6.820 and dFil =
@@ -539,9 +539,9 @@ Module GeometryUtils
 
         objLine.AddArcTo(-dFil, -y3, 0.13)
 
-        objLine.AddLineTo(-dFil - ang / 2, -y3)
+        objLine.AddLineTo(-dFil - dRingWidth / 2, -y3)
 
-        objLine.AddArcTo(dFil + ang / 2, -y3, 0.96)
+        objLine.AddArcTo(dFil + dRingWidth / 2, -y3, 0.96)
 
         objLine.AddLineTo(dFil, -y3)
 
@@ -549,8 +549,8 @@ Module GeometryUtils
 
         objLine.AddLineTo(x, -y)
 
-        objLine.AddFilletAt(5, ang / 2)
-        objLine.AddFilletAt(7, ang / 2)
+        objLine.AddFilletAt(5, dRingWidth / 2)
+        objLine.AddFilletAt(7, dRingWidth / 2)
 
 
         ' Only inner diameters above 10 up to and including 34 use the reduced offset. It moves
@@ -600,7 +600,7 @@ Module GeometryUtils
             ZPos1 = -dblTh
         End If
 
-        Dim ang As Double
+        Dim dRingWidth As Double
         Dim dFil As Double
         Dim x3 As Double
         Dim y3 As Double
@@ -632,7 +632,7 @@ Module GeometryUtils
         x2 = dblOpenSpace / 2
         y2 = Math.Sqrt(dblDInt / 2 * dblDInt / 2 - x2 * x2)
 
-        ang = (dblDExt - dblDInt) / 2
+        dRingWidth = (dblDExt - dblDInt) / 2
         x3 = (dblDInt / 2) * 0.8
 
         ' Here the 43 degree point lies on the outer circle, where CreaShaftV uses the inner one.
@@ -651,9 +651,9 @@ Module GeometryUtils
 
         objLine.AddArcTo(-dFil, -y3, 0.13)
 
-        objLine.AddLineTo(-dFil, -y3 + (ang / 2))
+        objLine.AddLineTo(-dFil, -y3 + (dRingWidth / 2))
 
-        objLine.AddArcTo(dFil, -y3 + (ang / 2), 1.06)
+        objLine.AddArcTo(dFil, -y3 + (dRingWidth / 2), 1.06)
 
         objLine.AddLineTo(dFil, -y3)
 
@@ -662,9 +662,9 @@ Module GeometryUtils
 
         objLine.AddLineTo(x2, -y2)
         '------------
-        objLine.AddFilletAt(5, ang / 2)
+        objLine.AddFilletAt(5, dRingWidth / 2)
 
-        objLine.AddFilletAt(7, ang / 2)
+        objLine.AddFilletAt(7, dRingWidth / 2)
 
         If ((dblDInt > 10) And (dblDInt <= 34)) Then
             dHoleOffset = dblDHole / 2.1
