@@ -748,15 +748,15 @@ Module GeometryUtils
         x6 = ((y0) + (dblExtHole)) * Math.Sin(50 * (Math.PI / 180))
         y6 = ((y0) + (dblExtHole)) * Math.Cos(50 * (Math.PI / 180))
 
-        Dim dObtRootplexX As Double
-        Dim dObtRootplexY As Double
-        Dim dObstRootplex2X As Double
-        Dim dObstRootplex2Y As Double
+        Dim x7 As Double
+        Dim y7 As Double
+        Dim x8 As Double
+        Dim y8 As Double
 
-        dObtRootplexX = ((y0) + (dblExtHole)) * Math.Sin(60 * (Math.PI / 180))
-        dObtRootplexY = ((y0) + (dblExtHole)) * Math.Cos(60 * (Math.PI / 180))
-        dObstRootplex2X = ((y0) + (dblOpenSpace / 2.5)) * Math.Sin(60 * (Math.PI / 180))
-        dObstRootplex2Y = ((y0) + (dblOpenSpace / 2.5)) * Math.Cos(60 * (Math.PI / 180))
+        x7 = ((y0) + (dblExtHole)) * Math.Sin(60 * (Math.PI / 180))
+        y7 = ((y0) + (dblExtHole)) * Math.Cos(60 * (Math.PI / 180))
+        x8 = ((y0) + (dblOpenSpace / 2.5)) * Math.Sin(60 * (Math.PI / 180))
+        y8 = ((y0) + (dblOpenSpace / 2.5)) * Math.Cos(60 * (Math.PI / 180))
 
 
         objLine = objProf.Components(EyeShapeComponentTypes.eyeComponent).Add()
@@ -778,11 +778,11 @@ Module GeometryUtils
 
         objLine.AddArcTo(-y5, x5, 0.13)
         objLine.AddLineTo(-y6, x6)
-        objLine.AddLineTo(-dObtRootplexY, dObtRootplexX)
-        objLine.AddLineTo(-dObstRootplex2Y, dObstRootplex2X)
-        objLine.AddArcTo(dObstRootplex2Y, dObstRootplex2X, 0.15)
+        objLine.AddLineTo(-y7, x7)
+        objLine.AddLineTo(-y8, x8)
+        objLine.AddArcTo(y8, x8, 0.15)
 
-        objLine.AddLineTo(dObtRootplexY, dObtRootplexX)
+        objLine.AddLineTo(y7, x7)
         objLine.AddLineTo(y6, x6)
         objLine.AddLineTo(y5, x5)
         objLine.AddArcTo(y4, -x4, 0.11)
