@@ -37,7 +37,7 @@ Module GeometryUtils
             ZPos1 = -dblTh
         End If
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
 
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
 
@@ -130,7 +130,7 @@ Module GeometryUtils
             ZPos1 = -dblTh
         End If
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
         InitializeSizebox(objShape, dblDExt / 2, dblDExt / 2, dblTh)
         SetShapePosition(objShape, 0, 0, ZPos1)
@@ -211,7 +211,7 @@ Module GeometryUtils
             ZPos1 = -dblTh
         End If
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
         InitializeSizebox(objShape, dblDExt / 2, dblDExt / 2, dblTh)
         SetShapePosition(objShape, 0, 0, ZPos1)
@@ -285,7 +285,7 @@ Module GeometryUtils
         Dim dAppoY As Double
 
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
 
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
 
@@ -406,7 +406,7 @@ Module GeometryUtils
         Else
             ZPos1 = -dblTh
         End If
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
 
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
 
@@ -488,7 +488,7 @@ Module GeometryUtils
         Dim y3 As Double
         Dim dHoleOffset As Double
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
 
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
 
@@ -607,7 +607,7 @@ Module GeometryUtils
         Dim dHoleOffset As Double
 
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
 
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
 
@@ -715,7 +715,7 @@ Module GeometryUtils
 
         Dim y0, x0 As Double
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
         InitializeSizebox(objShape, dblDExt / 2, dblDExt / 2, dblTh)
 
@@ -855,7 +855,7 @@ Module GeometryUtils
         Dim dAppoY8 As Double
         Dim dFil As Double
 
-        objComp = parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objComp = parent.Components(EyeShapeComponentTypes.eProfileComponent).Item(1)
         objShape = objComp.Shapes(EyeShapeTypes.eyeBody).Add()
         InitializeSizebox(objShape, dblDExt / 2, dblDExt / 2, dblTh)
         SetShapePosition(objShape, 0, 0, ZPos1)
