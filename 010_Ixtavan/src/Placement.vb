@@ -160,7 +160,7 @@ Public Class Placement
         ' mtx(15) declares 16 elements, indices 0 to 15, which GetMatrix4dFromArray reads as a 4
         ' by 4 matrix.
         Dim mtx(15) As Double
-        Dim dummy As ICAOCommon.ICMatrix4d = New ICAOCommon.ICMatrix4d()
+        Dim mtxParent As ICAOCommon.ICMatrix4d = New ICAOCommon.ICMatrix4d()
 
         'Ausfuehrungsparameter
         Try
@@ -170,7 +170,7 @@ Public Class Placement
 
         End Try
 
-        dummy = GetMatrix4dFromArray(mtx, pDragDropHook.Page)
+        mtxParent = GetMatrix4dFromArray(mtx, pDragDropHook.Page)
 
         If (pDragDropHook.HitElementType = eyeHitElementTypes_Face) Or (pDragDropHook.HitElementType = eyeHitElementTypes_Edge) Then
             ' These values are provisional. For circle, arc or circular edge geometry,
@@ -180,7 +180,7 @@ Public Class Placement
             m_cVecPosition.Y = pDragDropHook.HitElement.PointY
             m_cVecPosition.Z = pDragDropHook.HitElement.PointZ
             If (pDragDropHook.HitElement.GeometryType = eyeGeometryTypes_Circle) Or (pDragDropHook.HitElement.GeometryType = eyeGeometryTypes_Arc) Or (pDragDropHook.HitElement.GeometryType = eyeGeometryTypes_CircularEdge) Then
-                setPositionOnEdge(pDragDropHook, dummy)
+                setPositionOnEdge(pDragDropHook, mtxParent)
             Else
                 Dim badDlg As New dlgBadSelection
                 badDlg.ShowDialog()
