@@ -293,7 +293,7 @@ Public Class Placement
 
         Dim vecPosition1 As ICAOCommon.ICVector4d
         Dim vecPosition2 As ICAOCommon.ICVector4d
-        Dim bel As Boolean
+        Dim bOnFace As Boolean
 
         Dim HitElement As Object = hook.HitElement
 
@@ -308,11 +308,11 @@ Public Class Placement
         ' the element's own point.
         vecPosition1 = New ICAOCommon.ICVector4d()
         vecPosition1.SetPosition(ptX, ptY, ptZ)
-        ' bel is True only for face hits. It is passed to getEdgeType as bPlacedOnEdge, so face
+        ' bOnFace is True only for face hits. It is passed to getEdgeType as bPlacedOnFace, so face
         ' hits take that function's second branch.
-        bel = False
+        bOnFace = False
         If hook.HitElementType = eyeHitElementTypes_Face Then
-            bel = True
+            bOnFace = True
             ptX = HitElement.PointX
             ptY = HitElement.PointY
             ptZ = HitElement.PointZ
@@ -400,7 +400,7 @@ Public Class Placement
         m_objPartOverDrop = HitElement.part(False)
         ' getEdgeType reads m_dEdgeDiameter and m_objPartOverDrop, so it must run after both are
         ' set.
-        m_bIsOnSolidEdge = getEdgeType(vecPosition1, bel)
+        m_bIsOnSolidEdge = getEdgeType(vecPosition1, bOnFace)
 
     End Sub
 
@@ -408,7 +408,7 @@ Public Class Placement
     ''' Returns False unless one of the tests below succeeds. Any exception is swallowed and also
     ''' yields False.
     ''' </summary>
-    Private Function getEdgeType(ByVal cPntCenter As ICAOCommon.ICVector4d, ByVal bPlacedOnEdge As Boolean) As Boolean
+    Private Function getEdgeType(ByVal cPntCenter As ICAOCommon.ICVector4d, ByVal bPlacedOnFace As Boolean) As Boolean
 
         Dim ptLoc As Object = Nothing
         Dim ptClose As interop.ICApiIronCAD.ZMathPoint
@@ -424,7 +424,7 @@ Public Class Placement
 
         getEdgeType = False
         Try
-            If Not bPlacedOnEdge Then
+            If Not bPlacedOnFace Then
 
                 Dim shape1 As interop.ICApiIronCAD.IZElement = Utils.XformShapeToIZElement(m_objPartOverDrop)
 
