@@ -20,7 +20,7 @@ Public Class Seeger
     Private m_dblN As Double
     Private m_dblH As Double
     Private m_lngCompID As Long
-    Private m_lAssociatedOring As Long
+    Private m_lAssociatedRing As Long
 
     Private m_bHollowActive As Boolean
     Private m_bChamfHoll As Boolean
@@ -930,7 +930,7 @@ Public Class Seeger
 
             Utils.printMatrix(matrice2d, "")
 
-            m_lAssociatedOring = m_cIZElement.Id
+            m_lAssociatedRing = m_cIZElement.Id
 
             'IronCAD entities
             Dim objHistory2D As Object = Utils.XformIZElementToTShape(objSeegerPart.application.activepage, hole2d_ize)
@@ -1221,7 +1221,7 @@ Public Class Seeger
         objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eComponentPropertyVariable, 1).value = m_iSeegerType
         ' Slot 2 holds the ring's element Id here instead of a component ID. RemoveHollow finds
         ' the groove through that Id.
-        objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eComponentPropertyVariable, 2).value = CDbl(m_lAssociatedOring)
+        objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eComponentPropertyVariable, 2).value = CDbl(m_lAssociatedRing)
         objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eComponentPropertyVariable, 5).Value = m_iIDNorma
         objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eComponentPropertyVariable, 6).Value = 1
         objVar.Variable(IronCADCOMInterop.EyeVariableComponentVariables.eComponentPropertyVariable, 7).Value = CInt(m_bChamfHoll)
