@@ -376,10 +376,10 @@ Public Class Seeger
             If ZIronApp Is Nothing Then ZIronApp = CType(IronCADApp.ZInovateApp, interop.ICApiIronCAD.IZBaseApp)
         Catch exCatch As Exception
         End Try
-        Dim mainHwnd As Integer = ZIronApp.GetProcessID()
+        Dim iProcessID As Integer = ZIronApp.GetProcessID()
         Dim objIRONCADwnd As New IPROGetICOpenDialogs.GetICOpenWindows
         ' Editing is refused while any dialog of the host process is open.
-        If Not objIRONCADwnd.AreAllDialogsClosed(mainHwnd) Then
+        If Not objIRONCADwnd.AreAllDialogsClosed(iProcessID) Then
             Exit Sub
         End If
         '--------------------
