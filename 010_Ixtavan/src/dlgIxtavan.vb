@@ -255,7 +255,7 @@ Public Class dlgIxtavan
 
     ' Take the page now, because the cleanup below sets m_objShapePart to Nothing and the page is
     ' still needed to reset the interactor and return focus.
-    Dim obj1 As Object = m_objShapePart.application.activepage
+    Dim objPage As Object = m_objShapePart.application.activepage
 
     If Not m_bOnEdit Then
       'cleanup on cancel  if needed
@@ -271,7 +271,7 @@ Public Class dlgIxtavan
           m_cPlacement = Nothing
           m_objShapePart = Nothing
           m_cIZElement = Nothing
-          Utils.ResetInteractor(obj1)
+          Utils.ResetInteractor(objPage)
         Catch ex As Exception
         End Try
 
@@ -291,17 +291,17 @@ Public Class dlgIxtavan
         m_objShapePart = Nothing
         m_cIZElement = Nothing
 
-        Utils.ResetInteractor(obj1)
+        Utils.ResetInteractor(objPage)
       End If
     End If
 
     'return the focus to main window
     Try
-      Dim hWnd As Integer = obj1.application.HWND
+      Dim hWnd As Integer = objPage.application.HWND
       apiSetFocus(hWnd)
       ' When the TriBall toggle is checked the interactor is left active after the dialog closes.
       If Not ToggleTriBall.Checked Then
-        Utils.ResetInteractor(obj1)
+        Utils.ResetInteractor(objPage)
       End If
     Catch ex As Exception
     End Try
@@ -316,18 +316,18 @@ Public Class dlgIxtavan
   Private Sub dlgIxtavan_Activated(sender As Object, e As EventArgs) Handles Me.Activated, Me.MouseEnter
     If m_objShapePart Is Nothing Then Exit Sub
 
-    Dim app, obj As Object
+    Dim objPage, obj As Object
 
     ' under ironcad
     ' get the recent selected item
-    app = m_objShapePart.application.activepage
+    objPage = m_objShapePart.application.activepage
 
     ' if on edit mode retrieve the last part selected
     If m_bOnEdit Then
       'get the latest selected shape
-      If app.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Count > 0 Then
+      If objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Count > 0 Then
         ' COM selection collections are 1-based.
-        obj = app.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Item(1)
+        obj = objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Item(1)
         If obj Is m_objShapePart Then
           'all is ok keep editing
         Else
@@ -363,12 +363,12 @@ Public Class dlgIxtavan
       Try
 
         'get the latest selected shape
-        If app.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Count = 0 Then
+        If objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Count = 0 Then
           'restore the current selection if no shape is selected
           Utils.SelectShapeInScene(m_objShapePart)
         Else
           ' if on new shape always restore teh current used shape
-          If app.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Item(1) Is m_objShapePart Then
+          If objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Item(1) Is m_objShapePart Then
             'all is ok keep editing
           Else
             ' restore the current shape
