@@ -325,9 +325,9 @@ Public Class dlgIxtavan
     ' if on edit mode retrieve the last part selected
     If m_bOnEdit Then
       'get the latest selected shape
-      If objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Count > 0 Then
+      If objPage.SelectedItems(IronCADCOMInterop.EyeSelectedItemsTypes.triShape).Count > 0 Then
         ' COM selection collections are 1-based.
-        obj = objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Item(1)
+        obj = objPage.SelectedItems(IronCADCOMInterop.EyeSelectedItemsTypes.triShape).Item(1)
         If obj Is m_objShapePart Then
           'all is ok keep editing
         Else
@@ -363,12 +363,12 @@ Public Class dlgIxtavan
       Try
 
         'get the latest selected shape
-        If objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Count = 0 Then
+        If objPage.SelectedItems(IronCADCOMInterop.EyeSelectedItemsTypes.triShape).Count = 0 Then
           'restore the current selection if no shape is selected
           Utils.SelectShapeInScene(m_objShapePart)
         Else
           ' if on new shape always restore teh current used shape
-          If objPage.SelectedItems(CType(1, IronCADCOMInterop.EyeSelectedItemsTypes)).Item(1) Is m_objShapePart Then
+          If objPage.SelectedItems(IronCADCOMInterop.EyeSelectedItemsTypes.triShape).Item(1) Is m_objShapePart Then
             'all is ok keep editing
           Else
             ' restore the current shape
