@@ -165,9 +165,9 @@ Friend Module HoleUtils
 						objVariableComp = pChildShapes.Item(j).InstanceShape.Components(EyeShapeComponentTypes.Eye_Component_Variables).Item(1) 'ONE BASED
 						If objVariableComp.Variable(EyeVariableComponentVariables.Eye_vComponent_VariableType_Heading, 0).value = "IronPRO" _
 						   And objVariableComp.Variable(EyeVariableComponentVariables.Eye_vComponent_VariableType_Heading, 1).value = "HSeeger" Then
-							' The hole ID is stored in the third heading entry (index 2) of
+							' The ring's Id is stored in property slot 2 (SetHollowData) of
 							' the tagged component.
-							If objVariableComp.Variable(CType(1, EyeVariableComponentVariables), 2).value = lID Then
+							If objVariableComp.Variable(EyeVariableComponentVariables.eComponentPropertyVariable, 2).value = lID Then
 								objHoleCollection.Add(pChildShapes.Item(j).InstanceShape, )
 							End If
 						End If
