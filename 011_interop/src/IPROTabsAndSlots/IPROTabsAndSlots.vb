@@ -1544,10 +1544,10 @@ Public Class IPROTabsAndSlots
 
             ' Only the first two faces of the edge are used; fewer than two raises an error, which
             ' InitPlacement turns into False.
-            Dim est As ICApiIronCAD.IZFace = ciBodyFace.GetFace(omniFaces(0))
-            est.GetArea(0.001, dx, dblArea1)
-            est = ciBodyFace.GetFace(omniFaces(1))
-            est.GetArea(0.001, dy, dblArea2)
+            Dim cIZFace As ICApiIronCAD.IZFace = ciBodyFace.GetFace(omniFaces(0))
+            cIZFace.GetArea(0.001, dx, dblArea1)
+            cIZFace = ciBodyFace.GetFace(omniFaces(1))
+            cIZFace.GetArea(0.001, dy, dblArea2)
             Dim ID1 As Integer = omniFaces(0)
             Dim maxAr As Double = dblArea1
             If dblArea2 > dblArea1 Then
@@ -1573,8 +1573,8 @@ Public Class IPROTabsAndSlots
                 If face(i) <> ID1 Then
 
                     'CONTROLLA UNA FACCIA PER VOLTA AFFINCHE SIANO VERIFICATE LE CONDIZIONI PER ESSERE IL LATO CORRETTO
-                    est = ciBodyFace.GetFace(face(i))
-                    est.GetArea(0.001, dx, dblSzarea)
+                    cIZFace = ciBodyFace.GetFace(face(i))
+                    cIZFace.GetArea(0.001, dx, dblSzarea)
 
                     ' Areas count as equal when they differ by less than 0.001. Example: 2.5004
                     ' and 2.5000 give 0.4 after scaling, which passes.
@@ -1767,10 +1767,10 @@ Public Class IPROTabsAndSlots
             dblArea1 = 0
             dblArea2 = 0
             Dim cIZBodyFace As ICApiIronCAD.IZBodyFace = cIZBody
-            Dim est As ICApiIronCAD.IZFace = cIZBodyFace.GetFace(omni(0))
-            est.GetArea(0.001, dx, dblArea1)
-            est = cIZBodyFace.GetFace(omni(1))
-            est.GetArea(0.001, dy, dblArea2)
+            Dim cIZFace As ICApiIronCAD.IZFace = cIZBodyFace.GetFace(omni(0))
+            cIZFace.GetArea(0.001, dx, dblArea1)
+            cIZFace = cIZBodyFace.GetFace(omni(1))
+            cIZFace.GetArea(0.001, dy, dblArea2)
             Dim ptOrigin As ICApiIronCAD.ZMathPoint = Nothing
             Dim cVectorFaceNormal As ICApiIronCAD.ZMathVector = Nothing
             ' Of the two faces at the edge, the larger face's normal drives the rotation. The
