@@ -1908,10 +1908,10 @@ Public Class IPROTabsAndSlots
                 ' copies from.
                 m_cTabs.Add(m_cTabFeatures)
                 For i As Integer = 1 To m_iTabNum - 1
-                    Dim strTest() As ICApiIronCAD.IZElement = GetTabElements(cTabElms, index)
+                    Dim cTabGroup() As ICApiIronCAD.IZElement = GetTabElements(cTabElms, index)
                     ' A call that finds nothing adds no group, so m_cTabs can hold fewer groups
                     ' than m_iTabNum.
-                    If Not strTest Is Nothing Then m_cTabs.Add(strTest)
+                    If Not cTabGroup Is Nothing Then m_cTabs.Add(cTabGroup)
                 Next
 
                 Return True
