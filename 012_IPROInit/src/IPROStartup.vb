@@ -1101,7 +1101,6 @@ Partial Public Class IPROStartup
         If Not zSelMgr Is Nothing Then
             Try
                 Dim iSelElements As ICApiIronCAD.IZElement = Nothing
-                Dim dummyObj As Object = 0
                 Dim zSelElements As ICApiIronCAD.IZArray
                 zSelElements = zSelMgr.GetSelectedElementsZArray
                 zSelElements.Count(lNumSelectedItems)
