@@ -1087,7 +1087,6 @@ Partial Public Class IPROStartup
     Private Sub cButtonNumbering_OnClick() Handles cButtonTalreNia.OnClick
 
         Dim lNumSelectedItems As Long
-        Dim SelAssembly As ICApiIronCAD.IZElement = Nothing
         Dim zSelMgr As ICApiIronCAD.IZSelectionMgr = Nothing
         Dim ActiveDoc As ICApiIronCAD.IZDoc = Me.m_cICapp.ActiveDoc
 
