@@ -649,7 +649,7 @@ Public Class IPROBatchMgr
 
         Dim iPrintMode As Integer
         Dim iPrintMethod As Integer
-        Dim setOffice As Object
+        Dim studioApp As Object
         Dim studioDoc As Object
         Dim studioAppSetups As IZBaseAppSetups
 
@@ -674,8 +674,8 @@ Public Class IPROBatchMgr
             bZeroWidthLines = cStreamReader.ReadLine()
             ' Attaches to an application instance that is already running. If none is registered,
             ' this throws and the job stops with iStep 0.
-            setOffice = GetObject(, "IronCAD.Application")
-            If setOffice Is Nothing = False Then
+            studioApp = GetObject(, "IronCAD.Application")
+            If studioApp Is Nothing = False Then
 
                 Dim strLine As String
                 strLine = ""
@@ -689,7 +689,7 @@ Public Class IPROBatchMgr
                         Try
                             ' An open failure is swallowed here and reported below as "Impossible
                             ' to open".
-                            studioDoc = setOffice.ModelBooks.Add(strLine, False)
+                            studioDoc = studioApp.ModelBooks.Add(strLine, False)
                         Catch ex As Exception
 
                         End Try
@@ -868,15 +868,15 @@ Public Class IPROBatchMgr
         Dim studioDoc As IZDoc
         Dim studioAppSetups As IZBaseAppSetups
 
-        Dim setOffice
+        Dim studioApp
         Try
             studioAppSetups = m_cICapp
             studioAppSetups.SilentMode = True
             m_cICapp.Frame.Visible = False
-            setOffice = GetObject(, "IronCAD.Application")
+            studioApp = GetObject(, "IronCAD.Application")
 
             ' Ensure we can make an instance of the product.
-            If setOffice Is Nothing = False Then
+            If studioApp Is Nothing = False Then
                 Dim strLine As String
                 Dim chSeparator() As Char = {";"c}
                 Do
