@@ -132,8 +132,7 @@ Public Class dlgInsert
 
         Dim iTreeWidth As Integer = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "TreeView_W", TreeFolders.Width))
         Dim iTreeHeight As Integer = Val(GetSetting("IronPROXT-IPROInsert", "Dialog", "TreeView_H", TreeFolders.Height))
-        Dim tprefSize As New Drawing.Size(iTreeWidth, iTreeHeight)
-        PopupContainerFolders.PreferredDropDownSize = tprefSize
+        PopupContainerFolders.PreferredDropDownSize = New Drawing.Size(iTreeWidth, iTreeHeight)
 
         ' Size takes integers, so 1.4 * 87 = 121.8 rounds to 122 and 1.4 * 90.5 = 126.7 rounds to
         ' 127. Each item is 5 pixels larger than its image.
