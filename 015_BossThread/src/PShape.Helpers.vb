@@ -11,7 +11,7 @@ Partial Public Class PShape
 
 #Region "Private Methods"
 
-    ''' <summary ID="TPMBT16220">
+    ''' <summary>
     ''' Add a surface finish on the thread face
     ''' </summary>
     ''' <remarks></remarks>
@@ -95,7 +95,7 @@ Partial Public Class PShape
 
     End Sub
 
-    ''' <summary ID="TPMBT11779" remarks="ID="TPMBT16219"">
+    ''' <summary>
     ''' Return the Size box's height
     ''' </summary>
     ''' <param name="objIShape"></param>
@@ -112,7 +112,7 @@ Partial Public Class PShape
 
     End Function
 
-    ''' <summary ID="TPMBT11778" remarks="ID="TPMBT16224"">
+    ''' <summary>
     ''' Return the Size box's width
     ''' </summary>
     ''' <param name="objIShape"></param>
@@ -128,7 +128,7 @@ Partial Public Class PShape
 
     End Function
 
-    ''' <summary ID="TPMBT16340">
+    ''' <summary>
     ''' Return wether the Size box's width is formulated
     ''' </summary>
     ''' <param name="objIShape"></param>
@@ -152,7 +152,7 @@ Partial Public Class PShape
 
     End Function
 
-    ''' <summary ID="TPMBT16384">
+    ''' <summary>
     ''' Return True if shape is an IPRO library part
     ''' </summary>
     ''' <param name="objShape">Pipe shape</param>

@@ -1,6 +1,6 @@
 Partial Public Class dlgBadSelection
 
-    ''' <summary ID="TPMBT11813" remarks="ID="TPMBT11814"">
+    ''' <summary>
     ''' Constructor
     ''' </summary>
     ''' <remarks></remarks>
