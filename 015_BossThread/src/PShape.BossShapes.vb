@@ -80,9 +80,9 @@ Partial Public Class PShape
         Dim objSolidParent As Object
         Dim objSolidChild As Object
         Dim objSizeboxChild As Object
-        Dim dzStart As Double
-        Dim docADX As Double
-        Dim daxAngle As Double
+        Dim dblXPoint As Double
+        Dim dblYPoint As Double
+        Dim dblZPoint As Double
         Dim unitUtils As New ICAOCommon.UnitUtils
         Dim dblRealD As Double, dblRealLb As Double, dblRealLo As Double, dblReal2Sw As Double, dblRealL As Double, dblRealL2 As Double
         If Not m_bIsImperial Then
@@ -127,9 +127,9 @@ Partial Public Class PShape
         objSolidChild.AddEllipse(0, 0, dblExttD / 2)
 
 
-        dzStart = Utils.PageUnitsToCent(m_objPage, dblRealD / 2)
-        docADX = dzStart
-        daxAngle = Utils.PageUnitsToCent(m_objPage, (dblRealL2 - dblRealLo) / 2)
+        dblXPoint = Utils.PageUnitsToCent(m_objPage, dblRealD / 2)
+        dblYPoint = dblXPoint
+        dblZPoint = Utils.PageUnitsToCent(m_objPage, (dblRealL2 - dblRealLo) / 2)
 
         'ristoro
         m_objIShape.Update()
@@ -138,7 +138,7 @@ Partial Public Class PShape
         objSolidChild = m_objIShape.Components(CType(14, EyeShapeComponentTypes)).Item(1)
         objSolidChild.Variable(EyeSolidComponentVariables.eyeVariableThreadTurns).Value = EyeActivatedEditHandles.eyeNone
 
-        SetSurfaceFinishThread(m_objIShape, dzStart, docADX, daxAngle, dblRealD, dblRealLb)
+        SetSurfaceFinishThread(m_objIShape, dblXPoint, dblYPoint, dblZPoint, dblRealD, dblRealLb)
         objSizeboxChild = m_objIShape.Components(EyeShapeComponentTypes.eyeShapeComponentTypeSizebox).Item(1)
         objSizeboxChild.Variable(EyeSizeboxComponentVariables.eyeVariableSideAngle).Value = 0
         objSizeboxChild.Variable(EyeSizeboxComponentVariables.eyeVariableSideMode).Value = EyeSizeboxDisplayTypes.eyeSizeboxSideModeResizedSide
