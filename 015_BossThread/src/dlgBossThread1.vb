@@ -340,23 +340,23 @@ Public Class dlgBossThread1
     Private Function elaborateCalloutString() As String
         Dim strHead As String
         Dim strBody As String
-        Dim strCyl As String
-        Dim strROut As String
+        Dim strLength As String
+        Dim strPitch As String
 
-        strROut = ""
-        strCyl = ""
+        strPitch = ""
+        strLength = ""
         strBody = ""
         strHead = ""
 
         strHead = "M "
         strBody = getStringValue(txtDiameter.Text)
         If ToggleCalloutH.Checked = True Then
-            strCyl = " x " & getStringValue(ComboLength.Text)
+            strLength = " x " & getStringValue(ComboLength.Text)
         End If
         If toggleCalloutP.Checked = True Then
-            strROut = " x " & getStringValue(ComboPitch.Text)
+            strPitch = " x " & getStringValue(ComboPitch.Text)
         End If
-        elaborateCalloutString = strHead.Trim() & strBody & strROut & strCyl
+        elaborateCalloutString = strHead.Trim() & strBody & strPitch & strLength
     End Function
 
     ''' <summary>
