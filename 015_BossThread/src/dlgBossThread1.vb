@@ -438,7 +438,7 @@ Public Class dlgBossThread1
             End If
 
 
-        Catch Max As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -464,7 +464,7 @@ Public Class dlgBossThread1
             SaveSetting("IronPROXT-BossThread1", "BossThread", "HasCalloutP", CInt(toggleCalloutP.Checked))
             SaveSetting("IronPROXT-BossThread1", "BossThread", "CalloutString", txtCallout.Text)
 
-        Catch Max As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
