@@ -381,12 +381,12 @@ Partial Public Class PShape
             strSMode = ""
 
             'TEST!!!
-            If CInt(m_iThreadType) > 0 Then
+            If m_iThreadType > 0 Then
                 strFinalSize = m_strThreadDiam
                 strStandard = m_strThreadLabel
             End If
 
-            If CInt(m_iThreadMode) > 0 Then
+            If m_iThreadMode > 0 Then
                 strSMode = "SX"
             End If
 
@@ -394,7 +394,7 @@ Partial Public Class PShape
             If m_strCallout = "" Then
                 ' Replace forces a dot in the pitch where the culture writes a decimal comma,
                 ' so 1.5 stays "1.5" and not "1,5". The diameter part is not treated this way.
-                m_strCallout = strStandard & strFinalSize & " x " & CStr(m_dblP.ToString).Replace(",", ".")
+                m_strCallout = strStandard & strFinalSize & " x " & m_dblP.ToString.Replace(",", ".")
             Else
                 ' A callout without " x" is rebuilt from standard and size. It ends in " x SX"
                 ' when thread mode is above 0, and in a trailing " x " when placed in a
@@ -503,7 +503,7 @@ Partial Public Class PShape
 
 
         'SMUSSO
-        If CInt(m_intSm) = 1 And CInt(iBossThreadType) = 0 Then
+        If m_intSm = 1 And iBossThreadType = 0 Then
         End If
 
         Length = GetValueInSystemUnits(m_objIShape.Page, Len01)
