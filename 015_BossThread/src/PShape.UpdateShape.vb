@@ -56,19 +56,19 @@ Partial Public Class PShape
             If m_bCreateRunOut = True And m_objRunOutIShape Is Nothing Then
                 'get again also the runout shape
                 'get the orientation of the JAM cylinder and rotate the ISHape in the same way
-                Dim varFrom As ICVector4d = New ICVector4d()
-                Dim varTo As ICVector4d = New ICVector4d()
+                Dim varFromVec As ICVector4d = New ICVector4d()
+                Dim varFromPt As ICVector4d = New ICVector4d()
                 Dim oICMatrix4d As ICMatrix4d = New ICMatrix4d()
-                Dim varAxis As ICVector4d = New ICVector4d()
-                Dim varRot As ICVector4d = New ICVector4d()
-                varFrom.SetPosition(0, 0, 1)
-                varTo.SetPosition(0, 0, 0)
-                varAxis.SetPosition(m_dCenterX, m_dCenterY, m_dCenterZ)
-                varRot.SetPosition(m_dDirX, m_dDirY, m_dDirZ)
+                Dim varToPt As ICVector4d = New ICVector4d()
+                Dim varToVec As ICVector4d = New ICVector4d()
+                varFromVec.SetPosition(0, 0, 1)
+                varFromPt.SetPosition(0, 0, 0)
+                varToPt.SetPosition(m_dCenterX, m_dCenterY, m_dCenterZ)
+                varToVec.SetPosition(m_dDirX, m_dDirY, m_dDirZ)
                 ' This rotation carries +Z at the origin onto the boss direction at the
                 ' centre. Only its axis and angle are read below, and they are reused for each
                 ' shape so run-out and boss share one orientation.
-                oICMatrix4d.SetRotationFromPtAndVecToPtAndVec(varTo, varFrom, varAxis, varRot)
+                oICMatrix4d.SetRotationFromPtAndVecToPtAndVec(varFromPt, varFromVec, varToPt, varToVec)
                 Dim arbitraryAxisRotX As Double, arbitraryAxisRotY As Double, arbitraryAxisRotZ As Double, arbitraryAxisAngle As Double
                 oICMatrix4d.GetAxisAndAngle(arbitraryAxisRotX, arbitraryAxisRotY, arbitraryAxisRotZ, arbitraryAxisAngle)
 
@@ -127,17 +127,17 @@ Partial Public Class PShape
                 SetRunOutData()
                 'then, we create the BossThread solid
                 'retrieves the current rotation of the runoutshape using the concept of the arbitrary axis and angle
-                Dim varFrom As ICVector4d = New ICVector4d()
-                Dim varTo As ICVector4d = New ICVector4d()
+                Dim varFromVec As ICVector4d = New ICVector4d()
+                Dim varFromPt As ICVector4d = New ICVector4d()
                 Dim oICMatrix4d As ICMatrix4d = New ICMatrix4d()
-                Dim varAxis As ICVector4d = New ICVector4d()
-                Dim varRot As ICVector4d = New ICVector4d()
-                varFrom.SetPosition(0, 0, 1)
-                varTo.SetPosition(0, 0, 0)
+                Dim varToPt As ICVector4d = New ICVector4d()
+                Dim varToVec As ICVector4d = New ICVector4d()
+                varFromVec.SetPosition(0, 0, 1)
+                varFromPt.SetPosition(0, 0, 0)
 
-                varAxis.SetPosition(m_dCenterX, m_dCenterY, m_dCenterZ)
-                varRot.SetPosition(m_dDirX, m_dDirY, m_dDirZ)
-                oICMatrix4d.SetRotationFromPtAndVecToPtAndVec(varTo, varFrom, varAxis, varRot)
+                varToPt.SetPosition(m_dCenterX, m_dCenterY, m_dCenterZ)
+                varToVec.SetPosition(m_dDirX, m_dDirY, m_dDirZ)
+                oICMatrix4d.SetRotationFromPtAndVecToPtAndVec(varFromPt, varFromVec, varToPt, varToVec)
 
                 Dim arbitraryAxisRotX As Double, arbitraryAxisRotY As Double, arbitraryAxisRotZ As Double, arbitraryAxisAngle As Double
                 oICMatrix4d.GetAxisAndAngle(arbitraryAxisRotX, arbitraryAxisRotY, arbitraryAxisRotZ, arbitraryAxisAngle)
@@ -201,18 +201,18 @@ Partial Public Class PShape
                 m_objPartSelected.update()
                 m_objPartSelected.page.update()
             ElseIf (m_bCreateRunOut = False And m_objRunOutIShape Is Nothing) Then
-                Dim varFrom As ICVector4d = New ICVector4d()
-                Dim varTo As ICVector4d = New ICVector4d()
+                Dim varFromVec As ICVector4d = New ICVector4d()
+                Dim varFromPt As ICVector4d = New ICVector4d()
                 Dim oICMatrix4d As ICMatrix4d = New ICMatrix4d()
-                Dim varAxis As ICVector4d = New ICVector4d()
-                Dim varRot As ICVector4d = New ICVector4d()
+                Dim varToPt As ICVector4d = New ICVector4d()
+                Dim varToVec As ICVector4d = New ICVector4d()
 
                 If m_objIShape Is Nothing = True Then
-                    varFrom.SetPosition(0, 0, 1)
-                    varTo.SetPosition(0, 0, 0)
-                    varAxis.SetPosition(m_dCenterX, m_dCenterY, m_dCenterZ)
-                    varRot.SetPosition(m_dDirX, m_dDirY, m_dDirZ)
-                    oICMatrix4d.SetRotationFromPtAndVecToPtAndVec(varTo, varFrom, varAxis, varRot)
+                    varFromVec.SetPosition(0, 0, 1)
+                    varFromPt.SetPosition(0, 0, 0)
+                    varToPt.SetPosition(m_dCenterX, m_dCenterY, m_dCenterZ)
+                    varToVec.SetPosition(m_dDirX, m_dDirY, m_dDirZ)
+                    oICMatrix4d.SetRotationFromPtAndVecToPtAndVec(varFromPt, varFromVec, varToPt, varToVec)
                     Dim arbitraryAxisRotX As Double, arbitraryAxisRotY As Double, arbitraryAxisRotZ As Double, arbitraryAxisAngle As Double
                     oICMatrix4d.GetAxisAndAngle(arbitraryAxisRotX, arbitraryAxisRotY, arbitraryAxisRotZ, arbitraryAxisAngle)
                     m_objIShape = m_objPartSelected.Components(EyeListChildren).Item(1).Shapes(EyeConeShape).Add()
