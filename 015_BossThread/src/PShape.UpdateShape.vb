@@ -141,8 +141,6 @@ Partial Public Class PShape
 
                 Dim arbitraryAxisRotX As Double, arbitraryAxisRotY As Double, arbitraryAxisRotZ As Double, arbitraryAxisAngle As Double
                 oICMatrix4d.GetAxisAndAngle(arbitraryAxisRotX, arbitraryAxisRotY, arbitraryAxisRotZ, arbitraryAxisAngle)
-                Dim oIVec34 As ICVector4d = New ICVector4d()
-                oIVec34.SetPosition(arbitraryAxisRotX, arbitraryAxisRotY, arbitraryAxisRotZ)
 
                 Dim currPosX As Double, currPosY As Double, currPosZ As Double
 
