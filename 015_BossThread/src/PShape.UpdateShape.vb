@@ -248,16 +248,16 @@ Partial Public Class PShape
     ''' </summary>
     Private Sub SetMoveBehavior(ByVal objShape As Object)
 
-        Dim objSolidRoot As Object
+        Dim objBehav As Object
 
         ' The first behaviour component is reused, and one is added only when the shape has
         ' none, so repeated calls never add a second.
         If (objShape.Components(EyeBehaviorComponent).Count = 0) Then
-            objSolidRoot = objShape.Components(EyeBehaviorComponent).Add()
+            objBehav = objShape.Components(EyeBehaviorComponent).Add()
         Else
-            objSolidRoot = objShape.Components(EyeBehaviorComponent).Item(1) ' return the first linear behavior
+            objBehav = objShape.Components(EyeBehaviorComponent).Item(1) ' return the first linear behavior
         End If
-        objSolidRoot.Variable(EyeMoveBehaviorMode).Value = 4
+        objBehav.Variable(EyeMoveBehaviorMode).Value = 4
 
         ' Shifting out and back by one unit along X is a net-zero move made right after the
         ' mode change. The shape ends where it was.
@@ -270,14 +270,14 @@ Partial Public Class PShape
     ''' </summary>
     Private Sub ResetMoveBehavior(ByVal objShape As Object)
 
-        Dim objSolidRoot As Object
+        Dim objBehav As Object
 
         If (objShape.Components(EyeBehaviorComponent).Count = 0) Then
-            objSolidRoot = objShape.Components(EyeBehaviorComponent).Add()
+            objBehav = objShape.Components(EyeBehaviorComponent).Add()
         Else
-            objSolidRoot = objShape.Components(EyeBehaviorComponent).Item(1) ' return the first linear behavior
+            objBehav = objShape.Components(EyeBehaviorComponent).Item(1) ' return the first linear behavior
         End If
-        objSolidRoot.Variable(EyeMoveBehaviorMode).Value = EyeMoveUser
+        objBehav.Variable(EyeMoveBehaviorMode).Value = EyeMoveUser
 
         objShape.Shift(1, 0, 0, True)
         objShape.Shift(-1, 0, 0, True)
