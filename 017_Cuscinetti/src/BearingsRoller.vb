@@ -772,7 +772,7 @@ Module BearingsRoller
         Dim tCoordinate2 As tPoint
 
         Dim dblTgBeta As Double
-        Dim dblHeight As Double
+        Dim dblRollerAngle As Double
 
         Dim tSegment1 As tSlopeEquation
         Dim tPerpen1 As tSlopeEquation
@@ -793,12 +793,12 @@ Module BearingsRoller
         tCoordinate2.X = (dblInsideRingOuterDiam / 2) + dblSphereRadius
         tCoordinate2.Y = dblThickness / 2
         ' dblTgBeta is the slope from the origin to a point one sphere radius beyond the inner
-        ' ring face at mid-thickness. dblHeight holds that angle in radians, not a length. With an
+        ' ring face at mid-thickness. dblRollerAngle holds that angle in radians. With an
         ' inner ring diameter of 60 this is 15/72.72 ≈ 0.206, about 11.7°.
         dblTgBeta = (tCoordinate2.Y - tCoordinate1.Y) / (tCoordinate2.X - tCoordinate1.X)
-        dblHeight = System.Math.Atan(dblTgBeta)
+        dblRollerAngle = System.Math.Atan(dblTgBeta)
 
-        Debug.Print("Roller Angle : " & dblHeight * (180 / Math.PI) & " Degrees")
+        Debug.Print("Roller Angle : " & dblRollerAngle * (180 / Math.PI) & " Degrees")
 
         dblCalculation = Math.Pow(((tCoordinate2.X - tCoordinate1.X) ^ 2 + (tCoordinate2.Y - tCoordinate1.Y) ^ 2), 0.5)
         ' dblPartial is twice the sphere radius less that point's distance from the origin, and it
@@ -833,8 +833,8 @@ Module BearingsRoller
 
         dblRollerEllipticalRatio = (dblPartial - dblLeft) / 2 / dblTemp
 
-        dblHelp = ((dblLeft / 2) * Math.Cos(dblHeight)) + Point1.X
-        dblHelp = dblHelp - (dblTemp / 2 * Math.Sin(dblHeight))
+        dblHelp = ((dblLeft / 2) * Math.Cos(dblRollerAngle)) + Point1.X
+        dblHelp = dblHelp - (dblTemp / 2 * Math.Sin(dblRollerAngle))
 
         ' dblHelp steps from Point1 half the base width along the tilt angle and back half the
         ' height across it. Doubled, it is the pitch diameter used for the count, about 72.7 in
@@ -851,7 +851,7 @@ Module BearingsRoller
         End If
 
         'Set the Angle between two Rolers
-        tRollerData.dblAngle = dblHeight
+        tRollerData.dblAngle = dblRollerAngle
         'Set the Base Width
         tRollerData.dblBaseWidth = dblLeft
         'Set the Elliptical Ratio by segment
@@ -860,8 +860,8 @@ Module BearingsRoller
         tRollerData.dblMaximumWidth = dblPartial
         ' dblXPos is the radius of the roller circle. dblYPos is added to half the thickness when
         ' the first row is placed.
-        tRollerData.dblXPos = Point1.X + (dblLeft / 2 * Math.Cos(dblHeight))
-        tRollerData.dblYPos = Point1.Y + (dblLeft / 2 * Math.Sin(dblHeight))
+        tRollerData.dblXPos = Point1.X + (dblLeft / 2 * Math.Cos(dblRollerAngle))
+        tRollerData.dblYPos = Point1.Y + (dblLeft / 2 * Math.Sin(dblRollerAngle))
         'Set Height
         tRollerData.dblHeight = dblTemp
         'Set the Thickness
