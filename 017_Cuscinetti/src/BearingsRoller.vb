@@ -656,16 +656,16 @@ Module BearingsRoller
         Dim tSpinShapeIR As tSpinShapeData
         Dim objPath As Object
 
-        ' Though named a diameter, dblRollerD is the hypotenuse of half the outer ring bore and
+        ' dblRollerSphereRadius is the hypotenuse of half the outer ring bore and
         ' half the thickness, and it is used below as the sphere radius. For example, a bore of 80
         ' and a thickness of 30 give √(40² + 15²) ≈ 42.72.
-        Dim dblRollerD As Double
+        Dim dblRollerSphereRadius As Double
         Dim dblDummyHeight As Double
         ' dblRollerHeight is a thirteenth of the thickness, so 30 gives 2.31. dblDummyHeight is
         ' the rest halved, (30 − 2.31)/2 ≈ 13.85.
         Dim dblRollerHeight As Double
         ' dblDistanceBetweenCenters ends as the sagitta R − √(R² − h²) of a circle of radius
-        ' dblRollerD over half-chord dblDummyHeight: 42.72 − 40.41 ≈ 2.31. It is how far the inner
+        ' dblRollerSphereRadius over half-chord dblDummyHeight: 42.72 − 40.41 ≈ 2.31. It is how far the inner
         ' ring face bulges past dblInsideRingOuterDiam/2.
         Dim dblDistanceBetweenCenters As Double
         Dim dblEllipticalRatio As Double
@@ -674,7 +674,7 @@ Module BearingsRoller
 #End Region
 
         'Set Up the Roller Sphere Diameter
-        dblRollerD = Math.Pow((Math.Pow((dblOutsideRingInnerDiam / 2), 2) + Math.Pow((dblThickness / 2), 2)), 0.5)
+        dblRollerSphereRadius = Math.Pow((Math.Pow((dblOutsideRingInnerDiam / 2), 2) + Math.Pow((dblThickness / 2), 2)), 0.5)
 
         'Set the Roller Height as 1/13 of the Thickness
         dblRollerHeight = (1 / 13) * dblThickness
@@ -682,9 +682,9 @@ Module BearingsRoller
         'Set the Dummy Height
         dblDummyHeight = (dblThickness - dblRollerHeight) / 2
         'Set the Height
-        dblDistanceBetweenCenters = Math.Pow(((Math.Pow(dblRollerD, 2)) - (Math.Pow(dblDummyHeight, 2))), 0.5)
+        dblDistanceBetweenCenters = Math.Pow(((Math.Pow(dblRollerSphereRadius, 2)) - (Math.Pow(dblDummyHeight, 2))), 0.5)
         'Invert Offset Value
-        dblDistanceBetweenCenters = dblRollerD - dblDistanceBetweenCenters
+        dblDistanceBetweenCenters = dblRollerSphereRadius - dblDistanceBetweenCenters
 
         'Call the Inside Ring spin Shape
         tSpinShapeIR = AddSpinShape(Parent)
@@ -725,7 +725,7 @@ Module BearingsRoller
         'Get the Ring Profile
         objPath = tSpinShapeIR.objPath
         'Set Elliptical Ratio
-        dblEllipticalRatio = (dblRollerD - (dblOutsideRingInnerDiam / 2)) / dblThickness
+        dblEllipticalRatio = (dblRollerSphereRadius - (dblOutsideRingInnerDiam / 2)) / dblThickness
         'Set Up the R.H.S Chamfer Dimensions
         dblChamferSize = ((dblOutsideDiameter - dblOutsideRingInnerDiam) / 2) * (1 / 6)
         'No Hole on the Outside Ring
@@ -743,7 +743,7 @@ Module BearingsRoller
         End If
 
         ' The outer ring bore is the single arc that closes the path back to the start. Its ratio
-        ' is (dblRollerD − bore/2)/thickness, about (42.72 − 40)/30 ≈ 0.091 in the example.
+        ' is (dblRollerSphereRadius − bore/2)/thickness, about (42.72 − 40)/30 ≈ 0.091 in the example.
         objPath.AddLineTo(dblOutsideDiameter / 2, dblThickness)        'LINE 3 SETTING
         objPath.AddLineTo(dblOutsideRingInnerDiam / 2, dblThickness)   'LINE 4 SETTING
         'Add the Arc over the Ellipse
@@ -785,7 +785,7 @@ Module BearingsRoller
         Dim Point1 As tPoint
         Dim Point2 As tPoint
 
-        dblSphereRadius = dblRollerD
+        dblSphereRadius = dblRollerSphereRadius
 
         tCoordinate1.X = 0
         tCoordinate1.Y = 0
