@@ -930,7 +930,7 @@ Module BearingsRoller
 
         Dim tSegement1 As tSlopeEquation
         Dim tSegement2 As tSlopeEquation
-        Dim tPerpen1 As tSlopeEquation
+        Dim tParallel1 As tSlopeEquation
 
         Point1.X = dblSID / 2
         Point1.Y = dblHeight
@@ -956,14 +956,14 @@ Module BearingsRoller
         tSegement2 = GetLineEquationForTwoPoints(Point4, Point2)
         Point1.X = dblSID / 2
         Point1.Y = dblHeight
-        ' Despite its name, tPerpen1 takes the slope of tSegement2, so it is parallel to that line
+        ' tParallel1 takes the slope of tSegement2, so it is parallel to that line
         ' and passes through Point1, the outer ring corner at (dblSID/2, dblHeight).
-        tPerpen1 = GetEquationFromPointAndSlope(Point1, tSegement2.M)
+        tParallel1 = GetEquationFromPointAndSlope(Point1, tSegement2.M)
         ' From here tSegement1 and Point2 take new meanings. tSegement1 becomes the line
-        ' Point3–Point4, and Point2 becomes where that line meets tPerpen1. The earlier Point2 is
+        ' Point3–Point4, and Point2 becomes where that line meets tParallel1. The earlier Point2 is
         ' rebuilt further down, where it is needed again.
         tSegement1 = GetLineEquationForTwoPoints(Point3, Point4)
-        Point2 = GetLineIntersectPoint(tSegement1, tPerpen1)
+        Point2 = GetLineIntersectPoint(tSegement1, tParallel1)
 
         'Edit the Ring
         tSpinShapeIR = AddSpinShape(Parent)
@@ -978,9 +978,9 @@ Module BearingsRoller
         objPath.AddLineTo(dblSID / 2, dblSID / 2 * tSegement2.M + tSegement2.b)
         objPath.AddLineTo(Point4.X, Point4.Y)
         objPath.AddLineTo(Point2.X, Point2.Y)
-        ' The back face ends where tPerpen1 reaches dblInsideRingHeight, at x = (y − b)/M. A zero
+        ' The back face ends where tParallel1 reaches dblInsideRingHeight, at x = (y − b)/M. A zero
         ' slope would divide by zero.
-        objPath.AddLineTo((dblInsideRingHeight - tPerpen1.b) / tPerpen1.M, dblInsideRingHeight)
+        objPath.AddLineTo((dblInsideRingHeight - tParallel1.b) / tParallel1.M, dblInsideRingHeight)
         objPath.AddLineTo(dblBoreDiameter / 2, dblInsideRingHeight)
         objPath.AddLineTo(dblBoreDiameter / 2, 0)
 
@@ -1031,9 +1031,9 @@ Module BearingsRoller
         End If
 
         Dim tSegement3 As tSlopeEquation = InverseEquationAboutPoint(tCoordinate3, tSegement2)
-        ' tPerpen1 is parallel to tSegement2, so this distance is the gap between the two lines,
+        ' tParallel1 is parallel to tSegement2, so this distance is the gap between the two lines,
         ' and it becomes the roller height.
-        Dim dblHelp As Double = GetShortestDistanceToPointFromLine(tCoordinate3, tPerpen1)
+        Dim dblHelp As Double = GetShortestDistanceToPointFromLine(tCoordinate3, tParallel1)
         tRollerData.dblAngle = Math.PI / 2 - Math.Atan(-tSegement3.M)
         tRollerData.dblBaseWidth = dblPartial
         tRollerData.dblTopWidth = dblCalculation
