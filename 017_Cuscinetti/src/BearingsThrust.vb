@@ -28,10 +28,10 @@ Module BearingsThrust
                         ByVal iShapeType As Integer, _
                         ByVal iBallNumber As Integer)
 
-        ' Holds a radius despite its name. It is the midpoint between the bottom ring inner radius
+        ' The midpoint between the bottom ring inner radius
         ' and the outer radius, e.g. BRID 20 and OD 40 give 15. Callers pass it doubled as a
         ' diameter.
-        Dim dblBallContactDiameter As Double
+        Dim dblBallContactRadius As Double
         ' Height of the groove edges. The ball centre is at dblHeight/2 and the groove chord lies
         ' Sqrt(R^2 - r^2) below it. If the ball radius is smaller than dblArcBallRadius the root
         ' is of a negative number and gives NaN. E.g. H 10, Dball 8, r 2.5 gives 5 - 3.122 =
@@ -52,7 +52,7 @@ Module BearingsThrust
 
         'Get little circle where sphere and ring are tangent.
         'First with respect to horizontal coordinates (those of the ring lateral face).
-        dblBallContactDiameter = (dblBottomRingInsideDiameter / 2) + _
+        dblBallContactRadius = (dblBottomRingInsideDiameter / 2) + _
                                  (dblOutsideDiameter - dblBottomRingInsideDiameter) / 4
 
         'Retrieve sphere radius.
@@ -82,8 +82,8 @@ Module BearingsThrust
         'External bottom, upper edge.
         objPath.AddLineTo(dblOutsideDiameter / 2, dblZArcBallOffset)
         'Start creating arc, contact between ring and ball.
-        objPath.AddLineTo(dblBallContactDiameter + dblArcBallRadius, dblZArcBallOffset)
-        objPath.AddArcTo(dblBallContactDiameter - dblArcBallRadius, dblZArcBallOffset, _
+        objPath.AddLineTo(dblBallContactRadius + dblArcBallRadius, dblZArcBallOffset)
+        objPath.AddArcTo(dblBallContactRadius - dblArcBallRadius, dblZArcBallOffset, _
                          dblBulge)
         'Create straight part from the arc.
         objPath.AddLineTo(dblBottomRingInsideDiameter / 2, dblZArcBallOffset)
@@ -112,10 +112,10 @@ Module BearingsThrust
         objPath.AddLineTo(dblBoreDiameter / 2, dblHeight)
         objPath.AddLineTo(dblTopRingOutsideDiameter / 2, dblHeight)
         objPath.AddLineTo(dblTopRingOutsideDiameter / 2, dblHeight - dblZArcBallOffset)
-        objPath.AddLineTo(dblBallContactDiameter + dblArcBallRadius, dblHeight - dblZArcBallOffset)
+        objPath.AddLineTo(dblBallContactRadius + dblArcBallRadius, dblHeight - dblZArcBallOffset)
         ' This arc runs in the same direction as the bottom ring's arc, so the bulge sign is
         ' flipped to make the groove open downward toward the balls.
-        objPath.AddArcTo(dblBallContactDiameter - dblArcBallRadius, dblHeight - dblZArcBallOffset, _
+        objPath.AddArcTo(dblBallContactRadius - dblArcBallRadius, dblHeight - dblZArcBallOffset, _
                          -dblBulge)
         'TOP ALIGNMENT RETURNS HERE.
         objPath.AddLineTo(dblBoreDiameter / 2, dblHeight - dblZArcBallOffset)
@@ -135,14 +135,14 @@ Module BearingsThrust
                 lngBallsNumber = iBallNumber
             Else
                 'Retrieve numbe of balls that fit inside bearing.
-                lngBallsNumber = GetBallBearingCount(dblBallDiameter, dblBallContactDiameter * 2)
+                lngBallsNumber = GetBallBearingCount(dblBallDiameter, dblBallContactRadius * 2)
             End If
 
 
             ' Z - sagitta equals dblHeight/2 - ball radius, the lowest point of the ball, because
             ' the half circle is drawn upward from z 0. E.g. 1.878 - 0.878 = 1.0 = 5 - 4.
             CreateThrustBearings(Parent, lngBallsNumber, dblZArcBallOffset - dblBallOffset, _
-                        dblBallDiameter, dblBallContactDiameter * 2, iShapeType)
+                        dblBallDiameter, dblBallContactRadius * 2, iShapeType)
 
         End If
 
@@ -220,16 +220,16 @@ Module BearingsThrust
         UpdateSpinShape(tSpinShapeData)
 
         Dim dblRollerDiameter As Double
-        ' Also a radius: the bore radius plus half the radial width left over by the roller. E.g.
+        ' The bore radius plus half the radial width left over by the roller. E.g.
         ' bore 20 and ring OD 40 give width 10, roller 8.5 and radius 10 + 0.75 = 10.75.
-        Dim dblBallContactDiameter As Double
+        Dim dblBallContactRadius As Double
         Dim lngRollerNumber As Long
 
         If bIsFullDetailed Then
             'Roller diameter.
             dblRollerDiameter = ((dblBottomRingOutsideDiameter - dblBoreDiameter) / 2) * 0.85
             'Diameter where cylinders are in contact.
-            dblBallContactDiameter = (dblBoreDiameter / 2) + (((dblBottomRingOutsideDiameter - _
+            dblBallContactRadius = (dblBoreDiameter / 2) + (((dblBottomRingOutsideDiameter - _
                                      dblBoreDiameter) / 2) - dblRollerDiameter) / 2
 
             ' Same rule as for balls. The computed fit uses the gap height and the placement
@@ -240,7 +240,7 @@ Module BearingsThrust
             Else
                 'Retrieve numbe of rollers that fit inside bearing.
                 lngRollerNumber = GetCylindricalThrustRollerCount((dblHeight - (2 * dblRingThickness)), _
-                                                                        dblBallContactDiameter)
+                                                                        dblBallContactRadius)
             End If
 
 
@@ -250,7 +250,7 @@ Module BearingsThrust
             ' degrees by PositionRoller, so its length ends up radial. The Z offset is the middle
             ' of that gap.
             CreateThrustBearings(Parent, lngRollerNumber, dblRingThickness + ((dblHeight - _
-                                 (2 * dblRingThickness)) / 2), 0, dblBallContactDiameter * 2, _
+                                 (2 * dblRingThickness)) / 2), 0, dblBallContactRadius * 2, _
                                  iShapeType, True, , (dblHeight - (2 * dblRingThickness)), _
                                  dblRollerDiameter)
 
@@ -282,8 +282,8 @@ Module BearingsThrust
         ' the rows and above the upper row. E.g. H 30 and Dball 6 give a centre at 9 (fraction
         ' 0.3), with gaps of 6.
         Dim dblRingTopSegment As Double
-        ' Same value as in CreateTA, the mean of the inner and outer radii. It is still a radius.
-        Dim dblBallContactDiameter As Double
+        ' Same value as in CreateTA, the mean of the inner and outer radii.
+        Dim dblBallContactRadius As Double
         Dim dblZArcBallOffset As Double
         Dim dblArcBallRadius As Double
         Dim dblBallOffset As Double
@@ -317,7 +317,7 @@ Module BearingsThrust
         dblBulge = dblBallOffset / (dblArcBallRadius * 2)
 
         'Get central part of ring.
-        dblBallContactDiameter = ((dblOutsideDiameter + dblBottomRingInsideDiameter) / 4)
+        dblBallContactRadius = ((dblOutsideDiameter + dblBottomRingInsideDiameter) / 4)
 
         'Create lower ring.
         tSpinShapeData = AddSpinShape(Parent)
@@ -333,8 +333,8 @@ Module BearingsThrust
         'External bottom, upper edge.
         objPath.AddLineTo(dblOutsideDiameter / 2, dblZArcBallOffset)
         'Start creating arc, contact between ring and ball.
-        objPath.AddLineTo(dblBallContactDiameter + dblArcBallRadius, dblZArcBallOffset)
-        objPath.AddArcTo(dblBallContactDiameter - dblArcBallRadius, dblZArcBallOffset, _
+        objPath.AddLineTo(dblBallContactRadius + dblArcBallRadius, dblZArcBallOffset)
+        objPath.AddArcTo(dblBallContactRadius - dblArcBallRadius, dblZArcBallOffset, _
                          dblBulge)
         'Create straight part from the arc.
         objPath.AddLineTo(dblBottomRingInsideDiameter / 2, dblZArcBallOffset)
@@ -366,17 +366,17 @@ Module BearingsThrust
         objPath = tSpinShapeData.objPath
 
         objPath.SetStartPoint(dblBoreDiameter / 2, (dblHeight / 2) - (dblMiddleRingThickness / 2))
-        objPath.AddLineTo(dblBallContactDiameter - dblMiddleArcRadius, _
+        objPath.AddLineTo(dblBallContactRadius - dblMiddleArcRadius, _
                           (dblHeight / 2) - (dblMiddleRingThickness / 2))
-        objPath.AddArcTo(dblBallContactDiameter + dblMiddleArcRadius, _
+        objPath.AddArcTo(dblBallContactRadius + dblMiddleArcRadius, _
                          (dblHeight / 2) - (dblMiddleRingThickness / 2), dblMiddleBulge)
         objPath.AddLineTo(dblOutsideDiameter / 2, (dblHeight / 2) - (dblMiddleRingThickness / 2))
         objPath.AddLineTo(dblOutsideDiameter / 2, (dblHeight / 2) + (dblMiddleRingThickness / 2))
-        objPath.AddLineTo(dblBallContactDiameter + dblMiddleArcRadius, _
+        objPath.AddLineTo(dblBallContactRadius + dblMiddleArcRadius, _
                           (dblHeight / 2) + (dblMiddleRingThickness / 2))
         ' The lower face arc runs from minus to plus and this one from plus to minus. The same
         ' bulge sign therefore gives grooves on both faces facing outward toward each ball row.
-        objPath.AddArcTo(dblBallContactDiameter - dblMiddleArcRadius, _
+        objPath.AddArcTo(dblBallContactRadius - dblMiddleArcRadius, _
                          (dblHeight / 2) + (dblMiddleRingThickness / 2), dblMiddleBulge)
         objPath.AddLineTo(dblBoreDiameter / 2, (dblHeight / 2) + (dblMiddleRingThickness / 2))
         objPath.AddLineTo(dblBoreDiameter / 2, (dblHeight / 2) - (dblMiddleRingThickness / 2))
@@ -396,10 +396,10 @@ Module BearingsThrust
         objPath = tSpinShapeData.objPath
 
         objPath.SetStartPoint(dblBottomRingInsideDiameter / 2, dblHeight - dblZArcBallOffset)
-        objPath.AddLineTo(dblBallContactDiameter - dblArcBallRadius, dblHeight - dblZArcBallOffset)
+        objPath.AddLineTo(dblBallContactRadius - dblArcBallRadius, dblHeight - dblZArcBallOffset)
         ' This arc runs the opposite way to the bottom ring's (minus r to plus r), so the positive
         ' bulge already mirrors the groove to open downward.
-        objPath.AddArcTo(dblBallContactDiameter + dblArcBallRadius, dblHeight - dblZArcBallOffset, _
+        objPath.AddArcTo(dblBallContactRadius + dblArcBallRadius, dblHeight - dblZArcBallOffset, _
                          dblBulge)
         objPath.AddLineTo(dblOutsideDiameter / 2, dblHeight - dblZArcBallOffset)
         objPath.AddLineTo(dblOutsideDiameter / 2, dblHeight)
@@ -422,16 +422,16 @@ Module BearingsThrust
                 lngBallsNumber = iBallNumber
             Else
                 'Retrieve number of balls that fit inside bearing.
-                lngBallsNumber = GetBallBearingCount(dblBallDiameter, dblBallContactDiameter * 2)
+                lngBallsNumber = GetBallBearingCount(dblBallDiameter, dblBallContactRadius * 2)
             End If
 
             'Create both balls lines.
             CreateThrustBearings(Parent, lngBallsNumber, dblUsefulHeight, _
-                        dblBallDiameter, dblBallContactDiameter * 2, iShapeType)
+                        dblBallDiameter, dblBallContactRadius * 2, iShapeType)
             ' The top row is mirrored about mid-height: its lowest point is dblHeight - lower-row
             ' bottom - Dball. With the numbers above that is 30 - 6 - 6 = 18.
             CreateThrustBearings(Parent, lngBallsNumber, dblHeight - dblUsefulHeight - dblBallDiameter, _
-                        dblBallDiameter, dblBallContactDiameter * 2, iShapeType)
+                        dblBallDiameter, dblBallContactRadius * 2, iShapeType)
         End If
 
         DestructSpinShapeData(tSpinShapeData)
