@@ -632,10 +632,10 @@ Module Utils
 
 
     ''' <summary>
-    ''' ValuesNotToConvert holds array indexes, not values. Any index listed there is copied
-    ''' unchanged instead of being converted from millimeters to meters.
+    ''' Any array index listed in IndexesNotToConvert is copied unchanged instead of being
+    ''' converted from millimeters to meters.
     ''' </summary>
-    Public Sub ConverArrayFromMMToScene(ByVal objPage As Object, ByVal dblFromArray() As Double, ByRef dblToArray() As Double, ByVal ParamArray ValuesNotToConvert() As Double)
+    Public Sub ConverArrayFromMMToScene(ByVal objPage As Object, ByVal dblFromArray() As Double, ByRef dblToArray() As Double, ByVal ParamArray IndexesNotToConvert() As Double)
         Dim iLow As Long
         Dim iUp As Long
         Dim lb As Long
@@ -646,15 +646,15 @@ Module Utils
 
         iLow = LBound(dblFromArray)
         iUp = UBound(dblFromArray)
-        lb = LBound(ValuesNotToConvert)
-        ub = UBound(ValuesNotToConvert)
+        lb = LBound(IndexesNotToConvert)
+        ub = UBound(IndexesNotToConvert)
         ' ReDim drops whatever dblToArray held and sizes it from 0 to the source upper bound.
         ReDim dblToArray(iUp)
-        ' Every source index is written, converted unless listed in ValuesNotToConvert.
+        ' Every source index is written, converted unless listed in IndexesNotToConvert.
         For i = iLow To iUp
             bConvert = True
             For j = lb To ub
-                If i = ValuesNotToConvert(j) Then bConvert = False
+                If i = IndexesNotToConvert(j) Then bConvert = False
             Next
             If bConvert Then
                 dblToArray(i) = ConvertMMtoScene(objPage, dblFromArray(i))
