@@ -594,7 +594,7 @@
                 strPartNumberLib = strPartNumberLib.Trim.Replace(vbTab, "")
                 Dim tmpSupplier As String = ""
                 Dim tmpSupplierCode As String = ""
-                Dim SuppExist As Boolean = False
+                Dim bUseAutoName As Boolean = False
                 ' A library entry of the form "partnumber@partname" also gives a separate
                 ' part-name template. Without "@" the part name is the finished part number.
                 If strPartNumberLib.Contains("@") Then
@@ -603,7 +603,7 @@
                     Dim sep1() As Char = ar1.ToCharArray
                     aStr1 = strPartNumberLib.Split(sep1, StringSplitOptions.RemoveEmptyEntries)
                     strPartNumberLib = aStr1(0).Trim
-                    SuppExist = True
+                    bUseAutoName = True
                     strPartNName = aStr1(1).Trim
                     'Supplier Name
                     strPartNName = strPartNName.Replace("<C>", m_strCodice)
@@ -628,7 +628,7 @@
                         m_strPartNumber = m_strPartNumber.Replace("<Md>", tmpSupplierCode)
                     End If
                     'PNPREFIX
-                    If SuppExist = False Then strPartNName = m_strPartNumber
+                    If bUseAutoName = False Then strPartNName = m_strPartNumber
                     If m_bUsePNPrefix = True Then
                         m_strPartNumber = m_strPNPrefix & m_strPartNumber
                     End If
