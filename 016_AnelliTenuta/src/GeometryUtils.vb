@@ -30,12 +30,12 @@ Module GeometryUtils
         SetShapePosition(BodyProfile, 0, 0, 0)
         BodyLine = BodyProfile.Components(EyeShapeComponentTypes.eSCTLine).Add
         ' With dblDExt 60, dblDInt 30 and dblSpess 9, the values are: fondo (60-30)/2/3 = 5,
-        ' anello2 ≈ 1.667, angolo1 0.9, inizio_z 6 and angolo2 (9-6)/3 = 1.
-        Dim z_passo_fondo As Double = (dblDExt - dblDInt) / 2.0 / 3.0
-        Dim z_passo_anello2 As Double = z_passo_fondo / 3.0
-        Dim x_passo_angolo1 As Double = dblSpess / 10.0
-        Dim x_inizio_z As Double = dblSpess / 3.0 * 2.0
-        Dim x_passo_angolo2 As Double = (dblSpess - x_inizio_z) / 3.0
+        ' anello2 ≈ 1.667, angolo1 0.9, inizio 6 and angolo2 (9-6)/3 = 1.
+        Dim x_passo_fondo As Double = (dblDExt - dblDInt) / 2.0 / 3.0
+        Dim x_passo_anello2 As Double = x_passo_fondo / 3.0
+        Dim z_passo_angolo1 As Double = dblSpess / 10.0
+        Dim z_inizio As Double = dblSpess / 3.0 * 2.0
+        Dim z_passo_angolo2 As Double = (dblSpess - z_inizio) / 3.0
 
         'Profilo
         BodyLine.SetStartPoint(dblDExt / 2, dblSpess - dblSmusso)
@@ -43,17 +43,17 @@ Module GeometryUtils
         ' while dblSmusso is no more than dblSpess/2.
         BodyLine.AddLineTo(dblDExt / 2, dblSmusso)
         BodyLine.AddLineTo(dblDExt / 2 - dblSmusso, 0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_anello2, 0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_anello2, x_inizio_z * 0.6)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_anello2 / 3, x_inizio_z * 0.6)
-        BodyLine.AddLineTo(dblDInt / 2, dblSpess - x_passo_angolo1 - x_passo_angolo2)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_anello2, dblSpess - x_passo_angolo1)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess - x_passo_angolo1)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, x_inizio_z + x_passo_angolo2 * 2)
-        BodyLine.AddArcTo(dblDInt / 2 + z_passo_fondo, x_inizio_z, 0.5)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess / 3.0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo * 2.0, dblSpess / 3.0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo * 2.0, dblSpess)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_anello2, 0)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_anello2, z_inizio * 0.6)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_anello2 / 3, z_inizio * 0.6)
+        BodyLine.AddLineTo(dblDInt / 2, dblSpess - z_passo_angolo1 - z_passo_angolo2)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_anello2, dblSpess - z_passo_angolo1)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess - z_passo_angolo1)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, z_inizio + z_passo_angolo2 * 2)
+        BodyLine.AddArcTo(dblDInt / 2 + x_passo_fondo, z_inizio, 0.5)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess / 3.0)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo * 2.0, dblSpess / 3.0)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo * 2.0, dblSpess)
         BodyLine.AddLineTo(dblDExt / 2 - dblSmusso, dblSpess)
         ' Ends exactly on the start point, so the outline is closed.
         BodyLine.AddLineTo(dblDExt / 2, dblSpess - dblSmusso)
@@ -88,30 +88,30 @@ Module GeometryUtils
         BodyLine = BodyProfile.Components(EyeShapeComponentTypes.eSCTLine).Add
         ' The formulas match variant 1, so with 60/30/9 the results are again 5, ≈1.667, 0.9, 6
         ' and 1.
-        Dim z_passo_fondo As Double = (dblDExt - dblDInt) / 2.0 / 3.0
-        Dim z_passo_anello2 As Double = z_passo_fondo / 3.0
-        Dim x_passo_angolo1 As Double = dblSpess / 10.0
-        Dim x_inizio_z As Double = dblSpess / 3.0 * 2.0
-        Dim x_passo_angolo2 As Double = (dblSpess - x_inizio_z) / 3.0
+        Dim x_passo_fondo As Double = (dblDExt - dblDInt) / 2.0 / 3.0
+        Dim x_passo_anello2 As Double = x_passo_fondo / 3.0
+        Dim z_passo_angolo1 As Double = dblSpess / 10.0
+        Dim z_inizio As Double = dblSpess / 3.0 * 2.0
+        Dim z_passo_angolo2 As Double = (dblSpess - z_inizio) / 3.0
 
         'Profilo
         BodyLine.SetStartPoint(dblDExt / 2, dblSpess - dblSmusso)
         BodyLine.AddLineTo(dblDExt / 2, dblSmusso)
         BodyLine.AddLineTo(dblDExt / 2 - dblSmusso, 0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, 0)
-        BodyLine.AddArcTo(dblDInt / 2 + z_passo_anello2 * 2, 0, -0.25)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_anello2, 0)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, 0)
+        BodyLine.AddArcTo(dblDInt / 2 + x_passo_anello2 * 2, 0, -0.25)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_anello2, 0)
         ' The inner corner is lifted by half an anello2 step, ≈0.833 in the 60/30/9 example.
-        BodyLine.AddLineTo(dblDInt / 2, z_passo_anello2 / 2)
-        BodyLine.AddArcTo(dblDInt / 2 + z_passo_anello2 / 3, x_inizio_z * 0.8, -0.4)
-        BodyLine.AddLineTo(dblDInt / 2, dblSpess - x_passo_angolo1 - x_passo_angolo2)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_anello2, dblSpess - x_passo_angolo1)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess - x_passo_angolo1)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, x_inizio_z + x_passo_angolo2 * 2)
-        BodyLine.AddArcTo(dblDInt / 2 + z_passo_fondo, x_inizio_z, 0.5)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess / 3.0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo * 2.0, dblSpess / 3.0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo * 2.0, dblSpess)
+        BodyLine.AddLineTo(dblDInt / 2, x_passo_anello2 / 2)
+        BodyLine.AddArcTo(dblDInt / 2 + x_passo_anello2 / 3, z_inizio * 0.8, -0.4)
+        BodyLine.AddLineTo(dblDInt / 2, dblSpess - z_passo_angolo1 - z_passo_angolo2)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_anello2, dblSpess - z_passo_angolo1)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess - z_passo_angolo1)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, z_inizio + z_passo_angolo2 * 2)
+        BodyLine.AddArcTo(dblDInt / 2 + x_passo_fondo, z_inizio, 0.5)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess / 3.0)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo * 2.0, dblSpess / 3.0)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo * 2.0, dblSpess)
         BodyLine.AddLineTo(dblDExt / 2 - dblSmusso, dblSpess)
         BodyLine.AddLineTo(dblDExt / 2, dblSpess - dblSmusso)
 
@@ -145,24 +145,24 @@ Module GeometryUtils
         BodyLine = BodyProfile.Components(EyeShapeComponentTypes.eSCTLine).Add
         ' The radial wall here is split into four steps, not three. With 60/30 that gives 3.75.
         ' angolo1 is dblSpess/6, which is 1.5 for a thickness of 9.
-        Dim z_passo_fondo As Double = (dblDExt - dblDInt) / 2.0 / 4.0
-        Dim z_passo_anello2 As Double = z_passo_fondo / 3.0
-        Dim x_passo_angolo1 As Double = dblSpess / 6.0
-        Dim x_inizio_z As Double = dblSpess / 3.0 * 2.0
-        Dim x_passo_angolo2 As Double = (dblSpess - x_inizio_z) / 3.0
+        Dim x_passo_fondo As Double = (dblDExt - dblDInt) / 2.0 / 4.0
+        Dim x_passo_anello2 As Double = x_passo_fondo / 3.0
+        Dim z_passo_angolo1 As Double = dblSpess / 6.0
+        Dim z_inizio As Double = dblSpess / 3.0 * 2.0
+        Dim z_passo_angolo2 As Double = (dblSpess - z_inizio) / 3.0
         ' This is an absolute 0.6 mm in page units, not scaled with size. The pocket stays open
-        ' only while dblSpess > 1.2 mm and dblDExt/2 - 0.6 mm > dblDInt/2 + z_passo_fondo.
+        ' only while dblSpess > 1.2 mm and dblDExt/2 - 0.6 mm > dblDInt/2 + x_passo_fondo.
         Dim z_sbalzo_finale As Double = ConvertToSceneUnit(parent.page, 0.6, UnitUtils.ICUnit.eIMillimeter)
         'Profilo
         BodyLine.SetStartPoint(dblDExt / 2, dblSpess)
         BodyLine.AddLineTo(dblDExt / 2, 0)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, 0)
-        BodyLine.AddLineTo(dblDInt / 2, x_inizio_z)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess - x_passo_angolo1)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess - x_passo_angolo1 * 2)
-        BodyLine.AddArcTo(dblDInt / 2 + z_passo_fondo, dblSpess - x_passo_angolo1 * 4, 0.5)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, dblSpess - x_passo_angolo1 * 5)
-        BodyLine.AddLineTo(dblDInt / 2 + z_passo_fondo, z_sbalzo_finale)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, 0)
+        BodyLine.AddLineTo(dblDInt / 2, z_inizio)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess - z_passo_angolo1)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess - z_passo_angolo1 * 2)
+        BodyLine.AddArcTo(dblDInt / 2 + x_passo_fondo, dblSpess - z_passo_angolo1 * 4, 0.5)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, dblSpess - z_passo_angolo1 * 5)
+        BodyLine.AddLineTo(dblDInt / 2 + x_passo_fondo, z_sbalzo_finale)
         BodyLine.AddLineTo(dblDExt / 2 - z_sbalzo_finale, z_sbalzo_finale)
         BodyLine.AddLineTo(dblDExt / 2 - z_sbalzo_finale, dblSpess - z_sbalzo_finale)
         BodyLine.AddLineTo(dblDInt / 2, dblSpess - z_sbalzo_finale)
