@@ -299,8 +299,8 @@ Module BearingsThrust
 
         'Proportion used to define distance 
         'between benches of bottom and space
-        dblRingTopSegment = ((CDbl(dblBallDiameter / 2) + _
-                            ((CDbl(dblHeight) - CDbl(dblBallDiameter * 2)) / 3)) / dblHeight)
+        dblRingTopSegment = ((dblBallDiameter / 2 + _
+                            ((dblHeight - dblBallDiameter * 2) / 3)) / dblHeight)
 
         'Retrieve sphere radius.
         dblArcBallRadius = ((dblOutsideDiameter - dblBottomRingInsideDiameter) / 2) * 0.25
