@@ -401,12 +401,12 @@ Public Class dlgBearings
         If My.Computer.FileSystem.FileExists(StatusLabelDatFile.ToolTipText) Then
             Try
                 ' Edit DATA file
-                Dim foo As New System.Diagnostics.ProcessStartInfo("notepad.exe")
-                foo.Arguments = StatusLabelDatFile.ToolTipText
+                Dim proc As New System.Diagnostics.ProcessStartInfo("notepad.exe")
+                proc.Arguments = StatusLabelDatFile.ToolTipText
                 ' The "runas" verb asks for elevation so files in protected folders can be saved.
                 ' If the prompt is declined, Process.Start throws and the catch swallows it.
-                foo.Verb = "runas"
-                System.Diagnostics.Process.Start(foo)
+                proc.Verb = "runas"
+                System.Diagnostics.Process.Start(proc)
             Catch ex As Exception
 
             End Try
@@ -421,10 +421,10 @@ Public Class dlgBearings
         If My.Computer.FileSystem.FileExists(sPathData & sIniFile) Then
             Try
                 ' Edit INI file
-                Dim foo As New System.Diagnostics.ProcessStartInfo("notepad.exe")
-                foo.Arguments = sPathData & sIniFile
-                foo.Verb = "runas"
-                System.Diagnostics.Process.Start(foo)
+                Dim proc As New System.Diagnostics.ProcessStartInfo("notepad.exe")
+                proc.Arguments = sPathData & sIniFile
+                proc.Verb = "runas"
+                System.Diagnostics.Process.Start(proc)
             Catch ex As Exception
 
             End Try
