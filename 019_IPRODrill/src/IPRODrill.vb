@@ -654,12 +654,12 @@ Public Class IPRODrill
                         oPositions.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Value = holes.PosY
                         oPositions.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Value = holes.PosZ
                         'Verify if exists mirroring
-                        Dim nMirrorMngr As Integer
-                        nMirrorMngr = isTShapeMirrored(objTPartToDrill)
+                        Dim nMirrorState As Integer
+                        nMirrorState = isTShapeMirrored(objTPartToDrill)
                         ' If the target chain is mirrored, the copy's transform is mirrored
                         ' through Utils. Axis, angle and translation are then rewritten from the
                         ' mirrored matrix, replacing the values set just above.
-                        If nMirrorMngr <> 0 Then
+                        If nMirrorState <> 0 Then
                             Dim objICShape As New ICAOCommon.ICShape
                             objICShape.Shape = objDrillPartShapeO
                             Dim objICMtrx As ICAOCommon.ICMatrix4d
@@ -672,7 +672,7 @@ Public Class IPRODrill
                             Dim nAxisY As Double
                             Dim nAxisZ As Double
                             Dim nAngleR As Double
-                            Call Utils.mirrorTheMatrix(objICMtrx, nMirrorMngr)
+                            Call Utils.mirrorTheMatrix(objICMtrx, nMirrorState)
                             'gives the info about the matrix mov and rot
                             Call objICMtrx.GetTranslation(nXOffset, nYOffset, nZOffset)
                             Call objICMtrx.GetAxisAndAngle(nAxisX, nAxisY, nAxisZ, nAngleR)
@@ -687,14 +687,14 @@ Public Class IPRODrill
                             oPositions.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Value = nZOffset
                             'Set Mirroring
                             If isTShapeMirrored(objDrillShape) = 0 Then
-                                oPositions.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value = nMirrorMngr
+                                oPositions.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value = nMirrorState
                             End If
                         Else
                             ' With no mirroring on the target, the copy takes the drill's own
                             ' combined mirror state.
-                            nMirrorMngr = isTShapeMirrored(objDrillShape)
-                            If nMirrorMngr <> 0 Then
-                                oPositions.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value = nMirrorMngr
+                            nMirrorState = isTShapeMirrored(objDrillShape)
+                            If nMirrorState <> 0 Then
+                                oPositions.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value = nMirrorState
                             End If
                         End If
                     End If
