@@ -750,8 +750,8 @@ Public Class IPRODrill
     Private Function isShapeMirrored(ByVal ctShape) As Long
 
         Try
-            Dim cTree As Object = ctShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)
-            isShapeMirrored = cTree.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value
+            Dim oPositions As Object = ctShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)
+            isShapeMirrored = oPositions.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value
         Catch ex As Exception
 
         End Try
