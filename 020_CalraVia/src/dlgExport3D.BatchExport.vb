@@ -181,7 +181,7 @@ Partial Public Class dlgExport3D
 
 
 
-    Private Function getLatestIronCADInstalled(ByRef strAppName As String, ByRef strPathExeFile As String) As Boolean
+    Private Function getLatestIronCADInstalled(ByRef strAppName As String, ByRef strInstallFolder As String) As Boolean
 
         ' returns TRUE if IronCAD installed
         Dim bOk As Boolean = False
@@ -231,10 +231,10 @@ Partial Public Class dlgExport3D
                                     ' "Install" is joined with no separator here but with "\Bin"
                                     ' in getRequestedIronCADInstalled, so this path only resolves
                                     ' when the stored value ends in a backslash.
-                                    Dim sKey As String = rkiro.GetValue("Install") & "Bin\IronCAD.exe"
-                                    If My.Computer.FileSystem.FileExists(sKey) Then
+                                    Dim strExePath As String = rkiro.GetValue("Install") & "Bin\IronCAD.exe"
+                                    If My.Computer.FileSystem.FileExists(strExePath) Then
                                         strAppName = strKeyName
-                                        strPathExeFile = rkiro.GetValue("Install")
+                                        strInstallFolder = rkiro.GetValue("Install")
 
                                         bOk = True
 
@@ -265,7 +265,7 @@ Partial Public Class dlgExport3D
     End Function
 
 
-    Private Function getRequestedIronCADInstalled(ByVal iIndex As Integer, ByRef strAppName As String, ByRef strPathExeFile As String) As Boolean
+    Private Function getRequestedIronCADInstalled(ByVal iIndex As Integer, ByRef strAppName As String, ByRef strInstallFolder As String) As Boolean
 
         ' returns TRUE if specified version of IronCAD is installed
         Dim bOk As Boolean = False
@@ -294,12 +294,12 @@ Partial Public Class dlgExport3D
                             Dim strKeyName As String = vAppInstalled(iCnt)
                             Dim rkiro As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\IronCAD\\" & strKeyName & "\\Directories")
                             If Not rkiro Is Nothing Then
-                                Dim sKey As String = CStr(rkiro.GetValue("Install"))
-                                If My.Computer.FileSystem.FileExists(sKey & "\Bin\IronCAD.exe") Then
+                                Dim strInstall As String = CStr(rkiro.GetValue("Install"))
+                                If My.Computer.FileSystem.FileExists(strInstall & "\Bin\IronCAD.exe") Then
                                     strAppName = strKeyName
                                     ' This returns the install folder, as getLatestIronCADInstalled
                                     ' does; the caller appends "Bin\IronCAD.exe".
-                                    strPathExeFile = sKey
+                                    strInstallFolder = strInstall
 
                                     bOk = True
                                 End If
