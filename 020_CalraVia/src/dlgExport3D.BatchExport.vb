@@ -198,7 +198,6 @@ Partial Public Class dlgExport3D
 
             vAppInstalled = rk.GetSubKeyNames()
 
-            Dim iIndex As Integer = 0
             Dim iMaxAPIVAlueIndex As Integer = -1
 
             For iCnt = 0 To vAppInstalled.Length - 1
@@ -281,8 +280,6 @@ Partial Public Class dlgExport3D
             Dim CurIndex As Integer = 0
             For iCnt = 0 To vAppInstalled.Length - 1
                 If vAppInstalled(iCnt).ToUpper.StartsWith("IRONCAD") And Not vAppInstalled(iCnt).ToUpper.StartsWith("IRONCAD COMPOSE") And Not vAppInstalled(iCnt).ToUpper.StartsWith("IRONCAD DRAFT") Then
-
-                    Dim strAppVersion As String = vAppInstalled(iCnt).ToUpper.Replace("IRONCAD", "")
 
 
                     ' iIndex is a zero-based position among the subkeys that pass the filter

@@ -79,9 +79,7 @@ Partial Public Class dlgExport3D
     End Sub
 
     Private Function GetSelectedApplication() As Integer
-        Dim iRet As Integer = -1
-        iRet = Val(GetSetting("IronPROXT", "ProductToRun", "SelectedVersion", -1))
-        Return iRet
+        Return Val(GetSetting("IronPROXT", "ProductToRun", "SelectedVersion", -1))
     End Function
 
     Private Sub SetSelectedApplication(ByVal iIndex As Integer)
@@ -224,9 +222,7 @@ Partial Public Class dlgExport3D
         ' are trimmed, and drawings no longer on disk are dropped.
         strTemp = Environ("TEMP")
         strLogName = strTemp & "\Export3D.log"
-        Dim bRet As Boolean
-        bRet = System.IO.File.Exists(strLogName)
-        If bRet Then 'If logfile exists
+        If System.IO.File.Exists(strLogName) Then 'If logfile exists
             Try
                 Dim SR As StreamReader
                 ' Encoding.Default is the system ANSI code page, so the log is read as ANSI text.
@@ -240,7 +236,7 @@ Partial Public Class dlgExport3D
                             Dim strPath As String = l.Trim()
                             If System.IO.File.Exists(strPath) Then  'If drawing still exists
                                 i += 1
-                                Dim itm As ListViewItem = LvFilesToExport.Items.Add(strPath, strPath, 0)
+                                LvFilesToExport.Items.Add(strPath, strPath, 0)
                             End If
                         End If
                     End If
@@ -264,7 +260,7 @@ Partial Public Class dlgExport3D
             For i As Integer = 0 To strItems.Length - 1
                 Dim strPath As String = strItems(i).Replace("?", " ")
                 If strPath <> "" Then
-                    Dim itm As ListViewItem = LvFilesToExport.Items.Add(strPath, strPath, 0)
+                    LvFilesToExport.Items.Add(strPath, strPath, 0)
                 End If
             Next
         Next
@@ -315,7 +311,6 @@ Partial Public Class dlgExport3D
     End Function
 
     Private Sub startExportProcess()
-        Dim strInfoDrawing As String = ""
         btnExport.Enabled = False
         btnSelectDrawings.Enabled = False
         TabFormat.Enabled = False
@@ -352,8 +347,7 @@ Partial Public Class dlgExport3D
             ' file is complete when the launched application runs.
             Dim swBatchFile As StreamWriter = CreateExport3DBatchCommand()
             For i As Integer = 0 To m_strFiles.Length - 1
-                Dim strFile As String = m_strFiles(i)
-                swBatchFile.WriteLine(strFile)
+                swBatchFile.WriteLine(m_strFiles(i))
             Next
             swBatchFile.Flush()
             swBatchFile.Close()
