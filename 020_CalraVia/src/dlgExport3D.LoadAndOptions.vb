@@ -217,7 +217,7 @@ Partial Public Class dlgExport3D
     ''' sets the other control's index, which keeps both in step whichever one the user clicks.
     ''' </summary>
     Private Sub ListFormat_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListFormat.SelectedIndexChanged
-        getDialogSettings(CInt(ListFormat.SelectedIndex))
+        getDialogSettings(ListFormat.SelectedIndex)
         TabFormat.SelectedIndex = ListFormat.SelectedIndex
 
         ' Export is re-evaluated from scratch: it stays off unless a format is checked and a file
@@ -234,9 +234,7 @@ Partial Public Class dlgExport3D
     End Sub
 
     Private Sub TabFormat_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabFormat.SelectedIndexChanged
-        Dim ind As Integer
-        ind = CInt(TabFormat.SelectedIndex)
-        ListFormat.SelectedIndex = ind
+        ListFormat.SelectedIndex = TabFormat.SelectedIndex
 
         btnExport.Enabled = False
 
