@@ -198,7 +198,7 @@ Namespace Global.ICAOStandard
             Dim row As Double() = FindRow()
             bFound = row IsNot Nothing
             If row Is Nothing Then row = Estimate()
-            Dim d As Double = row(0), dD As Double = row(1), dB As Double = row(2)
+            Dim dD As Double = row(1), dB As Double = row(2)
 
             Select Case eDimension
                 Case BearingDimensions.OutsideDiameter : Return dD
@@ -274,7 +274,7 @@ Namespace Global.ICAOStandard
         ' bore, BallDiameter fillet r1, BallsPerRow ball diameter (the values the builders take
         ' under these names); double direction: Pitch central washer, PitchSeparation fillet r3
         Private Function ThrustDimension(ByVal eDimension As BearingDimensions, ByVal row As Double()) As Double
-            Dim d As Double = row(0), dD As Double = row(1), dT As Double = row(2)
+            Dim dT As Double = row(2)
             If m_iBearing = 2 Then
                 Select Case eDimension
                     Case BearingDimensions.BearingDimensionRaceDiameterOuter : Return row(4)
