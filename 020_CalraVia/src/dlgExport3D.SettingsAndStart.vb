@@ -228,14 +228,12 @@ Partial Public Class dlgExport3D
                 ' Encoding.Default is the system ANSI code page, so the log is read as ANSI text.
                 SR = New StreamReader(strLogName, System.Text.Encoding.Default)
                 Dim l As String
-                Dim i As Integer
                 Do
                     l = SR.ReadLine()
                     If l IsNot Nothing Then
                         If Not l.StartsWith("#") Then
                             Dim strPath As String = l.Trim()
                             If System.IO.File.Exists(strPath) Then  'If drawing still exists
-                                i += 1
                                 LvFilesToExport.Items.Add(strPath, strPath, 0)
                             End If
                         End If
