@@ -103,11 +103,7 @@ Public Class EDOUpdateByExcel
                                         ' Starting a file path opens it in the program associated
                                         ' with its extension. Each file that fails shows its own
                                         ' message, and the loop goes on to the next one.
-                                        If IsSpreadsheetFile(strFileName) Then
-                                            Process.Start(strFileName)
-                                        Else
-                                            MessageBox.Show("Not a spreadsheet file:" + vbCrLf + strFileName, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                        End If
+                                        OpenSpreadsheetFile(strFileName)
                                     Catch ex As Exception
                                         MessageBox.Show("Error starting MSExcel:" + vbCrLf + ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     End Try
@@ -202,10 +198,18 @@ Public Class EDOUpdateByExcel
         Next
         Return ExcelFiles
     End Function
-    Friend Shared Function IsSpreadsheetFile(ByVal strFileName As String) As Boolean
+    ''' <summary>
+    ''' Opens a spreadsheet file in the program associated with its extension; any other file is
+    ''' refused with a message.
+    ''' </summary>
+    Friend Shared Sub OpenSpreadsheetFile(ByVal strFileName As String)
         Dim ext As String = Path.GetExtension(strFileName).ToLowerInvariant()
-        Return ext = ".xls" OrElse ext = ".xlsx" OrElse ext = ".xlsm" OrElse ext = ".xlsb" OrElse ext = ".csv"
-    End Function
+        If ext = ".xls" OrElse ext = ".xlsx" OrElse ext = ".xlsm" OrElse ext = ".xlsb" OrElse ext = ".csv" Then
+            Process.Start(strFileName)
+        Else
+            MessageBox.Show("Not a spreadsheet file:" + vbCrLf + strFileName, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
     Public Sub OnPostUISizeboxEdit(ByVal piElement As ICApiIronCAD.IZElement, ByRef pvbOverride As Boolean) Implements ICApiIronCAD.IZEDOInteractionCallback.OnPostUISizeboxEdit
     End Sub
 End Class

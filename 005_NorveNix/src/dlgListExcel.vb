@@ -40,11 +40,7 @@ Public Class dlgListExcel
         Dim strFile As String = m_aFiles(ListFiles.SelectedIndex)
         If File.Exists(strFile) Then
             Try
-                If EDOUpdateByExcel.IsSpreadsheetFile(strFile) Then
-                    Process.Start(strFile)
-                Else
-                    MessageBox.Show("Not a spreadsheet file:" + vbCrLf + strFile, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End If
+                EDOUpdateByExcel.OpenSpreadsheetFile(strFile)
             Catch ex As Exception
                 MessageBox.Show("Error starting MSExcel:" + vbCrLf + ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

@@ -1658,11 +1658,7 @@ Public Class dlgSelectData
             Dim aryExcelFiles() As String = IPROActivePart.GetDefinedExcelFiles(m_cIZElement)
             For iIndex As Integer = 0 To aryExcelFiles.Length - 1
                 Try
-                    If EDOUpdateByExcel.IsSpreadsheetFile(aryExcelFiles(iIndex)) Then
-                        System.Diagnostics.Process.Start(aryExcelFiles(iIndex))
-                    Else
-                        MessageBox.Show("Not a spreadsheet file:" & vbCrLf & aryExcelFiles(iIndex), "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End If
+                    EDOUpdateByExcel.OpenSpreadsheetFile(aryExcelFiles(iIndex))
                 Catch ex As Exception
                     MessageBox.Show("Error starting MSExcel:" & vbCrLf & ex.Message, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
