@@ -388,6 +388,32 @@ Public Class Part003Tests
     End Sub
 
     <Fact>
+    Public Sub AtTheStartTheForwardButtonStepsToTheNewSteelsOwnSideConnector()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cOld As HostShape = DropWithDefaults(cDoc, "Tubes", "RHS60x40x4", "2000", {0.1, 0.1, 0.01})
+        Dim cOldSteel As New SelreZo.SelreZo(CObj(cOld))
+        cOldSteel.StartTaperAngle = 45
+        cOldSteel.StartTaperOrientation = 1
+        cOldSteel.UpdatePart(cOld)
+        SaveSetting("IronPROXT-CustomSteels", "Dialog", "DropBehavior", "0")
+        Dim cPlacement As New SelreZo.Placement
+        cPlacement.CreateCustomSteel(HostHook.Drop(cDoc, cOld.Name, point:={0, 0, 0.02}, normal:={0, 0, -1}))
+        Dim dlg As SelreZo.dlgCustomSteels = OpenDialog()
+        ' The old steel's start cut leaves it no side connectors at its start; the new steel, made
+        ' without the cut, has them.
+        dlg.ToggleStartSection.Checked = False
+        dlg.btnApply.PerformClick()
+        Dim cNew As HostShape = cDoc.FindByName("Assembly1").Children.Last()
+        Dim dBox As Double() = cNew.BoundingBox()
+
+        dlg.btnTop2.PerformClick()
+
+        Assert.Equal("IPROSteels_N (B1)", cPlacement.LandingAttachPointName)
+        Assert.NotEqual(dBox, cNew.BoundingBox())
+        dlg.btnCancel.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub ASteelWithoutConnectorsRegeneratesToo()
         SaveDefaults("HEA", "HEA120", "1000")
         SaveSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", "0")

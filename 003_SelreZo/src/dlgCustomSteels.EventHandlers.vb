@@ -91,11 +91,11 @@ Partial Public Class dlgCustomSteels
                     nBack = Val(m_cPlacement.LandingAttachPointName.Substring(15)) + 1
                 End If
                 Dim strConnector As String = "IPROSteels_N (B" & nBack & ")"
-                Dim index = GetConnectorIndexByName(m_cPlacement.IZElementOverDrop, strConnector)
+                Dim index = GetConnectorIndexByName(m_cIZElement, strConnector)
                 If index < 0 Then
                     nBack = 1
                     strConnector = "IPROSteels_N (B" & nBack & ")"
-                    index = GetConnectorIndexByName(m_cPlacement.IZElementOverDrop, strConnector)
+                    index = GetConnectorIndexByName(m_cIZElement, strConnector)
                 End If
                 'set new landing connector
                 m_cPlacement.LandingAttachPointIndex = index
