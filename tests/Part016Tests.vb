@@ -146,6 +146,20 @@ Public Class Part016Tests
         Assert.Equal(0.01, dPos(13), 6)
     End Sub
 
+    ''' <summary>A custom titles file longer than the slots left grows the caller's array, with every line in it.</summary>
+    <Fact>
+    Public Sub TheCustomTitlesBeyondTheCallersSlotsReachItsArray()
+        Dim strLib As String = Path.Combine(Path.GetTempPath(), "p016-" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strLib)
+        File.WriteAllText(strLib & "IPRO_BOM.INI", "AnelliTenuta.ini;AT<C>;Shaft seal <C>;1;SealCustoms.ini" & vbCrLf)
+        File.WriteAllText(strLib & "SealCustoms.ini", "Elastomer=NBR" & vbCrLf & "Spring=Steel" & vbCrLf & "Supplier=Acme" & vbCrLf)
+        Dim tCustoms(2) As ICAOCommon.tCustomData
+
+        Assert.True(AnelliTenuta.DataUtils.GetCustomDefined(strLib, "AnelliTenuta.ini", 1, tCustoms, 1))
+        Assert.Equal({"Elastomer", "Spring", "Supplier"}, tCustoms.Skip(1).Take(3).Select(Function(t) t.strTitle))
+        Directory.Delete(strLib, True)
+    End Sub
+
     ''' <summary>Section A3 (metal case): its 0.6 mm lip stays 0.6 mm in an inch scene, so the profile in metres is the mm scene's (issue 86).</summary>
     <Fact>
     Public Sub AMetalCaseRingInAnInchSceneHasTheProfileOfTheMillimetreScene()

@@ -131,7 +131,7 @@ Module DataUtils
         End If
     End Function
     '----------------- recupera se presenti
-    Public Function GetCustomDefined(ByVal strPathINIFile As String, ByVal strINIFile As String, ByVal iIDComp As Integer, ByVal tCustoms() As tCustomData, ByVal iStartIndex As Integer) As Boolean
+    Public Function GetCustomDefined(ByVal strPathINIFile As String, ByVal strINIFile As String, ByVal iIDComp As Integer, ByRef tCustoms() As tCustomData, ByVal iStartIndex As Integer) As Boolean
         If My.Computer.FileSystem.FileExists(strPathINIFile & "IPRO_BOM.INI") Then
             Dim strCustomFileName As String = ""
             Try
