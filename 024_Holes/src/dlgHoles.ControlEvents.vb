@@ -874,7 +874,12 @@ Partial Public Class dlgHoles
 			saveSettings() ' aggiunta per salvataggio impostazioni se cambiate e selezionato 2 fori + autoget
 
 
-		Catch : End Try
+		Catch ex As Exception
+			' A failed apply leaves the dialog on its own hole, with its handlers on, and says so.
+			m_objShapeHole = objLocalShape
+			m_bOnInit = False
+			MessageBox.Show(ex.Message, "IPROHoles", MessageBoxButtons.OK, MessageBoxIcon.Error)
+		End Try
 
 	End Sub
 
