@@ -145,6 +145,7 @@ Public Class Part017Tests
 
         Dim cBearing As HostShape = Bearings(cDoc).Single()
         Assert.Equal("TS51104", cBearing.BOMPartNumber)
+        Assert.Equal(7800, cBearing.Density, 3)
         Assert.Equal("Spherical roller thrust bearing ISO 104 511 51104", cBearing.BOMDescription)
         Assert.Equal("Bearing works", Prop(cBearing, "Supplier"))
         Assert.Equal({"BottomRing", "TopRing", "Rollers"}, Names(cBearing))
@@ -161,6 +162,7 @@ Public Class Part017Tests
 
         Dim cBearing As HostShape = Bearings(cDoc).Single()
         Assert.Equal("RBNU204", cBearing.BOMPartNumber)
+        Assert.Equal(7800, cBearing.Density, 3)
         Assert.Equal("Bearing works", Prop(cBearing, "Supplier"))
         Assert.Equal("Polyamide", Prop(cBearing, "Cage"))
     End Sub

@@ -772,11 +772,11 @@
         SetData(m_objShapeMain)
         ' The authored state is applied after the settings are stored.
         m_objShapeMain.AuthoredState = m_bAuthoredState
-        ' Mass density 780 (0.78 × 1000) is set on parts only. A failure is ignored.
+        ' Mass density 7800 (DENSITY × 1000) is set on parts only. A failure is ignored.
         If Not m_cIZElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then
             Try
                 Dim iZPP As interop.ICApiIronCAD.IZPartProperty = izMainElement
-                iZPP.MassDensity = 0.78 * 1000
+                iZPP.MassDensity = DENSITY * 1000
             Catch ex As Exception
             End Try
         End If

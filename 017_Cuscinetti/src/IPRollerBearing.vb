@@ -1186,7 +1186,7 @@ Public Class IPRollerBearing
                 ' set Part density
                 Dim cIZPartProperty As interop.ICApiIronCAD.IZPartProperty
                 cIZPartProperty = m_cIZElement
-                cIZPartProperty.MassDensity = 780
+                cIZPartProperty.MassDensity = DENSITY * 1000
             Catch ex As Exception
             End Try
         End If
