@@ -127,6 +127,16 @@ Public Class Part020Tests
         End Using
     End Sub
 
+    ''' <summary>The direct export (IronCAD in this process) writes the format checked in the list: VRML at 4.</summary>
+    <Fact>
+    Public Sub DirectExportWritesTheCheckedFormat()
+        Dim dlg = ShowDialog()
+        dlg.ListFormat.SetItemChecked(4, True)
+        dlg.GetType().GetField("m_strFiles", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dlg, {MakeScene("v.ics")})
+        CallPrivate(dlg, "startExportProcessOLD")
+        Assert.Contains("Z_MODEL_VRML", File.ReadAllText(Directory.GetFiles(OutDir).Single()))
+    End Sub
+
     ''' <summary>The command file holds the 9 format blocks in tab order, as 013 reads them.</summary>
     <Fact>
     Public Sub CommandFileHoldsEveryFormatBlock()

@@ -658,7 +658,7 @@ Partial Public Class dlgExport3D
                         End If
 
                         'STL
-                    Case 4
+                    Case 5
 
                         vModelToExp = eZModelType.Z_MODEL_STEREOLITHOGRAPHY
                         strExt = ".stl"
@@ -678,7 +678,7 @@ Partial Public Class dlgExport3D
                         End If
 
                         'VRML
-                    Case 5
+                    Case 4
 
                         vModelToExp = eZModelType.Z_MODEL_VRML
                         strExt = ".wrl"
