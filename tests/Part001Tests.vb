@@ -290,4 +290,10 @@ Public Class Part001Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APrinterThatIsNotFoundHasAnUnknownStatus()
+        Assert.Equal(Printers.PrinterStates.Online, Printers.GetPrinterStatus("PDF"))
+        Assert.Equal(Printers.PrinterStates.Unknown, Printers.GetPrinterStatus("NoSuchPrinter"))
+    End Sub
+
 End Class

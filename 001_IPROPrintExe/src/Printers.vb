@@ -20,13 +20,13 @@ Public NotInheritable Class Printers
         ' literal; a null name is searched as empty. For example, \\srv\P1 becomes \\\\srv\\P1.
         Dim safeName As String = If(printerName, "").Replace("\", "\\").Replace("""", "\""")
         Dim query As New ObjectQuery("SELECT * FROM Win32_Printer WHERE Name = """ & safeName & """")
+        GetPrinterStatus = PrinterStates.Unknown
         Using searcher As New ManagementObjectSearcher(scope, query)
         Using searchCollection As ManagementObjectCollection = searcher.Get()
         For Each obj As ManagementObject In searchCollection
             Using obj
             If CStr(obj("Name")).Equals(printerName, StringComparison.OrdinalIgnoreCase) Then
-                ' WorkOffline wins over PrinterState. If no name matches, the result stays 0,
-                ' which reads as Online.
+                ' WorkOffline wins over PrinterState. If no name matches, the result stays Unknown.
                 If CBool(obj("WorkOffline")) = True Then
                     GetPrinterStatus = PrinterStates.Offline
 
