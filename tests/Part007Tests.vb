@@ -94,6 +94,14 @@ Public Class Part007Tests
     End Sub
 
     <Fact>
+    Public Sub ACaptureThatFailsLeavesNoReleasedPictureShown()
+        Dim dlg = OpenImageManager()
+        ' nothing selected: the pictures are released and none is exported
+        Assert.False(dlg.ImageManager.GenerateSelectedExportedImage())
+        Assert.Null(dlg.PicBox.Image)
+    End Sub
+
+    <Fact>
     Public Sub CapturesPartsOfDifferentAssembliesWithoutWhatTheirSiblingsHold()
         Dim stand = m_doc.Root.AddChild("assembly", "Stand")
         stand.AddChild("part", "Leg")

@@ -194,9 +194,11 @@ Imports IPROMain
 			'release the images just in case
 			If Not (m_cPictureBox.Image Is Nothing) Then
 				m_cPictureBox.Image.Dispose()
+				m_cPictureBox.Image = Nothing
 			End If
 			If Not (m_cOrgImage Is Nothing) Then
 				m_cOrgImage.Dispose()
+				m_cOrgImage = Nothing
 			End If
 
 			'Find the screen height
@@ -283,9 +285,11 @@ Imports IPROMain
             'release the images just in case
             If Not (m_cPictureBox.Image Is Nothing) Then
                 m_cPictureBox.Image.Dispose()
+                m_cPictureBox.Image = Nothing
             End If
             If Not (m_cOrgImage Is Nothing) Then
                 m_cOrgImage.Dispose()
+                m_cOrgImage = Nothing
             End If
 
             'Find the screen height
@@ -603,9 +607,11 @@ Imports IPROMain
 		'release the images just in case
 		If Not (m_cPictureBox.Image Is Nothing) Then
 			m_cPictureBox.Image.Dispose()
+			m_cPictureBox.Image = Nothing
 		End If
 		If Not (m_cOrgImage Is Nothing) Then
 			m_cOrgImage.Dispose()
+			m_cOrgImage = Nothing
 		End If
 
 		Dim strTmp As String = My.Computer.FileSystem.SpecialDirectories.Temp
