@@ -679,4 +679,19 @@ Public Class Part004Tests
         dlg.Close()
     End Sub
 
+    <Fact>
+    Public Sub ClosingThePlacementDialogByItsCloseBoxRemovesThePreview()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        Dim iAssemblies As Integer = cDoc.AllElements().Count(Function(e) e.Kind = "assembly")
+        SelectNames(cDoc, "Pin", "Path")
+        Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgShapeAlongWire)()
+        dlg.txtNumber.Text = "3"
+        dlg.btnApply.PerformClick()
+        Assert.Equal(4, cDoc.AllElements().Count(Function(e) e.Name = "Pin"))
+        dlg.Close()
+        Assert.Equal(1, cDoc.AllElements().Count(Function(e) e.Name = "Pin"))
+        Assert.Equal(iAssemblies, cDoc.AllElements().Count(Function(e) e.Kind = "assembly"))
+    End Sub
+
 End Class

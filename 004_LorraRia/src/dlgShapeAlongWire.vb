@@ -57,6 +57,9 @@ Public Class dlgShapeAlongWire
         ' Runs on every close, including Cancel, OK and the window's close box.
         SaveSetting("WellaDexXT-ShapeAlongWire", "Dialog", "Left", Me.Left)
 
+        ' The window's close box, which neither OK nor Cancel marks, cancels as Cancel does.
+        If Me.DialogResult = DialogResult.None Then m_cPlaceShapeAlongWire.RemovePlacedElements(True)
+
     End Sub
 
     Private Sub ToggleDistribution_CheckedChanged(sender As Object, e As EventArgs) Handles ToggleDistribution.CheckedChanged
@@ -81,6 +84,7 @@ Public Class dlgShapeAlongWire
         Cursor.Current = System.Windows.Forms.Cursors.Default
 
         ' Chiusura della dialog
+        Me.DialogResult = DialogResult.Cancel
         Me.Close()
 
     End Sub
@@ -124,6 +128,7 @@ Public Class dlgShapeAlongWire
         Cursor.Current = System.Windows.Forms.Cursors.Default
 
         ' Chiusura della dialog
+        Me.DialogResult = DialogResult.OK
         Me.Close()
 
     End Sub
