@@ -43,6 +43,7 @@ Partial Class dlgShapeAlongWire
         resources.ApplyResources(Me.btnCancel, "btnCancel")
         Me.btnCancel.FlatAppearance.BorderSize = 0
         Me.btnCancel.Image = My.Resources.Resources.IpMech_05
+        Me.btnCancel.CausesValidation = False
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.TabStop = False
         Me.btnCancel.UseVisualStyleBackColor = True

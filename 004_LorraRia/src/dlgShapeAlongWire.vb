@@ -57,6 +57,8 @@ Public Class dlgShapeAlongWire
         ' Runs on every close, including Cancel, OK and the window's close box.
         SaveSetting("WellaDexXT-ShapeAlongWire", "Dialog", "Left", Me.Left)
 
+        ' A count left invalid does not hold the dialog open.
+        e.Cancel = False
         ' The window's close box, which neither OK nor Cancel marks, cancels as Cancel does.
         If Me.DialogResult = DialogResult.None Then m_cPlaceShapeAlongWire.RemovePlacedElements(True)
 
@@ -162,7 +164,8 @@ Public Class dlgShapeAlongWire
     End Sub
 
     ''' <summary>
-    ''' Cancelling keeps focus in the box until the count is a positive number.
+    ''' Cancelling keeps focus in the box until the count is a positive number; Cancel and the
+    ''' window's close box still close the dialog.
     ''' </summary>
     Private Sub txtNumber_Validating(sender As Object, e As CancelEventArgs) Handles txtNumber.Validating
 
