@@ -665,7 +665,7 @@ Public Class Part004Tests
         Dim cDoc As HostDoc = OpenScene()
         SelectNames(cDoc, "Shaft", "Pin")
         Shape(cDoc, "Sub").Component(4).Variable(1).Value = 20
-        Shape(cDoc, "Pin").Component(4).Variable(2).Value = 5
+        Shape(cDoc, "Pin").Component(4).Variable(2).Value = 5.25
         Dim cHook As HostHook = HostHook.Drop(cDoc, "Plate")
         cHook.ShiftPressed = True
         Dim cCoords = WithFields(New LorraRia.IPROSceneCoordinates(), "m_cIZApp", AppOf(cHook), "m_objPage", cHook.Page, "m_objICAppl", cHook.Application)
@@ -673,8 +673,9 @@ Public Class Part004Tests
         Dim dlg = OpenForm(Of LorraRia.dlgCoords)()
         Dim n As Integer = dlg.UltraDataSource.Rows.Count
         Assert.Equal({"Assembly1\Shaft", "Assembly1\Sub\Pin"}, {n - 2, n - 1}.Select(Function(i) CStr(dlg.UltraDataSource.Rows(i)("ELM"))).ToArray())
-        ' Global positions in the page's millimetres, through the sub-assembly's own position.
-        Assert.Equal("50,0,10;20,5,0", String.Join(";", {n - 2, n - 1}.Select(Function(i) String.Join(",", {"GX", "GY", "GZ"}.Select(Function(c) CStr(dlg.UltraDataSource.Rows(i)(c)))))))
+        ' Global positions in the page's millimetres, through the sub-assembly's own position, to
+        ' the host's dialog precision.
+        Assert.Equal("50,0,10;20,5.25,0", String.Join(";", {n - 2, n - 1}.Select(Function(i) String.Join(",", {"GX", "GY", "GZ"}.Select(Function(c) CStr(dlg.UltraDataSource.Rows(i)(c)))))))
         cCoords.Terminate()
         dlg.Close()
     End Sub

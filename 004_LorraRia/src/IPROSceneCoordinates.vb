@@ -138,6 +138,8 @@ Public Class IPROSceneCoordinates
 
         If Not (m_cIZApp Is Nothing) Then
             Dim cIZSceneDoc As IZSceneDoc = m_cIZApp.ActiveDoc
+            'first get precision of dialog box
+            m_iPrecision = m_objPage.application.dialogprecision
             ' With Shift held and shapes selected, every selected shape is evaluated and the drop
             ' point itself is ignored.
             If pDragDropHook.ShiftPressed Then
@@ -147,8 +149,6 @@ Public Class IPROSceneCoordinates
                 End If
             End If
             m_objPage.ClearSelectedItems()
-            'first get precision of dialog box
-            m_iPrecision = m_objPage.application.dialogprecision
 
             Dim bRightButtonPressed As Boolean = pDragDropHook.RightButtonDown
             m_cVecPosition = New ICVector4d
@@ -357,9 +357,7 @@ Public Class IPROSceneCoordinates
                 Dim ultraRow As UltraDataRow = m_cDlg.UltraDataSource.Rows.Add()
                 Dim i1 As Integer = (m_cDlg.UltraDataSource.Rows.Count - 1)
 
-                ' m_iPrecision is only read in OnDragDropGetCoordinates after the Shift branch, so
-                ' this path keeps the value from an earlier drop, or 0 if there was none, which
-                ' rounds to whole numbers.
+                ' m_iPrecision was read in GetCoordinatesOfDrop before the Shift branch.
                 ultraRow("GX") = CType(Math.Round(m_cVecPosition.X, m_iPrecision), Object)
                 ultraRow("GY") = CType(Math.Round(m_cVecPosition.Y, m_iPrecision), Object)
                 ultraRow("GZ") = CType(Math.Round(m_cVecPosition.Z, m_iPrecision), Object)
