@@ -711,4 +711,15 @@ Public Class Part004Tests
         Assert.Equal(1, cDoc.AllElements().Count(Function(e) e.Name = "Pin"))
     End Sub
 
+    <Fact>
+    Public Sub OkWithoutACountKeepsTheIntelliShapeToPlace()
+        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        SelectNames(cDoc, "Boss", "Path")
+        Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
+        Dim dlg = OpenForm(Of LorraRia.dlgShapeAlongWire)()
+        dlg.btnOk.PerformClick()
+        Assert.True(dlg.IsDisposed)
+        Assert.Equal(1, cDoc.AllElements().Count(Function(e) e.Name = "Boss"))
+    End Sub
+
 End Class

@@ -123,8 +123,9 @@ Public Class dlgShapeAlongWire
             ElaboratePlacement()
         End If
 
-        ' Conferma piazzamento
-        m_cPlaceShapeAlongWire.ConfirmPlacement(ToggleAssembly.Checked, ToggleLinkElms.Checked)
+        ' Conferma piazzamento; without a count nothing was placed, and confirming would remove an
+        ' IntelliShape's source.
+        If Val(txtNumber.Text) > 0 Then m_cPlaceShapeAlongWire.ConfirmPlacement(ToggleAssembly.Checked, ToggleLinkElms.Checked)
 
         'Cambio del puntatore del mouse
         Cursor.Current = System.Windows.Forms.Cursors.Default
