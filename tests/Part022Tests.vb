@@ -260,6 +260,21 @@ Public Class Part022Tests
     End Sub
 
     <Fact>
+    Public Sub ARightDropOnOnePulleyAndThePlateAsksForThePulleys()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cPulley As HostShape = DropPulley(cDoc, 0.05)
+        cDoc.Selection.Clear()
+        cDoc.Selection.AddRange({cPulley, Named(cDoc, "Plate")})
+
+        Dim objHook As Object = HostHook.Drop(cDoc, "Plate", face:="Top", right:=True)
+        Call New PROGears.Placement().CreateBelt(objHook, objHook.application.ZIronCADApp)
+
+        ' One pulley carries no belt: the pulley selection dialog opens, not the belt dialog.
+        Assert.Single(Application.OpenForms.OfType(Of PROGears.dlgSelectPulleys)())
+        Assert.Empty(Application.OpenForms.OfType(Of PROGears.dlgPulleyBelt)())
+    End Sub
+
+    <Fact>
     Public Sub ARackFromTheRackTabIsBuiltFromTheTable()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)

@@ -215,8 +215,8 @@ Public Class BeltPulley
     End Property
     ''' <summary>
     ''' A right-click with more than one selected item uses the selected pulleys directly. Any other
-    ''' case, a selection without pulleys, or an exception opens the pulley selection dialog
-    ''' instead.
+    ''' case, a selection of fewer than two pulleys, or an exception opens the pulley selection
+    ''' dialog instead.
     ''' </summary>
     Public Sub StartBeltPlacementCMD(ByVal objSelection As Object, ByVal bRightButtonDown As Boolean)
         Dim w32Parent As Win32HWNDWrapper
@@ -237,7 +237,7 @@ Public Class BeltPulley
                     Next
 
                     If Not m_objPulleys Is Nothing Then
-                        If m_objPulleys.Length > 0 Then
+                        If m_objPulleys.Length > 1 Then
                             CreateBeltCmd()
                             Exit Sub
                         End If
