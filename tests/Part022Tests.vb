@@ -372,6 +372,11 @@ Public Class Part022Tests
         ' 50 mm further apart: two straight spans 100 mm longer.
         Assert.Equal("HTD-417.68-5M-15", cBelt.Name)
         Assert.Single(cDoc.AllElements().Where(Function(s) s.Name.StartsWith("HTD-")))
+
+        ' One pulley left carries no outline, and the belt stays a belt that opens on a double-click.
+        cSecond.Delete()
+        cRebuild.RebuildBelt(cBelt)
+        Assert.Equal("{B449749C-3877-4184-90E5-67CFE9012487}", cBelt.Behaviour)
     End Sub
 
     <Fact>

@@ -874,6 +874,7 @@ Public Class BeltPulley
     ''' With exactly two circles the belt is an open drive: m is the radius difference, l the centre
     ''' distance and d = sqrt(l² − m²) the length of each straight span. Example: radii 50 and 30
     ''' with l = 100 give m = 20 and d ≈ 97.98. l must exceed m; otherwise Math.Sqrt returns NaN.
+    ''' A single circle (the other pulleys deleted) draws nothing.
     ''' </summary>
     Private Sub CreateProfile(ByVal cIZProfile As interop.ICApiIronCAD.IZProfile)
         Dim cCircleA As Circle
@@ -990,7 +991,7 @@ Public Class BeltPulley
             P2(0) = Utils.ConvertToSystemUnits(m_objPage, Px, m_iUnit)
             P2(1) = Utils.ConvertToSystemUnits(m_objPage, Py, m_iUnit)
             cIZProfile.CreateLine(P1, P2)
-        Else
+        ElseIf m_cCircles.Length > 2 Then
             ' Three or more circles: ReorderCircles must run first, because CreateProfileMulti
             ' joins circles strictly in array order and closes from the last one back to the
             ' first.
