@@ -422,6 +422,34 @@ Public Class Part021Tests
 
 
     <Fact>
+    Public Sub ACustomNutsNewSizeSetsItsParametersFromThatSizesRow()
+        Dim strNorme As String = Path.Combine(Path.GetTempPath(), "Part021Custom" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strNorme & "Norme/UNI/Customs/Nuts/Data")
+        File.WriteAllLines(strNorme & "Norme/UNI/Customs/Nuts/Data/MyNuts.dat", {"<CODE|TH|PN>", "M8 |6.8|N8", "M12 |10.8|N12"})
+        File.WriteAllLines(strNorme & "Norme/UNI/Customs/IPRO_BOM.INI", {"_CustomNuts.ini;CN-<C>;Custom nut <C>;1"})
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(4)
+        Pick(dlg.ComboMeasure, "M12")
+        dlg.btnOk.PerformClick()
+        Dim cNut As HostShape = Built(cDoc).Single()
+        ' A custom nut of the M12 row: its type stored negative, its parameter Th from the row.
+        Dim cVars As Object = cNut.Components(IronCADCOMInterop.EyeShapeComponentTypes.triVariable).Item(1)
+        cVars.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triNumber, 1).Value = -1
+        cVars.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triName, 15).Value = "MyNuts.dat"
+        cNut.AddParam("Th", 0.0108, 1)
+        CodeKey("").SetValue("NormeDir", strNorme)
+
+        Assert.True(New Fasteners.Nut().ChangeMeasure(cNut, "M8"))
+
+        Assert.Equal(0.0068, CDbl(cNut.Params.Single().Value), 9)
+        Assert.Equal("CN-M8", cNut.BOMPartNumber)
+        Assert.Equal("M8", CStr(cVars.Variable(IronCADCOMInterop.EyeVariableComponentVariables.triName, 14).Value))
+        Directory.Delete(strNorme, True)
+    End Sub
+
+
+    <Fact>
     Public Sub ABoltWithASimpleFirstHoleDrillsThePlateAndKeepsItsHoleChoices()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)

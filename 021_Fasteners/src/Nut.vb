@@ -937,11 +937,9 @@ ProgId("Fasteners.Nut")> Public Class Nut
     Public Function ChangeMeasure(ByRef objShape As Object, ByVal strNewMeasure As String) As Boolean
 
         If GetData(objShape) Then
+            m_objShapePart = objShape
             'Creo dado
             If m_iNutType > 0 Then
-
-                m_objShapePart = objShape
-
 
                 Dim strValues()     As String
 
@@ -1026,8 +1024,8 @@ ProgId("Fasteners.Nut")> Public Class Nut
 
                 Dim objParameterDataFile As New ParameterDataFile()
 
-                If objParameterDataFile.GetParameterData(strDataFile, m_strCodice, -1) Then
-
+                If objParameterDataFile.GetParameterData(strDataFile, strNewMeasure, -1) Then
+                    m_strCodice = strNewMeasure
                     m_strPNData = objParameterDataFile.Parameter(objParameterDataFile.ParameterCount - 1).Text
 
                     'Carico le informazioni dell'oggetto
@@ -1036,7 +1034,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                     'Carico parametri con i valori personalizzati
                     Try
                         Dim scenePart As IZSceneElement
-
+                        If m_cIZElement Is Nothing Then m_cIZElement = XformShapeToIZElement(m_objShapePart)
                         scenePart = m_cIZElement
 
                         Dim paramMgr As IZParameterMgr
