@@ -450,6 +450,22 @@ Public Class Part021Tests
 
 
     <Fact>
+    Public Sub CustomTitlesBeyondTheFreeSlotsReachTheCaller()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "Part021Titles" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strDir)
+        File.WriteAllLines(strDir & "IPRO_BOM.INI", {"Nuts.ini;<N>-<C>;Nut <C>;1;Titles.ini"})
+        File.WriteAllLines(strDir & "Titles.ini", Enumerable.Range(1, 30).Select(Function(i) "Title" & i & "=Value" & i))
+        ' 26 slots, as a nut read back from its part holds them; the titles go in from slot 3.
+        Dim tCustoms(25) As ICAOCommon.tCustomData
+
+        Assert.True(Fasteners.DataUtils.GetCustomDefined(strDir, "Nuts.ini", 1, tCustoms, 3))
+
+        Assert.Equal(Enumerable.Range(1, 30).Select(Function(i) "Title" & i), tCustoms.Skip(3).Take(30).Select(Function(t) t.strTitle))
+        Directory.Delete(strDir, True)
+    End Sub
+
+
+    <Fact>
     Public Sub ABoltWithASimpleFirstHoleDrillsThePlateAndKeepsItsHoleChoices()
         Dim cDoc As HostDoc = OpenScene()
         Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)

@@ -129,7 +129,7 @@ Partial Module DataUtils
     ''' "title=value" file in the same folder. Returns False when there is no field 4, the file is
     ''' missing, or it has no "=" line.
     ''' </summary>
-    Public Function GetCustomDefined(ByVal strPathINIFile As String, ByVal strINIFile As String, ByVal iIDComp As Integer, ByVal tCustoms() As tCustomData, ByVal iStartIndex As Integer) As Boolean
+    Public Function GetCustomDefined(ByVal strPathINIFile As String, ByVal strINIFile As String, ByVal iIDComp As Integer, ByRef tCustoms() As tCustomData, ByVal iStartIndex As Integer) As Boolean
 
         GetCustomDefined = False
 
