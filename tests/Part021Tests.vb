@@ -421,6 +421,27 @@ Public Class Part021Tests
     End Sub
 
 
+    <Theory>
+    <InlineData(1, "ISO 4762", "M8", "40", "ISO 4762-M10x40-8.8")>
+    <InlineData(2, "ISO 4026", "M8", "16", "ISO 4026-M10x20-8.8")>
+    Public Sub AScrewsNewSizeInACmSceneTakesTheRowNearestItsLength(ByVal iTab As Integer, ByVal strNorm As String, ByVal strSize As String,
+                                                                    ByVal strLength As String, ByVal strPN As String)
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Units = "cm"
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(iTab)
+        Pick(dlg.ComboNormative, strNorm)
+        Pick(dlg.ComboMeasure, strSize)
+        Pick(dlg.ComboLength, strLength)
+        dlg.btnOk.PerformClick()
+        Dim cPart As Object = Built(cDoc).Single()
+
+        Assert.True(If(iTab = 1, New Fasteners.Screw().ChangeMeasure(cPart, "M10"), New Fasteners.ScrewNoHead().ChangeMeasure(cPart, "M10")))
+
+        Assert.Equal(strPN, CType(cPart, HostShape).BOMPartNumber)
+    End Sub
+
+
     <Fact>
     Public Sub ACustomNutsNewSizeSetsItsParametersFromThatSizesRow()
         Dim strNorme As String = Path.Combine(Path.GetTempPath(), "Part021Custom" & Guid.NewGuid().ToString("N")) & "/"

@@ -136,7 +136,7 @@ Partial Public Class Screw
 
             If GetComponentData _
                    (strShadowLibrary & strFastenerFolder & m_strDataFile, _
-                    strNewMeasure, m_dblL, m_iUnit, strResults) Then
+                    strNewMeasure, ConvertFromPageUnitToUnit(objShape.page, m_dblL, m_iUnit), m_iUnit, strResults) Then
 
                 m_strPNData = strResults(strResults.Length - 1).Trim
 

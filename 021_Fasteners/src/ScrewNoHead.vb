@@ -711,7 +711,7 @@ Public Class ScrewNoHead
 
             End If
 
-            If DataUtils.GetComponentData(strPath & strFile & Me.m_strDataFile, strNewMeasure, m_dblL, m_iUnit, strValues) Then
+            If DataUtils.GetComponentData(strPath & strFile & Me.m_strDataFile, strNewMeasure, Utils.ConvertFromPageUnitToUnit(objShape.page, Me.m_dblL, Me.m_iUnit), m_iUnit, strValues) Then
                 'ricavo il valore di D/DADM
                 m_strPNData = strValues(strValues.Length - 1).Trim
 
