@@ -486,6 +486,23 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub TheDefinedExcelFilesSkipAMalformedField()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        Dim strFile As String = MakeWorkbook(strFolder, 40)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
+        cSet.Items.Add(New HostProp With {.Name = "Field1", .Value = "Length|Parameter"})
+        cSet.Items.Add(New HostProp With {.Name = "Field2", .Value = "Length|Parameter|" & strFolder & "|Sizes.xlsx|Sizes|B2"})
+        cBolt.AttributeSets.Add(cSet)
+        Try
+            Assert.Equal({strFolder & "\Sizes.xlsx"}, NorveNix.IPROActivePart.GetDefinedExcelFiles(cBolt))
+        Finally
+            Directory.Delete(strFolder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AddedExcelParametersReadTheirCellsWithTheirUnits()
         Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
         Dim strFile As String = Path.Combine(strFolder, "Params.xlsx")

@@ -947,9 +947,9 @@ NothingFound:
         If Not strExcel Is Nothing Then
             For i As Integer = 0 To strExcel.Length - 1
                 Dim arrTemp() As String
-                arrTemp = strExcel(i).Split("|")
 
                 If strExcel(i) <> "" Then
+                    arrTemp = strExcel(i).Split("|")
                     Dim strIdElement As String
                     Dim strElementName As String
                     Dim strPath As String
