@@ -503,6 +503,26 @@ Public Class Part005Tests
     End Sub
 
     <Fact>
+    Public Sub AFileMovedIsFoundInTheSecondSearchFolder()
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        Dim strOther As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
+        MakeWorkbook(strFolder, 40)
+        Dim strOld As String = NorveNix.GetExcelSearchFolders()
+        NorveNix.SetExcelSearchFolders(strOther & vbCrLf & strFolder)
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cBolt As HostShape = cDoc.FindByName("Bolt")
+        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
+        cSet.Items.Add(New HostProp With {.Name = "Field1", .Value = "Length|Parameter|" & strOther & "|Sizes.xlsx|Sizes|B2"})
+        cBolt.AttributeSets.Add(cSet)
+        Try
+            Assert.Equal({strFolder & "\Sizes.xlsx"}, NorveNix.IPROActivePart.GetDefinedExcelFiles(cBolt))
+        Finally
+            NorveNix.SetExcelSearchFolders(If(strOld, ""))
+            Directory.Delete(strFolder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AddedExcelParametersReadTheirCellsWithTheirUnits()
         Dim strFolder As String = Path.Combine(Path.GetTempPath(), "p005-" & Guid.NewGuid().ToString("N"))
         Dim strFile As String = Path.Combine(strFolder, "Params.xlsx")
