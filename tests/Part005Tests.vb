@@ -516,6 +516,11 @@ Public Class Part005Tests
         cBolt.AttributeSets.Add(cSet)
         Try
             Assert.Equal({strFolder & "\Sizes.xlsx"}, NorveNix.IPROActivePart.GetDefinedExcelFiles(cBolt))
+            Dim strMsg As String = ""
+            ActivePartOf(cDoc).UpdateParametersDrivedByExcel(cBolt, strMsg)
+            Assert.Equal("", strMsg)
+            Assert.Equal(40.0, ParamOf(cBolt, "Length"))
+            Assert.Equal("B-40", cBolt.BOMPartNumber)
         Finally
             NorveNix.SetExcelSearchFolders(If(strOld, ""))
             Directory.Delete(strFolder, True)

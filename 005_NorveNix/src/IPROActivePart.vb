@@ -1570,7 +1570,7 @@ NothingFound:
                                 If strAppPath <> "" Then
                                     Dim arrFolders() As String
                                     Dim iLen As System.Int32
-                                    arrFolders = strAppPath.Split(vbCrLf)
+                                    arrFolders = strAppPath.Split(New Char() {ControlChars.Cr, ControlChars.Lf})
                                     iLen = arrFolders.Length
                                     For iFold As Integer = 0 To iLen - 1
                                         If arrFolders(iFold) <> "" Then
