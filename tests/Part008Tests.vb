@@ -131,6 +131,21 @@ Public Class Part008Tests
         Assert.Contains("Z_MODEL_STEP", File.ReadAllText(Path.Combine(OutDir, "Shaft_2.stp")))
     End Sub
 
+    ''' <summary>An unsaved scene (no file name), STEP and STL checked, STL's keep-in-native-folder
+    ''' stored on: the toggle stays off for both, and both files go to the output folder.</summary>
+    <Fact>
+    Public Sub UnsavedSceneExportsToTheOutputFolder()
+        SaveSetting("IronPROXT-IPROExport", "DlgExport", "Type2", "1")
+        SaveSetting("IronPROXT-IPROExport", "DlgExport", "Type5", "1")
+        SaveSetting("IronPROXT-IPROExport", "DlgExport5", "UseOutputDir", "1")
+        Dim app As New HostApp(True)
+        Dim doc As HostDoc = app.NewDoc()
+        doc.Selection.Add(doc.Root.AddChild("part", "Shaft"))
+        Dim dlg = ShowExport(app)
+        dlg.btnExport.PerformClick()
+        Assert.Equal(2, Exported().Length)
+    End Sub
+
     ''' <summary>The VRML tab (index 4) exports VRML with the VRML options, VRML 2.0 as ticked.</summary>
     <Fact>
     Public Sub VrmlTabExportsVrmlWithItsOwnOptions()

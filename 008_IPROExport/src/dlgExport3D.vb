@@ -524,7 +524,8 @@ Public Class dlgExport3D
         Try
             ' The output folder defaults to "C:\Temp" for a format not yet used.
             txtDir.Text = GetSetting("IronPROXT-IPROExport", "DlgExport" & iindex, "OutputDir", "C:\Temp")
-            ToggleKeepInNativeFolder.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport", "DlgExport" & iindex, "UseOutputDir", "0")))
+            ' Load disables the toggle for a document without a file; it then stays cleared.
+            ToggleKeepInNativeFolder.Checked = ToggleKeepInNativeFolder.Enabled AndAlso CBool(Val(GetSetting("IronPROXT-IPROExport", "DlgExport" & iindex, "UseOutputDir", "0")))
 
             ComboACISVersion.SelectedIndex = Val(GetSetting("IronPROXT-IPROExport", "DlgExport", "ACISVersion", "0"))
             ComboParasolidVersion.SelectedIndex = Val(GetSetting("IronPROXT-IPROExport", "DlgExport", "ParasolidVersion", "0"))
