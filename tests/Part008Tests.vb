@@ -131,6 +131,16 @@ Public Class Part008Tests
         Assert.Contains("Z_MODEL_STEP", File.ReadAllText(Path.Combine(OutDir, "Shaft_2.stp")))
     End Sub
 
+    ''' <summary>An export that fails (a folder holds the file's name) says so.</summary>
+    <Fact>
+    Public Sub FailedExportIsReported()
+        SaveSetting("IronPROXT-IPROExport", "DlgExport", "Type2", "1")
+        Directory.CreateDirectory(Path.Combine(OutDir, "Shaft.stp"))
+        Dim dlg = ShowExport(OpenScene(MakeScene(), "Shaft"))
+        Dim texts = Dialogs.Messages(Sub() dlg.btnExport.PerformClick())
+        Assert.Single(texts)
+    End Sub
+
     ''' <summary>An unsaved scene (no file name), STEP and STL checked, STL's keep-in-native-folder
     ''' stored on: the toggle stays off for both, and both files go to the output folder.</summary>
     <Fact>

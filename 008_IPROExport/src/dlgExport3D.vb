@@ -838,6 +838,7 @@ Public Class dlgExport3D
                     If cIZAssembly Is Nothing = False Then cIZAssembly.Export(strDirSaveTo & "\" & strBasename & extFile, imp)
                     If cIZPart Is Nothing = False Then cIZPart.Export(strDirSaveTo & "\" & strBasename & extFile, imp)
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, "IPROExport", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
                 If bFixValue Then RestoreElementName(cIZElm)
