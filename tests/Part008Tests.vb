@@ -248,6 +248,28 @@ Public Class Part008Tests
         Assert.Contains(Path.Combine(strScenes, "sub", "two.ics"), lines)
     End Sub
 
+    ''' <summary>A folder search goes on past a subfolder it may not read (as a user other than root).</summary>
+    <Fact>
+    Public Sub SearchGoesOnPastAnUnreadableSubfolder()
+        Dim strScenes As String = Path.Combine(m_strDir, "scenes")
+        For Each s In {"a", "b", "c", "d"}
+            Directory.CreateDirectory(Path.Combine(strScenes, s))
+            File.WriteAllText(Path.Combine(strScenes, s, s & ".ics"), "<scene />")
+        Next
+        Directory.CreateDirectory(Path.Combine(strScenes, "denied"))
+        Process.Start("chmod", "000 " & Path.Combine(strScenes, "denied")).WaitForExit()
+        Dim found As New List(Of String)
+        Dim bw As New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}
+        AddHandler bw.ProgressChanged, Sub(o, e) found.AddRange(CType(e.UserState, FileInfo()).Select(Function(f) f.Name))
+        Try
+            GetType(IPROExport.dlgExplorer).GetMethod("getICSFIles", BindingFlags.NonPublic Or BindingFlags.Instance).
+                Invoke(New IPROExport.dlgExplorer, {New DirectoryInfo(strScenes), bw, New ComponentModel.DoWorkEventArgs(Nothing)})
+        Finally
+            Process.Start("chmod", "755 " & Path.Combine(strScenes, "denied")).WaitForExit()
+        End Try
+        Assert.Equal({"a.ics", "b.ics", "c.ics", "d.ics"}, found.OrderBy(Function(n) n).ToArray())
+    End Sub
+
     ''' <summary>Activating a scene shows its custom properties, read through the DSOFile object
     ''' loaded from the application's bin folder.</summary>
     <Fact>

@@ -219,7 +219,11 @@ Public Class dlgExplorer
                         ' The search is depth-first. Files in subfolders are reported before the
                         ' files of the folder itself.
                         For Each item As System.IO.DirectoryInfo In subdirectories
-                            getICSFIles(item, worker, e)
+                            ' A subfolder that cannot be read is skipped; its siblings are still searched.
+                            Try
+                                getICSFIles(item, worker, e)
+                            Catch ex As Exception
+                            End Try
                         Next
                     End If
                 Catch ex As Exception
