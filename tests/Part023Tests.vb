@@ -257,4 +257,27 @@ Public Class Part023Tests
         Assert.Equal(0.1, dA)
     End Sub
 
+    <Fact>
+    Public Sub TheStandardsPastABlankLineAreListed()
+        ' A standards file with a blank line between its two standards.
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "p023-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(strDir, "Norme", "Grooves"))
+        File.WriteAllLines(Path.Combine(strDir, "Norme", "Grooves", "Grooves.ini"), {"1|DIN 509|DIN509_E.dat|E|1", "", "5|DIN 76|DIN76_AB.dat|A-B|5"})
+        Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("NormeDir", strDir & "/")
+        End Using
+        Try
+            Dim cCombo As New ComboBox
+            Assert.True(LanteVo.DataUtils.populateComboNormative(cCombo))
+            Assert.Equal({"DIN 509", "DIN 76"}, cCombo.Items.Cast(Of Object)().Select(Function(o) o.ToString()).ToArray())
+            Assert.True(LanteVo.DataUtils.populateComboTypes(cCombo, "DIN 76"))
+            Assert.Equal(1, cCombo.Items.Count)
+        Finally
+            Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+                k.SetValue("NormeDir", Path.Combine(RepoRoot, "DataFiles") & "/")
+            End Using
+            Directory.Delete(strDir, True)
+        End Try
+    End Sub
+
 End Class

@@ -44,18 +44,17 @@ Module DataUtils
                         If Not strLine.StartsWith("#"c) Then
                             'splits the line in substrings.
                             Dim substrings() As String = strLine.Split(separator, StringSplitOptions.None)
-                            If substrings.Length > 0 Then
+                            ' Lines with fewer than five fields (a blank line among them) are
+                            ' skipped.
+                            If substrings.Length > 4 Then
                                 ' Deduplicates by standard name: only the first line for each name
                                 ' is added, even if later lines carry other values.
                                 Dim nPos As Integer = cCombo.FindStringExact(substrings(1).Trim)
                                 If nPos < 0 Then
-                                    ' Needs at least five fields; a shorter or blank line throws,
-                                    ' ending the read with False while the items already added
-                                    ' stay in the combo.
                                     cCombo.Items.Add(New NormativeData(substrings(1).Trim, substrings(2).Trim, substrings(3).Trim, CInt(Val(substrings(4).Trim))))
                                 End If
-                                ' True as soon as one non-comment line has been processed, even if
-                                ' it added nothing new.
+                                ' True as soon as one line of five fields has been processed, even
+                                ' if it added nothing new.
                                 bOk = True
                             End If
                         End If
@@ -97,7 +96,7 @@ Module DataUtils
                         If Not strLine.StartsWith("#"c) Then
                             'splits the line in substrings.
                             Dim substrings() As String = strLine.Split(separator, StringSplitOptions.None)
-                            If substrings.Length > 0 Then
+                            If substrings.Length > 4 Then
 
                                 ' Exact, case-sensitive match on the trimmed name column.
                                 If substrings(1).Trim = strNormName Then
