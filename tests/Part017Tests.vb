@@ -262,6 +262,32 @@ Public Class Part017Tests
         Assert.InRange(cCurves(7).Args(1), 0.0, cCurves(2).Args(1))
     End Sub
 
+    ''' <summary>A double row ball bearing (type 4) of bore 40, outside 80 and thickness 23 is built 30.2 mm thick in an inch scene too.</summary>
+    <Fact>
+    Public Sub AWideDoubleRowBallBearingInAnInchSceneIsBuiltWithItsMillimetreThickness()
+        Dim strNorme As String = Path.Combine(Path.GetTempPath(), "p017-" & Guid.NewGuid().ToString("N")) & "/"
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(RepoRoot, "DataFiles", "Norme"), strNorme & "Norme")
+        File.AppendAllText(strNorme & "Norme/UNI/Bearings/Ball62.dat", "4208|40|80|23|30.7|24|9500|0.54|9|#Seal=Open|4208" & vbLf)
+        CodeKey("").SetValue("NormeDir", strNorme)
+        SaveSetting("IronPROXT-Bearings", "Bearings", "Component1", "4")
+        SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "4")
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p017-" & Guid.NewGuid().ToString("N") & ".ics")
+        File.WriteAllText(strFile, File.ReadAllText(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics")).Replace("units=""mm""", "units=""in"""))
+        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
+        File.Delete(strFile)
+        Dim dlg As Cuscinetti.dlgBearings = Nothing
+        Messages(Sub() dlg = DropOnShaft(cDoc))
+        dlg.ComboDiamInt.SelectedItem = "40"
+        Assert.Equal("4208", dlg.txtCode.Text)
+        dlg.btnOk.PerformClick()
+        Directory.Delete(strNorme, True)
+
+        Dim cBearing As HostShape = Bearings(cDoc).Single()
+        Assert.Equal("BD4208", cBearing.BOMPartNumber)
+        ' The outside ring's profile rises from 0 to the thickness, in metres.
+        Assert.Equal(0.0302, cBearing.Children(1).Children(0).Component(3).Profile.Component(3).Curves(2).Args(1), 9)
+    End Sub
+
     ''' <summary>A bearing built as a part is one of the suite's bearings: selecting it while another is edited moves the editor to it.</summary>
     <Fact>
     Public Sub SelectingAnotherBearingPartWhileEditingMovesTheEditorToIt()

@@ -1245,7 +1245,7 @@ Public Class IPBallBearing
                     Utils.ConverArrayFromMMToScene(m_objShapeMain.page, dblOuterDimensions, dblScenaDimensions)
 
                     If (dblThickness2 > 0) Then
-                        dblScenaDimensions(3) = dblThickness2
+                        dblScenaDimensions(3) = Utils.ConvertMMtoScene(m_objShapeMain.page, dblThickness2)
                         m_dblThickness = dblThickness2
                     End If
 
