@@ -94,6 +94,23 @@ Public Class Part022Tests
         Assert.Equal({0.15, 0.02, 0.01}, Rounded(cGear.GlobalMatrix.Skip(12).Take(3)))
     End Sub
 
+
+    <Fact>
+    Public Sub ASpurWithHollowsInCentimetresCutsThemBetweenTheHubAndTheRoot()
+        Dim cDoc As HostDoc = OpenScene("cm")
+        Dim dlg As PROGears.dlgGears = DropOnPlate(cDoc)
+        dlg.ComboSpurM.SelectedItem = "2"
+        dlg.ComboSpurZ.SelectedItem = "30"
+        dlg.txtSpurA.Text = "0"
+        dlg.txtSpurDM.Text = "30"
+        dlg.btnOk.PerformClick()
+
+        ' The first line of the profile runs from the hub radius (15 mm) halfway to the root radius
+        ' (27.5 mm): 21.25 mm.
+        Dim cHollows As HostShape = Named(cDoc, "SG-M2-Z30").Children.Single(Function(s) s.Name = "Hollows")
+        Dim cLine As HostComponent = cHollows.Comps.First(Function(c) c.HasProfile).Profile.Comps.First(Function(c) c.Curves.Count > 0)
+        Assert.Equal({0.015, 0.02125}, cLine.Curves.Take(2).Select(Function(c) Math.Round(c.Args(0), 9)).ToArray())
+    End Sub
     <Fact>
     Public Sub CancelBeforeApplyDeletesThePreviewGear()
         Dim cDoc As HostDoc = OpenScene()

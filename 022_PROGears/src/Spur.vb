@@ -1135,7 +1135,7 @@ Public Class Spur
         '
         'crea il profilo
         '
-        dblTraccia = (m_dblDf / 2 - dblHmozzo / 2) / 2
+        dblTraccia = (Utils.ConvertToSceneUnit(m_objShapePart.page, m_dblDf, m_iUnit) / 2 - dblHmozzo / 2) / 2
         'crea le linee del profilo della rotazione
         objFeature = objProfile.Components(IronCADCOMInterop.EyeShapeComponentTypes.EyeProfileLineShape).Add
         ' Internamente settiamo l'origine locale
