@@ -131,6 +131,13 @@ Public Class Part022Tests
     End Sub
 
     <Fact>
+    Public Sub AStubToothRackHasAnAddendumOfEightTenthsOfItsModule()
+        Dim cRack As New PROGears.Rack With {.Modulo = 2, .Ribassato = True}
+        Assert.Equal(1.6, cRack.Addendum, 9)
+        Assert.Equal(3.7, cRack.AltDente, 9)
+    End Sub
+
+    <Fact>
     Public Sub DroppingOnTwoSelectedSpursMovesTheSecondToTheirCentreDistance()
         Dim cDoc As HostDoc = OpenScene()
         DropOnPlate(cDoc).btnOk.PerformClick()

@@ -117,13 +117,13 @@ Public Class Rack
     End Property
 
     ''' <summary>
-    ''' When Ribassato is set, the addendum is fixed at 0.8 whatever the module. Otherwise it
-    ''' equals the module.
+    ''' When Ribassato is set, the addendum is 0.8 times the module (1.6 for module 2). Otherwise
+    ''' it equals the module.
     ''' </summary>
     Public ReadOnly Property Addendum() As Double
         Get
             If m_bRibassato Then
-                m_dblHa = 0.8
+                m_dblHa = 0.8 * m_dblM
             Else
                 m_dblHa = m_dblM
             End If
@@ -132,7 +132,7 @@ Public Class Rack
     End Property
 
     ''' <summary>
-    ''' Dedendum = addendum + module/4. Module 2 gives 2.5, or 1.3 when Ribassato is set.
+    ''' Dedendum = addendum + module/4. Module 2 gives 2.5, or 2.1 when Ribassato is set.
     ''' </summary>
     Public ReadOnly Property Dedendum() As Double
         Get
