@@ -255,6 +255,18 @@ Public Class Part024Tests
     End Sub
 
     <Fact>
+    Public Sub APartsSizesAlongTheAxesFollowItsTurn()
+        Dim cDoc As HostDoc = OpenScene()
+        ' The 200 x 100 x 20 plate turned 90 degrees about Z: 100 along X, 200 along Y, 20 along Z,
+        ' the through length along the hole's axis.
+        cDoc.FindByName("Plate").Rotate(3, Math.PI / 2)
+        Dim dX, dY, dZ As Double
+        Holes.Utils.GetSizeDim(cDoc.FindByName("Plate"), dX, dY, dZ)
+        Assert.Equal({100.0, 200.0, 20.0}, {Math.Round(dX, 9), Math.Round(dY, 9), Math.Round(dZ, 9)})
+        Assert.Equal(20.0, Holes.Utils.CalcValueOfThrough(cDoc.FindById(5)), 9)
+    End Sub
+
+    <Fact>
     Public Sub PostUpdateAppliesTheThreadTextureAgain()
         Dim cDoc As HostDoc = OpenScene()
         Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)

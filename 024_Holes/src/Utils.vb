@@ -213,7 +213,7 @@ Partial Module Utils
         ' position rotation and read back as a position. Math.Abs below removes the sign a
         ' rotation can introduce.
         If angleAxisPiece <> 0 Then
-            shtranform.ShiftLocal(axeZdim, axeYdim, axeXdim)
+            shtranform.ShiftLocal(axeXdim, axeYdim, axeZdim)
             shtranform.GetPosition(axeXpiece, axeYpiece, axeZpiece)
 
         Else
