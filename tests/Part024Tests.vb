@@ -239,6 +239,18 @@ Public Class Part024Tests
     End Sub
 
     <Fact>
+    Public Sub AnInchThreadedCounterdrillKeepsItsThreadsPerInch()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)
+                                                       d.OptHoleCDrill.Checked = True
+                                                       d.TabType.SelectedIndex = 1
+                                                       d.ComboUOM.SelectedIndex = 1
+                                                   End Sub)
+        Assert.Equal("CDHole.19x24", cHole.Name)
+        Assert.Equal(24, CInt(Data(cHole, 1, 51)))
+    End Sub
+
+    <Fact>
     Public Sub AThroughHoleTakesThePartsThicknessAndFollowsItOnUpdate()
         Dim cDoc As HostDoc = OpenScene()
         Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)

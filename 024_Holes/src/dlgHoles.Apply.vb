@@ -662,6 +662,7 @@ Partial Public Class dlgHoles
 
             cHole.isThread = True
             cHole.ThreadPitch = Val(Me.txtPitch.Text.Replace(",", "."))
+            cHole.ThreadPerInch = CInt(Val(ComboPitch.SelectedItem))
 
             cHole.isCallout = ToggleCallout.Checked
             If cHole.isCallout Then
