@@ -550,6 +550,30 @@ Public Class Part024Tests
     End Sub
 
     <Fact>
+    Public Sub ASizeChangeKeepsApplyOffWhileTheCounterboreIsAsDeepAsTheHole()
+        Dim dlg = DropHole(OpenScene())
+        Try
+            dlg.OptHoleCBore.Checked = True
+            dlg.ToggleLoadStandardAuto.Checked = False
+            dlg.ToggleSetC.Checked = True
+            dlg.ComboLength.Text = "15"
+            dlg.ComboCounterDepth.Text = "20"
+            Assert.False(dlg.btnApply.Enabled)
+            ' A size typed and left: the counterbore is still deeper than the hole.
+            dlg.ComboSTDDim.Text = "10.5"
+            GetType(Control).GetMethod("OnValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg.ComboSTDDim, {New System.ComponentModel.CancelEventArgs})
+            Assert.False(dlg.btnApply.Enabled)
+            Assert.False(dlg.btnOk.Enabled)
+            ' A size picked from the list doubles the length past the counterbore: Apply is back.
+            dlg.ComboSTDDim.SelectedIndex = dlg.ComboSTDDim.FindStringExact("10")
+            Assert.Equal("40", dlg.ComboLength.Text)
+            Assert.True(dlg.btnApply.Enabled)
+        Finally
+            dlg.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DrillingThePartsBelowAddsAThroughHoleToEachPartAlongTheAxis()
         Dim cDoc As HostDoc = OpenScene(Under)
         Dim cHole As HostShape = AppliedHole(cDoc, Sub(d)

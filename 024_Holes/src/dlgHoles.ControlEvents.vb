@@ -341,6 +341,8 @@ Partial Public Class dlgHoles
 		ComboSTDDim.Text = ComboSTDDim.SelectedItem.ToString.Trim
 		Call ComboSTDDim_Validating(ComboSTDDim, New System.ComponentModel.CancelEventArgs)
 		Call ComboCounterDiameter_Validating(ComboCounterDiameter, New System.ComponentModel.CancelEventArgs)
+		' The length that check may have doubled is set against the counter depth again.
+		Call ComboCounterDepth_Validating(ComboCounterDiameter, New System.ComponentModel.CancelEventArgs)
 	End Sub
 
 	''' <summary>
@@ -389,6 +391,10 @@ Partial Public Class dlgHoles
 				End If
 
 
+				' NOTIFICA RESET NORMALE
+				Me.ErrorProvider.SetError(Me.ComboSTDDim, "")
+				Me.btnApply.Enabled = True : Me.btnOk.Enabled = True
+
 				If Me.ToggleSetC.Enabled = True Then
 					If Me.ToggleSetC.Checked = True Then
 						Call ComboCounterDepth_Validating(ComboCounterDiameter, New System.ComponentModel.CancelEventArgs)
@@ -396,10 +402,6 @@ Partial Public Class dlgHoles
 						Call ComboCounterDiameter_Validating(ComboCounterDiameter, New System.ComponentModel.CancelEventArgs)
 					End If
 				End If
-
-				' NOTIFICA RESET NORMALE
-				Me.ErrorProvider.SetError(Me.ComboSTDDim, "")
-				Me.btnApply.Enabled = True : Me.btnOk.Enabled = True
 			Else ' ComboUOM.SelectedIndex <> 0   pollici
 				' Inch sizes have their own list of threads per inch, so the pitch list depends on
 				' the selected dimension.
