@@ -471,6 +471,22 @@ Public Class Part021Tests
 
 
     <Fact>
+    Public Sub ACustomNutReloadsItsNormFromTheCustomINI()
+        Dim strNorme As String = Path.Combine(Path.GetTempPath(), "Part021Custom" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strNorme & "Norme/UNI/Customs")
+        File.WriteAllLines(strNorme & "Norme/UNI/Customs/_CustomNuts.ini", {"MyNuts.dat|CN 1|Custom nut|Fasteners.mat"})
+        CodeKey("").SetValue("NormeDir", strNorme)
+        Dim cNut As New Fasteners.Nut() With {.IDTypeComponent = -1, .FileData = "MyNuts.dat"}
+
+        Assert.True(cNut.ReloadIniInformations())
+
+        Assert.Equal("CN 1", cNut.Normative)
+        Assert.Equal("Custom nut", cNut.NormativeDescription)
+        Directory.Delete(strNorme, True)
+    End Sub
+
+
+    <Fact>
     Public Sub CustomTitlesBeyondTheFreeSlotsReachTheCaller()
         Dim strDir As String = Path.Combine(Path.GetTempPath(), "Part021Titles" & Guid.NewGuid().ToString("N")) & "/"
         Directory.CreateDirectory(strDir)

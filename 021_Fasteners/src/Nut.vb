@@ -1126,7 +1126,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
         Else
             'Custom
             strIniFile = "_Custom" & GetLibraryINIFile(4)
-            strCommonPath = GetLibraryDataFolder(m_iIDNorma) & "Customs\"
+            strCommonPath = GetLibraryDataFolder(m_iIDNorma)
             If Not strCommonPath.EndsWith("\") Then
                 strCommonPath = strCommonPath & "\"
             End If
