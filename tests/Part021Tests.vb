@@ -693,6 +693,31 @@ Public Class Part021Tests
 
 
     <Fact>
+    Public Sub ASlottedSetScrewWithADogPointIsAsLongAsItsTableLength()
+        ' A table for type 6 (slotted, dog point): size |d|l|dp|n|t|P|chamfer angle|dog length|part number data.
+        Dim strNorme As String = Path.Combine(Path.GetTempPath(), "Part021Dog" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strNorme & "Norme/UNI/ScrewsND")
+        File.WriteAllLines(strNorme & "Norme/UNI/ScrewsND.ini", {"[6]", "Dog.dat|ISO 7435|Slotted set screws with long dog point|Fasteners.mat"})
+        File.WriteAllLines(strNorme & "Norme/UNI/ScrewsND/Dog.dat", {"<UNIT> MM", "M6 |6|20|4|1|2|1|90|3|7435-06"})
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        CodeKey("").SetValue("NormeDir", strNorme)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(2)
+        dlg.OptScrewND5.Checked = True
+        Pick(dlg.ComboNormative, "ISO 7435")
+        Pick(dlg.ComboMeasure, "M6")
+        Pick(dlg.ComboLength, "20")
+        dlg.btnOk.PerformClick()
+
+        ' The shank and the dog point below it: together as long as the table's 20 mm.
+        Dim cParts As List(Of HostShape) = Built(cDoc).Single().Descendants(False).ToList()
+        Dim dHeight = Function(strName As String) cParts.Single(Function(c) c.Name = strName).Size(2)
+        Assert.Equal(0.02, dHeight("Body") + dHeight("Head"), 9)
+        Directory.Delete(strNorme, True)
+    End Sub
+
+
+    <Fact>
     Public Sub AnM10SocketScrewsCounterboreComesFromTheM10Row()
         ' In a scene in inches, as the table is looked up in its own unit (millimetres).
         Dim cDoc As HostDoc = OpenScene()

@@ -1557,7 +1557,8 @@ Public Class ScrewNoHead
                 Me.m_dblDp = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(3)), Me.m_iUnit)
 
                 Me.m_dblSmDown = 90
-                Me.m_dblL = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(2)), Me.m_iUnit)
+                ' As for hexagon sockets, the shank is built without the dog point, which then ends at the full length.
+                Me.m_dblL = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(2)), Me.m_iUnit) - Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(8)), Me.m_iUnit)
 
                 Me.m_dblLInt = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), Me.m_iUnit)
                 Me.m_dblHInt = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(5)), Me.m_iUnit)
@@ -1576,6 +1577,7 @@ Public Class ScrewNoHead
                     GeometryUtils.CreateRecessRettangolare(m_objShapePart, 0, m_dblLInt, m_dblD, m_dblHInt)
                     GeometryUtils.CreaTestaCilindrica(m_objShapePart, m_dblL + m_dblCylH, m_dblCylD, m_dblCylH, 0)
                 End If
+                m_dblL += m_dblCylH
 
             Case ScrewTypes.ST_INTAGLIO_CONICA
                 Me.m_dblD = Utils.ConvertToSceneUnit(m_objShapePart.page, Val(strValues(1)), Me.m_iUnit)
