@@ -1577,7 +1577,7 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 m_rCal = Val(strValues(12))
                 m_r1Cal = Val(strValues(13))
                 If m_iUnit = ICUnit.icUnitMetric Then
-                    m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
+                    m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(14)), m_iUnit)
                 Else
                     'Elimino 25.4 dividendo val 1 per il passo
                     m_dblPasso = InchesToPageUnits(m_objShapePart.page, 1) / Val(strValues(14))
