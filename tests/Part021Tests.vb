@@ -471,6 +471,32 @@ Public Class Part021Tests
 
 
     <Fact>
+    Public Sub AFlatDomeBlindNutInACmSceneTakesItsDomeFromTheTableInMillimetres()
+        ' A table for type 6 (blind nut, flat dome): size |d|-|-|m|s|inner dome height|-|dome d|inner d|total height|-|r|r1|P|part number data.
+        Dim strNorme As String = Path.Combine(Path.GetTempPath(), "Part021Dome" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strNorme & "Norme/UNI/Nuts")
+        File.WriteAllLines(strNorme & "Norme/UNI/Nuts.ini", {"[6]", "Dome.dat|DIN 917|Hexagon cap nuts, low form|Fasteners.mat"})
+        File.WriteAllLines(strNorme & "Norme/UNI/Nuts/Dome.dat", {"<UNIT> MM", "M8 |8|0|0|6.5|13|6|0|12|10|15|0|0.5|0.3|1.25|917-08"})
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Units = "cm"
+        Dim dlg As Fasteners.dlgFasteners = DropOnPlate(cDoc)
+        CodeKey("").SetValue("NormeDir", strNorme)
+        dlg.TabTypes.SelectedTab = dlg.TabTypes.Tabs(4)
+        dlg.OptNut5.Checked = True
+        Pick(dlg.ComboNormative, "DIN 917")
+        Pick(dlg.ComboMeasure, "M8")
+        dlg.btnOk.PerformClick()
+
+        ' The dome's profile: its inner height of 6 mm, its fillets of 0.5 and 0.3 mm.
+        Dim cDome As HostShape = Built(cDoc).Single().Descendants(False).Last(Function(c) c.Name = "Body")
+        Dim cPath As HostComponent = cDome.Components(IronCADCOMInterop.EyeShapeComponentTypes.triProfile).Item(1).Profile.Components(IronCADCOMInterop.EyeShapeComponentTypes.triPath).Item(1)
+        Assert.Contains(cPath.Curves, Function(c) c.Kind = "line" AndAlso c.Args(0) = 0 AndAlso Math.Abs(c.Args(1) - 0.006) < 0.000000001)
+        Assert.Equal({0.0005, 0.0005, 0.0003}, cPath.Curves.Where(Function(c) c.Kind = "fillet").Select(Function(c) Math.Round(c.Args(1), 9)))
+        Directory.Delete(strNorme, True)
+    End Sub
+
+
+    <Fact>
     Public Sub ACustomNutReloadsItsNormFromTheCustomINI()
         Dim strNorme As String = Path.Combine(Path.GetTempPath(), "Part021Custom" & Guid.NewGuid().ToString("N")) & "/"
         Directory.CreateDirectory(strNorme & "Norme/UNI/Customs")

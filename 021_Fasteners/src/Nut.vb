@@ -1573,9 +1573,9 @@ ProgId("Fasteners.Nut")> Public Class Nut
                 ' The dome height is measured above the hexagon: total height minus hexagon
                 ' height.
                 m_hCal = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(10)), m_iUnit) - ConvertToSceneUnit(m_objShapePart.page, Val(strValues(4)), m_iUnit)
-                m_hCalInt = Val(strValues(6))
-                m_rCal = Val(strValues(12))
-                m_r1Cal = Val(strValues(13))
+                m_hCalInt = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(6)), m_iUnit)
+                m_rCal = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(12)), m_iUnit)
+                m_r1Cal = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(13)), m_iUnit)
                 If m_iUnit = ICUnit.icUnitMetric Then
                     m_dblPasso = ConvertToSceneUnit(m_objShapePart.page, Val(strValues(14)), m_iUnit)
                 Else
