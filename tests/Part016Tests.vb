@@ -84,6 +84,26 @@ Public Class Part016Tests
         Assert.Equal("NBR", Prop(cRing, "Elastomer"))
         Assert.Equal("20x35x7", Prop(cRing, "Measure"))
     End Sub
+
+    ''' <summary>A BOM template with &lt;X&gt; takes the size row's last field (the part number data) on a new ring.</summary>
+    <Fact>
+    Public Sub ANewRingFillsThePartNumberDataPlaceholderFromItsRow()
+        Dim strNorme As String = Path.Combine(Path.GetTempPath(), "p016-" & Guid.NewGuid().ToString("N")) & "/"
+        Directory.CreateDirectory(strNorme & "Norme/UNI/AnelliTenuta")
+        File.Copy(RepoRoot & "/DataFiles/Norme/UNI/AnelliTenuta.ini", strNorme & "Norme/UNI/AnelliTenuta.ini")
+        File.Copy(RepoRoot & "/DataFiles/Norme/UNI/AnelliTenuta/DIN3760.dat", strNorme & "Norme/UNI/AnelliTenuta/DIN3760.dat")
+        File.WriteAllText(strNorme & "Norme/UNI/IPRO_BOM.INI", "AnelliTenuta.ini;AT<X>@Seal <X>;Shaft seal <N> <X>;1" & vbCrLf)
+        CodeKey().SetValue("NormeDir", strNorme)
+        Dim cDoc As HostDoc = OpenScene()
+
+        DropOnShaft(cDoc).btnOk.PerformClick()
+
+        Dim cRing As HostShape = Rings(cDoc).Single()
+        Assert.Equal("AT203507", cRing.BOMPartNumber)
+        Assert.Equal("Shaft seal DIN 3760 A 203507", cRing.BOMDescription)
+        Assert.Equal("Seal 203507", cRing.Name)
+        Directory.Delete(strNorme, True)
+    End Sub
     <Fact>
     Public Sub DoubleClickingARingAndApplyingAnotherSizeRebuildsItInPlace()
         Dim cDoc As HostDoc = OpenScene()

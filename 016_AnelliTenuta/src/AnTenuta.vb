@@ -402,6 +402,8 @@ Public Class AnTenuta
         ' Reads the row for m_strCodice in unit m_iUnit. Entries starting with "#" carry extra
         ' custom properties.
         If GetComponentData(strLibFolder & strCmpFolder & m_strDataFile, m_strCodice, m_iUnit, strValues) = True Then
+            ' <X> resolves to the last field of the row, as LoadData reads it.
+            m_strPNData = strValues(strValues.Length - 1).Trim()
             Dim iCounter As Integer = 0
             ' ReDim Preserve to -1 empties the array so custom data from an earlier size does not
             ' survive. Each "#" entry has every "#" removed, for example "#Finish=Zinc" becomes
