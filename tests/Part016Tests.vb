@@ -128,6 +128,33 @@ Public Class Part016Tests
         Assert.Same(cRing, Rings(cDoc).Single())
     End Sub
 
+    ''' <summary>With two standards libraries, editing a ring of the second shows it, and picking the first moves the ring there.</summary>
+    <Fact>
+    Public Sub EditingARingOfTheSecondLibraryShowsItAndPickingTheFirstMovesIt()
+        Dim cKey As RegistryKey = CodeKey().CreateSubKey("ANTenuta")
+        m_saved.Add(Sub() CodeKey().DeleteSubKeyTree("ANTenuta", False))
+        For i As Integer = 0 To 1
+            cKey.SetValue("Norme#" & i, {"DIN", "ISO"}(i))
+            cKey.SetValue("Norme Dir#" & i, "\Norme\UNI\")
+        Next
+        cKey.SetValue("Data#0", "AnelliTenuta\")
+        cKey.SetValue("File INI#0", "AnelliTenuta.ini")
+        cKey.Close()
+        Dim cDoc As HostDoc = OpenScene()
+        Dim dlg As AnelliTenuta.dlgHolderRings = DropOnShaft(cDoc)
+        dlg.ComboNorma.SelectedIndex = 1
+        dlg.btnOk.PerformClick()
+        Dim cRing As HostShape = Rings(cDoc).Single()
+
+        Call New AnelliTenuta.AnTenuta().DblClick(cRing, 0, 0)
+        dlg = OpenDialog()
+        Assert.Equal(1, dlg.ComboNorma.SelectedIndex)
+        dlg.ComboNorma.SelectedIndex = 0
+        dlg.btnOk.PerformClick()
+
+        Assert.Equal(0, New AnelliTenuta.AnTenuta(cRing).IDNormativa)
+    End Sub
+
     <Fact>
     Public Sub CancelBeforeApplyDeletesThePreviewRing()
         Dim cDoc As HostDoc = OpenScene()

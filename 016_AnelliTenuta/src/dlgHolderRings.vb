@@ -782,11 +782,12 @@ Public Class dlgHolderRings
 
     ''' <summary>
     ''' The component type and norm are taken from the edited ring before the combos are refilled,
-    ''' because the lists depend on them.
+    ''' because the lists depend on them. The norm combo shows the ring's norm when the list holds it.
     ''' </summary>
     Private Sub updateDialog()
         m_iIDComponent = m_cCompToEdit.IDTypeComponent
         m_iIDNorma = m_cCompToEdit.IDNormativa
+        If m_iIDNorma < ComboNorma.Items.Count Then ComboNorma.SelectedIndex = m_iIDNorma
         dropBtnHRing.Appearance.Image = getHRingImage(m_iIDComponent - 1)
         populateComboNormative()
         Dim iPos As Integer
