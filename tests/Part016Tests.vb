@@ -85,15 +85,20 @@ Public Class Part016Tests
         Assert.Equal("20x35x7", Prop(cRing, "Measure"))
     End Sub
 
-    ''' <summary>A BOM template with &lt;X&gt; takes the size row's last field (the part number data) on a new ring.</summary>
-    <Fact>
-    Public Sub ANewRingFillsThePartNumberDataPlaceholderFromItsRow()
+    ''' <summary>A copy of the shipped library whose BOM templates use &lt;X&gt;, the size row's last field (the part number data).</summary>
+    Private Shared Function UsePNDataTemplates() As String
         Dim strNorme As String = Path.Combine(Path.GetTempPath(), "p016-" & Guid.NewGuid().ToString("N")) & "/"
         Directory.CreateDirectory(strNorme & "Norme/UNI/AnelliTenuta")
         File.Copy(RepoRoot & "/DataFiles/Norme/UNI/AnelliTenuta.ini", strNorme & "Norme/UNI/AnelliTenuta.ini")
         File.Copy(RepoRoot & "/DataFiles/Norme/UNI/AnelliTenuta/DIN3760.dat", strNorme & "Norme/UNI/AnelliTenuta/DIN3760.dat")
         File.WriteAllText(strNorme & "Norme/UNI/IPRO_BOM.INI", "AnelliTenuta.ini;AT<X>@Seal <X>;Shaft seal <N> <X>;1" & vbCrLf)
         CodeKey().SetValue("NormeDir", strNorme)
+        Return strNorme
+    End Function
+
+    <Fact>
+    Public Sub ANewRingFillsThePartNumberDataPlaceholderFromItsRow()
+        Dim strNorme As String = UsePNDataTemplates()
         Dim cDoc As HostDoc = OpenScene()
 
         DropOnShaft(cDoc).btnOk.PerformClick()
@@ -102,6 +107,31 @@ Public Class Part016Tests
         Assert.Equal("AT203507", cRing.BOMPartNumber)
         Assert.Equal("Shaft seal DIN 3760 A 203507", cRing.BOMDescription)
         Assert.Equal("Seal 203507", cRing.Name)
+        Directory.Delete(strNorme, True)
+    End Sub
+
+    ''' <summary>Selecting another ring while one is edited, then changing its BOM data alone, keeps its &lt;X&gt; filled.</summary>
+    <Fact>
+    Public Sub ARingSelectedWhileEditingKeepsItsPartNumberDataOnABOMChange()
+        Dim strNorme As String = UsePNDataTemplates()
+        Dim cDoc As HostDoc = OpenScene()
+        DropOnShaft(cDoc).btnOk.PerformClick()
+        Dim cFirst As HostShape = Rings(cDoc).Single()
+        Dim dlg As AnelliTenuta.dlgHolderRings = DropOnShaft(cDoc)
+        dlg.ComboDiamRing.SelectedItem = "40"
+        dlg.btnOk.PerformClick()
+        Dim cSecond As HostShape = Rings(cDoc).Single(Function(s) s IsNot cFirst)
+
+        Call New AnelliTenuta.AnTenuta().DblClick(cFirst, 0, 0)
+        dlg = OpenDialog()
+        cDoc.SelectItem(cSecond)
+        GetType(AnelliTenuta.dlgHolderRings).GetMethod("dlgHRings_Activated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg, {Nothing, EventArgs.Empty})
+        dlg.TogglePNPrefix.Checked = True
+        dlg.txtBOMPrefix.Text = "X-"
+        dlg.btnApply.PerformClick()
+
+        Assert.Equal("X-AT204007", cSecond.BOMPartNumber)
+        Assert.Equal("AT203507", cFirst.BOMPartNumber)
         Directory.Delete(strNorme, True)
     End Sub
     <Fact>

@@ -63,12 +63,13 @@ Public Class AnTenuta
 
     End Sub
     ''' <summary>
-    ''' Loads the stored parameters and BOM data from an existing shape. If the shape carries no
-    ''' ANTenuta data, the fields keep their defaults.
+    ''' Loads the stored parameters, the size row (as DblClick does) and BOM data from an existing
+    ''' shape. If the shape carries no ANTenuta data, the fields keep their defaults.
     ''' </summary>
     Public Sub New(ByVal objShapePart As Object)
         m_objShapePart = objShapePart
         GetData(m_objShapePart)
+        LoadData()
         GetBOMInformation()
     End Sub
 
