@@ -21,6 +21,9 @@ Public Class Part004Tests
         "<element id=""7"" kind=""assembly"" name=""Sub""><element id=""8"" kind=""part"" name=""Pin"" /><element id=""9"" kind=""part"" name=""Nut"" /></element>" &
         "</element></scene>"
 
+    ''' <summary>The scene with a 0.1 m wire "Path" along X from the origin.</summary>
+    Private Shared ReadOnly WIRE_SCENE As String = SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly""")
+
     Private Shared Function OpenScene(Optional ByVal strXml As String = SCENE) As HostDoc
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "p004-" & Guid.NewGuid().ToString("N") & ".ics")
         File.WriteAllText(strFile, strXml)
@@ -682,7 +685,7 @@ Public Class Part004Tests
 
     <Fact>
     Public Sub ClosingThePlacementDialogByItsCloseBoxRemovesThePreview()
-        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        Dim cDoc As HostDoc = OpenScene(WIRE_SCENE)
         Dim iAssemblies As Integer = cDoc.AllElements().Count(Function(e) e.Kind = "assembly")
         SelectNames(cDoc, "Pin", "Path")
         Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
@@ -697,7 +700,7 @@ Public Class Part004Tests
 
     <Fact>
     Public Sub ThePlacementDialogCancelsWithTheCountBoxCleared()
-        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        Dim cDoc As HostDoc = OpenScene(WIRE_SCENE)
         SelectNames(cDoc, "Pin", "Path")
         Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
         Dim dlg = OpenForm(Of LorraRia.dlgShapeAlongWire)()
@@ -713,7 +716,7 @@ Public Class Part004Tests
 
     <Fact>
     Public Sub OkWithoutACountKeepsTheIntelliShapeToPlace()
-        Dim cDoc As HostDoc = OpenScene(SCENE.Replace("<element id=""7"" kind=""assembly""", "<element id=""12"" kind=""wire"" name=""Path""><edge id=""13"" name=""Leg"" geometry=""line"" point=""0,0,0"" end=""0.1,0,0"" /></element><element id=""7"" kind=""assembly"""))
+        Dim cDoc As HostDoc = OpenScene(WIRE_SCENE)
         SelectNames(cDoc, "Boss", "Path")
         Call New LorraRia.ShapeUtils().PlaceElementAlongWire(HostHook.Drop(cDoc))
         Dim dlg = OpenForm(Of LorraRia.dlgShapeAlongWire)()

@@ -407,6 +407,15 @@ Public Class Part005Tests
         SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
     End Sub
 
+    ''' <summary>Links the shape's parameters to workbook cells as the data dialog stores them: one "FieldN" item a link.</summary>
+    Private Shared Sub LinkFields(ByVal cShape As HostShape, ParamArray strLinks() As String)
+        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
+        For i As Integer = 0 To strLinks.Length - 1
+            cSet.Items.Add(New HostProp With {.Name = "Field" & (i + 1), .Value = strLinks(i)})
+        Next
+        cShape.AttributeSets.Add(cSet)
+    End Sub
+
     ''' <summary>A workbook with a sheet "Sizes": B1 a part number, B2 a length.</summary>
     Private Shared Function MakeWorkbook(ByVal strFolder As String, ByVal dLength As Double) As String
         Directory.CreateDirectory(strFolder)
@@ -455,12 +464,8 @@ Public Class Part005Tests
         MakeWorkbook(strFolder, 40)
         Dim cDoc As HostDoc = OpenScene()
         Dim cBolt As HostShape = cDoc.FindByName("Bolt")
-        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
-        cSet.Items.Add(New HostProp With {.Name = "Field1", .Value = "Length|Parameter|" & strFolder & "|Sizes.xlsx|Sizes|B2"})
-        cBolt.AttributeSets.Add(cSet)
-        Dim cPlate As HostShape = cDoc.FindByName("Plate")
-        cPlate.AttributeSets.Add(New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"})
-        cPlate.AttributeSets(0).Items.Add(New HostProp With {.Name = "Field1", .Value = "PartNumber|PartNumber|" & strFolder & "|Missing.xlsx|Sizes|B1"})
+        LinkFields(cBolt, "Length|Parameter|" & strFolder & "|Sizes.xlsx|Sizes|B2")
+        LinkFields(cDoc.FindByName("Plate"), "PartNumber|PartNumber|" & strFolder & "|Missing.xlsx|Sizes|B1")
         Try
             Dim objHook As Object = HostHook.Drop(cDoc)
             ActivePartOf(cDoc).RefreshExcelDrivedParameters(objHook, cDoc.App, objHook.application)
@@ -491,10 +496,7 @@ Public Class Part005Tests
         Dim strFile As String = MakeWorkbook(strFolder, 40)
         Dim cDoc As HostDoc = OpenScene()
         Dim cBolt As HostShape = cDoc.FindByName("Bolt")
-        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
-        cSet.Items.Add(New HostProp With {.Name = "Field1", .Value = "Length|Parameter"})
-        cSet.Items.Add(New HostProp With {.Name = "Field2", .Value = "Length|Parameter|" & strFolder & "|Sizes.xlsx|Sizes|B2"})
-        cBolt.AttributeSets.Add(cSet)
+        LinkFields(cBolt, "Length|Parameter", "Length|Parameter|" & strFolder & "|Sizes.xlsx|Sizes|B2")
         Try
             Assert.Equal({strFolder & "\Sizes.xlsx"}, NorveNix.IPROActivePart.GetDefinedExcelFiles(cBolt))
         Finally
@@ -511,9 +513,7 @@ Public Class Part005Tests
         NorveNix.SetExcelSearchFolders(strOther & vbCrLf & strFolder)
         Dim cDoc As HostDoc = OpenScene()
         Dim cBolt As HostShape = cDoc.FindByName("Bolt")
-        Dim cSet As New HostAttributeSet With {.Name = "IPROActivePart_DrivedFields"}
-        cSet.Items.Add(New HostProp With {.Name = "Field1", .Value = "Length|Parameter|" & strOther & "|Sizes.xlsx|Sizes|B2"})
-        cBolt.AttributeSets.Add(cSet)
+        LinkFields(cBolt, "Length|Parameter|" & strOther & "|Sizes.xlsx|Sizes|B2")
         Try
             Assert.Equal({strFolder & "\Sizes.xlsx"}, NorveNix.IPROActivePart.GetDefinedExcelFiles(cBolt))
             Dim strMsg As String = ""

@@ -242,10 +242,8 @@ Public Class Part017Tests
     Public Sub ADoubleDirectionThrustBearingInAnInchSceneHasTheMillimetreMiddleRing()
         SaveSetting("IronPROXT-Bearings", "Bearings", "Component3", "2")
         SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "2")
-        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p017-" & Guid.NewGuid().ToString("N") & ".ics")
-        File.WriteAllText(strFile, File.ReadAllText(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics")).Replace("units=""mm""", "units=""in"""))
-        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
-        File.Delete(strFile)
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Units = "in"
         Dim cBearing As HostShape = DropAndOk(cDoc, "2")
         Assert.Equal("TD51104", cBearing.BOMPartNumber)
         ' The groove arc of the middle ring's lower face, as in the mm scene (inside the 0.01-0.0175 m ring).
@@ -271,10 +269,8 @@ Public Class Part017Tests
         CodeKey("").SetValue("NormeDir", strNorme)
         SaveSetting("IronPROXT-Bearings", "Bearings", "Component1", "4")
         SaveSetting("IronPROXT-Bearings", "Bearings", "ComponentAct", "4")
-        Dim strFile As String = Path.Combine(Path.GetTempPath(), "p017-" & Guid.NewGuid().ToString("N") & ".ics")
-        File.WriteAllText(strFile, File.ReadAllText(Path.Combine(RepoRoot, "stubs", "IronCAD", "Scene.ics")).Replace("units=""mm""", "units=""in"""))
-        Dim cDoc As HostDoc = New HostApp(True).OpenDoc(strFile)
-        File.Delete(strFile)
+        Dim cDoc As HostDoc = OpenScene()
+        cDoc.Units = "in"
         Dim dlg As Cuscinetti.dlgBearings = Nothing
         Messages(Sub() dlg = DropOnShaft(cDoc))
         dlg.ComboDiamInt.SelectedItem = "40"
