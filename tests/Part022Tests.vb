@@ -138,6 +138,12 @@ Public Class Part022Tests
     End Sub
 
     <Fact>
+    Public Sub AStubToothSpurHasATipDiameterOfItsPitchDiameterPlusTwiceEightTenthsOfItsModule()
+        Dim cSpur As New PROGears.Spur With {.NumeroDenti = 20, .Modulo = 2, .Ribassato = True}
+        Assert.Equal(43.2, cSpur.DiamTesta, 9)
+    End Sub
+
+    <Fact>
     Public Sub DroppingOnTwoSelectedSpursMovesTheSecondToTheirCentreDistance()
         Dim cDoc As HostDoc = OpenScene()
         DropOnPlate(cDoc).btnOk.PerformClick()

@@ -184,10 +184,10 @@ Public Class Spur
     '
     Public ReadOnly Property DiamTesta() As Double
         Get
-            ' Uses the stored pitch diameter as it is, without recomputing it: d=40, m=2 gives 44.
-            ' This getter also refreshes m_dblDa, which the hollows and fast-mode code read
-            ' directly.
-            m_dblDa = m_dblD + (m_dblM * 2)
+            ' Uses the stored pitch diameter as it is, without recomputing it: d=40, m=2 gives 44,
+            ' or 43.2 for stub teeth (Ribassato). This getter also refreshes m_dblDa, which the
+            ' hollows and fast-mode code read directly.
+            m_dblDa = m_dblD + (Addendum * 2)
             DiamTesta = m_dblDa
         End Get
     End Property
