@@ -280,7 +280,7 @@ Public Class Part012Tests
     End Sub
 
     <Fact>
-    Public Sub SaveAsWritesTheSceneAndSaveThenWritesInPlaceWithoutADialog()
+    Public Sub SaveAsWritesTheSceneAndSaveThenWritesInPlaceWithoutADialogAndIsOffWithoutADocument()
         Dim saved As String = Path.Combine(m_temp, "Saved.ics")
         ClickWithDialog(Of dlgToolFile)("SaveAs", Sub(d)
                                                       d.txtPath.Text = saved
@@ -290,6 +290,8 @@ Public Class Part012Tests
         m_doc.Root.AddChild("part", "Washer")
         m_app.ClickCommand("Save")
         Assert.Contains("Washer", File.ReadAllText(saved))
+        m_app.CloseDoc(m_doc)
+        Assert.Throws(Of InvalidOperationException)(Sub() m_app.ClickCommand("Save"))
     End Sub
 
     <Fact>

@@ -616,7 +616,7 @@ Partial Public Class IPROStartup
     End Sub
 
     Private Sub cButtonSave_OnUpdate() Handles cButtonSave.OnUpdate
-        cButtonSave.Enabled = True
+        cButtonSave.Enabled = Not Me.m_cICapp.ActiveDoc Is Nothing
     End Sub
 
     Private Sub cButtonSaveAS_OnClick() Handles cButtonSaveAs.OnClick
