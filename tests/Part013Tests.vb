@@ -226,7 +226,7 @@ Public Class Part013Tests
     End Sub
 
     <Fact>
-    Public Sub ChangeSourcePointsEachDrawingAtTheSameFileInTheFolder()
+    Public Sub ChangeSourcePointsEachDrawingAtTheSameFileInTheFolderAndClosesIt()
         Dim strDrawing = MakeDrawing("A.icd")
         Dim strNoLink = MakeDrawing("NoLink.icd", "")
         Dim strFolder = Path.Combine(m_strDir, "new")
@@ -236,10 +236,11 @@ Public Class Part013Tests
         Assert.Contains("<link path=""" & strFolder & "\Bracket.ics"" />", File.ReadAllText(strDrawing))
         Assert.Contains(strDrawing & " Saved Succesfully", strReport)
         Assert.Contains("No Linked Scene found in " & strNoLink, strReport)
+        Assert.DoesNotContain(m_cApp.Main.Docs, Function(d) d.Path = strDrawing OrElse d.Path = strNoLink)
     End Sub
 
     <Fact>
-    Public Sub UpdateSourceReplacesTheLinkedScene()
+    Public Sub UpdateSourceReplacesTheLinkedSceneAndClosesTheDrawing()
         Dim strDrawing = MakeDrawing("B.icd")
         Dim strNew = Path.Combine(m_strDir, "Bracket2.ics")
 
@@ -247,6 +248,7 @@ Public Class Part013Tests
 
         Assert.Contains("<link path=""" & strNew & """ />", File.ReadAllText(strDrawing))
         Assert.Contains("Scene /old/Bracket.ics Replaced with " & strNew, strReport)
+        Assert.DoesNotContain(m_cApp.Main.Docs, Function(d) d.Path = strDrawing)
     End Sub
 
     <Fact>

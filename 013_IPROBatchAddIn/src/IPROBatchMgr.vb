@@ -942,6 +942,7 @@ Public Class IPROBatchMgr
                                     AddMessageToReport(Now() & "    <<Error in Elaboration " & strFileName & " >>" & vbCrLf & ex.Message & "<<End Error Description >>")
 
                                 End Try
+                                studioDoc.Close()
                             End If
                         End If
                     End If
@@ -2312,7 +2313,8 @@ EndFunction:
                             studioElement = studioSceneDocLocal.ImportModel(strLine, False)
                         Catch ex As Exception
                             AddMessageToReport(Now() & "    Unable to create :" & strExportFileName & "\" & strFileName)
-                            studioDoc.Close()
+                            If studioDoc IsNot Nothing Then studioDoc.Close()
+                            studioDoc = Nothing
                         End Try
                         Try
                             studioDoc.SaveAs(strExportFileName & "\" & strFileName)
@@ -2420,6 +2422,7 @@ EndFunction:
                             Catch ex As Exception
                                 AddMessageToReport(Now() & "      <<Error: " & ex.Message & " >>" & vbCrLf)
                             End Try
+                            studioDoc.Close()
                         End If
                     End If
                 Loop While strNextLine IsNot Nothing
