@@ -552,6 +552,8 @@ Partial Public Class dlgExport3D
                             If m_bProcessInterrupted Then
                                 vIzDoc.Close()
 
+                                m_objICApp.quit()
+                                m_objICApp = Nothing
                                 Exit Sub
                             End If
 
